@@ -1,0 +1,16 @@
+Imports Microsoft.Office.Interop
+Imports System.Web.Script.Serialization
+Imports Newtonsoft.Json
+
+Namespace Virtualisation
+''' <summary>
+''' A database key record with the same three text fields as C_Version.
+''' </summary>
+Class C_Clefs_bases
+
+    Public Property id As String
+    Public Property Version As String
+    Public Property Version2 As String
+
+End Class
+End Namespace

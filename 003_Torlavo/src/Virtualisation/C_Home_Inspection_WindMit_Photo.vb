@@ -1,0 +1,39 @@
+Namespace Virtualisation
+''' <summary>
+''' Photo slot for this home inspection: a reference, a button value and a description.
+''' </summary>
+Class C_Home_Inspection_WindMit_Photo
+    Private _ref As String
+    Private _ColoredButton As String
+    Private _Description As String
+    Public Property ref As String
+        Get
+            Return _ref
+        End Get
+        Set(value As String)
+            _ref = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Not set when the list is built from the stock data. Callers must assign it.
+    ''' </summary>
+    Public Property ColoredButton As String
+        Get
+            Return _ColoredButton
+        End Get
+        Set(value As String)
+            _ColoredButton = value
+        End Set
+    End Property
+
+    Public Property [Description] As String
+        Get
+            Return _Description
+        End Get
+        Set(value As String)
+            _Description = value
+        End Set
+    End Property
+End Class
+End Namespace

@@ -1,0 +1,25 @@
+Namespace Virtualisation
+Class Liste_Mold_Inspection_Photo
+
+    Private Shared _Mold_Inspection_Photo As List(Of C_Mold_Inspection_Photo)
+
+    Public Shared Sub Creer_Mold_Inspection_Photo()
+
+    End Sub
+
+    Public Shared Property Mold_Inspection_Photo() As List(Of C_Mold_Inspection_Photo)
+        Get
+            Return _Mold_Inspection_Photo
+        End Get
+        Set(ByVal value As List(Of C_Mold_Inspection_Photo))
+            _Mold_Inspection_Photo = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' This auto-property has its own hidden shared field. It never reads or writes
+    ''' _Mold_Inspection_Photo, so the two can hold different lists.
+    ''' </summary>
+    Public Shared Property Mold_Inspection_Photo_SansCreation As List(Of C_Mold_Inspection_Photo)
+End Class
+End Namespace

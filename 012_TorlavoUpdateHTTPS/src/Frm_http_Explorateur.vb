@@ -1,0 +1,325 @@
+Imports System.ComponentModel.ByteConverter
+Imports Torlavo.Fonction_Generales
+Imports Torlavo.Fonction_Communes
+Imports Torlavo.Variables_Couleur
+Imports System.Drawing.Drawing2D
+Imports VIBlend.Theme
+Imports VIBlend.Utilities
+Imports VIBlend.WinForms
+Imports VIBlend.WinForms.Controls
+Imports System.Threading
+Imports Newtonsoft.Json
+
+Partial Friend Class Frm_http_Explorateur
+
+    Inherits Form
+
+#Region "Invoke event"
+
+    ''' <summary>
+    ''' permet de changer l'icone globalement
+    ''' </summary>
+    Sub InvokeChangeControl_ChangeImage(_ImageKey As String)
+        ' The call is re-posted to the UI thread, and Exit Sub makes sure the body runs only once,
+        ' there.
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of String)(AddressOf InvokeChangeControl_ChangeImage), _ImageKey)
+            Exit Sub
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' modification de la jauge en tâche de fond
+    ''' </summary>
+    ''' <param name="percent_global">pourcentage de chargement</param>
+    ''' <param name="percent_file">latance traitée</param>
+    ''' <param name="speed">vitesse d'import</param>
+    Sub InvokeChangeControl_ProgressBar(percent_global As Integer, percent_file As Integer, speed As Double, speedinstantanee As Double, downladFileWrite As Long)
+        ' Invoke blocks this worker until the UI thread has run the call, so the UI thread must
+        ' never wait on a thread that reports progress here. Exit Sub keeps the body from also
+        ' running on the worker.
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of Integer, Integer, Double, Double, Long)(AddressOf InvokeChangeControl_ProgressBar), percent_global, percent_file, speed, speedinstantanee, downladFileWrite)
+            Exit Sub
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' affichage de l'erreur au téléchargement
+    ''' </summary>
+    ''' <param name="temps_attente_msecondes">temps avant de le masquer après affichage</param>
+    Sub InvokeChangeControl_ErreurConnexion(LlConnectError_Visible As Boolean, temps_attente_msecondes As Integer)
+        ' Same pattern: the body runs only on the UI thread, and the caller waits for it.
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of Boolean, Integer)(AddressOf InvokeChangeControl_ErreurConnexion), LlConnectError_Visible, temps_attente_msecondes)
+            Exit Sub
+        End If
+    End Sub
+
+#End Region
+
+#Region "Traduction"
+
+    Sub New()
+
+        ' Cet appel est requis par le concepteur.
+        ' Add any initialization after the InitializeComponent() call. 
+
+        InitializeComponent()
+        'définit la langue par défaut english = 0
+        Traduction(0)
+
+    End Sub
+    Sub Traduction(_Langue As C_Langues_Logiciel.C_Langue_Logiciel)
+
+        'appel de l'objet contenant les traductions
+        Dim c_langue As New C_Langues_Logiciel(_Langue)
+
+    End Sub
+
+#End Region
+
+#Region "Loading Form"
+    Dim _Timer_CmDLL_lance As Boolean
+    Dim _Timer_Upload_lance As Boolean
+    Private Sub FrameMainLoad(sender As Object, e As EventArgs) Handles Me.Load
+
+        'couleur de fond : couleur grise prédéfinie 
+        Me.BackColor = Transparente
+
+        ' Two spaces separate the title from the version.
+        Me.Text += "  " + Application.ProductVersion
+    End Sub
+#End Region
+
+#Region "Timer"
+
+    Private Sub Timer_CmDLL_Tick(sender As Object, e As EventArgs) Handles Timer_CmDLL.Tick
+
+    End Sub
+
+    Private Sub Timer_Upload_Tick(sender As Object, e As EventArgs) Handles Timer_Upload.Tick
+
+    End Sub
+
+
+#End Region
+
+#Region "Résultat"
+
+    Private Sub OnButtonClick(sender As Object, e As EventArgs)
+
+        ' CType throws if the sender is not a Button, so only buttons may be wired here; the check
+        ' below only catches Nothing.
+        Dim btn As Button = CType(sender, Button)
+        If btn Is Nothing = False Then
+            ' The choice is made on AccessibleName as set in the designer, so renaming it silently
+            ' disables the button.
+            Select Case btn.AccessibleName
+                Case = "ButtonEffacerSelection"
+                    Frm_ChoixDesComposants.Effacer_Tous_Choix()
+
+                Case = "ButtonEffacerTout"
+                    Frm_ChoixDesComposants.Effacer_Tous_Choix()
+
+            End Select
+        End If
+
+    End Sub
+
+    Private Shared Sub OnApplicationClose(sender As Object, e As FormClosingEventArgs)
+
+    End Sub
+
+    Private Sub ListView1_ColumnClick(sender As Object, e As System.Windows.Forms.ColumnClickEventArgs)
+
+    End Sub
+
+#Region "Connexion"
+
+
+
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+
+    End Sub
+
+    Private Sub Lancer_connexion_tread()
+
+        ' This runs on the worker thread, so the update goes through Invoke.
+        InvokeChangeControl_ProgressBar(0, 0, 0, 0, 0)
+        Me.Select()
+    End Sub
+
+    Public Sub Lancer_connexion()
+
+        ' This runs on the UI thread, so the gauge is set to 1 before the worker resets it to 0.
+        InvokeChangeControl_ProgressBar(1, 0, 0, 0, 0)
+
+
+        ' A new Thread is a foreground thread by default, so the process stays alive until it
+        ' returns even if the form is closed.
+        Dim thr As Thread = New Thread(AddressOf Lancer_connexion_tread)
+        thr.Start()
+
+
+    End Sub
+#End Region
+
+
+
+    Private Sub txt_mdp_KeyDown(sender As Object, e As KeyEventArgs) Handles txt_mdp.KeyDown
+        ' KeyData includes modifiers, so Shift+Enter or Ctrl+Enter do not start a connection.
+        If e.KeyData = Keys.Enter Then
+
+            ' Only the login must be filled in; an empty password still connects.
+            If Not String.IsNullOrEmpty(txt_login.Text) Then
+                'si la longueur du texte n'est pas nulle
+                'on lance un connect
+                Lancer_connexion()
+            Else
+                txt_login.Focus()
+            End If
+
+        End If
+    End Sub
+
+    Private Sub txt_mdp_TextChanged(sender As Object, e As EventArgs) Handles txt_mdp.TextChanged
+
+    End Sub
+
+    Private Sub DTGV_Acces_rapides_CellContentClick(sender As Object, e As DataGridViewCellEventArgs)
+#Disable Warning BC42016 ' Conversion implicite de 'Object' en 'String'.
+        ' Cells(1) is the path column of the quick-access grid.
+        rafraichir_repertoire(DTGV_Acces_rapides.CurrentRow.Cells(1).Value)
+#Enable Warning BC42016 ' Conversion implicite de 'Object' en 'String'.
+    End Sub
+
+    Private Sub DTGV_Acces_rapides_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs)
+#Disable Warning BC42016 ' Conversion implicite de 'Object' en 'String'.
+        rafraichir_repertoire(DTGV_Acces_rapides.CurrentRow.Cells(1).Value)
+#Enable Warning BC42016 ' Conversion implicite de 'Object' en 'String'.
+    End Sub
+
+    Private Sub rafraichir_repertoire(reperoire As String)
+        Liste_path = reperoire
+    End Sub
+
+
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+
+    End Sub
+
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
+
+    End Sub
+
+
+#End Region
+
+
+#Region "DTGV Fichiers"
+
+#Disable Warning BC42016 ' Conversion implicite de 'Object' en 'String'.
+    Private Sub DTGV_Fichiers_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DTGV_Fichiers.CellContentClick
+
+    End Sub
+
+    Dim MenuPrive As System.Windows.Forms.ContextMenuStrip
+    Dim DTGV_Fichiers_Rows_e_RowIndex As System.Windows.Forms.DataGridViewRow
+    Private Sub DTGV_Fichiers_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DTGV_Fichiers.CellClick
+
+        ' Header clicks give an index of -1, which would make Columns() throw.
+        If e.ColumnIndex < 0 OrElse e.RowIndex < 0 Then Exit Sub
+
+        ' Cases match column Name values from the designer and must be kept in step with them.
+        Select Case DTGV_Fichiers.Columns(e.ColumnIndex).Name
+
+            Case = "DTGV_Fichiers_Download"
+
+
+            Case = "DTGV_Fichiers_delete"
+
+                'attribution de la valeur de la cellule correspondante à la sélection de la ligne
+
+                DTGV_Fichiers_Rows_e_RowIndex = DTGV_Fichiers.Rows(e.RowIndex)
+
+
+            Case = "ColNom"
+
+
+            Case = "DTGV_Fichiers_Options"
+
+
+        End Select
+
+    End Sub
+
+    Private Sub DTGV_Fichiers_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DTGV_Fichiers.CellMouseDown
+
+        If e.ColumnIndex < 0 OrElse e.RowIndex < 0 Then Exit Sub
+
+        If e.Button = Windows.Forms.MouseButtons.Right = True Then
+
+            Select Case DTGV_Fichiers.Columns(e.ColumnIndex).Name
+
+                Case = "DTGV_Fichiers_Download"
+
+
+                Case = "DTGV_Fichiers_delete"
+
+                    'attribution de la valeur de la cellule correspondante à la sélection de la ligne
+
+                    DTGV_Fichiers_Rows_e_RowIndex = DTGV_Fichiers.Rows(e.RowIndex)
+
+
+                Case = "ColNom"
+
+
+                Case = "DTGV_Fichiers_Options"
+
+
+            End Select
+
+
+        End If
+
+    End Sub
+
+    Private Sub MenuPriveDTGV_Fichiers_Click(sender As Object, e As ToolStripItemClickedEventArgs)
+
+        ' The menu item's AccessibleName must equal this string to be handled.
+        Select Case e.ClickedItem.AccessibleName
+
+            Case = "DTGV_Fichiers_delete"
+
+        End Select
+
+    End Sub
+    Private Sub DTGV_Fichiers_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DTGV_Fichiers.CellDoubleClick
+
+        If e.RowIndex < 0 OrElse DTGV_Fichiers.CurrentRow Is Nothing Then Exit Sub
+
+#Disable Warning BC42016 ' Conversion implicite de 'Object' en 'String'.
+        ' Cells(2) is the folder path column, so a double-click opens the row's folder.
+        rafraichir_repertoire(DTGV_Fichiers.CurrentRow.Cells(2).Value)
+#Enable Warning BC42016 ' Conversion implicite de 'Object' en 'String'.
+
+    End Sub
+
+
+    Private Sub DTGV_Fichiers_DragDrop(sender As Object, e As DragEventArgs) Handles DTGV_Fichiers.DragDrop
+
+    End Sub
+
+    Private Sub DTGV_Fichiers_DragDrop(Chemin_fichier As String, reperoire_distant As String)
+
+    End Sub
+
+    Private Sub DTGV_Fichiers_DragEnter(sender As Object, e As DragEventArgs) Handles DTGV_Fichiers.DragEnter
+
+    End Sub
+
+
+#End Region
+#Enable Warning BC42016 ' Conversion implicite de 'Object' en 'String'.
+End Class

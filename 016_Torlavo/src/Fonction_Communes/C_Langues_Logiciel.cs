@@ -1,0 +1,35 @@
+namespace Torlavo.Fonction_Communes
+{
+    public static class C_Langues_Logiciel
+    {
+        /// <summary>
+        /// Adding members at the end keeps the numeric values of existing ones, which matters if
+        /// they are stored or cast as integers.
+        /// </summary>
+        public enum C_Langue_Logiciel
+        {
+            Francais,
+            Anglais,
+            Espagnol
+        }
+        public enum C_Pays_Logiciel
+        {
+            France,
+            USA,
+            Espagne,
+            CANADA,
+            England,
+            Mexico,
+            Belgium,
+            Italy,
+            Switzerland,
+            Deutschland,
+        }
+        /// <summary>
+        /// Mutable static fields shared by the whole process; any change is seen by every form at
+        /// once.
+        /// </summary>
+        public static C_Langue_Logiciel Langue_Programme = C_Langue_Logiciel.Francais;
+        public static C_Pays_Logiciel Pays_Programme = C_Pays_Logiciel.France;
+    }
+}

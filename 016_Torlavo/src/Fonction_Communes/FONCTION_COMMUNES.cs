@@ -1,0 +1,3 @@
+namespace Torlavo.FONCTION_COMMUNES
+{
+}

@@ -1,0 +1,87 @@
+using Torlavo.Controles;
+
+using System.Windows.Forms;
+
+
+
+namespace Torlavo.Fonction_Communes
+
+{
+
+    /// <summary>
+    /// Sealed and static only; it holds the one key object the whole program shares.
+    /// </summary>
+    public sealed class C__Run_Module_fonction_communes
+
+    {
+
+        #region Code de la clef
+
+        /// <summary>
+        /// Built when the class first loads; the key inside stays null until something sets it.
+        /// </summary>
+        public static C__Run_class_fonctions C__Run_Clef_TORLAVO_fonctions = new C__Run_class_fonctions();
+
+
+
+        /// <summary>
+        /// Always returns true, whether a key has been set or not.
+        /// </summary>
+        public static bool C__Run_Clef_TORLAVO_fonctions_test()
+
+        {
+
+            return true;
+
+        }
+
+
+
+        #endregion
+
+
+
+    }
+
+
+
+    public class C__Run_class_fonctions
+
+    {
+
+        /// <summary>
+        /// Null until set; nothing here checks its format.
+        /// </summary>
+        private string _Clef_TORLAVO;
+
+
+
+        #region Code de la clef
+
+
+
+        public string Clef_TORLAVO
+
+        {
+
+            get { return _Clef_TORLAVO; }
+
+            set { _Clef_TORLAVO = value; }
+
+
+
+        }
+
+
+
+        #endregion
+
+
+
+
+
+    }
+
+
+
+}

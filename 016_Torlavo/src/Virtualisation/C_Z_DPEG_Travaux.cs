@@ -1,0 +1,28 @@
+namespace Torlavo.Virtualisation
+{
+    /// <summary>
+    /// One planned work item of a diagnosis, held as a single string.
+    /// </summary>
+    public class C_Z_DPEG_Travaux
+    {
+
+        #region _Valeur 
+
+        private string _Valeur;
+
+        public string Valeur
+        {
+
+            get
+            {
+                return this._Valeur;
+            }
+            set
+            {
+                this._Valeur = value;
+            }
+        }
+
+        #endregion
+    }
+}

@@ -1,0 +1,969 @@
+using System.Windows.Forms;
+using System.Runtime.CompilerServices;
+using Microsoft.VisualBasic.CompilerServices;
+using System.Management;
+
+namespace Torlavo.Virtualisation
+{
+    /// <summary>
+    /// One record: a key plus one hundred string values, each kept in its own field and exposed
+    /// through a property with the same number. There is no indexer or collection, so code that
+    /// picks a value by number has to name the property itself, for example Slot42 for the
+    /// forty-second value. Nothing here converts, trims or checks a value, so each property returns
+    /// exactly the string that was last assigned to it.
+    /// </summary>
+    public class C_Z_Hotel_H_Surfaces
+    {
+        /// <summary>
+        /// The key of the record. It stays null until a caller sets it. Nothing here makes it
+        /// unique, so two instances can carry the same key, and any matching by key happens outside
+        /// this class.
+        /// </summary>
+        private string _ClefComposant;
+        /// <summary>
+        /// Numbering starts at 1, not 0. SlotN always reads and writes _Data_N, so Slot1 uses this
+        /// field and Slot37 uses _Data_37. Keep that pairing when adding or renaming a slot, or a
+        /// value will land in the wrong position.
+        /// </summary>
+        private string _Data_1;
+        private string _Data_2;
+        private string _Data_3;
+        private string _Data_4;
+        private string _Data_5;
+        private string _Data_6;
+        private string _Data_7;
+        private string _Data_8;
+        private string _Data_9;
+        private string _Data_10;
+        private string _Data_11;
+        private string _Data_12;
+        private string _Data_13;
+        private string _Data_14;
+        private string _Data_15;
+        private string _Data_16;
+        private string _Data_17;
+        private string _Data_18;
+        private string _Data_19;
+        private string _Data_20;
+        private string _Data_21;
+        private string _Data_22;
+        private string _Data_23;
+        private string _Data_24;
+        private string _Data_25;
+        private string _Data_26;
+        private string _Data_27;
+        private string _Data_28;
+        private string _Data_29;
+        private string _Data_30;
+        private string _Data_31;
+        private string _Data_32;
+        private string _Data_33;
+        private string _Data_34;
+        private string _Data_35;
+        private string _Data_36;
+        private string _Data_37;
+        private string _Data_38;
+        private string _Data_39;
+        private string _Data_40;
+        private string _Data_41;
+        private string _Data_42;
+        private string _Data_43;
+        private string _Data_44;
+        private string _Data_45;
+        private string _Data_46;
+        private string _Data_47;
+        private string _Data_48;
+        private string _Data_49;
+        private string _Data_50;
+        private string _Data_51;
+        private string _Data_52;
+        private string _Data_53;
+        private string _Data_54;
+        private string _Data_55;
+        private string _Data_56;
+        private string _Data_57;
+        private string _Data_58;
+        private string _Data_59;
+        private string _Data_60;
+        private string _Data_61;
+        private string _Data_62;
+        private string _Data_63;
+        private string _Data_64;
+        private string _Data_65;
+        private string _Data_66;
+        private string _Data_67;
+        private string _Data_68;
+        private string _Data_69;
+        private string _Data_70;
+        private string _Data_71;
+        private string _Data_72;
+        private string _Data_73;
+        private string _Data_74;
+        private string _Data_75;
+        private string _Data_76;
+        private string _Data_77;
+        private string _Data_78;
+        private string _Data_79;
+        private string _Data_80;
+        private string _Data_81;
+        private string _Data_82;
+        private string _Data_83;
+        private string _Data_84;
+        private string _Data_85;
+        private string _Data_86;
+        private string _Data_87;
+        private string _Data_88;
+        private string _Data_89;
+        private string _Data_90;
+        private string _Data_91;
+        private string _Data_92;
+        private string _Data_93;
+        private string _Data_94;
+        private string _Data_95;
+        private string _Data_96;
+        private string _Data_97;
+        private string _Data_98;
+        private string _Data_99;
+        /// <summary>
+        /// This is the highest position, so the record holds exactly one hundred values plus the
+        /// key.
+        /// </summary>
+        private string _Data_100;
+
+        /// <summary>
+        /// NoInlining on the constructor and on every accessor stops the JIT from folding these
+        /// bodies into their callers. Each access therefore stays a real call that shows up in
+        /// stack traces and profiles. It has no effect on what is stored or returned.
+        /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public C_Z_Hotel_H_Surfaces()
+        {
+        }
+
+        /// <summary>
+        /// The getter hands back the same string reference the setter stored. Strings cannot be
+        /// changed in place, so sharing that reference cannot alter the record later.
+        /// </summary>
+        public string ClefComposant
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._ClefComposant; }
+            // Null, empty and repeated values are all accepted, and the last write wins. There is
+            // no locking. A single reference assignment is atomic in .NET, so a concurrent reader
+            // sees either the old string or the new one, never a mix of both.
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._ClefComposant = value; }
+        }
+
+        /// <summary>
+        /// This is the first of the hundred value slots. Like every slot, it reads null until
+        /// something is assigned, because the constructor sets nothing.
+        /// </summary>
+        public string Slot1
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_1; }
+            // The value is stored as given, with no length limit and no conversion. Numeric text
+            // keeps its original formatting, so a value written as "12,5" reads back as "12,5".
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_1 = value; }
+        }
+
+        public string Slot2
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_2; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_2 = value; }
+        }
+
+        public string Slot3
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_3; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_3 = value; }
+        }
+
+        public string Slot4
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_4; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_4 = value; }
+        }
+
+        public string Slot5
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_5; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_5 = value; }
+        }
+
+        public string Slot6
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_6; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_6 = value; }
+        }
+
+        public string Slot7
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_7; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_7 = value; }
+        }
+
+        public string Slot8
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_8; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_8 = value; }
+        }
+
+        public string Slot9
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_9; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_9 = value; }
+        }
+
+        public string Slot10
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_10; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_10 = value; }
+        }
+
+        public string Slot11
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_11; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_11 = value; }
+        }
+
+        public string Slot12
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_12; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_12 = value; }
+        }
+
+        public string Slot13
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_13; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_13 = value; }
+        }
+
+        public string Slot14
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_14; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_14 = value; }
+        }
+
+        public string Slot15
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_15; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_15 = value; }
+        }
+
+        public string Slot16
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_16; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_16 = value; }
+        }
+
+        public string Slot17
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_17; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_17 = value; }
+        }
+
+        public string Slot18
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_18; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_18 = value; }
+        }
+
+        public string Slot19
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_19; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_19 = value; }
+        }
+
+        public string Slot20
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_20; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_20 = value; }
+        }
+
+        public string Slot21
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_21; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_21 = value; }
+        }
+
+        public string Slot22
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_22; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_22 = value; }
+        }
+
+        public string Slot23
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_23; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_23 = value; }
+        }
+
+        public string Slot24
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_24; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_24 = value; }
+        }
+
+        public string Slot25
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_25; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_25 = value; }
+        }
+
+        public string Slot26
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_26; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_26 = value; }
+        }
+
+        public string Slot27
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_27; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_27 = value; }
+        }
+
+        public string Slot28
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_28; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_28 = value; }
+        }
+
+        public string Slot29
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_29; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_29 = value; }
+        }
+
+        public string Slot30
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_30; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_30 = value; }
+        }
+
+        public string Slot31
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_31; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_31 = value; }
+        }
+
+        public string Slot32
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_32; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_32 = value; }
+        }
+
+        public string Slot33
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_33; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_33 = value; }
+        }
+
+        public string Slot34
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_34; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_34 = value; }
+        }
+
+        public string Slot35
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_35; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_35 = value; }
+        }
+
+        public string Slot36
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_36; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_36 = value; }
+        }
+
+        public string Slot37
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_37; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_37 = value; }
+        }
+
+        public string Slot38
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_38; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_38 = value; }
+        }
+
+        public string Slot39
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_39; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_39 = value; }
+        }
+
+        public string Slot40
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_40; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_40 = value; }
+        }
+
+        public string Slot41
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_41; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_41 = value; }
+        }
+
+        public string Slot42
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_42; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_42 = value; }
+        }
+
+        public string Slot43
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_43; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_43 = value; }
+        }
+
+        public string Slot44
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_44; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_44 = value; }
+        }
+
+        public string Slot45
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_45; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_45 = value; }
+        }
+
+        public string Slot46
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_46; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_46 = value; }
+        }
+
+        public string Slot47
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_47; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_47 = value; }
+        }
+
+        public string Slot48
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_48; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_48 = value; }
+        }
+
+        public string Slot49
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_49; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_49 = value; }
+        }
+
+        public string Slot50
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_50; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_50 = value; }
+        }
+
+        public string Slot51
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_51; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_51 = value; }
+        }
+
+        public string Slot52
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_52; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_52 = value; }
+        }
+
+        public string Slot53
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_53; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_53 = value; }
+        }
+
+        public string Slot54
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_54; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_54 = value; }
+        }
+
+        public string Slot55
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_55; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_55 = value; }
+        }
+
+        public string Slot56
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_56; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_56 = value; }
+        }
+
+        public string Slot57
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_57; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_57 = value; }
+        }
+
+        public string Slot58
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_58; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_58 = value; }
+        }
+
+        public string Slot59
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_59; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_59 = value; }
+        }
+
+        public string Slot60
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_60; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_60 = value; }
+        }
+
+        public string Slot61
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_61; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_61 = value; }
+        }
+
+        public string Slot62
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_62; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_62 = value; }
+        }
+
+        public string Slot63
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_63; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_63 = value; }
+        }
+
+        public string Slot64
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_64; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_64 = value; }
+        }
+
+        public string Slot65
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_65; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_65 = value; }
+        }
+
+        public string Slot66
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_66; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_66 = value; }
+        }
+
+        public string Slot67
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_67; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_67 = value; }
+        }
+
+        public string Slot68
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_68; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_68 = value; }
+        }
+
+        public string Slot69
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_69; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_69 = value; }
+        }
+
+        public string Slot70
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_70; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_70 = value; }
+        }
+
+        public string Slot71
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_71; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_71 = value; }
+        }
+
+        public string Slot72
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_72; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_72 = value; }
+        }
+
+        public string Slot73
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_73; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_73 = value; }
+        }
+
+        public string Slot74
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_74; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_74 = value; }
+        }
+
+        public string Slot75
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_75; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_75 = value; }
+        }
+
+        public string Slot76
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_76; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_76 = value; }
+        }
+
+        public string Slot77
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_77; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_77 = value; }
+        }
+
+        public string Slot78
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_78; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_78 = value; }
+        }
+
+        public string Slot79
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_79; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_79 = value; }
+        }
+
+        public string Slot80
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_80; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_80 = value; }
+        }
+
+        public string Slot81
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_81; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_81 = value; }
+        }
+
+        public string Slot82
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_82; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_82 = value; }
+        }
+
+        public string Slot83
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_83; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_83 = value; }
+        }
+
+        public string Slot84
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_84; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_84 = value; }
+        }
+
+        public string Slot85
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_85; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_85 = value; }
+        }
+
+        public string Slot86
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_86; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_86 = value; }
+        }
+
+        public string Slot87
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_87; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_87 = value; }
+        }
+
+        public string Slot88
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_88; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_88 = value; }
+        }
+
+        public string Slot89
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_89; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_89 = value; }
+        }
+
+        public string Slot90
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_90; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_90 = value; }
+        }
+
+        public string Slot91
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_91; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_91 = value; }
+        }
+
+        public string Slot92
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_92; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_92 = value; }
+        }
+
+        public string Slot93
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_93; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_93 = value; }
+        }
+
+        public string Slot94
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_94; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_94 = value; }
+        }
+
+        public string Slot95
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_95; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_95 = value; }
+        }
+
+        public string Slot96
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_96; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_96 = value; }
+        }
+
+        public string Slot97
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_97; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_97 = value; }
+        }
+
+        public string Slot98
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_98; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_98 = value; }
+        }
+
+        public string Slot99
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_99; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_99 = value; }
+        }
+
+        /// <summary>
+        /// This is the last value slot; there is no Slot0 and no Slot101.
+        /// </summary>
+        public string Slot100
+        {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get { return this._Data_100; }
+            // The last write wins here as in the other ninety-nine slots. Assigning null clears
+            // the value, and after that the getter returns null, not an empty string.
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set { this._Data_100 = value; }
+        }
+    }
+}

@@ -1,0 +1,27 @@
+namespace Torlavo.Virtualisation
+{
+    /// <summary>
+    /// Holds one optional criterion with its result per star level, one to five. Unlike the
+    /// mandatory row it carries no conclusions.
+    /// </summary>
+    public class C_Z_Hotel_M_Resultats_CriteresCarte
+    {
+        private string _Critere;
+        private string _Une_Etoile;
+        private string _Deux_Etoiles;
+        private string _Trois_Etoiles;
+        private string _Quatre_Etoiles;
+        private string _Cinq_Etoiles;
+
+        /// <summary>
+        /// All values are unvalidated strings that start out null.
+        /// </summary>
+        public string Critere { get => _Critere; set => _Critere = value; }
+        public string Une_Etoile { get => _Une_Etoile; set => _Une_Etoile = value; }
+        public string Deux_Etoiles { get => _Deux_Etoiles; set => _Deux_Etoiles = value; }
+        public string Trois_Etoiles { get => _Trois_Etoiles; set => _Trois_Etoiles = value; }
+        public string Quatre_Etoiles { get => _Quatre_Etoiles; set => _Quatre_Etoiles = value; }
+        public string Cinq_Etoiles { get => _Cinq_Etoiles; set => _Cinq_Etoiles = value; }
+    }
+
+}

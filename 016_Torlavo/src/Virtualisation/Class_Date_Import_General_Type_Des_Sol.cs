@@ -1,0 +1,104 @@
+using Torlavo.Outils_VB;
+using System.Collections.Generic;
+using System.Data.SqlClient;
+
+namespace Torlavo.Virtualisation
+{
+	/// <summary>
+	/// A floor type entry: a room reference paired with a display name. Both stay null when built
+	/// with the empty constructor.
+	/// </summary>
+	public class C_General_Type_Sol
+	{
+		private string _refPieces;
+		private string _Nom;
+
+		public string refPieces
+		{
+			get { return _refPieces; }
+			set { _refPieces = value; }
+		}
+
+		public string Nom
+		{
+			get { return _Nom; }
+			set { _Nom = value; }
+		}
+
+		// ============== CONSTRUCTEURS =================
+
+		public C_General_Type_Sol()
+		{ }
+
+		/// <summary>
+		/// Stores both values exactly as given, with no check for null or empty text.
+		/// </summary>
+		public C_General_Type_Sol(string __refPieces, string __Nom)
+		{
+			_refPieces = __refPieces;
+			_Nom = __Nom;
+		}
+
+
+
+	}
+
+	/// <summary>
+	/// One shared list of floor types for the whole process. Both properties read and write the
+	/// same field.
+	/// </summary>
+	public class Liste_General_Type_Sol
+	{
+		// --- 1) STOCKAGE STATIQUE ---
+		private static List<C_General_Type_Sol> _General_Type_Sol;
+
+		// --- 2) CONSTRUCTEUR STATIQUE ---
+		//     Exécuté avant toute utilisation de la classe, idéal pour du code d’initialisation.
+		static Liste_General_Type_Sol()
+		{
+		}
+
+		// --- 3) MÉTHODE DE CRÉATION DE LISTE ---
+		public static void Creer_Liste_General_Type_Sol()
+		{
+		}
+
+		// --- 4) PROPRIÉTÉS STATIQUES ---
+		public static List<C_General_Type_Sol> General_Type_Sol
+		{
+			get
+			{
+                // Creation runs only while the field is null. An assigned empty list is kept and
+                // never refilled.
+                if (_General_Type_Sol == null)
+                {
+                    Creer_Liste_General_Type_Sol();
+                }
+
+                // Returns whatever the creation method left in the field.
+                return _General_Type_Sol;
+            }
+			set
+			{
+				_General_Type_Sol = value;
+			}
+		}
+
+		/// <summary>
+		/// Variante : si tu récupères la liste *uniquement s'il ne faut pas la créer automatiquement*.
+		/// </summary>
+		public static List<C_General_Type_Sol> General_Type_Sol_SansCreation
+		{
+			get
+			{
+				// Ici on renvoie _General_Type_Sol sans forcer la création
+				return _General_Type_Sol;
+			}
+			// Setting null here also resets the automatic creation done by General_Type_Sol.
+			set
+			{
+				_General_Type_Sol = value;
+			}
+		}
+	}
+}

@@ -1,0 +1,49 @@
+using Torlavo.Virtualisation;
+using Torlavo.Fonction_Communes;
+using System.Collections.Generic;
+using System.Runtime.CompilerServices;
+using System.Data.SQLite;
+
+namespace Torlavo.Virtualisation
+{
+  /// <summary>
+  /// Holds the gas-inspection conclusions as one static list shared by the whole process.
+  /// </summary>
+  public class Liste_Ctrl_Gaz_liste_concl
+  {
+    [MethodImpl(MethodImplOptions.NoInlining)]
+    public Liste_Ctrl_Gaz_liste_concl()
+    {
+    }
+
+    private static List<C_Ctrl_Gaz_liste_concl> _Ctrl_Gaz_liste_concl;
+
+    /// <summary>
+    /// Replaces the shared list with an empty one. References taken before keep the old entries.
+    /// </summary>
+    [MethodImpl(MethodImplOptions.NoInlining)]
+    public static void Creer_Ctrl_Gaz_liste_concl()
+    {
+      _Ctrl_Gaz_liste_concl = new List<C_Ctrl_Gaz_liste_concl>();
+    }
+
+    /// <summary>
+    /// The first read creates an empty list, so this never returns null. Assigning null makes the
+    /// next read create a new one.
+    /// </summary>
+    public static List<C_Ctrl_Gaz_liste_concl> Ctrl_Gaz_liste_concl
+    {
+      get { if (_Ctrl_Gaz_liste_concl == null) Creer_Ctrl_Gaz_liste_concl(); return _Ctrl_Gaz_liste_concl; }
+      set { _Ctrl_Gaz_liste_concl = value; }
+    }
+
+    /// <summary>
+    /// Returns the field as is, so it is null until a list is created or assigned.
+    /// </summary>
+    public static List<C_Ctrl_Gaz_liste_concl> Ctrl_Gaz_liste_concl_SansCreation
+    {
+      get { return _Ctrl_Gaz_liste_concl; }
+      set { _Ctrl_Gaz_liste_concl = value; }
+    }
+  }
+}

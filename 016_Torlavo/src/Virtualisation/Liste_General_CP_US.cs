@@ -1,0 +1,40 @@
+using System.Collections.Generic;
+
+namespace Torlavo.Virtualisation
+{
+    /// <summary>
+    /// Static postal code table for one country; every member is static, so there is one table per
+    /// process.
+    /// </summary>
+    public class Liste_General_CP_US
+    {
+        private static string nom_bdd_cp;
+
+        /// <summary>
+        /// The runtime runs this once, before the first use of any static member, so
+        /// Creer_General_CP always runs before General_CP is first read.
+        /// </summary>
+        static Liste_General_CP_US()
+        {
+            Creer_General_CP();
+        }
+
+        /// <summary>
+        /// An auto-property with its own hidden storage, separate from _General_CP; it stays null
+        /// until assigned.
+        /// </summary>
+        public static List<C_General_CP> General_CP { get; set; }
+        static List<C_General_CP> _General_CP;
+
+
+        public static void Creer_General_CP()
+        {
+ 
+        }
+
+        public static void Sauver_Base_Ville_Specifique(List<C_General_CP> __General_CP)
+        {
+
+        }
+    }
+}

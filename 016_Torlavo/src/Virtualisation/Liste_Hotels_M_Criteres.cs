@@ -1,0 +1,34 @@
+using System.Collections.Generic;
+using Torlavo.Virtualisation;
+using RalsaLin.DAO;
+
+namespace Torlavo.Virtualisation
+{
+    /// <summary>
+    /// Shared list for M family rows; both the field and the property are static, so every caller
+    /// sees the same list.
+    /// </summary>
+    public class Liste_Hotels_M_Criteres {
+    
+        /// <summary>
+        /// Stays null until something assigns the property, so reading it first gives null.
+        /// </summary>
+        private static List<C_Hotels_M_Criteres> _Hotels_M_Criteres;
+
+        public static List<C_Hotels_M_Criteres> Hotels_M_Criteres {
+            get {return _Hotels_M_Criteres;}
+            set {_Hotels_M_Criteres = value;}
+        }
+
+        public Liste_Hotels_M_Criteres() {
+        }
+
+        /// <summary>
+        /// Leaves the list as it is, so calling it neither creates nor clears anything.
+        /// </summary>
+        public static void Creer_Liste_Hotels_M_Criteres() {
+
+        }
+
+    } //Fin public class Liste_Hotels_M_Criteres
+}

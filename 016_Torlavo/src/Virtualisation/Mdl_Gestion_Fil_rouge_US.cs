@@ -1,0 +1,15 @@
+using System.Runtime.CompilerServices;
+using Microsoft.VisualBasic;
+using Microsoft.VisualBasic.CompilerServices;
+
+namespace Torlavo.Virtualisation
+{
+	[StandardModule]
+	public sealed class Mdl_Gestion_Fil_rouge_US
+	{
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		public static void Proceder_a_l_Analyse_Fil_rouge_US()
+		{
+		}
+	}
+}

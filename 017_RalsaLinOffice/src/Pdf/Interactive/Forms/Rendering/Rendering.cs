@@ -1,0 +1,3 @@
+namespace RalsaLin.Office.Pdf.Interactive.Forms.Rendering
+{
+}

@@ -1,0 +1,9 @@
+#pragma warning disable
+namespace System.Collections
+{
+	internal interface IStructuralComparable
+	{
+		int CompareTo( object other, IComparer comparer );
+	}
+}
+#pragma warning restore

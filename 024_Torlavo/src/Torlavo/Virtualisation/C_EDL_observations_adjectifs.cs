@@ -1,0 +1,38 @@
+using System.Data.SQLite;
+using Torlavo.StandardBDD;
+
+namespace Torlavo.Virtualisation
+{
+	/// <summary>
+	/// Holds a reference and a name as two strings. The parameterless constructor leaves both null,
+	/// and nothing checks the values.
+	/// </summary>
+	class C_EDL_observations_adjectifs
+	{
+
+		private string _ref_parties;
+		private string _NomParties;
+
+		public C_EDL_observations_adjectifs()
+		{
+		}
+
+		public C_EDL_observations_adjectifs(string __ref_parties, string __NomParties)
+		{
+			_ref_parties = __ref_parties;
+			_NomParties = __NomParties;
+		}
+
+		public string ref_parties
+		{
+			get { return _ref_parties; }
+			set { _ref_parties = value; }
+		}
+
+		public string NomParties
+		{
+			get { return _NomParties; }
+			set { _NomParties = value; }
+		}
+	}
+}

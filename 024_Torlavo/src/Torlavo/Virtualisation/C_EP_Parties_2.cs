@@ -1,0 +1,49 @@
+namespace Torlavo.Virtualisation
+{
+	/// <summary>
+	/// A second inspected-part choice, pairing a reference with a display name.
+	/// </summary>
+	internal class C_EP_Parties_2
+	{
+		private string _ref_parties;
+
+		private string _NomParties;
+
+		public string ref_parties
+		{
+			get
+			{
+				return _ref_parties;
+			}
+			set
+			{
+				_ref_parties = value;
+			}
+		}
+
+		public string NomParties
+		{
+			get
+			{
+				return _NomParties;
+			}
+			set
+			{
+				_NomParties = value;
+			}
+		}
+
+		/// <summary>
+		/// Both values stay null until they are assigned.
+		/// </summary>
+		public C_EP_Parties_2()
+		{
+		}
+
+		public C_EP_Parties_2(string __ref_parties, string __NomParties)
+		{
+			ref_parties = __ref_parties;
+			NomParties = __NomParties;
+		}
+	}
+}

@@ -1,0 +1,11 @@
+namespace RalsaLin.Office.Document
+{
+    using External.Compilation;
+
+    /// <summary>
+    /// Defines an ordered collection of items of <see cref="Inline"/>.
+    /// </summary>
+    public class InlineCollection : ElementCollection<Inline>
+    {
+    }
+}

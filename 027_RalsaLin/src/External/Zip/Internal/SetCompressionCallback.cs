@@ -1,0 +1,10 @@
+using External.Zip.Internal.Zlib;
+
+namespace External.Zip.Internal {
+
+	/// <summary>
+	/// Lets the level be chosen per file from its local name and its name in the archive.
+	/// </summary>
+	internal delegate CompressionLevel SetCompressionCallback (string localFileName, string fileNameInArchive);
+
+}

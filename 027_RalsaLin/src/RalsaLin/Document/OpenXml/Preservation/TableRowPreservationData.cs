@@ -1,0 +1,12 @@
+namespace RalsaLin.Document.OpenXml.Preservation {
+    using System.Collections.Generic;
+
+    internal sealed class TableRowPreservationData {
+
+        #region Properties
+
+        public List<string> RangePermissions { get; } = new List<string> ();
+        #endregion Properties
+
+    }
+}

@@ -1,0 +1,47 @@
+using RalsaLin.Pdf.Content.Operations;
+
+namespace RalsaLin.Pdf.Content.Operations
+{
+    /// <summary>
+    /// Implements strokes the path.
+    /// </summary>
+    internal sealed class StrokePathOperation : IPdfContentOperationInfo
+    {
+        /// <summary>
+        /// Gets content‐stream operator.
+        /// </summary>
+        public PdfContentOperator Operator => PdfContentOperator.S;
+
+        /// <summary>
+        /// Gets the operator category.
+        /// </summary>
+        public PdfContentOperatorCategory Category => PdfContentOperatorCategory.PathPainting;
+
+        /// <summary>
+        /// Gets the page number which describe this operator.
+        /// </summary>
+        public int Page => 143;
+
+        /// <summary>
+        /// Executes the operation.
+        /// </summary>
+        /// <param name="operands">Operands for the operation.</param>
+        /// <param name="context">Context.</param>
+        public void Execute(PdfBasicContentOperandList operands, IPdfBasicContentContext context)
+        {
+            // Takes no operands. Whether the path is cleared after painting is left to the
+            // context.
+            context.S();
+        }
+
+        /// <summary>
+        /// Validates operands.
+        /// </summary>
+        /// <param name="operands">Operands.</param>
+        public PdfInvalidContentOperationInfo Validate(PdfBasicContentOperandList operands)
+        {
+            // With no types listed, the operator expects zero operands.
+            return PdfContentOperationInfoHelper.CheckOperands(this, operands);
+        }
+    }
+}

@@ -1,0 +1,13 @@
+namespace RalsaLin.Pdf.Content
+{
+    internal enum PdfContentElementType
+    {
+        Text,
+        Path,
+        Image,
+        Form,
+        Shading,
+        Group,
+        Mark
+    }
+}

@@ -1,0 +1,12 @@
+using System.Reflection;
+
+namespace RalsaLin.Pdf.Content
+{
+    [Obfuscation]
+	internal enum PdfLineJoin
+	{
+		Miter,
+		Round,
+		Bevel
+	}
+}

@@ -1,0 +1,13 @@
+namespace RalsaLin.Pdf.Content
+{
+    internal enum PdfTextFormattingMode
+    {
+        /// <summary>
+        /// Ways text layout can be carried out.
+        /// </summary>
+        Default,
+        WPF,
+        WPFDisplay,
+        HarfBuzz
+    }
+}

@@ -1,0 +1,50 @@
+using RalsaLin.Pdf.Objects;
+
+namespace RalsaLin.Pdf.Content.Text
+{
+    /// <summary>
+    /// Extension helpers for testing and setting bits of font descriptor flags.
+    /// </summary>
+    internal static class PdfFontDescriptorFlagsHelper
+    {
+        /// <summary>
+        /// Returns <see langword="true"/> if the symbolic flag is set; otherwise, <see langword="false"/>.
+        /// </summary>
+        /// <param name="value">The value.</param>
+        public static bool IsSymbolic(this PdfFontDescriptorFlags value)
+        {
+            return (value & PdfFontDescriptorFlags.Symbolic) != 0;
+        }
+
+        /// <summary>
+        /// Sets the symbolic flag to the flags.
+        /// </summary>
+        /// <param name="flags">The flags.</param>
+        /// <param name="value">The value.</param>
+        public static PdfFontDescriptorFlags SetSymbolic(this PdfFontDescriptorFlags flags, bool value)
+        {
+            // Clearing never removes Symbolic; passing false adds the Nonsymbolic bit instead,
+            // leaving any Symbolic bit in place.
+            if (value)
+                return flags | PdfFontDescriptorFlags.Symbolic;
+            else
+                return flags | PdfFontDescriptorFlags.Nonsymbolic;
+        }
+
+        /// <summary>
+        /// True only when every bit of value is set in field.
+        /// </summary>
+        public static bool Is(this PdfFontDescriptorFlags field, PdfFontDescriptorFlags value)
+        {
+            return (field & value) == value;
+        }
+
+        /// <summary>
+        /// True when field has no bits outside value, so an empty field always passes.
+        /// </summary>
+        public static bool IsNot(this PdfFontDescriptorFlags field, PdfFontDescriptorFlags value)
+        {
+            return (field & ~value) == 0;
+        }
+    }
+}

@@ -1,0 +1,10 @@
+namespace RalsaLin.Pdf.Filters;
+
+internal sealed class InvalidPdfFilterEncodedDataException : PdfException
+{
+	internal InvalidPdfFilterEncodedDataException(string message, int page)
+		: base(message, null)
+	{
+		base.HelpLink = Messages.GetHelpLink(page, external: false);
+	}
+}

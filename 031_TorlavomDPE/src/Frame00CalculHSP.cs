@@ -1,0 +1,104 @@
+using System.ComponentModel;
+using System.Windows.Forms;
+
+
+namespace Torlavo.mDPE
+{
+    /// <summary>
+    /// Dialog for entering rooms with surface and ceiling height to get a weighted ceiling height.
+    /// </summary>
+    class Frame00CalculHSP : Form
+    {
+        private IContainer components;
+
+        internal DataGridView Dtgv_CalculHSP;
+        internal Button Btn_selectionner;
+        internal Label Label1;
+        internal Label Label2;
+        internal Label Lbl_total_pondere_HSP;
+        internal TextBox Txt_Surface;
+        internal TextBox Txt_HSP;
+        internal Button Btn_Ajouter;
+        internal Button Btn_import_Carrez;
+        internal TextBox Txt_Local;
+        internal DataGridViewTextBoxColumn DtgvLocal;
+        internal DataGridViewTextBoxColumn DtgvSurface;
+        internal DataGridViewTextBoxColumn DtgvHSP;
+        internal DataGridViewImageColumn DtgvSupp;
+
+        public Frame00CalculHSP()
+        {
+            InitializeComponent();
+        }
+
+        /// <summary>
+        /// The finally block makes base.Dispose run even if disposing the components throws.
+        /// </summary>
+        protected override void Dispose(bool disposing)
+        {
+            try
+            {
+                if (disposing && components != null)
+                {
+                    components.Dispose();
+                }
+            }
+            finally
+            {
+                base.Dispose(disposing);
+            }
+        }
+
+        private void InitializeComponent()
+        {
+            this.Dtgv_CalculHSP = new DataGridView();
+            this.DtgvLocal = new DataGridViewTextBoxColumn();
+            this.DtgvSurface = new DataGridViewTextBoxColumn();
+            this.DtgvHSP = new DataGridViewTextBoxColumn();
+            this.DtgvSupp = new DataGridViewImageColumn();
+            this.Btn_selectionner = new Button();
+            this.Label1 = new Label();
+            this.Label2 = new Label();
+            this.Lbl_total_pondere_HSP = new Label();
+            this.Txt_Surface = new TextBox();
+            this.Txt_HSP = new TextBox();
+            this.Btn_Ajouter = new Button();
+            this.Btn_import_Carrez = new Button();
+            this.Txt_Local = new TextBox();
+            ((ISupportInitialize)this.Dtgv_CalculHSP).BeginInit();
+            this.SuspendLayout();
+
+            this.Dtgv_CalculHSP.Columns.AddRange(new DataGridViewColumn[] { this.DtgvLocal, this.DtgvSurface, this.DtgvHSP, this.DtgvSupp });
+            this.Dtgv_CalculHSP.Name = "Dtgv_CalculHSP";
+            this.DtgvLocal.Name = "DtgvLocal";
+            this.DtgvSurface.Name = "DtgvSurface";
+            this.DtgvHSP.Name = "DtgvHSP";
+            this.DtgvSupp.Name = "DtgvSupp";
+            this.Btn_selectionner.Name = "Btn_selectionner";
+            this.Label1.Name = "Label1";
+            this.Label2.Name = "Label2";
+            this.Lbl_total_pondere_HSP.Name = "Lbl_total_pondere_HSP";
+            this.Txt_Surface.Name = "Txt_Surface";
+            this.Txt_HSP.Name = "Txt_HSP";
+            this.Btn_Ajouter.Name = "Btn_Ajouter";
+            this.Btn_import_Carrez.Name = "Btn_import_Carrez";
+            this.Txt_Local.Name = "Txt_Local";
+
+            this.Controls.Add(this.Dtgv_CalculHSP);
+            this.Controls.Add(this.Btn_selectionner);
+            this.Controls.Add(this.Label1);
+            this.Controls.Add(this.Label2);
+            this.Controls.Add(this.Lbl_total_pondere_HSP);
+            this.Controls.Add(this.Txt_Surface);
+            this.Controls.Add(this.Txt_HSP);
+            this.Controls.Add(this.Btn_Ajouter);
+            this.Controls.Add(this.Btn_import_Carrez);
+            this.Controls.Add(this.Txt_Local);
+            this.Name = "Frame00CalculHSP";
+
+            ((ISupportInitialize)this.Dtgv_CalculHSP).EndInit();
+            this.ResumeLayout(false);
+            this.PerformLayout();
+        }
+    }
+}
