@@ -20,7 +20,7 @@ Public Class frame_telechargement
 
     ' Déclaration des delegates
     Delegate Sub Frame(ByVal type As [Boolean], ByVal f As [String])
-    Delegate Sub Stats(ByVal length As [Long], ByVal position As [Long], ByVal percent As [Integer], ByVal speed As Double, ByVal exename As [String])
+    Delegate Sub Stats(ByVal length As Long, ByVal position As Long, ByVal percent As Integer, ByVal speed As Double, ByVal exename As [String])
 
     ' Déclaration des variables string
     Dim ligne_de_commande As String = ""
