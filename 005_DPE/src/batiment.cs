@@ -281,9 +281,7 @@ namespace DPE
 				// S_ratio is the installation's share of the building area. For example, 60 m²
 				// heated in a 120 m² building gives 0.5. Shares are not checked to sum to 1.
 				installation_collection[i].S_ratio = installation_collection[i].Sh_chauffee / Stotal;
-				// The enum member and the called method do not always share a number:
-				// installation_6 goes to Calcul_Cch_installation_11, and installation_7 to 11 go
-				// to methods 6 to 10.
+				// Each id runs the method of the same number.
 				switch(installation_collection[i].id) 
 				{
 					case installation.id_installation.installation_1:
@@ -301,22 +299,22 @@ namespace DPE
 					case installation.id_installation.installation_5:
 						Calcul_Cch_installation_5(i);
 						break;
-					case installation.id_installation.installation_7:
+					case installation.id_installation.installation_6:
 						Calcul_Cch_installation_6(i);
 						break;
-					case installation.id_installation.installation_8:
+					case installation.id_installation.installation_7:
 						Calcul_Cch_installation_7(i);
 						break;
-					case installation.id_installation.installation_9:
+					case installation.id_installation.installation_8:
 						Calcul_Cch_installation_8(i);
 						break;
-					case installation.id_installation.installation_10:
+					case installation.id_installation.installation_9:
 						Calcul_Cch_installation_9(i);
 						break;
-					case installation.id_installation.installation_11:
+					case installation.id_installation.installation_10:
 						Calcul_Cch_installation_10(i);
 						break;
-					case installation.id_installation.installation_6:
+					case installation.id_installation.installation_11:
 						Calcul_Cch_installation_11(i);
 						break;
 					default:
@@ -372,7 +370,7 @@ namespace DPE
 			} // i
 			
 
-			// The electric backup computed by the installation_11 path is counted as electricity
+			// The electric backup computed by the installation_10 path is counted as electricity
 			// here. Cch_solaire is reported on its own and stays out of Cch.
 			Cch_electricite1 = Cch_electricite1 + Cch_appoint_elec1;
             
@@ -401,8 +399,8 @@ namespace DPE
 			if(departement <= 0 || departement > 96) { throw new System.ArgumentException("Le paramètre doit avoir une valeur comprise entre 1 et 96 inclus.", "departement"); }
 			if(altitude < 0) { throw new System.ArgumentException("Le paramètre doit avoir une valeur supérieure ou égale à 0.", "altitude"); }
 			// Above 800 m the winter zone moves down one step (3 becomes 2, 2 becomes 1). Zone 1
-			// stays at 1. Only zone_hiv is changed; Zone_hiver in the table is left as it is, and
-			// installation_9 still reads the table value.
+			// stays at 1. Only zone_hiv is changed, which F() and installation_9 read; Zone_hiver
+			// in the table is left as it is.
 			if(altitude > 800 && Zone_hiver[departement] == 3) 
 			{ 
 				zone_hiv = 2;
@@ -517,8 +515,7 @@ namespace DPE
 				if(installation_collection[ind].Re == 0 || installation_collection[ind].Rr == 0 || installation_collection[ind].Rd == 0) { throw new System.ArgumentException("L'installation " + ind + " n'a pas été saisie correctement. Il manque les valeurs de Re, Rd ou Rr", "installation_collection[" + ind + "].Reinstallation_collection[" + ind + "].Rdinstallation_collection[" + ind + "].Rr"); }
 				installation_collection[ind].generateur_collection[j].Ich(installation_collection[ind].Re, installation_collection[ind].Rd, installation_collection[ind].Rr);
 				installation_collection[ind].generateur_collection[j].Cch1 = installation_collection[ind].S_ratio * installation_collection[ind].generateur_collection[j].Part_Efchauf *  (installation_collection[ind].generateur_collection[j].Ich1 * Bch1 * installation_collection[ind].INT1 * (1.0 - fch1));
-				// The solar credit uses generator 0's Ich1 for every generator j.
-				Cch_solaire1 = Cch_solaire1 + installation_collection[ind].S_ratio * installation_collection[ind].generateur_collection[j].Part_Efchauf *  (installation_collection[ind].generateur_collection[0].Ich1 * Bch1 * installation_collection[ind].INT1 * fch1);
+				Cch_solaire1 = Cch_solaire1 + installation_collection[ind].S_ratio * installation_collection[ind].generateur_collection[j].Part_Efchauf *  (installation_collection[ind].generateur_collection[j].Ich1 * Bch1 * installation_collection[ind].INT1 * fch1);
 			}
 		}
 
@@ -567,8 +564,8 @@ namespace DPE
 		}
 
 		/// <summary>
-		/// The main/backup 75/25 split is weighted by (1 - ffch1) for generator 0 and ffch1 for
-		/// generator 1. The solar credit adds a further 10% of the ffch1-weighted need.
+		/// The main/backup 75/25 split is weighted by (1 - ffch1) for both generators. The solar
+		/// credit is the ffch1-weighted rest of the need.
 		/// </summary>
 		private void Calcul_Cch_installation_6(int ind) 
 		{
@@ -584,8 +581,8 @@ namespace DPE
 			installation_collection[ind].generateur_collection[0].Ich(installation_collection[ind].Re,installation_collection[ind].Rd,installation_collection[ind].Rr);
 			installation_collection[ind].generateur_collection[1].Ich();
 			installation_collection[ind].generateur_collection[0].Cch1 = installation_collection[ind].S_ratio * (installation_collection[ind].generateur_collection[0].Ich1 * Bch1 * installation_collection[ind].INT1 * (1.0 - ffch1) * 0.75);
-			installation_collection[ind].generateur_collection[1].Cch1 = installation_collection[ind].S_ratio * (installation_collection[ind].generateur_collection[1].Ich1 * Bch1 * installation_collection[ind].INT1 * ffch1 * 0.25);
-			Cch_solaire1 = Cch_solaire1 + installation_collection[ind].S_ratio * (ffch1 * Bch1 * installation_collection[ind].INT1 * 0.1 * (0.75 * installation_collection[ind].generateur_collection[0].Ich1 + installation_collection[ind].generateur_collection[1].Ich1 * 0.25));
+			installation_collection[ind].generateur_collection[1].Cch1 = installation_collection[ind].S_ratio * (installation_collection[ind].generateur_collection[1].Ich1 * Bch1 * installation_collection[ind].INT1 * (1.0 - ffch1) * 0.25);
+			Cch_solaire1 = Cch_solaire1 + installation_collection[ind].S_ratio * (ffch1 * Bch1 * installation_collection[ind].INT1 * (0.75 * installation_collection[ind].generateur_collection[0].Ich1 + installation_collection[ind].generateur_collection[1].Ich1 * 0.25));
 		}
 
 		/// <summary>
@@ -634,22 +631,21 @@ namespace DPE
 			// pgen_dim is the nominal power of generator 0 reduced by the installation's three
 			// efficiencies.
 			pgen_dim = installation_collection[ind].generateur_collection[0].Pn * installation_collection[ind].Re * installation_collection[ind].Rr * installation_collection[ind].Rd;
-			if(Zone_hiver[departement] == 1.0) {
+			if(zone_hiv == 1.0) {
 				tmoy = 6.58;
 				nref_zone = 42030.0;
 				// tfin is the outdoor temperature below which the base generator no longer
-				// suffices. It divides by Bch, so Bch1 must already be computed. Zone 1 also
-				// halves Xtmoy.
+				// suffices. It divides by Bch, so Bch1 must already be computed.
 				tfin = 14.0 - pgen_dim * nref_zone / Bch;
-				Xtmoy = 0.5 * (tfin - tbase) / (tmoy - tbase);
+				Xtmoy = (tfin - tbase) / (tmoy - tbase);
 			}
-			if(Zone_hiver[departement] == 2.0) {
+			if(zone_hiv == 2.0) {
 				tmoy = 8.08;
 				nref_zone = 33300.0;
 				tfin = 14.0 - pgen_dim * nref_zone / Bch;
 				Xtmoy = (tfin - tbase) / (tmoy - tbase);
 			}
-			if(Zone_hiver[departement] == 3.0) {
+			if(zone_hiv == 3.0) {
 				tmoy = 9.65;
 				nref_zone = 22200.0;
 				tfin = 14.0 - pgen_dim * nref_zone / Bch;
@@ -688,12 +684,11 @@ namespace DPE
 			if(installation_collection[ind].Re == 0 || installation_collection[ind].Rr == 0 || installation_collection[ind].Rd == 0) { throw new System.ArgumentException("L'installation " + ind + " n'a pas été saisie correctement. Il manque les valeurs de Re, Rd ou Rr", "installation_collection[" + ind + "].Reinstallation_collection[" + ind + "].Rdinstallation_collection[" + ind + "].Rr"); }
 			installation_collection[ind].generateur_collection[0].Ich(installation_collection[ind].Re,installation_collection[ind].Rd,installation_collection[ind].Rr);
 			installation_collection[ind].generateur_collection[0].Cch1 = installation_collection[ind].S_ratio * (installation_collection[ind].generateur_collection[0].Ich1 * Bch1 * 0.6);
-            Cch_appoint_elec1 = installation_collection[ind].S_ratio * (installation_collection[ind].generateur_collection[0].Ich1 * Bch1 * installation_collection[ind].INT1 * 0.4);
+            Cch_appoint_elec1 += installation_collection[ind].S_ratio * (installation_collection[ind].generateur_collection[0].Ich1 * Bch1 * installation_collection[ind].INT1 * 0.4);
 		}
 
 		/// <summary>
-		/// Fixed 75/25 split. Both shares use generator 0's Ich1, even though generator 1's Ich is
-		/// also computed.
+		/// Fixed 75/25 split; both generators use the installation's efficiencies.
 		/// </summary>
 		private void Calcul_Cch_installation_11(int ind)
 		{
@@ -701,7 +696,7 @@ namespace DPE
 			installation_collection[ind].generateur_collection[0].Ich(installation_collection[ind].Re,installation_collection[ind].Rd,installation_collection[ind].Rr);
 			installation_collection[ind].generateur_collection[1].Ich(installation_collection[ind].Re,installation_collection[ind].Rd,installation_collection[ind].Rr);
 			installation_collection[ind].generateur_collection[0].Cch1 = installation_collection[ind].S_ratio * (installation_collection[ind].generateur_collection[0].Ich1 * Bch1 * installation_collection[ind].INT1 * 0.75);
-			installation_collection[ind].generateur_collection[1].Cch1 = installation_collection[ind].S_ratio * (installation_collection[ind].generateur_collection[0].Ich1 * Bch1 * installation_collection[ind].INT1 * 0.25);
+			installation_collection[ind].generateur_collection[1].Cch1 = installation_collection[ind].S_ratio * (installation_collection[ind].generateur_collection[1].Ich1 * Bch1 * installation_collection[ind].INT1 * 0.25);
 		}
 
 		/// <summary>
@@ -794,10 +789,9 @@ namespace DPE
 				} 
 				else 
 				{
-					// Prel is each generator's share of the pair's combined nominal power. These
-					// shares are read from installation 0's generators.
-					installation_collection[i].generateur_collection[0].Prel = installation_collection[0].generateur_collection[0].Pn / (installation_collection[0].generateur_collection[0].Pn + installation_collection[0].generateur_collection[1].Pn);
-					installation_collection[i].generateur_collection[1].Prel = installation_collection[0].generateur_collection[1].Pn / (installation_collection[0].generateur_collection[0].Pn + installation_collection[0].generateur_collection[1].Pn);
+					// Prel is each generator's share of the pair's combined nominal power.
+					installation_collection[i].generateur_collection[0].Prel = installation_collection[i].generateur_collection[0].Pn / (installation_collection[i].generateur_collection[0].Pn + installation_collection[i].generateur_collection[1].Pn);
+					installation_collection[i].generateur_collection[1].Prel = installation_collection[i].generateur_collection[1].Pn / (installation_collection[i].generateur_collection[0].Pn + installation_collection[i].generateur_collection[1].Pn);
 					if(installation_collection[i].cascade_priorite == 1) 
 					{
 						if(installation_collection[i].generateur_collection[0].Rpn <= 0) { throw new System.ArgumentException("Le générateur" + 0 + "de l'installation" + 0 + "doit avoir un rendement à charge nominale compris entre 0 et 100%.", "installation_collection[0].generateur_collection[0].Rpn"); }
