@@ -942,7 +942,7 @@ Gestion_erreur:
                     For Each str_cellule_excel As String In ParamTableurCell_Color1.Cells_Cellules
                         Dim _VariableCellRange As C_VariableCellRange = FormaterSelection(str_cellule_excel, workSheet)
                         Dim style As New CellStyle()
-                        Dim couleur As Color = ParamTableurCell_Color1.Cells_Couleur()
+                        Dim couleur As Color = ParamTableurCell_Color1.Cells_Couleur
                         style.FillPattern.SetPattern(FillPatternStyle.Solid, couleur, couleur)
                         FormaterSelection_tr(_VariableCellRange, style)
                     Next
