@@ -24,7 +24,7 @@ namespace TalbeVia
         /// </summary>
         private bool _commentExpanded;
 
-        public MainWindow(ChatViewModel viewModel, NorrorioSettingsCache settingsCache)
+        public MainWindow(ChatViewModel viewModel, LiciaSettingsCache settingsCache)
         {
             InitializeComponent();
             _viewModel = viewModel;
@@ -189,7 +189,7 @@ namespace TalbeVia
             }), System.Windows.Threading.DispatcherPriority.Input);
         }
 
-        public void ApplyNorrorioSettings(NorrorioSettings settings)
+        public void ApplyNorrorioSettings(LiciaSettings settings)
         {
             Dispatcher.Invoke(() => _viewModel.ApplyNorrorioSettings(settings));
         }

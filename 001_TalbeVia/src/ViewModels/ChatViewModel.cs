@@ -31,7 +31,7 @@ namespace TalbeVia.ViewModels
         private readonly Random _random = new();
         private readonly HttpIAService _iaService;
         private readonly ILogger<ChatViewModel> _logger;
-        private readonly NorrorioSettingsCache _settingsCache;
+        private readonly LiciaSettingsCache _settingsCache;
         private readonly List<string> _allSuggestedMessages;
         private int _numPageHistoryLoad;
 
@@ -363,7 +363,7 @@ namespace TalbeVia.ViewModels
         }
 
         public ChatViewModel(HttpIAService iaService, ILogger<ChatViewModel> logger,
-            NorrorioSettingsCache settingsCache)
+            LiciaSettingsCache settingsCache)
         {
             _iaService = iaService;
             _logger = logger;
@@ -423,7 +423,7 @@ namespace TalbeVia.ViewModels
 
         // --- LOGIC & METHODS ---
 
-        public void ApplyNorrorioSettings(NorrorioSettings settings)
+        public void ApplyNorrorioSettings(LiciaSettings settings)
         {
             if (settings.HasContextPerso)
             {
