@@ -18,6 +18,11 @@ Namespace My.Resources
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
         Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("Torlavo.mRad.Img.Resources", GetType(Resources).Assembly)
+                    resourceMan = temp
+                End If
+                Return resourceMan
             End Get
         End Property
 
@@ -28,8 +33,10 @@ Namespace My.Resources
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
         Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
+                Return resourceCulture
             End Get
             Set(ByVal value As Global.System.Globalization.CultureInfo)
+                resourceCulture = value
             End Set
         End Property
 
@@ -38,6 +45,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept01_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept01_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -46,6 +55,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept01_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept01_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -54,6 +65,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept02_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept02_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -62,6 +75,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept02_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept02_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -70,6 +85,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept03_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept03_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -78,6 +95,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept03_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept03_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -86,6 +105,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept04_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept04_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -94,6 +115,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept04_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept04_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -102,6 +125,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept05_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept05_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -110,6 +135,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept05_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept05_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -118,6 +145,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept06_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept06_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -126,6 +155,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept06_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept06_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -134,6 +165,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept07_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept07_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -142,6 +175,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept07_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept07_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -150,6 +185,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept08_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept08_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -158,6 +195,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept08_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept08_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -166,6 +205,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept09_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept09_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -174,6 +215,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept09_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept09_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -182,6 +225,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept10_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept10_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -190,6 +235,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept10_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept10_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -198,6 +245,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept11_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept11_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -206,6 +255,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept11_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept11_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -214,6 +265,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept12_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept12_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -222,6 +275,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept12_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept12_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -230,6 +285,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept13_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept13_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -238,6 +295,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept13_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept13_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -246,6 +305,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept14_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept14_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -254,6 +315,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept14_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept14_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -262,6 +325,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept15_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept15_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -270,6 +335,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept15_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept15_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -278,6 +345,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept16_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept16_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -286,6 +355,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept16_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept16_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -294,6 +365,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept17_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept17_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -302,6 +375,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept17_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept17_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -310,6 +385,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept18_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept18_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -318,6 +395,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept18_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept18_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -326,6 +405,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept19_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept19_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -334,6 +415,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept19_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept19_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -342,6 +425,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept21_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept21_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -350,6 +435,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept21_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept21_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -358,6 +445,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept22_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept22_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -366,6 +455,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept22_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept22_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -374,6 +465,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept23_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept23_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -382,6 +475,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept23_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept23_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -390,6 +485,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept24_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept24_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -398,6 +495,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept24_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept24_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -406,6 +505,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept25_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept25_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -414,6 +515,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept25_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept25_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -422,6 +525,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept26_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept26_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -430,6 +535,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept26_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept26_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -438,6 +545,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept27_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept27_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -446,6 +555,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept27_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept27_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -454,6 +565,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept28_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept28_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -462,6 +575,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept28_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept28_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -470,6 +585,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept29_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept29_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -478,6 +595,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept29_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept29_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -486,6 +605,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept2A_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept2A_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -494,6 +615,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept2A_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept2A_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -502,6 +625,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept2B_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept2B_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -510,6 +635,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept2B_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept2B_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -518,6 +645,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept30_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept30_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -526,6 +655,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept30_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept30_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -534,6 +665,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept31_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept31_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -542,6 +675,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept31_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept31_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -550,6 +685,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept32_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept32_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -558,6 +695,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept32_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept32_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -566,6 +705,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept33_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept33_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -574,6 +715,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept33_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept33_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -582,6 +725,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept34_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept34_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -590,6 +735,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept34_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept34_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -598,6 +745,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept35_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept35_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -606,6 +755,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept35_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept35_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -614,6 +765,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept36_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept36_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -622,6 +775,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept36_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept36_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -630,6 +785,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept37_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept37_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -638,6 +795,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept37_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept37_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -646,6 +805,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept38_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept38_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -654,6 +815,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept38_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept38_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -662,6 +825,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept39_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept39_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -670,6 +835,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept39_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept39_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -678,6 +845,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept40_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept40_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -686,6 +855,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept40_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept40_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -694,6 +865,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept41_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept41_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -702,6 +875,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept41_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept41_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -710,6 +885,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept42_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept42_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -718,6 +895,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept42_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept42_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -726,6 +905,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept43_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept43_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -734,6 +915,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept43_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept43_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -742,6 +925,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept44_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept44_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -750,6 +935,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept44_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept44_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -758,6 +945,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept45_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept45_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -766,6 +955,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept45_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept45_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -774,6 +965,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept46_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept46_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -782,6 +975,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept46_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept46_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -790,6 +985,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept47_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept47_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -798,6 +995,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept47_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept47_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -806,6 +1005,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept48_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept48_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -814,6 +1015,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept48_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept48_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -822,6 +1025,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept49_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept49_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -830,6 +1035,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept49_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept49_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -838,6 +1045,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept50_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept50_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -846,6 +1055,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept50_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept50_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -854,6 +1065,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept51_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept51_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -862,6 +1075,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept51_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept51_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -870,6 +1085,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept52_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept52_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -878,6 +1095,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept52_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept52_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -886,6 +1105,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept53_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept53_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -894,6 +1115,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept53_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept53_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -902,6 +1125,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept54_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept54_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -910,6 +1135,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept54_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept54_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -918,6 +1145,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept55_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept55_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -926,6 +1155,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept55_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept55_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -934,6 +1165,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept56_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept56_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -942,6 +1175,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept56_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept56_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -950,6 +1185,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept57_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept57_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -958,6 +1195,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept57_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept57_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -966,6 +1205,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept58_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept58_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -974,6 +1215,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept58_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept58_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -982,6 +1225,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept59_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept59_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -990,6 +1235,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept59_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept59_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -998,6 +1245,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept60_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept60_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1006,6 +1255,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept60_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept60_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1014,6 +1265,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept61_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept61_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1022,6 +1275,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept61_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept61_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1030,6 +1285,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept62_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept62_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1038,6 +1295,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept62_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept62_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1046,6 +1305,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept63_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept63_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1054,6 +1315,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept63_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept63_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1062,6 +1325,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept64_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept64_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1070,6 +1335,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept64_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept64_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1078,6 +1345,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept65_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept65_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1086,6 +1355,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept65_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept65_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1094,6 +1365,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept66_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept66_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1102,6 +1375,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept66_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept66_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1110,6 +1385,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept67_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept67_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1118,6 +1395,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept67_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept67_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1126,6 +1405,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept68_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept68_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1134,6 +1415,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept68_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept68_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1142,6 +1425,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept69_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept69_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1150,6 +1435,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept69_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept69_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1158,6 +1445,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept70_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept70_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1166,6 +1455,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept70_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept70_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1174,6 +1465,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept71_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept71_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1182,6 +1475,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept71_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept71_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1190,6 +1485,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept72_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept72_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1198,6 +1495,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept72_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept72_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1206,6 +1505,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept73_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept73_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1214,6 +1515,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept73_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept73_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1222,6 +1525,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept74_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept74_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1230,6 +1535,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept74_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept74_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1238,6 +1545,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept75_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept75_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1246,6 +1555,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept75_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept75_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1254,6 +1565,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept76_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept76_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1262,6 +1575,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept76_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept76_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1270,6 +1585,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept77_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept77_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1278,6 +1595,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept77_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept77_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1286,6 +1605,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept78_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept78_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1294,6 +1615,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept78_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept78_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1302,6 +1625,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept79_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept79_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1310,6 +1635,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept79_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept79_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1318,6 +1645,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept80_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept80_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1326,6 +1655,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept80_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept80_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1334,6 +1665,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept81_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept81_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1342,6 +1675,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept81_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept81_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1350,6 +1685,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept82_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept82_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1358,6 +1695,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept82_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept82_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1366,6 +1705,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept83_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept83_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1374,6 +1715,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept83_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept83_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1382,6 +1725,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept84_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept84_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1390,6 +1735,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept84_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept84_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1398,6 +1745,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept85_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept85_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1406,6 +1755,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept85_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept85_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1414,6 +1765,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept86_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept86_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1422,6 +1775,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept86_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept86_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1430,6 +1785,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept87_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept87_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1438,6 +1795,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept87_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept87_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1446,6 +1805,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept88_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept88_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1454,6 +1815,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept88_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept88_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1462,6 +1825,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept89_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept89_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1470,6 +1835,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept89_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept89_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1478,6 +1845,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept90_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept90_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1486,6 +1855,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept90_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept90_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1494,6 +1865,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept91_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept91_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1502,6 +1875,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept91_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept91_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1510,6 +1885,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept92_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept92_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1518,6 +1895,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept92_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept92_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1526,6 +1905,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept93_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept93_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1534,6 +1915,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept93_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept93_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1542,6 +1925,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept94_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept94_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1550,6 +1935,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept94_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept94_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1558,6 +1945,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept95_3() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept95_3", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1566,6 +1955,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property dept95_4() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("dept95_4", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1574,6 +1965,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property image_btn_origine() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("image_btn_origine", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1582,6 +1975,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property image_btn_propagation() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("image_btn_propagation", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1590,6 +1985,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property image_btn_reduire() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("image_btn_reduire", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1598,6 +1995,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property image_btn_risque() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("image_btn_risque", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1606,6 +2005,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property image_btn_variation() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("image_btn_variation", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -1614,6 +2015,8 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property image_generalites1() As System.Drawing.Bitmap
             Get
+                Dim obj As Object = ResourceManager.GetObject("image_generalites1", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
     End Module
