@@ -34,7 +34,8 @@ Public Class frame_telechargement
     Private application_repertoire As String = My.Application.Info.DirectoryPath & "\"
     Private application_repertoire_temp As String = application_repertoire & "temp" & "\"
     Private application_nom As String = My.Application.Info.AssemblyName & ".exe"
-    Private SERVEUR_TORLAVO As String = "fichier.example"
+    ' The update server (md5.php, quavelia.exe, quavelia_updater.exe): the setting QUAVELIA_SERVEUR (host[:port]), else the maker's.
+    Private SERVEUR_TORLAVO As String = If(Environment.GetEnvironmentVariable("QUAVELIA_SERVEUR"), "fichier.example")
     Private SERVEUR_EXE As String = "/TORLAVO_WebDAV/quavelia.exe"
     Private SERVEUR_EXE_UPDATER As String = "/TORLAVO_WebDAV/quavelia_updater.exe"
     ' ********************************************************************************************************************************
@@ -650,6 +651,8 @@ Public Class frame_telechargement
             ' ********************************************************************************************************************************
             ' if the file is empty
             If contentlength <= 0 Then
+                ' Closed, else under Mono the connection stays taken and the third request to the host waits.
+                dlres.Close()
                 Return ""
             End If
             ' ********************************************************************************************************************************
@@ -658,6 +661,7 @@ Public Class frame_telechargement
                 Dim stream_network As Stream
                 stream_network = dlres.GetResponseStream()
                 HTTP_RESPONSE = New StreamReader(stream_network).ReadToEnd()
+                dlres.Close()
                 Return HTTP_RESPONSE
 
             End If
