@@ -45,7 +45,7 @@ using Microsoft.Web.WebView2.Core;
 
 using Microsoft.VisualBasic.CompilerServices;
 
-using static Mdl_Debug;
+using static Torlavo.Fonction_Communes.Mdl_Debug;
 
 using static Torlavo.Controles.Tools;
 

@@ -1,6 +1,7 @@
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using Microsoft.VisualBasic;
+using Microsoft.VisualBasic.CompilerServices;
 
 namespace Torlavo.Fonction_Communes;
 

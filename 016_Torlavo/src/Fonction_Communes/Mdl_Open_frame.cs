@@ -7,6 +7,7 @@ using Torlavo.Fonction_Internet;
 using RalsaLin.DAO;
 using Torlavo.Properties;
 using Microsoft.VisualBasic;
+using Microsoft.VisualBasic.CompilerServices;
 
 namespace Torlavo.Fonction_Communes;
 

@@ -4,7 +4,7 @@ using System.Diagnostics;
 using System.Drawing;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
-using Torlavo.Fonction_Communes.C_Langues_Logiciel;
+using static Torlavo.Fonction_Communes.C_Langues_Logiciel;
 using Torlavo.Fonction_Communes.Outils;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;

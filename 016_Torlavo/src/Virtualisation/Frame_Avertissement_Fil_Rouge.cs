@@ -4,7 +4,7 @@ using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using Torlavo.Control_Vblend;
 using Torlavo.Fonction_Communes;
-using Torlavo.Fonction_Communes.C_Langues_Logiciel;
+using static Torlavo.Fonction_Communes.C_Langues_Logiciel;
 
 namespace Torlavo.Virtualisation
 {

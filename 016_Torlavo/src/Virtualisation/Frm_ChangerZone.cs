@@ -9,7 +9,7 @@ using System.Windows.Forms;
 using static Torlavo.Fonctions_Communes.Fct_Communes_Variables;
 using static Torlavo.Fonction_Communes.C_Langues_Logiciel;
 using static Torlavo.Virtualisation.Globale.Variables_locales;
-using static Torlavo.Fonction_Communes.C_Langues_Logiciel.C_Modeles;
+using static Torlavo.Fonction_Communes.C_Modeles;
 using Torlavo.Fonctions_Communes;
 using Logiciel.C_Base.Defines;
 using Logiciel.C_Base.Fonctions;

@@ -5,7 +5,7 @@ using System.Linq;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using Torlavo.Fonction_Communes;
-using Torlavo.Fonction_Communes.C_Langues_Logiciel;
+using static Torlavo.Fonction_Communes.C_Langues_Logiciel;
 using Microsoft.VisualBasic.CompilerServices;
 using MySql.Data.MySqlClient;
 

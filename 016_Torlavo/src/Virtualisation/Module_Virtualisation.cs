@@ -3,7 +3,6 @@ using System.CodeDom;
 using System.Collections.Generic;
 using static Torlavo.Virtualisation.Accueil;
 using static Torlavo.Virtualisation.Form_Envoie_MSI;
-using static Torlavo.Virtualisation.Application;
 using System.Security.AccessControl;
 
 namespace Torlavo.Virtualisation

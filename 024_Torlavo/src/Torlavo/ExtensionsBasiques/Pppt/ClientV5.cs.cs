@@ -8,7 +8,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt
     /// <summary>
     /// Client des routes v5 du service compagnon du tableau de bord PPPT publié.
     /// </summary>
-    internal sealed class ClientV5
+    public sealed class ClientV5
     {
         /// <summary>Nom de l'en-tête portant l'id marié du jumelage.</summary>
         public const string EnteteIdMarie = "X-Torlavo-Id-Marie";

@@ -6,7 +6,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt
     /// La licence du poste que le client présente au service compagnon sous forme
     /// d'en-têtes : le numéro de série, la demande d'activation, la version et le poste.
     /// </summary>
-    internal sealed class LicencePoste
+    public sealed class LicencePoste
     {
         /// <summary>
         /// Each field is sent in its own header: the licence key, the activation request, the

@@ -7,7 +7,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
     /// La pastille de statut d'une cellule : teinte de fond, teinte de l'encre
     /// et présence de la puce. Valeur immuable.
     /// </summary>
-    internal sealed class PastilleRapport
+    public sealed class PastilleRapport
     {
         #region Champs et constructeurs
 
@@ -85,7 +85,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
     /// <summary>
     /// Une cellule de la grille : un texte, une image et une pastille de statut facultatives.
     /// </summary>
-    internal sealed class CelluleRapport
+    public sealed class CelluleRapport
     {
         #region Champs et propriétés
 
@@ -142,7 +142,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
     }
 
     /// <summary>Une ligne, ou l'intercalaire d'un groupe quand Intercalaire est vrai.</summary>
-    internal sealed class LigneRapport
+    public sealed class LigneRapport
     {
         #region Champs et propriétés
 
@@ -183,7 +183,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
     }
 
     /// <summary>Un tableau de la maquette : son code et les lignes qu'il porte.</summary>
-    internal sealed class TableauRapport
+    public sealed class TableauRapport
     {
         #region Champs et propriétés
 
@@ -226,7 +226,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
     /// <summary>
     /// Un bloc généré : un titre, un texte, une grille ou une image.
     /// </summary>
-    internal abstract class BlocGenere
+    public abstract class BlocGenere
     {
         #region Propriétés
 
@@ -240,7 +240,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
     }
 
     /// <summary>Un titre de niveau donné.</summary>
-    internal sealed class TitreGenere : BlocGenere
+    public sealed class TitreGenere : BlocGenere
     {
         #region Champs et propriétés
 
@@ -280,7 +280,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
     /// <summary>
     /// Un paragraphe de texte.
     /// </summary>
-    internal sealed class TexteGenere : BlocGenere
+    public sealed class TexteGenere : BlocGenere
     {
         #region Champs et propriétés
 
@@ -315,7 +315,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
     /// <summary>
     /// Une grille : ses entêtes, ses lignes et les colonnes à la largeur de leur contenu.
     /// </summary>
-    internal sealed class GrilleGeneree : BlocGenere
+    public sealed class GrilleGeneree : BlocGenere
     {
         #region Champs et propriétés
 
@@ -388,7 +388,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
     /// <summary>
     /// Une image en plein bloc.
     /// </summary>
-    internal sealed class ImageGeneree : BlocGenere
+    public sealed class ImageGeneree : BlocGenere
     {
         #region Champs et propriétés
 
