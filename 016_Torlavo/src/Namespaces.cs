@@ -62,7 +62,6 @@ namespace Torlavo.ExportExcelCalc.Calcul_DPE { }
 namespace Torlavo.Export_Document { }
 namespace Torlavo.Export_Excel { }
 namespace Torlavo.Export_PDF { }
-namespace Torlavo.Fialid.VC { }
 namespace Torlavo.FireFox_PDF { }
 namespace Torlavo.Flux_Xml { }
 namespace Torlavo.Fonction { }

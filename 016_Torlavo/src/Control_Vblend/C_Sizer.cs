@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Drawing;
 using System.Windows.Forms;
 using Torlavo.Fialid.VC;
+using VIBlend.WinForms.Controls;
 
 namespace Torlavo.Control_Vblend
 {
