@@ -4,7 +4,7 @@ using TriangleNet.Log;
 
 namespace TriangleNet
 {
-    class Carver
+    partial class Carver
     {
         Mesh mesh;
 

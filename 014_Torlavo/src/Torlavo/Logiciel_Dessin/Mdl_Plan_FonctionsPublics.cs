@@ -28,7 +28,7 @@ using Size = System.Drawing.Size;
 
 namespace Torlavo.Logiciel_Dessin
 {
-    internal sealed class Mdl_Plan_FonctionsPublics
+    internal sealed partial class Mdl_Plan_FonctionsPublics
     {
 
         #region "Colle en plus II"
