@@ -12,3 +12,5 @@ using System.Runtime.InteropServices;
 [assembly: AssemblyFileVersion("4.0.0.0")]
 [assembly: AssemblyTitle("DraviRen")]
 [assembly: ComVisible(false)]
+[assembly: InternalsVisibleTo("Torlavo.Tests.CS")]
+[assembly: InternalsVisibleTo("Part014Triangulation")]

@@ -1,4 +1,5 @@
 using System.Collections.Generic;
+using System.Linq;
 using TriangleNet.Data;
 using TriangleNet.Geometry;
 
@@ -17,9 +18,10 @@ namespace TriangleNet
         private List<Vertex> vertices = new List<Vertex>();
         private int nextId;
 
-        public ICollection<Triangle> Triangles
+        /// <summary>The triangles of the mesh, those removed left out.</summary>
+        public IEnumerable<Triangle> Triangles
         {
-            get { return triangles.Values; }
+            get { return triangles.Values.Where(t => !t.deadkey); }
         }
 
         /// <summary>
@@ -69,11 +71,13 @@ namespace TriangleNet
             return (a + 1) % n == b || (b + 1) % n == a;
         }
 
-        /// <summary>Removes a triangle from the mesh; its neighbours lose it.</summary>
+        /// <summary>
+        /// Removes a triangle from the mesh; its neighbours lose it. It stays in the dictionary,
+        /// marked dead, as the Carver deallocates while it walks the dictionary.
+        /// </summary>
         internal void TriangleDealloc(Triangle tri)
         {
             tri.deadkey = true;
-            triangles.Remove(tri.id);
             foreach (Triangle voisin in tri.neighbors)
             {
                 if (voisin == null) continue;
