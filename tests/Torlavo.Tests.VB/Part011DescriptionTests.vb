@@ -19,6 +19,17 @@ Namespace Part011
             Next
         End Sub
 
+        ''' <summary>The frame of the other lead (CREP) elements lists its 18 element buttons once loaded.</summary>
+        <Fact>
+        Public Sub The_other_lead_elements_frame_lists_its_buttons_when_it_opens()
+            Using f As New FrameDescription_Crep_Autres()
+                Assert.Null(f.TableauBoutons)
+                f.Show()
+                Assert.Equal(18, f.TableauBoutons.Count)
+                Assert.Same(f.Btn_Element17, f.TableauBoutons(17))
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
