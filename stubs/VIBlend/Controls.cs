@@ -261,6 +261,11 @@ namespace VIBlend.WinForms.Controls
     {
         public enum Symbols { None }
         public Symbols Symbol { get; set; }
+        public Size SymbolSize { get; set; }
+        public System.Drawing.Drawing2D.DashStyle BorderStyle { get; set; }
+        public int BorderThickness { get; set; }
+        /// <summary>The font of the title; the box's Font stays that of its content.</summary>
+        public Font TitleFont { get; set; }
     }
 
     public class vLabel : Label { }
