@@ -98,8 +98,6 @@ namespace Torlavo.Fonction_Communes_Visual_Basic_NET { }
 namespace Torlavo.Fonction_Internet { }
 namespace Torlavo.Fonction_Projet { }
 namespace Torlavo.Fonction_Up_Date { }
-namespace Torlavo.Fonctions { }
-namespace Torlavo.Fonctions_Communes { }
 namespace Torlavo.Fonctions_Communes.Modules_Partagees { }
 namespace Torlavo.Fonctions_Dev.Emissions { }
 namespace Torlavo.Fonctions_Modules { }
