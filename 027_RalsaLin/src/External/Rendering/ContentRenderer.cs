@@ -3,6 +3,8 @@ using External.Rendering.Shapes;
 using RalsaLin.Drawing;
 using System;
 using System.Collections;
+using External.Rendering;
+using RalsaLin.Document;
 
 namespace External.Rendering
 {

@@ -11,6 +11,8 @@ using External.Rendering.DocumentObjectModel;
 using External.Rendering.DocumentObjectModel.Fields;
 using External.Rendering.Hyphenation;
 using External.Rendering.Shapes;
+using External.Rendering;
+using RalsaLin.Document;
 
 namespace External.Rendering
 {

@@ -5,6 +5,7 @@ using System.Linq;
 using RalsaLin.Pagination;
 using RalsaLin.Drawing;
 using RalsaLin.Drawing.Imaging;
+using RalsaLin.Pdf;
 
 namespace RalsaLin.Document {
 	/// <summary>

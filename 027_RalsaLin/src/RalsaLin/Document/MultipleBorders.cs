@@ -4,6 +4,7 @@ using System.ComponentModel;
 using System.Linq;
 using RalsaLin.Document.StyleImplementation;
 using System.Collections;
+using External.Fixed.Structure;
 
 namespace RalsaLin.Document {
 	public class MultipleBorders : IEnumerable {

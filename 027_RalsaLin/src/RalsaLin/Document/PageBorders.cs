@@ -1,6 +1,7 @@
 using System;
 using System.Diagnostics;
 using System.Drawing;
+using External.Fixed.Structure;
 
 namespace RalsaLin.Document
 {

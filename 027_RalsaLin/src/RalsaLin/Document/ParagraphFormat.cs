@@ -5,6 +5,7 @@ using System.Diagnostics;
 using RalsaLin.Document.StyleImplementation;
 using RalsaLin.Document.Tracking;
 using RalsaLin.Document.Utilities.Flyweight;
+using External.Fixed.Structure;
 
 namespace RalsaLin.Document
 {

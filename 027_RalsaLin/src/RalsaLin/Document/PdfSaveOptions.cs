@@ -12,6 +12,7 @@ using External.Pdf.DigitalSignatures;
 using External.Pdf.Drawing;
 using External.Pdf.Security;
 using External.Rendering;
+using RalsaLin.Pdf.Security;
 
 namespace RalsaLin.Document
 {

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Diagnostics;
 using System.Linq;
+using RalsaLin.Drawing;
 
 namespace External.Fixed.Content {
     sealed class DrawingCollection : Collection<Drawing> {

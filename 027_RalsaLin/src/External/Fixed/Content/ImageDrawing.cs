@@ -1,6 +1,7 @@
 using System;
 using System.Diagnostics;
 using External.Fixed.StructureRecognition;
+using RalsaLin.Drawing;
 
 
 namespace External.Fixed.Content

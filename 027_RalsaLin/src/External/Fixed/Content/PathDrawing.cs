@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Diagnostics;
 using External.Fixed.StructureRecognition;
+using RalsaLin.Drawing;
 
 namespace External.Fixed.Content
 {

@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Text;
 using External.Pdf;
 using External.Pdf.Advanced;
+using RalsaLin.Pdf;
 
 namespace External.Fixed.Pdf
 {

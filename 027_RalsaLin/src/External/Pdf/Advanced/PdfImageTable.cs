@@ -5,6 +5,8 @@ using System.Runtime.CompilerServices;
 using RalsaLin.Drawing;
 using RalsaLin.Drawing.Imaging;
 using RalsaLin.Drawing.Imaging.Pdf;
+using RalsaLin.Pdf;
+using RalsaLin.Pdf.Content;
 
 namespace External.Pdf.Advanced
 {

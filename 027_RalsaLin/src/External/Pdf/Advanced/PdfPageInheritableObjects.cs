@@ -1,5 +1,6 @@
 using System;
 using System.Diagnostics.CodeAnalysis;
+using RalsaLin.Pdf;
 
 namespace External.Pdf.Advanced
 {

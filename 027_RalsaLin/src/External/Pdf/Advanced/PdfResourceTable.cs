@@ -1,3 +1,4 @@
+using RalsaLin.Pdf;
 namespace External.Pdf.Advanced
 {
     /// <summary>

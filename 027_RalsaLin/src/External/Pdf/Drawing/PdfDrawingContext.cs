@@ -11,6 +11,8 @@ using RalsaLin.Drawing;
 using RalsaLin.Drawing.Imaging;
 using RalsaLin.Drawing.Text.Formatting;
 using RalsaLin.Internal;
+using RalsaLin.Pdf.Annotations;
+using RalsaLin.Pdf.Content;
 
 namespace External.Pdf.Drawing
 {

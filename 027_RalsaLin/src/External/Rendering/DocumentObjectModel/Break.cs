@@ -1,3 +1,4 @@
+using External.Rendering;
 namespace External.Rendering.DocumentObjectModel
 {
     /// <summary>

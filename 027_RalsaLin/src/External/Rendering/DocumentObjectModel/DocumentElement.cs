@@ -1,4 +1,5 @@
 using System.Diagnostics;
+using External.Rendering;
 
 namespace External.Rendering.DocumentObjectModel
 {

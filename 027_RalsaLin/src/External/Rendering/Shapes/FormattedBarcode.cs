@@ -2,6 +2,7 @@ using System.Collections.Generic;
 using External.Rendering.DocumentObjectModel.Shapes;
 using External.Rendering.DocumentObjectModel.Shapes.GeometryProviders;
 using RalsaLin.Drawing;
+using External.Rendering;
 using BarCodes = External.BarCodes.OneDimensional;
 
 namespace External.Rendering.Shapes

@@ -3,6 +3,7 @@ using RalsaLin.Drawing.Imaging;
 using External.Rendering.DocumentObjectModel.Shapes;
 using External.Rendering.Svg;
 using RalsaLin.IO;
+using External.Rendering;
 
 namespace External.Rendering.Shapes
 {

@@ -2,6 +2,7 @@ using External.BarCodes.QR;
 using RalsaLin.Drawing;
 using External.Rendering.DocumentObjectModel.Shapes;
 using External.Rendering.DocumentObjectModel.Shapes.GeometryProviders;
+using External.Rendering;
 
 namespace External.Rendering.Shapes
 {

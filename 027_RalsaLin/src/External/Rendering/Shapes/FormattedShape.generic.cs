@@ -1,5 +1,6 @@
 using External.Rendering.DocumentObjectModel.Shapes;
 using RalsaLin.Drawing;
+using External.Rendering;
 
 namespace External.Rendering.Shapes
 {

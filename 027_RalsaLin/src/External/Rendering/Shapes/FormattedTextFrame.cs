@@ -7,6 +7,7 @@ using External.Rendering.Rtl;
 using External.WordDocument.Layout;
 using RalsaLin.Drawing;
 using RalsaLin.ExRich;
+using External.Rendering;
 
 namespace External.Rendering.Shapes
 {

@@ -2,6 +2,7 @@ using System.Diagnostics;
 using External.Rendering.DocumentObjectModel;
 using External.Rendering.DocumentObjectModel.Tables;
 using External.Rendering.Shapes;
+using External.Rendering;
 
 namespace External.Rendering.Tables
 {

@@ -1,6 +1,7 @@
 using System;
 using External.Rendering.DocumentObjectModel;
 using External.Rendering.Shapes;
+using External.Rendering;
 
 namespace External.Rendering.Tables
 {

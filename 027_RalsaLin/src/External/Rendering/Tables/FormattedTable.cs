@@ -3,6 +3,7 @@ using System.Linq;
 using External.Rendering.DocumentObjectModel;
 using External.Rendering.DocumentObjectModel.Tables;
 using RalsaLin.Drawing;
+using External.Rendering;
 
 namespace External.Rendering.Tables
 {

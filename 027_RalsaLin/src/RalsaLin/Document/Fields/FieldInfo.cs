@@ -1,6 +1,7 @@
 using System;
 using System.Globalization;
 using System.Text.RegularExpressions;
+using RalsaLin.Document.MailMerging;
 
 namespace RalsaLin.Document.Fields
 {

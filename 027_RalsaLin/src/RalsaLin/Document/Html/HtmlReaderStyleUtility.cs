@@ -11,6 +11,7 @@ using RalsaLin.Document.Tables;
 using RalsaLin.Document.Utilities.Flyweight;
 using RalsaLin.Html;
 using RalsaLin.Html.Style;
+using External.Fixed.Structure;
 
 namespace RalsaLin.Document.Html
 {

@@ -5,6 +5,7 @@ using System.Linq;
 using RalsaLin.Document.Tables;
 using RalsaLin.Html;
 using RalsaLin.OpenXmlPackaging;
+using External.Fixed.Structure;
 
 namespace RalsaLin.Document.OpenXml
 {

@@ -10,6 +10,7 @@ using RalsaLin.Document.StyleImplementation;
 using RalsaLin;
 using RalsaLin.DrawingML;
 using RalsaLin.OpenXml.Xml;
+using External.Fixed.Structure;
 
 namespace RalsaLin.Document.OpenXml
 {

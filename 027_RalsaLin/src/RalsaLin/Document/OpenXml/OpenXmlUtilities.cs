@@ -1,3 +1,4 @@
+using External.Fixed.Structure;
 namespace RalsaLin.Document.OpenXml
 {
     using System;

@@ -10,6 +10,7 @@ using RalsaLin.Document.StyleImplementation;
 using RalsaLin.Document.Tables;
 using RalsaLin.Document.Tracking;
 using RalsaLin.Document.Forms;
+using External.Fixed.Structure;
 
 using Size = System.Drawing.Size;
 

@@ -1,3 +1,4 @@
+using External.Fixed.Structure;
 namespace RalsaLin.Document.Rendering
 {
     using System;

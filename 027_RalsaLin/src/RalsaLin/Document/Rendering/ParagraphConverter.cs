@@ -21,6 +21,8 @@ using RalsaLin.External.Rendering.DocumentObjectModel.Shapes;
 using RalsaLin.External.Rendering.DocumentObjectModel.Shapes.GeometryProviders;
 using RalsaLin.External.Rendering.Rtl;
 using RalsaLin.External.Rendering.Svg;
+using External.Rendering.DocumentObjectModel;
+using External.Rendering.DocumentObjectModel.Shapes;
 
 using Break = RalsaLin.External.Rendering.DocumentObjectModel.Break;
 using Character = RalsaLin.External.Rendering.DocumentObjectModel.Character;

@@ -3,6 +3,7 @@ using System.Linq;
 using RalsaLin.Document;
 using RalsaLin.Document.StyleImplementation;
 using RalsaLin.Document.Utilities.Flyweight;
+using External.Fixed.Structure;
 
 namespace RalsaLin.Document.Tables
 {

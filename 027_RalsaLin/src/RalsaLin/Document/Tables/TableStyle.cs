@@ -4,6 +4,7 @@ using System.Diagnostics.CodeAnalysis;
 using System.Linq;
 using RalsaLin.Document.StyleImplementation;
 using RalsaLin.Document.Utilities.Flyweight;
+using External.Fixed.Structure;
 
 namespace RalsaLin.Document.Tables
 {

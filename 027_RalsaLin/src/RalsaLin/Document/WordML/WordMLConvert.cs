@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Diagnostics.CodeAnalysis;
 using System.Globalization;
 using System.Linq;
+using External.Fixed.Structure;
 using DocIO = RalsaLin.Document;
 using Tables = RalsaLin.Document.Tables;
 using StyleImplementation = RalsaLin.Document.StyleImplementation;

@@ -6,6 +6,7 @@ using RalsaLin.Document.Paragraphs;
 using RalsaLin.Document.StyleImplementation;
 using RalsaLin.Document.Tables;
 using RalsaLin.OpenXml.Xml;
+using External.Fixed.Structure;
 
 namespace RalsaLin.Document.WordML
 {

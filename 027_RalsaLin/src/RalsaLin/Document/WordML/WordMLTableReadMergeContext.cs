@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 
 using RalsaLin.Document.Tables;
+using External.Fixed.Structure;
 
 namespace RalsaLin.Document.WordML
 {

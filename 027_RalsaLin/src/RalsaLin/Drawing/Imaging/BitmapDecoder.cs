@@ -1,3 +1,5 @@
+using RalsaLin.Drawing.Imaging;
+using System.Buffers;
 namespace RalsaLin.Drawing.Imaging;
 
 using System.Diagnostics;

@@ -1,3 +1,4 @@
+using System.Buffers;
 namespace RalsaLin.Drawing.Imaging;
 
 using System.Diagnostics;

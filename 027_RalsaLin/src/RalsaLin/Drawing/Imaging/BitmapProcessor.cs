@@ -6,6 +6,7 @@ using System.Buffers;
 using System.IO;
 using System.Runtime.ExceptionServices;
 using System.Text;
+using RalsaLin.Drawing.Imaging;
 
 namespace RalsaLin.Drawing.Imaging
 {

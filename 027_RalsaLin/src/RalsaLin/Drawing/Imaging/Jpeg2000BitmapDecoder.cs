@@ -7,6 +7,7 @@ using System.Buffers;
 using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
+using RalsaLin.Drawing.Imaging;
 
 namespace RalsaLin.Drawing.Imaging {
 	/// <summary>

@@ -9,6 +9,7 @@ using System.Runtime.CompilerServices;
 using RalsaLin.Drawing.Imaging.Jpeg;
 using RalsaLin.Drawing.Imaging.Pdf;
 using RalsaLin.IO;
+using RalsaLin.Drawing.Imaging;
 
 namespace RalsaLin.Drawing.Imaging
 {

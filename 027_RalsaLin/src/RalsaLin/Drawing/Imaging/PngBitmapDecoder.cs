@@ -9,6 +9,7 @@ using RalsaLin.Drawing.Imaging.PixelConverters;
 using RalsaLin.Drawing.Imaging.Pixels;
 using RalsaLin.Drawing.Imaging.Png;
 using RalsaLin.IO;
+using RalsaLin.Drawing.Imaging;
 
 namespace RalsaLin.Drawing.Imaging
 {

@@ -1,3 +1,4 @@
+using RalsaLin.Pdf.Content.Text;
 namespace RalsaLin.Pdf.Text
 {
     using System.Collections.Generic;

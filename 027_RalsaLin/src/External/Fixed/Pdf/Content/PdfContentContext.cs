@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using External.Fixed.Content;
+using RalsaLin.Drawing;
 
 namespace External.Fixed.Pdf.Content {
     /// <summary>

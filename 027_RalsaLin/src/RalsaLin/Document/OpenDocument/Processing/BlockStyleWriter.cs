@@ -4,6 +4,7 @@ using System.Linq;
 
 using RalsaLin.Document.OpenDocument.Models;
 using RalsaLin.Document.StyleImplementation;
+using External.Fixed.Structure;
 
 namespace RalsaLin.Document.OpenDocument.Processing
 {

@@ -2,6 +2,7 @@ using System;
 using System.Buffers;
 using RalsaLin.Drawing.Imaging.Impl;
 using RalsaLin.Drawing.Imaging.NativeBitmapFrames;
+using RalsaLin.Drawing.Imaging;
 
 namespace RalsaLin.Drawing.Imaging.Impl
 {

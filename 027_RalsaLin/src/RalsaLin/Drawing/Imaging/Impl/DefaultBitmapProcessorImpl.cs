@@ -4,6 +4,7 @@ using System.IO;
 using System.Windows;
 using RalsaLin.Drawing.Imaging.NativeBitmapFrames;
 using RalsaLin.Drawing.Imaging.Options;
+using RalsaLin.Drawing.Imaging;
 
 namespace RalsaLin.Drawing.Imaging.Impl
 {

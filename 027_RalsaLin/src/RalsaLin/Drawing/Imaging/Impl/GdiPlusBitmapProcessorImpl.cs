@@ -9,6 +9,7 @@ using System.Runtime.InteropServices;
 
 using RalsaLin.Drawing.Imaging.NativeBitmapFrames;
 using RalsaLin.Drawing.Imaging.Options;
+using RalsaLin.Drawing.Imaging;
 
 namespace RalsaLin.Drawing.Imaging.Impl
 {

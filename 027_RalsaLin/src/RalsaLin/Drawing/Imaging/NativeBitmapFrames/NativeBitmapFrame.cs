@@ -1,3 +1,4 @@
+using RalsaLin.Drawing.Imaging;
 namespace RalsaLin.Drawing.Imaging.NativeBitmapFrames
 {
     using System;

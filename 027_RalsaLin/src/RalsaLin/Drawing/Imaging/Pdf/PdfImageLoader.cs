@@ -3,6 +3,7 @@ using RalsaLin.Drawing.Imaging.PixelConverters;
 using System;
 using System.Buffers;
 using System.IO;
+using RalsaLin.Drawing.Imaging;
 
 namespace RalsaLin.Drawing.Imaging.Pdf
 {

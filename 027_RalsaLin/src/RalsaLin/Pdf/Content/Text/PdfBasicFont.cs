@@ -3,6 +3,7 @@ using RalsaLin.Pdf.Content.Text.Formatting;
 using RalsaLin.Pdf.Objects;
 using System;
 using System.Diagnostics;
+using RalsaLin.Pdf.Text;
 
 namespace RalsaLin.Pdf.Content.Text
 {

@@ -3,6 +3,7 @@ using System.Diagnostics;
 using System.IO;
 using RalsaLin.IO;
 using RalsaLin.Pdf.Objects;
+using RalsaLin.Pdf.Text;
 
 namespace RalsaLin.Pdf.Content.Text
 {

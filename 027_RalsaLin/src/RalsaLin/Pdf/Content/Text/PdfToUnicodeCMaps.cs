@@ -5,6 +5,7 @@ using RalsaLin.Pdf.Objects;
 using RalsaLin.Pdf.Objects.IO;
 using System.Diagnostics;
 using System.Threading;
+using RalsaLin.Pdf.Text;
 
 namespace RalsaLin.Pdf.Content.Text
 {

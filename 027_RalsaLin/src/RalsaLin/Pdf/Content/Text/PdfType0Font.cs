@@ -2,6 +2,7 @@ using RalsaLin.Pdf.Content.Text.Formatting;
 using RalsaLin.Pdf.Content.Text.FontPrograms;
 using RalsaLin.Pdf.Objects;
 using System.Diagnostics;
+using RalsaLin.Pdf.Text;
 
 namespace RalsaLin.Pdf.Content.Text
 {

@@ -3,6 +3,7 @@ using RalsaLin.Drawing.Text.Fonts;
 using RalsaLin.Pdf.Text.Fonts;
 using System;
 using System.Text.RegularExpressions;
+using RalsaLin.Pdf.Content;
 
 namespace RalsaLin.Pdf.Text.Fonts
 {

@@ -7,6 +7,7 @@ using RalsaLin.Drawing.Text;
 using RalsaLin.Drawing.Text.Formatting;
 using RalsaLin.Pdf.Content.Marked;
 using RalsaLin.Pdf.Objects;
+using RalsaLin.Pdf.Text;
 
 namespace RalsaLin.Pdf.Content.Text.Formatting
 {

@@ -1,3 +1,4 @@
+using RalsaLin.Pdf.Text;
 namespace RalsaLin.Pdf.Content.Text.IO;
 
 using System;

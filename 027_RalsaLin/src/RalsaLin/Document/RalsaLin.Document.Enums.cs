@@ -1,0 +1,338 @@
+namespace RalsaLin.Document {
+	// Enums of the document model that no copy of the library holds, written from their callers
+	// (members are those the code names; orders follow the converters that index or cast them).
+
+	/// <summary>Order follows the unit table of LengthUnitConverter.</summary>
+	public enum LengthUnit {
+		Point,
+		Pixel,
+		Inch,
+		Millimeter,
+		Centimeter,
+		Pica,
+		Twip,
+		Emu,
+	}
+
+	public enum HorizontalAlignment {
+		Left,
+		Center,
+		Right,
+		Justify,
+	}
+
+	public enum HeaderFooterType {
+		HeaderFirst,
+		HeaderDefault,
+		HeaderEven,
+		FooterFirst,
+		FooterDefault,
+		FooterEven,
+	}
+
+	public enum HorizontalPositionAnchor {
+		Margin,
+		Page,
+		Column,
+		Character,
+		LeftMargin,
+		RightMargin,
+		InsideMargin,
+		OutsideMargin,
+		TopLeftCorner,
+	}
+
+	public enum HorizontalPositionType {
+		Absolute,
+		Left,
+		Center,
+		Right,
+		Inside,
+		Outside,
+	}
+
+	/// <summary>Level1 to Level9 are 1 to 9 (OpenXmlConvert adds one to the file's 0-based level).</summary>
+	public enum OutlineLevel {
+		BodyText,
+		Level1,
+		Level2,
+		Level3,
+		Level4,
+		Level5,
+		Level6,
+		Level7,
+		Level8,
+		Level9,
+	}
+
+	public enum NumberStyle {
+		None,
+		Decimal,
+		UpperRoman,
+		LowerRoman,
+		UpperLetter,
+		LowerLetter,
+		Bullet,
+		DecimalZero,
+		Chicago,
+		JapaneseCounting,
+		ChineseCounting,
+	}
+
+	public enum LineSpacingRule {
+		Multiple,
+		Exactly,
+		AtLeast,
+	}
+
+	[System.Flags]
+	public enum MultipleBorderTypes {
+		None = 0,
+		Left = 1,
+		Top = 2,
+		Right = 4,
+		Bottom = 8,
+		InsideHorizontal = 16,
+		InsideVertical = 32,
+		DiagonalDown = 64,
+		DiagonalUp = 128,
+		Outside = Left | Top | Right | Bottom,
+		Inside = InsideHorizontal | InsideVertical,
+		All = Outside | Inside,
+	}
+
+	public enum SpecialCharacterType {
+		LineBreak,
+		PageBreak,
+		ColumnBreak,
+		Tab,
+		CarriageReturn,
+		NoteMark,
+		EndNoteMark,
+		CustomMark,
+		Separator,
+		ContinuationSeparator,
+	}
+
+	public enum TabStopLeader {
+		None,
+		Dot,
+		Hyphen,
+		Underscore,
+	}
+
+	public enum TabStopAlignment {
+		Left,
+		Center,
+		Right,
+		Decimal,
+		Bar,
+		List,
+		Clear,
+	}
+
+	public enum StyleType {
+		Paragraph,
+		Character,
+		Table,
+		List,
+	}
+
+	public enum ListTrailingCharacter {
+		Tab,
+		Space,
+		Nothing,
+	}
+
+	public enum NoteType {
+		Footnote,
+		Endnote,
+	}
+
+	public enum LineNumberRestartSetting {
+		NewPage,
+		NewSection,
+		Continuous,
+	}
+
+	public enum Orientation {
+		Portrait,
+		Landscape,
+	}
+
+	public enum SectionStart {
+		NewPage,
+		Continuous,
+		EvenPage,
+		OddPage,
+	}
+
+	public enum PageVerticalAlignment {
+		Top,
+		Center,
+		Justify,
+		Bottom,
+	}
+
+	public enum PictureFormat {
+		Png,
+		Jpeg,
+		Gif,
+		Tiff,
+		Wmf,
+		Emf,
+		Svg,
+	}
+
+	public enum ListTemplateType {
+		None,
+		Bullet,
+		BulletCircle,
+		BulletSquare,
+		BulletDiamonds,
+		BulletArrow,
+		BulletCheckmark,
+		NumberWithDot,
+		NumberWithBracket,
+		LowerLetterWithDot,
+		LowerLetterWithBracket,
+		UpperLetterWithDot,
+		LowerRomanNumberWithDot,
+		UpperRomanNumberWithDot,
+	}
+
+	public enum ListStyleType {
+		SingleLevel,
+		MultiLevel,
+		HybridMultiLevel,
+	}
+
+	public enum StyleTemplateType {
+		Normal,
+		Heading1,
+		Heading2,
+		Heading3,
+		Heading4,
+		Heading5,
+		Heading6,
+		FootnoteText,
+		FootnoteReference,
+		EndnoteText,
+		EndnoteReference,
+		LineNumber,
+		TableGrid,
+		PlaceholderText,
+	}
+
+	public enum ContentControlType {
+		RichText,
+		PlainText,
+		CheckBox,
+		Date,
+		Picture,
+		ComboBox,
+		DropDownList,
+		DocPartObj,
+		BuildingBlockGallery,
+		RepeatingSection,
+		RepeatingSectionItem,
+		Equation,
+		Citation,
+		Bibliography,
+		Group,
+	}
+
+	public enum FormTextType {
+		Regular,
+		Number,
+		Date,
+		CurrentDate,
+		CurrentTime,
+		Calculation,
+	}
+
+	public enum FieldType {
+		None,
+		Unknown,
+		AddressBlock,
+		Advance,
+		Ask,
+		Author,
+		AutoNum,
+		AutoNumLgl,
+		AutoNumOut,
+		AutoText,
+		AutoTextList,
+		BarCode,
+		Bibliography,
+		Citation,
+		Comments,
+		Compare,
+		CreateDate,
+		Database,
+		Date,
+		DisplayBarcode,
+		DocProperty,
+		DocVariable,
+		EditTime,
+		Eq,
+		FileName,
+		FileSize,
+		FillIn,
+		FormCheckBox,
+		FormDropDown,
+		FormText,
+		Formula,
+		GoToButton,
+		GreetingLine,
+		Hyperlink,
+		If,
+		IncludePicture,
+		IncludeText,
+		Index,
+		Info,
+		Keywords,
+		LastSavedBy,
+		Link,
+		ListNum,
+		MacroButton,
+		MergeBarcode,
+		MergeField,
+		MergeRec,
+		MergeSeq,
+		Next,
+		NextIf,
+		NoteRef,
+		NumChars,
+		NumPages,
+		NumWords,
+		Page,
+		PageRef,
+		Print,
+		PrintDate,
+		Quote,
+		RD,
+		Ref,
+		RevNum,
+		SaveDate,
+		Section,
+		SectionPages,
+		Seq,
+		Set,
+		SkipIf,
+		StyleRef,
+		Subject,
+		Symbol,
+		TA,
+		TC,
+		Template,
+		Time,
+		Title,
+		TOA,
+		TOC,
+		UserAddress,
+		UserInitials,
+		UserName,
+		XE,
+	}
+}
