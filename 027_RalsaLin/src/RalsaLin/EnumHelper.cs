@@ -1,4 +1,3 @@
-using RalsaLin.Reflection;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;

@@ -15,8 +15,6 @@ using System.Windows.Xps.Packaging;
 using System.Xml;
 using RalsaLin.Document.CalculationEngine;
 using RalsaLin.Document.CustomMarkups;
-using RalsaLin.Document.External.Rendering;
-using RalsaLin.Document.External.Rendering.Hyphenation;
 using RalsaLin.Document.Rendering;
 using RalsaLin.Document.StyleImplementation;
 using RalsaLin.Document.Tracking;

@@ -1,4 +1,3 @@
-using RalsaLin.Reflection;
 using System;
 using System.IO;
 using System.Reflection;

@@ -1,4 +1,3 @@
-using RalsaLin.Utilities;
 using System;
 using System.Globalization;
 using System.IO;

@@ -10,7 +10,6 @@ using RalsaLin.Characters;
 using RalsaLin.Drawing;
 using RalsaLin.Drawing.Imaging;
 using RalsaLin.Drawing.Text.Formatting;
-using RalsaLin.Internal;
 using RalsaLin.Pdf.Annotations;
 using RalsaLin.Pdf.Content;
 

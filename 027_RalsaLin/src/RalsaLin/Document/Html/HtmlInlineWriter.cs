@@ -9,7 +9,6 @@ namespace RalsaLin.Document.Html
 	using External.Rendering.Svg;
 	using Fields;
 	using IO;
-	using OpenXml.Xml;
 	using Rendering;
 	using RalsaLin.Drawing.Imaging;
 	

@@ -7,7 +7,6 @@ using RalsaLin.Document.OpenDocument.Fields;
 using RalsaLin.Document.OpenDocument.Models;
 using RalsaLin.Document.OpenDocument.Styles;
 using RalsaLin.IO.Compression;
-using RalsaLin.Utilities.RegularExpressions;
 using RalsaLin.Xml;
 
 namespace RalsaLin.Document.OpenDocument

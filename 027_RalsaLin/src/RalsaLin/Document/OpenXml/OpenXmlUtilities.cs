@@ -6,9 +6,7 @@ namespace RalsaLin.Document.OpenXml
 
     using RalsaLin.Document;
     using RalsaLin.Document.StyleImplementation;
-    using RalsaLin.Document.Styles;
     using RalsaLin.Document.Tables;
-    using RalsaLin.Document.Text;
 
     /// <summary>
     /// Contains utilities related to Open XML SDK.

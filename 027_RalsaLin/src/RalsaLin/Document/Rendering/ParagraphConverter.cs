@@ -14,13 +14,6 @@ using RalsaLin.Document.Fields;
 using RalsaLin.Document.StyleImplementation;
 using RalsaLin.Document.Tracking;
 using RalsaLin.Document.Utilities.Flyweight;
-using RalsaLin.External.Rendering;
-using RalsaLin.External.Rendering.DocumentObjectModel;
-using RalsaLin.External.Rendering.DocumentObjectModel.Fields;
-using RalsaLin.External.Rendering.DocumentObjectModel.Shapes;
-using RalsaLin.External.Rendering.DocumentObjectModel.Shapes.GeometryProviders;
-using RalsaLin.External.Rendering.Rtl;
-using RalsaLin.External.Rendering.Svg;
 using External.Rendering.DocumentObjectModel;
 using External.Rendering.DocumentObjectModel.Shapes;
 

@@ -1,4 +1,3 @@
-using RalsaLin.Text;
 using System;
 using System.Collections;
 using System.Collections.Generic;

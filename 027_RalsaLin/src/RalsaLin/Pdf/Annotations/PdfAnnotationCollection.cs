@@ -5,7 +5,6 @@ using System.Globalization;
 using System.IO;
 
 using RalsaLin.IO;
-using RalsaLin.Pdf.Adobe;
 using RalsaLin.Pdf.Content;
 using RalsaLin.Pdf.Content.Operators;
 using RalsaLin.Pdf.Filters;

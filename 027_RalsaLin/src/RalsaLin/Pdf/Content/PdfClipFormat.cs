@@ -1,4 +1,3 @@
-using RalsaLin.Pdf.Content.Objects;
 using System.Diagnostics;
 
 namespace RalsaLin.Pdf.Content

@@ -1,6 +1,5 @@
 using RalsaLin.Drawing;
 using RalsaLin.Pdf.Content.Colors;
-using RalsaLin.Pdf.Content.Objects;
 using RalsaLin.Pdf.Content.Patterns;
 using RalsaLin.Pdf.Objects;
 using System;

@@ -1,7 +1,6 @@
 using RalsaLin.Pdf.Content.Colors;
 using RalsaLin.Pdf.Graphics;
 using RalsaLin.Pdf.Objects;
-using RalsaLin.Pdf.Resources;
 using System;
 using System.Linq;
 #pragma warning disable CS1591

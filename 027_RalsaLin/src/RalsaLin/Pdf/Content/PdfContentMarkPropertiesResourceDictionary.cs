@@ -1,6 +1,5 @@
 using RalsaLin.Pdf.Content.Marked;
 using RalsaLin.Pdf.Objects;
-using RalsaLin.Pdf.Resources;
 using System;
 using System.Collections.Generic;
 #pragma warning disable CS1591

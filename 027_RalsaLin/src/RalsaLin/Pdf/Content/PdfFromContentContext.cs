@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
-using RalsaLin.Internal;
 using RalsaLin.Pdf.Content.Colors;
 using RalsaLin.Pdf.Content.Marked;
 using RalsaLin.Pdf.Content.Patterns;

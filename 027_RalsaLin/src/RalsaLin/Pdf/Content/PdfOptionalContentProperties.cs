@@ -1,7 +1,6 @@
 using System;
 using System.Diagnostics;
 using System.Diagnostics.CodeAnalysis;
-using RalsaLin.Pdf.Collections;
 using RalsaLin.Pdf.Objects;
 
 namespace RalsaLin.Pdf.Content;

@@ -3,7 +3,6 @@ using System.Diagnostics;
 using System.Linq;
 using System.Collections;
 using System.Collections.Generic;
-using RalsaLin.Pdf.Appearance;
 using RalsaLin.Pdf.Objects;
 using RalsaLin.Shared;
 

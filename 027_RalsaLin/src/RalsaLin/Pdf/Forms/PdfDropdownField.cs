@@ -1,5 +1,4 @@
 using RalsaLin.Pdf.Annotations;
-using RalsaLin.Pdf.Appearance;
 using RalsaLin.Pdf.Objects;
 using RalsaLin.Shared;
 

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Reflection;
-using RalsaLin.Pdf.Drawing;
 using RalsaLin.Pdf.Objects;
 
 namespace RalsaLin.Pdf.Forms

@@ -13,6 +13,13 @@ namespace RalsaLin.Pdf.Objects
 		/// </value>
 		public PdfName Key { get; }
 
+		public PdfDictionaryEntryInfo(string key, PdfValueTypes type, int page, PdfVersion version, PdfValueOptions options = PdfValueOptions.Optional, PdfValueOptions? setOptions = null)
+			: base(type, options, setOptions ?? options, page)
+		{
+			Key = PdfName.Create(key);
+			PdfVersion = version;
+		}
+
 		/// <summary>
 		/// Gets the minimum version of the PDF required to use this <see cref="PdfValueInfo"/>.
 		/// </summary>

@@ -8,8 +8,6 @@ using RalsaLin.Binary;
 using RalsaLin.IO;
 using RalsaLin.Pdf.Filters;
 using RalsaLin.Pdf.Serializers;
-using RalsaLin.Text;
-using RalsaLin.Text.Encodings;
 
 namespace RalsaLin.Pdf.Objects
 {

@@ -4,7 +4,6 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     using System.Windows.Media;
 
     using External.Drawing;
-    using External.Drawing.Shapes;
     using Colors = External.Drawing.Colors;
     using Point = System.Windows.Point;
     using Rect = System.Windows.Rect;

@@ -6,7 +6,6 @@ using External.Rendering.DocumentObjectModel.Environments;
 using External.Rendering.DocumentObjectModel.Formatting;
 using External.Rendering.DocumentObjectModel.Internal;
 using RalsaLin.Collections;
-using RalsaLin.Text;
 
 namespace External.Rendering.DocumentObjectModel.Tables
 {

@@ -9,7 +9,6 @@ using RalsaLin.Cryptography.Cms;
 using RalsaLin.Cryptography.Etsi;
 using RalsaLin.Cryptography.X509;
 using RalsaLin.IO;
-using RalsaLin.Utilities;
 using RalsaLin.Cryptography.Tsp;
 using RalsaLin.Cryptography.X509.Transports;
 using RalsaLin.Cryptography.Adobe;

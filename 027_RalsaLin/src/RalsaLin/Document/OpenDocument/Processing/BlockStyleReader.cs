@@ -4,7 +4,6 @@ namespace RalsaLin.Document.OpenDocument.Processing
 
     using System;
     using System.Collections.Generic;
-    using Document.Consolidation;
     using Document.OpenDocument.Models;
     using Document.OpenDocument.Styles;
     using Document.StyleImplementation;

@@ -3,7 +3,6 @@ using System;
 using RalsaLin.OpenXml.Drawing.Charts;
 using RalsaLin.OpenXml.Extensions;
 using RalsaLin.Document.Tables;
-using RalsaLin.Document.Text;
 using RalsaLin.Document.Elements;
 using RalsaLin.Document.OpenXml.Extensions;
 using RalsaLin.OpenXml.Diagrams.Common;

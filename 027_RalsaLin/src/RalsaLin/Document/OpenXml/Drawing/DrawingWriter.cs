@@ -1,6 +1,5 @@
 using System;
 using RalsaLin.Document.Tables;
-using RalsaLin.Document.Text;
 using RalsaLin.Document.Elements;
 using RalsaLin.Document.OpenXml.Extensions;
 using RalsaLin.OpenXml;

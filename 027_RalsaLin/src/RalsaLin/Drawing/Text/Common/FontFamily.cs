@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
-using RalsaLin.Windows.Media;
 
 namespace RalsaLin.Drawing.Text.Common {
  /// <summary>

@@ -4,7 +4,6 @@ using System.Diagnostics;
 using System.Globalization;
 using RalsaLin.Drawing;
 using RalsaLin.Drawing.Legacy;
-using RalsaLin.Windows.Media;
 
 namespace RalsaLin.Drawing.Text.Common {
  /// <summary>

@@ -7,7 +7,6 @@ using RalsaLin.IO;
 using RalsaLin.Pdf.Objects;
 using RalsaLin.Pdf.Objects.IO;
 using RalsaLin.Pdf.Objects.IO.Serialization;
-using RalsaLin.Text;
 
 #nullable enable
 namespace RalsaLin.Pdf.Content.IO
