@@ -1,6 +1,7 @@
 using System;
 using System.Diagnostics.CodeAnalysis;
 using RalsaLin.Pdf;
+using RalsaLin.Pdf.Objects;
 
 namespace External.Pdf.Advanced
 {

@@ -1,5 +1,6 @@
 using System.Collections.Generic;
 using System.Printing;
+using RalsaLin.Document;
 
 namespace External.Rendering.DocumentObjectModel
 {

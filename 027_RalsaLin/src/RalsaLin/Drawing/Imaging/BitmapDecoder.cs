@@ -1,5 +1,8 @@
 using RalsaLin.Drawing.Imaging;
 using System.Buffers;
+using System;
+using System.Collections.Generic;
+using System.IO;
 namespace RalsaLin.Drawing.Imaging;
 
 using System.Diagnostics;

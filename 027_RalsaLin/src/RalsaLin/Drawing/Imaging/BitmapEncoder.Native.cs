@@ -1,4 +1,7 @@
 using System.Buffers;
+using System;
+using System.Collections.Generic;
+using System.IO;
 namespace RalsaLin.Drawing.Imaging;
 
 using System.Diagnostics;

@@ -1,4 +1,6 @@
 using System.Buffers;
+using System;
+using System.IO;
 namespace RalsaLin.Drawing.Imaging;
 
 using System.Diagnostics;

@@ -1,5 +1,7 @@
 using RalsaLin.Drawing.Imaging;
 using System.Buffers;
+using System;
+using System.Collections.Generic;
 namespace RalsaLin.Drawing.Imaging;
 
 using System.Globalization;

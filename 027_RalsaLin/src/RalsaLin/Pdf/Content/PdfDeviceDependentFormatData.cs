@@ -1,5 +1,6 @@
 using System.Diagnostics;
 using RalsaLin.Pdf.Objects;
+using System;
 
 namespace RalsaLin.Pdf.Content;
 

@@ -1,6 +1,7 @@
 using System.Diagnostics;
 using RalsaLin.Pdf.Content.Colors;
 using RalsaLin.Pdf.Objects;
+using System;
 
 namespace RalsaLin.Pdf.Content;
 

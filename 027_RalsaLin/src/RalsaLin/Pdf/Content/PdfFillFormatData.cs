@@ -1,5 +1,6 @@
 using System.Diagnostics;
 using RalsaLin.Pdf.Content.Colors;
+using System;
 
 namespace RalsaLin.Pdf.Content;
 

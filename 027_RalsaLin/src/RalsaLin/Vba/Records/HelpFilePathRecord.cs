@@ -1,5 +1,6 @@
 using System.Diagnostics;
 using System.IO;
+using RalsaLin.Document.Validation;
 
 namespace RalsaLin.Vba.Records
 {

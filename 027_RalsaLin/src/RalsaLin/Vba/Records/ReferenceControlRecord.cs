@@ -1,4 +1,5 @@
 using System.IO;
+using RalsaLin.Document.Validation;
 
 namespace RalsaLin.Vba.Records
 {

@@ -1,6 +1,7 @@
 using System.Diagnostics;
 using System.IO;
 using System.Text;
+using RalsaLin.Document.Validation;
 
 namespace RalsaLin.Vba.Records
 {

@@ -6,6 +6,7 @@ using System.Linq;
 
 using RalsaLin.Vba.Records;
 using RalsaLin.Vba.Streams;
+using RalsaLin.Document.Validation;
 
 namespace RalsaLin.Vba.Streams {
   /// <summary>

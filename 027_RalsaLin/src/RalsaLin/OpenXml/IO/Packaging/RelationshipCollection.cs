@@ -1,3 +1,4 @@
+using RalsaLin.OpenXml.Xml;
 namespace RalsaLin.OpenXml.IO.Packaging {
 using System;
 using System.Collections;
