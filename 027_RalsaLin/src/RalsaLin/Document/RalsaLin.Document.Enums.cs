@@ -335,4 +335,119 @@ namespace RalsaLin.Document {
 		UserName,
 		XE,
 	}
+
+	public enum FreeLimitReachedAction {
+		ThrowException,
+		Stop,
+		ContinueAsTrial,
+	}
+
+	public enum HtmlType {
+		Html,
+		Mhtml,
+	}
+
+	public enum XmlType {
+		FlatOPC,
+		WordML,
+	}
+
+	public enum PdfLoadType {
+		Default,
+		HighFidelity,
+	}
+
+	public enum PaperType {
+		Custom,
+		Letter,
+		Legal,
+		Executive,
+		A3,
+		A4,
+		A5,
+		A6,
+		B4,
+		B5,
+		Paper11x17,
+		EnvelopeDL,
+		EnvelopeC5,
+	}
+
+	/// <summary>Handed on as its number to the PDF writer's own conformance level.</summary>
+	public enum PdfConformanceLevel {
+		None,
+	}
+
+	/// <summary>Handed on as its number to the TIFF encoder's compression option.</summary>
+	public enum TiffCompression {
+		Default,
+	}
+}
+
+namespace RalsaLin.Document.Drawing {
+	public enum LineEndType {
+		None,
+		Arrow,
+		Triangle,
+		Stealth,
+		Diamond,
+		Oval,
+	}
+
+	public enum LineEndLength {
+		Small,
+		Medium,
+		Large,
+	}
+
+	public enum LineEndWidth {
+		Small,
+		Medium,
+		Large,
+	}
+
+	public enum TextAutoFit {
+		None,
+		ResizeShapeToFitText,
+		ShrinkTextOnOverflow,
+	}
+}
+
+namespace RalsaLin.Document.CustomMarkups {
+	public enum CalendarType {
+		None,
+		Gregorian,
+		GregorianArabic,
+		GregorianEnglish,
+		GregorianMiddleEastFrench,
+		GregorianTransliteratedEnglish,
+		GregorianTransliteratedFrench,
+		Hebrew,
+		Hijri,
+		Japan,
+		Korean,
+		Saka,
+		Taiwan,
+		Thai,
+	}
+
+	public enum DateStorageFormat {
+		Text,
+		Date,
+		DateTime,
+	}
+
+	public enum ContentControlDisplayMode {
+		BoundingBox,
+		StartEndTag,
+		None,
+	}
+}
+
+namespace RalsaLin.Document {
+	public enum TextDirection {
+		Horizontal,
+		Rotate90,
+		Rotate270,
+	}
 }

@@ -17,15 +17,15 @@ using RalsaLin.Document.Utilities.Flyweight;
 using External.Rendering.DocumentObjectModel;
 using External.Rendering.DocumentObjectModel.Shapes;
 
-using Break = RalsaLin.External.Rendering.DocumentObjectModel.Break;
-using Character = RalsaLin.External.Rendering.DocumentObjectModel.Character;
-using Font = RalsaLin.External.Rendering.DocumentObjectModel.Font;
-using Image = RalsaLin.External.Rendering.DocumentObjectModel.Shapes.Image;
+using Break = External.Rendering.DocumentObjectModel.Break;
+using Character = External.Rendering.DocumentObjectModel.Character;
+using Font = External.Rendering.DocumentObjectModel.Font;
+using Image = External.Rendering.DocumentObjectModel.Shapes.Image;
 using ImageFormat = RalsaLin.Drawing.Imaging.ImageFormat;
 using Paragraph = RalsaLin.Document.Paragraph;
 using ShapeType = RalsaLin.Document.Drawing.ShapeType;
-using Table = RalsaLin.External.Rendering.DocumentObjectModel.Tables.Table;
-using Text = RalsaLin.External.Rendering.DocumentObjectModel.Text;
+using Table = External.Rendering.DocumentObjectModel.Tables.Table;
+using Text = External.Rendering.DocumentObjectModel.Text;
 
 namespace RalsaLin.Document.Rendering
 {
@@ -64,7 +64,7 @@ namespace RalsaLin.Document.Rendering
             this.sequentialFieldResolver = sequentialFieldResolver;
         }
 
-        public void ConvertAndAdd(RalsaLin.Document.Paragraph para, DocumentElements exBlocks, bool underToc, SimpleFlyweight<RalsaLin.External.Rendering.DocumentObjectModel.Font> fonts, ref int paragraphIndex)
+        public void ConvertAndAdd(RalsaLin.Document.Paragraph para, DocumentElements exBlocks, bool underToc, SimpleFlyweight<External.Rendering.DocumentObjectModel.Font> fonts, ref int paragraphIndex)
         {
             // A paragraph with no spacing and no drawings is not emitted at all. Only its first
             // page or column break survives, as a block-level break, so an empty spacer paragraph
@@ -288,7 +288,7 @@ namespace RalsaLin.Document.Rendering
             // from the paragraph-mark formatting. Otherwise it uses the style's character format,
             // which may be null. The page-break flag tells the converter that this paragraph
             // directly follows a page break.
-            RalsaLin.External.Rendering.DocumentObjectModel.ParagraphFormat exParaFormat = DocumentConverterHelper.Convert(paragraphFormat,
+            External.Rendering.DocumentObjectModel.ParagraphFormat exParaFormat = DocumentConverterHelper.Convert(paragraphFormat,
                                                                  ContainsIgnorableInlines(paragraph.Inlines) ? paragraph.CharacterFormatForParagraphMark : (paragraphFormat.Style != null ? paragraphFormat.Style.CharacterFormat : null),
                                                                  paragraph.CharacterFormatForParagraphMark,
                                                                  FirstNonContentControlParent(paragraph),
@@ -353,15 +353,15 @@ namespace RalsaLin.Document.Rendering
             inlineCount = hiddenInlineCount = 0;
         }
 
-        void AdjustParagraphBordersAndShading(RalsaLin.External.Rendering.DocumentObjectModel.ParagraphFormat exParaFormat)
+        void AdjustParagraphBordersAndShading(External.Rendering.DocumentObjectModel.ParagraphFormat exParaFormat)
         {
             if (!exParaFormat.HasBorders && !exParaFormat.HasShading)
                 return;
 
-            if (exParaFormat.Borders.Top.Style == RalsaLin.External.Rendering.DocumentObjectModel.BorderStyle.None &&
-                exParaFormat.Borders.Right.Style == RalsaLin.External.Rendering.DocumentObjectModel.BorderStyle.None &&
-                exParaFormat.Borders.Bottom.Style == RalsaLin.External.Rendering.DocumentObjectModel.BorderStyle.None &&
-                exParaFormat.Borders.Left.Style == RalsaLin.External.Rendering.DocumentObjectModel.BorderStyle.None &&
+            if (exParaFormat.Borders.Top.Style == External.Rendering.DocumentObjectModel.BorderStyle.None &&
+                exParaFormat.Borders.Right.Style == External.Rendering.DocumentObjectModel.BorderStyle.None &&
+                exParaFormat.Borders.Bottom.Style == External.Rendering.DocumentObjectModel.BorderStyle.None &&
+                exParaFormat.Borders.Left.Style == External.Rendering.DocumentObjectModel.BorderStyle.None &&
                 exParaFormat.HasShading == false)
             {
                 return;
@@ -434,14 +434,14 @@ namespace RalsaLin.Document.Rendering
         /// <summary>
         /// Adjusts the line spacing to the line pitch of the section's document grid.
         /// </summary>
-        void AdjustLineSpacing(RalsaLin.External.Rendering.DocumentObjectModel.ParagraphFormat exParaFormat)
+        void AdjustLineSpacing(External.Rendering.DocumentObjectModel.ParagraphFormat exParaFormat)
         {
             var linePitch = GetCurrentLinePitch();
             if (linePitch == null) return;
 
             // The grid rule replaces whatever spacing rule the paragraph had. The spacing value
             // becomes the grid pitch in points.
-            exParaFormat.LineSpacingRule = RalsaLin.External.Rendering.DocumentObjectModel.LineSpacingRule.Grid;
+            exParaFormat.LineSpacingRule = External.Rendering.DocumentObjectModel.LineSpacingRule.Grid;
             exParaFormat.LineSpacing = linePitch.Value;
         }
 
@@ -608,7 +608,7 @@ namespace RalsaLin.Document.Rendering
         {
             RalsaLin.Document.ListLevelFormat levelFormat = listItem.Paragraph.ListFormat.ListLevelFormat;
 
-            var exListItem = new RalsaLin.External.Rendering.DocumentObjectModel.ListItem
+            var exListItem = new External.Rendering.DocumentObjectModel.ListItem
             {
                 Numbers = listItem.Numbers,
                 Level = levelFormat.Level,
