@@ -1,13 +1,13 @@
 using System;
 using System.ComponentModel;
-using RalsaLin.Office.Pdf.Actions;
-using RalsaLin.Office.Pdf.Content.Patterns;
-using RalsaLin.Office.Pdf.Objects;
-using RalsaLin.Office.Pdf.Objects.OptionalContent;
-using RalsaLin.Office.Pdf.Objects.ResourceDictionary;
-using RalsaLin.Office.Security.Cryptography.X509Certificates;
+using RalsaLin.Pdf.Actions;
+using RalsaLin.Pdf.Content.Patterns;
+using RalsaLin.Pdf.Objects;
+using RalsaLin.Pdf.Objects.OptionalContent;
+using RalsaLin.Pdf.Objects.ResourceDictionary;
+using RalsaLin.Security.Cryptography.X509Certificates;
 
-namespace RalsaLin.Office.Pdf.Annotations
+namespace RalsaLin.Pdf.Annotations
 {
 	/// <summary>
 	/// Bit positions follow the annotation F entry; values can be combined and None means no bit is
