@@ -23,6 +23,7 @@ namespace RalsaLin.PDF.Core
     internal string PropModDate;
     internal bool PropCompressText;
     internal bool PropRoundImageData;
+    internal PdfWriter2 pdo;
     internal bool PropEmbedFonts;
     internal bool PropExactTextPlacement;
     internal bool PropBinaryHint;
@@ -1016,12 +1017,12 @@ namespace RalsaLin.PDF.Core
     internal PdfContext.LOGBRUSH GetLogBrush(out bool IsNullBrush)
     {
         IsNullBrush = (bool)false;
-        return (PdfContext.LOGBRUSH)null;
+        return default(PdfContext.LOGBRUSH);
     }
     internal PdfContext.LOGPEN GetLogPen(out bool IsNullPen)
     {
         IsNullPen = (bool)false;
-        return (PdfContext.LOGPEN)null;
+        return default(PdfContext.LOGPEN);
     }
     /// <summary>
     /// EndCapStyle and JoinStyle are assigned in one chained statement, so both always hold the
@@ -1031,7 +1032,7 @@ namespace RalsaLin.PDF.Core
     {
         IsNullPen = false;
         EndCapStyle = JoinStyle = 0;
-        return (PdfContext.LOGPEN)null;
+        return default(PdfContext.LOGPEN);
     }
     internal bool LPtoDP(ConverterBase.OP_POINT[] pt, int count)
     { return (bool)true; }
