@@ -1,4 +1,5 @@
 using System.Buffers;
+using Int32Rect = System.Windows.Int32Rect;
 
 namespace RalsaLin.Drawing.Imaging
 {

@@ -3,6 +3,7 @@ using System.Buffers;
 using System;
 using System.Collections.Generic;
 using System.IO;
+using Int32Rect = System.Windows.Int32Rect;
 namespace RalsaLin.Drawing.Imaging;
 
 using System.Diagnostics;

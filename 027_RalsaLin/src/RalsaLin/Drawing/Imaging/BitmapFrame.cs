@@ -2,6 +2,7 @@ using RalsaLin.Drawing.Imaging;
 using System.Buffers;
 using System;
 using System.Collections.Generic;
+using Int32Rect = System.Windows.Int32Rect;
 namespace RalsaLin.Drawing.Imaging;
 
 using System.Globalization;

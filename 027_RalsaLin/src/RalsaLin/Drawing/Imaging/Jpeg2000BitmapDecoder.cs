@@ -8,6 +8,7 @@ using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
 using RalsaLin.Drawing.Imaging;
+using Int32Rect = System.Windows.Int32Rect;
 
 namespace RalsaLin.Drawing.Imaging {
 	/// <summary>

@@ -10,6 +10,7 @@ using RalsaLin.Drawing.Imaging.Pixels;
 using RalsaLin.Drawing.Imaging.Png;
 using RalsaLin.IO;
 using RalsaLin.Drawing.Imaging;
+using Int32Rect = System.Windows.Int32Rect;
 
 namespace RalsaLin.Drawing.Imaging
 {

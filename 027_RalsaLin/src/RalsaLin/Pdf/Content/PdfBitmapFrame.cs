@@ -11,6 +11,7 @@ using RalsaLin.IO;
 using RalsaLin.Pdf.Content.Colors;
 using RalsaLin.Pdf.Filters;
 using RalsaLin.Pdf.Objects;
+using Int32Rect = System.Windows.Int32Rect;
 
 namespace RalsaLin.Pdf.Content
 {

@@ -10,6 +10,7 @@ using System.Runtime.InteropServices;
 using RalsaLin.Drawing.Imaging.NativeBitmapFrames;
 using RalsaLin.Drawing.Imaging.Options;
 using RalsaLin.Drawing.Imaging;
+using Int32Rect = System.Windows.Int32Rect;
 
 namespace RalsaLin.Drawing.Imaging.Impl
 {

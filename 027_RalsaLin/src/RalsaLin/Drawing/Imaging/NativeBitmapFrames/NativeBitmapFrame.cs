@@ -1,4 +1,5 @@
 using RalsaLin.Drawing.Imaging;
+using Int32Rect = System.Windows.Int32Rect;
 namespace RalsaLin.Drawing.Imaging.NativeBitmapFrames
 {
     using System;
