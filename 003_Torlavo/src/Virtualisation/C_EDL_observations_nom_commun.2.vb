@@ -2,7 +2,7 @@ Namespace Virtualisation
 ''' <summary>
 ''' Code and label pair; built empty, both properties stay Nothing.
 ''' </summary>
-Class C_EDL_observations_nom_commun
+Public Class C_EDL_observations_nom_commun
     Public Sub New()
 
     End Sub

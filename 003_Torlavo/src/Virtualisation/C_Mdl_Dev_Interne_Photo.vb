@@ -4,7 +4,7 @@ Namespace Virtualisation
 ''' Plain data holder: each property stores its value as given, without checks, and reads as Nothing
 ''' until set.
 ''' </summary>
-Class C_Mdl_Dev_Interne_Photo 'Classe représentant un créabalise Interne
+Public Class C_Mdl_Dev_Interne_Photo 'Classe représentant un créabalise Interne
     Private _ref As String
     Public Property ref() As String
         Get

@@ -2,7 +2,7 @@ using System;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using Torlavo.Fonction_Communes;
-using Torlavo.Fonction_Communes.C__Run_Module_fonction_communes;
+using static Torlavo.Fonction_Communes.C__Run_Module_fonction_communes;
 using Torlavo.Fonction_LDiag;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
