@@ -15,11 +15,35 @@ namespace SollaBex
         [DebuggerNonUserCode]
         protected override void Dispose(bool disposing)
         {
+            try
+            {
+                if (disposing && this.components != null)
+                {
+                    this.components.Dispose();
+                }
+            }
+            finally
+            {
+                base.Dispose(disposing);
+            }
         }
 
         [DebuggerStepThrough]
         private void InitializeComponent()
         {
+            this.Label1 = new Label();
+            this.SuspendLayout();
+            this.Label1.Dock = DockStyle.Fill;
+            this.Label1.Name = "Label1";
+            this.Label1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.ClientSize = new System.Drawing.Size(320, 80);
+            this.Controls.Add(this.Label1);
+            this.ControlBox = false;
+            this.FormBorderStyle = FormBorderStyle.FixedDialog;
+            this.Name = "Frm_Patienter";
+            this.ShowInTaskbar = false;
+            this.StartPosition = FormStartPosition.CenterScreen;
+            this.ResumeLayout(false);
         }
 
         public virtual Label Label1
@@ -55,6 +79,7 @@ namespace SollaBex
         public Frm_Patienter()
         {
             base.Load += new EventHandler(this.Frm_Patienter_Load);
+            this.InitializeComponent();
         }
 
         public void Traduction(Torlavo.Fonction_Communes.C_Langues_Logiciel.C_Langue_Logiciel _Langue)

@@ -90,6 +90,19 @@ namespace SollaBex
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void Main_Terrain(string[] arg)
         {
+            // The dossier's link comes first on the command line, the transfer reason second; the
+            // waiting window stays up while the cloud handles the dossier.
+            Frm_Patienter frm_Patienter = new Frm_Patienter();
+            frm_Patienter.Traduction(C_Langues_Logiciel.Langue_Programme);
+            frm_Patienter.afficher_formulaire = true;
+            try
+            {
+                Mdl_Gestion_dossier.Main_Gestion_Dossier_cloud(arg[0], arg.Length > 1 ? arg[1] : "");
+            }
+            finally
+            {
+                frm_Patienter.Close();
+            }
         }
     }
 }

@@ -13,14 +13,14 @@ namespace Torlavo.Fonction_Communes.CS.Facturation
         [JsonProperty("date_resiliation")] public DateTime? DateResiliation { get; set; }
 
         /// <summary>
-        /// Active only when a creation date exists and is on or before the given date. A
-        /// cancellation date counts only while Actif is non-zero, and a cancellation on that exact
+        /// Active only when a creation date exists and is on or before the given date, and Actif is
+        /// non-zero with no cancellation date before the given date; a cancellation on that exact
         /// date still counts as active.
         /// </summary>
         public bool EstActive(DateTime maintenant)
         {
             bool afficheAuJourdhui = this.DateCreation != null && this.DateCreation <= maintenant;
-            bool pasResilie = this.Actif == 0 || this.DateResiliation == null || this.DateResiliation >= maintenant;
+            bool pasResilie = this.Actif != 0 && (this.DateResiliation == null || this.DateResiliation >= maintenant);
             return afficheAuJourdhui && pasResilie;
         }
     }

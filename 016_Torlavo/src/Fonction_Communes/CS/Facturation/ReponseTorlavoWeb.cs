@@ -19,10 +19,9 @@ namespace Torlavo.Fonction_Communes.CS.Facturation
             if (string.IsNullOrWhiteSpace(json))
                 return null;
 
-            // Deserializing the literal "null" yields null, and the Erreur check below would then
-            // throw.
+            // Deserializing the literal "null" yields null, which is returned as it is.
             T reponse = JsonConvert.DeserializeObject<T>(json);
-            if (reponse.Erreur != null && reponse.Erreur.Length > 0)
+            if (reponse == null || reponse.Erreur != null && reponse.Erreur.Length > 0)
                 return null;
 
             return reponse;
