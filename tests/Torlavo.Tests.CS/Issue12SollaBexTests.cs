@@ -2,6 +2,7 @@ using System;
 using System.Diagnostics;
 using System.IO;
 using SollaBex;
+using Torlavo.ExtensionsBasiques.Pppt;
 using Torlavo.Fonction_Communes.CS.Facturation;
 using Xunit;
 
@@ -92,6 +93,15 @@ namespace Torlavo.Tests.Part024
             Assert.False(new BriqueTorlavoWeb { Actif = 1, DateCreation = creee, DateResiliation = jour.AddDays(-1) }.EstActive(jour));
             Assert.False(new BriqueTorlavoWeb { Actif = 0, DateCreation = creee }.EstActive(jour));
             Assert.False(new BriqueTorlavoWeb { Actif = 1, DateCreation = jour.AddDays(1) }.EstActive(jour));
+        }
+
+        // The licence stays in force: with no serial number or no activation request it is not presented.
+        [Fact]
+        public void ALicenceWithoutItsKeyIsNotUsable()
+        {
+            Assert.False(new LicencePoste(" ", "DEMANDE", "1.0", "POSTE").IsUsable);
+            Assert.False(new LicencePoste("SERIE", null, "1.0", "POSTE").IsUsable);
+            Assert.True(new LicencePoste(" SERIE ", "DEMANDE", "1.0", "POSTE").IsUsable);
         }
 
         [Fact]

@@ -26,6 +26,10 @@ namespace Torlavo.ExtensionsBasiques.Pppt
         /// <param name="poste">Nom du poste appelant.</param>
         public LicencePoste(string numeroSerie, string demandeActivation, string version, string poste)
         {
+            NumeroSerie = numeroSerie;
+            DemandeActivation = demandeActivation;
+            Version = version;
+            Poste = poste;
         }
 
         /// <summary>
@@ -33,8 +37,8 @@ namespace Torlavo.ExtensionsBasiques.Pppt
         /// </summary>
         public string NumeroSerie
         {
-            get { return default(string); }
-            private set { }
+            get { return _numeroSerie; }
+            private set { _numeroSerie = Normalize(value); }
         }
 
         /// <summary>
@@ -42,8 +46,8 @@ namespace Torlavo.ExtensionsBasiques.Pppt
         /// </summary>
         public string DemandeActivation
         {
-            get { return default(string); }
-            private set { }
+            get { return _demandeActivation; }
+            private set { _demandeActivation = Normalize(value); }
         }
 
         /// <summary>
@@ -51,8 +55,8 @@ namespace Torlavo.ExtensionsBasiques.Pppt
         /// </summary>
         public string Version
         {
-            get { return default(string); }
-            private set { }
+            get { return _version; }
+            private set { _version = Normalize(value); }
         }
 
         /// <summary>
@@ -60,8 +64,8 @@ namespace Torlavo.ExtensionsBasiques.Pppt
         /// </summary>
         public string Poste
         {
-            get { return default(string); }
-            private set { }
+            get { return _poste; }
+            private set { _poste = Normalize(value); }
         }
 
         /// <summary>
@@ -69,8 +73,9 @@ namespace Torlavo.ExtensionsBasiques.Pppt
         /// </summary>
         public bool IsUsable
         {
-            // Only a usable licence should be presented to the service.
-            get { return true; }
+            // Only a usable licence should be presented to the service: it needs its serial number and
+            // its activation request.
+            get { return NumeroSerie != "" && DemandeActivation != ""; }
         }
 
         /// <summary>
@@ -80,7 +85,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt
         private static string Normalize(string valeur)
         {
             // Applied to each licence value before it is stored.
-            return default(string);
+            return valeur == null ? "" : valeur.Trim();
         }
     }
 }
