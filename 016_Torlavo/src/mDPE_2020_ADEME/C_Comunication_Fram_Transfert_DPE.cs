@@ -41,12 +41,11 @@ namespace Torlavo.mDPE_2020_ADEME
         {
             get
             {
-            			// Always returns false and the setter stores nothing, so the backing field
-            			// is never read or written through this property.
-            			return default(bool);
+            			return __Mode_ademe_DEV;
             }
             set
             {
+                __Mode_ademe_DEV = value;
             }
         }
 
@@ -73,12 +72,11 @@ namespace Torlavo.mDPE_2020_ADEME
         {
             get
             {
-                // Each control property returns null and ignores assignment, so code that
-                // dereferences it will throw.
-                return default(TextBox);
+                return _Txt_num_ademe_v2;
             }
             set
             {
+                _Txt_num_ademe_v2 = value;
             }
         }
         private TextBox _Txt_historique_ADEME_envoie_XML;
@@ -86,10 +84,11 @@ namespace Torlavo.mDPE_2020_ADEME
         {
             get
             {
-                return default(TextBox);
+                return _Txt_historique_ADEME_envoie_XML;
             }
             set
             {
+                _Txt_historique_ADEME_envoie_XML = value;
             }
         }
 
@@ -98,10 +97,11 @@ namespace Torlavo.mDPE_2020_ADEME
         {
             get
             {
-                return default(TextBox);
+                return _Txt_historique_ADEME_details;
             }
             set
             {
+                _Txt_historique_ADEME_details = value;
             }
         }
 
@@ -134,10 +134,11 @@ namespace Torlavo.mDPE_2020_ADEME
         {
             get
             {
-                return default(Label);
+                return _Lbl_DPE_QrCode;
             }
             set
             {
+                _Lbl_DPE_QrCode = value;
             }
         }
 

@@ -731,7 +731,7 @@ namespace Torlavo.mDPE_2020_ADEME
 		public void Fenetre_parent_Txt_num_ademe_v2_SetColor(string color)
 		{
 			// Color.FromName gives an empty-looking color for unknown names rather than throwing.
-			Fenetre_parent.Txt_num_ademe_v2.FillColor = Color.FromName(color);
+			Fenetre_parent.Txt_num_ademe_v2.BackColor = Color.FromName(color);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]

@@ -41,7 +41,7 @@ namespace Torlavo.Virtualisation
 		DPE
 	}
 
-	internal enum C_DPE_Autres_Type_transaction_Valeur
+	public enum C_DPE_Autres_Type_transaction_Valeur
 	{
 		DPE_Vente = 1,
 		DPE_Location,
@@ -60,7 +60,7 @@ namespace Torlavo.Virtualisation
 		Copropriété
 	}
 
-	internal enum C_DPE_Habitation_Valeur
+	public enum C_DPE_Habitation_Valeur
 	{
 		/// <summary>
 		/// Bureau is 4 here but 2 in C_DPE_Habitation_Type, so the two enums cannot be converted by
