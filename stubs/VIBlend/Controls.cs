@@ -185,6 +185,9 @@ namespace VIBlend.WinForms.Controls
 
     public class vCircularProgressBar : ProgressBar
     {
+        /// <summary>The ring is drawn over its parent: a transparent background is allowed.</summary>
+        public vCircularProgressBar() => SetStyle(ControlStyles.SupportsTransparentBackColor, true);
+
         public event EventHandler ValueChanged;
 
         public new int Value

@@ -7,6 +7,11 @@ using System.Runtime.CompilerServices;
 using System.Security.Cryptography;
 using XML_Ralbenex;
 using Newtonsoft.Json;
+using Newtonsoft.Json.Linq;
+using System.Collections.Generic;
+using Torlavo.mDPE_2020_ADEME.FonctionsMenagees;
+using Torlavo.mDPE_2020_ADEME.Http.Auth0;
+using Torlavo.mDPE_2020_ADEME.Model;
 using Mdl_DPE_Module_Communs_Calculs_DPE_Zenlanor;
 
 namespace Torlavo.mDPE_2020_ADEME
@@ -73,9 +78,43 @@ namespace Torlavo.mDPE_2020_ADEME
         /// <returns></returns>
         internal static bool Envoyer_DPE_ADEME(bool Mode_ademe_DEV, C_Dossier_DPE_Resume _resumeDPE, ref string historique_ADEME_XML, ref string historique_ADEME_envoie_XML, string Fichier_XML_a_envoyer, ref string message_ADEME_status, ref string message_ADEME_message, ref string ADEME_DPE_Identifiant_identifiant, ref string ADEME_DPE_Identifiant_mot_de_passe, ref string Txt_num_ademe_v2, bool IsAudit, string fichierHistorique = "")
         {
-            // Always returns true here, whatever the inputs, so callers cannot use the return
-            // value to detect a failed send.
-            return true; 
+            // The ID token is asked with the diagnostician's ADEME login, then the XML is posted; the
+            // answer gives the DPE number, or its status, message and the errors found in the XML.
+            Envoyer_DPE_ADEME_sucess = false;
+            string xml = System.IO.File.ReadAllText(Fichier_XML_a_envoyer);
+            historique_ADEME_envoie_XML = xml;
+            Envoi_Api envoi_Api = new Envoi_Api();
+            string reponse;
+            try
+            {
+                envoi_Api.RecupererToken(Mode_ademe_DEV, ADEME_DPE_Identifiant_identifiant, ADEME_DPE_Identifiant_mot_de_passe);
+                Dictionary<string, string> entetes = new Dictionary<string, string>();
+                entetes.Add("X-API-KEY", envoi_Api.getApiKeyById(Mode_ademe_DEV));
+                entetes.Add("Authorization", "Bearer " + envoi_Api.getToken(Mode_ademe_DEV));
+                ResultatEnvoiException erreurEnvoi = null;
+                reponse = Fonctions_reseau.RecupererHTTPS_Header(CDEE.GetUrlAPI(Mode_ademe_DEV) + (IsAudit ? "audit_logement" : "dpe_logement") + "/v2/xml", ref erreurEnvoi, false, xml, "POST", entetes);
+            }
+            catch (ResultatEnvoiException ex)
+            {
+                reponse = ex.Reponse;
+                if (string.IsNullOrEmpty(reponse))
+                {
+                    message_ADEME_status = "Erreur";
+                    message_ADEME_message = ex.Message;
+                    historique_ADEME_XML = ex.Message;
+                    lbl_etat_avancement_transmission_var = ex.Message;
+                    return false;
+                }
+            }
+            historique_ADEME_XML = reponse;
+            JObject resultat = JObject.Parse(reponse);
+            message_ADEME_status = resultat.Value<string>("status") ?? "";
+            message_ADEME_message = (resultat.Value<string>("message") ?? "") + Get_Error_messages(reponse);
+            Txt_num_ademe_v2 = resultat.Value<string>("numero_dpe") ?? "";
+            dernier_id_bdd_ademe = resultat.Value<string>("id") ?? "";
+            Envoyer_DPE_ADEME_sucess = Txt_num_ademe_v2 != "";
+            lbl_etat_avancement_transmission_var = Envoyer_DPE_ADEME_sucess ? "DPE enregistré par l'ADEME : " + Txt_num_ademe_v2 : message_ADEME_message;
+            return Envoyer_DPE_ADEME_sucess;
         }
 
         /// <summary>
@@ -95,7 +134,12 @@ namespace Torlavo.mDPE_2020_ADEME
         /// <returns></returns>
         private static string Get_Error_messages(string _message_ademe)
         {
-            return null;
+            // One line "element : message" an error of the answer's "erreurs" list.
+            string erreurs = "";
+            if (JObject.Parse(_message_ademe)["erreurs"] is JArray liste)
+                foreach (JToken erreur in liste)
+                    erreurs += "\r\n" + erreur.Value<string>("balise") + " : " + erreur.Value<string>("message");
+            return erreurs;
         }
 
         /// <summary>

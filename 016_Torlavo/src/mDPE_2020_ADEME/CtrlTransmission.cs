@@ -538,6 +538,28 @@ namespace Torlavo.mDPE_2020_ADEME
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void Transmission_Demarrage_tr(int phase, bool relancer_tout)
 		{
+			// Runs on the send thread: the XML is sent, then the QR code of the number given is asked,
+			// and the outcome is written back onto the window through Invoke.
+			Invoke(new Action<string>(VCircularProgressBar1_SetText), "10");
+			bool envoye = Class_Envoie_ADEME.Envoyer_DPE_ADEME(Fenetre_parent._Mode_ademe_DEV, Class_Envoie_ADEME._Dossier_DPE_Resume, ref historique_ADEME_XML, ref historique_ADEME_envoie_XML, Fichier_XML_a_envoyer, ref message_ADEME_status, ref message_ADEME_message, ref _txt_identifiant_ademe, ref _txt_mdp_ademe, ref Txt_num_ademe_v2, IsAudit, Fichier_Historique_a_envoyer);
+			Invoke(new Action<string>(VCircularProgressBar1_SetText), "60");
+			string qrCodeMessage = "";
+			Txt_QR_code = envoye ? RecupererDpeQrCode(Fenetre_parent._Mode_ademe_DEV, Txt_num_ademe_v2, _txt_identifiant_ademe, _txt_mdp_ademe, ref qrCodeMessage) : "";
+			Fenetre_parent.ADEME_Status = message_ADEME_status;
+			Fenetre_parent.ADEME_Message = message_ADEME_message;
+			Fenetre_parent.ADEME_Code = message_ADEME_code ?? "";
+			Fenetre_parent.DPE_Num = Txt_num_ademe_v2;
+			Fenetre_parent.DPE_Qrcode = Txt_QR_code;
+			Fenetre_parent.type_affichage_erreur_ADEME = true;
+			Invoke((Action)delegate
+			{
+				Fenetre_parent_Txt_num_ademe_v2_SetText(Txt_num_ademe_v2);
+				Fenetre_parent_Txt_num_ademe_v2_SetColor(envoye ? "LightGreen" : "LightCoral");
+				lbl_etat_avancement_transmission.Text = Class_Envoie_ADEME.lbl_etat_avancement_transmission_var;
+				VCircularProgressBar1_SetText("100");
+				Mise_a_jour_des_champs(Fenetre_parent);
+				AnnulerTransmission();
+			});
 		}
 
 		/// <summary>
