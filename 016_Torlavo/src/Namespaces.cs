@@ -152,10 +152,7 @@ namespace Torlavo.VisualSetup { }
 namespace Torlavo.WS_ADEME { }
 namespace Torlavo.generic { }
 namespace Torlavo.imports { }
-namespace Torlavo.mDPE_2020_ADEME.FonctionsMenagees { }
-namespace Torlavo.mDPE_2020_ADEME.Http.Auth0 { }
 namespace Torlavo.mDPE_2020_ADEME.LogsHistorique { }
-namespace Torlavo.mDPE_2020_ADEME.Model { }
 namespace Torlavo.mDPE_2020_ADEME.Tabs { }
 namespace TorlavoAdomeBd { }
 namespace VDOC_API { }
