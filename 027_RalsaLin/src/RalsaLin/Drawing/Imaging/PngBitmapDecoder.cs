@@ -9,6 +9,8 @@ using RalsaLin.Drawing.Imaging.PixelConverters;
 using RalsaLin.Drawing.Imaging.Pixels;
 using RalsaLin.Drawing.Imaging.Png;
 using RalsaLin.IO;
+using RalsaLin.Drawing.Imaging;
+using Int32Rect = System.Windows.Int32Rect;
 
 namespace RalsaLin.Drawing.Imaging
 {
