@@ -156,7 +156,7 @@ namespace Torlavo.Controles.DemandeModification.Forms
             // BtnCapture
             // 
             BtnCapture.Dock = DockStyle.Fill;
-            BtnCapture.Image = Properties.Resources.camera_photo;
+            BtnCapture.Image = DemandeModificationResources.camera_photo;
             BtnCapture.Location = new Point(0, 0);
             BtnCapture.Name = "BtnCapture";
             BtnCapture.Size = new Size(140, 73);

@@ -130,7 +130,7 @@ namespace Torlavo.Controles.DemandeModification.Forms
             _btnEnvoyer.Cursor = Cursors.Default;
             _btnEnvoyer.Font = new Font("Microsoft Sans Serif", 9);
             _btnEnvoyer.ForeColor = SystemColors.ControlText;
-            _btnEnvoyer.Image = Properties.Resources.enregistrer_30x30;
+            _btnEnvoyer.Image = DemandeModificationResources.enregistrer_30x30;
             _btnEnvoyer.Location = new Point(1010, 136);
             _btnEnvoyer.Name = "_btnEnvoyer";
             _btnEnvoyer.Size = new Size(180, 60);
@@ -180,7 +180,7 @@ namespace Torlavo.Controles.DemandeModification.Forms
             _btnCapture.Cursor = Cursors.Default;
             _btnCapture.Font = new Font("Microsoft Sans Serif", 8);
             _btnCapture.ForeColor = SystemColors.ControlText;
-            _btnCapture.Image = Properties.Resources.camera_photo;
+            _btnCapture.Image = DemandeModificationResources.camera_photo;
             _btnCapture.Location = new Point(10, 10);
             _btnCapture.Name = "_btnCapture";
             _btnCapture.Size = new Size(90, 64);
@@ -248,7 +248,7 @@ namespace Torlavo.Controles.DemandeModification.Forms
             _btnGommer.Cursor = Cursors.Default;
             _btnGommer.Font = new Font("Microsoft Sans Serif", 8);
             _btnGommer.ForeColor = SystemColors.ControlText;
-            _btnGommer.Image = Properties.Resources.gomme;
+            _btnGommer.Image = DemandeModificationResources.gomme;
             _btnGommer.Location = new Point(10, 220);
             _btnGommer.Name = "_btnGommer";
             _btnGommer.Size = new Size(90, 64);
@@ -264,7 +264,7 @@ namespace Torlavo.Controles.DemandeModification.Forms
             _btnEffacerTout.Cursor = Cursors.Default;
             _btnEffacerTout.Font = new Font("Microsoft Sans Serif", 8);
             _btnEffacerTout.ForeColor = SystemColors.ControlText;
-            _btnEffacerTout.Image = Properties.Resources.supp16_16;
+            _btnEffacerTout.Image = DemandeModificationResources.supp16_16;
             _btnEffacerTout.Location = new Point(10, 292);
             _btnEffacerTout.Name = "_btnEffacerTout";
             _btnEffacerTout.Size = new Size(90, 64);

@@ -16,7 +16,9 @@ namespace Torlavo.Controles.DemandeModification.Services
     internal sealed class ZendeskService : IDisposable
     {
         private const string Subdomain = "torlavo";
-        private static readonly string BaseUrl = string.Format("https://{0}.zendesk.com/api/v2/", Subdomain);
+        // The setting TORLAVO_SUPPORT_DESK, when set, names another server (e.g. http://127.0.0.1:8766/api/v2/).
+        private static readonly string BaseUrl = Environment.GetEnvironmentVariable("TORLAVO_SUPPORT_DESK")
+            ?? string.Format("https://{0}.zendesk.com/api/v2/", Subdomain);
         private const string AgentEmail = "support.agent@helpdesk.example";
         private const string ApiToken = "YOUR_ZENDESK_API_TOKEN";
         private const long GroupId = 26697030234268L;
