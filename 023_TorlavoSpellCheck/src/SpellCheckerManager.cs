@@ -1,4 +1,4 @@
-using Torlavo.Fonction_Communes.Mdp_Environnement_Logiciel;
+using static Torlavo.Fonction_Communes.Mdp_Environnement_Logiciel;
 using NHunspell;
 using System;
 using System.Collections.Generic;
