@@ -70,7 +70,8 @@ namespace Torlavo.Fonction_Communes
 
         internal static Frm_Creation_Classes Frm_Creation_Classes_Debug;
 
-        internal static Frm_Performance Frm_Assisance_Performance;
+        // Frm_Performance stays out of the build (it calls a Module3/Utils framework found nowhere).
+        internal static Form Frm_Assisance_Performance;
 
         public static Object Frm_Assisance_Depanage;
 
@@ -122,12 +123,13 @@ namespace Torlavo.Fonction_Communes
 
 
         /// <summary>
-        /// Empty as written, so calling it creates no form.
+        /// Creates the debug window when none is open.
         /// </summary>
         internal static void EnsureFrmDebug()
 
         {
-
+            if (Frm_Assisance_Debug == null || Frm_Assisance_Debug.IsDisposed)
+                Frm_Assisance_Debug = new Frm_Debug();
         }
 
 
@@ -145,7 +147,9 @@ namespace Torlavo.Fonction_Communes
         public static void AfficherFormulaireDebug_direct(string Code_lancement, bool _Toutes_erreures = false)
 
         {
-
+            EnsureFrmDebug();
+            Frm_Assisance_Debug.Actualiser(_Toutes_erreures);
+            Frm_Assisance_Debug.Show();
         }
 
 
@@ -264,7 +268,9 @@ namespace Torlavo.Fonction_Communes
         public static void Sauvegarder_les_log_d_erreur()
 
         {
-
+            if (liste_erreur.Count == 0 || SerilogBootstrapper.LogFolder == null)
+                return;
+            Sauvegarder_les_log_d_erreur(System.IO.Path.Combine(SerilogBootstrapper.LogFolder, "erreurs_" + DateTime.Now.ToString("yyyyMMdd") + ".txt"));
         }
 
 
@@ -272,9 +278,9 @@ namespace Torlavo.Fonction_Communes
         public static void Copier_les_log_d_erreur_dans_le_press_papier()
 
         {
-
-
-
+            string t = Texte_des_erreurs();
+            if (t != "")
+                Clipboard.SetText(t);
         }
 
 
@@ -292,7 +298,17 @@ namespace Torlavo.Fonction_Communes
         private static void Sauvegarder_les_log_d_erreur(string _fichier_log)
 
         {
+            string t = Texte_des_erreurs();
+            EcrireFichier_AppendText(ref t, _fichier_log);
+        }
 
+        /// <summary>One line an error of liste_erreur: date, level, program, message, system error.</summary>
+        private static string Texte_des_erreurs()
+        {
+            var texte = new System.Text.StringBuilder();
+            foreach (C_Erreur_VBNet erreur in liste_erreur)
+                texte.AppendLine(erreur.Date_Erreur.ToString("yyyy-MM-dd HH:mm:ss") + "\t" + erreur.Niveau_erreur + "\t" + erreur.Logiciel + "\t" + erreur.Erreur_Torlavo + "\t" + erreur.Erreur_Windows.Replace(Environment.NewLine, " "));
+            return texte.ToString();
         }
 
 
@@ -316,7 +332,15 @@ namespace Torlavo.Fonction_Communes
         internal static void EcrireFichier_AppendText(ref string t, string fichier)
 
         {
-
+            ecriture_en_cours = true;
+            try
+            {
+                System.IO.File.AppendAllText(fichier, t);
+            }
+            finally
+            {
+                ecriture_en_cours = false;
+            }
         }
 
 

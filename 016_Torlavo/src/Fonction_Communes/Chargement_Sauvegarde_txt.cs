@@ -30,7 +30,33 @@ namespace Torlavo.Fonction_Communes
 
 		private static string Traiter_contenu_fichier_txt(string contenu, bool pas_de_trim, bool pas_de_supp_des_DoublesCotes)
 		{
-			return null;
+			if (!pas_de_trim)
+				contenu = contenu.Trim();
+			// The double quotes that Sauver_fichier_txt_tr puts around the content.
+			if (!pas_de_supp_des_DoublesCotes && contenu.Length >= 2 && contenu.StartsWith("\"") && contenu.EndsWith("\""))
+				contenu = contenu.Substring(1, contenu.Length - 2);
+			return contenu;
+		}
+
+		/// <summary>
+		/// A dialog filter from a file type: ".xlsx", "xlsx", "*.xlsx" or several joined by ";".
+		/// </summary>
+		private static string Filtre_dialogue(string type_fichier)
+		{
+			var motifs = new List<string>();
+			foreach (string partie in (type_fichier ?? "").Split(';'))
+			{
+				string motif = partie.Trim();
+				if (motif == "")
+					continue;
+				if (!motif.StartsWith("*"))
+					motif = (motif.StartsWith(".") ? "*" : "*.") + motif;
+				motifs.Add(motif);
+			}
+			if (motifs.Count == 0)
+				motifs.Add("*.*");
+			string liste = string.Join(";", motifs);
+			return liste + "|" + liste;
 		}
 
 		/// <summary>
@@ -52,7 +78,7 @@ namespace Torlavo.Fonction_Communes
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string Ajouter_texte_a_la_ligne(string texte_existant, string texte_a_ajouter)
 		{
-			return null;
+			return string.IsNullOrEmpty(texte_existant) ? texte_a_ajouter : texte_existant + "\r\n" + texte_a_ajouter;
 		}
 
 		/// <summary>
@@ -62,7 +88,17 @@ namespace Torlavo.Fonction_Communes
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string Charger_fichier_txt_tr(string fichier_a_charger, bool pas_de_trim = false, bool pas_de_supp_des_DoublesCotes = false)
 		{
-			return null;
+			if (!Mdl_Operations_Fichiers.FO_FileExists(fichier_a_charger))
+				return "";
+			try
+			{
+				return Traiter_contenu_fichier_txt(System.IO.File.ReadAllText(fichier_a_charger), pas_de_trim, pas_de_supp_des_DoublesCotes);
+			}
+			catch (System.Exception ex)
+			{
+				Mdl_Debug.Message_erreur(" -> Erreur: " + ex.Message, ex, 1);
+				return "";
+			}
 		}
 
 		/// <summary>
@@ -91,19 +127,24 @@ namespace Torlavo.Fonction_Communes
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string Selectionner_fichier_pour_sauvegarder(string Repertoire_initial, string type_fichier, bool Ne_Pas_changer_de_repertoire, string Nom_fichier_defaut = "")
 		{
-			return null;
+			using (var dialogue = new SaveFileDialog { InitialDirectory = Repertoire_initial, Filter = Filtre_dialogue(type_fichier), FileName = Nom_fichier_defaut, RestoreDirectory = Ne_Pas_changer_de_repertoire })
+				return dialogue.ShowDialog() == DialogResult.OK ? dialogue.FileName : "";
 		}
 
+		/// <summary>The file the user picked, "" when the dialog was cancelled.</summary>
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string Selectionner_fichier_pour_charger(string Repertoire_initial, string type_fichier, bool Ne_Pas_chager_de_repertoire)
 		{
-			return null;
+			using (var dialogue = new OpenFileDialog { InitialDirectory = Repertoire_initial, Filter = Filtre_dialogue(type_fichier), RestoreDirectory = Ne_Pas_chager_de_repertoire })
+				return dialogue.ShowDialog() == DialogResult.OK ? dialogue.FileName : "";
 		}
 
+		/// <summary>The files the user picked, none when the dialog was cancelled.</summary>
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		public static List<string> Selectionner_fichier_pour_charger_multiselection(string Repertoire_initial, string type_fichier, bool Ne_Pas_chager_de_repertoire)
+		public static List<string> Selectionner_fichier_pour_charger_multiselection(string Repertoire_initial, string type_fichier, bool Ne_Pas_chager_de_repertoire = false)
 		{
-			return null;
+			using (var dialogue = new OpenFileDialog { InitialDirectory = Repertoire_initial, Filter = Filtre_dialogue(type_fichier), RestoreDirectory = Ne_Pas_chager_de_repertoire, Multiselect = true })
+				return dialogue.ShowDialog() == DialogResult.OK ? new List<string>(dialogue.FileNames) : new List<string>();
 		}
 
 		/// <summary>
@@ -112,6 +153,19 @@ namespace Torlavo.Fonction_Communes
 		[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
 		public static void Sauver_fichier_txt_tr(string fichier_a_charger, string contenu_fichier, bool pas_de_double_cotes = false, string _encodage = "")
 		{
+			try
+			{
+				Mdl_Operations_Fichiers.Creer_dossier(Mdl_Operations_Fichiers.Selectionner_repertoire_d_un_fichier(fichier_a_charger));
+				string contenu = pas_de_double_cotes ? contenu_fichier : "\"" + contenu_fichier + "\"";
+				if (_encodage == "")
+					System.IO.File.WriteAllText(fichier_a_charger, contenu);
+				else
+					System.IO.File.WriteAllText(fichier_a_charger, contenu, System.Text.Encoding.GetEncoding(_encodage));
+			}
+			catch (System.Exception ex)
+			{
+				Mdl_Debug.Message_erreur(" -> Erreur: " + ex.Message, ex, 1);
+			}
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]

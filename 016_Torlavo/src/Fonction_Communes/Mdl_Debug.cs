@@ -31,8 +31,7 @@ namespace Torlavo.Fonction_Communes
     public sealed class Mdl_Debug
     {
          /// <summary>
-         /// Backing value kept next to DEV_REP_DIAG_DEFAUT(), which returns null regardless of this
-         /// field.
+         /// Backing value of DEV_REP_DIAG_DEFAUT(); empty means the executable's folder.
          /// </summary>
          static string _DEV_REP_DIAG_DEFAUT = "";
         
@@ -129,12 +128,14 @@ namespace Torlavo.Fonction_Communes
         #region REPERTOIRES DE PROGRAMMATION POUR DEBUG
 
         /// <summary>
-        /// Returns null rather than _DEV_REP_DIAG_DEFAUT, so callers must handle a null folder.
+        /// The data folder used in programming (debug) mode, ending with its separator.
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static string DEV_REP_DIAG_DEFAUT()
         {
-            return null;
+            if (_DEV_REP_DIAG_DEFAUT != "")
+                return _DEV_REP_DIAG_DEFAUT;
+            return Mdl_Operations_Fichiers.Selectionner_repertoire_d_un_fichier(Application.ExecutablePath);
         }
 
         #endregion
@@ -152,12 +153,12 @@ namespace Torlavo.Fonction_Communes
         }
 
         /// <summary>
-        /// Always true: every branch guarded by this check behaves as in debug mode.
+        /// True when the program runs under a debugger (programming mode).
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool Mode_Programmation_Debug()
         {
-            return true;
+            return Debugger.IsAttached;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -245,8 +246,7 @@ namespace Torlavo.Fonction_Communes
 
         #region Zone_form_de_sortie_des_message_erreurs  VBNet != AppBrd
         /// <summary>
-        /// Always returns DialogResult.None and shows nothing, so code comparing the result with OK
-        /// or Yes never takes that branch.
+        /// Logs the message and shows it in a message box; returns the user's answer.
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static DialogResult Message_information(
@@ -262,7 +262,8 @@ namespace Torlavo.Fonction_Communes
             , string Titre_Btn3 = ""
             )
         {
-            return DialogResult.None;
+            SerilogBootstrapper.LogInformation(_Message_a_montrer, Titre, _MessageBoxButtons, _MessageBoxIcon);
+            return MessageBox.Show(_Message_a_montrer, Titre, _MessageBoxButtons, _MessageBoxIcon, _MessageBoxDefaultButton);
         }
 
         #endregion
@@ -274,27 +275,42 @@ namespace Torlavo.Fonction_Communes
 
         // ERREUR LIEE AU DEBUG  DPE  ERREUR LIEE AU DEBUG  DPE  ERREUR LIEE AU DEBUG  DPE 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        public static bool Message_erreur(string _Message_a_montrer, Exception _ex, int _Niveau, bool _afficher_message_erreur = false, string _Message_Client = "", bool _resume_next = false, bool _pas_de_recherche_histoique = false, bool Pas_de_tracage_Internet = false, TypeErreur ErreurType = TypeErreur.NErreurs)
+        public static bool Message_erreur(string _Message_a_montrer, Exception _ex = null, int _Niveau = 0, bool _afficher_message_erreur = false, string _Message_Client = "", bool _resume_next = false, bool _pas_de_recherche_histoique = false, bool Pas_de_tracage_Internet = false, TypeErreur ErreurType = TypeErreur.NErreurs)
         {
-            // Always true whatever the exception or level; no message is shown and nothing is
-            // logged.
-            return true;
+            // The error is kept in the debug list and written to the log; it is shown only when
+            // asked, the client's wording first. The result tells the caller to resume next.
+            string historique = _pas_de_recherche_histoique ? "" : Environment.StackTrace;
+            C_Debug_liste_erreur_add(Pas_de_tracage_Internet, new C_Erreur_VBNet(_Niveau, Nom_logiciel(), _Message_a_montrer, _ex == null ? "" : _ex.ToString(), _Message_Client, historique, 0));
+            SerilogBootstrapper.LogErreur(_Message_a_montrer, _ex, _Niveau, Nom_logiciel(), _Message_Client, ErreurType.ToString(), Pas_de_tracage_Internet);
+            if (_afficher_message_erreur)
+                MessageBox.Show(_Message_Client != "" ? _Message_Client : _Message_a_montrer, "", MessageBoxButtons.OK, MessageBoxIcon.Error);
+            return _resume_next;
+        }
+
+        /// <summary>The name of the running program (its executable's name), for the error records.</summary>
+        private static string Nom_logiciel()
+        {
+            return Mdl_Operations_Fichiers.Selectionner_fichier_nom_sans_extension(Application.ExecutablePath);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static void Ajouter_log_dans_fichier_mode_debug_txt(string Texte_a_ajouter)
         {
+            SerilogBootstrapper.LogDebugTxt(Texte_a_ajouter);
         }
 
         #region DEBUG_LIGNE_RAJOUT
 
         /// <summary>
-        /// Does not add to _liste_erreurs_hors_mode_debug; that list only grows through other
-        /// callers.
+        /// Keeps the error in the debug window's list; outside debug mode its text also goes to
+        /// _liste_erreurs_hors_mode_debug.
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static void C_Debug_liste_erreur_add(bool Pas_de_tracage_Internet, C_Erreur_VBNet _C_Erreur_VBNet)
         {
+            C_Debug.liste_erreur.Add(_C_Erreur_VBNet);
+            if (!_ModeDebugActive)
+                _liste_erreurs_hors_mode_debug.Add(_C_Erreur_VBNet.Erreur_Torlavo);
         }
         #endregion
 

@@ -145,7 +145,10 @@ namespace Torlavo.Fonction_Communes
         /// <summary>
         /// Si un variable vaux nothing, elle est remplacé pas du texte vide
         /// </summary>
-        public static string Filtre_string_Nothing(object _string) { return null; }
+        public static string Filtre_string_Nothing(object _string)
+		{
+			return _string == null || _string is DBNull ? "" : _string.ToString();
+		}
 
 
         /// <summary>
@@ -169,9 +172,9 @@ namespace Torlavo.Fonction_Communes
 		/// The name keeps the VB constant it mirrors. The returned text is produced here, not by a
 		/// VB runtime.
 		/// </summary>
-		public static string vbcr_vbnet() { return null; }
+		public static string vbcr_vbnet() { return "\r\n"; }
 
-		public static string vbTab_vbnet() { return null; }
+		public static string vbTab_vbnet() { return "\t"; }
 
 		public static string Imp_vbCR(string variable) { return null; }
 
@@ -181,7 +184,13 @@ namespace Torlavo.Fonction_Communes
 		public static string Filtre_champs_Diez(string variable) { return null; }
 
 		/// <param name="carractere_vide">Si la chaine entrée est vide, si vide retourne vide</param>
-		public static string substring_right(string variable, int nb_caracteres, string carractere_vide = " ") { return null; }
+		public static string substring_right(string variable, int nb_caracteres, string carractere_vide = " ")
+		{
+			if (string.IsNullOrEmpty(variable))
+				return carractere_vide;
+			nb_caracteres = Math.Max(0, Math.Min(nb_caracteres, variable.Length));
+			return variable.Substring(variable.Length - nb_caracteres);
+		}
 
 		/// <summary>
 		/// The count is an int, so a negative value can be passed in. Callers should not assume it
@@ -193,13 +202,24 @@ namespace Torlavo.Fonction_Communes
 		/// The padding character defaults to a single space, shared with substring_right and
 		/// substring_mid.
 		/// </summary>
-		public static string substring_left(string variable, int nb_caracteres, string carractere_vide = " ") { return null; }
+		public static string substring_left(string variable, int nb_caracteres, string carractere_vide = " ")
+		{
+			if (string.IsNullOrEmpty(variable))
+				return carractere_vide;
+			return variable.Substring(0, Math.Max(0, Math.Min(nb_caracteres, variable.Length)));
+		}
 
 		/// <summary>
 		/// The start position is zero-based, as the parameter name says, and is separate from the
 		/// length argument.
 		/// </summary>
-		public static string substring_mid(string variable, int caracteres_debut_base0, int nb_caracteres, string carractere_vide = " ") { return null; }
+		public static string substring_mid(string variable, int caracteres_debut_base0, int nb_caracteres, string carractere_vide = " ")
+		{
+			if (string.IsNullOrEmpty(variable))
+				return carractere_vide;
+			int debut = Math.Max(0, Math.Min(caracteres_debut_base0, variable.Length));
+			return variable.Substring(debut, Math.Max(0, Math.Min(nb_caracteres, variable.Length - debut)));
+		}
 
 		#endregion
 
@@ -407,7 +427,15 @@ namespace Torlavo.Fonction_Communes
 		/// </summary>
 		public static string Format_chiffre_visuel_dbl(double Expression, bool valeur_exacte) { return null; }
 
-		public static bool Tester_champ_numerique_dbl(string Expression, bool zero_autorise) { return true; }
+		public static bool Tester_champ_numerique_dbl(string Expression, bool zero_autorise)
+		{
+			if (string.IsNullOrWhiteSpace(Expression))
+				return false;
+			double valeur;
+			if (!double.TryParse(Expression.Trim().Replace(" ", "").Replace(",", "."), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, out valeur))
+				return false;
+			return zero_autorise || valeur != 0;
+		}
 
 		public static bool Tester_champ_numerique_dbl_couleur(Control composant, bool zero_autorise) { return true; }
 
@@ -442,7 +470,12 @@ namespace Torlavo.Fonction_Communes
 
 		public static bool Verif_Couleur_identiques(Color _Couleur1, Color _Couleur2) { return true; }
 
-		public static bool Verif_si_champ_contient(string champs_a_verifier, string variable_a_trouver) { return true; }
+		public static bool Verif_si_champ_contient(string champs_a_verifier, string variable_a_trouver)
+		{
+			if (string.IsNullOrEmpty(champs_a_verifier) || string.IsNullOrEmpty(variable_a_trouver))
+				return false;
+			return champs_a_verifier.Contains(variable_a_trouver);
+		}
 
 		
 
@@ -480,9 +513,23 @@ namespace Torlavo.Fonction_Communes
 		/// Trimming is on by default, because Pas_de_Trim defaults to false. Callers pass true to
 		/// keep surrounding spaces.
 		/// </summary>
-		public static string Extraire_parie_1_champ(string Str, string separateur, bool Pas_de_Trim = false) { return null; }
+		public static string Extraire_parie_1_champ(string Str, string separateur, bool Pas_de_Trim = false)
+		{
+			// The part before the first separator, the whole text when there is none.
+			Str = Str ?? "";
+			int pos = string.IsNullOrEmpty(separateur) ? -1 : Str.IndexOf(separateur, StringComparison.Ordinal);
+			string partie = pos < 0 ? Str : Str.Substring(0, pos);
+			return Pas_de_Trim ? partie : partie.Trim();
+		}
 
-		public static string Extraire_parie_2_champ(string Str, string separateur, bool Pas_de_Trim = false) { return null; }
+		public static string Extraire_parie_2_champ(string Str, string separateur, bool Pas_de_Trim = false)
+		{
+			// The part after the first separator, "" when there is none.
+			Str = Str ?? "";
+			int pos = string.IsNullOrEmpty(separateur) ? -1 : Str.IndexOf(separateur, StringComparison.Ordinal);
+			string partie = pos < 0 ? "" : Str.Substring(pos + separateur.Length);
+			return Pas_de_Trim ? partie : partie.Trim();
+		}
 
 		/// <summary>
 		/// The part number is passed as an int, next to the same trim option as the first and
@@ -490,9 +537,21 @@ namespace Torlavo.Fonction_Communes
 		/// </summary>
 		public static string Extraire_parie_x_champ(string Str, string separateur, int nPartie, bool Pas_de_Trim = false) { return null; }
 
-		public static string Extraire_parie_1_champ_partant_de_la_fin(string Str, string separateur) { return null; }
+		public static string Extraire_parie_1_champ_partant_de_la_fin(string Str, string separateur)
+		{
+			// The part before the last separator, the whole text when there is none.
+			Str = Str ?? "";
+			int pos = string.IsNullOrEmpty(separateur) ? -1 : Str.LastIndexOf(separateur, StringComparison.Ordinal);
+			return pos < 0 ? Str : Str.Substring(0, pos);
+		}
 
-		public static string Extraire_parie_2_champ_partant_de_la_fin(string Str, string separateur) { return null; }
+		public static string Extraire_parie_2_champ_partant_de_la_fin(string Str, string separateur)
+		{
+			// The part after the last separator, "" when there is none.
+			Str = Str ?? "";
+			int pos = string.IsNullOrEmpty(separateur) ? -1 : Str.LastIndexOf(separateur, StringComparison.Ordinal);
+			return pos < 0 ? "" : Str.Substring(pos + separateur.Length);
+		}
 
 		public static string Extraire_Pays(string Str) { return null; }
 
@@ -522,7 +581,14 @@ namespace Torlavo.Fonction_Communes
 		/// <summary>
 		/// Case sensitivity defaults to true.
 		/// </summary>
-		public static string Remplacer(string texte_a_remplacer, string v1, string v2, bool Case_Sensitive = true) { return null; }
+		public static string Remplacer(string texte_a_remplacer, string v1, string v2, bool Case_Sensitive = true)
+		{
+			if (string.IsNullOrEmpty(texte_a_remplacer) || string.IsNullOrEmpty(v1))
+				return texte_a_remplacer ?? "";
+			if (Case_Sensitive)
+				return texte_a_remplacer.Replace(v1, v2 ?? "");
+			return System.Text.RegularExpressions.Regex.Replace(texte_a_remplacer, System.Text.RegularExpressions.Regex.Escape(v1), (v2 ?? "").Replace("$", "$$"), System.Text.RegularExpressions.RegexOptions.IgnoreCase);
+		}
 
 		/// <summary>
 		/// Case sensitivity defaults to true here as well, matching Remplacer.

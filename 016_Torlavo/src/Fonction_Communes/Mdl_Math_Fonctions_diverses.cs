@@ -76,15 +76,20 @@ public sealed class Mdl_Math_Fonctions_diverses
 	[MethodImpl(MethodImplOptions.NoInlining)]
 	public static double Filtre_numerique_dbl(double Expression)
 	{
-		double result = default(double);
-		return result;
+		return double.IsNaN(Expression) || double.IsInfinity(Expression) ? 0 : Expression;
 	}
 
+	/// <summary>
+	/// The number written in the text, with a comma or a point as decimal mark and spaces between
+	/// thousands; 0 when it holds none.
+	/// </summary>
 	[MethodImpl(MethodImplOptions.NoInlining)]
 	public static double Filtre_numerique_dbl(string Expression)
 	{
-		double result = default(double);
-		return result;
+		double result;
+		if (string.IsNullOrWhiteSpace(Expression) || !double.TryParse(Expression.Trim().Replace(" ", "").Replace("\u00A0", "").Replace(",", "."), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, out result))
+			return 0;
+		return Filtre_numerique_dbl(result);
 	}
 
 	/// <summary>

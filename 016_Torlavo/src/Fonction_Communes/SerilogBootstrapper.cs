@@ -67,37 +67,33 @@ namespace Torlavo.Fonction_Communes
         }
 
         /// <summary>
-        /// Reports enabled even though EnsureInitialized does nothing and no logger is set up.
+        /// False once the start of the logger failed (see DisableReason).
         /// </summary>
         public static bool IsEnabled
         {
             [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return true; }
+            get { EnsureInitialized(); return !_disabled; }
         }
 
-        /// <summary>
-        /// Always null, so callers cannot tell a failed start from a successful one.
-        /// </summary>
         public static Exception? LastInitError
         {
             [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return null; }
+            get { return _lastInitError; }
         }
 
         public static string? DisableReason
         {
             [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return null; }
+            get { return _disableReason; }
         }
 
         /// <summary>
-        /// Null regardless of LogFolderEnvVar or DefaultLogSubPath; do not combine it into a path
-        /// without a check.
+        /// The folder of the log files, once the logger has started.
         /// </summary>
         public static string? LogFolder
         {
             [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return null; }
+            get { EnsureInitialized(); return _resolvedLogFolder; }
         }
 
         public static string? OtlpEndpoint
@@ -125,16 +121,38 @@ namespace Torlavo.Fonction_Communes
         }
 
         /// <summary>
-        /// Does nothing; it is safe to call it any number of times and in any order.
+        /// Starts the logger once (a file a day, LogFileNameTemplate, in the log folder); it is
+        /// safe to call it any number of times and in any order.
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static void EnsureInitialized()
         {
+            if (System.Threading.Interlocked.CompareExchange(ref _initFlag, 1, 0) != 0)
+                return;
+            try
+            {
+                _resolvedLogFolder = ResolveLogFolder();
+                System.IO.Directory.CreateDirectory(_resolvedLogFolder!);
+                Log.Logger = new LoggerConfiguration()
+                    .MinimumLevel.Debug()
+                    .WriteTo.File(System.IO.Path.Combine(_resolvedLogFolder!, LogFileNameTemplate),
+                        rollingInterval: RollingInterval.Day, shared: true,
+                        outputTemplate: "{Timestamp:yyyy-MM-dd HH:mm:ss.fff} [{Level:u3}] {Message:lj}{NewLine}{Exception}")
+                    .CreateLogger();
+            }
+            catch (Exception ex)
+            {
+                _disabled = true;
+                _lastInitError = ex;
+                _disableReason = ex.Message;
+            }
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static void LogErreur(string message, Exception? ex, int niveau, string typeLogiciel, string messageClient, string erreurType, bool pasDeTracageInternet)
         {
+            EnsureInitialized();
+            Log.Error(ex, "{Message} (niveau {Niveau}, {TypeLogiciel}, {ErreurType}) {MessageClient}", message, niveau, typeLogiciel, erreurType, messageClient);
         }
 
         /// <summary>
@@ -150,20 +168,28 @@ namespace Torlavo.Fonction_Communes
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static void LogInformation(string message, string titre, MessageBoxButtons buttons, MessageBoxIcon icon)
         {
+            EnsureInitialized();
+            Log.Information("{Titre} : {Message}", titre, message);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static void LogDebugTxt(string texte)
         {
+            EnsureInitialized();
+            Log.Debug("{Texte}", texte);
         }
 
         /// <summary>
-        /// Returns null; the environment variable and default subpath constants are not consulted.
+        /// LogFolderEnvVar when set, else DefaultLogSubPath under the user's local application data.
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static string? ResolveLogFolder()
         {
-            return null;
+            string? dossier = Environment.GetEnvironmentVariable(LogFolderEnvVar);
+            if (!string.IsNullOrEmpty(dossier))
+                return dossier;
+            return System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData),
+                DefaultLogSubPath.Replace('\\', System.IO.Path.DirectorySeparatorChar));
         }
 
         /// <summary>
