@@ -78,6 +78,7 @@ namespace Torlavo.Fonction_Communes.C_Fonction_Metier { }
 namespace Torlavo.Fonction_Communes.C_Fonction_OpenXML { }
 namespace Torlavo.Fonction_Communes.C_Fonction_Pref_Crypt { }
 namespace Torlavo.Fonction_Communes.C_Fonction_string { }
+namespace Torlavo.Fonction_Liees_Appli { }
 namespace Torlavo.Fonction_Communes.C_Fonction_wb_O_DataGrid { }
 namespace Torlavo.Fonction_Communes.C_Lancer_Appli_Externe { }
 namespace Torlavo.Fonction_Communes.C_Masquage { }

@@ -18,9 +18,29 @@ namespace Torlavo.Fonction_Communes
         #region Code de la clef
 
         /// <summary>
-        /// Built when the class first loads; the key inside stays null until something sets it.
+        /// The key that the program sets at its start, and the accessors of its hidden texts.
+        /// A class, so that VB imports it (Imports ...C__Run_Clef_TORLAVO_fonctions); the key
+        /// stays null until something sets it.
         /// </summary>
-        public static C__Run_class_fonctions C__Run_Clef_TORLAVO_fonctions = new C__Run_class_fonctions();
+        public static class C__Run_Clef_TORLAVO_fonctions
+        {
+            private static readonly C__Run_class_fonctions _Clef = new C__Run_class_fonctions();
+
+            public static string Clef_TORLAVO
+            {
+                get { return _Clef.Clef_TORLAVO; }
+                set { _Clef.Clef_TORLAVO = value; }
+            }
+
+            /// <summary>Hidden text n: not decoded here, so no text.</summary>
+            public static string Clef_phrase_TORLAVO(int n) { return ""; }
+
+            /// <summary>Hidden text n: not decoded here, so no text.</summary>
+            public static string Clef_nmbre_TORLAVO(int n) { return ""; }
+
+            /// <summary>The empty key, for the programs that run without one.</summary>
+            public static string Clé_nulle() { return ""; }
+        }
 
 
 
