@@ -101,6 +101,7 @@ namespace Torlavo.Fonction_Projet { }
 namespace Torlavo.Fonction_Up_Date { }
 namespace Torlavo.Fonctions_Communes.Modules_Partagees { }
 namespace Torlavo.Fonctions_Dev.Emissions { }
+namespace Torlavo.Fonctions_DiversesTorlavo { }
 namespace Torlavo.Fonctions_Modules { }
 namespace Torlavo.Form_DPE.Classe { }
 namespace Torlavo.Form_DPE.Global { }
@@ -135,6 +136,7 @@ namespace Torlavo.SSII { }
 namespace Torlavo.ScriptVBN { }
 namespace Torlavo.Simplification { }
 namespace Torlavo.Structure_DPE { }
+namespace Torlavo.Structures { }
 namespace Torlavo.TableDIAGNOCOM { }
 namespace Torlavo.Theme { }
 namespace Torlavo.ToolTorlavoCheckUp { }
