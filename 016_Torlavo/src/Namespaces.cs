@@ -2,7 +2,6 @@
 // declared nowhere in the suite; Torlavo.Controles and Torlavo.ExportExcelCalc are declared only in
 // projects built above this one (013/032, 003/015) and hold nothing these files use. Declared empty here
 // so that the directives resolve; an empty namespace adds nothing to the built assembly.
-namespace ConstDeclarations { }
 namespace CrypIni { }
 namespace DAO { }
 namespace DG3VTest { }
@@ -102,7 +101,6 @@ namespace Torlavo.Fonction_Up_Date { }
 namespace Torlavo.Fonctions_Communes.Modules_Partagees { }
 namespace Torlavo.Fonctions_Dev.Emissions { }
 namespace Torlavo.Fonctions_DiversesTorlavo { }
-namespace Torlavo.Fonctions_Modules { }
 namespace Torlavo.Form_DPE.Classe { }
 namespace Torlavo.Form_DPE.Global { }
 namespace Torlavo.Form_acceil.UserControl { }
@@ -154,7 +152,6 @@ namespace Torlavo.Virtualisation.Virtualisation_2012 { }
 namespace Torlavo.VisualSetup { }
 namespace Torlavo.WS_ADEME { }
 namespace Torlavo.generic { }
-namespace Torlavo.imports { }
 namespace Torlavo.mDPE_2020_ADEME.FonctionsMenagees { }
 namespace Torlavo.mDPE_2020_ADEME.Http.Auth0 { }
 namespace Torlavo.mDPE_2020_ADEME.LogsHistorique { }

@@ -1,0 +1,122 @@
+using System;
+using System.IO;
+using Torlavo.Fonction_Communes;
+using Xunit;
+using static Torlavo.Fonction_Communes.Mdl_Operations_Fichiers;
+
+namespace Torlavo.Tests.Part016
+{
+    /// <summary>016's common functions, as the programs and the other parts call them (issue 5).</summary>
+    public class Issue05FonctionsCommunesTests
+    {
+        static string Dossier()
+        {
+            string d = Path.Combine(Path.GetTempPath(), "t016_" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            return d;
+        }
+
+        static string Lire_partage(string fichier)
+        {
+            using (var flux = new FileStream(fichier, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+            using (var lecteur = new StreamReader(flux))
+                return lecteur.ReadToEnd();
+        }
+
+        [Fact]
+        public void A_settings_file_is_written_into_a_new_folder_and_read_back()
+        {
+            string fichier = Dossier() + "Param" + Path.DirectorySeparatorChar + "config.txt";
+            Chargement_Sauvegarde_txt.Sauver_fichier_txt_tr(fichier, "<Lock>C:\\verrou</Lock>");
+            Assert.Equal("\"<Lock>C:\\verrou</Lock>\"", File.ReadAllText(fichier));
+            Assert.Equal("<Lock>C:\\verrou</Lock>", Chargement_Sauvegarde_txt.Charger_fichier_txt_tr(fichier));
+            Assert.Equal("\"<Lock>C:\\verrou</Lock>\"", Chargement_Sauvegarde_txt.Charger_fichier_txt_tr(fichier, false, true));
+            Assert.Equal("", Chargement_Sauvegarde_txt.Charger_fichier_txt_tr(fichier + ".absent"));
+        }
+
+        [Fact]
+        public void The_parts_of_a_path_keep_the_separator_of_the_folder()
+        {
+            Assert.Equal("C:\\Diag\\", Selectionner_repertoire_d_un_fichier("C:\\Diag\\TalleFen.exe"));
+            Assert.Equal("/opt/diag/", Selectionner_repertoire_d_un_fichier("/opt/diag/TalleFen.exe"));
+            Assert.Equal("TalleFen", Selectionner_fichier_nom_sans_extension("C:\\Diag\\TalleFen.exe"));
+            Assert.Equal("rapport.tar", Selectionner_fichier_nom_sans_extension("/a/rapport.tar.gz"));
+            Assert.Equal("xlsx", Selectionner_fichier_extension("C:\\x\\Classeur.xlsx"));
+            Assert.Equal("", Selectionner_fichier_extension("C:\\x.y\\LISEZMOI"));
+            Assert.Equal("C:\\Diag\\", SecuriteAntiSlashAbsent("C:\\Diag", true));
+            Assert.Equal("C:\\Diag\\", SecuriteAntiSlashAbsent("C:\\Diag\\", true));
+            Assert.Equal("/srv/verrou/", SecuriteAntiSlashAbsent("/srv/verrou", false));
+        }
+
+        [Fact]
+        public void Files_are_copied_moved_and_deleted_over_what_stands_there()
+        {
+            string d = Dossier();
+            Assert.True(Creer_dossier(d + "temporaires"));
+            string a = d + "a.txt", b = d + "temporaires" + Path.DirectorySeparatorChar + "b.txt";
+            File.WriteAllText(a, "neuf");
+            File.WriteAllText(b, "ancien");
+            Assert.True(FO_FileCopy(a, b));
+            Assert.Equal("neuf", File.ReadAllText(b));
+            File.WriteAllText(a, "deplace");
+            Assert.True(FO_FileMove(a, b));
+            Assert.False(FO_FileExists(a));
+            Assert.Equal("deplace", File.ReadAllText(b));
+            File.SetAttributes(b, FileAttributes.ReadOnly);
+            Assert.True(Supprimer_delete_fichier(b, true));
+            Assert.False(FO_FileExists(b));
+            // A copy from a file that is not there fails and says so in the log.
+            Assert.False(FO_FileCopy(d + "absent.txt", b));
+        }
+
+        [Fact]
+        public void An_error_is_logged_and_its_record_saved_with_the_error_logs()
+        {
+            string marque = "erreur-" + Guid.NewGuid().ToString("N");
+            Assert.False(Mdl_Debug.Message_erreur(" -> Erreur: " + marque));
+            Assert.True(Mdl_Debug.Message_erreur(marque + "-suite", new InvalidOperationException("cause"), 2, false, "", true));
+            string dossier = SerilogBootstrapper.LogFolder;
+            Assert.True(SerilogBootstrapper.IsEnabled, SerilogBootstrapper.DisableReason);
+            string journal = Path.Combine(dossier, "torlavo-" + DateTime.Now.ToString("yyyyMMdd") + ".log");
+            string texte = Lire_partage(journal);
+            Assert.Contains(marque, texte);
+            Assert.Contains("InvalidOperationException: cause", texte);
+
+            C_Debug.Sauvegarder_les_log_d_erreur();
+            string erreurs = Lire_partage(Path.Combine(dossier, "erreurs_" + DateTime.Now.ToString("yyyyMMdd") + ".txt"));
+            Assert.Contains(marque + "-suite", erreurs);
+        }
+
+        [Fact]
+        public void Text_helpers_split_replace_and_test_fields()
+        {
+            Assert.Equal("largeur", Mdl_Fonction_Communes.Extraire_parie_1_champ(" largeur : 12,5 ", ":"));
+            Assert.Equal("12,5", Mdl_Fonction_Communes.Extraire_parie_2_champ(" largeur : 12,5 ", ":"));
+            Assert.Equal("sans", Mdl_Fonction_Communes.Extraire_parie_1_champ("sans", ";"));
+            Assert.Equal("", Mdl_Fonction_Communes.Extraire_parie_2_champ("sans", ";"));
+            Assert.Equal("b", Mdl_Fonction_Communes.Extraire_parie_2_champ_partant_de_la_fin("a[0].b", "[0]."));
+            Assert.Equal("x%0Ay", Mdl_Fonction_Communes.Remplacer("x\r\ny", Mdl_Fonction_Communes.vbcr_vbnet(), "%0A"));
+            Assert.Equal("un $ DEUX", Mdl_Fonction_Communes.Remplacer("un a DEUX", "A", "$", false));
+            Assert.Equal("Feuil", Mdl_Fonction_Communes.substring_left("Feuille1", 5));
+            Assert.Equal(" ", Mdl_Fonction_Communes.substring_left("", 30));
+            Assert.True(Mdl_Fonction_Communes.Tester_champ_numerique_dbl("1 208,5", false));
+            Assert.False(Mdl_Fonction_Communes.Tester_champ_numerique_dbl("0", false));
+            Assert.False(Mdl_Fonction_Communes.Tester_champ_numerique_dbl("douze", true));
+            Assert.False(Mdl_Fonction_Communes.Verif_si_champ_contient("-silence", "-auto"));
+            Assert.True(Mdl_Fonction_Communes.Verif_si_champ_contient("TalleFen -auto", "-auto"));
+            Assert.Equal("", Mdl_Fonction_Communes.Filtre_string_Nothing(DBNull.Value));
+            Assert.Equal(12.5, Mdl_Math_Fonctions_diverses.Filtre_numerique_dbl("12,5"));
+        }
+
+        [Fact]
+        public void Spreadsheet_columns_are_named_and_numbered_both_ways()
+        {
+            Assert.Equal("A", Mdl_Excel.Transfomer_num_colonne_en_nom_A_Z(1));
+            Assert.Equal("Z", Mdl_Excel.Transfomer_num_colonne_en_nom_A_Z(26));
+            Assert.Equal("AA", Mdl_Excel.Transfomer_num_colonne_en_nom_A_Z(27));
+            Assert.Equal("ZZ", Mdl_Excel.Transfomer_num_colonne_en_nom_A_Z(702));
+            Assert.Equal("AAA", Mdl_Excel.Transfomer_num_colonne_en_nom_A_Z(703));
+            Assert.Equal(703, Mdl_Excel.Transfomer_nom_colonne_A_Z_en_numero("aaa"));
+            Assert.Equal(28, Mdl_Excel.Transfomer_nom_colonne_A_Z_en_numero("AB"));
+        }
+    }
+}
