@@ -2,7 +2,7 @@ using System;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using Torlavo.Fonction_Communes;
-using Torlavo.Fonction_Communes.C__Run_Module_fonction_communes;
+using static Torlavo.Fonction_Communes.C__Run_Module_fonction_communes;
 using Torlavo.Fonction_LDiag;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
@@ -90,6 +90,19 @@ namespace SollaBex
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void Main_Terrain(string[] arg)
         {
+            // The dossier's link comes first on the command line, the transfer reason second; the
+            // waiting window stays up while the cloud handles the dossier.
+            Frm_Patienter frm_Patienter = new Frm_Patienter();
+            frm_Patienter.Traduction(C_Langues_Logiciel.Langue_Programme);
+            frm_Patienter.afficher_formulaire = true;
+            try
+            {
+                Mdl_Gestion_dossier.Main_Gestion_Dossier_cloud(arg[0], arg.Length > 1 ? arg[1] : "");
+            }
+            finally
+            {
+                frm_Patienter.Close();
+            }
         }
     }
 }

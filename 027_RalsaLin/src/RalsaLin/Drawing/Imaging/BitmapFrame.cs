@@ -1,3 +1,8 @@
+using RalsaLin.Drawing.Imaging;
+using System.Buffers;
+using System;
+using System.Collections.Generic;
+using Int32Rect = System.Windows.Int32Rect;
 namespace RalsaLin.Drawing.Imaging;
 
 using System.Globalization;
