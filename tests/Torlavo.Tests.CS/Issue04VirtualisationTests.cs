@@ -74,5 +74,12 @@ namespace Torlavo.Tests.Part016
             }
             Assert.Throws<MySqlException>(() => Liste_PTZ_Banques.Creer_PTZ_Banques());
         }
+
+        [Fact]
+        public void A_list_kept_in_an_Access_base_reports_that_its_base_cannot_be_read()
+        {
+            var e = Assert.Throws<ArgumentException>(() => Liste_General_type_bien.Creer_Liste_General_type_biens());
+            Assert.StartsWith("Erreur Table_General_type_bien.mdb", e.Message);
+        }
     }
 }
