@@ -67,7 +67,6 @@ namespace Torlavo.Fonction { }
 namespace Torlavo.FonctionCrypt { }
 namespace Torlavo.FonctionCrypt_V2 { }
 namespace Torlavo.Fonction_Administration { }
-namespace Torlavo.Fonction_Communes.C_Code_Calcul { }
 namespace Torlavo.Fonction_Communes.C_Fonction_Add_In { }
 namespace Torlavo.Fonction_Communes.C_Fonction_Div { }
 namespace Torlavo.Fonction_Communes.C_Fonction_Dossier { }

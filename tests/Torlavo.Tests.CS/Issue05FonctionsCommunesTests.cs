@@ -1,6 +1,9 @@
 using System;
 using System.IO;
+using System.Linq;
+using System.Windows.Forms;
 using Torlavo.Fonction_Communes;
+using Torlavo.Fonction_LDiag;
 using Xunit;
 using static Torlavo.Fonction_Communes.Mdl_Operations_Fichiers;
 
@@ -105,6 +108,41 @@ namespace Torlavo.Tests.Part016
             Assert.True(Mdl_Fonction_Communes.Verif_si_champ_contient("TalleFen -auto", "-auto"));
             Assert.Equal("", Mdl_Fonction_Communes.Filtre_string_Nothing(DBNull.Value));
             Assert.Equal(12.5, Mdl_Math_Fonctions_diverses.Filtre_numerique_dbl("12,5"));
+        }
+
+        /// <summary>Shows the combo input box, lets <paramref name="saisir"/> act on it once shown, returns its answer.</summary>
+        static string Repondre(Action<Form> saisir, string defaut = "Maison")
+        {
+            var minuteur = new Timer { Interval = 200 };
+            minuteur.Tick += (o, e) =>
+            {
+                var boite = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Text == "Type de bien");
+                if (boite == null) return;
+                minuteur.Stop();
+                saisir(boite);
+            };
+            minuteur.Start();
+            string[] choix = { "Maison", "Appartement" };
+            return Inputbox_main.Message_Inputbox("Type ?", "Type de bien", defaut, C_type_inputbox.Combo, ref choix);
+        }
+
+        [Fact]
+        public void The_combo_input_box_returns_what_was_typed_and_refuses_an_empty_entry()
+        {
+            bool refusee = false;
+            Assert.Equal("Garage", Repondre(boite =>
+            {
+                var saisie = boite.Controls.OfType<ComboBox>().Single();
+                var valider = (Button)boite.Controls[2];
+                saisie.Text = "";
+                valider.PerformClick();
+                refusee = boite.Visible && saisie.BackColor == System.Drawing.Color.Red;
+                saisie.Text = "Garage";
+                valider.PerformClick();
+            }));
+            Assert.True(refusee);
+            // Cancelled, the box answers its default entry.
+            Assert.Equal("Maison", Repondre(boite => ((Button)boite.Controls[3]).PerformClick()));
         }
 
         [Fact]

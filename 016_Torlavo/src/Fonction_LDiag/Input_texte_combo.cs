@@ -48,6 +48,9 @@ namespace Torlavo.Fonction_LDiag
 
         private void Input_FormClosing(object sender, FormClosingEventArgs e)
         {
+            // Valider closes with no reason given: the entry is accepted.
+            if (e.CloseReason == CloseReason.None)
+                DialogResult = DialogResult.OK;
             Close();
         }
 

@@ -72,7 +72,22 @@ sealed public class Inputbox_main
     /// </summary>
     static public string Message_Inputbox(string _Message_a_montrer, string Titre, [Optional, DefaultParameterValue("")] string _message_par_dafaut, [Optional, DefaultParameterValue("Simple")] string _C_type_inputbox, [Optional, DefaultParameterValue(null)] ref string[] _liste_choix_possibles, int _timout_fenetre = -1, string _valeur_en_cas_d_annulation = "idem_message_defaut", bool NP_selectionner_le_texte = false, Size _Size = default, bool enableBan = false)
     {
-        return null;
+        // Only the combo box's form is in this layer; the other types give no answer here.
+        if (_C_type_inputbox != C_type_inputbox.Combo)
+            return null;
+        using (var formulaire = new Input_texte_combo(_Message_a_montrer, Titre, _message_par_dafaut, _timout_fenetre, _valeur_en_cas_d_annulation, NP_selectionner_le_texte, _liste_choix_possibles))
+        {
+            if (!location_Input_texte_combo.IsEmpty)
+            {
+                formulaire.StartPosition = FormStartPosition.Manual;
+                formulaire.Location = location_Input_texte_combo;
+            }
+            bool valide = formulaire.ShowDialog() == DialogResult.OK;
+            location_Input_texte_combo = formulaire.Location;
+            if (valide)
+                return formulaire.ComboBox1.Text;
+            return _valeur_en_cas_d_annulation == "idem_message_defaut" ? _message_par_dafaut : _valeur_en_cas_d_annulation;
+        }
     }
 
     /// <summary>
