@@ -81,6 +81,17 @@ namespace DPE
         public double Rr { get; set; }
         public double Re { get; set; }
         public double Rd { get; set; }
+
+        // Members set by 031's C_Calcul_DPE_DLL_Gouv. The emission efficiency is Re.
+        public int column1, column2, column3, column4;
+        public string Siret_createur_installation { get; set; }
+        public bool Presence_installation_ECS { get; set; }
+        public bool Presence_clim { get; set; }
+        public bool Installation_collective_ECS { get; set; }
+        public bool Installation_collective_equipement { get; set; }
+        public int Nombre_equipements { get; set; }
+        public double Rendement_emission { get { return Re; } set { Re = value; } }
+        public void define_generateur(generateur g) { generateur_collection.Add(g); }
     }
 
 
@@ -97,6 +108,8 @@ namespace DPE
         public double DR;
         public int inertie;
         public double Sse;
+        public double shon;
+        public double shob;
         internal double GV1;
         public enveloppe()
         {

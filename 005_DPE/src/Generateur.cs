@@ -61,6 +61,7 @@ namespace DPE
         public double Re { get; set; } //rendement de l'emetteur
         public double Rd { get; set; } // rendement de distribution
         public double Rg { get { return Rg1; } set { Rg1 = value; } } //rendement de génération 
+        public double rendement { get { return Rg; } set { Rg = value; } } // le rendement de génération, sous le nom que lui donne 031
         public double Pn { get; set; } // puissance nominale  
         public double Pveil { get; set; } //puissance de veille
         public double Rpn { get; set; } //rendement a pleine puissance

@@ -392,6 +392,30 @@ namespace DPE
 			Sorties();
 		}
 
+		// The calls of 031's C_Calcul_DPE_DLL_Gouv, made on the same classes: the envelope and the
+		// installations are handed in, then the calculation runs through Run.
+		public string Stat_definition { get; set; }
+		private readonly System.Collections.Generic.Dictionary<string, string> options = new System.Collections.Generic.Dictionary<string, string>();
+
+		public void define_enveloppe(enveloppe e) { enveloppe = e; }
+
+		public void add_installation(installation i) { installation_collection.Add(i); }
+
+		/// <summary>
+		/// Options are kept by name; this calculation reads none of them.
+		/// </summary>
+		public void set_option(string nom, string valeur) { options[nom] = valeur; }
+
+		/// <summary>
+		/// The reference climate of the building (degree-hours of its departement, corrected for
+		/// altitude): refuses a departement or an altitude out of the tables.
+		/// </summary>
+		public void define_batiment_reference() { DHcor(); }
+
+		public void computation() { Run(); }
+
+		public void computation_dpe() { Run(); }
+
 		private void DHcor() 
 		{
 			// Tables are indexed directly by departement, so only 1 to 96 are valid; index 0 is

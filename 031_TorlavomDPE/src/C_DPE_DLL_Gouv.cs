@@ -128,6 +128,13 @@ namespace Torlavo.mDPE
         // 2) Partie variable Donné, Abonnement fixe: Calcul du tarif énergie à partir du ratio (Consommation énergie / Consommation Gouvernement)
 
         #region "Propriétées"
+        // The figures of C_Constantes_DPE.Calculer_Prix_energie: subscription (€/year), price of
+        // the energy (€/kWh), of the off-peak energy, and the off-peak share.
+        public double Abonnement { get; set; }
+        public double Energie { get; set; }
+        public double Energie_hc { get; set; }
+        public double Ration_Heure_Creuse_Base { get; set; }
+
         private string _Tarif_Conso_HPleine;
         public string Tarif_Conso_HPleine
         {

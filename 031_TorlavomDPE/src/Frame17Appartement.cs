@@ -50,7 +50,7 @@ namespace Torlavo.mDPE
         {
         }
 
-        private void Chargement_composant_Appartement(Torlavo.Fractionnement.donnees.C_DPE_Zones_homogenes composant_en_cours, bool pas_copier_lot)
+        private void Chargement_composant_Appartement(C_DPE_Zones_homogenes composant_en_cours, bool pas_copier_lot)
         {
         }
 

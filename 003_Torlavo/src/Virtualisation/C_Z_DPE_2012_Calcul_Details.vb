@@ -8,7 +8,7 @@ Namespace Virtualisation
 ''' for one use and one energy. Option Compare Text makes the string = tests below ignore case, so
 ''' "Gaz" and "GAZ" fall in the same group.
 ''' </summary>
-Friend Class C_Z_DPE_2012_Calcul_Details
+Public Class C_Z_DPE_2012_Calcul_Details
 
 #Region "Attributs-propriétés"
 	Private Const C_Nom_de_la_table As String = "Z_DPE_2012_Calcul_Details"
@@ -186,6 +186,25 @@ Friend Class C_Z_DPE_2012_Calcul_Details
 		End Set
 	End Property
 
+	' Figures that 031's C_Constantes_DPE.appliquer_coefficient_ponderation weights for an apartment.
+	Public Property ConsommationReferenceParM2_chauffage As Double
+	Public Property ConsommationReferenceParM2_refroidissement As Double
+	Public Property Depenses_anualisees_chauffage_Par_Valeur_Finale As Double
+	Public Property expanser_DATA_Recommandation_Liencourt_1 As Double
+	Public Property expanser_DATA_Recommandation_Liencourt_2 As Double
+	Public Property Depense_BatEval_Qwe As Double
+	Public Property Depense_BatEval_Qwj As Double
+	Public Property Depense_BatEval_Qde As Double
+	Public Property Fref_calcul As Double
+	Public Property FRef_Refroidissement_calcul As Double
+	Public Property Fref_Ecs_calcul As Double
+	Public Property Fref_Eclairage_calcul As Double
+	Public Property Fref_auxiliaire_calcul As Double
+	Public Property Fref_Chauffage_ajoutee_au_total_calcul As Double
+	Public Property Fref_Ecs_ajoutee_au_total_calcul As Double
+	Public Property Fref_Eclairage_ajoutee_au_total_calcul As Double
+	Public Property Fref_auxiliaire_ajoutee_au_total_calcul As Double
+
 #End Region
 
 #Region "Constructeurs"
@@ -233,7 +252,7 @@ Friend Class C_Z_DPE_2012_Calcul_Details
 		Me._Pch_requise += _C_Calcul_DPE_Details.Pch_requise
 	End Sub
 
-	Friend Enum Grouper_Calcul_Details_type
+	Public Enum Grouper_Calcul_Details_type
 		Usage
 		Usage_energie
 	End Enum

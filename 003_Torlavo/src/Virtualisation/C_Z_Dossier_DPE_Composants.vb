@@ -6,7 +6,7 @@ Namespace Virtualisation
 ''' several XML texts, keyed by Clef and Clef_groupe_composant. Deperditions is held as text rather
 ''' than as a number.
 ''' </summary>
-Friend Class C_Z_Dossier_DPE_Composants
+Public Class C_Z_Dossier_DPE_Composants
 
 #Region "Attributs-propriétés"
 	Private Const C_Nom_de_la_table As String = "Z_Dossier_DPE_Composants"
@@ -170,6 +170,9 @@ Friend Class C_Z_Dossier_DPE_Composants
 			Me._Clef_groupe_composant = Value
 		End Set
 	End Property
+
+	' Code of the heating / hot-water use of an installation ("01" to "04"), read by 031's C_Calcul_DPE_DLL_Gouv.
+	Public Property chauffage_ecs_u As String
 
 #End Region
 

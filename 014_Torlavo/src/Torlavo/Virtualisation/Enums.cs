@@ -49,7 +49,7 @@ namespace Torlavo.Virtualisation
 		DPE_Public
 	}
 
-	internal enum C_DPE_Habitation_Type
+	public enum C_DPE_Habitation_Type
 	{
 		Habitation = 1,
 		Bureau,
