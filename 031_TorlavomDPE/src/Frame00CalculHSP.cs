@@ -29,6 +29,53 @@ namespace Torlavo.mDPE
         public Frame00CalculHSP()
         {
             InitializeComponent();
+            Btn_Ajouter.Click += Btn_Ajouter_Click;
+            Btn_selectionner.Click += Btn_selectionner_Click;
+            Dtgv_CalculHSP.CellClick += Dtgv_CalculHSP_CellClick;
+        }
+
+        /// <summary>
+        /// The ceiling height of the rooms entered, weighted by their surfaces: sum of S × HSP over
+        /// sum of S (0 while no room is entered).
+        /// </summary>
+        internal double HSP_ponderee { get; private set; }
+
+        // A room is added when its surface and height are numbers; the entries are then emptied.
+        private void Btn_Ajouter_Click(object sender, System.EventArgs e)
+        {
+            if (!double.TryParse(Txt_Surface.Text.Replace(',', '.'), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, out double surface)
+                || !double.TryParse(Txt_HSP.Text.Replace(',', '.'), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, out double hsp))
+                return;
+            Dtgv_CalculHSP.Rows.Add(Txt_Local.Text, surface, hsp);
+            Txt_Local.Text = Txt_Surface.Text = Txt_HSP.Text = "";
+            Calculer_HSP();
+        }
+
+        // A click in the last column removes the room.
+        private void Dtgv_CalculHSP_CellClick(object sender, DataGridViewCellEventArgs e)
+        {
+            if (e.RowIndex < 0 || e.ColumnIndex != DtgvSupp.Index) return;
+            Dtgv_CalculHSP.Rows.RemoveAt(e.RowIndex);
+            Calculer_HSP();
+        }
+
+        private void Calculer_HSP()
+        {
+            double surfaces = 0, volumes = 0;
+            foreach (DataGridViewRow ligne in Dtgv_CalculHSP.Rows)
+            {
+                if (ligne.IsNewRow) continue;
+                surfaces += (double)ligne.Cells[DtgvSurface.Index].Value;
+                volumes += (double)ligne.Cells[DtgvSurface.Index].Value * (double)ligne.Cells[DtgvHSP.Index].Value;
+            }
+            HSP_ponderee = surfaces == 0 ? 0 : volumes / surfaces;
+            Lbl_total_pondere_HSP.Text = HSP_ponderee.ToString("0.00");
+        }
+
+        private void Btn_selectionner_Click(object sender, System.EventArgs e)
+        {
+            DialogResult = DialogResult.OK;
+            Close();
         }
 
         /// <summary>

@@ -19,6 +19,23 @@ namespace Torlavo.mDPE
         [System.Diagnostics.DebuggerStepThrough()]
         private void InitializeComponent()
         {
+            // The designer code of this window is not in the repository: its plainest form, the
+            // list of rooms and the button that selects one.
+            components = new System.ComponentModel.Container();
+            DtgvPiecesDescripM1 = new System.Windows.Forms.DataGridView { Name = "DtgvPiecesDescripM1", Location = new System.Drawing.Point(10, 10), Size = new System.Drawing.Size(360, 300), AllowUserToAddRows = false };
+            DtgvPiecesDescripM1_Colpiece = new System.Windows.Forms.DataGridViewTextBoxColumn { Name = "DtgvPiecesDescripM1_Colpiece", HeaderText = "Local", AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.Fill };
+            Btn_selectionner = new System.Windows.Forms.Button { Name = "Btn_selectionner", Text = "Sélectionner", Location = new System.Drawing.Point(135, 320), Width = 110 };
+            SuspendLayout();
+            DtgvPiecesDescripM1.Columns.Add(DtgvPiecesDescripM1_Colpiece);
+            DtgvPiecesDescripM1.CellContentClick += DTGV_Modeles_Admin_CellContentClick;
+            DtgvPiecesDescripM1.CellDoubleClick += DtgvPiecesDescripM1_CellDoubleClick;
+            Btn_selectionner.Click += Btn_selectionner_Click;
+            Controls.Add(DtgvPiecesDescripM1);
+            Controls.Add(Btn_selectionner);
+            ClientSize = new System.Drawing.Size(380, 360);
+            Name = "Frame00Recher_LNC";
+            Load += Input_texte_Liste_of_String_in_DTGV_Load;
+            ResumeLayout(false);
         }
         internal virtual System.Windows.Forms.DataGridView DtgvPiecesDescripM1 { get; set; }
 

@@ -18,6 +18,9 @@ internal partial class Frame11Facture : global::System.Windows.Forms.Form
     [MethodImpl(MethodImplOptions.NoInlining)]
     public Frame11Facture(string Clef_Composant, bool valider_immediatement_apres)
     {
+        InitializeComponent();
+        Clef_code_Composant = Clef_Composant;
+        Conposant_valider_immediatement_apres = valider_immediatement_apres;
     }
 
     [MethodImpl(MethodImplOptions.NoInlining)]

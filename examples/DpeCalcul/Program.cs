@@ -1,14 +1,26 @@
 // Example caller of part 005: builds a 100 m² house heated by a gas condensing boiler, runs the
 // DPE calculation and prints its figures. Run: mono build/bin/examples/DpeCalcul/DpeCalcul/DpeCalcul.exe
+// With "dpe" it opens 031's DPE window instead, with "hsp" 031's ceiling-height dialog (it prints
+// the weighted height when "Sélectionner" is pressed).
 using System;
+using System.Windows.Forms;
 using DPE;
+using Torlavo.mDPE;
 
 namespace DpeCalcul
 {
     static class Program
     {
-        static void Main()
+        [STAThread]
+        static void Main(string[] args)
         {
+            if (args.Length > 0 && args[0] == "dpe") { Application.Run(new FrameDPE()); return; }
+            if (args.Length > 0 && args[0] == "hsp")
+            {
+                var f = new Frame00CalculHSP();
+                if (f.ShowDialog() == DialogResult.OK) Console.WriteLine("HSP pondérée {0:F2} m", f.HSP_ponderee);
+                return;
+            }
             // departement is a slot of the climate tables: 1 to 19, then 2A = 20, 2B = 21, 21 to 95 = 22 to 96.
             var b = new batiment { SH = 100, departement = 76, altitude = 35 };
             var e = b.enveloppe;
