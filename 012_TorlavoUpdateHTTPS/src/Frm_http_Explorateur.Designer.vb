@@ -564,7 +564,7 @@ Partial Class Frm_http_Explorateur
         'ColOptions
         '
         Me.ColOptions.HeaderText = "Options"
-        Me.ColOptions.Name = "ColOptions"
+        Me.ColOptions.Name = "DTGV_Fichiers_Options"
         Me.ColOptions.ReadOnly = True
         Me.ColOptions.Width = 150
         '

@@ -42,6 +42,7 @@ Partial Friend Class Frm_http_Explorateur
             Me.Invoke(New Action(Of Integer, Integer, Double, Double, Long)(AddressOf InvokeChangeControl_ProgressBar), percent_global, percent_file, speed, speedinstantanee, downladFileWrite)
             Exit Sub
         End If
+        ProgressBar.Value = percent_global
     End Sub
 
     ''' <summary>
@@ -54,6 +55,8 @@ Partial Friend Class Frm_http_Explorateur
             Me.Invoke(New Action(Of Boolean, Integer)(AddressOf InvokeChangeControl_ErreurConnexion), LlConnectError_Visible, temps_attente_msecondes)
             Exit Sub
         End If
+        LlConnectError.Visible = LlConnectError_Visible
+        LlConnectSuccess.Visible = Not LlConnectError_Visible
     End Sub
 
 #End Region
@@ -94,12 +97,22 @@ Partial Friend Class Frm_http_Explorateur
 
 #Region "Timer"
 
+    ''' <summary>Looks for new queue files on a thread, one look at a time.</summary>
     Private Sub Timer_CmDLL_Tick(sender As Object, e As EventArgs) Handles Timer_CmDLL.Tick
-
+        If _Timer_CmDLL_lance Then Exit Sub
+        _Timer_CmDLL_lance = True
+        Dim thr As New Thread(Sub()
+                                  ThreadAnalyse_des_nouveau_fichiers()
+                                  ThreadAjouterListe()
+                                  _Timer_CmDLL_lance = False
+                              End Sub) With {.IsBackground = True}
+        thr.Start()
     End Sub
 
     Private Sub Timer_Upload_Tick(sender As Object, e As EventArgs) Handles Timer_Upload.Tick
-
+        If _Timer_Upload_lance Then Exit Sub
+        _Timer_Upload_lance = True
+        UploadsInit()
     End Sub
 
 
@@ -140,13 +153,34 @@ Partial Friend Class Frm_http_Explorateur
 
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-
+        Lancer_connexion()
     End Sub
+
+    ''' <summary>The base (account) of the login on the server, "-1" when the server refuses it.</summary>
+    Friend ID_base As String = ""
+    Private Liste_path As String = "/"
+
+    ''' <summary>
+    ''' Sends a command to the server named in txt_serveur (its fields separated by null characters) and
+    ''' returns the server's answer.
+    ''' </summary>
+    Friend Function dialogue_client_serveur(_commande As String) As String
+        Using _client = C_General_Internet_upload.Client()
+            Return _client.UploadString(txt_serveur.Text.TrimEnd("/"c) & "/dialogue", _commande)
+        End Using
+    End Function
 
     Private Sub Lancer_connexion_tread()
 
         ' This runs on the worker thread, so the update goes through Invoke.
         InvokeChangeControl_ProgressBar(0, 0, 0, 0, 0)
+        Try
+            ID_base = dialogue_client_serveur("connexion" & vbNullChar & txt_login.Text & vbNullChar & txt_mdp.Text)
+        Catch ex As Net.WebException
+            ID_base = "-1"
+        End Try
+        InvokeChangeControl_ErreurConnexion(ID_base = "-1", 0)
+        If ID_base <> "-1" Then Me.Invoke(New Action(Of String)(AddressOf rafraichir_repertoire), "/")
         Me.Select()
     End Sub
 
@@ -200,17 +234,28 @@ Partial Friend Class Frm_http_Explorateur
 #Enable Warning BC42016 ' Conversion implicite de 'Object' en 'String'.
     End Sub
 
+    ''' <summary>
+    ''' Lists the server folder: one line per entry, tab fields 3 name, 5 folder (a folder's own path, a
+    ''' file's folder), 6 size, 7 date, 8 type, as the restoration form reads them.
+    ''' </summary>
     Private Sub rafraichir_repertoire(reperoire As String)
         Liste_path = reperoire
+        TextBox3.Text = reperoire
+        DTGV_Fichiers.Rows.Clear()
+        For Each elem In dialogue_client_serveur("getliste" & vbNullChar & reperoire & vbNullChar & ID_base).Split(vbLf)
+            If elem.Trim = "" OrElse elem = "-1" Then Continue For
+            Dim fic_info() As String = elem.Split(vbTab)
+            DTGV_Fichiers.Rows.Add(Nothing, fic_info(3), fic_info(5), fic_info(8), fic_info(6), fic_info(7), Nothing, Nothing, Nothing)
+        Next
     End Sub
 
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-
+        rafraichir_repertoire(Liste_path.Substring(0, Math.Max(1, Liste_path.TrimEnd("/"c).LastIndexOf("/"c))))
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
-
+        rafraichir_repertoire(Liste_path)
     End Sub
 
 

@@ -20,20 +20,20 @@ Friend Class Frm_http_restauration
     End Sub
 
     ''' <summary>
-    ''' The explorer must have a node selected, since its full path is read here.
+    ''' Lists the saved versions of the file given to the constructor (its server path).
     ''' </summary>
     Private Sub Frm_http_restauration_Load(sender As Object, e As EventArgs) Handles Me.Load
         DTGV_Fichiers.Visible = False
         Label1.Text = "  Recherche des archives correspondante "
         Dim Global_Inet_Reponse As String
         ' Recherche les archives
-        Global_Inet_Reponse = Liste_des_archives_internet(_Frm_http_Explorateur.Txt_Access_chemin_dossier.Text & _Frm_http_Explorateur.TV_Explorateur.SelectedNode.FullPath)
+        Global_Inet_Reponse = Liste_des_archives_internet(_fichier_averifier)
 
-        'Si vide effectue la recherche via le thread
-        If Global_Inet_Reponse = "" Then
+        'Si vide effectue la recherche via le thread, qui traite aussi "-1" (aucune version)
+        If Global_Inet_Reponse = "" Or Global_Inet_Reponse = "-1" Then
             Me.Text = "Version précédente du fichier"
 
-            Liste_des_archives_tread(_Frm_http_Explorateur.Txt_Access_chemin_dossier.Text & _Frm_http_Explorateur.TV_Explorateur.SelectedNode.FullPath)
+            Liste_des_archives_tread(_fichier_averifier)
 
         Else
             ' Pas besoin de recherche en thread
@@ -123,7 +123,9 @@ Friend Class Frm_http_restauration
     Private Sub DTGV_Fichiers_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DTGV_Fichiers.CellContentClick
         ' Only the Restaurer button column, index 6, is handled.
         If e.ColumnIndex <> 6 Then Exit Sub
-
+        ' The server puts the version (its folder and name) back in place of the file.
+        Label1.Text = "  " & _Frm_http_Explorateur.dialogue_client_serveur("restaurer_archive" & vbNullChar & DTGV_Fichiers.Rows(e.RowIndex).Cells(2).Value & "/" & DTGV_Fichiers.Rows(e.RowIndex).Cells(1).Value & vbNullChar & _Frm_http_Explorateur.ID_base)
+        Me.DialogResult = DialogResult.OK
 
     End Sub
 End Class

@@ -52,7 +52,11 @@ Module Mdl_Traduction
     ''' Nothing.
     ''' </summary>
     Function Traduction_Transfert_Termine() As String
-        Return Nothing
+        Select Case Torlavo.Fonction_Communes.C_Langues_Logiciel.Langue_Programme
+            Case Torlavo.Fonction_Communes.C_Langues_Logiciel.C_Langue_Logiciel.Anglais : Return "Transfer completed"
+            Case Torlavo.Fonction_Communes.C_Langues_Logiciel.C_Langue_Logiciel.Espagnol : Return "Transferencia terminada"
+            Case Else : Return "Transfert terminé"
+        End Select
     End Function
 
     Function Traduction_Transfert_en_cours() As String
@@ -73,7 +77,11 @@ Module Mdl_Traduction
 
     Function Traduction_Envoie_de() As String
 
-        Return Nothing
+        Select Case Torlavo.Fonction_Communes.C_Langues_Logiciel.Langue_Programme
+            Case Torlavo.Fonction_Communes.C_Langues_Logiciel.C_Langue_Logiciel.Anglais : Return "Sending "
+            Case Torlavo.Fonction_Communes.C_Langues_Logiciel.C_Langue_Logiciel.Espagnol : Return "Envío de "
+            Case Else : Return "Envoi de "
+        End Select
 
     End Function
 

@@ -1,7 +1,11 @@
 namespace Torlavo.Fonction_Communes
 {
-    public static class C_Langues_Logiciel
+    public class C_Langues_Logiciel
     {
+        /// <summary>The texts object of one language, as 012's explorer makes it for its Traduction.</summary>
+        public C_Langues_Logiciel(C_Langue_Logiciel langue) { Langue_des_textes = langue; }
+        public readonly C_Langue_Logiciel Langue_des_textes;
+
         /// <summary>
         /// Adding members at the end keeps the numeric values of existing ones, which matters if
         /// they are stored or cast as integers.
