@@ -97,7 +97,10 @@ Public Class QuaveliaTests
         Dim local As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "quavelia_updater.exe")
         File.WriteAllText(local, "updater v1")
         Environment.SetEnvironmentVariable("QUAVELIA_SERVEUR", "127.0.0.1:" & port)
-        Appeler(New frame_telechargement(), "verifier_maj_updater")
+        Attendre(Function()
+                     Appeler(New frame_telechargement(), "verifier_maj_updater")
+                     Return True
+                 End Function)
         Assert.Equal("updater v2", File.ReadAllText(local))
     End Sub
 
