@@ -16,12 +16,12 @@ namespace QRCoder
         /// </summary>
         public Bitmap RenderQrCode(string text_a_encoder)
         {
-            QRCode qrGenerator = new QRCode();
+            QRCodeGenerator qrGenerator = new QRCodeGenerator();
             // Level Q keeps the code readable when part of it is damaged, at the cost of a larger
             // matrix for the same text.
-            QRCodeData qrCodeData = qrGenerator.CreateQrCode(text_a_encoder, QRCode.ECCLevel.Q/*Error correction level ~25%*/);
+            QRCodeData qrCodeData = qrGenerator.CreateQrCode(text_a_encoder, QRCodeGenerator.ECCLevel.Q/*Error correction level ~25%*/);
             // Get the BitMap object from teh  QRCodeData object
-            return qrCodeData.GetGraphic(20);
+            return new QRCode(qrCodeData).GetGraphic(20);
         }
 
         private Bitmap GetIconBitmap()
