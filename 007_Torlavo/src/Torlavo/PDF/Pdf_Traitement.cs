@@ -69,7 +69,7 @@ public class Pdf_Traitement
 	}
 
 	[MethodImpl(MethodImplOptions.NoInlining)]
-	private void AddText_tr(string[] watermarkText, BaseFont watermarkFont = null, float watermarkFontSize = 48f, Color watermarkFontColor = null, float watermarkFontOpacity = 0.3f, float watermarkRotation = 56f, string watermarkposition_string = "", float watermarkposition_x = 0f, float watermarkposition_y = 0f)
+	private void AddText_tr(string[] watermarkText, BaseFont watermarkFont = null, float watermarkFontSize = 48f, BaseColor watermarkFontColor = null, float watermarkFontOpacity = 0.3f, float watermarkRotation = 56f, string watermarkposition_string = "", float watermarkposition_x = 0f, float watermarkposition_y = 0f)
 	{
 	}
 

@@ -41,7 +41,7 @@ namespace Torlavo.Virtualisation
 		DPE
 	}
 
-	internal enum C_DPE_Autres_Type_transaction_Valeur
+	public enum C_DPE_Autres_Type_transaction_Valeur
 	{
 		DPE_Vente = 1,
 		DPE_Location,
@@ -49,7 +49,7 @@ namespace Torlavo.Virtualisation
 		DPE_Public
 	}
 
-	internal enum C_DPE_Habitation_Type
+	public enum C_DPE_Habitation_Type
 	{
 		Habitation = 1,
 		Bureau,
@@ -60,7 +60,7 @@ namespace Torlavo.Virtualisation
 		Copropriété
 	}
 
-	internal enum C_DPE_Habitation_Valeur
+	public enum C_DPE_Habitation_Valeur
 	{
 		/// <summary>
 		/// Bureau is 4 here but 2 in C_DPE_Habitation_Type, so the two enums cannot be converted by
@@ -103,7 +103,7 @@ namespace Torlavo.Virtualisation
 		Pb_eau
 	}
 
-	internal enum C_Modules_TypesPhotoPlan
+	public enum C_Modules_TypesPhotoPlan
 	{
 		/// <summary>
 		/// Values of zero and below sit outside the module range. 34 and 37 have no member.

@@ -1,4 +1,4 @@
-using Torlavo.Fonction_Communes.C_Langues_Logiciel;
+using static Torlavo.Fonction_Communes.C_Langues_Logiciel;
 using Microsoft.VisualBasic.CompilerServices;
 using System;
 using System.ComponentModel;

@@ -18,7 +18,7 @@ using Image = System.Drawing.Image;
 
 namespace Torlavo.lib.Impression
 {
-    static partial class Mdl_Divers_impression
+    sealed partial class Mdl_Divers_impression
     {
         #region cst_colonne
 
