@@ -98,12 +98,54 @@ namespace Torlavo.mDPEImp
 
         public static Data_Etiquette_energie Etiquettes_Details_2024(string Zone_Climatique, int Altitude, double surface_reference, double valeur_Energie, double valeur_CO2, ref string Justificatif_Classement_Etiquette)
         {
-            return null;
+            Data_Etiquette_seuils seuils = Etiquettes_Details_determination_des_seuils_2024(Zone_Climatique, Altitude, surface_reference);
+            string lettre_energie = Lettre_classe(valeur_Energie, seuils.Classe_A_max_Nrj, seuils.Classe_B_max_Nrj, seuils.Classe_C_max_Nrj, seuils.Classe_D_max_Nrj, seuils.Classe_E_max_Nrj, seuils.Classe_F_max_Nrj);
+            string lettre_CO2 = Lettre_classe(valeur_CO2, seuils.Classe_A_max_CO2, seuils.Classe_B_max_CO2, seuils.Classe_C_max_CO2, seuils.Classe_D_max_CO2, seuils.Classe_E_max_CO2, seuils.Classe_F_max_CO2);
+            // The label takes the worse of the two classes.
+            string lettre = string.CompareOrdinal(lettre_CO2, lettre_energie) > 0 ? lettre_CO2 : lettre_energie;
+            int rang = lettre[0] - 'A';
+            if (seuils.Classe_EFG_justif_altitude != null && rang >= 4)
+                Justificatif_Classement_Etiquette = seuils.Classe_EFG_justif_altitude;
+            return new Data_Etiquette_energie
+            {
+                Classe_Etiquette_Energie_Climat = lettre,
+                Classe_Etiquette_CO2 = lettre_CO2,
+                Declassement_GES = lettre != lettre_energie,
+                // the values stand beside the arrow of their class, one row of 25 px a class
+                Decalage_Texte_X_Energie_Climat_Conso = 150,
+                Decalage_Texte_X_Energie_Climat_Co2 = 280,
+                Decalage_Texte_Y_Energie_Climat = 10 + 25 * rang,
+                Base_Image_Energie_Climat_Resume = (Bitmap)My.Resources.Resources.ResourceManager.GetObject("DPE_2020_Hab_Resume_" + lettre)
+            };
+        }
+
+        /// <summary>
+        /// The letter of the first class whose maximum the value does not pass; G above F.
+        /// </summary>
+        private static string Lettre_classe(double valeur, params double[] maximums)
+        {
+            int i = 0;
+            while (i < maximums.Length && valeur > maximums[i])
+                i++;
+            return ((char)('A' + i)).ToString();
         }
 
         public static Data_Etiquette_seuils Etiquettes_Details_determination_des_seuils_2024(string Zone_Climatique, int Altitude, double surface_reference)
         {
-            return null;
+            // kWh of primary energy and kg of CO2 per m2 and year
+            Data_Etiquette_seuils seuils = new Data_Etiquette_seuils
+            {
+                Classe_A_max_Nrj = 70, Classe_B_max_Nrj = 110, Classe_C_max_Nrj = 180, Classe_D_max_Nrj = 250, Classe_E_max_Nrj = 330, Classe_F_max_Nrj = 420,
+                Classe_A_max_CO2 = 6, Classe_B_max_CO2 = 11, Classe_C_max_CO2 = 30, Classe_D_max_CO2 = 50, Classe_E_max_CO2 = 70, Classe_F_max_CO2 = 100
+            };
+            // Above 800 m in the zones H1b, H1c and H2d, classes E and F reach further.
+            if (Altitude > 800 && Array.IndexOf(new[] { "H1B", "H1C", "H2D" }, (Zone_Climatique ?? "").ToUpperInvariant()) >= 0)
+            {
+                seuils.Classe_E_max_Nrj = 390; seuils.Classe_E_max_CO2 = 80;
+                seuils.Classe_F_max_Nrj = 500; seuils.Classe_F_max_CO2 = 110;
+                seuils.Classe_EFG_justif_altitude = C_FWK.Langue_Fixe("Seuils des classes E, F et G adaptés à l'altitude (plus de 800 m en zone H1b, H1c ou H2d)");
+            }
+            return seuils;
         }
 
         public static double CalculerValeurIntermediaire(double coord_max_dbl, double coord_min_dbl, double coord, double valeur_max_dbl, double valeur_min_dbl)
@@ -181,7 +223,12 @@ namespace Torlavo.mDPEImp
             bool Avec_unites,
             bool ERREUR_Calcul)
             {
-            return null;
+            string justificatif = "";
+            Data_Etiquette_energie details = Etiquettes_Details_2024(Zone_Climatique, Altitude, surface_reference, valeur_Energie, valeur_CO2, ref justificatif);
+            Afficher_etiquette_energie_Climat_Simple_Resume_imgShow = new Bitmap(details.Base_Image_Energie_Climat_Resume);
+            Afficher_etiquette_energie_Climat_Simple_Resume_g = Graphics.FromImage(Afficher_etiquette_energie_Climat_Simple_Resume_imgShow);
+            Afficher_etiquette_Enerige_Climat_Simple_TR(ref Afficher_etiquette_energie_Climat_Simple_Resume_g, Math.Round(valeur_Energie).ToString(), Math.Round(valeur_CO2).ToString(), details, 0, 0, Avec_unites);
+            return Afficher_etiquette_energie_Climat_Simple_Resume_imgShow;
 
             }
 
@@ -257,6 +304,12 @@ namespace Torlavo.mDPEImp
             int _decalage_Y,
             bool Avec_unites)
         {
+            using (Font police = new Font(FontFamily.GenericSansSerif, 11f, System.Drawing.FontStyle.Bold))
+            {
+                int y = _Etiquettes_Details.Decalage_Texte_Y_Energie_Climat + _decalage_Y;
+                _g.DrawString(valeur_Energie_txt + (Avec_unites ? " kWh/m².an" : ""), police, Brushes.Black, _Etiquettes_Details.Decalage_Texte_X_Energie_Climat_Conso + _decalage_x, y);
+                _g.DrawString(valeur_CO2_txt + (Avec_unites ? " kg CO₂/m².an" : ""), police, Brushes.Black, _Etiquettes_Details.Decalage_Texte_X_Energie_Climat_Co2 + _decalage_x, y);
+            }
         }
 
         private static Graphics Afficher_etiquette_energie_Climat_Resume_g = null;

@@ -38,18 +38,12 @@ namespace Torlavo.lib.Impression
 
         #region Evenements   
 
-        /// <summary>
-        /// Delegate signatures are part of the event contract. Handlers elsewhere must match these
-        /// parameter types exactly, so changing them breaks every subscriber.
-        /// </summary>
-        public delegate void MessageEventHandler(object sender, FermetureFormEventArgs e);
-        public delegate void FinMessageEventHandler(object sender, EventArgs e);
+        // The delegates of these events are declared in Frm_Impression.2.cs.
         /// <summary>
         /// Declared as a field-like event, so it is null until someone subscribes. Raising it needs
         /// a null check or the ?. operator.
         /// </summary>
         public event DPE_A_IMPRIMEREventHandler DPE_A_IMPRIMEREvent;
-        public delegate void DPE_A_IMPRIMEREventHandler(object sender, Refresh_DPE_A_IMPRIMER_EventArgs e);
 
         #endregion
 

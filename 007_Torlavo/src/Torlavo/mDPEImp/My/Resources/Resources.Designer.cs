@@ -23,7 +23,9 @@ namespace Torlavo.mDPEImp.My.Resources
         {
             get
             {
-                return default(global::System.Resources.ResourceManager);
+                if (resourceMan == null)
+                    resourceMan = new global::System.Resources.ResourceManager("Torlavo.mDPEImp.My.Resources.Resources", typeof(Resources).Assembly);
+                return resourceMan;
             }
         }
 
@@ -203,7 +205,7 @@ namespace Torlavo.mDPEImp.My.Resources
         {
             get
             {
-                return default(global::System.Drawing.Bitmap);
+                return (global::System.Drawing.Bitmap)ResourceManager.GetObject("DPE_2020_Hab_Resume_A", resourceCulture);
             }
         }
 
@@ -211,7 +213,7 @@ namespace Torlavo.mDPEImp.My.Resources
         {
             get
             {
-                return default(global::System.Drawing.Bitmap);
+                return (global::System.Drawing.Bitmap)ResourceManager.GetObject("DPE_2020_Hab_Resume_B", resourceCulture);
             }
         }
 
@@ -219,7 +221,7 @@ namespace Torlavo.mDPEImp.My.Resources
         {
             get
             {
-                return default(global::System.Drawing.Bitmap);
+                return (global::System.Drawing.Bitmap)ResourceManager.GetObject("DPE_2020_Hab_Resume_C", resourceCulture);
             }
         }
 
@@ -283,7 +285,7 @@ namespace Torlavo.mDPEImp.My.Resources
         {
             get
             {
-                return default(global::System.Drawing.Bitmap);
+                return (global::System.Drawing.Bitmap)ResourceManager.GetObject("DPE_2020_Hab_Resume_D", resourceCulture);
             }
         }
 
@@ -291,7 +293,7 @@ namespace Torlavo.mDPEImp.My.Resources
         {
             get
             {
-                return default(global::System.Drawing.Bitmap);
+                return (global::System.Drawing.Bitmap)ResourceManager.GetObject("DPE_2020_Hab_Resume_E", resourceCulture);
             }
         }
 
@@ -299,7 +301,7 @@ namespace Torlavo.mDPEImp.My.Resources
         {
             get
             {
-                return default(global::System.Drawing.Bitmap);
+                return (global::System.Drawing.Bitmap)ResourceManager.GetObject("DPE_2020_Hab_Resume_F", resourceCulture);
             }
         }
 
@@ -307,7 +309,7 @@ namespace Torlavo.mDPEImp.My.Resources
         {
             get
             {
-                return default(global::System.Drawing.Bitmap);
+                return (global::System.Drawing.Bitmap)ResourceManager.GetObject("DPE_2020_Hab_Resume_G", resourceCulture);
             }
         }
 
