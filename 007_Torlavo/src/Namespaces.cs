@@ -37,7 +37,8 @@ namespace Torlavo.Method_BD { }
 namespace Torlavo.MetierDal.DalCreator { }
 namespace Torlavo.ModulePrincipal { }
 namespace Torlavo.Msg_Forme { }
-namespace Torlavo.Ressources.Imp.IMPRESSION { }
+namespace Ressources.Imp.IMPRESSION { }
+namespace Torlavo.Ressources.Imp { }
 namespace Torlavo.UEARS.Metier.Erreurs { }
 namespace Torlavo.UEARS.Metier.GestionDevis { }
 namespace Torlavo.UEARS.Metier.GestionFichesExterne { }

@@ -91,10 +91,19 @@ public class Pdf_Traitement
 	}
 
 	/// <summary>
-	/// The body is empty, so no file is written at the destination.
+	/// Writes the image alone on one page of its own size.
 	/// </summary>
 	[MethodImpl(MethodImplOptions.NoInlining)]
 	public void ConvertImageToPDF(string imgPath, string dstFilename)
 	{
+		Image image = Image.GetInstance(imgPath);
+		using (System.IO.FileStream flux = new System.IO.FileStream(dstFilename, System.IO.FileMode.Create))
+		{
+			Document document = new Document(new Rectangle(image.Width, image.Height), 0, 0, 0, 0);
+			PdfWriter.GetInstance(document, flux);
+			document.Open();
+			document.Add(image);
+			document.Close();
+		}
 	}
 }

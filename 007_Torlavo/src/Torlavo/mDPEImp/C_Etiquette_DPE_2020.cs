@@ -112,8 +112,8 @@ namespace Torlavo.mDPEImp
                 Classe_Etiquette_CO2 = lettre_CO2,
                 Declassement_GES = lettre != lettre_energie,
                 // the values stand beside the arrow of their class, one row of 25 px a class
-                Decalage_Texte_X_Energie_Climat_Conso = 150,
-                Decalage_Texte_X_Energie_Climat_Co2 = 280,
+                Decalage_Texte_X_Energie_Climat_Conso = 100,
+                Decalage_Texte_X_Energie_Climat_Co2 = 240,
                 Decalage_Texte_Y_Energie_Climat = 10 + 25 * rang,
                 Base_Image_Energie_Climat_Resume = (Bitmap)My.Resources.Resources.ResourceManager.GetObject("DPE_2020_Hab_Resume_" + lettre)
             };
