@@ -103,7 +103,7 @@ namespace Torlavo.Virtualisation
 		Pb_eau
 	}
 
-	internal enum C_Modules_TypesPhotoPlan
+	public enum C_Modules_TypesPhotoPlan
 	{
 		/// <summary>
 		/// Values of zero and below sit outside the module range. 34 and 37 have no member.
