@@ -8,21 +8,21 @@ namespace Torlavo.Fonction_Communes
   public class C_Bases_de_Donnees
   {
     /// <summary>
-    /// Every name field is static and stays null until assigned, so it is shared by the whole
-    /// process.
+    /// Every name field is static, so it is shared by the whole process; the names are those of
+    /// 033's copy (bare file names, without a folder).
     /// </summary>
-    public static string Nom_Base_Amiante;
-    public static string Nom_Base_DPE_2013;
-    public static string Nom_Base_DPE_2020;
-    public static string Nom_Base_Termites;
-    public static string Nom_Base_General;
-    public static string Nom_Base_Plomb;
-    public static string Nom_Base_Gaz;
-    public static string Nom_Base_Autres;
-    public static string Nom_Base_DICO;
-    public static string Nom_Base_VILLE;
-    public static string Nom_Base_Controles;
-    public static string Nom_Base_Hotel;
+    public static string Nom_Base_Amiante = "Base_DB_Amiante.accdb";
+    public static string Nom_Base_DPE_2013 = "Base_DB_DPE_2013.accdb";
+    public static string Nom_Base_DPE_2020 = "Base_DB_DPE_2020.accdb";
+    public static string Nom_Base_Termites = "Base_DB_Termites.accdb";
+    public static string Nom_Base_General = "Base_DB_General.accdb";
+    public static string Nom_Base_Plomb = "Base_DB_Plomb.accdb";
+    public static string Nom_Base_Gaz = "Base_DB_Gaz.accdb";
+    public static string Nom_Base_Autres = "Base_DB_Autres.accdb";
+    public static string Nom_Base_DICO = "Base_DB_DICO.accdb";
+    public static string Nom_Base_VILLE = "Base_DB_VILLE.accdb";
+    public static string Nom_Base_Controles = "Base_DB_Controles.accdb";
+    public static string Nom_Base_Hotel = "Base_DB_Hotel.accdb";
     public static string Nom_Base_donnes_client()
     {
       return string.Empty;

@@ -3,19 +3,19 @@ namespace Torlavo.Fonction_Communes
   using System.Windows.Forms;
 
   /// <summary>
-  /// Static column type names; each is null until assigned, so comparisons against them need that
-  /// assignment first.
+  /// Static column type names (the labels of 033's copy); not readonly, so any code can reassign
+  /// them.
   /// </summary>
   public class C_Champs_Tables_DB_Types
   {
-    public static string _DATETIME;
-    public static string _NUMAUTO;
-    public static string _NUMERIC;
-    public static string _DOUBLE;
-    public static string _BOOLEAN;
-    public static string _OLE;
-    public static string _MEMO;
-    public static string _TEXTE;
+    public static string _DATETIME = "DateTime";
+    public static string _NUMAUTO = "NumAuto";
+    public static string _NUMERIC = "Numeric";
+    public static string _DOUBLE = "Double";
+    public static string _BOOLEAN = "Boolean";
+    public static string _OLE = "OLE";
+    public static string _MEMO = "MEMO";
+    public static string _TEXTE = "Texte";
   }
 
   /// <summary>

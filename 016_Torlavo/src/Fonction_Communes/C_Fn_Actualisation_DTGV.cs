@@ -90,6 +90,30 @@ namespace Torlavo.Fonction_Communes
         }
 
         /// <summary>
+        /// Shows a list in the grid, one row per item and one column per public property, keeping
+        /// the selection and the first row shown (Initialiser, Remettre_en_selection). The widths,
+        /// separated by ';', are given to the columns in order; an empty text keeps them. Called
+        /// from a worker thread, it hands itself over to the grid's thread.
+        /// </summary>
+        public void Load_data_fonction(System.Collections.IList _liste, System.Windows.Forms.DataGridView _DataGridView, string _largeurs_colonnes, bool _Mode_manuel)
+        {
+            if (_DataGridView.InvokeRequired)
+            {
+                _DataGridView.Invoke(new System.Action(() => Load_data_fonction(_liste, _DataGridView, _largeurs_colonnes, _Mode_manuel)));
+                return;
+            }
+            Initialiser(ref _DataGridView);
+            _DataGridView.DataSource = new System.Collections.ArrayList(_liste);
+            string[] largeurs = (_largeurs_colonnes ?? "").Split(new[] { ';' }, StringSplitOptions.RemoveEmptyEntries);
+            for (int i = 0; i < largeurs.Length && i < _DataGridView.Columns.Count; i++)
+            {
+                if (int.TryParse(largeurs[i], out int largeur))
+                    _DataGridView.Columns[i].Width = largeur;
+            }
+            Remettre_en_selection(ref _DataGridView, false, true);
+        }
+
+        /// <summary>
         /// Restores what Initialiser saved. With no visible rows the selection is cleared;
         /// pas_de_selection_de_ligne clears it on purpose.
         /// </summary>

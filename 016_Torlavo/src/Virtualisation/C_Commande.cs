@@ -296,6 +296,62 @@ namespace Torlavo.Virtualisation
 
 
         #endregion
+
+        #region commande des prelevements amiante (025, mAmiPostLabo)
+        // The order as 025's FrameAmiante_Envoi_Prelevement builds it and sends it, as JSON, to
+        // the laboratory's API.
+        public string Type_de_PL_Amiante;
+        public string Objet_commande;
+        public string Cle_API_Laboratoire;
+        public string Date_heure_prelevement;
+        public string Nom_Labo;
+        public string CLIENT_SIREN_LAB_ACCRED_MGR;
+        public string Code_client_Torlavo;
+        public string API_Mail;
+        public string Nom_Labo_PL;
+        public string Texte_commande;
+        public string Num_PL;
+        public string Nom_du_client;
+        public string CODE_TIC_Client;
+        public string Nom_du_labo_client;
+        public string Email_Client;
+        public bool DECLARATION_DU_PAYEUR;
+        public int Delais_estime_traitement;
+        public List<C_Commande_Prelevement> Liste_commande_prelevement = new List<C_Commande_Prelevement>();
+        public List<C_Contact_Payeur> Liste_contact_payeur = new List<C_Contact_Payeur>();
+
+        public C_Commande_Labo()
+        {
+        }
+
+        public C_Commande_Labo(string _Type_de_PL_Amiante, string _Objet_commande, string _Cle_API_Laboratoire, string _Date_heure_prelevement, string _Nom_Labo, string _CLIENT_SIREN_LAB_ACCRED_MGR, string _Code_client_Torlavo, string _API_Mail)
+        {
+            Type_de_PL_Amiante = _Type_de_PL_Amiante;
+            Objet_commande = _Objet_commande;
+            Cle_API_Laboratoire = _Cle_API_Laboratoire;
+            Date_heure_prelevement = _Date_heure_prelevement;
+            Nom_Labo = _Nom_Labo;
+            CLIENT_SIREN_LAB_ACCRED_MGR = _CLIENT_SIREN_LAB_ACCRED_MGR;
+            Code_client_Torlavo = _Code_client_Torlavo;
+            API_Mail = _API_Mail;
+        }
+
+        public void Ajout_commande_prelevement(C_Commande_Prelevement _prelevement)
+        {
+            Liste_commande_prelevement.Add(_prelevement);
+        }
+
+        public void Ajout_commande_contact_payeur(C_Contact_Payeur _contact)
+        {
+            Liste_contact_payeur.Add(_contact);
+        }
+        #endregion
+    }
+    /// <summary>
+    /// The paying contact of an order (025's sending frame adds an empty one).
+    /// </summary>
+    public class C_Contact_Payeur
+    {
     }
     /// <summary>
     /// Holds one sample of an analysis order. Every field is a free string with no validation, so
@@ -314,6 +370,19 @@ namespace Torlavo.Virtualisation
         public const string HAP_UNIQUEMENT = "Uniquement";
         public const string HAP_NON = "Non";
         #endregion
+
+        public C_Commande_Prelevement()
+        {
+        }
+
+        /// <summary>
+        /// A sample of the dossier given by its id, as 025's sending frame adds it to an order.
+        /// </summary>
+        public C_Commande_Prelevement(int _type_diag, int _id_prelevement)
+        {
+            type_diag = _type_diag.ToString();
+            prelevement_num = _id_prelevement.ToString();
+        }
         #region property
         string _prelevement_num;
         string _prelevement_clef_Composant;

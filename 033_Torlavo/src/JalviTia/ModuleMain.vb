@@ -1,6 +1,5 @@
 Imports Torlavo.Fonction_Communes
 Imports Torlavo.Fonction_Communes.C__Run_Module_fonction_communes.C__Run_Clef_TORLAVO_fonctions
-Imports Torlavo.Fonction_Communes.Mdp_Environnement_Logiciel.Ref_Variables_programme
 Imports Torlavo.Fonction_Communes.C_Version_En_cours
 Imports Torlavo.Fonction_Communes.Mdl_Operations_Fichiers
 Imports Torlavo.Fonction_Communes.Mdl_Debug
@@ -24,23 +23,23 @@ Friend Module ModuleMain
         Application.SetCompatibleTextRenderingDefault(False)
         Verifier_alerte_torlavo_simplifie()
 
-        Application_Icone = My.Resources.Torlavo
-        Application_Titre_logiciel = "Recherche de dossier"
+        Ref_Variables_programme.Application_Icone = My.Resources.Torlavo
+        Ref_Variables_programme.Application_Titre_logiciel = "Recherche de dossier"
 
 
         ' The spaces are part of the key, so trimming or reformatting this literal changes it.
-        ClefCryptage = "eocihnoub écd ouhpzèojp hlcpk zpHG i jozejdv lèj hicuhch ic hl kh vkjvb sdl jh pljljvd hlh" 'avec espace
-        Ref_Logiciel.Logiciel = "JalviTia"
-        Ref_Logiciel.Version = Verion_numero
-        Ref_Logiciel.CodeLogiciel = "ERZLDEPJ9833324"
-        Ref_Logiciel.Date_Publication = Date_Publication
-        Ref_Logiciel.NomEXE = Selectionner_fichier_nom_sans_extension(Application.ExecutablePath)
+        Ref_Variables_programme.ClefCryptage = "eocihnoub écd ouhpzèojp hlcpk zpHG i jozejdv lèj hicuhch ic hl kh vkjvb sdl jh pljljvd hlh" 'avec espace
+        Ref_Variables_programme.Ref_Logiciel.Logiciel = "JalviTia"
+        Ref_Variables_programme.Ref_Logiciel.Version = Verion_numero
+        Ref_Variables_programme.Ref_Logiciel.CodeLogiciel = "ERZLDEPJ9833324"
+        Ref_Variables_programme.Ref_Logiciel.Date_Publication = Date_Publication
+        Ref_Variables_programme.Ref_Logiciel.NomEXE = Selectionner_fichier_nom_sans_extension(Application.ExecutablePath)
         Verification_Langue_logiciel("")
 
         ' Test arguments are built only in debug mode and only when the command line is empty, so
         ' real arguments passed at launch always take precedence.
         If Mode_Programmation_Debug() AndAlso arg.Length <= 0 Then
-            AfficherFormulaireDebug_direct()
+            C_Fonction_Debug_FnCommunnes.AfficherFormulaireDebug_direct()
             ' ShowDialog blocks until the form is closed, so the choice made there is complete
             ' before the test arguments are built.
             Dim formulaire As New Torlavo.Fonction_Communes.Input_choix_Langue_et_mode_client
@@ -68,6 +67,12 @@ Erreur:
     End Sub
 
     Public Sub Main_Terrain(ByVal arg() As String)
+        ' The argument's segments, separated by "|||GO_TO|||": the folder to search is the "rep=" one.
+        Dim repertoire As String = ""
+        For Each segment As String In String.Join("", arg).Split({"|||GO_TO|||"}, StringSplitOptions.RemoveEmptyEntries)
+            If segment.StartsWith("rep=") Then repertoire = segment.Substring(4)
+        Next
+        Application.Run(New Frm_Recherche_Dossier(repertoire))
     End Sub
 End Module
 End Namespace
