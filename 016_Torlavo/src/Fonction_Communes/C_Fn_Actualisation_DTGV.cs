@@ -102,8 +102,12 @@ namespace Torlavo.Fonction_Communes
                 _DataGridView.Invoke(new System.Action(() => Load_data_fonction(_liste, _DataGridView, _largeurs_colonnes, _Mode_manuel)));
                 return;
             }
+            // A cell style without a font takes the grid's under .NET; Mono paints nothing then.
+            if (_DataGridView.DefaultCellStyle.Font == null)
+                _DataGridView.DefaultCellStyle.Font = _DataGridView.Font;
             Initialiser(ref _DataGridView);
-            _DataGridView.DataSource = new System.Collections.ArrayList(_liste);
+            _DataGridView.DataSource = null;
+            _DataGridView.DataSource = _liste;
             string[] largeurs = (_largeurs_colonnes ?? "").Split(new[] { ';' }, StringSplitOptions.RemoveEmptyEntries);
             for (int i = 0; i < largeurs.Length && i < _DataGridView.Columns.Count; i++)
             {

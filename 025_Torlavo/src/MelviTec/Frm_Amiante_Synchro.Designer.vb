@@ -106,7 +106,7 @@ Partial Class Frm_Amiante_Synchro
         '
         'GfgfToolStripMenuItem
         '
-        Me.GfgfToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Actualisation_AutomatiqueToolStripMenuItem})
+        Me.GfgfToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Actualisation_AutomatiqueToolStripMenuItem, Me.ActualisationManuelleToolStripMenuItem})
         Me.GfgfToolStripMenuItem.Name = "GfgfToolStripMenuItem"
         Me.GfgfToolStripMenuItem.Size = New System.Drawing.Size(71, 20)
         Me.GfgfToolStripMenuItem.Text = "Synchro web"

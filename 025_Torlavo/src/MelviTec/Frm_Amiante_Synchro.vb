@@ -174,6 +174,22 @@ Partial Friend Class Frm_Amiante_Synchro
 
     End Sub
     Private Sub Lancer_Synchronisation_Complete_Tread_tr(ByVal Mode_manuel As Boolean)
+        ' The laboratory's answers are kept, then the grid shows the samples again.
+        Synchronisation_Complete_en_cours = True
+        Try
+            C_prelevement_Labo.Synchroniser(Rep_Client_Courant, Mode_manuel)
+        Finally
+            Synchronisation_Complete_en_cours = False
+        End Try
+        ActualizeListView_tread(Mode_manuel)
+    End Sub
+
+    Private Sub Actualiser_menu(ByVal _Actif As Boolean)
+        If InvokeRequired Then
+            Invoke(Sub() Actualiser_menu(_Actif))
+            Return
+        End If
+        MenuStrip1.Enabled = _Actif
     End Sub
 
 
@@ -182,7 +198,7 @@ Partial Friend Class Frm_Amiante_Synchro
         ' are handled in ActualizeListView_tr.
         Try
             Dim _liste_des_requetes As New List(Of String)
-            Dim _liste_prelevement_Lab As New List(Of C_prelevement_Labo)
+            Dim _liste_prelevement_Lab As List(Of C_prelevement_Labo) = C_prelevement_Labo.Charger_liste(Rep_Client_Courant)
 
             Select Case Mode_manuel
                 Case True

@@ -1,4 +1,5 @@
 Imports Newtonsoft.Json
+Imports Torlavo.Fonction_Communes
 
 Namespace Torlavo.Virtualisation
 ''' <summary>
@@ -42,25 +43,32 @@ Public Class C_Labo_Amiante_Gestion_Amiante
     End Function
 
     ''' <summary>
-    ''' Sends an order (its JSON) with the laboratory's API key; returns the order number the
-    ''' laboratory gives. A refusal raises the WebException with the service's answer.
+    ''' Sends an order (its JSON) with the laboratory's API key; returns the samples the laboratory
+    ''' registered, with the order number it gave. A refusal raises the WebException with the
+    ''' service's answer.
     ''' </summary>
-    Public Shared Function Envoyer_commande(ByVal _Commande As C_Commande_Labo, ByVal _json As String) As String
+    Public Shared Function Envoyer_commande(ByVal _Commande As C_Commande_Labo, ByVal _json As String) As List(Of C_prelevement_Labo)
         Using _client = Client(_Commande.Cle_API_Laboratoire)
-            Dim reponse = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(_client.UploadString(Adresse_API() & "commandes", _json))
-            Return reponse("NumCommande").ToString()
+            Return Prelevements(_client.UploadString(Adresse_API() & "commandes", _json))
         End Using
     End Function
 
     ''' <summary>
-    ''' The samples of an order as the laboratory answers them: NumReference, Resultat (empty while
-    ''' the analysis runs) and DateResultat.
+    ''' The samples of an order as the laboratory answers them, with their result (empty while the
+    ''' analysis runs).
     ''' </summary>
-    Public Shared Function Lire_resultats(ByVal _NumCommande As String) As List(Of Dictionary(Of String, String))
+    Public Shared Function Lire_resultats(ByVal _NumCommande As String) As List(Of C_prelevement_Labo)
         Using _client = Client("")
-            Dim reponse = JsonConvert.DeserializeObject(Of Dictionary(Of String, List(Of Dictionary(Of String, String))))(_client.DownloadString(Adresse_API() & "commandes/" & Uri.EscapeDataString(_NumCommande)))
-            Return reponse("Prelevements")
+            Return Prelevements(_client.DownloadString(Adresse_API() & "commandes/" & Uri.EscapeDataString(_NumCommande)))
         End Using
+    End Function
+
+    ' The service's answer about an order: {"NumCommande": …, "Prelevements": [{"NumReference", "Resultat", "DateResultat"}]}.
+    Private Shared Function Prelevements(ByVal _reponse As String) As List(Of C_prelevement_Labo)
+        Dim commande = Linq.JObject.Parse(_reponse)
+        Dim liste = commande("Prelevements").ToObject(Of List(Of C_prelevement_Labo))()
+        liste.ForEach(Sub(p) p.Num_comm_site = commande("NumCommande").ToString())
+        Return liste
     End Function
 End Class
 End Namespace

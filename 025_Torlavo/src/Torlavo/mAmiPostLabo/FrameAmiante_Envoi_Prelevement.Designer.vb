@@ -73,6 +73,10 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
         Me.Label6 = New System.Windows.Forms.Label()
         Me.Txt_num_suiviPostal = New System.Windows.Forms.TextBox()
+        Me.BLL_NomInstit = New System.Windows.Forms.TextBox()
+        Me.BLL_code_TIC = New System.Windows.Forms.TextBox()
+        Me.BLL_NominstitFS = New System.Windows.Forms.TextBox()
+        Me.BLL_Email = New System.Windows.Forms.TextBox()
         Me.Panel_utilisateur.SuspendLayout()
         Me.VTabControl1.SuspendLayout()
         Me.VTabPage_Info.SurfaceArea.SuspendLayout()
@@ -395,6 +399,10 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.VTabPage_Info.SurfaceArea.Controls.Add(Me.Label13)
         Me.VTabPage_Info.SurfaceArea.Controls.Add(Me.VLabel7)
         Me.VTabPage_Info.SurfaceArea.Controls.Add(Me.TxtNomA)
+        Me.VTabPage_Info.SurfaceArea.Controls.Add(Me.BLL_NomInstit)
+        Me.VTabPage_Info.SurfaceArea.Controls.Add(Me.BLL_code_TIC)
+        Me.VTabPage_Info.SurfaceArea.Controls.Add(Me.BLL_NominstitFS)
+        Me.VTabPage_Info.SurfaceArea.Controls.Add(Me.BLL_Email)
         Me.VTabPage_Info.SurfaceArea.Dock = System.Windows.Forms.DockStyle.Fill
         Me.VTabPage_Info.Appearance.AllowTextOverride = True
         Me.VTabPage_Info.Appearance.ForeColor = System.Drawing.Color.White
@@ -406,6 +414,30 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.VTabPage_Info.Name = "VTabPage_Info"
         Me.VTabPage_Info.Size = New System.Drawing.Size(752, 423)
         Me.VTabPage_Info.TabIndex = 0
+        '
+        'BLL_NomInstit
+        '
+        Me.BLL_NomInstit.Location = New System.Drawing.Point(450, 205)
+        Me.BLL_NomInstit.Name = "BLL_NomInstit"
+        Me.BLL_NomInstit.Size = New System.Drawing.Size(240, 20)
+        '
+        'BLL_code_TIC
+        '
+        Me.BLL_code_TIC.Location = New System.Drawing.Point(450, 234)
+        Me.BLL_code_TIC.Name = "BLL_code_TIC"
+        Me.BLL_code_TIC.Size = New System.Drawing.Size(240, 20)
+        '
+        'BLL_NominstitFS
+        '
+        Me.BLL_NominstitFS.Location = New System.Drawing.Point(450, 263)
+        Me.BLL_NominstitFS.Name = "BLL_NominstitFS"
+        Me.BLL_NominstitFS.Size = New System.Drawing.Size(240, 20)
+        '
+        'BLL_Email
+        '
+        Me.BLL_Email.Location = New System.Drawing.Point(450, 295)
+        Me.BLL_Email.Name = "BLL_Email"
+        Me.BLL_Email.Size = New System.Drawing.Size(240, 20)
         '
         'VTabPage_Prelevements
         '
@@ -783,5 +815,9 @@ Partial Class FrameAmiante_Envoi_Prelevement
     Friend WithEvents Timer1 As Timer
     Friend WithEvents Label6 As Label
     Friend WithEvents Txt_num_suiviPostal As TextBox
+    Friend WithEvents BLL_NomInstit As TextBox
+    Friend WithEvents BLL_code_TIC As TextBox
+    Friend WithEvents BLL_NominstitFS As TextBox
+    Friend WithEvents BLL_Email As TextBox
 End Class
 End Namespace

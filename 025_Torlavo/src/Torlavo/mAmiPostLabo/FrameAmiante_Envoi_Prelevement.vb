@@ -439,6 +439,9 @@ Friend Class FrameAmiante_Envoi_Prelevement
                 System.IO.File.AppendAllText(Nom_du_fichier_json, _dossier_Prelevement_json, System.Text.Encoding.UTF8)
             End If
 
+            'Envoi de la commande au laboratoire ; ses prélèvements enregistrés sont gardés pour la synchronisation des résultats
+            Fonction_Communes.C_prelevement_Labo.Enregistrer_commande(Fonction_Communes.Rep_Client_Courant, C_Labo_Amiante_Gestion_Amiante.Envoyer_commande(_C_Commande_Labo, _dossier_Prelevement_json))
+
         Catch ex As Exception
 
             Throw ex

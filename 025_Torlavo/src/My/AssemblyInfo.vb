@@ -1,0 +1,4 @@
+Imports System.Runtime.CompilerServices
+
+<Assembly: InternalsVisibleTo("Torlavo.Tests.VB")>
+<Assembly: InternalsVisibleTo("MelviTecExemple")>
