@@ -178,10 +178,12 @@ Partial Friend Class Frm_Amiante_Synchro
         Synchronisation_Complete_en_cours = True
         Try
             C_prelevement_Labo.Synchroniser(Rep_Client_Courant, Mode_manuel)
+            ActualizeListView_tread(Mode_manuel)
+        Catch ex As Exception
+            Call Dev_MsgBox_error_structure_Message(ex)
         Finally
             Synchronisation_Complete_en_cours = False
         End Try
-        ActualizeListView_tread(Mode_manuel)
     End Sub
 
     Private Sub Actualiser_menu(ByVal _Actif As Boolean)
