@@ -4,7 +4,7 @@ Namespace Virtualisation
 ''' <summary>Class C_Z_Exp_Handicape_Pieces_Toutes - Ensemble des pièces</summary>
 ''' <remarks>Objet metier du/des client(s) 
 ''' <para>Utiliser comme objet dans une collection <see cref="C_Z_Exp_Handicape_Pieces_Toutes">C_Z_Exp_Handicape_Pieces_Toutes</see></para></remarks>
-Friend Class C_Z_Exp_Handicape_Pieces_Toutes
+Public Class C_Z_Exp_Handicape_Pieces_Toutes
 
 #Region "déclaration"
 	Private Const _C_Nom_de_la_table As String = "Z_Exp_Handicape_Pieces_Toutes"
@@ -117,7 +117,7 @@ Friend Class C_Z_Exp_Handicape_Pieces_Toutes
 End Class
 
 ''' <summary>Class C_Z_Exp_Handicape_Pieces - Liste des pieces pour les les photos 1 pièces Format Handicapé</summary>
-Friend Class C_Z_Exp_Handicape_Pieces
+Public Class C_Z_Exp_Handicape_Pieces
 #Region "Déclaration"
 
 	Private Const _C_Nom_de_la_table As String = "Z_Exp_Handicape_Pieces"
@@ -187,7 +187,7 @@ End Class
 
 
 ''' <summary>Class C_Z_Exp_Handicape_Pieces_Non_Visitees - Liste des pieces non visites pour les les photos 6-1 pièces Format Handicapé</summary>
-Friend Class C_Z_Exp_Handicape_Pieces_Non_Visitees
+Public Class C_Z_Exp_Handicape_Pieces_Non_Visitees
 #Region "Déclaration"
 
 	Private Const _C_Nom_de_la_table As String = "Z_Exp_Handicape_Pieces_Non_Visitees"

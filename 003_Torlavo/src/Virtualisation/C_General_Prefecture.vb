@@ -2,7 +2,7 @@ Namespace Virtualisation
 ''' <summary>
 ''' Has only a parameterless constructor, so every field is set one by one. Only id is not a string.
 ''' </summary>
-Class C_General_Prefecture
+Public Class C_General_Prefecture
     Public Property id As Long
     Public Property num_departement As String
     Public Property Departement As String

@@ -2,7 +2,7 @@ Namespace Virtualisation
 ''' <summary>
 ''' A web transfer reply: an integer code, a modification date and details.
 ''' </summary>
-Class C_Reponse_transfert_Web
+Public Class C_Reponse_transfert_Web
     Public Property Reponse As Integer
     Public Property date_modification As String
     Public Property details As String

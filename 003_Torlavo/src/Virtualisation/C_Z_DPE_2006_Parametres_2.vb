@@ -5,7 +5,7 @@ Namespace Virtualisation
 ''' Plain record of a Type, a Conso and ten text columns Data_1 to Data_10. Every value is a String,
 ''' so numeric content has to be parsed by whoever reads it, and each one stays Nothing until set.
 ''' </summary>
-Friend Class C_Z_DPE_2006_Parametres_2
+Public Class C_Z_DPE_2006_Parametres_2
 
 #Region "Attributs-propriétés"
 	Private Const C_Nom_de_la_table As String = "Z_DPE_2006_Parametres_2"

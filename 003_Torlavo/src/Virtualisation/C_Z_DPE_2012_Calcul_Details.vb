@@ -8,7 +8,7 @@ Namespace Virtualisation
 ''' for one use and one energy. Option Compare Text makes the string = tests below ignore case, so
 ''' "Gaz" and "GAZ" fall in the same group.
 ''' </summary>
-Friend Class C_Z_DPE_2012_Calcul_Details
+Public Class C_Z_DPE_2012_Calcul_Details
 
 #Region "Attributs-propriétés"
 	Private Const C_Nom_de_la_table As String = "Z_DPE_2012_Calcul_Details"
@@ -233,7 +233,7 @@ Friend Class C_Z_DPE_2012_Calcul_Details
 		Me._Pch_requise += _C_Calcul_DPE_Details.Pch_requise
 	End Sub
 
-	Friend Enum Grouper_Calcul_Details_type
+	Public Enum Grouper_Calcul_Details_type
 		Usage
 		Usage_energie
 	End Enum

@@ -6,7 +6,7 @@ Namespace Virtualisation
 ''' several XML texts, keyed by Clef and Clef_groupe_composant. Deperditions is held as text rather
 ''' than as a number.
 ''' </summary>
-Friend Class C_Z_Dossier_DPE_Composants
+Public Class C_Z_Dossier_DPE_Composants
 
 #Region "Attributs-propriétés"
 	Private Const C_Nom_de_la_table As String = "Z_Dossier_DPE_Composants"

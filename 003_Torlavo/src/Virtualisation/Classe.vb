@@ -95,7 +95,7 @@ End Class
 ''' <summary>
 ''' All fields are strings, so a postal code such as 01000 keeps its leading zero.
 ''' </summary>
-Class C_General_CP
+Public Class C_General_CP
     Public Property id As String
     Public Property CP As String
     Public Property Ville As String

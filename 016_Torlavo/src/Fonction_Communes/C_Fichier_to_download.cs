@@ -2,7 +2,7 @@ using System.IO.Compression;
 using System.Windows.Forms.DataVisualization.Charting;
 using Torlavo.File;
 using Torlavo.Flux_Xml;
-using Mdp_Environnement_Logiciel;
+using static Torlavo.Fonction_Communes.Mdp_Environnement_Logiciel;
 using Newtonsoft.Json;
 using XML_Ralbenex;
 

@@ -5,7 +5,7 @@ using System.Net.Http;
 using System.Threading.Tasks;
 using Torlavo.DataAccess;
 using Torlavo.File;
-using Mdp_Environnement_Logiciel;
+using static Torlavo.Fonction_Communes.Mdp_Environnement_Logiciel;
 using Newtonsoft.Json;
 
 namespace Torlavo.Fonction_Communes

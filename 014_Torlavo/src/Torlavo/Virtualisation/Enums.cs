@@ -12,7 +12,7 @@ namespace Torlavo.Virtualisation
 		ZSPO
 	}
 
-	internal enum C_Croquis_images_Type
+	public enum C_Croquis_images_Type
 	{
 		/// <summary>
 		/// Implicit members continue from the previous one: Image_GAZ is 2 and Image_ELEC is 5. 7
@@ -29,7 +29,7 @@ namespace Torlavo.Virtualisation
 		Image_divers = -1
 	}
 
-	internal enum C_DPE_Autres_Type_transaction_Nom
+	public enum C_DPE_Autres_Type_transaction_Nom
 	{
 		DPE_Vente = 1,
 		DPE_Location,
@@ -49,7 +49,7 @@ namespace Torlavo.Virtualisation
 		DPE_Public
 	}
 
-	internal enum C_DPE_Habitation_Type
+	public enum C_DPE_Habitation_Type
 	{
 		Habitation = 1,
 		Bureau,
@@ -103,7 +103,7 @@ namespace Torlavo.Virtualisation
 		Pb_eau
 	}
 
-	internal enum C_Modules_TypesPhotoPlan
+	public enum C_Modules_TypesPhotoPlan
 	{
 		/// <summary>
 		/// Values of zero and below sit outside the module range. 34 and 37 have no member.
