@@ -81,5 +81,21 @@ namespace Torlavo.Tests.Part016
             var e = Assert.Throws<ArgumentException>(() => Liste_General_type_bien.Creer_Liste_General_type_biens());
             Assert.StartsWith("Erreur Table_General_type_bien.mdb", e.Message);
         }
+
+        [Fact]
+        public void The_DPE_transaction_criteria_give_their_labels_by_name_and_value()
+        {
+            var age = new C_DPE_Type_transaction { nom_donnee = C_DPE_Autres_Type_transaction_Nom.Age_de_l_habitation, valeur = C_DPE_Autres_Type_transaction_Valeur.De_1949_a_1974 };
+            Assert.Equal("âge de l'habitation", age.nom_donnee_to_txt());
+            Assert.Equal("Entre 1949 et 1974", age.valeur_to_txt());
+            // The same value under the construction period reads through the module's wording.
+            age.nom_donnee = C_DPE_Autres_Type_transaction_Nom.Periode_de_construction;
+            Assert.Equal("de 1949 à 1974", age.valeur_to_txt());
+            // A value that does not belong to the criterion gives no label.
+            var secteur = new C_DPE_Type_transaction { nom_donnee = C_DPE_Autres_Type_transaction_Nom.Secteur, valeur = C_DPE_Autres_Type_transaction_Valeur.Collectif };
+            Assert.Equal("", secteur.valeur_to_txt());
+            Assert.Null(new C_DPE_Type_transaction { nom_donnee = C_DPE_Autres_Type_transaction_Nom.Code }.nom_donnee_to_txt());
+            Assert.Equal("duplex", new C_DPE_Habitation { type = C_DPE_Habitation_Type.Duplex }.Type_to_txt());
+        }
     }
 }

@@ -106,6 +106,9 @@ namespace Torlavo.Fonction_Communes
             exclus_telechargement = _C_Fichier_to_download.exclus_telechargement;
         }
 
+        /// <summary>The file name of a local path (ChargerFichier is declared nowhere else in this form).</summary>
+        private static void ChargerFichier(string chemin, ref string nom) { nom = System.IO.Path.GetFileName(chemin); }
+
         /// <summary>
         /// Takes the file name from ChargerFichier on the local path. Title, size and annex mode
         /// keep their default values.

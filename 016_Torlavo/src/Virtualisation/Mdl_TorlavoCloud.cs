@@ -37,7 +37,7 @@ using Torlavo.Fonction_Communes.C_Fonction_string;
 using Torlavo.Fonction_Communes.C_Fonction_wb_O_DataGrid;
 using Torlavo.Fonction_Communes.C_jours_feries;
 using Torlavo.Fonction_Communes.C_Lancer_Appli_Externe;
-using Torlavo.Fonction_Communes.C_Langues_Logiciel;
+using static Torlavo.Fonction_Communes.C_Langues_Logiciel;
 using Torlavo.Fonction_Communes.C_TorlaVoNet;
 using Torlavo.Fonction_Communes.C_Masquage;
 using Torlavo.Fonction_Communes.C_Masquage_Puissance;

@@ -38,7 +38,22 @@ namespace Torlavo.Virtualisation
 		/// <summary>
 		/// DPE takes 5, a value the Valeur enum below has no member for.
 		/// </summary>
-		DPE
+		DPE,
+		// The DPE's other data (016.b's C_DPE_Type_transaction names them)
+		Periode_de_construction,
+		Age_de_l_habitation,
+		Logement_recements_construit,
+		Nombre_de_logement,
+		type_batiment,
+		Plenum,
+		Place_de_parking,
+		Tyle_de_launage,
+		Archi_Dou_the_exterieur,
+		Archi_Dou_the_partie_commune,
+		Nature_de_mur_exterieur_gauche_gauche,
+		Nombre_de_cages_escalier,
+		Secteur,
+		Code
 	}
 
 	public enum C_DPE_Autres_Type_transaction_Valeur
@@ -46,7 +61,25 @@ namespace Torlavo.Virtualisation
 		DPE_Vente = 1,
 		DPE_Location,
 		DPE_Neuf,
-		DPE_Public
+		DPE_Public,
+		// Their values (016.b's C_DPE_Type_transaction and M_DPE_Autres_Type_transaction)
+		Avant_1948 = 6,
+		De_1949_a_1974,
+		De_1975_A_1977,
+		De_1978_A_2000,
+		_2001_a_2011,
+		_2012_a_nos_jours,
+		Apres_RT_2012,
+		Avant_RT_2012,
+		Collectif,
+		Individuel,
+		Prioritaire,
+		Secondaire,
+		Exterieur,
+		Aucun,
+		Public,
+		Prive,
+		Non_residentiel
 	}
 
 	public enum C_DPE_Habitation_Type
@@ -57,7 +90,14 @@ namespace Torlavo.Virtualisation
 		Autres,
 		Centres_Commerciaux,
 		AutresNeuf,
-		Copropriété
+		Copropriété,
+		// The dwelling's kind and levels (016.b's C_DPE_Habitation)
+		Simplex,
+		Duplex,
+		Niveau1,
+		Niveau2,
+		Appartement,
+		Maison
 	}
 
 	public enum C_DPE_Habitation_Valeur
@@ -73,7 +113,14 @@ namespace Torlavo.Virtualisation
 		Occupation_continue,
 		Autres,
 		Centres_Commerciaux,
-		Copropriété
+		Copropriété,
+		// Construction periods (016.b's M_DPE_Habitation)
+		Avant_1948,
+		De_1949_a_1974,
+		De_1975_A_1977,
+		De_1978_A_2000,
+		_2001_a_2011,
+		_2012_a_nos_jours
 	}
 
 	/// <summary>
