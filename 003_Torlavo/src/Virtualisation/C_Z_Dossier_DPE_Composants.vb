@@ -171,6 +171,9 @@ Public Class C_Z_Dossier_DPE_Composants
 		End Set
 	End Property
 
+	' Code of the heating / hot-water use of an installation ("01" to "04"), read by 031's C_Calcul_DPE_DLL_Gouv.
+	Public Property chauffage_ecs_u As String
+
 #End Region
 
 #Region "Constructeurs"
