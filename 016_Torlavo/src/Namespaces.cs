@@ -178,4 +178,3 @@ namespace Torlavo.Virtualisation { internal static class volume_Famille_Carrez {
 namespace Torlavo.Virtualisation.Globale { internal static class Variables_locales { } }
 namespace Torlavo.Virtualisation.Virtualisation_2012 { internal static class Divers_DPE2012 { } }
 namespace Torlavo.Virtualisation.Virtualisation_2012 { internal static class Variables_DPE2012 { } }
-namespace XML_Ralbenex.Commun_XML_Ralbenex.Actions { }
