@@ -2,7 +2,7 @@ using System.IO.Compression;
 using System.Windows.Forms.DataVisualization.Charting;
 using Torlavo.File;
 using Torlavo.Flux_Xml;
-using Mdp_Environnement_Logiciel;
+using static Torlavo.Fonction_Communes.Mdp_Environnement_Logiciel;
 using Newtonsoft.Json;
 using XML_Ralbenex;
 
@@ -105,6 +105,9 @@ namespace Torlavo.Fonction_Communes
 
             exclus_telechargement = _C_Fichier_to_download.exclus_telechargement;
         }
+
+        /// <summary>The file name of a local path (ChargerFichier is declared nowhere else in this form).</summary>
+        private static void ChargerFichier(string chemin, ref string nom) { nom = System.IO.Path.GetFileName(chemin); }
 
         /// <summary>
         /// Takes the file name from ChargerFichier on the local path. Title, size and annex mode
