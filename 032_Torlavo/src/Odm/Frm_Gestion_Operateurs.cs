@@ -19,7 +19,7 @@ using Torlavo.Fonction_Communes.C_Transfert_Variable;
 using static Torlavo.Fonction_Communes.Remplissage_Formulaire_Avance;
 using static Torlavo.Fonction_Communes.Remplissage_Formulaire_Simplifier;
 using static Torlavo.Fonction_Communes.Maj_Botanique;
-using Torlavo.Fonction_Communes.C_Langues_Logiciel;
+using static Torlavo.Fonction_Communes.C_Langues_Logiciel;
 using Serilog;
 using static Torlavo.Fonction_Communes.Calculs_Formule;
 using static Torlavo.Fonction_Communes.Maj_Referentiel;
