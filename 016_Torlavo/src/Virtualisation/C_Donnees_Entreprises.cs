@@ -8,8 +8,8 @@ using System.Windows.Forms;
 namespace Torlavo.Virtualisation
 {
     /// <summary>
-    /// Company and operator data holder. The list and initials helpers return an empty list and an
-    /// empty string.
+    /// Company and operator data holder. The operators listed, and their initials, are those of
+    /// 003's copy of the class (its one example operator).
     /// </summary>
     public class C_Donnees_Entreprises
     {
@@ -161,16 +161,48 @@ namespace Torlavo.Virtualisation
             }
         }
 
+        /// <summary>
+        /// A new list on each call (003's copy of this class gives its one example operator), so
+        /// changes made by one caller reach no other.
+        /// </summary>
         public static List<C_Donnees_Entreprises> Lister_les_operateurs()
         {
             List<C_Donnees_Entreprises> maliste = new List<C_Donnees_Entreprises>();
 
+            maliste.Add(new C_Donnees_Entreprises()
+            {
+                Nom_Opérateur = "EXEMPLE DIAG GESTION",
+                Nom_initiales = "JDU",
+                Nom_ODI_Famille = "DUPONT",
+                Nom_ODI_Prenom = "Jean",
+                Nom_ODI_Genre = "M.",
+                Nom_Entreprise = "EXEMPLE DIAG",
+                Signature_Opérateur = @"C:\Users\Utilisateur\Documents\Signatures\signature_operateur.jpg",
+                PDF_Opérateur = @"D:\Gerance\PDF_Impression\Operateur.pdf",
+                Certif_Societe = "EXEMPLE DIAG",
+                Certif_num = "A 0000 0000 000",
+                Certif_echeance = "30/12/2020",
+                Certif_obtention = "30/12/2019"
+            });
+
             return maliste;
         }
 
+        /// <summary>
+        /// The initials of the operator of that name (003's copy): the last match with initials wins;
+        /// none gives "UNK".
+        /// </summary>
         public static String Retourner_Initiales_ListeOperateurs(String _Nom_Opérateur)
         {
-            return "";
+            String Nom_initiales = "UNK";
+
+            foreach (C_Donnees_Entreprises _operateur in Lister_les_operateurs())
+            {
+                if (_operateur.Nom_Opérateur != null && _operateur.Nom_Opérateur.Trim() == _Nom_Opérateur && _operateur.Nom_initiales.Trim() != "")
+                    Nom_initiales = _operateur.Nom_initiales;
+            }
+
+            return Nom_initiales;
         }
     }
 }

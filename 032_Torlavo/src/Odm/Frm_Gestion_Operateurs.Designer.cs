@@ -25,6 +25,49 @@ namespace Torlavo.Odm
             }
         }
 
+        [System.Diagnostics.DebuggerStepThrough()]
+        private void InitializeComponent()
+        {
+            this.DTGV_Operateurs_Bdd = new System.Windows.Forms.DataGridView();
+            this.DTGV_Operateurs_Bdd_Initiales = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this.DTGV_Operateurs_Bdd_Nom = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this.DTGV_Operateurs_Bdd_Pourcentage = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this.Btn_ToutAjouter = new VIBlend.WinForms.Controls.vButton();
+            this.Label1 = new System.Windows.Forms.Label();
+            this.Lbl_total_pourcenatge = new System.Windows.Forms.Label();
+            this.SuspendLayout();
+            this.DTGV_Operateurs_Bdd_Initiales.Name = "DTGV_Operateurs_Bdd_Initiales";
+            this.DTGV_Operateurs_Bdd_Initiales.HeaderText = "Initiales";
+            this.DTGV_Operateurs_Bdd_Initiales.ReadOnly = true;
+            this.DTGV_Operateurs_Bdd_Nom.Name = "DTGV_Operateurs_Bdd_Nom";
+            this.DTGV_Operateurs_Bdd_Nom.HeaderText = "Nom";
+            this.DTGV_Operateurs_Bdd_Nom.ReadOnly = true;
+            this.DTGV_Operateurs_Bdd_Nom.Width = 250;
+            this.DTGV_Operateurs_Bdd_Pourcentage.Name = "DTGV_Operateurs_Bdd_Pourcentage";
+            this.DTGV_Operateurs_Bdd_Pourcentage.HeaderText = "%";
+            this.DTGV_Operateurs_Bdd.Name = "DTGV_Operateurs_Bdd";
+            this.DTGV_Operateurs_Bdd.AllowUserToAddRows = false;
+            this.DTGV_Operateurs_Bdd.Location = new System.Drawing.Point(12, 12);
+            this.DTGV_Operateurs_Bdd.Size = new System.Drawing.Size(500, 250);
+            this.DTGV_Operateurs_Bdd.Columns.AddRange(new System.Windows.Forms.DataGridViewColumn[] { this.DTGV_Operateurs_Bdd_Initiales, this.DTGV_Operateurs_Bdd_Nom, this.DTGV_Operateurs_Bdd_Pourcentage });
+            this.Btn_ToutAjouter.Name = "Btn_ToutAjouter";
+            this.Btn_ToutAjouter.Text = "Tout ajouter";
+            this.Btn_ToutAjouter.Location = new System.Drawing.Point(12, 270);
+            this.Btn_ToutAjouter.Size = new System.Drawing.Size(120, 25);
+            this.Label1.Name = "Label1";
+            this.Label1.Text = "Total :";
+            this.Label1.Location = new System.Drawing.Point(360, 275);
+            this.Label1.Size = new System.Drawing.Size(60, 20);
+            this.Lbl_total_pourcenatge.Name = "Lbl_total_pourcenatge";
+            this.Lbl_total_pourcenatge.Location = new System.Drawing.Point(420, 275);
+            this.Lbl_total_pourcenatge.Size = new System.Drawing.Size(90, 20);
+            this.ClientSize = new System.Drawing.Size(524, 305);
+            this.Controls.AddRange(new System.Windows.Forms.Control[] { this.DTGV_Operateurs_Bdd, this.Btn_ToutAjouter, this.Label1, this.Lbl_total_pourcenatge });
+            this.Name = "Frm_Gestion_Operateurs";
+            this.Text = "Opérateurs";
+            this.ResumeLayout(false);
+        }
+
         internal virtual System.Windows.Forms.DataGridView DTGV_Operateurs_Bdd
         {
             get;

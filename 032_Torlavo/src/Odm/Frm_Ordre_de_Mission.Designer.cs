@@ -972,12 +972,267 @@ namespace Torlavo.Odm {
         internal int Mode_Verrouiller_Facture;
         internal int Mode_Verrouiller_Paiement;
 
+        [System.Diagnostics.DebuggerStepThrough()]
+        private void InitializeComponent()
+        {
+            this._VTabControl_Principale = new vTabControl();
+            this._TabClient = new vTabPage();
+            this._TabDestinataires = new vTabPage();
+            this._TabImmeuble = new vTabPage();
+            this._TabPlanification = new vTabPage();
+            this._TabFacturation = new vTabPage();
+            this._TabNotes = new vTabPage();
+            this._Label32 = new System.Windows.Forms.Label();
+            this._Txt_num_dossier = new System.Windows.Forms.TextBox();
+            this._Lbl_nom_operateur = new System.Windows.Forms.Label();
+            this._Cmb_nom_operateur = new System.Windows.Forms.ComboBox();
+            this._Btn_Multi_operateurs = new System.Windows.Forms.Button();
+            this._DTGV_Facturation = new System.Windows.Forms.DataGridView();
+            this._DTGV_Facturation_no = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Facturation_Numfacture = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Facturation_RéfCommande = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Facturation_Produit = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Facturation_Nomproduit = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Facturation_PrixUnitaireTTC = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Facturation_PrixUnitaireHT = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Facturation_TauxTVA = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Facturation_Quantité = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Facturation_Remise = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Facturation_TotalHT = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Facturation_TVA = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Facturation_TotalTTC = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Facturation_Idfacturation = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Paiement = new System.Windows.Forms.DataGridView();
+            this._DTGV_Paiement_No = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Paiement_Datepaiement = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Paiement_TypePaiement = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Paiement_Quantitepayee = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Paiement_RéfPaiement = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Paiement_RéfCommande = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._DTGV_Paiement_Idfacturation = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this._Btn_composant_ajouter = new System.Windows.Forms.Button();
+            this._Btn_composant_effacer = new System.Windows.Forms.Button();
+            this._Btn_composant_crer_remise = new System.Windows.Forms.Button();
+            this._Btn_paiement_ajouter = new System.Windows.Forms.Button();
+            this._Btn_paiement_effacer = new System.Windows.Forms.Button();
+            this._Txt_CA_HT = new System.Windows.Forms.TextBox();
+            this._Txt_CA_TVA = new System.Windows.Forms.TextBox();
+            this._Txt_CA_TTC = new System.Windows.Forms.TextBox();
+            this._Txt_CA_paye = new System.Windows.Forms.TextBox();
+            this._Txt_restant_a_payer = new System.Windows.Forms.TextBox();
+            this._Txt_Notes_libres = new System.Windows.Forms.TextBox();
+            this.SuspendLayout();
+            //
+            // VTabControl_Principale
+            //
+            this._VTabControl_Principale.Name = "VTabControl_Principale";
+            this._VTabControl_Principale.Dock = DockStyle.Fill;
+            this._VTabControl_Principale.TabPages.Add(this._TabClient);
+            this._VTabControl_Principale.TabPages.Add(this._TabDestinataires);
+            this._VTabControl_Principale.TabPages.Add(this._TabImmeuble);
+            this._VTabControl_Principale.TabPages.Add(this._TabPlanification);
+            this._VTabControl_Principale.TabPages.Add(this._TabFacturation);
+            this._VTabControl_Principale.TabPages.Add(this._TabNotes);
+            this._VTabControl_Principale.SelectedIndexChanged += new System.EventHandler(this.VTabControl_Principale_SelectedIndexChanged);
+            this._TabClient.Name = "TabClient";
+            this._TabClient.Text = "Client";
+            this._TabDestinataires.Name = "TabDestinataires";
+            this._TabDestinataires.Text = "Destinataires";
+            this._TabImmeuble.Name = "TabImmeuble";
+            this._TabImmeuble.Text = "Immeuble";
+            this._TabPlanification.Name = "TabPlanification";
+            this._TabPlanification.Text = "Planification";
+            this._TabFacturation.Name = "TabFacturation";
+            this._TabFacturation.Text = "Facturation";
+            this._TabNotes.Name = "TabNotes";
+            this._TabNotes.Text = "Notes";
+            //
+            // TabPlanification: dossier number and operators
+            //
+            this._Label32.Name = "Label32";
+            this._Label32.Text = "N° dossier";
+            this._Label32.Location = new Point(12, 15);
+            this._Label32.Size = new Size(100, 20);
+            this._Txt_num_dossier.Name = "Txt_num_dossier";
+            this._Txt_num_dossier.Location = new Point(120, 12);
+            this._Txt_num_dossier.Size = new Size(200, 20);
+            this._Lbl_nom_operateur.Name = "Lbl_nom_operateur";
+            this._Lbl_nom_operateur.Text = "Opérateur";
+            this._Lbl_nom_operateur.Location = new Point(12, 45);
+            this._Lbl_nom_operateur.Size = new Size(100, 20);
+            this._Cmb_nom_operateur.Name = "Cmb_nom_operateur";
+            this._Cmb_nom_operateur.Location = new Point(120, 42);
+            this._Cmb_nom_operateur.Size = new Size(400, 21);
+            this._Btn_Multi_operateurs.Name = "Btn_Multi_operateurs";
+            this._Btn_Multi_operateurs.Text = "...";
+            this._Btn_Multi_operateurs.Location = new Point(525, 41);
+            this._Btn_Multi_operateurs.Size = new Size(30, 23);
+            this._Btn_Multi_operateurs.Click += new System.EventHandler(this.Btn_Multi_operateurs_Click);
+            this._TabPlanification.SurfaceArea.Controls.AddRange(new Control[] { this._Label32, this._Txt_num_dossier, this._Lbl_nom_operateur, this._Cmb_nom_operateur, this._Btn_Multi_operateurs });
+            //
+            // TabFacturation: invoice lines, payments, totals
+            //
+            this._DTGV_Facturation_no.Name = "DTGV_Facturation_no";
+            this._DTGV_Facturation_no.HeaderText = "No";
+            this._DTGV_Facturation_Numfacture.Name = "DTGV_Facturation_Numfacture";
+            this._DTGV_Facturation_Numfacture.HeaderText = "N° facture";
+            this._DTGV_Facturation_RéfCommande.Name = "DTGV_Facturation_RéfCommande";
+            this._DTGV_Facturation_RéfCommande.HeaderText = "Réf. commande";
+            this._DTGV_Facturation_Produit.Name = "DTGV_Facturation_Produit";
+            this._DTGV_Facturation_Produit.HeaderText = "Produit";
+            this._DTGV_Facturation_Nomproduit.Name = "DTGV_Facturation_Nomproduit";
+            this._DTGV_Facturation_Nomproduit.HeaderText = "Nom produit";
+            this._DTGV_Facturation_PrixUnitaireTTC.Name = "DTGV_Facturation_PrixUnitaireTTC";
+            this._DTGV_Facturation_PrixUnitaireTTC.HeaderText = "Prix unitaire TTC";
+            this._DTGV_Facturation_PrixUnitaireTTC.ReadOnly = true;
+            this._DTGV_Facturation_PrixUnitaireHT.Name = "DTGV_Facturation_PrixUnitaireHT";
+            this._DTGV_Facturation_PrixUnitaireHT.HeaderText = "Prix unitaire HT";
+            this._DTGV_Facturation_TauxTVA.Name = "DTGV_Facturation_TauxTVA";
+            this._DTGV_Facturation_TauxTVA.HeaderText = "Taux TVA";
+            this._DTGV_Facturation_Quantité.Name = "DTGV_Facturation_Quantité";
+            this._DTGV_Facturation_Quantité.HeaderText = "Quantité";
+            this._DTGV_Facturation_Remise.Name = "DTGV_Facturation_Remise";
+            this._DTGV_Facturation_Remise.HeaderText = "Remise %";
+            this._DTGV_Facturation_TotalHT.Name = "DTGV_Facturation_TotalHT";
+            this._DTGV_Facturation_TotalHT.HeaderText = "Total HT";
+            this._DTGV_Facturation_TotalHT.ReadOnly = true;
+            this._DTGV_Facturation_TVA.Name = "DTGV_Facturation_TVA";
+            this._DTGV_Facturation_TVA.HeaderText = "TVA";
+            this._DTGV_Facturation_TVA.ReadOnly = true;
+            this._DTGV_Facturation_TotalTTC.Name = "DTGV_Facturation_TotalTTC";
+            this._DTGV_Facturation_TotalTTC.HeaderText = "Total TTC";
+            this._DTGV_Facturation_TotalTTC.ReadOnly = true;
+            this._DTGV_Facturation_Idfacturation.Name = "DTGV_Facturation_Idfacturation";
+            this._DTGV_Facturation_Idfacturation.HeaderText = "Id facturation";
+            this._DTGV_Facturation_Idfacturation.Visible = false;
+            this._DTGV_Facturation.Name = "DTGV_Facturation";
+            this._DTGV_Facturation.AllowUserToAddRows = false;
+            this._DTGV_Facturation.Location = new Point(12, 12);
+            this._DTGV_Facturation.Size = new Size(900, 200);
+            this._DTGV_Facturation.Columns.AddRange(new DataGridViewColumn[] { this._DTGV_Facturation_no, this._DTGV_Facturation_Numfacture, this._DTGV_Facturation_RéfCommande, this._DTGV_Facturation_Produit, this._DTGV_Facturation_Nomproduit, this._DTGV_Facturation_PrixUnitaireTTC, this._DTGV_Facturation_PrixUnitaireHT, this._DTGV_Facturation_TauxTVA, this._DTGV_Facturation_Quantité, this._DTGV_Facturation_Remise, this._DTGV_Facturation_TotalHT, this._DTGV_Facturation_TVA, this._DTGV_Facturation_TotalTTC, this._DTGV_Facturation_Idfacturation });
+            this._DTGV_Facturation.CellValueChanged += new DataGridViewCellEventHandler(this.DTGV_CellValueChanged);
+            this._Btn_composant_ajouter.Name = "Btn_composant_ajouter";
+            this._Btn_composant_ajouter.Text = "Ajouter";
+            this._Btn_composant_ajouter.Location = new Point(920, 12);
+            this._Btn_composant_ajouter.Size = new Size(90, 23);
+            this._Btn_composant_ajouter.Click += new System.EventHandler(this.Btn_composant_ajouter_Click);
+            this._Btn_composant_effacer.Name = "Btn_composant_effacer";
+            this._Btn_composant_effacer.Text = "Effacer";
+            this._Btn_composant_effacer.Location = new Point(920, 41);
+            this._Btn_composant_effacer.Size = new Size(90, 23);
+            this._Btn_composant_effacer.Click += new System.EventHandler(this.Btn_composant_effacer_Click);
+            this._Btn_composant_crer_remise.Name = "Btn_composant_crer_remise";
+            this._Btn_composant_crer_remise.Text = "Remise";
+            this._Btn_composant_crer_remise.Location = new Point(920, 70);
+            this._Btn_composant_crer_remise.Size = new Size(90, 23);
+            this._Btn_composant_crer_remise.Click += new System.EventHandler(this.Btn_composant_crer_remise_Click);
+            this._DTGV_Paiement_No.Name = "DTGV_Paiement_No";
+            this._DTGV_Paiement_No.HeaderText = "No";
+            this._DTGV_Paiement_Datepaiement.Name = "DTGV_Paiement_Datepaiement";
+            this._DTGV_Paiement_Datepaiement.HeaderText = "Date paiement";
+            this._DTGV_Paiement_TypePaiement.Name = "DTGV_Paiement_TypePaiement";
+            this._DTGV_Paiement_TypePaiement.HeaderText = "Type paiement";
+            this._DTGV_Paiement_Quantitepayee.Name = "DTGV_Paiement_Quantitepayee";
+            this._DTGV_Paiement_Quantitepayee.HeaderText = "Montant payé";
+            this._DTGV_Paiement_RéfPaiement.Name = "DTGV_Paiement_RéfPaiement";
+            this._DTGV_Paiement_RéfPaiement.HeaderText = "Réf. paiement";
+            this._DTGV_Paiement_RéfCommande.Name = "DTGV_Paiement_RéfCommande";
+            this._DTGV_Paiement_RéfCommande.HeaderText = "Réf. commande";
+            this._DTGV_Paiement_Idfacturation.Name = "DTGV_Paiement_Idfacturation";
+            this._DTGV_Paiement_Idfacturation.HeaderText = "Id facturation";
+            this._DTGV_Paiement_Idfacturation.Visible = false;
+            this._DTGV_Paiement.Name = "DTGV_Paiement";
+            this._DTGV_Paiement.AllowUserToAddRows = false;
+            this._DTGV_Paiement.Location = new Point(12, 220);
+            this._DTGV_Paiement.Size = new Size(900, 150);
+            this._DTGV_Paiement.Columns.AddRange(new DataGridViewColumn[] { this._DTGV_Paiement_No, this._DTGV_Paiement_Datepaiement, this._DTGV_Paiement_TypePaiement, this._DTGV_Paiement_Quantitepayee, this._DTGV_Paiement_RéfPaiement, this._DTGV_Paiement_RéfCommande, this._DTGV_Paiement_Idfacturation });
+            this._DTGV_Paiement.CellValueChanged += new DataGridViewCellEventHandler(this.DTGV_CellValueChanged);
+            this._DTGV_Paiement.CellDoubleClick += new DataGridViewCellEventHandler(this.DTGV_Paiement_CellDoubleClick);
+            this._Btn_paiement_ajouter.Name = "Btn_paiement_ajouter";
+            this._Btn_paiement_ajouter.Text = "Ajouter";
+            this._Btn_paiement_ajouter.Location = new Point(920, 220);
+            this._Btn_paiement_ajouter.Size = new Size(90, 23);
+            this._Btn_paiement_ajouter.Click += new System.EventHandler(this.Btn_paiement_ajouter_Click);
+            this._Btn_paiement_effacer.Name = "Btn_paiement_effacer";
+            this._Btn_paiement_effacer.Text = "Effacer";
+            this._Btn_paiement_effacer.Location = new Point(920, 249);
+            this._Btn_paiement_effacer.Size = new Size(90, 23);
+            this._Btn_paiement_effacer.Click += new System.EventHandler(this.Btn_paiement_effacer_Click);
+            this._Txt_CA_HT.Name = "Txt_CA_HT";
+            this._Txt_CA_HT.ReadOnly = true;
+            this._Txt_CA_HT.Location = new Point(12, 380);
+            this._Txt_CA_TVA.Name = "Txt_CA_TVA";
+            this._Txt_CA_TVA.ReadOnly = true;
+            this._Txt_CA_TVA.Location = new Point(130, 380);
+            this._Txt_CA_TTC.Name = "Txt_CA_TTC";
+            this._Txt_CA_TTC.ReadOnly = true;
+            this._Txt_CA_TTC.Location = new Point(250, 380);
+            this._Txt_CA_paye.Name = "Txt_CA_paye";
+            this._Txt_CA_paye.ReadOnly = true;
+            this._Txt_CA_paye.Location = new Point(370, 380);
+            this._Txt_restant_a_payer.Name = "Txt_restant_a_payer";
+            this._Txt_restant_a_payer.ReadOnly = true;
+            this._Txt_restant_a_payer.Location = new Point(490, 380);
+            this._TabFacturation.SurfaceArea.Controls.AddRange(new Control[] { this._DTGV_Facturation, this._Btn_composant_ajouter, this._Btn_composant_effacer, this._Btn_composant_crer_remise, this._DTGV_Paiement, this._Btn_paiement_ajouter, this._Btn_paiement_effacer, this._Txt_CA_HT, this._Txt_CA_TVA, this._Txt_CA_TTC, this._Txt_CA_paye, this._Txt_restant_a_payer });
+            //
+            // TabNotes
+            //
+            this._Txt_Notes_libres.Name = "Txt_Notes_libres";
+            this._Txt_Notes_libres.Multiline = true;
+            this._Txt_Notes_libres.Dock = DockStyle.Fill;
+            this._TabNotes.SurfaceArea.Controls.Add(this._Txt_Notes_libres);
+            //
+            // Frm_Ordre_de_Mission
+            //
+            this.ClientSize = new Size(1030, 460);
+            this.Controls.Add(this._VTabControl_Principale);
+            this.Name = "Frm_Ordre_de_Mission";
+            this.Text = "Ordre de mission";
+            this.ResumeLayout(false);
+        }
+
         private void DTGV_Paiement_CellDoubleClick(object sender, DataGridViewCellEventArgs e)
         {
         }
 
+        /// <summary>
+        /// Each invoice line from its unit price excluding tax less its discount in percent, times its
+        /// quantity, then its VAT and its total including tax (as C__Dossier.Calculer_Detail_ligne_Facture
+        /// works from the price excluding tax); the totals add up the lines as written, and what remains to
+        /// be paid is the total including tax less the payments.
+        /// </summary>
         internal void Actualiser_calcul()
         {
+            double total_HT = 0, total_TVA = 0, total_TTC = 0, total_paye = 0;
+            _changement_en_cours = true;
+            foreach (DataGridViewRow ligne in _DTGV_Facturation.Rows)
+            {
+                var prestation = new Torlavo.Virtualisation.C_Donnees_Facture_Prestations
+                {
+                    PrixUnitaire = Valeur(ligne.Cells[_DTGV_Facturation_PrixUnitaireHT.Index].Value),
+                    TauxTVA = Valeur(ligne.Cells[_DTGV_Facturation_TauxTVA.Index].Value),
+                    Quantité = Valeur(ligne.Cells[_DTGV_Facturation_Quantité.Index].Value),
+                    Remise = Valeur(ligne.Cells[_DTGV_Facturation_Remise.Index].Value)
+                };
+                prestation.total_HT = prestation.Prix_unitaire_HT() * prestation.Quantité;
+                prestation.TVA = prestation.total_HT * prestation.TauxTVA / 100.0;
+                prestation.total_TTC = prestation.total_HT + prestation.TVA;
+                ligne.Cells[_DTGV_Facturation_PrixUnitaireTTC.Index].Value = Montant(prestation.PrixUnitaire * (1.0 + prestation.TauxTVA / 100.0));
+                ligne.Cells[_DTGV_Facturation_TotalHT.Index].Value = Montant(prestation.total_HT);
+                ligne.Cells[_DTGV_Facturation_TVA.Index].Value = Montant(prestation.TVA);
+                ligne.Cells[_DTGV_Facturation_TotalTTC.Index].Value = Montant(prestation.total_TTC);
+                total_HT += Valeur(ligne.Cells[_DTGV_Facturation_TotalHT.Index].Value);
+                total_TVA += Valeur(ligne.Cells[_DTGV_Facturation_TVA.Index].Value);
+                total_TTC += Valeur(ligne.Cells[_DTGV_Facturation_TotalTTC.Index].Value);
+            }
+            foreach (DataGridViewRow paiement in _DTGV_Paiement.Rows)
+                total_paye += Valeur(paiement.Cells[_DTGV_Paiement_Quantitepayee.Index].Value);
+            _Txt_CA_HT.Text = Montant(total_HT);
+            _Txt_CA_TVA.Text = Montant(total_TVA);
+            _Txt_CA_TTC.Text = Montant(total_TTC);
+            _Txt_CA_paye.Text = Montant(total_paye);
+            _Txt_restant_a_payer.Text = Montant(total_TTC - total_paye);
+            _changement_en_cours = false;
         }
 
         private void bnCreerDevis_Click(object sender, EventArgs e)
@@ -1067,8 +1322,15 @@ namespace Torlavo.Odm {
         {
         }
 
+        /// <summary>Shares the dossier between operators; their names and shares become its operator.</summary>
         private void Btn_Multi_operateurs_Click(object sender, EventArgs e)
         {
+            using (var formulaire = new Frm_Gestion_Operateurs())
+            {
+                formulaire.ShowDialog(this);
+                if (!string.IsNullOrEmpty(formulaire.reponse_texte))
+                    _Cmb_nom_operateur.Text = formulaire.reponse_texte;
+            }
         }
 
         private void Btn_SaveSize_Click(object sender, EventArgs e)

@@ -27,13 +27,21 @@ internal sealed class ModuleMain
         }
     }
 
+    /// <summary>The mission-order module's start: Windows Forms set up, then the program's run.</summary>
     [MethodImpl(MethodImplOptions.NoInlining)]
     private static void Main_ODM_Dll_tr(string[] arg)
     {
+        System.Windows.Forms.Application.EnableVisualStyles();
+        System.Windows.Forms.Application.SetCompatibleTextRenderingDefault(false);
+        Main_tr(arg);
     }
 
+    /// <summary>Opens the mission order of the dossier named first on the command line.</summary>
     [MethodImpl(MethodImplOptions.NoInlining)]
     private static void Main_tr(string[] arg)
     {
+        var formulaire = new Torlavo.Odm.Frm_Ordre_de_Mission();
+        formulaire.id_dossier_a_ouvrir = arg.Length > 0 ? arg[0] : "";
+        System.Windows.Forms.Application.Run(formulaire);
     }
 }
