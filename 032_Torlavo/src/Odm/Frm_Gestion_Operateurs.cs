@@ -89,7 +89,7 @@ namespace Torlavo.Odm
         }
 
         /// <summary>The total of the shares, in red while it is not 100 %.</summary>
-        private double Calculer_total()
+        private void Calculer_total()
         {
             double total = 0;
             foreach (DataGridViewRow ligne in DTGV_Operateurs_Bdd.Rows)
@@ -97,7 +97,6 @@ namespace Torlavo.Odm
             total = System.Math.Round(total, 2);
             Lbl_total_pourcenatge.Text = total + " %";
             Lbl_total_pourcenatge.ForeColor = total == 100 ? System.Drawing.Color.Black : System.Drawing.Color.Red;
-            return total;
         }
 
         private void Frm_Gestion_Operateurs_FormClosing(object sender, FormClosingEventArgs e)
