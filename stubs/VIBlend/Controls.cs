@@ -228,6 +228,7 @@ namespace VIBlend.WinForms.Controls
         public ProgressTextFormat TextFormat { get; set; }
         public Padding TextMargin { get; set; }
         public bool TextVisible { get; set; }
+        public enThemes Theme { get; set; }
     }
 
     public class vProgressBar : ProgressBar

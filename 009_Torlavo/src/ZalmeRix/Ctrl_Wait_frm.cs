@@ -26,6 +26,8 @@ namespace ZalmeRix
 
 		private string _label_first = "";
 
+		private delegate void SetTextCallback(string text);
+
         #region "Getters/Setters"
 
 

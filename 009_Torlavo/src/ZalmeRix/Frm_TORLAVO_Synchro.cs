@@ -35,6 +35,11 @@ namespace ZalmeRix
         [DebuggerNonUserCode()]
         protected override void Dispose(bool disposing)
         {
+            if (disposing && components != null)
+            {
+                components.Dispose();
+            }
+            base.Dispose(disposing);
         }
         
         //Requis par le Concepteur Windows Form
@@ -46,6 +51,149 @@ namespace ZalmeRix
         [DebuggerStepThrough()]
         private void InitializeComponent()
         {
+            this.components = new System.ComponentModel.Container();
+            this.VTabControl_Principal = new VIBlend.WinForms.Controls.vTabControl();
+            this.VTabPage_Introduction = new VIBlend.WinForms.Controls.vTabPage();
+            this.VTabPage_Dossiers_Up = new VIBlend.WinForms.Controls.vTabPage();
+            this.VTabPage_Dossier_Down = new VIBlend.WinForms.Controls.vTabPage();
+            this.Lbl_Etat_transferts = new Label();
+            this.Lbl_Etat_Stats = new Label();
+            this.Btn_Lancer_synchro_dossier = new VIBlend.WinForms.Controls.vButton();
+            this.Btn_Mettre_en_Pause = new VIBlend.WinForms.Controls.vButton();
+            this.DTGV_Dossiers = new DataGridView();
+            this.DTGV_Dossiers_id = new DataGridViewTextBoxColumn();
+            this.DTGV_Dossiers_Etat_Transfert = new DataGridViewTextBoxColumn();
+            this.DTGV_Dossiers_Date_Modification = new DataGridViewTextBoxColumn();
+            this.DTGV_Dossiers_Num_Dossier = new DataGridViewTextBoxColumn();
+            this.DTGV_Dossiers_Details = new DataGridViewTextBoxColumn();
+            this.DTGV_Dossiers_Export = new DataGridView();
+            this.DTGV_Dossiers_Export_Id = new DataGridViewTextBoxColumn();
+            this.DTGV_Dossiers_Export_EtatTransfert = new DataGridViewTextBoxColumn();
+            this.DTGV_Dossiers_Export_Date_modif = new DataGridViewTextBoxColumn();
+            this.DTGV_Dossiers_Export_num_dossiers = new DataGridViewTextBoxColumn();
+            this.Timer_1_seconde_SynchroDossiers = new System.Windows.Forms.Timer(this.components);
+            this.NotifyIcon_TORLAVOCloud = new NotifyIcon(this.components);
+            this.ContextMenu1 = new ContextMenuStrip(this.components);
+            this.ContextMenuOuvrir = new ToolStripMenuItem();
+            this.MettreEnPauseLaSynchronisationToolStripMenuItem = new ToolStripMenuItem();
+            this.ContextMenuQuitter = new ToolStripMenuItem();
+            this.SuspendLayout();
+            //
+            // VTabControl_Principal
+            //
+            this.VTabControl_Principal.Dock = DockStyle.Fill;
+            this.VTabControl_Principal.Name = "VTabControl_Principal";
+            this.VTabControl_Principal.TabPages.Add(this.VTabPage_Introduction);
+            this.VTabControl_Principal.TabPages.Add(this.VTabPage_Dossiers_Up);
+            this.VTabControl_Principal.TabPages.Add(this.VTabPage_Dossier_Down);
+            this.VTabPage_Introduction.Name = "VTabPage_Introduction";
+            this.VTabPage_Introduction.Text = "Synchronisation";
+            this.VTabPage_Introduction.SurfaceArea.Controls.Add(this.Btn_Mettre_en_Pause);
+            this.VTabPage_Introduction.SurfaceArea.Controls.Add(this.Btn_Lancer_synchro_dossier);
+            this.VTabPage_Introduction.SurfaceArea.Controls.Add(this.Lbl_Etat_Stats);
+            this.VTabPage_Introduction.SurfaceArea.Controls.Add(this.Lbl_Etat_transferts);
+            this.VTabPage_Dossiers_Up.Name = "VTabPage_Dossiers_Up";
+            this.VTabPage_Dossiers_Up.Text = "Dossiers envoyés";
+            this.VTabPage_Dossiers_Up.SurfaceArea.Controls.Add(this.DTGV_Dossiers);
+            this.VTabPage_Dossier_Down.Name = "VTabPage_Dossier_Down";
+            this.VTabPage_Dossier_Down.Text = "Dossiers reçus";
+            this.VTabPage_Dossier_Down.SurfaceArea.Controls.Add(this.DTGV_Dossiers_Export);
+            //
+            // Lbl_Etat_transferts, Lbl_Etat_Stats
+            //
+            this.Lbl_Etat_transferts.Dock = DockStyle.Top;
+            this.Lbl_Etat_transferts.Name = "Lbl_Etat_transferts";
+            this.Lbl_Etat_transferts.Size = new System.Drawing.Size(600, 40);
+            this.Lbl_Etat_Stats.Dock = DockStyle.Top;
+            this.Lbl_Etat_Stats.Name = "Lbl_Etat_Stats";
+            this.Lbl_Etat_Stats.Size = new System.Drawing.Size(600, 60);
+            //
+            // Btn_Lancer_synchro_dossier, Btn_Mettre_en_Pause
+            //
+            this.Btn_Lancer_synchro_dossier.Location = new System.Drawing.Point(12, 110);
+            this.Btn_Lancer_synchro_dossier.Name = "Btn_Lancer_synchro_dossier";
+            this.Btn_Lancer_synchro_dossier.Size = new System.Drawing.Size(260, 34);
+            this.Btn_Lancer_synchro_dossier.Text = "Lancer la synchronisation";
+            this.Btn_Lancer_synchro_dossier.Click += new EventHandler(this.Btn_Lancer_synchro_dossier_Click);
+            this.Btn_Mettre_en_Pause.Location = new System.Drawing.Point(284, 110);
+            this.Btn_Mettre_en_Pause.Name = "Btn_Mettre_en_Pause";
+            this.Btn_Mettre_en_Pause.Size = new System.Drawing.Size(260, 34);
+            this.Btn_Mettre_en_Pause.Text = "Mettre en pause la synchronisation";
+            this.Btn_Mettre_en_Pause.Click += new EventHandler(this.Btn_Mettre_en_Pause_Click);
+            //
+            // DTGV_Dossiers
+            //
+            this.DTGV_Dossiers.AllowUserToAddRows = false;
+            this.DTGV_Dossiers.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill;
+            this.DTGV_Dossiers.Columns.AddRange(new DataGridViewColumn[] { this.DTGV_Dossiers_id, this.DTGV_Dossiers_Etat_Transfert, this.DTGV_Dossiers_Date_Modification, this.DTGV_Dossiers_Num_Dossier, this.DTGV_Dossiers_Details });
+            this.DTGV_Dossiers.Dock = DockStyle.Fill;
+            this.DTGV_Dossiers.Name = "DTGV_Dossiers";
+            this.DTGV_Dossiers.ReadOnly = true;
+            this.DTGV_Dossiers_id.HeaderText = "Id";
+            this.DTGV_Dossiers_id.Name = "DTGV_Dossiers_id";
+            this.DTGV_Dossiers_Etat_Transfert.HeaderText = "Etat du transfert";
+            this.DTGV_Dossiers_Etat_Transfert.Name = "DTGV_Dossiers_Etat_Transfert";
+            this.DTGV_Dossiers_Date_Modification.HeaderText = "Date de modification";
+            this.DTGV_Dossiers_Date_Modification.Name = "DTGV_Dossiers_Date_Modification";
+            this.DTGV_Dossiers_Num_Dossier.HeaderText = "Dossier";
+            this.DTGV_Dossiers_Num_Dossier.Name = "DTGV_Dossiers_Num_Dossier";
+            this.DTGV_Dossiers_Details.HeaderText = "Détails";
+            this.DTGV_Dossiers_Details.Name = "DTGV_Dossiers_Details";
+            //
+            // DTGV_Dossiers_Export
+            //
+            this.DTGV_Dossiers_Export.AllowUserToAddRows = false;
+            this.DTGV_Dossiers_Export.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill;
+            this.DTGV_Dossiers_Export.Columns.AddRange(new DataGridViewColumn[] { this.DTGV_Dossiers_Export_Id, this.DTGV_Dossiers_Export_EtatTransfert, this.DTGV_Dossiers_Export_Date_modif, this.DTGV_Dossiers_Export_num_dossiers });
+            this.DTGV_Dossiers_Export.Dock = DockStyle.Fill;
+            this.DTGV_Dossiers_Export.Name = "DTGV_Dossiers_Export";
+            this.DTGV_Dossiers_Export.ReadOnly = true;
+            this.DTGV_Dossiers_Export_Id.HeaderText = "Id";
+            this.DTGV_Dossiers_Export_Id.Name = "DTGV_Dossiers_Export_Id";
+            this.DTGV_Dossiers_Export_EtatTransfert.HeaderText = "Etat du transfert";
+            this.DTGV_Dossiers_Export_EtatTransfert.Name = "DTGV_Dossiers_Export_EtatTransfert";
+            this.DTGV_Dossiers_Export_Date_modif.HeaderText = "Date de modification";
+            this.DTGV_Dossiers_Export_Date_modif.Name = "DTGV_Dossiers_Export_Date_modif";
+            this.DTGV_Dossiers_Export_num_dossiers.HeaderText = "Dossier";
+            this.DTGV_Dossiers_Export_num_dossiers.Name = "DTGV_Dossiers_Export_num_dossiers";
+            //
+            // Timer_1_seconde_SynchroDossiers
+            //
+            this.Timer_1_seconde_SynchroDossiers.Interval = 1000;
+            this.Timer_1_seconde_SynchroDossiers.Tick += new EventHandler(this.Timer_1_seconde_SynchroDossiers_Tick);
+            //
+            // ContextMenu1
+            //
+            this.ContextMenu1.Items.AddRange(new ToolStripItem[] { this.ContextMenuOuvrir, this.MettreEnPauseLaSynchronisationToolStripMenuItem, this.ContextMenuQuitter });
+            this.ContextMenu1.Name = "ContextMenu1";
+            this.ContextMenuOuvrir.Name = "ContextMenuOuvrir";
+            this.ContextMenuOuvrir.Text = "Ouvrir";
+            this.ContextMenuOuvrir.Click += new EventHandler(this.ContextMenuOuvrir_Click);
+            this.MettreEnPauseLaSynchronisationToolStripMenuItem.Name = "MettreEnPauseLaSynchronisationToolStripMenuItem";
+            this.MettreEnPauseLaSynchronisationToolStripMenuItem.Text = "Mettre en pause la synchronisation";
+            this.MettreEnPauseLaSynchronisationToolStripMenuItem.Click += new EventHandler(this.MettreEnPauseLaSynchronisationToolStripMenuItem_Click);
+            this.ContextMenuQuitter.Name = "ContextMenuQuitter";
+            this.ContextMenuQuitter.Text = "Quitter";
+            this.ContextMenuQuitter.Click += new EventHandler(this.ContextMenuQuitter_Click);
+            //
+            // NotifyIcon_TORLAVOCloud
+            //
+            this.NotifyIcon_TORLAVOCloud.ContextMenuStrip = this.ContextMenu1;
+            this.NotifyIcon_TORLAVOCloud.Icon = My.Resources.Resources.torlavo_Cloud;
+            this.NotifyIcon_TORLAVOCloud.Text = "TORLAVO Synchro";
+            this.NotifyIcon_TORLAVOCloud.MouseDoubleClick += new MouseEventHandler(this.NotifyIcon_TORLAVOCloud_MouseDoubleClick);
+            this.NotifyIcon_TORLAVOCloud.BalloonTipClicked += new EventHandler(this.NotifyIcon_TORLAVOCloud_BalloonTipClicked);
+            //
+            // Frm_TORLAVO_Synchro
+            //
+            this.ClientSize = new System.Drawing.Size(640, 400);
+            this.Controls.Add(this.VTabControl_Principal);
+            this.Icon = My.Resources.Resources.torlavo_Cloud;
+            this.Name = "Frm_TORLAVO_Synchro";
+            this.Text = "TORLAVO Synchro";
+            this.Load += new EventHandler(this.OnLoadFramePrint);
+            this.FormClosing += new FormClosingEventHandler(this.Frm_TORLAVO_Synchro_FormClosing);
+            this.ResumeLayout(false);
         }
         
         internal virtual VIBlend.WinForms.Controls.vTabControl VTabControl_Principal { get; set; }
@@ -174,6 +322,10 @@ namespace ZalmeRix
         private Frm_TORLAVO_Synchro.Affichage_PnlMsg_Wait_OFFEventHandler Affichage_PnlMsg_Wait_OFFEvent;
 
 
+        public delegate void Affichage_PnlMsg_Wait_OFFEventHandler(object sender, EventArgs e);
+
+        public delegate void Affichage_PnlMsg_WaitEventHandler(object sender, EventArgs e);
+
         public event Affichage_PnlMsg_Wait_OFFEventHandler Affichage_PnlMsg_Wait_OFF
         {
             [MethodImpl(MethodImplOptions.NoInlining)]
@@ -238,6 +390,7 @@ namespace ZalmeRix
         [MethodImpl(MethodImplOptions.NoInlining)]
         public Frm_TORLAVO_Synchro(string[] arg)
         {
+            InitializeComponent();
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -258,6 +411,10 @@ namespace ZalmeRix
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void OnLoadFramePrint(object sender, EventArgs e)
         {
+            LoadConfig();
+            Affichage_Systray();
+            Timer_1_seconde_SynchroDossiers.Start();
+            _formLoaded = true;
         }
 
         /// <summary>
@@ -266,6 +423,13 @@ namespace ZalmeRix
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void LoadConfig()
         {
+            // The address of TORLAVO Cloud's synchronisation is a setting of this machine; without it
+            // the synchronisation asks for the configuration.
+            TORLAVO_Synchro.Adresse_Cloud = Environment.GetEnvironmentVariable("TORLAVO_CLOUD_URL") ?? "";
+            if (string.IsNullOrEmpty(Mdp_Environnement_Logiciel.Ref_Variables_programme.Repertoire_base_Clients))
+                Mdp_Environnement_Logiciel.Ref_Variables_programme.Repertoire_base_Clients = Mdl_Operations_Fichiers.SecuriteAntiSlashAbsent(Mdp_Environnement_Logiciel.Ref_Variables_programme.Repertoire_Programme_Diag, false) + "Clients";
+            // An automatic synchronisation every ten minutes.
+            timout_bouton_Btn_Lancer_synchro_dossier_base = 600;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -281,11 +445,13 @@ namespace ZalmeRix
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void NotifyIcon_TORLAVOCloud_MouseDoubleClick(object sender, MouseEventArgs e)
         {
+            Afficher_TORLAVOCloud();
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void NotifyIcon_TORLAVOCloud_BalloonTipClicked(object sender, EventArgs e)
         {
+            Afficher_TORLAVOCloud();
         }
 
 
@@ -294,36 +460,55 @@ namespace ZalmeRix
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void Masquer_TORLAVOCloud()
         {
+            Hide();
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void Afficher_TORLAVOCloud()
         {
+            if (WindowState != FormWindowState.Normal) WindowState = FormWindowState.Normal;
+            Show();
+            Activate();
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void ContextMenuQuitter_Click(object sender, EventArgs e)
         {
+            ContextMenuQuitter_Click_tr();
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void ContextMenuQuitter_Click_tr()
         {
+            // The timer stops first so that no tick starts a synchronisation while the program ends;
+            // the tray icon is hidden so that it does not stay in the notification area.
+            Timer_1_seconde_SynchroDossiers.Stop();
+            NotifyIcon_TORLAVOCloud.Visible = false;
+            Application.Exit();
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void ContextMenuOuvrir_Click(object sender, EventArgs e)
         {
+            Afficher_TORLAVOCloud();
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void Frm_TORLAVO_Synchro_FormClosing(object sender, System.Windows.Forms.FormClosingEventArgs e)
         {
+            // Closing the window leaves the program in the tray; it ends through the tray's Quitter.
+            if (e.CloseReason == CloseReason.UserClosing)
+            {
+                e.Cancel = true;
+                Masquer_TORLAVOCloud();
+            }
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         public void Affichage_Systray()
         {
+            NotifyIcon_TORLAVOCloud.Text = Text;
+            NotifyIcon_TORLAVOCloud.Visible = true;
         }
 
 
@@ -368,6 +553,7 @@ namespace ZalmeRix
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void Btn_Lancer_synchro_dossier_Click(object sender, EventArgs e)
         {
+            Lancer_Synchronisation_Complete_Tread(false);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -378,21 +564,43 @@ namespace ZalmeRix
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void Lancer_Synchronisation_Complete_Tread(bool Pas_de_message)
         {
+            latache = new Thread(() => Lancer_Synchronisation_Complete_Tread_tr(Pas_de_message)) { IsBackground = true, Name = "Thread_Synchro_Dossiers" };
+            latache.Start();
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void Lancer_Synchronisation_Complete_Tread_tr(bool Pas_de_message)
         {
+            Activer_Desactiver_boutons(false);
+            try
+            {
+                Lancer_Synchronisation_Complete_Tread_tr_tr(Pas_de_message);
+            }
+            catch (Exception ex)
+            {
+                Mdl_Debug.Message_erreur(" -> Erreur: " + ex.Message, ex, 1);
+            }
+            finally
+            {
+                Activer_Desactiver_boutons(true);
+            }
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void Activer_Desactiver_boutons(bool Activer)
         {
+            if (InvokeRequired)
+                Invoke(new Action(() => Activer_Desactiver_boutons(Activer)));
+            else
+                Btn_Lancer_synchro_dossier.Enabled = Activer;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void Lancer_Synchronisation_Complete_Tread_tr_tr(bool Pas_de_message)
         {
+            // The cloud options (sent, received, updated when present here, state refreshed, no age
+            // limit) are those of the options window, which this program does not hold.
+            TORLAVO_Synchro.Lancer_Synchronisation_Dossiers_tr_Verif_ALL_dossier(Pas_de_message, true, true, false, true, true, 0);
         }
 
 
@@ -484,13 +692,14 @@ namespace ZalmeRix
             [MethodImpl(MethodImplOptions.NoInlining)]
             get
             {
-                // default is false; the getter does not read _Pause_compteur, and the setter does
-                // not write it.
-                return default;
+                return _Pause_compteur;
             }
             [MethodImpl(MethodImplOptions.NoInlining)]
             set
             {
+                _Pause_compteur = value;
+                Btn_Mettre_en_Pause.Text = value ? Mdl_Traduction.Traduction_Continuer_synchronisation() : Mdl_Traduction.Traduction_Mettre_Pause_synchronisation();
+                MettreEnPauseLaSynchronisationToolStripMenuItem.Text = Btn_Mettre_en_Pause.Text;
             }
         }
 
@@ -498,16 +707,34 @@ namespace ZalmeRix
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void MettreEnPauseLaSynchronisationToolStripMenuItem_Click(object sender, EventArgs e)
         {
+            Pause_compteur = !Pause_compteur;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void Btn_Mettre_en_Pause_Click(object sender, EventArgs e)
         {
+            Pause_compteur = !Pause_compteur;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void Timer_1_seconde_SynchroDossiers_Tick(object sender, EventArgs e)
         {
+            // A tick that comes while the previous one runs is skipped; nothing is counted while a
+            // synchronisation runs. Paused, each tick pushes the next automatic run one second back.
+            if (Timer_1_seconde_en_cours) return;
+            Timer_1_seconde_en_cours = true;
+            if (!TORLAVO_Synchro.Lancer_Synchronisation_Dossiers_en_cours)
+            {
+                if (Pause_compteur)
+                    timout_bouton_Btn_Lancer_synchro_dossier_base++;
+                else if (++timout_bouton_Btn_Lancer_synchro_dossier >= timout_bouton_Btn_Lancer_synchro_dossier_base)
+                {
+                    timout_bouton_Btn_Lancer_synchro_dossier = 0;
+                    var bouton = Btn_Lancer_synchro_dossier;
+                    Timer_Operation_int_Timer_Operation_Synchro_Dossier_Tick(ref bouton);
+                }
+            }
+            Timer_1_seconde_en_cours = false;
         }
 
         /// <summary>
@@ -547,6 +774,8 @@ namespace ZalmeRix
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void Timer_Operation_int_Timer_Operation_Synchro_Dossier_Tick(ref VIBlend.WinForms.Controls.vButton _sender)
         {
+            // Runs started by the timer show no message.
+            Lancer_Synchronisation_Complete_Tread(true);
         }
 
 
@@ -594,6 +823,46 @@ namespace ZalmeRix
         private void DTGV_Dossiers_Export_CellContentClick(object sender, DataGridViewCellEventArgs e)
         {
         }
+
+        #region Reached by the wait control (Ctrl_Wait_frm)
+        /// <summary>The window the wait control works for: this one.</summary>
+        internal Frm_TORLAVO_Synchro Fenetre_Principale => this;
+
+        /// <summary>This window has no HTML test mode: the option stays unchecked and is not shown.</summary>
+        internal RadioButton RadioButton_testeur_HTML = new RadioButton();
+
+        /// <summary>The synchronisation thread running, if any.</summary>
+        internal Thread latache;
+
+        internal DialogResult DialogResult_Wait_out;
+        internal DialogResult DialogResult_Wait_en_cours;
+        internal DialogResult DialogResult_Wait => DialogResult_Wait_out;
+
+        /// <summary>Where the wait control writes the percentage of the transfer.</summary>
+        internal Label W_Pourcentage => Lbl_Etat_transferts;
+
+        internal void TransmissionCamionLancement()
+        {
+            Lancer_Synchronisation_Complete_Tread(true);
+        }
+
+        internal System.Threading.Tasks.Task Executer_Synchro_Cloud()
+        {
+            return System.Threading.Tasks.Task.Run(() => Lancer_Synchronisation_Complete_Tread_tr(true));
+        }
+
+        /// <summary>Asks the synchronisation in progress to stop.</summary>
+        internal bool ClearWait()
+        {
+            TORLAVO_Synchro.Formulaire_STOP_Synchro = true;
+            return true;
+        }
+
+        internal void SetOnglet4(string texte, int valeur)
+        {
+            TORLAVO_Synchro.Formulaire_Lbl_Etat_transferts_Text(texte);
+        }
+        #endregion
 
         /// <summary>
         /// Computers allowed to synchronise. The values are explicit, so reordering members does

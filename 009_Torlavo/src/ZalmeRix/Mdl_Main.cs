@@ -4,7 +4,7 @@ using System.Windows.Forms;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using Torlavo.Fonction_Communes;
-using Torlavo.Fonction_Communes.Mdp_Environnement_Logiciel;
+using static Torlavo.Fonction_Communes.Mdp_Environnement_Logiciel;
 using static Torlavo.Fonction_Communes.Mdl_Operations_Fichiers;
 using static Torlavo.Fonction_LDiag.Mdl_Gestion_des_Formulaires_et_protection;
 
@@ -92,6 +92,8 @@ namespace ZalmeRix
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void Main_tr(string[] arg)
         {
+            TORLAVO_Synchro.Formulaire = new Frm_TORLAVO_Synchro(arg);
+            Application.Run(TORLAVO_Synchro.Formulaire);
         }
     }
 }

@@ -81,13 +81,13 @@ namespace ZalmeRix
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static string Traduction_Continuer_synchronisation()
         {
-            return null;
+            return "Continuer la synchronisation";
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static string Traduction_Mettre_Pause_synchronisation()
         {
-            return null;
+            return "Mettre en pause la synchronisation";
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -110,7 +110,9 @@ namespace ZalmeRix
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static string Traduction_Detail_Synchro(int resume_txt_nb_total, int resume_txt_nb_A_traites, int resume_txt_nb_A_verifier, int resume_txt_nb_Quarentaine_poids, int resume_txt_nb_Quarentaine_banni, int resume_txt_nb_Quarentaine_caracteres, int resume_txt_nb_Echec, int resume_txt_nb_Conflit)
         {
-            return null;
+            return resume_txt_nb_total + " dossier(s) vu(s) : " + resume_txt_nb_A_traites + " traité(s), " + resume_txt_nb_A_verifier + " à vérifier, "
+                + (resume_txt_nb_Quarentaine_poids + resume_txt_nb_Quarentaine_banni + resume_txt_nb_Quarentaine_caracteres) + " en quarantaine, "
+                + resume_txt_nb_Echec + " en échec, " + resume_txt_nb_Conflit + " en conflit";
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -132,13 +134,13 @@ namespace ZalmeRix
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static string Traduction_Configuration_TORLAVO_Cloud_Requise()
         {
-            return null;
+            return "La configuration de TORLAVO Cloud est requise pour synchroniser les dossiers.";
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static string Traduction_Erreur_recuperation_donnees()
         {
-            return null;
+            return "Erreur de récupération des données";
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -150,7 +152,7 @@ namespace ZalmeRix
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static string Traduction_Synchronisation()
         {
-            return null;
+            return "Synchronisation";
         }
 
         /// <summary>

@@ -45,6 +45,50 @@ namespace Torlavo.Control_Vblend
         private FontFamily _FontFamily_Segoe_UI;
 
         /// <summary>
+        /// Size of the container when its controls were recorded by
+        /// ControleSizer_Ajouter_Controle_WidthHeight; Redimensionne_Controle scales from it.
+        /// </summary>
+        private readonly int _Largeur_initiale;
+        private readonly int _Hauteur_initiale;
+        private List<ControlProperties> _Controles_WidthHeight;
+
+        public C_Sizer()
+        {
+        }
+
+        public C_Sizer(int Largeur_initiale, int Hauteur_initiale)
+        {
+            _Largeur_initiale = Largeur_initiale;
+            _Hauteur_initiale = Hauteur_initiale;
+        }
+
+        /// <summary>Records the children of the container (geometry and font size), recursively.</summary>
+        public void ControleSizer_Ajouter_Controle_WidthHeight(Control conteneur)
+        {
+            if (_Controles_WidthHeight is null) _Controles_WidthHeight = new List<ControlProperties>();
+            foreach (Control c in conteneur.Controls)
+            {
+                _Controles_WidthHeight.Add(new ControlProperties() { Top = c.Top, Left = c.Left, Height = c.Height, Width = c.Width, FntSize = c.Font.Size, ctl = c });
+                ControleSizer_Ajouter_Controle_WidthHeight(c);
+            }
+        }
+
+        /// <summary>
+        /// Scales the recorded controls by the container's present size against its size at
+        /// recording (width and height apart; fonts by the smaller of the two ratios).
+        /// </summary>
+        public void Redimensionne_Controle(object conteneur)
+        {
+            if (_Controles_WidthHeight is null || !(conteneur is Control cc) || _Largeur_initiale <= 0 || _Hauteur_initiale <= 0) return;
+            float rx = (float)cc.Width / _Largeur_initiale, ry = (float)cc.Height / _Hauteur_initiale;
+            foreach (var p in _Controles_WidthHeight)
+            {
+                p.ctl.SetBounds((int)(p.Left * rx), (int)(p.Top * ry), (int)(p.Width * rx), (int)(p.Height * ry));
+                if (Math.Min(rx, ry) > 0) p.ctl.Font = new Font(p.ctl.Font.FontFamily, p.FntSize * Math.Min(rx, ry), p.ctl.Font.Style);
+            }
+        }
+
+        /// <summary>
         /// The first call records the control tree. Nothing happens when the form is minimized or
         /// cc has no form, because only the Maximized and Normal states are handled.
         /// </summary>

@@ -12,8 +12,9 @@ namespace Torlavo.Fonction_Communes
         public static FileStream verouillage_stream_fichier_Logiciel;
 
         /// <summary>
-        /// Always reports success without opening a stream, so the ref FileStream is left as
-        /// passed.
+        /// Takes the program's lock: the lock file is opened for this copy alone and held (and
+        /// locked, which other processes see under Mono too) through the ref stream. When another
+        /// copy holds it, the message, if any, is shown and false is returned.
         /// </summary>
         public static bool Mettre_un_lock_sur_Logiciel(
             string fichier_de_lecture,
@@ -21,16 +22,31 @@ namespace Torlavo.Fonction_Communes
             string message_erreur_a_afficher,
             string _nom_du_poste)
         {
-            return true;
+            FileStream flux = null;
+            try
+            {
+                flux = new FileStream(fichier_de_lecture, FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.None);
+                flux.Lock(0, 1);
+                verouillage_stream_fichier_de_lecture = flux;
+                return true;
+            }
+            catch (IOException)
+            {
+                flux?.Dispose();
+                if (message_erreur_a_afficher != "")
+                    System.Windows.Forms.MessageBox.Show(message_erreur_a_afficher, _nom_du_poste);
+                return false;
+            }
         }
 
-        /// <summary>
-        /// Empty body, so any stream the caller passes in stays open and is not released here.
-        /// </summary>
+        /// <summary>Releases the lock taken by Mettre_un_lock_sur_Logiciel and removes its file.</summary>
         public static void Liberer_le_lock_sur_Logiciel(
             string fichier_de_lecture,
             ref FileStream verouillage_stream_fichier_de_lecture)
         {
+            verouillage_stream_fichier_de_lecture?.Dispose();
+            verouillage_stream_fichier_de_lecture = null;
+            File.Delete(fichier_de_lecture);
         }
     }
 }

@@ -766,12 +766,62 @@ namespace Torlavo.Param
 		[DebuggerNonUserCode]
 		protected override void Dispose(bool disposing)
 		{
+			if (disposing && components != null)
+			{
+				components.Dispose();
+			}
+			base.Dispose(disposing);
 		}
 
 		[DebuggerStepThrough]
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void InitializeComponent()
 		{
+			this.LblMin = new Label();
+			this.NudMin = new NumericUpDown();
+			this.LblMax = new Label();
+			this.NudMax = new NumericUpDown();
+			this.BtnEnregistrer = new vButton();
+			this.BtnAnnuler = new vButton();
+			this.SuspendLayout();
+			this.LblMin.Location = new System.Drawing.Point(12, 16);
+			this.LblMin.Name = "LblMin";
+			this.LblMin.Text = "Minimum";
+			this.NudMin.DecimalPlaces = 2;
+			this.NudMin.Location = new System.Drawing.Point(120, 14);
+			this.NudMin.Maximum = 1000000;
+			this.NudMin.Name = "NudMin";
+			this.NudMin.Validating += new CancelEventHandler(this.NudMin_Validating);
+			this.LblMax.Location = new System.Drawing.Point(12, 48);
+			this.LblMax.Name = "LblMax";
+			this.LblMax.Text = "Maximum";
+			this.NudMax.DecimalPlaces = 2;
+			this.NudMax.Location = new System.Drawing.Point(120, 46);
+			this.NudMax.Maximum = 1000000;
+			this.NudMax.Name = "NudMax";
+			this.NudMax.Validating += new CancelEventHandler(this.NudMax_Validating);
+			this.BtnEnregistrer.Location = new System.Drawing.Point(12, 84);
+			this.BtnEnregistrer.Name = "BtnEnregistrer";
+			this.BtnEnregistrer.Size = new System.Drawing.Size(110, 30);
+			this.BtnEnregistrer.Text = "Enregistrer";
+			this.BtnEnregistrer.Click += new EventHandler(this.BtnEnregistrer_Click);
+			this.BtnAnnuler.CausesValidation = false;
+			this.BtnAnnuler.Location = new System.Drawing.Point(130, 84);
+			this.BtnAnnuler.Name = "BtnAnnuler";
+			this.BtnAnnuler.Size = new System.Drawing.Size(110, 30);
+			this.BtnAnnuler.Text = "Annuler";
+			this.BtnAnnuler.Click += new EventHandler(this.Btn_Annuler_Click);
+			this.ClientSize = new System.Drawing.Size(260, 126);
+			this.Controls.Add(this.LblMin);
+			this.Controls.Add(this.NudMin);
+			this.Controls.Add(this.LblMax);
+			this.Controls.Add(this.NudMax);
+			this.Controls.Add(this.BtnEnregistrer);
+			this.Controls.Add(this.BtnAnnuler);
+			this.Name = "FrameParam_Modif_Tranche_Metier";
+			this.Text = "Tranche";
+			this.Load += new EventHandler(this.Frm_Modif_Tranche_Metier_Load);
+			this.ResumeLayout(false);
 		}
 
 		internal virtual vButton BtnEnregistrer
@@ -779,11 +829,12 @@ namespace Torlavo.Param
 			[MethodImpl(MethodImplOptions.NoInlining)]
 			get
 			{
-				return default(vButton);
+				return _BtnEnregistrer;
 			}
 			[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.Synchronized)]
 			set
 			{
+				_BtnEnregistrer = value;
 			}
 		}
 
@@ -792,11 +843,12 @@ namespace Torlavo.Param
 			[MethodImpl(MethodImplOptions.NoInlining)]
 			get
 			{
-				return default(Label);
+				return _LblMin;
 			}
 			[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.Synchronized)]
 			set
 			{
+				_LblMin = value;
 			}
 		}
 
@@ -805,11 +857,12 @@ namespace Torlavo.Param
 			[MethodImpl(MethodImplOptions.NoInlining)]
 			get
 			{
-				return default(Label);
+				return _LblMax;
 			}
 			[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.Synchronized)]
 			set
 			{
+				_LblMax = value;
 			}
 		}
 
@@ -818,11 +871,12 @@ namespace Torlavo.Param
 			[MethodImpl(MethodImplOptions.NoInlining)]
 			get
 			{
-				return default(vButton);
+				return _BtnAnnuler;
 			}
 			[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.Synchronized)]
 			set
 			{
+				_BtnAnnuler = value;
 			}
 		}
 
@@ -831,11 +885,12 @@ namespace Torlavo.Param
 			[MethodImpl(MethodImplOptions.NoInlining)]
 			get
 			{
-				return default(NumericUpDown);
+				return _NudMin;
 			}
 			[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.Synchronized)]
 			set
 			{
+				_NudMin = value;
 			}
 		}
 
@@ -844,11 +899,12 @@ namespace Torlavo.Param
 			[MethodImpl(MethodImplOptions.NoInlining)]
 			get
 			{
-				return default(NumericUpDown);
+				return _NudMax;
 			}
 			[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.Synchronized)]
 			set
 			{
+				_NudMax = value;
 			}
 		}
 
@@ -857,11 +913,12 @@ namespace Torlavo.Param
 			[MethodImpl(MethodImplOptions.NoInlining)]
 			get
 			{
-				return default(C_Donnees_Tranches_Metiers);
+				return _tranche;
 			}
 			[MethodImpl(MethodImplOptions.NoInlining)]
 			set
 			{
+				_tranche = value;
 			}
 		}
 
@@ -872,6 +929,8 @@ namespace Torlavo.Param
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public FrameParam_Modif_Tranche_Metier(C_Donnees_Tranches_Metiers tranche)
 		{
+			InitializeComponent();
+			Tranche = tranche;
 		}
 
 		/// <summary>
@@ -881,11 +940,19 @@ namespace Torlavo.Param
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void Frm_Modif_Tranche_Metier_Load(object sender, EventArgs e)
 		{
+			NudMin.Value = Tranche.Min;
+			NudMax.Value = Tranche.Max;
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void BtnEnregistrer_Click(object sender, EventArgs e)
 		{
+			// A bound refused by its check is not saved.
+			if (!ValidateChildren()) return;
+			Tranche.Min = NudMin.Value;
+			Tranche.Max = NudMax.Value;
+			DialogResult = DialogResult.OK;
+			Close();
 		}
 
 		/// <summary>
@@ -896,6 +963,7 @@ namespace Torlavo.Param
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void NudMin_Validating(object sender, CancelEventArgs e)
 		{
+			e.Cancel = NudMin.Value > NudMax.Value;
 		}
 
 		/// <summary>
@@ -905,11 +973,18 @@ namespace Torlavo.Param
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void NudMax_Validating(object sender, CancelEventArgs e)
 		{
+			e.Cancel = NudMax.Value < NudMin.Value;
 		}
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void Btn_Annuler_Click(object sender, EventArgs e)
         {
+            // The bounds entered are dropped: the fields show the bracket again, so that closing,
+            // which validates them, is not refused.
+            NudMin.Value = Tranche.Min;
+            NudMax.Value = Tranche.Max;
+            DialogResult = DialogResult.Cancel;
+            Close();
         }
 	}
 }
