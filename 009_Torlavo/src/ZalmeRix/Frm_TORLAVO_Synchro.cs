@@ -535,8 +535,7 @@ namespace ZalmeRix
         }
 
         /// <summary>
-        /// Backing field named after Pause_compteur. That property's shown accessors neither read
-        /// nor write it.
+        /// Backing field of Pause_compteur: while true, the automatic synchronisation waits.
         /// </summary>
         private bool _Pause_compteur;
 

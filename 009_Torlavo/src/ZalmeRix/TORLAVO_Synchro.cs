@@ -284,7 +284,7 @@ namespace ZalmeRix {
         }
 
         /// <summary>
-        /// Returns true; the ref list collects the folders that fail to download.
+        /// True when every dossier came; the ref list collects those that failed to download.
         /// </summary>
         static bool Lancer_Synchronisation_Dossiers_tr_DownLoad_dossier_TR(bool Pas_de_message, ref List<string> _liste_des_dossier_posant_pb_au_telechargement)
         {
@@ -395,7 +395,7 @@ namespace ZalmeRix {
 
 
         /// <summary>
-        /// Returns null for any input number.
+        /// The number as dossiers are matched by: without line breaks nor outer spaces, in lower case.
         /// </summary>
         private static string FiltrageNumDossierRetourLigneTolower(string NumeroBrut)
         {

@@ -947,8 +947,8 @@ namespace Torlavo.Param
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void BtnEnregistrer_Click(object sender, EventArgs e)
 		{
-			// A bound refused by its check is not saved.
-			if (!ValidateChildren()) return;
+			// Nothing is saved while a bound is refused by its check or the minimum is above the maximum.
+			if (!ValidateChildren() || NudMin.Value > NudMax.Value) return;
 			Tranche.Min = NudMin.Value;
 			Tranche.Max = NudMax.Value;
 			DialogResult = DialogResult.OK;
@@ -963,7 +963,7 @@ namespace Torlavo.Param
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void NudMin_Validating(object sender, CancelEventArgs e)
 		{
-			e.Cancel = NudMin.Value > NudMax.Value;
+			e.Cancel = !decimal.TryParse(NudMin.Text, out _);
 		}
 
 		/// <summary>
@@ -973,7 +973,7 @@ namespace Torlavo.Param
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void NudMax_Validating(object sender, CancelEventArgs e)
 		{
-			e.Cancel = NudMax.Value < NudMin.Value;
+			e.Cancel = !decimal.TryParse(NudMax.Text, out _);
 		}
 
         [MethodImpl(MethodImplOptions.NoInlining)]
