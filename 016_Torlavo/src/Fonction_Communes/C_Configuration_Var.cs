@@ -938,6 +938,12 @@ namespace Torlavo.Fonction_Communes
         #region Gestion Fenêtre
         public string Nom_du_poste_actuel;
 
+        /// <summary>Le nom du poste actuel, sans blancs autour ; vide quand il n'est pas renseigné.</summary>
+        public string Nom_du_poste_actuel_filtre()
+        {
+            return (Nom_du_poste_actuel ?? string.Empty).Trim();
+        }
+
         /// <summary>
         /// On by default: selecting another window closes the current one.
         /// </summary>

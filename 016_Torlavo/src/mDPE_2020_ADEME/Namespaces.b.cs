@@ -128,7 +128,29 @@ namespace Torlavo.XmlPlugins { }
 namespace Torlavo.code.calcul { }
 namespace TorlavoDPE.Helpers { }
 // Classes named only by a `using static` line of a 016.b file (Liste, Mdl_000_Virtualiser_Champs_Module,
-// Mdl_Conversion_Champs_Operateurs), declared nowhere, from which nothing is used.
+// Mdl_Conversion_Champs_Operateurs, M_Internet), declared nowhere, from which nothing is used.
 namespace Formulaire_Torlavo_Ademe { internal static class F_General { } }
 namespace Rapport { internal static class Mdl_001_Editeur_Hub { } }
 namespace Torlavo.Virtualisation { internal static class Dossier { } }
+namespace Torlavo.Fonction_Communes
+{
+    internal static class Mdl_Fonction_Torlavo { }
+    internal static class Mdl_Fonction { }
+    internal static class Mdl_DotNet_Rappatrier { }
+    internal static class Mdl_Fonction_outils { }
+    internal static class Mdl_Fonction_Dates { }
+    internal static class Mdl_Fonction_Windows { }
+    internal static class Mdl_Fonction_Formulaire { }
+    internal static class Mdl_Fonction_Traitements_Chaines { }
+    internal static class Mdl_Fonction_Te { }
+    internal static class Mdl_Fonction_Regional { }
+    internal static class Mdl_Fonction_Liens { }
+    internal static class Mdl_Fonction_Message { }
+    internal static class Mdl_Fonction_Regional_MDI { }
+    internal static class Mdl_Fonction_Systeme { }
+    internal static class Mdl_toolbox_Dot_Net { }
+    internal static class Mdl_toolbox_juridique { }
+    internal static class Mdl_Manipulation_Interne_Quete_et_Connexion { }
+    internal static class Mdl_Torlavo_Definition_Variables_Globales_Dot_NET { }
+    internal static class Mdl_Toolbox_connexions { }
+}
