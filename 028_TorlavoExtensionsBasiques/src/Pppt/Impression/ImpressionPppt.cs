@@ -334,6 +334,12 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
             return premiere != null ? premiere.Texte(suffixe) : string.Empty;
         }
 
+        /// <summary>La colonne de ce suffixe, quelle que soit sa casse ; null quand la section n’en a pas.</summary>
+        public ColonnePppt Colonne(string suffixe)
+        {
+            return Colonnes.FirstOrDefault(colonne => string.Equals(colonne.Suffixe, suffixe, StringComparison.OrdinalIgnoreCase));
+        }
+
         internal SectionPppt Regroupee(string groupe)
         {
             return new SectionPppt(Code, Titre, Volet, groupe, EstCarte, Colonnes, Lignes);

@@ -41,6 +41,11 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
     /// <summary>La valeur d’une cellule : le texte tel qu’il s’imprime, l’image éventuelle et sa pastille de couleur.</summary>
     public sealed class CelluleRapport
     {
+        public CelluleRapport(string texte)
+            : this(texte, null, null)
+        {
+        }
+
         public CelluleRapport(string texte, string image)
             : this(texte, image, null)
         {

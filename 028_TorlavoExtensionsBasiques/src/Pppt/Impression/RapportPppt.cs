@@ -679,7 +679,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
             // Classes are searched from T5 down and levels from N1 up, so the pair shows the
             // strongest class and the nearest horizon found, even when no single item holds both;
             // either half is dropped by Joindre when no item carries a known code.
-            string classement = CodesClassements.Reverse().FirstOrDefault(code => postes.Any(p => Classement(p) == code));
+            string classement = Enumerable.Reverse(CodesClassements).FirstOrDefault(code => postes.Any(p => Classement(p) == code));
             string niveau = CodesNiveaux.FirstOrDefault(code => postes.Any(p => Niveau(p) == code));
 
             return Joindre(" / ", classement, niveau);
@@ -850,6 +850,11 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
             // Blank values are dropped and the rest trimmed, so an input with no text gives the
             // empty string that the callers test for.
             return string.Join(SautDeLigne, lignes.Where(ligne => !String.IsNullOrWhiteSpace(ligne)).Select(ligne => ligne.Trim()));
+        }
+
+        internal static string Lignes(params string[] lignes)
+        {
+            return Lignes((IEnumerable<string>)lignes);
         }
 
         /// <summary>Joint les valeurs non vides par le séparateur, les autres sont omises.</summary>

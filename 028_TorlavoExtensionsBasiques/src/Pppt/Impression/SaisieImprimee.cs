@@ -126,7 +126,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
         private static CelluleRapport CelluleDeTravaux(LignePppt ligne, ColonnePppt colonne)
         {
             CelluleRapport cellule = Cellule(ligne, colonne);
-            PastilleRapport pastille = Pastilles.DeTravaux(colonne, cellule.Texte);
+            PastilleRapport pastille = Pastilles.PorteDesPastilles(colonne) ? Pastilles.DeTravaux(colonne, cellule.Texte) : null;
             return pastille == null ? cellule : new CelluleRapport(cellule.Texte, cellule.Image, pastille);
         }
 

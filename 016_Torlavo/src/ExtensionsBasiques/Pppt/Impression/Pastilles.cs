@@ -54,13 +54,13 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
         {
             // Throws KeyNotFoundException for a column without badges; callers should check
             // PorteDesPastilles first. Column keys match ignoring case.
-            return DeTravaux(TravauxParColonne[colonne.Cle], valeur);
+            return DeTravaux(TravauxParColonne[colonne.Suffixe], valeur);
         }
 
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool PorteDesPastilles(ColonnePppt colonne)
         {
-            return TravauxParColonne.ContainsKey(colonne.Cle);
+            return TravauxParColonne.ContainsKey(colonne.Suffixe);
         }
 
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]

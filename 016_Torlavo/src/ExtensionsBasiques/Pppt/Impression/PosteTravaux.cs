@@ -22,13 +22,13 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression {
             IReadOnlyList<LigneTravaux> travaux,
             bool avecTva) {
             _poste = poste;
-            _categorieDesignation = ligne.Valeur("categorie-designation");
-            _categorieCode = ligne.Valeur("categorie-code");
-            _etat = ligne.Valeur("etat");
-            _classement = ligne.Valeur("tag-categorie");
-            _niveau = ligne.Valeur("niveau");
-            _commentaire = ligne.Valeur("commentaire");
-            _image = ligne.Valeur("image");
+            _categorieDesignation = ligne.Brute("categorie-designation");
+            _categorieCode = ligne.Brute("categorie-code");
+            _etat = ligne.Brute("etat");
+            _classement = ligne.Brute("tag-categorie");
+            _niveau = ligne.Brute("niveau");
+            _commentaire = ligne.Brute("commentaire");
+            _image = ligne.Brute("image");
             _travaux = travaux;
             _avecTva = avecTva;
         }
@@ -124,15 +124,15 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression {
         internal static IEnumerable<PosteTravaux> Lire(SectionPppt section) {
             // Only the section whose id is "travaux" yields items; every other section yields
             // nothing.
-            if (section.Id != "travaux") { yield break; }
+            if (section.Code != "travaux") { yield break; }
             ColonnePppt colonneTravaux = section.Colonne("lignes-travaux");
             if (colonneTravaux == null) { yield break; }
             foreach (LignePppt ligne in section.Lignes) {
-                string poste = ligne.Valeur("poste");
-                if (poste == null) { continue; }
+                string poste = ligne.Brute("poste");
+                if (poste.Length == 0) { continue; }
                 // A row whose detail field is empty gives an empty list, so its cost is zero and
                 // the row is skipped below.
-                IReadOnlyList<LigneTravaux> travaux = LigneTravaux.Lire(ligne.Valeur(colonneTravaux.Id));
+                IReadOnlyList<LigneTravaux> travaux = LigneTravaux.Lire(ligne.Brute(colonneTravaux.Suffixe));
                 decimal cout = 0;
                 // The filter always uses amounts including VAT, whatever the column's VAT setting.
                 foreach (LigneTravaux lt in travaux) { cout += lt.TotalTTC; }

@@ -135,9 +135,8 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
             {
                 _identifiant = section.Value<string>("id");
                 // Columns are sorted in descending order by their "ligne" value, then by "label".
-                // Each column is named after the section id, so it is a fixed column unless the
-                // section id is missing.
-                _colonnes = Json.Tableau(section, "columns").OrderByDescending(c => c.Value<int>("ligne")).ThenByDescending(c => c.Value<int>("label")).Select(c => Colonne(_identifiant, c, Libelle(c.Value<JToken>("col")))).ToList();
+                // A column is a fixed column when its "col" names a key (colid), else a free one.
+                _colonnes = Json.Tableau(section, "columns").OrderByDescending(c => c.Value<int>("ligne")).ThenByDescending(c => c.Value<int>("label")).Select(c => Colonne(Json.Texte(c.Value<JToken>("col"), "colid"), c.Value<JToken>("col"), Libelle(c.Value<JToken>("col")))).ToList();
                 _code = Json.Texte(section, "code");
                 if (_code == null)
                 {
@@ -188,7 +187,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
                         }
                         foreach (JToken ligne in Json.Tableau(saisie, "values"))
                         {
-                            lignes.Add(Ligne(ligne, parId));
+                            lignes.Add(Ligne(ligne, parId, colonnes));
                         }
                     }
                 }
@@ -202,6 +201,8 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
                         saisies[Json.Texte(valeur, "code") ?? ""] = valeur;
                     }
 
+                    // A column's values go down the rows: the n-th value of each column makes row n.
+                    List<Dictionary<string, string>> rangs = new List<Dictionary<string, string>>();
                     foreach (ColonnePppt colonne in _colonnes)
                     {
                         List<string> valeurs = new List<string>();
@@ -211,28 +212,36 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
                             valeurs.Add(Json.Texte(valeur, "value"));
                         }
 
-                        if (valeurs.Count == 0)
-                        {
-                            continue;
-                        }
                         JToken valeurSaisie;
-                        // When no value carries the column's code, the row's value stays null.
-                        saisies.TryGetValue(colonne.Id, out valeurSaisie);
-                        lignes.Add(new LignePppt(new Dictionary<string, string>
+                        // A column without values down the rows takes the value entered under its
+                        // code, in the first row; with neither it stays empty.
+                        if (valeurs.Count == 0 && saisies.TryGetValue(colonne.Id, out valeurSaisie))
                         {
-                            ["colonne"] = colonne.Id, ["titre"] = colonne.Titre, ["valeur"] = Formater(colonne, Json.Scalaire(valeurSaisie))
-                        }, valeurs));
+                            valeurs.Add(Json.Texte(valeurSaisie, "value"));
+                        }
+                        for (int rang = 0; rang < valeurs.Count; rang++)
+                        {
+                            if (rangs.Count <= rang)
+                            {
+                                rangs.Add(new Dictionary<string, string>(StringComparer.Ordinal));
+                            }
+                            if (valeurs[rang] != null)
+                            {
+                                rangs[rang][colonne.Suffixe] = Formater(colonne, valeurs[rang]);
+                            }
+                        }
                     }
+                    lignes.AddRange(rangs.Select(valeurs => Enregistrement(valeurs, _colonnes)));
                 }
                 return new SectionPppt(
                     _code, _titre, _volet, _groupe,
-                    _estCarte ? "cartes" : "colonnes",
+                    _estCarte,
                     _colonnes,
                     lignes);
             }
 
             /// <summary>Ligne d'une section à cartes : un champ reconnu par son identifiant est porté par sa colonne, les autres par leur colonne libre.</summary>
-            private static LignePppt Ligne(JToken ligne, Dictionary<string, ColonnePppt> parId)
+            private static LignePppt Ligne(JToken ligne, Dictionary<string, ColonnePppt> parId, List<ColonnePppt> colonnes)
             {
                 Dictionary<string, string> valeurs = new Dictionary<string, string>(StringComparer.Ordinal);
                 List<string> colonnesLibres = new List<string>();
@@ -242,7 +251,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
                     ColonnePppt colonne;
                     if (id != null && parId.TryGetValue(id, out colonne) && colonne.Id != null)
                     {
-                        valeurs[colonne.Id] = Formater(colonne, Json.Scalaire(champ.Value<JToken>("current")));
+                        valeurs[colonne.Suffixe] = Formater(colonne, Json.Scalaire(champ.Value<JToken>("current")));
                         continue;
                     }
                     JToken col = champ.Value<JToken>("col");
@@ -260,7 +269,14 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
                         colonnesLibres.Add(colid ?? "");
                     }
                 }
-                return new LignePppt(valeurs, colonnesLibres);
+                return Enregistrement(valeurs, colonnes);
+            }
+
+            /// <summary>La ligne de ces valeurs, rangées par suffixe ; celles des colonnes d'images sont aussi ses images.</summary>
+            private static LignePppt Enregistrement(Dictionary<string, string> valeurs, List<ColonnePppt> colonnes)
+            {
+                List<string> images = colonnes.Where(colonne => colonne.EstImage && valeurs.ContainsKey(colonne.Suffixe)).Select(colonne => valeurs[colonne.Suffixe]).ToList();
+                return new LignePppt(valeurs, new Dictionary<string, string>(valeurs, StringComparer.Ordinal), images);
             }
 
             /// <summary>Saisie formatée telle que portée au dossier.</summary>
@@ -272,9 +288,10 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
             /// <summary>Modèle de colonne : colonne fixe lorsqu'elle porte une clé, colonne libre de saisie lorsqu'elle n'en porte pas.</summary>
             private static ColonnePppt Colonne(string id, JToken colonne, string libelle)
             {
-                // The id given here is the section's, so every column of a section gets the same
-                // "colonne;" key.
-                return new ColonnePppt(id == null ? "saisie;;" + libelle : "colonne;" + id, libelle);
+                // The code (colcode) gives the suffix that the rows are read by; the value and entry
+                // types and the description (its "3pt-field|" line) tell what the column holds.
+                return new ColonnePppt(id == null ? "saisie;;" + libelle : id, Json.Texte(colonne, "colcode") ?? id ?? libelle, libelle,
+                    Json.Entier(colonne, "typevaleur"), Json.EntierOuNul(colonne, "typesaisie"), Json.Texte(colonne, "description"));
             }
         }
     }

@@ -28,7 +28,10 @@ namespace Torlavo.Fonction_Communes.CS.Adresses
             // Escaping keeps spaces, ampersands and accents in the typed text from breaking the
             // query string.
             string urlEncoded = Uri.EscapeDataString(texteRecherche);
-            string url = $"https://api-adresse.data.gouv.fr/search/?q={urlEncoded}&type=housenumber&limit={limit}";
+            // The setting TORLAVO_BAN_URL, when set, names another server (e.g. http://127.0.0.1:8768/ for
+            // stubs/AdresseBAN).
+            string serveur = Environment.GetEnvironmentVariable("TORLAVO_BAN_URL") ?? "https://api-adresse.data.gouv.fr/";
+            string url = $"{serveur}search/?q={urlEncoded}&type=housenumber&limit={limit}";
 
             try
             {
