@@ -129,7 +129,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression {
             if (colonneTravaux == null) { yield break; }
             foreach (LignePppt ligne in section.Lignes) {
                 string poste = ligne.Brute("poste");
-                if (poste.Length == 0) { continue; }
+                if (string.IsNullOrWhiteSpace(poste)) { continue; }
                 // A row whose detail field is empty gives an empty list, so its cost is zero and
                 // the row is skipped below.
                 IReadOnlyList<LigneTravaux> travaux = LigneTravaux.Lire(ligne.Brute(colonneTravaux.Suffixe));
