@@ -1,6 +1,7 @@
 using System;
 using System.Diagnostics;
 using System.IO;
+using System.Linq;
 using SollaBex;
 using Torlavo.ExtensionsBasiques.Pppt;
 using Torlavo.Fonction_Communes.CS.Facturation;
@@ -36,18 +37,25 @@ namespace Torlavo.Tests.Part024
             Directory.Delete(racine, true);
         }
 
-        // As Main_Terrain does: the waiting window is up while the cloud takes the dossier with its reason.
+        // The program's start, as its command line gives it: the dossier's link, then the transfer reason.
         [Fact]
-        public void TheCloudTakesTheDossierWhileTheWaitingWindowShows()
+        public void MainHandsTheDossierToTheCloudAndClosesTheWaitingWindow()
+        {
+            ModuleMain.Main(new[] { dossiers + "D42", "synchro" });
+            Assert.Contains("\"transferts\": [\"synchro\"]", File.ReadAllText(Path.Combine(racine, "dossiers", "D42.json")));
+            Assert.Empty(System.Windows.Forms.Application.OpenForms.OfType<Frm_Patienter>());
+        }
+
+        // As Main_Terrain shows it: the waiting window is up, in the program's language.
+        [Fact]
+        public void TheWaitingWindowShowsInTheProgramsLanguage()
         {
             var fenetre = new Frm_Patienter();
             fenetre.Traduction(Torlavo.Fonction_Communes.C_Langues_Logiciel.Langue_Programme);
             fenetre.afficher_formulaire = true;
             Assert.True(fenetre.Visible);
             Assert.Equal("Veuillez patienter...", fenetre.Label1.Text);
-            Assert.Equal("Diag en cours", Mdl_Gestion_dossier.Main_Gestion_Dossier_cloud(dossiers + "D42", "synchro"));
             fenetre.Close();
-            Assert.Contains("\"transferts\": [\"synchro\"]", File.ReadAllText(Path.Combine(racine, "dossiers", "D42.json")));
         }
 
         [Fact]
