@@ -96,6 +96,7 @@ namespace Torlavo.Fonction_Communes.Crypto { }
 namespace Torlavo.Fonction_Communes.Outils { }
 namespace Torlavo.Fonction_Communes_Visual_Basic_NET { }
 namespace Torlavo.Fonction_Internet { }
+namespace Torlavo.Fonction_Liees_Appli { }
 namespace Torlavo.Fonction_Projet { }
 namespace Torlavo.Fonction_Up_Date { }
 namespace Torlavo.Fonctions_Communes.Modules_Partagees { }

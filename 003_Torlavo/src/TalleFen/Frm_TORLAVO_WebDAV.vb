@@ -22,10 +22,12 @@ Partial Class Frm_TORLAVO_WebDAV
 
     Public Sub Traduction(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel)
         Traduction_Frm_TORLAVO_WebDAV(Me)
-        Traduction_Frm_TORLAVO_WebDAV_diag(Me)
+        Traduction_Frm_TORLAVO_Synchro(Me)
     End Sub
 
     Private Sub OnLoadFramePrint(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+        Call Affichage_Systray()
+        _formLoaded = True
     End Sub
 
     Private Sub FrameME_Resize(ByVal sender As Object, ByVal e As EventArgs)
@@ -110,7 +112,7 @@ Partial Class Frm_TORLAVO_WebDAV
 
         ' The title is built only when empty, so a title set earlier is kept.
         If Titre_Fenetre = "" Then
-            Titre_Fenetre = Application_Titre_logiciel & " " & C_Version_En_cours.Verion_numero
+            Titre_Fenetre = Ref_Variables_programme.Application_Titre_logiciel & " " & C_Version_En_cours.Verion_numero
         End If
 
         Me.Text = Titre_Fenetre
@@ -119,7 +121,7 @@ Partial Class Frm_TORLAVO_WebDAV
         ContextMenuQuitter.Text = Langue_Item_tr(Me, ContextMenuQuitter)
 
         'trame systray
-        NotifyIcon_TORLAVOCloud.Text = Application_Titre_logiciel & " " & ToolStripStatusLabelSynchronisation_En_cours.Text
+        NotifyIcon_TORLAVOCloud.Text = Ref_Variables_programme.Application_Titre_logiciel & " " & ToolStripStatusLabelSynchronisation_En_cours.Text
 
         Try
             If NotifyIcon_TORLAVOCloud.Visible Then
@@ -176,7 +178,10 @@ Partial Class Frm_TORLAVO_WebDAV
     End Sub
 
     Private Sub Btn_Terminer_edition_tous_fichiers_Click(sender As Object, e As EventArgs) Handles Btn_Terminer_edition_tous_fichiers.Click
-        ' This clears only the grid rows. No other list or file state is touched.
+        ' The edition of every file ends: they are no longer watched nor sent back.
+        SyncLock _liste_fichier_Fichier_WebDav
+            _liste_fichier_Fichier_WebDav.Clear()
+        End SyncLock
         Me.DTGV_Dossiers.Rows.Clear()
     End Sub
 End Class

@@ -1,7 +1,6 @@
 Imports Torlavo
 Imports Torlavo.Fonction_Communes
-Imports Torlavo.Fonction_Communes.C__Run_Module_fonction_communes.C__Run_Clef_TORLAVO_fonctions
-Imports Torlavo.Fonction_Communes.Mdp_Environnement_Logiciel.Ref_Variables_programme
+Imports Torlavo.Fonction_Communes.C__Run_Module_fonction_communes
 Imports Torlavo.Fonction_LDiag
 
 Namespace Global.TalleFen
@@ -9,7 +8,7 @@ Module Mdl_Main
     <STAThread()>
     Friend Sub Main(arg() As String)
         ' Clef_TORLAVO is assigned before any of the key lookups below.
-        Clef_TORLAVO = Clef_nmbre_TORLAVO(1140)
+        C__Run_Clef_TORLAVO_fonctions.Clef_TORLAVO = Clef_nmbre_TORLAVO(1140)
 
 
         ' Both calls must run before any window is created. SetCompatibleTextRenderingDefault
@@ -18,16 +17,16 @@ Module Mdl_Main
         Application.SetCompatibleTextRenderingDefault(False)
 
         'lancement et declaration des variables
-        Ref_Logiciel.Logiciel = Clef_phrase_TORLAVO(1488)
-        Ref_Logiciel.Version = C_Version_En_cours.Verion_numero
-        Ref_Logiciel.CodeLogiciel = Clef_phrase_TORLAVO(1530)
-        Ref_Logiciel.Date_Publication = C_Version_En_cours.Date_Publication
-        Ref_Logiciel.NomEXE = Selectionner_fichier_nom_sans_extension(Application.ExecutablePath)
+        Ref_Variables_programme.Ref_Logiciel.Logiciel = Clef_phrase_TORLAVO(1488)
+        Ref_Variables_programme.Ref_Logiciel.Version = C_Version_En_cours.Verion_numero
+        Ref_Variables_programme.Ref_Logiciel.CodeLogiciel = Clef_phrase_TORLAVO(1530)
+        Ref_Variables_programme.Ref_Logiciel.Date_Publication = C_Version_En_cours.Date_Publication
+        Ref_Variables_programme.Ref_Logiciel.NomEXE = Selectionner_fichier_nom_sans_extension(Application.ExecutablePath)
 
-        Application_Icone = My.Resources.torlavo_NetWork
-        Application_Titre_logiciel = Clef_nmbre_TORLAVO(1536)
-        Type_logiciel = Clef_phrase_TORLAVO(1552)
-        ClefCryptage = Clef_phrase_TORLAVO(1566)
+        Ref_Variables_programme.Application_Icone = Global.Torlavo.My.Resources.torlavo_NetWork
+        Ref_Variables_programme.Application_Titre_logiciel = Clef_nmbre_TORLAVO(1536)
+        Ref_Variables_programme.Type_logiciel = Clef_phrase_TORLAVO(1552)
+        Ref_Variables_programme.ClefCryptage = Clef_phrase_TORLAVO(1566)
 
         Verification_Langue_logiciel("")
 
@@ -38,7 +37,7 @@ Module Mdl_Main
             Repertoire_Diag = DEV_REP_DIAG_DEFAUT()
         End If
 
-        Repertoire_Programme_Diag = Repertoire_Diag
+        Ref_Variables_programme.Repertoire_Programme_Diag = Repertoire_Diag
 
         If Mode_Programmation_Debug() Then
             Call C_Fonction_Debug_FnCommunnes.AfficherFormulaireDebug_direct()
@@ -60,7 +59,11 @@ Module Mdl_Main
     End Sub
 
     Private Sub Main_tr(arg() As String)
-
+        TORLAVO_WebDAV.Formulaire = New Frm_TORLAVO_WebDAV
+        For Each ligne As String In arg
+            Ajouter_Fichier_A_traiter_en_WebDAV(ligne)
+        Next
+        Application.Run(TORLAVO_WebDAV.Formulaire)
     End Sub
 End Module
 End Namespace

@@ -84,5 +84,13 @@ Module Mdl_Traduction
 
     End Sub
 
+    ''' <summary>
+    ''' The text of a menu item of the form in the program's language; French, the language the
+    ''' form is written in, is the only one with texts here.
+    ''' </summary>
+    Friend Function Langue_Item_tr(ByVal _Frm As Form, ByVal _Item As ToolStripItem) As String
+        Return _Item.Text
+    End Function
+
 End Module
 End Namespace

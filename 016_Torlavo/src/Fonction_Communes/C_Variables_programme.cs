@@ -1072,7 +1072,6 @@ namespace Torlavo.Fonction_Communes
             [MethodImpl(MethodImplOptions.NoInlining)]
             get
             {
-                // Null until assigned.
                 return _Ref_Logiciel;
             }
             // ---- Set ----`
@@ -1082,7 +1081,7 @@ namespace Torlavo.Fonction_Communes
                 _Ref_Logiciel = value;
             }
         }
-        private C_Variables_version _Ref_Logiciel;
+        private C_Variables_version _Ref_Logiciel = new C_Variables_version(); // filled by each program's Main
 
         #endregion
         #region Getsonly Dossier modèles de certificats

@@ -12,12 +12,12 @@ namespace Torlavo.Fonction_Communes
 
         private double _Version;        // Version de kompasocket plus le numéro de livraison en 5ème Digit
         private string _Logiciel;       // Nom du logiciel
-        private string _CodeLogiciel;   // Code court du logiciel
+        private string _CodeLogiciel = "WCCG";   // Code court du logiciel
         private string _Date_Publication;
         private string _NomEXE;
 
         // Website
-        private bool _ModeServeurWeb;
+        private bool _ModeServeurWeb = true;
         #endregion
 
         #region propriétés Public 

@@ -35,6 +35,14 @@ namespace Torlavo.Fonction_Communes
 
         }
 
+        /// <summary>
+        /// Accessors of the program's hidden strings, by number (callers: 003's TalleFen Main). None is
+        /// decoded here: each reads as an empty text.
+        /// </summary>
+        public static string Clef_phrase_TORLAVO(int numero) { return ""; }
+
+        public static string Clef_nmbre_TORLAVO(int numero) { return ""; }
+
 
 
         #endregion

@@ -7,7 +7,7 @@ namespace Torlavo.Fonction_Communes
 	/// <summary>
 	/// Indefinie is 0, so an unset field defaults to it.
 	/// </summary>
-	internal enum C_Connexion_Type_Connexions
+	public enum C_Connexion_Type_Connexions
 	{
 		Indefinie,
 		Access,
@@ -15,14 +15,14 @@ namespace Torlavo.Fonction_Communes
 		MySQL
 	}
 
-	internal enum C_Variables_programme_Repertoire_des_modeles_Type
+	public enum C_Variables_programme_Repertoire_des_modeles_Type
 	{
 		Modeles,
 		Modele_annexes,
 		Modele_annexes_Attestations_PDF
 	}
 
-	internal enum C_Internet_Resultat_Type
+	public enum C_Internet_Resultat_Type
 	{
 		Telechargement_a_faire,
 		MD5_ok_pas_de_telechargement,
@@ -33,14 +33,14 @@ namespace Torlavo.Fonction_Communes
 		Erreur_connexion_page_MD5 = -1
 	}
 
-	internal enum C_Moteur_de_generation
+	public enum C_Moteur_de_generation
 	{
 		TORLAVO_docx,
 		OpenOffice,
 		Word
 	}
 
-	internal enum C_Mode_Version_Logiciel
+	public enum C_Mode_Version_Logiciel
 	{
 		V1_Version_Simple,
 		V2_Version_Business,
@@ -48,7 +48,7 @@ namespace Torlavo.Fonction_Communes
 		V9_Version_TORLAVO
 	}
 
-	internal enum C_Type_Bese_a_Convertir
+	public enum C_Type_Bese_a_Convertir
 	{
 		Local,
 		Distant,
