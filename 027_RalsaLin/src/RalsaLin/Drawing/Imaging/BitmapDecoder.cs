@@ -1,3 +1,9 @@
+using RalsaLin.Drawing.Imaging;
+using System.Buffers;
+using System;
+using System.Collections.Generic;
+using System.IO;
+using Int32Rect = System.Windows.Int32Rect;
 namespace RalsaLin.Drawing.Imaging;
 
 using System.Diagnostics;
