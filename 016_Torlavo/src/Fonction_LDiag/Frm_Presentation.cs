@@ -1,7 +1,7 @@
 namespace Torlavo.Fonction_LDiag;
 
 [global::Microsoft.VisualBasic.CompilerServices.DesignerGenerated()]
-internal partial class Frm_Presentation : global::System.Windows.Forms.Form
+public partial class Frm_Presentation : global::System.Windows.Forms.Form
 {
     // Form écrasé remplace la méthode Dispose pour nettoyer la liste des composants.
     [global::System.Diagnostics.DebuggerNonUserCode()]

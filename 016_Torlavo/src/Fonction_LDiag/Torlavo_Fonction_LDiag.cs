@@ -226,7 +226,7 @@ namespace Torlavo.Fonction_LDiag
         internal static List<C_Liste_Licences> Liste_num_Series_SansCreation { get => null; set { } }
     }
 
-    internal class C_Liste_Licences
+    public class C_Liste_Licences
     {
         private string _Num_Licence;
         private string _Modules;
@@ -293,7 +293,7 @@ namespace Torlavo.Fonction_LDiag
     #endregion
     #region Classe_XML_Correspondance_attributs_to_lettre
 
-    internal class C_OCR
+    public class C_OCR
     {
         private float[,] modX;
         private float[,] modY;
