@@ -3,7 +3,7 @@ Namespace Virtualisation
 ''' <summary>
 ''' Pairs a reference with a name, both kept as text.
 ''' </summary>
-Class C_EDL_observations_nom_commun
+Public Class C_EDL_observations_nom_commun
     Private _ref_parties As String
     Private _NomParties As String
 
