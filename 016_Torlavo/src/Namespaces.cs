@@ -2,7 +2,6 @@
 // declared nowhere in the suite; Torlavo.Controles and Torlavo.ExportExcelCalc are declared only in
 // projects built above this one (013/032, 003/015) and hold nothing these files use. Declared empty here
 // so that the directives resolve; an empty namespace adds nothing to the built assembly.
-namespace ConstDeclarations { }
 namespace CrypIni { }
 namespace DAO { }
 namespace DG3VTest { }
@@ -68,7 +67,6 @@ namespace Torlavo.Fonction { }
 namespace Torlavo.FonctionCrypt { }
 namespace Torlavo.FonctionCrypt_V2 { }
 namespace Torlavo.Fonction_Administration { }
-namespace Torlavo.Fonction_Communes.C_Code_Calcul { }
 namespace Torlavo.Fonction_Communes.C_Fonction_Add_In { }
 namespace Torlavo.Fonction_Communes.C_Fonction_Div { }
 namespace Torlavo.Fonction_Communes.C_Fonction_Dossier { }
@@ -78,6 +76,7 @@ namespace Torlavo.Fonction_Communes.C_Fonction_Metier { }
 namespace Torlavo.Fonction_Communes.C_Fonction_OpenXML { }
 namespace Torlavo.Fonction_Communes.C_Fonction_Pref_Crypt { }
 namespace Torlavo.Fonction_Communes.C_Fonction_string { }
+namespace Torlavo.Fonction_Liees_Appli { }
 namespace Torlavo.Fonction_Communes.C_Fonction_wb_O_DataGrid { }
 namespace Torlavo.Fonction_Communes.C_Lancer_Appli_Externe { }
 namespace Torlavo.Fonction_Communes.C_Masquage { }
@@ -101,7 +100,7 @@ namespace Torlavo.Fonction_Projet { }
 namespace Torlavo.Fonction_Up_Date { }
 namespace Torlavo.Fonctions_Communes.Modules_Partagees { }
 namespace Torlavo.Fonctions_Dev.Emissions { }
-namespace Torlavo.Fonctions_Modules { }
+namespace Torlavo.Fonctions_DiversesTorlavo { }
 namespace Torlavo.Form_DPE.Classe { }
 namespace Torlavo.Form_DPE.Global { }
 namespace Torlavo.Form_acceil.UserControl { }
@@ -135,6 +134,7 @@ namespace Torlavo.SSII { }
 namespace Torlavo.ScriptVBN { }
 namespace Torlavo.Simplification { }
 namespace Torlavo.Structure_DPE { }
+namespace Torlavo.Structures { }
 namespace Torlavo.TableDIAGNOCOM { }
 namespace Torlavo.Theme { }
 namespace Torlavo.ToolTorlavoCheckUp { }
@@ -152,11 +152,7 @@ namespace Torlavo.Virtualisation.Virtualisation_2012 { }
 namespace Torlavo.VisualSetup { }
 namespace Torlavo.WS_ADEME { }
 namespace Torlavo.generic { }
-namespace Torlavo.imports { }
-namespace Torlavo.mDPE_2020_ADEME.FonctionsMenagees { }
-namespace Torlavo.mDPE_2020_ADEME.Http.Auth0 { }
 namespace Torlavo.mDPE_2020_ADEME.LogsHistorique { }
-namespace Torlavo.mDPE_2020_ADEME.Model { }
 namespace Torlavo.mDPE_2020_ADEME.Tabs { }
 namespace TorlavoAdomeBd { }
 namespace VDOC_API { }
