@@ -105,6 +105,8 @@ Partial Class Frm_TORLAVO_WebDAV
         Call Afficher_TORLAVOCloud()
     End Sub
     Private Sub Frm_TORLAVO_Synchro_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        ' The tray icon leaves with the window.
+        NotifyIcon_TORLAVOCloud.Visible = False
     End Sub
     Public Sub Affichage_Systray()
         ' The status text is taken from the label's Tag.

@@ -84,7 +84,13 @@ namespace Torlavo.Fonction_Communes
         /// </summary>
         /// <param name="_Type">Le type de zone pour lequel le nom du répertoire est généré.</param>
         /// <returns>Le chemin d'accès complet du répertoire temporaire.</returns>
-        public static string Nom_Repertoire_Temporaire_unique_zone_echange(Nom_Repertoire_Temporaire_Type _Type) { return null; }
+        public static string Nom_Repertoire_Temporaire_unique_zone_echange(Nom_Repertoire_Temporaire_Type _Type)
+        {
+            // <temp>\TORLAVO is the root (Racine); each call names a new folder under the zone's own.
+            string racine = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "TORLAVO");
+            if (_Type == Nom_Repertoire_Temporaire_Type.Racine) return racine;
+            return System.IO.Path.Combine(racine, _Type.ToString().TrimStart('_'), System.Guid.NewGuid().ToString("N"));
+        }
         #endregion
 
         #region  ========================= SWITCH =========================
