@@ -35,7 +35,11 @@ Class FrameParam_LaboAmiante
     End Sub
 
     Private Sub FrameParam_LaboAmiante_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-
+        ' The record handed in is shown as saved.
+        Txt_BD_Labo_Amiante_Nom.Text = _Liste_Donnees_Labo_Amiante.nom
+        Txt_BD_Labo_Amiante_CofraqSiret.Text = _Liste_Donnees_Labo_Amiante.COFRAQ
+        Txt_BD_Labo_Amiante_Adresse.Text = _Liste_Donnees_Labo_Amiante.adresse
+        Txt_BD_Labo_Amiante_CpVille.Text = _Liste_Donnees_Labo_Amiante.CP_VILLE
     End Sub
 
 #End Region
@@ -43,7 +47,10 @@ Class FrameParam_LaboAmiante
 #Region "Fonction base de donnéees"
 
     Private Sub Actualiser_class(ByRef _class As C_Donnees_Labo_Amiante)
-
+        _class.nom = Txt_BD_Labo_Amiante_Nom.Text
+        _class.COFRAQ = Txt_BD_Labo_Amiante_CofraqSiret.Text
+        _class.adresse = Txt_BD_Labo_Amiante_Adresse.Text
+        _class.CP_VILLE = Txt_BD_Labo_Amiante_CpVille.Text
     End Sub
 
 #End Region
@@ -51,12 +58,14 @@ Class FrameParam_LaboAmiante
 #Region "Fonctions interface graphique"
 
     Private Sub Btn_Valider_Click(sender As Object, e As EventArgs) Handles Btn_Valider.Click
-
+        Actualiser_class(_Liste_Donnees_Labo_Amiante)
     End Sub
 
 
     Private Sub Btn_Valider_et_fermer_Click(sender As Object, e As EventArgs) Handles Btn_Valider_et_fermer.Click
-
+        Actualiser_class(_Liste_Donnees_Labo_Amiante)
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
     End Sub
 #End Region
 

@@ -6,7 +6,10 @@ Partial Class FrameParam_LaboCREP
     'Form remplace la méthode Dispose pour nettoyer la liste des composants.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
     End Sub
 
     'Requise par le Concepteur Windows Form
@@ -17,6 +20,53 @@ Partial Class FrameParam_LaboCREP
     'Ne la modifiez pas à l'aide de l'éditeur de code.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.VLabel38 = New System.Windows.Forms.Label
+        Me.Txt_BD_Labo_CREP_Nom = New System.Windows.Forms.TextBox
+        Me.VLabel39 = New System.Windows.Forms.Label
+        Me.Txt_BD_Labo_CREP_Contcat = New System.Windows.Forms.TextBox
+        Me.VLabel40 = New System.Windows.Forms.Label
+        Me.Txt_BD_Labo_CREP_Adresse = New System.Windows.Forms.TextBox
+        Me.Btn_Valider = New VIBlend.WinForms.Controls.vButton
+        Me.Btn_Valider_et_fermer = New VIBlend.WinForms.Controls.vButton
+        Me.SuspendLayout()
+        Me.VLabel38.Location = New System.Drawing.Point(12, 15)
+        Me.VLabel38.Size = New System.Drawing.Size(150, 20)
+        Me.VLabel38.Text = "Nom"
+        Me.Txt_BD_Labo_CREP_Nom.Location = New System.Drawing.Point(170, 12)
+        Me.Txt_BD_Labo_CREP_Nom.Size = New System.Drawing.Size(300, 20)
+        Me.Txt_BD_Labo_CREP_Nom.Name = "Txt_BD_Labo_CREP_Nom"
+        Me.Controls.Add(Me.VLabel38)
+        Me.Controls.Add(Me.Txt_BD_Labo_CREP_Nom)
+        Me.VLabel39.Location = New System.Drawing.Point(12, 43)
+        Me.VLabel39.Size = New System.Drawing.Size(150, 20)
+        Me.VLabel39.Text = "Contact"
+        Me.Txt_BD_Labo_CREP_Contcat.Location = New System.Drawing.Point(170, 40)
+        Me.Txt_BD_Labo_CREP_Contcat.Size = New System.Drawing.Size(300, 20)
+        Me.Txt_BD_Labo_CREP_Contcat.Name = "Txt_BD_Labo_CREP_Contcat"
+        Me.Controls.Add(Me.VLabel39)
+        Me.Controls.Add(Me.Txt_BD_Labo_CREP_Contcat)
+        Me.VLabel40.Location = New System.Drawing.Point(12, 71)
+        Me.VLabel40.Size = New System.Drawing.Size(150, 20)
+        Me.VLabel40.Text = "Coordonnées"
+        Me.Txt_BD_Labo_CREP_Adresse.Location = New System.Drawing.Point(170, 68)
+        Me.Txt_BD_Labo_CREP_Adresse.Size = New System.Drawing.Size(300, 20)
+        Me.Txt_BD_Labo_CREP_Adresse.Name = "Txt_BD_Labo_CREP_Adresse"
+        Me.Controls.Add(Me.VLabel40)
+        Me.Controls.Add(Me.Txt_BD_Labo_CREP_Adresse)
+        Me.Btn_Valider.Location = New System.Drawing.Point(170, 104)
+        Me.Btn_Valider.Size = New System.Drawing.Size(145, 28)
+        Me.Btn_Valider.Name = "Btn_Valider"
+        Me.Btn_Valider.Text = "Valider"
+        Me.Controls.Add(Me.Btn_Valider)
+        Me.Btn_Valider_et_fermer.Location = New System.Drawing.Point(325, 104)
+        Me.Btn_Valider_et_fermer.Size = New System.Drawing.Size(145, 28)
+        Me.Btn_Valider_et_fermer.Name = "Btn_Valider_et_fermer"
+        Me.Btn_Valider_et_fermer.Text = "Valider et fermer"
+        Me.Controls.Add(Me.Btn_Valider_et_fermer)
+        Me.ClientSize = New System.Drawing.Size(490, 144)
+        Me.Name = "FrameParam_LaboCREP"
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
     End Sub
     Friend WithEvents Txt_BD_Labo_CREP_Adresse As System.Windows.Forms.TextBox
     Friend WithEvents Txt_BD_Labo_CREP_Contcat As System.Windows.Forms.TextBox
