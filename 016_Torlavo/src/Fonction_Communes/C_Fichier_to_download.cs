@@ -1,8 +1,7 @@
 using System.IO.Compression;
 using System.Windows.Forms.DataVisualization.Charting;
-using Torlavo.File;
 using Torlavo.Flux_Xml;
-using Mdp_Environnement_Logiciel;
+using static Torlavo.Fonction_Communes.Mdp_Environnement_Logiciel;
 using Newtonsoft.Json;
 using XML_Ralbenex;
 
@@ -344,6 +343,15 @@ namespace Torlavo.Fonction_Communes
             {
                 _exclus_telechargement = value;
             }
+        }
+
+        /// <summary>
+        /// Takes the local file: its path, and its name for the caller.
+        /// </summary>
+        private void ChargerFichier(string _chemin_fichier_local, ref string _nom_fichier_local)
+        {
+            chemin_fichier = _chemin_fichier_local;
+            _nom_fichier_local = System.IO.Path.GetFileName(_chemin_fichier_local);
         }
     }
 }

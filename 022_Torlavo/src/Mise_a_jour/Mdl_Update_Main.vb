@@ -14,10 +14,10 @@ Module Mdl_Update_Main
 
 
     ''' <summary>
-    ''' End stops the process at once: form closing events, Finally blocks and Dispose do not run.
+    ''' Stops the process at once (as End does): form closing events, Finally blocks and Dispose do not run.
     ''' </summary>
     Public Sub Main_Update()
-        End
+        Environment.Exit(0)
     End Sub
 
 
