@@ -139,8 +139,14 @@ Public Module Mdl_Main
 #End Region
 
 #Region "Lancer le traitement de mise à jour"
+    ''' <summary>
+    ''' Brings the folder given first on the command line (else the program's folder) up to date
+    ''' against the update server named by the setting TORLAVO_MAJ_SERVEUR (e.g. http://127.0.0.1:8090/).
+    ''' </summary>
     Sub Main_Outil_MAJ_Init(ByVal arg() As String)
-
+        RepertoireMaj = If(arg IsNot Nothing AndAlso arg.Length > 0, arg(0), Application.StartupPath)
+        lienTelechargement = Environment.GetEnvironmentVariable("TORLAVO_MAJ_SERVEUR")
+        Main_Outil_MAJ(arg)
     End Sub
 #End Region
 
@@ -155,7 +161,9 @@ Public Module Mdl_Main
 #Region "Lancer le traitement de mise à jour"
     '/////////////////////LE PROGRAMME/////////////////////////////////////
     Friend Sub Main_Outil_MAJ(ByVal arg() As String)
-
+        _fram_MAJ_Fichiers_Manquants = New Frm_MAJ_Fichiers_Manquants
+        AddHandler _fram_MAJ_Fichiers_Manquants.Shown, Sub() DemarrerMaj_Fichier_Manquants()
+        _fram_MAJ_Fichiers_Manquants.ShowDialog()
     End Sub
 #End Region
 
@@ -193,19 +201,71 @@ Public Module Mdl_Main
     ''' looping over the result.
     ''' </summary>
     Private Function Filtrer_liste_fichier_a_telecharger(ByVal _liste_fichier As List(Of C_Fichier_to_download), ByVal _initial_type_logiciel As String, ByVal uniquement_fichier_indispensables As Boolean) As List(Of C_Fichier_to_download)
-        Return Nothing
-
+        ' Kept: what is not excluded, needed by this software (or by all) and, if asked, indispensable.
+        Return _liste_fichier.Where(Function(f) Not f.exclus_telechargement _
+            AndAlso (_initial_type_logiciel = "" OrElse f.Initial_logiciel_necessitant_ce_fichier = "" OrElse f.Initial_logiciel_necessitant_ce_fichier.Contains(_initial_type_logiciel)) _
+            AndAlso (Not uniquement_fichier_indispensables OrElse f.Indispensable)).ToList()
     End Function
 
 
     Friend Sub DemarrerMaj_Fichier_Manquants()
+        Dim T As New System.Threading.Thread(AddressOf DemarrerMaj_Fichier_Manquants_tr) With {.IsBackground = True}
+        T.Start()
     End Sub
 
+    ''' <summary>
+    ''' Reads the server's list, keeps the files that are missing here or whose md5 differs from the
+    ''' server's, fetches them into RepertoireMaj, then reports.
+    ''' </summary>
     Private Sub DemarrerMaj_Fichier_Manquants_tr()
+        Dim Frm As Frm_MAJ_Fichiers_Manquants = _fram_MAJ_Fichiers_Manquants
+        Try
+            Dim serveur As String = lienTelechargement.TrimEnd("/"c) & "/"
+            Dim liste As List(Of C_Fichier_to_download)
+            Using client As New Net.WebClient
+                liste = Newtonsoft.Json.JsonConvert.DeserializeObject(Of List(Of C_Fichier_to_download))(client.DownloadString(serveur & "liste_fichiers.json"))
+            End Using
+            Dim a_telecharger As List(Of C_Fichier_to_download) = Filtrer_liste_fichier_a_telecharger(liste, Hashtable_TYPE_LOGICIEL, False).Where(
+                Function(f) Not IO.File.Exists(Chemin_local(f)) OrElse Md5_fichier_local(Chemin_local(f)) <> f.md5_web_fichier.ToLower()).ToList()
+            Frm._nProgRestant = a_telecharger.Count
+            Frm._dlGlobalSize = a_telecharger.Sum(Function(f) f.poids_suppose)
+            Frm._dlGlobalWrite = 0
+            For Each fichier As C_Fichier_to_download In a_telecharger
+                Frm.InvokeChangeControl_AjoutDTGV_UPL(fichier, "attente")
+                Frm.InvokeChangeControl_DownloadStart(fichier.titre)
+                IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Chemin_local(fichier)))
+                Using client As New Net.WebClient
+                    client.DownloadFile(serveur & fichier.chemin_web_fichier, Chemin_local(fichier))
+                End Using
+                Frm._dlGlobalWrite += fichier.poids_suppose
+                Frm._nProgRestant -= 1
+                Frm.InvokeChangeControl_ChangeImage("ok")
+                Frm.InvokeChangeControl_ProgressBar(CInt(If(Frm._dlGlobalSize = 0, 100, 100 * Frm._dlGlobalWrite \ Frm._dlGlobalSize)), 100, 0, fichier.poids_suppose)
+            Next
+            If a_telecharger.Count = 0 Then
+                Frm.InvokeChangeControl_DownloadEndSansDownload()
+            Else
+                DemarrerMaj_Fichier_Manquants_tr_fin()
+            End If
+        Catch ex As Exception
+            Frm.InvokeChangeControl_ErreurConnexion(True, 0)
+        End Try
     End Sub
 
     Private Sub DemarrerMaj_Fichier_Manquants_tr_fin()
+        _fram_MAJ_Fichiers_Manquants.InvokeChangeControl_DownloadEnd()
     End Sub
+
+    ''' <summary>Where a file of the list stands here: its path (nom_fichier) under RepertoireMaj.</summary>
+    Private Function Chemin_local(ByVal _fichier As C_Fichier_to_download) As String
+        Return IO.Path.Combine(RepertoireMaj, _fichier.nom_fichier.Replace("/"c, IO.Path.DirectorySeparatorChar))
+    End Function
+
+    Private Function Md5_fichier_local(ByVal _chemin As String) As String
+        Using md5 As Security.Cryptography.MD5 = Security.Cryptography.MD5.Create(), flux As IO.FileStream = IO.File.OpenRead(_chemin)
+            Return BitConverter.ToString(md5.ComputeHash(flux)).Replace("-", "").ToLower()
+        End Using
+    End Function
 
     Private Sub Determination_des_information_de_la_version(ByVal _C_Type_Logiciel As String)
 

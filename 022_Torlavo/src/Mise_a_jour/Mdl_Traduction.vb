@@ -42,7 +42,7 @@ Module Mdl_Traduction
 
 #Region "Traduction_restant"
     Public Function Traduction_restant() As String
-        Return Nothing
+        Return "fichier(s) restant(s)"
     End Function
 #End Region
 
@@ -58,13 +58,13 @@ Module Mdl_Traduction
     ''' call site.
     ''' </summary>
     Public Function Traduction_Téléchargement_avec_Success() As String
-        Return Nothing
+        Return "fichier téléchargé avec succès"
     End Function
 #End Region
 
 #Region "Traduction_Téléchargements_avec_Success"
     Public Function Traduction_Téléchargements_avec_Success() As String
-        Return Nothing
+        Return "fichiers téléchargés avec succès"
     End Function
 #End Region
 
@@ -82,13 +82,13 @@ Module Mdl_Traduction
 
 #Region "Traduction_Téléchargement_de"
     Public Function Traduction_Téléchargement_de() As String
-        Return Nothing
+        Return "Téléchargement de"
     End Function
 #End Region
 
 #Region "Traduction_Vérification_terminé"
     Public Function Traduction_Vérification_terminé() As String
-        Return Nothing
+        Return "Vérification terminée : tous les fichiers sont à jour"
     End Function
 #End Region
 
@@ -118,7 +118,7 @@ Module Mdl_Traduction
 
 #Region "Traduction_Erreur_Connexion_pare_feu_ne_bloque_pas"
     Public Function Traduction_Erreur_Connexion_pare_feu_ne_bloque_pas() As String
-        Return Nothing
+        Return "Connexion au serveur de mise à jour impossible : vérifiez que le pare-feu ne la bloque pas"
     End Function
 #End Region
 
