@@ -105,6 +105,9 @@ namespace Torlavo.Fonction_Communes
             exclus_telechargement = _C_Fichier_to_download.exclus_telechargement;
         }
 
+        /// <summary>The file name of a local path (ChargerFichier is declared nowhere else in this form).</summary>
+        private static void ChargerFichier(string chemin, ref string nom) { nom = System.IO.Path.GetFileName(chemin); }
+
         /// <summary>
         /// Takes the file name from ChargerFichier on the local path. Title, size and annex mode
         /// keep their default values.
@@ -343,15 +346,6 @@ namespace Torlavo.Fonction_Communes
             {
                 _exclus_telechargement = value;
             }
-        }
-
-        /// <summary>
-        /// Takes the local file: its path, and its name for the caller.
-        /// </summary>
-        private void ChargerFichier(string _chemin_fichier_local, ref string _nom_fichier_local)
-        {
-            chemin_fichier = _chemin_fichier_local;
-            _nom_fichier_local = System.IO.Path.GetFileName(_chemin_fichier_local);
         }
     }
 }

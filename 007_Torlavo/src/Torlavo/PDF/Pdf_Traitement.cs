@@ -69,7 +69,7 @@ public class Pdf_Traitement
 	}
 
 	[MethodImpl(MethodImplOptions.NoInlining)]
-	private void AddText_tr(string[] watermarkText, BaseFont watermarkFont = null, float watermarkFontSize = 48f, Color watermarkFontColor = null, float watermarkFontOpacity = 0.3f, float watermarkRotation = 56f, string watermarkposition_string = "", float watermarkposition_x = 0f, float watermarkposition_y = 0f)
+	private void AddText_tr(string[] watermarkText, BaseFont watermarkFont = null, float watermarkFontSize = 48f, BaseColor watermarkFontColor = null, float watermarkFontOpacity = 0.3f, float watermarkRotation = 56f, string watermarkposition_string = "", float watermarkposition_x = 0f, float watermarkposition_y = 0f)
 	{
 	}
 
@@ -91,10 +91,19 @@ public class Pdf_Traitement
 	}
 
 	/// <summary>
-	/// The body is empty, so no file is written at the destination.
+	/// Writes the image alone on one page of its own size.
 	/// </summary>
 	[MethodImpl(MethodImplOptions.NoInlining)]
 	public void ConvertImageToPDF(string imgPath, string dstFilename)
 	{
+		Image image = Image.GetInstance(imgPath);
+		using (System.IO.FileStream flux = new System.IO.FileStream(dstFilename, System.IO.FileMode.Create))
+		{
+			Document document = new Document(new Rectangle(image.Width, image.Height), 0, 0, 0, 0);
+			PdfWriter.GetInstance(document, flux);
+			document.Open();
+			document.Add(image);
+			document.Close();
+		}
 	}
 }
