@@ -3,11 +3,13 @@ Imports Torlavo.MsOutlook
 Imports Torlavo.Param
 Imports Torlavo.Virtualisation
 Imports Torlavo.Mise_a_jour
+Imports Torlavo.Fonction_LDiag
 
 ''' <summary>
 ''' Parts 003 and 022 (issue 7): the settings screens; the Outlook mail through the Outlook stand-in (stubs/Outlook),
 ''' whose sent mails land as .eml files in the outbox folder of the setting TORLAVO_BOITE_ENVOI; the updater against
-''' the update server stand-in (stubs/UpdateServer/server.py), started on a free port over a fresh folder.
+''' the update server stand-in (stubs/UpdateServer/server.py), started on a free port over a fresh folder; the
+''' activation window against the licence server stand-in (stubs/LicenceServer/server.py), which refuses every licence.
 ''' </summary>
 Public Class Issue07Tests
     Implements IDisposable
@@ -123,6 +125,32 @@ Public Class Issue07Tests
         Dim fenetre As Frm_MAJ_Fichiers_Manquants = Mettre_a_jour(dossier)
         Assert.StartsWith("Connexion au serveur de mise à jour impossible", fenetre.LlConnectSuccess.Text)
         Assert.Equal(0, fenetre.DTGV_UPL.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Une_licence_inconnue_est_refusee_par_l_ecran_d_activation()
+        Dim depot As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until File.Exists(Path.Combine(depot, "Torlavo.sln"))
+            depot = Path.GetDirectoryName(depot)
+        Loop
+        Dim serveur As Process = Process.Start(New ProcessStartInfo("python3", $"""{Path.Combine(depot, "stubs", "LicenceServer", "server.py")}""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Environment.SetEnvironmentVariable("TORLAVO_LICENCE_SERVEUR", "http://127.0.0.1:" & serveur.StandardOutput.ReadLine() & "/")
+        Try
+            Using ecran As New Frm_ActivationV3
+                ecran.Show()
+                Assert.False(ecran.btn_continuer.Enabled)
+                ecran.TextSerie1.Text = "abcd" : ecran.TextSerie2.Text = "EFGH" : ecran.TextSerie3.Text = "IJKL"
+                ecran.TextSerie4.Text = "MNOP" : ecran.TextSerie5.Text = "QRST"
+                ecran.btn_chercher_serie.PerformClick()
+                Assert.Equal("/licence?serie=ABCD-EFGH-IJKL-MNOP-QRST", serveur.StandardOutput.ReadLine())
+                Assert.False(ecran.btn_continuer.Enabled)
+                Assert.False(ecran.pic_num_serie_valide.Visible)
+                Assert.Equal("Numéro de série inconnu : la licence est refusée.", ecran.TextDescription.Text)
+                Assert.Equal("", C_CGlicencePersonnalise.Num_serie)
+            End Using
+        Finally
+            serveur.Kill()
+        End Try
     End Sub
 
 End Class

@@ -1,8 +1,12 @@
 Imports System.Security.Cryptography
 Imports Torlavo.Fonction_Communes
+Imports Newtonsoft.Json.Linq
 
 Namespace Fonction_LDiag
 Friend Class Frm_ActivationV3
+    ''' <summary>The serial number typed in the five boxes, joined by dashes.</summary>
+    Private _num_serie As String = ""
+
     Public Sub New()
 
         ' Cet appel est requis par le concepteur.
@@ -62,7 +66,17 @@ Friend Class Frm_ActivationV3
     End Sub
 
     Private Sub btn_chercher_serie_Click(sender As Object, e As EventArgs) Handles btn_chercher_serie.Click
-
+        Call Construire_num_serie()
+        ' Only a licence that the licence server confirms opens Continue.
+        If tester_numero_serie() Then
+            Me.TextDescription.Text = C_CGlicencePersonnalise.Description
+            Me.pic_num_serie_valide.Visible = True
+            Me.btn_continuer.Enabled = True
+        Else
+            Me.TextDescription.Text = C_Traduction.T("fr", "Frm_Activation", "label_refus_text")
+            Me.pic_num_serie_valide.Visible = False
+            Me.btn_continuer.Enabled = False
+        End If
     End Sub
 
     Private Sub TextSerie1_KeyUp(sender As Object, e As KeyEventArgs) Handles TextSerie1.KeyUp
@@ -77,14 +91,35 @@ Friend Class Frm_ActivationV3
     End Sub
 
     Private Sub Construire_num_serie()
-
+        _num_serie = String.Join("-", {TextSerie1.Text, TextSerie2.Text, TextSerie3.Text, TextSerie4.Text, TextSerie5.Text}).ToUpper()
     End Sub
+
+    ''' <summary>
+    ''' Asks the licence server (setting TORLAVO_LICENCE_SERVEUR, e.g. http://127.0.0.1:8091/) about the
+    ''' serial number: True, and the licence recorded, only when it confirms it; False when it refuses it
+    ''' or cannot be reached.
+    ''' </summary>
     Private Function tester_numero_serie() As Boolean
-        Return True
+        Try
+            Dim reponse As JObject
+            Using client As New Net.WebClient
+                reponse = JObject.Parse(client.DownloadString(Environment.GetEnvironmentVariable("TORLAVO_LICENCE_SERVEUR").TrimEnd("/"c) & "/licence?serie=" & Uri.EscapeDataString(_num_serie)))
+            End Using
+            If reponse.Value(Of Boolean)("valide") Then
+                C_CGlicencePersonnalise.Num_serie = _num_serie
+                C_CGlicencePersonnalise.Description = reponse.Value(Of String)("description")
+                C_CGlicencePersonnalise.mployeur = reponse.Value(Of String)("employeur")
+                Return True
+            End If
+        Catch ex As Exception
+            Message_erreur("tester_numero_serie", ex, 1)
+        End Try
+        Return False
     End Function
 
     Private Sub btn_continuer_Click(sender As Object, e As EventArgs) Handles btn_continuer.Click
-
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
     End Sub
 
     Private Sub option_num_serie_CheckedChanged(sender As Object, e As EventArgs)
