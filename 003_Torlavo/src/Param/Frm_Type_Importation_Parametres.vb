@@ -13,7 +13,7 @@ Friend Class Frm_Type_Importation_Parametres
         InitializeComponent()
         ' Must follow InitializeComponent, which creates the controls. The language is read only
         ' here, so a later language change does not reach an open form.
-        Traduction(Torlavo.Fonction_Communes.Mdl_langue.Langue_En_cours.Lc_Actuelle)
+        Traduction(Torlavo.Fonction_Communes.C_Langues_Logiciel.Langue_Programme)
         ' Ajoutez une initialisation quelconque après l'appel InitializeComponent().
 
     End Sub

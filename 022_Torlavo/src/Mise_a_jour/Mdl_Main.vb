@@ -197,8 +197,7 @@ Public Module Mdl_Main
     End Sub
 
     ''' <summary>
-    ''' As shown this returns Nothing, not an empty list, so a caller must test for Nothing before
-    ''' looping over the result.
+    ''' The files of the list that this software is to have (a new list; the one given is left as it is).
     ''' </summary>
     Private Function Filtrer_liste_fichier_a_telecharger(ByVal _liste_fichier As List(Of C_Fichier_to_download), ByVal _initial_type_logiciel As String, ByVal uniquement_fichier_indispensables As Boolean) As List(Of C_Fichier_to_download)
         ' Kept: what is not excluded, needed by this software (or by all) and, if asked, indispensable.

@@ -22,7 +22,7 @@ Module Mdl_Traduction
 
 #Region "Traduction_Vitesse"
     ''' <summary>
-    ''' As shown these functions return Nothing. VB's &amp; operator treats Nothing as an empty
+    ''' These functions give the French text; those with none return Nothing. VB's &amp; operator treats Nothing as an empty
     ''' string, but calling a String method on the result throws NullReferenceException.
     ''' </summary>
     Public Function Traduction_Vitesse() As String
