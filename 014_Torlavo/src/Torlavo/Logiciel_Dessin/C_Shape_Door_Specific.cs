@@ -11,7 +11,7 @@ namespace Torlavo.Logiciel_Dessin
     /// Classe pour la porte coulissante seule
     /// </summary>
 
-    class C_Shape_Door_Specific : C__Sketch_Base_Shape
+    partial class C_Shape_Door_Specific : C__Sketch_Base_Shape
     {
 
         // Variables privées

@@ -7,7 +7,7 @@ namespace Torlavo.Logiciel_Dessin
     /// <summary>
     /// A layer holds its shapes together with several derived subsets and a list of deleted shapes.
     /// </summary>
-    class C_Sketch_Layer
+    partial class C_Sketch_Layer
     {
             private string _Name_Value;
             private List<C__Sketch_Base_Shape> _Lst_Shapes;

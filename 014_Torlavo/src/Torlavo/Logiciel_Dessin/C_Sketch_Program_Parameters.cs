@@ -9,7 +9,7 @@ namespace Torlavo.Logiciel_Dessin
     /// construction, and the DefaultSketchParameters setter acts on that form directly, so the form
     /// must be set before any tool is assigned.
     /// </summary>
-    internal class C_Sketch_Program_Parameters
+    internal partial class C_Sketch_Program_Parameters
     {
         vButton _Last_SelectedButton;
         vButton _ProgramDefaultSelectedButton;

@@ -13,7 +13,7 @@ namespace Torlavo.Logiciel_Dessin
     /// methods are empty virtuals here, so a derived shape that does not override them draws
     /// nothing and accepts every point.
     /// </summary>
-    class C__Sketch_Base_Shape
+    partial class C__Sketch_Base_Shape
     {
         #region "Déclaration de variables publique temporaire"
 
@@ -149,7 +149,7 @@ namespace Torlavo.Logiciel_Dessin
             set { _Width = value; }
         }
 
-        public List<Point> Points_List
+        public List<Point> Points
         {
             get { return _Points_List; }
             set { _Points_List = value; }
@@ -956,9 +956,29 @@ namespace Torlavo.Logiciel_Dessin
         }
 
 
+        /// <summary>
+        /// Bounds of the points: X_Min..Y_Max and the corners MinP1 (top left) and MaxP1 (bottom right).
+        /// </summary>
         public virtual void Calculate_MinMax_Coordinates()
         {
-
+            if (this.Points == null || this.Points.Count == 0)
+                return;
+            int xmin = int.MaxValue, ymin = int.MaxValue, xmax = int.MinValue, ymax = int.MinValue;
+            foreach (Point p in this.Points)
+            {
+                xmin = Math.Min(xmin, p.X);
+                ymin = Math.Min(ymin, p.Y);
+                xmax = Math.Max(xmax, p.X);
+                ymax = Math.Max(ymax, p.Y);
+            }
+            this.X_Min = xmin;
+            this.Y_Min = ymin;
+            this.X_Max = xmax;
+            this.Y_Max = ymax;
+            this.Width = xmax - xmin;
+            this.Height = ymax - ymin;
+            this.MinP1 = new Point(xmin, ymin);
+            this.MaxP1 = new Point(xmax, ymax);
         }
 
         /// <summary>

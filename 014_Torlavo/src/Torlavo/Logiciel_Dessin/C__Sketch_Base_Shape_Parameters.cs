@@ -7,7 +7,7 @@ namespace Torlavo.Logiciel_Dessin
     /// Drawing style shared by shapes: line, colours, dash style and text settings. Each shape
     /// draws from its own instance.
     /// </summary>
-    internal class C__Sketch_Base_Shape_Parameters
+    internal partial class C__Sketch_Base_Shape_Parameters
     {
         /// <summary>
         /// Pramètres communs-------------

@@ -55,7 +55,17 @@ namespace Torlavo.Logiciel_Dessin
             Portes_Coulissantes,
             Portes_Garage,
             Portes_Vide,
-            Portes_CoulissantesDouble
+            Portes_CoulissantesDouble,
+            // The names the door shapes and the 2D components use: the five above, then the
+            // kinds only they name, and no door at all.
+            SLIDING = Portes_Coulissantes,
+            GARAGE = Portes_Garage,
+            EMPTY_SPACE = Portes_Vide,
+            SLIDING_DOUBLE = Portes_CoulissantesDouble,
+            OPEN_SPACE,
+            SEPARATION,
+            THERMAL_BREAK,
+            No_Porte
         }
 
 

@@ -16,7 +16,7 @@ namespace Torlavo.Logiciel_Dessin
     /// Room outline loaded from outside, stored in metres in the transformed lists and turned into
     /// pixels only when drawn. Its style is chosen by markers in the room name.
     /// </summary>
-    class C_Shape_Imported_Room : C__Sketch_Base_Shape
+    partial class C_Shape_Imported_Room : C__Sketch_Base_Shape
     {
         private bool _Is_Rotated = false;
         private bool _Is_Lined = false;
