@@ -14,3 +14,4 @@ using System.Runtime.InteropServices;
 [assembly: ComVisible(false)]
 [assembly: InternalsVisibleTo("Torlavo.Tests.CS")]
 [assembly: InternalsVisibleTo("Part014Triangulation")]
+[assembly: InternalsVisibleTo("Part014Plan")]

@@ -4,6 +4,7 @@ using System.Linq;
 using System.Windows.Forms;
 using Torlavo.Fonction_Communes;
 using Torlavo.lib.Carrez;
+using Torlavo.Logiciel_Dessin;
 using Torlavo.Triangulation;
 using TriangleNet;
 using TriangleNet.Geometry;
@@ -19,6 +20,90 @@ namespace Torlavo.Tests.Part014
             var g = new InputGeometry();
             for (int i = 0; i < xy.Length; i += 2) g.AddPoint(xy[i], xy[i + 1]);
             return g;
+        }
+
+        private static C__Sketch_Base_Shape Forme(C__Sketch_Base_Shape forme, params int[] xy)
+        {
+            for (int i = 0; i + 1 < xy.Length; i += 2)
+            {
+                var pt = new Point(xy[i], xy[i + 1]);
+                forme.Add_Point(ref pt);
+            }
+            return forme;
+        }
+
+        // Draws the plan's one layer through the plan save and reads the image back.
+        private static Bitmap Enregistrer(C_Sketch_Layer calque, bool carrez)
+        {
+            Color fond = Color.White;
+            var plan = new C_Sketch_Properties(100, 200, 96, 96, 1.0, ref fond, "m");
+            plan.Layers_List.Add(calque);
+            var controle = new Ctrl_Image { Sketch_Properties = plan };
+            string dossier = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "plan014_" + System.Guid.NewGuid().ToString("N"));
+            System.IO.Directory.CreateDirectory(dossier);
+            Mdl_Plan_FonctionsPublics.Enregistrer_ImagesFromCalques(dossier, ref controle, carrez);
+            using (var image = new Bitmap(System.IO.Path.Combine(dossier, calque.Name_Value + ".png")))
+                return new Bitmap(image);
+        }
+
+        private static bool Noir(Bitmap b, int x, int y) => b.GetPixel(x, y).GetBrightness() < 0.5f;
+
+        [Fact]
+        public void A_plan_is_drawn_from_its_shapes_and_saved_as_an_image()
+        {
+            var noms = new C__Sketch_Base_Shape_Names();
+            var calque = new C_Sketch_Layer("PLAN");
+            calque.Lst_Shapes.Add(Forme(new C_Shape_Line(noms.F_Ligne), 20, 50, 180, 50));
+            calque.Lst_Shapes.Add(Forme(new C_Shape_Wall_Simple(noms.F_MurSimple), 100, 10, 120, 90));
+            // A shape still being drawn is left out of the image.
+            var enCours = new C_Shape_Line(noms.F_Ligne);
+            enCours.Points.AddRange(new[] { new Point(20, 80), new Point(90, 80) });
+            calque.Lst_Shapes.Add(enCours);
+
+            using (Bitmap image = Enregistrer(calque, false))
+            {
+                Assert.Equal(new Size(200, 100), image.Size);
+                Assert.True(Noir(image, 50, 50));
+                Assert.True(Noir(image, 100, 30) && Noir(image, 120, 30) && Noir(image, 110, 10));
+                Assert.False(Noir(image, 110, 30));
+                Assert.False(Noir(image, 50, 80));
+            }
+        }
+
+        [Fact]
+        public void The_Carrez_surface_of_a_room_is_drawn_only_when_asked_for()
+        {
+            var noms = new C__Sketch_Base_Shape_Names();
+            default_values.adresse_location.Pt_sketch_Virtual = new Point(40, 90);
+            var piece = new C_Shape_Imported_Room(noms.F_Piece_importee) { NomPiece = "p " + C_Imported_Room_Type.Forme_interieures_carrez };
+            piece.Liste_de_points_apres_transformation = new List<Point> { new Point(0, 0), new Point(1, 0), new Point(1, 1) };
+            piece.Points.AddRange(piece.Liste_de_points_apres_transformation);
+            var calque = new C_Sketch_Layer("PIECES");
+            calque.Lst_Shapes.Add(piece);
+
+            using (Bitmap sans = Enregistrer(calque, false))
+            using (Bitmap avec = Enregistrer(calque, true))
+            {
+                Assert.False(Noir(sans, 93, 90));
+                Assert.True(Noir(avec, 93, 90));
+            }
+        }
+
+        [Fact]
+        public void Bounds_of_a_shape_and_the_handles_of_its_points()
+        {
+            var ligne = (C__Sketch_Base_Shape)Forme(new C_Shape_Line(new C__Sketch_Base_Shape_Names().F_Ligne), 30, 40, 10, 90, 50, 60);
+            Assert.Equal(new Point(10, 40), ligne.MinP1);
+            Assert.Equal(new Point(50, 90), ligne.MaxP1);
+            Assert.True(ligne.Test_Cursor_Between_Min_Max_Points(new Point(10, 90), 0));
+            Assert.False(ligne.Test_Cursor_Between_Min_Max_Points(new Point(9, 50), 0));
+            Assert.True(ligne.Is_Over_Edit_Zone(new Point(34, 44)));
+            Assert.False(ligne.Is_Over_Edit_Zone(new Point(36, 40)));
+            // A drag moves every point by the distance from where it started.
+            ligne.OldPt = new Point(0, 0);
+            ligne.Drag_Shape(new Point(5, -5));
+            Assert.Equal(new Point(15, 35), ligne.MinP1);
+            Assert.True(ligne.Is_Modified);
         }
 
         [Fact]

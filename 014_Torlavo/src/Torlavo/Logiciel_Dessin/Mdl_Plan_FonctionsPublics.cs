@@ -214,11 +214,11 @@ namespace Torlavo.Logiciel_Dessin
             return true;
         }
         /// <summary>
-        /// Returns null for any input, so callers must handle a null file name.
+        /// Name of the image file of a layer (a layer is named after its survey).
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)] public static string Creer_NomFichierCalque(string _Nom_Prestation)
         {
-            return default(string);
+            return _Nom_Prestation + ".png";
         }
         /// <summary>
         /// Returns null for any input.
@@ -573,16 +573,46 @@ namespace Torlavo.Logiciel_Dessin
                                             bool IS_Forcer_CARREZ, bool uniquement_xml)
         {
         }
+        /// <summary>
+        /// Saves each layer of the plan as an image in the folder _chemin. The Carrez surfaces
+        /// (imported rooms) are drawn when IS_Forcer_CARREZ is set, else only when the plan shows them.
+        /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static void Enregistrer_ImagesFromCalques(string _chemin, ref Ctrl_Image __Ctrl_Image, bool IS_Forcer_CARREZ)
         {
-            return;
+            List<C_Sketch_Layer> calques = __Ctrl_Image.Sketch_Properties.Layers_List;
+            for (int i = 0; i < calques.Count; i++)
+            {
+                Enregistrer_ImagesFromCalques_tr(System.IO.Path.Combine(_chemin, Creer_NomFichierCalque(calques[i].Name_Value)), i, ref __Ctrl_Image,
+                                                 IS_Forcer_CARREZ ? Redessiner_Forcer_surfaces.Mode_Forcer_surfaces : Redessiner_Forcer_surfaces.Mode_Auto);
+            }
         }
+        /// <summary>
+        /// Draws the shapes of one layer, hidden or not, on an image of the plan's size and
+        /// background, and saves it as PNG.
+        /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         static void Enregistrer_ImagesFromCalques_tr(string _chemin_fichier, int _index_Liste_Calques, ref Ctrl_Image __Ctrl_Image,
                                              Redessiner_Forcer_surfaces _Redessiner_Forcer_surfaces)
         {
-            return;
+            C_Sketch_Properties proprietes = __Ctrl_Image.Sketch_Properties;
+            C_Sketch_Program_Parameters parametres = __Ctrl_Image.Sketch_Program_Parameters;
+            C_Sketch_Layer calque = proprietes.Layers_List[_index_Liste_Calques];
+            bool surfaces = _Redessiner_Forcer_surfaces == Redessiner_Forcer_surfaces.Mode_Forcer_surfaces ||
+                            (_Redessiner_Forcer_surfaces == Redessiner_Forcer_surfaces.Mode_Auto && proprietes.Preview_Displayed_Surfaces);
+
+            using (Image image = proprietes.CreateEmptyImage(proprietes.Largeur_Bitmap, proprietes.Hauteur_Bitmap, proprietes.c_Sketch_Couleur_Fond,
+                                                             proprietes.ResolutionHoriz, proprietes.ResolutionVert))
+            using (Graphics g = Graphics.FromImage(image))
+            {
+                foreach (C__Sketch_Base_Shape forme in calque.Lst_Shapes)
+                {
+                    if (forme is C_Shape_Imported_Room && !surfaces)
+                        continue;
+                    forme.Draw_Shape(g, ref proprietes, ref parametres, calque.Name_Value, true);
+                }
+                image.Save(_chemin_fichier, System.Drawing.Imaging.ImageFormat.Png);
+            }
         }
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static void Sauvegarder_PlanProprietes_XML(C_Sketch_Properties __C_Sketch_Properties, string Chemin_fichier_config)
