@@ -62,6 +62,15 @@ namespace Torlavo.Control_Vblend
             _Hauteur_initiale = Hauteur_initiale;
         }
 
+        /// <summary>
+        /// Sizer of a window: its controls follow it (and their fonts with Ajuste_Polices) each
+        /// time the window is resized.
+        /// </summary>
+        public C_Sizer(Control conteneur, bool Ajuste_Polices = false, bool Forcer_Resize = false)
+        {
+            conteneur.Resize += (sender, e) => DoResize(conteneur, Ajuste_Polices, 1, Forcer_Resize);
+        }
+
         /// <summary>Records the children of the container (geometry and font size), recursively.</summary>
         public void ControleSizer_Ajouter_Controle_WidthHeight(Control conteneur)
         {
