@@ -107,6 +107,19 @@ namespace Torlavo.Tests.Part014
         }
 
         [Fact]
+        public void A_door_opening_angle_is_split_into_its_quarter_turn_and_refused_out_of_range()
+        {
+            var porte = new C_Shape_Door_Specific(new C__Sketch_Base_Shape_Names().F_Portes);
+            porte.opening_angle = 135;
+            Assert.Equal(90d, porte.StartAngle);
+            Assert.Equal(45d, porte.SweepAngle);
+            porte.opening_angle = 400;
+            Assert.Equal(135, porte.opening_angle);
+            // 0.1 m in millimetres, the unit in use.
+            Assert.Equal(100, porte.MINIMUM_ACCEPTABLE_HEIGHT);
+        }
+
+        [Fact]
         public void An_L_shaped_room_is_cut_into_triangles_covering_its_area()
         {
             var mesh = new Mesh();
