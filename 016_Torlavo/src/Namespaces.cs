@@ -156,6 +156,7 @@ namespace Torlavo.mDPE_2020_ADEME.Tabs { }
 namespace TorlavoAdomeBd { }
 namespace VDOC_API { }
 namespace WindowsApp2 { }
+namespace XML_Ralbenex.Commun_XML_Ralbenex.Actions { }
 namespace XML_Tchookit { }
 
 // Classes that files import with `using static` and that are declared nowhere in the suite; nothing of

@@ -28,6 +28,11 @@ namespace Torlavo.Virtualisation
         {
         }
 
+        // The payment under the names of the older invoice base (FACTURATION_PAIEMENT), which C__Dossier reads.
+        public string Clef { get => RéfPaiement; set => RéfPaiement = value; }
+        public string Designation { get => Type_Paiement; set => Type_Paiement = value; }
+        public string Montant_TTC { get => Quantite_payee.ToString(); set => Quantite_payee = Microsoft.VisualBasic.Conversion.Val(("" + value).Replace(",", ".")); }
+
         public Int64 No
         {
             get { return this._No; }

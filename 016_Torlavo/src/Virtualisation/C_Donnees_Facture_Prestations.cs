@@ -33,6 +33,21 @@ namespace Torlavo.Virtualisation
         {
         }
 
+        // The line under the names of the older invoice base (FACTURATION_PRESTATION), which C__Dossier
+        // reads and totals: its fields as texts, a comma or a point before the decimals.
+        private static double Nombre(string texte) => Microsoft.VisualBasic.Conversion.Val(("" + texte).Replace(",", "."));
+        public string Clef { get => Num_facturation; set => Num_facturation = value; }
+        public string IDFactures_dans_la_facture { get => Id_facturation; set => Id_facturation = value; }
+        public string Designation { get => Nomproduit; set => Nomproduit = value; }
+        public string Qte_article { get => Quantité.ToString(); set => Quantité = Nombre(value); }
+        public string Taux_TVA { get => TauxTVA.ToString(); set => TauxTVA = Nombre(value); }
+        public string Montant_HT { get => total_HT.ToString(); set => total_HT = Nombre(value); }
+        public string Montant_TVA { get => TVA.ToString(); set => TVA = Nombre(value); }
+        public string Total { get => total_TTC.ToString(); set => total_TTC = Nombre(value); }
+        public string Remise_Negociation { get => Remise.ToString(); set => Remise = Nombre(value); }
+        /// <summary>The unit price including tax as that base gives it (PrixUnitaire is excluding tax).</summary>
+        public string Prix_unitaire_TTC { get; set; }
+
         public Int64 No
         {
             get { return this._No; }

@@ -40,6 +40,20 @@ namespace Torlavo.Virtualisation
         public int No { get { return _No; } set { _No = value; } }
         public decimal Min { get { return _Min; } set { _Min = value; } }
         public decimal Max { get { return _Max; } set { _Max = value; } }
+
+        /// <summary>
+        /// A new bracket, equal to the one of the list numbered by code, else to the one in which the
+        /// measurement label origine falls (Liste_Donnees_Tranches_Metiers.GetOneTranche); null if none.
+        /// </summary>
+        public static C_Donnees_Tranches_Metiers GetNouvelleTrancheParDefaut1(string origine, string code)
+        {
+            C_Donnees_Tranches_Metiers tranche = null;
+            if (int.TryParse(code, out int no) && Liste_Donnees_Tranches_Metiers.DonneesDossiersTranchesMetiers != null)
+                tranche = Liste_Donnees_Tranches_Metiers.DonneesDossiersTranchesMetiers.Find(t => t.No == no);
+            if (tranche == null && !string.IsNullOrEmpty(origine))
+                tranche = Liste_Donnees_Tranches_Metiers.GetOneTranche(origine);
+            return tranche == null ? null : new C_Donnees_Tranches_Metiers(tranche.No, tranche.Min, tranche.Max);
+        }
     }
 
 

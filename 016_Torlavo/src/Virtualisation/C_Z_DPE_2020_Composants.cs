@@ -35,6 +35,8 @@ namespace Torlavo.Virtualisation
         public int Elements_Trie;
 
         private string _Clef;//valeur c_d_composant
+        /// <summary>The component's key (its c_d_composant value), by which a homogeneous zone names it.</summary>
+        public string Cles { get => _Clef; set => _Clef = value; }
         private string _Clef_groupe_composant;//valeur c_d_composant
         private string _IC_Motif_Element;//valeur c_d_composant
         private string _IC_Motif_Clef;//valeur c_d_composant

@@ -6,6 +6,8 @@ namespace Torlavo.Virtualisation
     public class C_Z_DPE_2020_Zones_homogenes
     {
         public string Clef { get; set; }
+        /// <summary>The key (Cles) of the DPE 2020 component this zone belongs to.</summary>
+        public string Z_DPE_2020_Composant_Lie { get; set; }
         public string Lot { get; set; }
         public string Descriptions { get; set; }
         public string IsVisite { get; set; }

@@ -1,0 +1,17 @@
+using Serilog;
+
+namespace Torlavo.Virtualisation
+{
+    /// <summary>
+    /// Declared nowhere in the parts; written from its caller (C_Sauvegarde_Base_Centrale): an event of
+    /// the service workshop (its type, module and text), written to the program's log (Mdl_Debug's
+    /// Serilog file).
+    /// </summary>
+    public static class C_EvenementLog
+    {
+        public static void EcrireDansFichierLogSQL_atelier_service(string type, string module = "", string evenement = "")
+        {
+            Log.Information("[{Type}] {Module} : {Evenement}", type, module, evenement);
+        }
+    }
+}
