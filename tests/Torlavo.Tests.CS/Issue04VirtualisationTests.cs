@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Data.SQLite;
 using System.IO;
 using System.Linq;
@@ -80,6 +81,99 @@ namespace Torlavo.Tests.Part016
         {
             var e = Assert.Throws<ArgumentException>(() => Liste_General_type_bien.Creer_Liste_General_type_biens());
             Assert.StartsWith("Erreur Table_General_type_bien.mdb", e.Message);
+        }
+
+        static string Dossier_temporaire() => Path.Combine(Path.GetTempPath(), "t016d_" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+
+        [Fact]
+        public void A_dossier_and_its_diagnostics_are_saved_in_its_folder_and_loaded_again()
+        {
+            string racine = Dossier_temporaire();
+            var admin = new C_Donnees_Dossier { No_dossier = 42, Proprietaire_Nom = "Durand", Designation_bien_Commune = "Lyon", N_Prop_Readressé_oui_non = true, Rep_Absolu_dossier_client = racine + "D42" + Path.DirectorySeparatorChar };
+            var dossier = new C__Dossier { Admin = admin, LignesFacture = new List<C_Donnees_Facture_Prestations> { new C_Donnees_Facture_Prestations { Designation = "DPE", Total = "120,50" } } };
+            C_Sauvegarde_Base_Centrale.Sauvegarder_Partie_Admin_dans_Dossier_Terrain_direct(racine, "D42", "Base_DB_General", dossier, true, true);
+            Mdl_000_Virtualiser_Dossier_Client.VDossier_Client = new C__Dossier_Client
+            {
+                Generalbien = new C_General_Bien { DOrdre_Type_Proprietaire = "Propriétaire" },
+                CtrlGaz_Conformites = new List<C_Z_CtrlGaz_Conformites> { new C_Z_CtrlGaz_Conformites { Data_0 = "C1" }, new C_Z_CtrlGaz_Conformites { Data_0 = "C2" } },
+            };
+            Mdl_000_Virtualiser_Dossier_Client.Sauvegarder_VDossier_Client_General_Bien(admin.Rep_Absolu_dossier_client, "Base_DB_General.accdb");
+            Mdl_000_Virtualiser_Dossier_Client.Sauvegarder_VDossier_Client_General_Revision(admin.Rep_Absolu_dossier_client, "Base_DB_General.accdb");
+            Mdl_CtrlGaz_Charger_Sauvegarder.Sauvegarder_CtrlGaz_Conformites(admin.Rep_Absolu_dossier_client, "Base_DB_General.accdb");
+
+            Mdl_000_Virtualiser_Dossier_Client.VDossier_Administratif = new C__Dossier { Admin = new C_Donnees_Dossier { Rep_Absolu_dossier_client = admin.Rep_Absolu_dossier_client } };
+            Mdl_000_Virtualiser_Dossier_Client.Charger_VDossier_Administratif(true);
+            Mdl_000_Virtualiser_Dossier_Client.Charger_VDossier_Client(true);
+
+            var charge = Mdl_000_Virtualiser_Dossier_Client.VDossier_Administratif;
+            Assert.Equal(42, charge.Admin.No_dossier);
+            Assert.Equal("Durand", charge.Admin.Proprietaire_Nom);
+            Assert.Equal("Lyon", charge.Admin.Designation_bien_Commune);
+            Assert.True(charge.Admin.N_Prop_Readressé_oui_non);
+            Assert.Equal("DPE", Assert.Single(charge.LignesFacture).Designation);
+            string detail = ""; double ht = 0, tva = 0, quantite = 0, total = 0;
+            charge.Calculer_Total_Facture(ref detail, ref total, ref ht, ref tva, ref quantite);
+            Assert.Equal(120.5, total);
+            var client = Mdl_000_Virtualiser_Dossier_Client.VDossier_Client;
+            Assert.Equal("Propriétaire", client.Generalbien.DOrdre_Type_Proprietaire);
+            // A list comes back in its order, one saved empty as an empty list; a part never saved stays unset.
+            Assert.Equal(new[] { "C1", "C2" }, client.CtrlGaz_Conformites.Select(c => c.Data_0));
+            Assert.Empty(client.General_Revision);
+            Assert.Null(client.Amiante_Collection_Classe_Element_Diagnostic);
+        }
+
+        [Fact]
+        public void The_admin_XML_overrides_the_identity_file_field_by_field_and_a_dossier_without_base_loads_nothing()
+        {
+            string rep = Dossier_temporaire();
+            var admin = new C_Donnees_Dossier { No_dossier = 7, Proprietaire_Nom = "Martin", Proprietaire_Commune = "Nantes", Rep_Absolu_dossier_client = rep };
+            new C_BDD_toXML { Dossier = admin }.Saveto_txt_Ident_dossier(rep);
+            new C_Donnees_Dossier { Proprietaire_Nom = "Bernard" }.Sauvegarde_Donnee_Admin(rep + "DONNEES_ADMINISTRATIVES.XML");
+            Mdl_000_Virtualiser_Dossier_Client.VDossier_Administratif = new C__Dossier { Admin = new C_Donnees_Dossier { Rep_Absolu_dossier_client = rep } };
+            Mdl_000_Virtualiser_Dossier_Client.Charger_VDossier_Administratif(false, true);
+            var charge = Mdl_000_Virtualiser_Dossier_Client.VDossier_Administratif.Admin;
+            Assert.Equal("Bernard", charge.Proprietaire_Nom);
+            // An empty field of the XML keeps the identity file's value.
+            Assert.Equal("Nantes", charge.Proprietaire_Commune);
+            // No base in the folder: the dossier keeps its parts.
+            Assert.False(Mdl_000_Virtualiser_Dossier_Client.Tester_Base_de_donnes_Dossier_Terrain_Valide(rep, "Base_DB_General.accdb"));
+            var client = new C__Dossier_Client { Generalbien = new C_General_Bien() };
+            Assert.False(C_Base_Dossier.Charger(client, rep, "Base_DB_General.accdb", "Generalbien"));
+            Assert.NotNull(client.Generalbien);
+            Assert.Throws<ArgumentException>(() => C_Base_Dossier.Sauvegarder(client, rep, "Base_DB_General.accdb", "Inconnue"));
+            // Without Forcer_creation_dossier a missing folder is not made.
+            C_Sauvegarde_Base_Centrale.Sauvegarder_Partie_Admin_dans_Dossier_Terrain_direct(rep, "absent", "Base_DB_General", new C__Dossier { Admin = admin }, true, false);
+            Assert.False(Directory.Exists(rep + "absent"));
+        }
+
+        [Fact]
+        public void The_record_card_is_read_from_the_central_SQLite_base_and_invoices_from_Access_are_refused_under_Mono()
+        {
+            string centrale = Path.Combine(Path.GetTempPath(), "t016c_" + Guid.NewGuid().ToString("N") + ".db");
+            using (var connexion = new SQLiteConnection("Data Source=" + centrale))
+            {
+                connexion.Open();
+                new SQLiteCommand("CREATE TABLE tb_diag_dossier (N___Dossier INTEGER, Donnees_societe_Adresse TEXT, Suite_Adresse_proprietaire INTEGER, id_data TEXT, Commune_du_bien TEXT);"
+                    + "INSERT INTO tb_diag_dossier VALUES (12, '3 rue X 75011', 1, 'P1', 'Paris');"
+                    + "CREATE TABLE tb_maitre_ouvrage (id TEXT, Nom TEXT); INSERT INTO tb_maitre_ouvrage VALUES ('P1', 'Petit');"
+                    + "CREATE TABLE tb_prestations (N_dossier INTEGER, IDProduit TEXT); INSERT INTO tb_prestations VALUES (12, 'RT1');"
+                    + "CREATE TABLE [RT IADS] (id_produit TEXT); INSERT INTO [RT IADS] VALUES ('RT1');"
+                    + "CREATE TABLE tb_joints (Dossier INTEGER, Nom TEXT, Tel_port TEXT); INSERT INTO tb_joints VALUES (12, 'A', ''), (12, 'B', ''), (12, 'C', '0601');", connexion).ExecuteNonQuery();
+            }
+            var dossier = new C_Donnees_Dossier();
+            dossier.ChargerDossierNo_FROM_BDD(centrale, 12);
+            Assert.Equal(12, dossier.No_dossier);
+            Assert.Equal("75011", dossier.Entreprise_Code_Postal);
+            Assert.True(dossier.N_Prop_Readressé_oui_non);
+            Assert.Equal("Paris", dossier.Designation_bien_Commune);
+            Assert.Equal("Petit", dossier.Proprietaire_Nom);
+            Assert.Equal("ITVL", dossier.Document_technique_joint);
+            Assert.Equal(new[] { "A", "B", "C", "0601" }, new[] { dossier.Intervenant_en_joint_N1_Nom, dossier.Intervenant_en_joint_N2_Nom, dossier.Intervenant_en_joint_N3_Nom, dossier.Intervenant_en_joint_N3_Telephone });
+            // A dossier the base does not hold leaves the card as it was.
+            var absent = new C_Donnees_Dossier { Proprietaire_Nom = "X" };
+            absent.ChargerDossierNo_FROM_BDD(centrale, 13);
+            Assert.Equal("X", absent.Proprietaire_Nom);
+            Assert.Throws<PlatformNotSupportedException>(() => new C__Dossier().ChargerLignePaiement("F1", "", false, dossier));
         }
 
         [Fact]

@@ -118,7 +118,17 @@ public class C_Sauvegarde_Base_Centrale
 
     public static void Sauvegarder_Partie_Admin_dans_Dossier_Terrain_direct(string _Repertoire_racine, string Dossier_Client_Sous_Repertoire, string Dossier_Client_Nom_du_Fichier_sans_extension, C__Dossier _VDossier_Administratif, bool Lignes_factures_paiement_egalement, bool Forcer_creation_dossier)
 	{
-	}
+        // The dossier's folder, created only when asked; its identity file and DONNEES_ADMINISTRATIVES.XML, then,
+        // when asked, its invoice and payment lines in its base.
+        string repertoire = System.IO.Path.Combine(_Repertoire_racine, Dossier_Client_Sous_Repertoire) + System.IO.Path.DirectorySeparatorChar;
+        if (!System.IO.Directory.Exists(repertoire) && !Forcer_creation_dossier)
+            return;
+        System.IO.Directory.CreateDirectory(repertoire);
+        new C_BDD_toXML { Dossier = _VDossier_Administratif.Admin }.Saveto_txt_Ident_dossier(repertoire);
+        _VDossier_Administratif.Admin.Sauvegarde_Donnee_Admin(repertoire + "DONNEES_ADMINISTRATIVES.XML");
+        if (Lignes_factures_paiement_egalement)
+            C_Base_Dossier.Sauvegarder(_VDossier_Administratif, repertoire, Dossier_Client_Nom_du_Fichier_sans_extension + ".db", nameof(C__Dossier.LignesFacture), nameof(C__Dossier.LignesPaiement));
+    }
 
 	public static bool Ajouter_transfert_a_prevoir_TORLAVO_Cloud(int _id_dossier_a_sauver, string _rep_base_centrale_pour_check, string _Etat_Dossier_a_modifier)
 	{

@@ -267,6 +267,8 @@ namespace Torlavo.Virtualisation
 
 		public void ChargerLigneFacture_via_SAV_Terrain(string Rep_Absolu_dossier_client)
 		{
+			// The lines kept with the dossier, in its base (Sauvegarder_Partie_Admin_dans_Dossier_Terrain_direct).
+			C_Base_Dossier.Charger(this, Rep_Absolu_dossier_client, Mdl_000_Virtualiser_Dossier_Client.Base_Dossier_Client, nameof(LignesFacture));
 		}
 
 		/// <summary>
@@ -357,6 +359,7 @@ namespace Torlavo.Virtualisation
 
 		public void ChargerLignePaiement_via_SAV_Terrain(string Rep_Absolu_dossier_client)
 		{
+			C_Base_Dossier.Charger(this, Rep_Absolu_dossier_client, Mdl_000_Virtualiser_Dossier_Client.Base_Dossier_Client, nameof(LignesPaiement));
 		}
 	}
 }

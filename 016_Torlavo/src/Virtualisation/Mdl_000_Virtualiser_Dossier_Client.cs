@@ -24,47 +24,68 @@ namespace Torlavo.Virtualisation
         /// <summary>
         /// Shared administrative folder, also created eagerly and never null unless reassigned.
         /// </summary>
-        public static C__Dossier VDossier_Administratif = new C__Dossier();
+        public static C__Dossier VDossier_Administratif = new C__Dossier { Admin = new C_Donnees_Dossier() };
+
+        static Mdl_000_Virtualiser_Dossier_Client()
+        {
+            C_Base_Dossier.Dossier_client_courant = () => VDossier_Client;
+        }
+
+        /// <summary>The base of the current dossier: its general base, in its folder.</summary>
+        public static string Base_Dossier_Client => Torlavo.Fonction_Communes.C_Bases_de_Donnees.Nom_Base_General;
         /// <summary>
-        /// Empty body: neither flag has any effect, and the shared folder keeps whatever state it
-        /// already had.
+        /// Loads the admin part of the current dossier (the folder of VDossier_Administratif.Admin) from its
+        /// identity file, then, with Autoriser_MAJ_XML, the fields DONNEES_ADMINISTRATIVES.XML holds over
+        /// them, then its invoice and payment lines. Forcer_Reinitialisation starts from an empty card.
         /// </summary>
         public static void Charger_VDossier_Administratif(bool Forcer_Reinitialisation = false, bool Autoriser_MAJ_XML = false)
         {
-
-
-
-
+            C_Donnees_Dossier admin = VDossier_Administratif.Admin ?? new C_Donnees_Dossier();
+            if (Forcer_Reinitialisation)
+                admin = new C_Donnees_Dossier { Rep_Absolu_dossier_client = admin.Rep_Absolu_dossier_client };
+            VDossier_Administratif.Admin = admin;
+            admin.ChargerDossierNo_FROM_XML(admin.No_dossier);
+            if (Autoriser_MAJ_XML)
+            {
+                string champs = admin.Champs_classe_Admin();
+                var xml = new C_Donnees_Dossier { Rep_Absolu_dossier_client = admin.Rep_Absolu_dossier_client };
+                xml.Chargement_Donnee_Admin(admin.Rep_Absolu_dossier_client + "DONNEES_ADMINISTRATIVES.XML");
+                string[] general = champs.Split('|'), depuis_xml = xml.Champs_classe_XML().Split('|');
+                for (int i = 0; i < general.Length && i < depuis_xml.Length; i++)
+                    if (depuis_xml[i] != "") general[i] = depuis_xml[i];
+                admin.Recuperer_Champs_vers_classe_Admin(string.Join("|", general));
+            }
+            VDossier_Administratif.ChargerLigneFacture("", "", Autoriser_MAJ_XML, admin);
+            VDossier_Administratif.ChargerLignePaiement_via_SAV_Terrain(admin.Rep_Absolu_dossier_client);
         }
 
         public static void Charger_VDossier_Version_logiciel(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
-
-
+            C_Base_Dossier.Charger(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.Version_Logiciel));
         }
         public static void Sauvegarder_VDossier_Client_Version_logiciel(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
-
+            C_Base_Dossier.Sauvegarder(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.Version_Logiciel));
         }
 
         /// <summary>
-        /// Forcer_Reinitialisation is ignored; VDossier_Client is not reset by this call.
+        /// Loads every part of the current dossier (its diagnostics included) from its base, in the folder of
+        /// VDossier_Administratif.Admin; Forcer_Reinitialisation starts from an empty dossier.
         /// </summary>
         public static void Charger_VDossier_Client(bool Forcer_Reinitialisation = false)
         {
-
-
+            if (Forcer_Reinitialisation)
+                VDossier_Client = new C__Dossier_Client();
+            C_Base_Dossier.Charger(VDossier_Client, VDossier_Administratif.Admin.Rep_Absolu_dossier_client, Base_Dossier_Client, C_Base_Dossier.Parties(typeof(C__Dossier_Client)));
         }
 
         #region ' CHARGEMENT DES SOUS VARIABLES --------------------------------------------
         public static void Charger__VDossier_Client_ModulesGeneraux(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
+            C_Base_Dossier.Charger(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.Version_Logiciel), nameof(C__Dossier_Client.Generalbien),
+                nameof(C__Dossier_Client.General_Liste_Pieces), nameof(C__Dossier_Client.General_Liste_Operateurs), nameof(C__Dossier_Client.Conclusions_Principales),
+                nameof(C__Dossier_Client.Conclusions_Rapports), nameof(C__Dossier_Client.Conclusions_Automatiques_Manuelles), nameof(C__Dossier_Client.Conclusions_ModuleFilRouge),
+                nameof(C__Dossier_Client.Photos_Proprietes_numerotation), nameof(C__Dossier_Client.Plan_Proprietes_numerotation), nameof(C__Dossier_Client.General_Revision));
         }
         public static void Charger_VDossier_Client_General_Bien_Premier_Lancement()
         {
@@ -80,16 +101,17 @@ namespace Torlavo.Virtualisation
         }
         public static void Charger_VDossier_Client_General_Bien(string chemin_base_de_donnee, string base_de_donnee)
         {
-
+            C_Base_Dossier.Charger(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.Generalbien));
         }
         /// <summary>
-        /// Taking the object by ref would let a body replace the caller's instance, but with the
-        /// empty body the caller's reference stays as passed.
+        /// Loads the property's general part from the base given into the caller's object (a new one when
+        /// the base holds it), not into VDossier_Client.
         /// </summary>
         public static void Charger_VDossier_Client_General_Bien_tr(ref C_General_Bien _Generalbien, string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
+            var dossier = new C__Dossier_Client { Generalbien = _Generalbien };
+            C_Base_Dossier.Charger(dossier, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.Generalbien));
+            _Generalbien = dossier.Generalbien;
         }
 
 
@@ -107,39 +129,30 @@ namespace Torlavo.Virtualisation
         }
         public static void Sauvegarder_VDossier_Client_General_Bien(string chemin_base_de_donnee, string base_de_donnee)
         {
+            C_Base_Dossier.Sauvegarder(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.Generalbien));
         }
 
-        /// <summary>
-        /// Reports any directory and database name as valid, including null or empty ones, so
-        /// callers never take their invalid-database path.
-        /// </summary>
+        /// <summary>Whether the dossier's base exists in the folder given.</summary>
         public static bool Tester_Base_de_donnes_Dossier_Terrain_Valide(string _Repertoire_base, string base_de_donnee)
         {
-
-
-            return true;
+            return System.IO.File.Exists(C_Base_Dossier.Fichier_base(_Repertoire_base, base_de_donnee));
         }
 
         public static void Charger_VDossier_Client_Conclusions_Principales(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
-
+            C_Base_Dossier.Charger(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.Conclusions_Principales));
         }
         public static void Charger_VDossier_Client_Conclusions_Rapports(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
+            C_Base_Dossier.Charger(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.Conclusions_Rapports));
         }
         public static void Sauvegarder_VDossier_Client_Conclusions_Principales(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
+            C_Base_Dossier.Sauvegarder(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.Conclusions_Principales));
         }
         public static void Sauvegarder_VDossier_Client_Conclusions_Rapports(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
+            C_Base_Dossier.Sauvegarder(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.Conclusions_Rapports));
         }
         public static void Sauvegarder_VDossier_Client_Conclusions_Principales_Creation_Conclusion_Principale()
         {
@@ -148,62 +161,43 @@ namespace Torlavo.Virtualisation
         }
         public static void Charger_VDossier_Client_Numerotation_Photo(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
+            C_Base_Dossier.Charger(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.Photos_Proprietes_numerotation));
         }
 
         public static void Sauvegarder_VDossier_Client_Numerotation_Photo(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
-
-
-
+            C_Base_Dossier.Sauvegarder(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.Photos_Proprietes_numerotation));
         }
 
 
 
         public static void Charger_VDossier_Client_Numerotation_Plan(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
-
-
-
+            C_Base_Dossier.Charger(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.Plan_Proprietes_numerotation));
         }
         public static void Sauvegarder_VDossier_Client_Numerotation_Plan(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
-
+            C_Base_Dossier.Sauvegarder(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.Plan_Proprietes_numerotation));
         }
 
 
 
         public static void Charger_VDossier_Client_Liste_Operateurs(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
-
+            C_Base_Dossier.Charger(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.General_Liste_Operateurs));
         }
         public static void Sauvegarder_VDossier_Client_Liste_Operateurs(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
+            C_Base_Dossier.Sauvegarder(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.General_Liste_Operateurs));
         }
         public static void Charger_VDossier_Client_General_Pieces_Visites_Et_Non_Visites(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
+            C_Base_Dossier.Charger(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.General_Liste_Pieces));
         }
 
         public static void Sauvegarder_VDossier_Client_General_Pieces_Visites(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
-
-
-
+            C_Base_Dossier.Sauvegarder(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.General_Liste_Pieces));
         }
 
 
@@ -259,21 +253,12 @@ namespace Torlavo.Virtualisation
 
         public static void Charger_VDossier_Client_General_Bien_conclusions(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
-
-
-
-
+            C_Base_Dossier.Charger(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.Conclusions_Automatiques_Manuelles));
         }
 
         public static void Charger_VDossier_Client_Conclusions_ModuleFilRouge(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
-
-
-
+            C_Base_Dossier.Charger(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.Conclusions_ModuleFilRouge));
         }
 
         /// <summary>
@@ -288,29 +273,19 @@ namespace Torlavo.Virtualisation
 
         public static void Sauvegarder_VDossier_Client_General_Bien_conclusions(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
-
+            C_Base_Dossier.Sauvegarder(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.Conclusions_Automatiques_Manuelles));
         }
         public static void Sauvegarder_VDossier_Client_Conclusions_ModuleFilRouge(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
-
-
+            C_Base_Dossier.Sauvegarder(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.Conclusions_ModuleFilRouge));
         }
         public static void Charger_VDossier_Client_General_Revision(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
-
-
+            C_Base_Dossier.Charger(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.General_Revision));
         }
         public static void Sauvegarder_VDossier_Client_General_Revision(string chemin_base_de_donnee, string base_de_donnee)
         {
-
-
-
+            C_Base_Dossier.Sauvegarder(VDossier_Client, chemin_base_de_donnee, base_de_donnee, nameof(C__Dossier_Client.General_Revision));
         }
 
 

@@ -15,9 +15,7 @@ namespace Torlavo.Virtualisation
     */
         public static Boolean Charger_CtrlGaz_General(string chemin_base_donnees, string base_de_donnees)
         {
-         
-            // Always true whatever the inputs, since neither argument is used.
-            return true;
+            return C_Base_Dossier.Charger(C_Base_Dossier.Dossier_client_courant(), chemin_base_donnees, base_de_donnees, "CtrlGaz_General");
         }
 
         /*
@@ -25,8 +23,7 @@ namespace Torlavo.Virtualisation
     */
         public static void Charger_CtrlGaz_Conformites(string chemin_base_donnees, string base_de_donnee)
         {
-           
-
+            C_Base_Dossier.Charger(C_Base_Dossier.Dossier_client_courant(), chemin_base_donnees, base_de_donnee, "CtrlGaz_Conformites");
         }
 
 
@@ -35,8 +32,7 @@ namespace Torlavo.Virtualisation
         */
         public static void Sauvegarder_CtrlGaz_Conformites(string chemin_base_donnees, string base_de_donnee)
         {
-         
-
+            C_Base_Dossier.Sauvegarder(C_Base_Dossier.Dossier_client_courant(), chemin_base_donnees, base_de_donnee, "CtrlGaz_Conformites");
         }
 
 
@@ -47,8 +43,7 @@ namespace Torlavo.Virtualisation
     */
         public static void Sauvegarder_CtrlGaz_General(string chemin_base_donnees, string base_de_donnee)
         {
-         
-
+            C_Base_Dossier.Sauvegarder(C_Base_Dossier.Dossier_client_courant(), chemin_base_donnees, base_de_donnee, "CtrlGaz_General");
         }
 
 
