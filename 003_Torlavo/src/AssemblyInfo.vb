@@ -2,3 +2,5 @@ Imports System.Runtime.CompilerServices
 
 ' The VB test project reaches TalleFen's and MsOutlook's modules and classes, which are Friend.
 <Assembly: InternalsVisibleTo("Torlavo.Tests.VB")>
+' The example that opens the settings window (examples/Parametres) reaches Param's Friend module.
+<Assembly: InternalsVisibleTo("ParametresExemple")>

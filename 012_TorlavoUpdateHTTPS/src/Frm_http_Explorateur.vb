@@ -293,7 +293,11 @@ Partial Friend Class Frm_http_Explorateur
 
 
             Case = "DTGV_Fichiers_Options"
-
+                ' The saved versions of the row's file, to restore one; the folder is listed again after.
+                Using _Frm As New Frm_http_restauration(DTGV_Fichiers.Rows(e.RowIndex).Cells(2).Value & "/" & DTGV_Fichiers.Rows(e.RowIndex).Cells(1).Value, Me)
+                    _Frm.ShowDialog(Me)
+                End Using
+                rafraichir_repertoire(Liste_path)
 
         End Select
 

@@ -4,9 +4,11 @@ Imports Torlavo.Param
 Imports Torlavo.Virtualisation
 Imports Torlavo.Mise_a_jour
 Imports Torlavo.Fonction_LDiag
+Imports Torlavo.Fonction_Communes.Mdp_Environnement_Logiciel
 
 ''' <summary>
-''' Parts 003 and 022 (issue 7): the settings screens; the Outlook mail through the Outlook stand-in (stubs/Outlook),
+''' Parts 003 and 022 (issue 7): the settings window and its screens, over a fresh settings folder, and the import
+''' and export of settings; the Outlook mail through the Outlook stand-in (stubs/Outlook),
 ''' whose sent mails land as .eml files in the outbox folder of the setting TORLAVO_BOITE_ENVOI; the updater against
 ''' the update server stand-in (stubs/UpdateServer/server.py), started on a free port over a fresh folder; the
 ''' activation window against the licence server stand-in (stubs/LicenceServer/server.py), which refuses every licence.
@@ -18,6 +20,8 @@ Public Class Issue07Tests
 
     Public Sub New()
         Directory.CreateDirectory(dossier)
+        Mdl_Parametres.Repertoire_Parametres = Path.Combine(dossier, "Parametres")
+        Liste_Donnees_Appareils_CREP.Donnees_Appareils_CREP = Nothing
         Environment.SetEnvironmentVariable("TORLAVO_BOITE_ENVOI", Path.Combine(dossier, "envoi"))
     End Sub
 
@@ -36,26 +40,150 @@ Public Class Issue07Tests
         Assert.Contains("rapport.pdf", eml)
     End Sub
 
-    <Fact>
-    Public Sub Les_ecrans_de_parametres_montrent_la_fiche_et_enregistrent_ce_qui_change()
-        Dim labo As New C_Donnees_Labo_Amiante With {.nom = "Labo Est", .COFRAQ = "1-2345", .adresse = "3 rue des Lilas", .CP_VILLE = "67000 Strasbourg"}
-        Using ecran As New FrameParam_LaboAmiante(labo)
-            ecran.Show()
-            Assert.Equal("1-2345", ecran.Txt_BD_Labo_Amiante_CofraqSiret.Text)
-            ecran.Txt_BD_Labo_Amiante_Adresse.Text = "5 rue des Roses"
-            ecran.Btn_Valider.PerformClick()
-            Assert.Equal("5 rue des Roses", labo.adresse)
-            Assert.Equal("Labo Est", labo.nom)
-        End Using
+    ' Acts once, from a timer, on the first open window of type T while the program shows a modal window.
+    Private Shared Sub Pendant(Of T As Form)(ByVal agir As Action(Of T))
+        Dim minuterie As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler minuterie.Tick, Sub()
+                                       Dim fenetre As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                       If fenetre Is Nothing Then Return
+                                       minuterie.Stop()
+                                       agir(fenetre)
+                                   End Sub
+        minuterie.Start()
+    End Sub
 
-        Dim appareil As New C_Donnees_Appareils_CREP With {.nom = "XRF 1", .num_serie = "S-77"}
-        Dim ecran_appareil As New FrameParam_Appareil_Plomb(appareil)
-        ecran_appareil.Show()
-        Assert.Equal("S-77", ecran_appareil.Txt_BD_Appareil_NumSerie.Text)
-        ecran_appareil.Txt_BD_Appareil_Etalon.Text = "E-9"
-        ecran_appareil.Btn_Valider_et_fermer.PerformClick()
-        Assert.Equal("E-9", appareil.Etalon)
-        Assert.True(ecran_appareil.IsDisposed)
+    ' The settings window as the program opens it, on the tab given; agir runs in it, then it is closed. A quit
+    ' message that a program tested before leaves on this thread (TalleFen's Quitter) ends the first modal loop
+    ' at once: the window is then opened again.
+    Private Shared Sub Parametres(ByVal onglet As String, ByVal agir As Action(Of FrameParam_Parametres))
+        Dim fait As Boolean = False
+        Pendant(Of FrameParam_Parametres)(Sub(fenetre)
+                                              agir(fenetre)
+                                              fait = True
+                                              fenetre.Close()
+                                          End Sub)
+        For essai As Integer = 1 To 3
+            Mdl_Variables_et_Fonctions.Ouvrir_Fenetre_Parametres_logiciel(False, onglet, "", False, Nothing)
+            If fait Then Exit For
+        Next
+        Assert.True(fait)
+    End Sub
+
+    <Fact>
+    Public Sub La_fenetre_des_parametres_ouvre_les_fiches_enregistrees_et_enregistre_ce_qui_change()
+        Liste_Donnees_Labo_Amiante.Donnees_Labo_Amiante = New List(Of C_Donnees_Labo_Amiante) From {New C_Donnees_Labo_Amiante With {.nom = "Labo Est", .COFRAQ = "1-2345", .adresse = "3 rue des Lilas"}}
+        Mdl_Parametres.Enregistrer_Parametres()
+        Liste_Donnees_Labo_Amiante.Donnees_Labo_Amiante = Nothing
+        Dim vu As String = ""
+        Parametres("Onglet_Laboratoires", Sub(fenetre)
+                                               vu = fenetre.Tab_Parametres.SelectedTab.Name
+                                               Pendant(Of FrameParam_LaboAmiante)(Sub(ecran)
+                                                                                      vu &= " " & ecran.Txt_BD_Labo_Amiante_CofraqSiret.Text
+                                                                                      ecran.Txt_BD_Labo_Amiante_Adresse.Text = "5 rue des Roses"
+                                                                                      ecran.Btn_Valider_et_fermer.PerformClick()
+                                                                                  End Sub)
+                                               fenetre.DTGV_BD_Labo_Amiante.ContextMenuStrip.Items("Modifier").PerformClick()
+                                               Pendant(Of FrameParam_Appareil_Plomb)(Sub(ecran)
+                                                                                         ecran.Txt_BD_Appareil_NumSerie.Text = "S-77"
+                                                                                         ecran.Btn_Valider_et_fermer.PerformClick()
+                                                                                     End Sub)
+                                               fenetre.DTGV_BD_Appareils.ContextMenuStrip.Items("Ajouter").PerformClick()
+                                               vu &= " " & fenetre.DTGV_BD_Appareils.Rows.Count
+                                           End Sub)
+        Assert.Equal("Onglet_Laboratoires 1-2345 1", vu)
+        Liste_Donnees_Labo_Amiante.Donnees_Labo_Amiante = Nothing
+        Mdl_Parametres.Charger_Parametres()
+        Assert.Equal("5 rue des Roses", Liste_Donnees_Labo_Amiante.Donnees_Labo_Amiante.Single().adresse)
+        Assert.Equal("S-77", Liste_Donnees_Appareils_CREP.Donnees_Appareils_CREP.Single().num_serie)
+    End Sub
+
+    <Fact>
+    Public Sub Une_fiche_ajoutee_puis_fermee_sans_valider_n_est_pas_gardee()
+        Parametres("Onglet_Appareils", Sub(fenetre)
+                                            Pendant(Of FrameParam_Appareil_Plomb)(Sub(ecran)
+                                                                                      ecran.Txt_BD_Appareil_Nom.Text = "XRF abandonné"
+                                                                                      ecran.Close()
+                                                                                  End Sub)
+                                            fenetre.DTGV_BD_Appareils.ContextMenuStrip.Items("Ajouter").PerformClick()
+                                        End Sub)
+        Mdl_Parametres.Charger_Parametres()
+        Assert.Empty(Liste_Donnees_Appareils_CREP.Donnees_Appareils_CREP)
+    End Sub
+
+    <Fact>
+    Public Sub La_numerotation_montre_les_prefixes_enregistres_et_enregistre_ceux_qui_changent()
+        Ref_Config.GNum_ZPSO_prefix = "Z"
+        Mdl_Parametres.Enregistrer_Parametres()
+        Ref_Config.GNum_ZPSO_prefix = Nothing
+        Dim vu As String = ""
+        Parametres("Onglet_Numerotation", Sub(fenetre)
+                                               Pendant(Of FrameNumerotation)(Sub(ecran)
+                                                                                 vu = ecran.Txt_Prefix_Num_ZPSO.Text
+                                                                                 ecran.Txt_Prefix_Num_Croquis.Text = "CR-"
+                                                                                 ecran.Btn_Enregistrement_Params.PerformClick()
+                                                                                 ecran.Close()
+                                                                             End Sub)
+                                               fenetre.Btn_Numerotation.PerformClick()
+                                           End Sub)
+        Assert.Equal("Z", vu)
+        Ref_Config.GNum_point_plan_prefix = Nothing
+        Mdl_Parametres.Charger_Parametres()
+        Assert.Equal("CR-", Ref_Config.GNum_point_plan_prefix)
+        Assert.Contains("GNum_point_plan_prefix=CR-", File.ReadAllLines(Path.Combine(dossier, "Parametres", "Numerotation.ini")))
+    End Sub
+
+    <Fact>
+    Public Sub La_zone_d_echange_selectionnee_est_modifiee_et_enregistree()
+        Mdl_Variables_et_Fonctions.Liste_ZoneEchange = New List(Of C_Donnees_Zones_Echange) From {New C_Donnees_Zones_Echange With {.Label_group = "Agence", .Ref_group = "Z1", .Mdp = "ancien"}}
+        Mdl_Parametres.Enregistrer_Parametres()
+        Dim vu As String = ""
+        Parametres("Onglet_ZoneEchange", Sub(fenetre)
+                                              Pendant(Of FrameParam_ZoneEchange)(Sub(ecran)
+                                                                                     vu = ecran.Cmb_Info_Web_IDZoneEchange.Text
+                                                                                     ecran.Cmb_Info_Web_MDP.Text = "nouveau"
+                                                                                     ecran.BtnValider.PerformClick()
+                                                                                 End Sub)
+                                              fenetre.Btn_Modifier_ZoneEchange.PerformClick()
+                                          End Sub)
+        Assert.Equal("Z1", vu)
+        Mdl_Parametres.Charger_Parametres()
+        Assert.Equal("nouveau", Mdl_Variables_et_Fonctions.Liste_ZoneEchange.Single().Mdp)
+    End Sub
+
+    <Fact>
+    Public Sub Les_parametres_exportes_sont_reimportes_selon_les_types_choisis()
+        Ref_Config.GNum_photo_plan_prefix = "PH"
+        Ref_Config.Amiante_Labo_nom = "Labo exporté"
+        Mdl_Parametres.Enregistrer_Parametres()
+        Dim fichier As String = Path.Combine(dossier, "export.zip")
+        Creation_Fichier_parametres_LD(Mdl_Parametres.Repertoire_Parametres, fichier, False)
+        Ref_Config.GNum_photo_plan_prefix = "autre"
+        Ref_Config.Amiante_Labo_nom = "autre"
+        Mdl_Parametres.Enregistrer_Parametres()
+
+        ' As the import window does it: the kinds unchecked are not taken.
+        Dim fenetre As New Frm_Type_Importation_Parametres With {.Chemin_fichier_parametre = fichier}
+        fenetre.Show()
+        fenetre.chkParalogiciel.Checked = False
+        fenetre.Btn_lancer_importation.PerformClick()
+        Assert.Equal(DialogResult.OK, fenetre.DialogResult)
+        Assert.Equal("PH", Ref_Config.GNum_photo_plan_prefix)
+        Assert.Equal("autre", Ref_Config.Amiante_Labo_nom)
+    End Sub
+
+    <Fact>
+    Public Sub Un_fichier_de_parametres_qui_ne_se_decompresse_pas_est_refuse()
+        Ref_Config.GNum_photo_plan_prefix = "PH"
+        Mdl_Parametres.Enregistrer_Parametres()
+        Dim fichier As String = Path.Combine(dossier, "faux.zip")
+        File.WriteAllText(fichier, "GNum_photo_plan_prefix=X")
+        Dim fenetre As New Frm_Type_Importation_Parametres With {.Chemin_fichier_parametre = fichier}
+        fenetre.Show()
+        fenetre.Btn_lancer_importation.PerformClick()
+        Assert.True(fenetre.Visible)
+        Assert.StartsWith("Importation impossible", fenetre.Lbl_Texte_source_importation.Text)
+        Assert.Equal("PH", Ref_Config.GNum_photo_plan_prefix)
+        fenetre.Close()
     End Sub
 
     Private Function Demarrer_serveur_de_mise_a_jour(ByVal racine As String) As Process

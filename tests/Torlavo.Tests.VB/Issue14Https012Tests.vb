@@ -104,6 +104,37 @@ Public Class Issue14Https012Tests
     End Sub
 
     <Fact>
+    Public Sub Une_version_sauvegardee_est_restauree_depuis_les_options_d_un_fichier_de_l_explorateur()
+        For Each version In {"Rapport v1", "Rapport v2"}
+            Assert.Equal("", C_Internet_upload.Upload(New C_Data_File_attente_Upload With {.Fichier_local = Local("rapport.txt", version), .Repertoire_distant = "/Dossiers", .ID_base = "alice"}))
+        Next
+        Dim explorateur As New Frm_http_Explorateur()
+        explorateur.txt_serveur.Text = adresse
+        explorateur.txt_login.Text = "alice"
+        explorateur.Show()
+        explorateur.Lancer_connexion()
+        Attendre(Function() explorateur.DTGV_Fichiers.Rows.Count > 0)
+        explorateur.DTGV_Fichiers.CurrentCell = explorateur.DTGV_Fichiers.Rows(0).Cells(1)
+        Appeler(explorateur, "DTGV_Fichiers_CellDoubleClick", explorateur.DTGV_Fichiers, New DataGridViewCellEventArgs(1, 0))
+        ' The restoration window, modal: its first saved version is restored (button column 6).
+        Dim versions As Integer = 0
+        Dim minuterie As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler minuterie.Tick, Sub()
+                                       Dim fenetre = Application.OpenForms.OfType(Of Frm_http_restauration)().FirstOrDefault()
+                                       If fenetre Is Nothing OrElse fenetre.DTGV_Fichiers.Rows.Count = 0 Then Return
+                                       minuterie.Stop()
+                                       versions = fenetre.DTGV_Fichiers.Rows.Count
+                                       Appeler(fenetre, "DTGV_Fichiers_CellContentClick", fenetre.DTGV_Fichiers, New DataGridViewCellEventArgs(6, 0))
+                                   End Sub
+        minuterie.Start()
+        Appeler(explorateur, "DTGV_Fichiers_CellClick", explorateur.DTGV_Fichiers, New DataGridViewCellEventArgs(explorateur.DTGV_Fichiers.Columns("DTGV_Fichiers_Options").Index, 0))
+        Assert.Equal(1, versions)
+        Assert.Equal("Rapport v1", File.ReadAllText(Sur_serveur("Dossiers/rapport.txt")))
+        Assert.Equal("rapport.txt", explorateur.DTGV_Fichiers.Rows(0).Cells(1).Value)
+        explorateur.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub Les_options_sont_enregistrees_et_relues()
         Using options As New Frm_Options_HTTP()
             options.Show()

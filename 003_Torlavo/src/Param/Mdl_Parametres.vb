@@ -25,10 +25,69 @@ Module Mdl_Parametres
     ''' </summary>
     Private __Titre_Prestation_ancien As String = ""
 
+    ''' <summary>
+    ''' Folder of the saved settings, beside the one where 012 keeps its own (Config_HTTPS.ini):
+    ''' ApplicationData\TORLAVO\Parametres. The software's settings (Ref_Config) are kept there as
+    ''' name=value lines, the numbering apart (Numerotation.ini); the laboratories, lead devices and
+    ''' exchange zones as XML lists.
+    ''' </summary>
+    Friend Repertoire_Parametres As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "TORLAVO", "Parametres")
+    Friend Const Fichier_Parametres_logiciel As String = "Parametres_logiciel.ini"
+    Friend Const Fichier_Numerotation As String = "Numerotation.ini"
+    Friend Const Fichier_Labo_Amiante As String = "Labo_Amiante.xml"
+    Friend Const Fichier_Labo_CREP As String = "Labo_CREP.xml"
+    Friend Const Fichier_Appareils_CREP As String = "Appareils_CREP.xml"
+    Friend Const Fichier_Zones_Echange As String = "Zones_Echange.xml"
+
+    ''' <summary>The fields of Ref_Config that are saved: texts, numbers and flags; those of the numbering (GNum_) or the others.</summary>
+    Private Function Champs_Ref_Config(ByVal _numerotation As Boolean) As IEnumerable(Of Reflection.FieldInfo)
+        Return GetType(C_Configuration_Var).GetFields().Where(Function(f) Not f.IsLiteral AndAlso Not f.IsInitOnly AndAlso
+            (f.FieldType.IsPrimitive OrElse f.FieldType Is GetType(String)) AndAlso f.Name.StartsWith("GNum") = _numerotation)
+    End Function
+
+    Private Sub Ecrire_Ref_Config(ByVal _fichier As String, ByVal _numerotation As Boolean)
+        IO.Directory.CreateDirectory(Repertoire_Parametres)
+        IO.File.WriteAllLines(IO.Path.Combine(Repertoire_Parametres, _fichier), Champs_Ref_Config(_numerotation).Select(Function(f) f.Name & "=" &
+            Convert.ToString(f.GetValue(Ref_Config), Globalization.CultureInfo.InvariantCulture).Replace(vbCrLf, vbLf).Replace(vbLf, "\n")))
+    End Sub
+
+    Private Sub Lire_Ref_Config(ByVal _fichier As String)
+        Dim _chemin As String = IO.Path.Combine(Repertoire_Parametres, _fichier)
+        If Not IO.File.Exists(_chemin) Then Exit Sub
+        For Each _ligne As String In IO.File.ReadAllLines(_chemin)
+            Dim _egal As Integer = _ligne.IndexOf("="c)
+            Dim _champ As Reflection.FieldInfo = If(_egal > 0, GetType(C_Configuration_Var).GetField(_ligne.Substring(0, _egal)), Nothing)
+            If _champ Is Nothing OrElse _champ.IsLiteral OrElse _champ.IsInitOnly Then Continue For
+            _champ.SetValue(Ref_Config, Convert.ChangeType(_ligne.Substring(_egal + 1).Replace("\n", vbCrLf), _champ.FieldType, Globalization.CultureInfo.InvariantCulture))
+        Next
+    End Sub
+
+    Private Function Lire_liste(Of T)(ByVal _fichier As String) As List(Of T)
+        Dim _chemin As String = IO.Path.Combine(Repertoire_Parametres, _fichier)
+        If Not IO.File.Exists(_chemin) Then Return New List(Of T)
+        Using _flux As IO.Stream = IO.File.OpenRead(_chemin)
+            Return CType(New Xml.Serialization.XmlSerializer(GetType(List(Of T))).Deserialize(_flux), List(Of T))
+        End Using
+    End Function
+
+    ''' <summary>A list never loaded (Nothing) leaves its file as it is.</summary>
+    Private Sub Ecrire_liste(Of T)(ByVal _fichier As String, ByVal _liste As List(Of T))
+        If _liste Is Nothing Then Exit Sub
+        IO.Directory.CreateDirectory(Repertoire_Parametres)
+        Using _flux As IO.Stream = IO.File.Create(IO.Path.Combine(Repertoire_Parametres, _fichier))
+            Call New Xml.Serialization.XmlSerializer(GetType(List(Of T))).Serialize(_flux, _liste)
+        End Using
+    End Sub
+
 #Region "Chargement & Enregistrement données"
 
     Public Sub Charger_Parametres()
-
+        Call Lire_Ref_Config(Fichier_Parametres_logiciel)
+        Call Charger_Parametres_Numerotation()
+        Liste_Donnees_Labo_Amiante.Donnees_Labo_Amiante = Lire_liste(Of C_Donnees_Labo_Amiante)(Fichier_Labo_Amiante)
+        Liste_Donnees_Labo_CREP.Donnees_Labo_CREP = Lire_liste(Of C_Donnees_Labo_CREP)(Fichier_Labo_CREP)
+        Liste_Donnees_Appareils_CREP.Donnees_Appareils_CREP = Lire_liste(Of C_Donnees_Appareils_CREP)(Fichier_Appareils_CREP)
+        Call Charger_Info_Web_DatasetZoneEchange()
     End Sub
 
     Private Sub Charger_Parametres_Entreprise()
@@ -36,7 +95,7 @@ Module Mdl_Parametres
     End Sub
 
     Private Sub Charger_Parametres_Numerotation()
-
+        Call Lire_Ref_Config(Fichier_Numerotation)
     End Sub
 
     Private Sub Charger_Parametres_Missions_Généralité()
@@ -101,7 +160,14 @@ Module Mdl_Parametres
 
 
     Public Sub Enregistrer_Parametres()
-
+        Call Ecrire_Ref_Config(Fichier_Parametres_logiciel, False)
+        Call Enregistrer_Numerotation()
+        Call Ecrire_liste(Fichier_Labo_Amiante, Liste_Donnees_Labo_Amiante.Donnees_Labo_Amiante)
+        Call Ecrire_liste(Fichier_Labo_CREP, Liste_Donnees_Labo_CREP.Donnees_Labo_CREP)
+        Call Ecrire_liste(Fichier_Appareils_CREP, Liste_Donnees_Appareils_CREP.Donnees_Appareils_CREP)
+        Call Ecrire_liste(Fichier_Zones_Echange, Liste_ZoneEchange)
+        Is_BD_Labo_Enregistre = True
+        Is_BD_Appareils_Enregistre = True
     End Sub
 
     ''' <summary>
@@ -134,15 +200,16 @@ Module Mdl_Parametres
 
 
     Friend Sub Enregistrer_Numerotation()
-
+        Call Ecrire_Ref_Config(Fichier_Numerotation, True)
     End Sub
 
     Friend Sub Charger_Info_Web_DatasetZoneEchange()
-
+        Liste_ZoneEchange = Lire_liste(Of C_Donnees_Zones_Echange)(Fichier_Zones_Echange)
     End Sub
 
     Friend Sub Actualiser_DTGV_Info_Web_ZoneEchange()
-
+        If FormulaireParam Is Nothing Then Exit Sub
+        FormulaireParam.DTGV_Info_Web_ZoneEchange.DataSource = New List(Of C_Donnees_Zones_Echange)(Liste_ZoneEchange)
     End Sub
 
     Friend Sub ImporterExporter_Excel_Produits()
@@ -300,11 +367,14 @@ Module Mdl_Parametres
 
 
     Friend Sub Actualiser_DTGV_BD_Labo()
-
+        If FormulaireParam Is Nothing Then Exit Sub
+        FormulaireParam.DTGV_BD_Labo_Amiante.DataSource = New List(Of C_Donnees_Labo_Amiante)(Liste_Donnees_Labo_Amiante.Donnees_Labo_Amiante)
+        FormulaireParam.DTGV_BD_Labo_Plomb.DataSource = New List(Of C_Donnees_Labo_CREP)(Liste_Donnees_Labo_CREP.Donnees_Labo_CREP)
     End Sub
 
     Friend Sub Actualiser_DTGV_BD_AppareilsPlomb()
-
+        If FormulaireParam Is Nothing Then Exit Sub
+        FormulaireParam.DTGV_BD_Appareils.DataSource = New List(Of C_Donnees_Appareils_CREP)(Liste_Donnees_Appareils_CREP.Donnees_Appareils_CREP)
     End Sub
 
 End Module

@@ -3,8 +3,8 @@ Namespace Param
 ''' The module has no access modifier, so it is Friend: every member, including those marked Public,
 ''' can only be reached from this assembly. Module members are implicitly Shared, so code in
 ''' Torlavo.Param can call them without qualifying the name. No function here reads culture,
-''' settings or its arguments, and every function returns Nothing, so a repeated call gives the same
-''' result.
+''' settings or its arguments; the functions return Nothing, but for the French texts of the
+''' messages that the settings window shows.
 ''' </summary>
 Module Mdl_Traduction
 
@@ -175,13 +175,11 @@ Module Mdl_Traduction
     End Function
 
     ''' <summary>
-    ''' This name has two overloads, and VB picks one by the number of arguments. The parameterless
-    ''' form and the two-string form both return Nothing, so moving a call site from one to the
-    ''' other changes nothing that the caller sees.
+    ''' This name has two overloads, and VB picks one by the number of arguments.
     ''' </summary>
     Friend Function Traduction_Importation_echouee_decompression() As String
 
-        Return Nothing
+        Return "Importation impossible : le fichier de paramètres ne peut être décompressé."
 
     End Function
 
@@ -2429,19 +2427,19 @@ Module Mdl_Traduction
 
     Friend Function Traduction_Confirmation_supp_Labo() As String
 
-        Return Nothing
+        Return "Supprimer ce laboratoire ?"
 
     End Function
 
     Friend Function Traduction_Confirmation_supp_Appareil() As String
 
-        Return Nothing
+        Return "Supprimer cet appareil ?"
 
     End Function
 
     Friend Function Traduction_Ligne_a_selectionner() As String
 
-        Return Nothing
+        Return "Sélectionnez d'abord une ligne."
 
     End Function
 

@@ -107,16 +107,29 @@ Module Mdl_Variables_et_Fonctions
     End Structure
 
     ''' <summary>
-    ''' Always returns True. The first argument is ByRef, so the caller's variable can be written
-    ''' back.
+    ''' Loads the saved settings and shows the settings window over _fenetre_Me, on the tab named
+    ''' _Onglet (e.g. "Onglet_Laboratoires") when there is one. Returns True once it is closed.
     ''' </summary>
     Public Function Ouvrir_Fenetre_Parametres_logiciel(ByRef _Ouvert_DepuisPartieTerrain As Boolean, ByVal _Onglet As String, ByVal Afficher_BD As String, ByVal _Is_base_distante As Boolean, ByRef _fenetre_Me As Form) As Boolean
-
+        Ouvert_DepuisPartieTerrain = _Ouvert_DepuisPartieTerrain
+        _OngletASelectionner = _Onglet
+        _Afficher_BD = Afficher_BD
+        Call Charger_Parametres()
+        FormulaireParam = New FrameParam_Parametres
+        Using FormulaireParam
+            FormulaireParam.ShowDialog(_fenetre_Me)
+        End Using
+        FormulaireParam = Nothing
         Return True
     End Function
 
     Public Function Ouvrir_Fenetre_Numerotation(ByRef _fenetre_Me As Form) As Boolean
-
+        Dim _depuis_parametres As Boolean = TypeOf _fenetre_Me Is FrameParam_Parametres
+        ' The settings window has loaded the saved settings already.
+        If Not _depuis_parametres Then Call Charger_Parametres()
+        Using _Frm As New FrameNumerotation(_depuis_parametres)
+            _Frm.ShowDialog(_fenetre_Me)
+        End Using
         Return True
     End Function
 
