@@ -14,6 +14,8 @@ Public Class Pdf_Traitement
     Dim Fichier_original As PdfReader = Nothing
     Dim Fichier_traite As PdfStamper = Nothing
     Dim Fichier_traite_nam_temp As String = Nothing
+    ' The stamper's file: the served iTextSharp port leaves it open on Close, so Fin_Edition closes it.
+    Dim Fichier_traite_flux As FileStream = Nothing
     Dim Fichier_traite_Nb_pages As Integer
     Dim Fichier_traite_Rectagle_Taille_page As Rectangle = Nothing
 
@@ -49,7 +51,8 @@ Public Class Pdf_Traitement
             Dim Np As PdfStamper = Nothing
             Fichier_traite_nam_temp = Source_Pdf & "_temp_" & Date.Now.ToString("yyyyMMddHHmmss") & ".pdf"
             ' The stamper keeps this stream open until Fin_Edition closes it.
-            Np = New PdfStamper(Fichier_original, New FileStream(Fichier_traite_nam_temp, FileMode.Create, FileAccess.Write))
+            Fichier_traite_flux = New FileStream(Fichier_traite_nam_temp, FileMode.Create, FileAccess.Write)
+            Np = New PdfStamper(Fichier_original, Fichier_traite_flux)
             Fichier_traite = Np
         End If
 
@@ -57,7 +60,7 @@ Public Class Pdf_Traitement
 ' Resume Next continues with the statement after the failing one, so later steps still run after
 ' an error.
 L0:
-        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.Erreur) Then realiser_un_resume_next()
+        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.NErreurs) Then realiser_un_resume_next()
         Verifier_PDF_Editable_erreur = Err.Description
         Resume Next
     End Sub
@@ -91,7 +94,7 @@ L0:
         Fichier_original.Close()
         Return NbPage
 L0:
-        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.Erreur) Then realiser_un_resume_next()
+        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.NErreurs) Then realiser_un_resume_next()
         Resume Next
     End Function
 
@@ -107,6 +110,7 @@ L0:
 
 
         Fichier_traite.Close()
+        Fichier_traite_flux.Close()
         Fichier_original.Close()
         If userPassword <> "" Or ownerPassword <> "" Then
 
@@ -147,7 +151,7 @@ L0:
         End If
         Exit Sub
 L0:
-        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.Erreur) Then realiser_un_resume_next()
+        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.NErreurs) Then realiser_un_resume_next()
         Resume Next
     End Sub
 
@@ -166,7 +170,7 @@ L0:
         AddText_tr(watermarkText, watermarkFont, watermarkFontSize, watermarkFontColor, watermarkFontOpacity, watermarkRotation)
         Exit Sub
 L0:
-        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.Erreur) Then realiser_un_resume_next()
+        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.NErreurs) Then realiser_un_resume_next()
         Resume Next
     End Sub
 
@@ -186,7 +190,7 @@ L0:
 
         Exit Sub
 L0:
-        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.Erreur) Then realiser_un_resume_next()
+        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.NErreurs) Then realiser_un_resume_next()
         Resume Next
     End Sub
 
@@ -305,7 +309,7 @@ L0:
 
         Exit Sub
 L0:
-        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.Erreur) Then realiser_un_resume_next()
+        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.NErreurs) Then realiser_un_resume_next()
         Resume Next
     End Sub
 
@@ -323,7 +327,7 @@ L0:
         Dim pdfNewDoc As Document = Nothing
         Dim writer As PdfCopy = Nothing
         Dim pdfPageNumber As Integer = 0
-        Dim bm As New System.Collections.ArrayList()
+        Dim bm As New List(Of System.util.INullValueDictionary(Of String, Object))()
         'Si plusieur PDF à fusionner
         If sourcePdfs.Length > 1 Then
             For i As Integer = 0 To sourcePdfs.GetUpperBound(0)
@@ -337,7 +341,7 @@ L0:
                 Dim pdfCurrentNumberOfPages As Integer = 0
                 pdfCurrentNumberOfPages = pdfReader.NumberOfPages
 
-                Dim pdfBookmarks As ArrayList = Nothing
+                Dim pdfBookmarks As IList(Of System.util.INullValueDictionary(Of String, Object)) = Nothing
                 pdfBookmarks = SimpleBookmark.GetBookmark(pdfReader)
                 'Création élèments pour la fusion 
                 If i = 0 Then
@@ -394,7 +398,7 @@ L0:
         Return bRes
 
 L0:
-        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.Erreur) Then realiser_un_resume_next()
+        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.NErreurs) Then realiser_un_resume_next()
         Resume Next
     End Function
 
@@ -409,7 +413,7 @@ L0:
         AddWatermarkImage(watermarkImage, 0)
         Exit Sub
 L0:
-        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.Erreur) Then realiser_un_resume_next()
+        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.NErreurs) Then realiser_un_resume_next()
         Resume Next
     End Sub
 
@@ -462,7 +466,7 @@ L0:
 
         Exit Sub
 L0:
-        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.Erreur) Then realiser_un_resume_next()
+        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.NErreurs) Then realiser_un_resume_next()
         Resume Next
     End Sub
 
@@ -487,7 +491,7 @@ L0:
         File.WriteAllBytes(dstFilename, stream.ToArray())
         Exit Sub
 L0:
-        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.Erreur) Then realiser_un_resume_next()
+        If Message_erreur(" -> Erreur: " & Err.Description, Nothing, 1, False, "", False, False, False, Mdl_Debug.TypeErreur.NErreurs) Then realiser_un_resume_next()
         Resume Next
     End Sub
 
