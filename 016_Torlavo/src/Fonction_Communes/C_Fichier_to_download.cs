@@ -1,6 +1,5 @@
 using System.IO.Compression;
 using System.Windows.Forms.DataVisualization.Charting;
-using Torlavo.File;
 using Torlavo.Flux_Xml;
 using static Torlavo.Fonction_Communes.Mdp_Environnement_Logiciel;
 using Newtonsoft.Json;
