@@ -329,7 +329,7 @@ l0:
 
 
         ' Saved in the same folder that the Excel load reads from.
-        ExportExcelCalc.Mdl_Fonctions_Excel.Sauver_fichier_Excel(Mdp_Environnement_Logiciel.Ref_Variables_programme.Dossier_Client_Repertoire_racine + Mdp_Environnement_Logiciel.Ref_Variables_programme.Dossier_Client_Sous_Repertoire, dset_contact, "", True, nom_fichier, ExportExcelCalc.Type_Operation_Apres_export.Vide)
+        ExportExcelCalc.Mdl_Fonctions_Excel.Sauver_fichier_Excel(Mdp_Environnement_Logiciel.Ref_Variables_programme.Dossier_Client_Repertoire_racine + Mdp_Environnement_Logiciel.Ref_Variables_programme.Dossier_Client_Sous_Repertoire, dset_contact, "", True, nom_fichier, ExportExcelCalc.Type_Operation_Apres_export.Ne_rien_faire)
 
         Exit Sub
 l0:

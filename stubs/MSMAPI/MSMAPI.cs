@@ -1,5 +1,5 @@
 // Stand-in for the MAPI ActiveX controls (MSMAPI32.OCX as AxMSMAPI.AxMAPISession / AxMAPIMessages), which
-// cannot be had here: only the members that 003's MsOutlook calls. The session signs on to no profile; the
+// cannot be had here: only the members that 003's MsOutlook and 010's ClassEmail call. The session signs on to no profile; the
 // message control composes with Action = 1, resolves the recipient with 13 and, with 3, hands the message
 // to System.Net.Mail, which writes it as a .eml file into the outbox folder named by the setting
 // TORLAVO_BOITE_ENVOI (by default <temp>/Outlook/Boite_envoi).
@@ -32,9 +32,17 @@ namespace AxMSMAPI
         public int MsgIndex { get; set; }
         public int MsgCount { get; private set; }
         public string RecipAddress { get; set; }
+        public string RecipDisplayName { get; set; }
         public string MsgSubject { get; set; }
         public string MsgNoteText { get; set; }
-        public int AttachmentIndex { get; set; }
+        private int attachmentIndex;
+        /// <summary>An index at or past the count adds an attachment.</summary>
+        public int AttachmentIndex
+        {
+            get => attachmentIndex;
+            set { attachmentIndex = value; if (value >= attachments.Count) AttachmentCount = value + 1; }
+        }
+        public int AttachmentPosition { get; set; }
         public int AttachmentCount
         {
             get => attachments.Count;
@@ -50,18 +58,24 @@ namespace AxMSMAPI
             set
             {
                 if (SessionID == 0) throw new InvalidOperationException("MAPI: no session signed on");
-                if (value == 1) { RecipAddress = MsgSubject = MsgNoteText = ""; attachments.Clear(); }
+                if (value == 1) { RecipAddress = RecipDisplayName = MsgSubject = MsgNoteText = ""; attachments.Clear(); }
                 else if (value == 13) new MailAddress(RecipAddress);
                 else if (value == 3) { Envoyer(); MsgCount++; }
             }
         }
+
+        /// <summary>As Action 1: a new message.</summary>
+        public void Compose() { Action = 1; }
+
+        /// <summary>As Action 3; a dialog is shown by no mail client here, the message goes as it is.</summary>
+        public void Send(bool dialog) { Action = 3; }
 
         private void Envoyer()
         {
             string outbox = Environment.GetEnvironmentVariable("TORLAVO_BOITE_ENVOI");
             if (string.IsNullOrEmpty(outbox)) outbox = Path.Combine(Path.GetTempPath(), "Outlook", "Boite_envoi");
             Directory.CreateDirectory(outbox);
-            using (var message = new MailMessage("mapi@localhost", RecipAddress, MsgSubject ?? "", MsgNoteText ?? ""))
+            using (var message = new MailMessage("mapi@localhost", string.IsNullOrEmpty(RecipAddress) ? RecipDisplayName : RecipAddress, MsgSubject ?? "", MsgNoteText ?? ""))
             using (var client = new SmtpClient { DeliveryMethod = SmtpDeliveryMethod.SpecifiedPickupDirectory, PickupDirectoryLocation = outbox })
             {
                 foreach (var a in attachments)

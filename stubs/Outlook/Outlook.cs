@@ -1,10 +1,14 @@
 // Stand-in for Outlook's object model (Microsoft.Office.Interop.Outlook), which cannot be had here (no COM,
 // no Office): only the members that 003's MsOutlook calls. A mail item that is sent is handed to
 // System.Net.Mail, which writes it as a .eml file into the outbox folder named by the setting
-// TORLAVO_BOITE_ENVOI (by default <temp>/Outlook/Boite_envoi). Display and PickFolder open no window.
+// TORLAVO_BOITE_ENVOI (by default <temp>/Outlook/Boite_envoi). The contacts folder is a folder of vCard
+// files (.vcf), named by the setting TORLAVO_CONTACTS_OUTLOOK (by default <temp>/Outlook/Contacts): its
+// items are read from there, and a contact item is written there when saved. Display and PickFolder open
+// no window.
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Linq;
 using System.Net.Mail;
 using System.Runtime.InteropServices;
 
@@ -44,11 +48,17 @@ namespace Microsoft.Office.Interop.Outlook
     public class Items : List<object>
     {
         private readonly OlDefaultFolders kind;
-        public Items(OlDefaultFolders kind) { this.kind = kind; }
-        /// <summary>A new item of the folder's kind: a mail in a mail folder, an appointment in the calendar.</summary>
+        public Items(OlDefaultFolders kind)
+        {
+            this.kind = kind;
+            if (kind == OlDefaultFolders.olFolderContacts && Directory.Exists(ContactItem.Dossier))
+                AddRange(Directory.GetFiles(ContactItem.Dossier, "*.vcf").OrderBy(f => f).Select(ContactItem.Lire));
+        }
+        /// <summary>A new item of the folder's kind: a mail in a mail folder, an appointment in the calendar, a contact in the contacts.</summary>
         public object Add()
         {
-            object item = kind == OlDefaultFolders.olFolderCalendar ? new AppointmentItem() : (object)new MailItem();
+            object item = kind == OlDefaultFolders.olFolderCalendar ? new AppointmentItem()
+                : kind == OlDefaultFolders.olFolderContacts ? new ContactItem() : (object)new MailItem();
             base.Add(item);
             return item;
         }
@@ -65,6 +75,81 @@ namespace Microsoft.Office.Interop.Outlook
         public string Location { get; set; }
         public void Display(bool modal = false) { }
         public void Save() { }
+    }
+
+    /// <summary>A contact, kept as a vCard 3.0 file of the contacts folder.</summary>
+    public class ContactItem
+    {
+        public static string Dossier
+        {
+            get
+            {
+                string dossier = Environment.GetEnvironmentVariable("TORLAVO_CONTACTS_OUTLOOK");
+                return string.IsNullOrEmpty(dossier) ? Path.Combine(Path.GetTempPath(), "Outlook", "Contacts") : dossier;
+            }
+        }
+
+        private string fichier;
+        public string CompanyName { get; set; } = "";
+        public string FullName { get; set; } = "";
+        public string BusinessAddress { get; set; } = "";
+        public string BusinessAddressPostalCode { get; set; } = "";
+        public string BusinessAddressCity { get; set; } = "";
+        public string BusinessTelephoneNumber { get; set; } = "";
+        public string MobileTelephoneNumber { get; set; } = "";
+        public string Email1Address { get; set; } = "";
+        public string BusinessFaxNumber { get; set; } = "";
+        public string BusinessHomePage { get; set; } = "";
+
+        public void Save()
+        {
+            Directory.CreateDirectory(Dossier);
+            fichier = fichier ?? Path.Combine(Dossier, Guid.NewGuid().ToString("N") + ".vcf");
+            File.WriteAllLines(fichier, new[] {
+                "BEGIN:VCARD", "VERSION:3.0", "FN:" + Ec(FullName), "ORG:" + Ec(CompanyName),
+                "ADR;TYPE=WORK:;;" + Ec(BusinessAddress) + ";" + Ec(BusinessAddressCity) + ";;" + Ec(BusinessAddressPostalCode) + ";",
+                "TEL;TYPE=WORK,VOICE:" + Ec(BusinessTelephoneNumber), "TEL;TYPE=CELL:" + Ec(MobileTelephoneNumber),
+                "TEL;TYPE=WORK,FAX:" + Ec(BusinessFaxNumber), "EMAIL;TYPE=INTERNET:" + Ec(Email1Address),
+                "URL:" + Ec(BusinessHomePage), "END:VCARD" });
+        }
+
+        internal static ContactItem Lire(string chemin)
+        {
+            var contact = new ContactItem { fichier = chemin };
+            // Folded lines (starting with a space or a tab) continue the line before.
+            string texte = File.ReadAllText(chemin).Replace("\r\n ", "").Replace("\r\n\t", "").Replace("\n ", "").Replace("\n\t", "");
+            foreach (string ligne in texte.Split('\n').Select(l => l.TrimEnd('\r')))
+            {
+                int deux_points = ligne.IndexOf(':');
+                if (deux_points < 0) continue;
+                string[] nom = ligne.Substring(0, deux_points).ToUpperInvariant().Split(';');
+                string valeur = ligne.Substring(deux_points + 1);
+                switch (nom[0])
+                {
+                    case "FN": contact.FullName = De(valeur); break;
+                    case "ORG": contact.CompanyName = De(Champs(valeur)[0]); break;
+                    case "EMAIL": contact.Email1Address = De(valeur); break;
+                    case "URL": contact.BusinessHomePage = De(valeur); break;
+                    case "ADR":
+                        string[] adr = Champs(valeur).Concat(Enumerable.Repeat("", 7)).ToArray();
+                        contact.BusinessAddress = De(adr[2]); contact.BusinessAddressCity = De(adr[3]); contact.BusinessAddressPostalCode = De(adr[5]);
+                        break;
+                    case "TEL":
+                        string types = string.Join(";", nom.Skip(1));
+                        if (types.Contains("FAX")) contact.BusinessFaxNumber = De(valeur);
+                        else if (types.Contains("CELL")) contact.MobileTelephoneNumber = De(valeur);
+                        else contact.BusinessTelephoneNumber = De(valeur);
+                        break;
+                }
+            }
+            return contact;
+        }
+
+        // vCard text: backslash, comma, semicolon and line breaks are escaped by a backslash.
+        private static string Ec(string v) => (v ?? "").Replace("\\", "\\\\").Replace(",", "\\,").Replace(";", "\\;").Replace("\r\n", "\\n").Replace("\n", "\\n");
+        private static string De(string v) => System.Text.RegularExpressions.Regex.Replace(v, @"\\(.)", m => m.Groups[1].Value == "n" || m.Groups[1].Value == "N" ? "\n" : m.Groups[1].Value);
+        // The fields of a structured value, split on the semicolons that are not escaped.
+        private static string[] Champs(string v) => System.Text.RegularExpressions.Regex.Split(v, @"(?<!\\);");
     }
 
     public class MailItem

@@ -1,11 +1,15 @@
 Imports System.Data
 Imports iTextSharp.text.pdf
+Imports Torlavo.Contacts
 Imports Torlavo.ExportExcelCalc
+Imports Torlavo.Fonction_Communes
+Imports Torlavo.MsOutlook
 Imports Torlavo.PDF
 
 ''' <summary>
-''' Issue 14's small parts, each job through the part's own code, in a fresh folder per test: 015's
-''' spreadsheet export and load, 019's PDF tools.
+''' Issue 14's small parts, each job through the part's own code, in a fresh folder per test: 002's address
+''' book (Outlook's contacts: the vCard folder of the Outlook stand-in), 010's mail (the outbox of the stand-ins),
+''' 015's spreadsheet export and load, 019's PDF tools.
 ''' </summary>
 Public Class Issue14SmallPartsTests
     Implements IDisposable
@@ -14,6 +18,34 @@ Public Class Issue14SmallPartsTests
 
     Public Sub New()
         Directory.CreateDirectory(racine)
+        Environment.SetEnvironmentVariable("TORLAVO_BOITE_ENVOI", Path.Combine(racine, "envoi"))
+        Environment.SetEnvironmentVariable("TORLAVO_CONTACTS_OUTLOOK", Path.Combine(racine, "outlook"))
+    End Sub
+
+    ' Iterator of a window's controls, nested ones included.
+    Private Shared Iterator Function Controles(ByVal parent As Control) As IEnumerable(Of Control)
+        For Each c As Control In parent.Controls
+            Yield c
+            For Each enfant In Controles(c) : Yield enfant : Next
+        Next
+    End Function
+
+    ' Runs a menu item as the user does: the file dialog it opens gets the path given, the message box is closed.
+    Private Shared Sub Cliquer(ByVal menu As ToolStripMenuItem, Optional ByVal chemin As String = Nothing)
+        Dim minuterie As New Timer With {.Interval = 500}
+        AddHandler minuterie.Tick, Sub()
+                                       Dim boite = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal)
+                                       If boite Is Nothing Then Return
+                                       minuterie.Stop()
+                                       Dim liste = Controles(boite).ToList()
+                                       Dim nom = liste.OfType(Of ComboBox).FirstOrDefault(Function(c) c.GetType() Is GetType(ComboBox) AndAlso Not c.Text.StartsWith("*"))
+                                       If nom Is Nothing Then boite.Close() : Return
+                                       nom.Text = chemin
+                                       liste.OfType(Of Button).First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+                                   End Sub
+        minuterie.Start()
+        menu.PerformClick()
+        minuterie.Dispose()
     End Sub
 
     ' The key that Pdf_Traitement's callers hand to Open_pdf and Nb_Pages_dans_PDF (the class names it).
@@ -32,6 +64,51 @@ Public Class Issue14SmallPartsTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Directory.Delete(racine, True)
+    End Sub
+
+    <Fact>
+    Public Sub Contacts_are_imported_from_outlook_and_excel_and_exported_again()
+        Directory.CreateDirectory(Path.Combine(racine, "outlook"))
+        File.WriteAllLines(Path.Combine(racine, "outlook", "dupont.vcf"), {"BEGIN:VCARD", "VERSION:3.0", "FN:Jean Dupont", "ORG:Dupont SARL",
+            "ADR;TYPE=WORK:;;3 rue des Lilas;Lyon;;69001;", "TEL;TYPE=CELL:0601020304", "EMAIL;TYPE=INTERNET:jean@dupont.fr", "END:VCARD"})
+        With Mdp_Environnement_Logiciel.Ref_Variables_programme
+            .Repertoire_base_Clients = racine & "/base/"
+            .Dossier_Client_Repertoire_racine = racine & "/"
+            .Dossier_Client_Sous_Repertoire = "excel/"
+        End With
+        Dim xlsx As String = Path.Combine(racine, "excel", "contacts.xlsx")
+        Using fenetre As New Frm_Import_Exports_Carnet_Adresse()
+            fenetre.Show()
+            Dim ligne = Function() fenetre.DTGV_liste_contact_rensanor.Rows.Cast(Of DataGridViewRow).Single().Cells
+            Cliquer(fenetre.ContactOutlookToolStripMenuItem)
+            Assert.Equal("Jean Dupont", ligne()(fenetre.C_prenom_contact.Name).Value)
+            Cliquer(fenetre.ExporterLesContactsSéléctionnésVersExcelToolStripMenuItem, xlsx)
+            fenetre.DTGV_liste_contact_rensanor.Rows.Clear()
+
+            Cliquer(fenetre.ContactExcelToolStripMenuItem, xlsx)
+            Assert.Equal({"Dupont SARL", "3 rue des Lilas", "69001", "Lyon", "0601020304", "jean@dupont.fr"},
+                         {fenetre.C_nom_societe, fenetre.C_adresse_client, fenetre.C_cp_client, fenetre.C_ville_client, fenetre.C_tel_port, fenetre.C_email_client}.Select(Function(c) ligne()(c.Name).Value))
+            Cliquer(fenetre.ImporterÉlémentsSéléctionnésDansTORLAVOToolStripMenuItem)
+            File.Delete(Path.Combine(racine, "outlook", "dupont.vcf"))
+            Cliquer(fenetre.ExporterLesContactsSéléctionnésVersOutlookToolStripMenuItem)
+        End Using
+
+        Liste_Donnees_Dossiers_Clients.Creer_Donnees_Dossiers_Clients()
+        Dim client As C_Contact = Liste_Donnees_Dossiers_Clients.Donnees_Dossiers_Clients.Single()
+        Assert.Equal("Dupont SARL", client.nom_societe)
+        Assert.Matches("^[0-9]{15}$", client.ref_externe) ' an empty external reference gets one made from the date
+        Dim vcard As String = File.ReadAllText(Directory.GetFiles(Path.Combine(racine, "outlook"), "*.vcf").Single())
+        Assert.Contains("ORG:Dupont SARL", vcard)
+        Assert.Contains("FN:Jean Dupont", vcard)
+    End Sub
+
+    <Fact>
+    Public Sub Mail_of_any_other_program_code_goes_through_MAPI()
+        Dim mail As New ClassEmail("client@example.org", "Rapport", "Bonjour", Nothing, 7)
+        mail.Envoi()
+        Dim eml As String = File.ReadAllText(Directory.GetFiles(Path.Combine(racine, "envoi"), "*.eml").Single())
+        Assert.Contains("From: mapi@localhost", eml)
+        Assert.Contains("To: client@example.org", eml)
     End Sub
 
     <Fact>

@@ -35,11 +35,25 @@ Friend Class ClassMsOutlook
         Public Sub New()
         End Sub
         ''' <summary>
-        ''' ContactList must be filled before the call. If it is Nothing, the loop throws, the error
-        ''' is caught and no contact is written.
+        ''' Exports Outlook's address book: ContactList gets every contact of Outlook's contacts folder
+        ''' (its caller, 002's address book, reads them right after).
         ''' </summary>
         Public Sub Export()
-            ClassMsOutlook.ShowWarning(AddressOf ExportInternal)
+            ContactList = New List(Of Contact)()
+            ClassMsOutlook.ShowWarning(AddressOf LectureInternal)
+        End Sub
+        Private Sub LectureInternal()
+            Try
+                Dim folder = ClassMsOutlook.CreateOutlookInstance().GetNamespace("MAPI").GetDefaultFolder(10) 'Outlook.OlDefaultFolders.olFolderContacts
+                For Each item In folder.Items
+                    ContactList.Add(New Contact With {.CompanyName = item.CompanyName, .FullName = item.FullName,
+                        .BusinessAddress = item.BusinessAddress, .BusinessAddressPostalCode = item.BusinessAddressPostalCode,
+                        .BusinessAddressCity = item.BusinessAddressCity, .BusinessTelephoneNumber = item.BusinessTelephoneNumber,
+                        .MobileTelephoneNumber = item.MobileTelephoneNumber, .Email1Address = item.Email1Address,
+                        .BusinessFaxNumber = item.BusinessFaxNumber, .BusinessHomePage = item.BusinessHomePage})
+                Next
+            Catch ex As Exception
+            End Try
         End Sub
         Private Sub ExportInternal()
             Try
@@ -82,9 +96,12 @@ Friend Class ClassMsOutlook
             liste.Add(cont)
             Import(liste)
         End Sub
+        ''' <summary>
+        ''' Imports the contacts given into Outlook's address book (as 002's address book calls it).
+        ''' </summary>
         Public Sub Import(cont As List(Of Contact))
-            ContactList = New List(Of Contact)()
-            Me.ImportInternal(cont)
+            ContactList = cont
+            ClassMsOutlook.ShowWarning(AddressOf ExportInternal)
         End Sub
         Private Sub ImportInternal(cont As Object)
             Try
@@ -215,9 +232,29 @@ Friend Class ClassMsOutlook
         Catch ex As Exception
         End Try
     End Sub
+    ''' <summary>
+    ''' Sends a mail through Outlook: ClassEmail's Outlook choice comes here (the sending of 003's copy of
+    ''' ClassEmail, whose class is built in 010).
+    ''' </summary>
     Public Shared Sub EnvoiMail([to] As String, subject As String, body As String, files As List(Of String))
-        Dim newMail = New ClassEmail([to], subject, body, files)
-        newMail.Envoi()
+        Dim olFolder As Outlook.MAPIFolder = CreateOutlookInstance().GetNamespace("MAPI").GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox)
+        Select Case Torlavo.Param.Mdl_MyTorlavo_Constantes.C_Constante_Email_Type_Envoi_Mail
+            Case Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Outlook_Par_Defaut
+            Case Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Outlook_Avec_Display
+            Case Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Outlook_Sans_Display
+            Case Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Envoi_Mail_Officiel
+                Dim Mail As Outlook.MailItem = olFolder.Items.Add
+                Mail.Display(True)
+                Mail.To = [to]
+                Mail.Subject = subject
+                Mail.Body = body
+                If files IsNot Nothing Then
+                    For Each oFile1 In files
+                        Mail.Attachments.Add(oFile1, Outlook.OlAttachmentType.olByValue, 1, Torlavo.Fonction_Communes.Mdl_Operations_Fichiers.Selectionner_fichier_nom_avec_extension(oFile1))
+                    Next
+                End If
+                Mail.Send()
+        End Select
     End Sub
     Private Delegate Sub FuncDelegate()
     Private Shared Sub ShowOutlook(outlookApp As Outlook.Application, Optional what As Outlook.OlDefaultFolders = Outlook.OlDefaultFolders.olFolderInbox)

@@ -19,5 +19,13 @@ namespace Torlavo.Fonction_Communes
     public C_Columns_Traduction(string _Trad_FR, string _Trad_US, string _Trad_ES)
 		{
 		}
+
+    /// <summary>
+    /// The pair form of C_Contact.List_columns (a column of the base, the property it fills); like the
+    /// three-language form above, it keeps nothing.
+    /// </summary>
+    public C_Columns_Traduction(string _Trad_FR, string _Trad_US)
+		{
+		}
 	}
 }

@@ -14,7 +14,9 @@ namespace Torlavo.Fonction_Communes
         {
             Francais,
             Anglais,
-            Espagnol
+            Espagnol,
+            // No language set yet (002's address book then keeps its designer texts).
+            Aucune_langue_active
         }
         public enum C_Pays_Logiciel
         {

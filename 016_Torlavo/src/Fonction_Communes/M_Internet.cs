@@ -201,6 +201,26 @@ namespace Torlavo.Fonction_Communes
         /// </summary>
         public static void Collection_de_classe_en_Datatable(ref DataTable dt, string[] Table_a_charger, object[] variable_donnees_class_a_lister, Type classType, bool vider_table = true, bool inserer_les_entetes = false)
         {
+            // A column per property named, a row per object with its values; with the headers, the
+            // first row holds the names and every column is text.
+            if (vider_table) { dt.Rows.Clear(); dt.Columns.Clear(); }
+            foreach (string nom in Table_a_charger)
+            {
+                Type type = classType.GetProperty(nom).PropertyType;
+                if (!dt.Columns.Contains(nom))
+                    dt.Columns.Add(nom, inserer_les_entetes ? typeof(string) : Nullable.GetUnderlyingType(type) ?? type);
+            }
+            if (inserer_les_entetes) dt.Rows.Add(Table_a_charger);
+            foreach (object objet in variable_donnees_class_a_lister)
+            {
+                DataRow ligne = dt.NewRow();
+                foreach (string nom in Table_a_charger)
+                {
+                    object valeur = classType.GetProperty(nom).GetValue(objet, null);
+                    ligne[nom] = valeur == null ? DBNull.Value : inserer_les_entetes ? valeur.ToString() : valeur;
+                }
+                dt.Rows.Add(ligne);
+            }
         }
         /// <summary>
         /// vider_table defaults to true, the same as the opposite conversion above.
@@ -208,9 +228,10 @@ namespace Torlavo.Fonction_Communes
         public static void Datatable_en_Collection_de_classe(DataTable dt, ref object[] new_variable_collection_class_a_lister, Type classType, bool vider_table = true)
         {
         }
+        /// <summary>The names of the class's public properties, in the order they are declared.</summary>
         public static string[] Lister_Proprietes_dans_Classe(Type classType)
         {
-            return default;
+            return Array.ConvertAll(classType.GetProperties(System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.Instance), p => p.Name);
         }
         public static List<string> Lister_Proprietes_dans_Classe_listString(Type classType)
         {

@@ -274,7 +274,7 @@ namespace Torlavo.Fonction_Communes
 		/// of another length. Callers should re-read the variable afterwards rather than keep an
 		/// old reference.
 		/// </summary>
-		public static void supprimer_dans_liste(ref string[] _ignoreList, string champ_a_supprimer) { }
+		public static void supprimer_dans_liste(ref string[] _ignoreList, string champ_a_supprimer) { _ignoreList = System.Array.FindAll(_ignoreList, c => c != champ_a_supprimer); }
 
 		/// <summary>
 		/// ''' Créer une chaine de liste non doublon unique a partir d'une chaine séparée par un separateur à la fin, supprime aussi les separateurs en doublons
@@ -673,7 +673,7 @@ namespace Torlavo.Fonction_Communes
 		/// </summary>
 		static public string Filtre_Champs_Uniquement_Caractere_Windows_Sans_Accents(string Str) { return null; }
 
-		static public string Filtre_Champs_Uniquement_Chiffre_et_lettres_avec_espaces(string Str) { return null; }
+		static public string Filtre_Champs_Uniquement_Chiffre_et_lettres_avec_espaces(string Str) { return new string(System.Array.FindAll((Str ?? "").ToCharArray(), c => char.IsLetterOrDigit(c) || c == ' ')); }
 
 		#endregion
 

@@ -15,12 +15,15 @@ namespace Torlavo.Fonction_Communes;
 public sealed class Mdl_Open_frame
 {
 	/// <summary>
-	/// The parent form is optional and null by default. Always returns null as written, so callers
-	/// must not use the result without a check.
+	/// Shows the window (owned by the parent form when one is given, which is optional) and returns it.
 	/// </summary>
 	[MethodImpl(MethodImplOptions.NoInlining)]
 	public static Form Open_Frame_Simple_avancee(Form localFrameObject, Form __frm_parent = null)
 	{
-		return null;
+		if (__frm_parent != null)
+			localFrameObject.Show(__frm_parent);
+		else
+			localFrameObject.Show();
+		return localFrameObject;
 	}
 }

@@ -132,3 +132,28 @@ namespace TorlavoDPE.Helpers { }
 namespace Formulaire_Torlavo_Ademe { internal static class F_General { } }
 namespace Rapport { internal static class Mdl_001_Editeur_Hub { } }
 namespace Torlavo.Virtualisation { internal static class Dossier { } }
+
+// Classes that M_Internet.cs imports with `using static` and that are declared nowhere in the suite; nothing
+// of them is used. Declared empty (internal) so that the directives resolve.
+namespace Torlavo.Fonction_Communes
+{
+    internal static class Mdl_Fonction_Torlavo { }
+    internal static class Mdl_Fonction { }
+    internal static class Mdl_DotNet_Rappatrier { }
+    internal static class Mdl_Fonction_outils { }
+    internal static class Mdl_Fonction_Dates { }
+    internal static class Mdl_Fonction_Windows { }
+    internal static class Mdl_Fonction_Formulaire { }
+    internal static class Mdl_Fonction_Traitements_Chaines { }
+    internal static class Mdl_Fonction_Te { }
+    internal static class Mdl_Fonction_Regional { }
+    internal static class Mdl_Fonction_Liens { }
+    internal static class Mdl_Fonction_Message { }
+    internal static class Mdl_Fonction_Regional_MDI { }
+    internal static class Mdl_Fonction_Systeme { }
+    internal static class Mdl_toolbox_Dot_Net { }
+    internal static class Mdl_toolbox_juridique { }
+    internal static class Mdl_Manipulation_Interne_Quete_et_Connexion { }
+    internal static class Mdl_Torlavo_Definition_Variables_Globales_Dot_NET { }
+    internal static class Mdl_Toolbox_connexions { }
+}
