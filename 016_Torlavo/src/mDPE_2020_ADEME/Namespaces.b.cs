@@ -128,13 +128,10 @@ namespace Torlavo.XmlPlugins { }
 namespace Torlavo.code.calcul { }
 namespace TorlavoDPE.Helpers { }
 // Classes named only by a `using static` line of a 016.b file (Liste, Mdl_000_Virtualiser_Champs_Module,
-// Mdl_Conversion_Champs_Operateurs), declared nowhere, from which nothing is used.
+// Mdl_Conversion_Champs_Operateurs, M_Internet), declared nowhere, from which nothing is used.
 namespace Formulaire_Torlavo_Ademe { internal static class F_General { } }
 namespace Rapport { internal static class Mdl_001_Editeur_Hub { } }
 namespace Torlavo.Virtualisation { internal static class Dossier { } }
-
-// Classes that M_Internet.cs imports with `using static` and that are declared nowhere in the suite; nothing
-// of them is used. Declared empty (internal) so that the directives resolve.
 namespace Torlavo.Fonction_Communes
 {
     internal static class Mdl_Fonction_Torlavo { }
