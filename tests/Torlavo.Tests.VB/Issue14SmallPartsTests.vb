@@ -130,6 +130,23 @@ Public Class Issue14SmallPartsTests
     End Sub
 
     <Fact>
+    Public Sub Load_keeps_the_columns_with_a_title_of_their_own_and_a_missing_file_gives_nothing()
+        Dim dt As New DataTable()
+        dt.Columns.Add() : dt.Columns.Add() : dt.Columns.Add()
+        dt.Rows.Add("ville", "ville", "")
+        dt.Rows.Add("Lyon", "Nantes", "Brest")
+        Dim ds As New DataSet()
+        ds.Tables.Add(dt)
+        Dim chemin As String = Path.Combine(racine, "titres.xlsx")
+        Mdl_Fonctions_Excel.Sauver_fichier_Excel_tr(chemin, ds, False, Type_Operation_Apres_export.Ne_rien_faire)
+
+        Dim lu As DataTable = Mdl_Fonctions_Excel.Charger_fichier_Excel_tr(chemin, 1, 1, True)
+        Assert.Equal({"ville"}, lu.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
+        Assert.Equal("Lyon", lu.Rows.Cast(Of DataRow).Single()(0))
+        Assert.Null(Mdl_Fonctions_Excel.Charger_fichier_Excel_tr(Path.Combine(racine, "absent.xlsx"), 1, 1, True))
+    End Sub
+
+    <Fact>
     Public Sub Two_pdfs_are_merged_then_one_is_watermarked_and_protected()
         Dim fusion As String = Path.Combine(racine, "fusion.pdf")
         Assert.True(New Pdf_Traitement().MergePdfFilesWithBookmarks({Pdf("a", 100, 200), Pdf("b", 300, 400)}, fusion))
