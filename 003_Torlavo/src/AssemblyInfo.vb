@@ -4,3 +4,6 @@ Imports System.Runtime.CompilerServices
 <Assembly: InternalsVisibleTo("Torlavo.Tests.VB")>
 ' The example that opens the settings window (examples/Parametres) reaches Param's Friend module.
 <Assembly: InternalsVisibleTo("ParametresExemple")>
+' 010's ClassEmail sends through MsOutlook's ClassMsOutlook and FormMAPI; 002's address book uses ClassMsOutlook.
+<Assembly: InternalsVisibleTo("TorlavoMsOutlook010")>
+<Assembly: InternalsVisibleTo("TorlavoContacts002")>

@@ -1,0 +1,198 @@
+Imports System.Data
+Imports iTextSharp.text.pdf
+Imports Torlavo.Contacts
+Imports Torlavo.ExportExcelCalc
+Imports Torlavo.Fonction_Communes
+Imports Torlavo.MsOutlook
+Imports Torlavo.PDF
+
+''' <summary>
+''' Issue 14's small parts, each job through the part's own code, in a fresh folder per test: 002's address
+''' book (Outlook's contacts: the vCard folder of the Outlook stand-in), 010's mail (the outbox of the stand-ins),
+''' 015's spreadsheet export and load, 019's PDF tools.
+''' </summary>
+Public Class Issue14SmallPartsTests
+    Implements IDisposable
+
+    Private ReadOnly racine As String = Path.Combine(Path.GetTempPath(), "petites_parties_" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(racine)
+        Environment.SetEnvironmentVariable("TORLAVO_BOITE_ENVOI", Path.Combine(racine, "envoi"))
+        Environment.SetEnvironmentVariable("TORLAVO_CONTACTS_OUTLOOK", Path.Combine(racine, "outlook"))
+    End Sub
+
+    ' Iterator of a window's controls, nested ones included.
+    Private Shared Iterator Function Controles(ByVal parent As Control) As IEnumerable(Of Control)
+        For Each c As Control In parent.Controls
+            Yield c
+            For Each enfant In Controles(c) : Yield enfant : Next
+        Next
+    End Function
+
+    ' Runs a menu item as the user does: the file dialog it opens gets the path given, the message box is closed.
+    Private Shared Sub Cliquer(ByVal menu As ToolStripMenuItem, Optional ByVal chemin As String = Nothing)
+        Dim minuterie As New Timer With {.Interval = 500}
+        AddHandler minuterie.Tick, Sub()
+                                       Dim boite = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal)
+                                       If boite Is Nothing Then Return
+                                       minuterie.Stop()
+                                       Dim liste = Controles(boite).ToList()
+                                       Dim nom = liste.OfType(Of ComboBox).FirstOrDefault(Function(c) c.GetType() Is GetType(ComboBox) AndAlso Not c.Text.StartsWith("*"))
+                                       If nom Is Nothing Then boite.Close() : Return
+                                       nom.Text = chemin
+                                       liste.OfType(Of Button).First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+                                   End Sub
+        minuterie.Start()
+        menu.PerformClick()
+        minuterie.Dispose()
+    End Sub
+
+    ' The key that Pdf_Traitement's callers hand to Open_pdf and Nb_Pages_dans_PDF (the class names it).
+    Private Const ClefPdf As String = "sdfs654fze541z635ef46z5f13sd2fd"
+
+    ' A one-page PDF of the size given, made by 019 from a picture.
+    Private Function Pdf(ByVal nom As String, ByVal largeur As Integer, ByVal hauteur As Integer) As String
+        Dim png As String = Path.Combine(racine, nom & ".png")
+        Using image As New System.Drawing.Bitmap(largeur, hauteur)
+            image.Save(png, System.Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Dim chemin As String = Path.Combine(racine, nom & ".pdf")
+        Call New Pdf_Traitement().ConvertImageToPDF(png, chemin)
+        Return chemin
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(racine, True)
+    End Sub
+
+    <Fact>
+    Public Sub Contacts_are_imported_from_outlook_and_excel_and_exported_again()
+        Directory.CreateDirectory(Path.Combine(racine, "outlook"))
+        File.WriteAllLines(Path.Combine(racine, "outlook", "dupont.vcf"), {"BEGIN:VCARD", "VERSION:3.0", "FN:Jean Dupont", "ORG:Dupont SARL",
+            "ADR;TYPE=WORK:;;3 rue des Lilas;Lyon;;69001;", "TEL;TYPE=CELL:0601020304", "EMAIL;TYPE=INTERNET:jean@dupont.fr", "END:VCARD"})
+        With Mdp_Environnement_Logiciel.Ref_Variables_programme
+            .Repertoire_base_Clients = racine & "/base/"
+            .Dossier_Client_Repertoire_racine = racine & "/"
+            .Dossier_Client_Sous_Repertoire = "excel/"
+        End With
+        Dim xlsx As String = Path.Combine(racine, "excel", "contacts.xlsx")
+        Using fenetre As New Frm_Import_Exports_Carnet_Adresse()
+            fenetre.Show()
+            Dim ligne = Function() fenetre.DTGV_liste_contact_rensanor.Rows.Cast(Of DataGridViewRow).Single().Cells
+            Cliquer(fenetre.ContactOutlookToolStripMenuItem)
+            Assert.Equal("Jean Dupont", ligne()(fenetre.C_prenom_contact.Name).Value)
+            Cliquer(fenetre.ExporterLesContactsSéléctionnésVersExcelToolStripMenuItem, xlsx)
+            fenetre.DTGV_liste_contact_rensanor.Rows.Clear()
+
+            Cliquer(fenetre.ContactExcelToolStripMenuItem, xlsx)
+            Assert.Equal({"Dupont SARL", "3 rue des Lilas", "69001", "Lyon", "0601020304", "jean@dupont.fr"},
+                         {fenetre.C_nom_societe, fenetre.C_adresse_client, fenetre.C_cp_client, fenetre.C_ville_client, fenetre.C_tel_port, fenetre.C_email_client}.Select(Function(c) ligne()(c.Name).Value))
+            Cliquer(fenetre.ImporterÉlémentsSéléctionnésDansTORLAVOToolStripMenuItem)
+            File.Delete(Path.Combine(racine, "outlook", "dupont.vcf"))
+            Cliquer(fenetre.ExporterLesContactsSéléctionnésVersOutlookToolStripMenuItem)
+        End Using
+
+        Liste_Donnees_Dossiers_Clients.Creer_Donnees_Dossiers_Clients()
+        Dim client As C_Contact = Liste_Donnees_Dossiers_Clients.Donnees_Dossiers_Clients.Single()
+        Assert.Equal("Dupont SARL", client.nom_societe)
+        Assert.Matches("^[0-9]{15}$", client.ref_externe) ' an empty external reference gets one made from the date
+        Dim vcard As String = File.ReadAllText(Directory.GetFiles(Path.Combine(racine, "outlook"), "*.vcf").Single())
+        Assert.Contains("ORG:Dupont SARL", vcard)
+        Assert.Contains("FN:Jean Dupont", vcard)
+    End Sub
+
+    <Fact>
+    Public Sub Mail_of_any_other_program_code_goes_through_MAPI()
+        Dim mail As New ClassEmail("client@example.org", "Rapport", "Bonjour", Nothing, 7)
+        mail.Envoi()
+        Dim eml As String = File.ReadAllText(Directory.GetFiles(Path.Combine(racine, "envoi"), "*.eml").Single())
+        Assert.Contains("From: mapi@localhost", eml)
+        Assert.Contains("To: client@example.org", eml)
+    End Sub
+
+    <Fact>
+    Public Sub Table_exported_to_xlsx_is_read_back()
+        Dim dt As New DataTable("Contacts")
+        dt.Columns.Add("nom_societe")
+        dt.Columns.Add("ville_client")
+        dt.Rows.Add("Dupont SARL", "Lyon")
+        dt.Rows.Add("Martin", "Nantes")
+        Dim ds As New DataSet()
+        ds.Tables.Add(dt)
+        Dim chemin As String = Path.Combine(racine, "contacts.xlsx")
+
+        Mdl_Fonctions_Excel.Sauver_fichier_Excel_tr(chemin, ds, True, Type_Operation_Apres_export.Ne_rien_faire)
+        Dim lu As DataTable = Mdl_Fonctions_Excel.Charger_fichier_Excel_tr(chemin, 1, 1, True)
+
+        Assert.Equal({"nom_societe", "ville_client"}, lu.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
+        Assert.Equal({"Dupont SARL|Lyon", "Martin|Nantes"}, lu.Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & r(1)))
+    End Sub
+
+    <Fact>
+    Public Sub Load_keeps_the_columns_with_a_title_of_their_own_and_a_missing_file_gives_nothing()
+        Dim dt As New DataTable()
+        dt.Columns.Add() : dt.Columns.Add() : dt.Columns.Add()
+        dt.Rows.Add("ville", "ville", "")
+        dt.Rows.Add("Lyon", "Nantes", "Brest")
+        Dim ds As New DataSet()
+        ds.Tables.Add(dt)
+        Dim chemin As String = Path.Combine(racine, "titres.xlsx")
+        Mdl_Fonctions_Excel.Sauver_fichier_Excel_tr(chemin, ds, False, Type_Operation_Apres_export.Ne_rien_faire)
+
+        Dim lu As DataTable = Mdl_Fonctions_Excel.Charger_fichier_Excel_tr(chemin, 1, 1, True)
+        Assert.Equal({"ville"}, lu.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
+        Assert.Equal("Lyon", lu.Rows.Cast(Of DataRow).Single()(0))
+        Assert.Null(Mdl_Fonctions_Excel.Charger_fichier_Excel_tr(Path.Combine(racine, "absent.xlsx"), 1, 1, True))
+    End Sub
+
+    <Fact>
+    Public Sub Two_pdfs_are_merged_then_one_is_watermarked_and_protected()
+        Dim fusion As String = Path.Combine(racine, "fusion.pdf")
+        Assert.True(New Pdf_Traitement().MergePdfFilesWithBookmarks({Pdf("a", 100, 200), Pdf("b", 300, 400)}, fusion))
+        Dim lu As New PdfReader(fusion)
+        Assert.Equal({200.0F, 400.0F}, {lu.GetPageSize(1).Height, lu.GetPageSize(2).Height})
+        lu.Close()
+
+        Dim marque As String = Path.Combine(racine, "marque.pdf")
+        Dim traitement As New Pdf_Traitement()
+        traitement.Open_pdf(fusion, "", ClefPdf)
+        traitement.AddWatermarkText({"COPIE"})
+        traitement.Fin_Edition(marque)
+        Pdf_Manipulation.ProtectPDF(marque, "lecteur", "auteur", True, True)
+
+        Assert.Throws(Of BadPasswordException)(Function() New PdfReader(marque))
+        lu = New PdfReader(marque, System.Text.Encoding.ASCII.GetBytes("lecteur"))
+        Assert.Equal(2, lu.NumberOfPages)
+        Assert.Contains("(COPIE)", System.Text.Encoding.ASCII.GetString(lu.GetPageContent(2)))
+        lu.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Protection_forbids_printing_only_when_asked()
+        Dim imprimable As String = Pdf("imprimable", 50, 50), non_imprimable As String = Pdf("non_imprimable", 50, 50)
+        Pdf_Manipulation.ProtectPDF(imprimable, "", "auteur", True, False)
+        Pdf_Manipulation.ProtectPDF(non_imprimable, "", "auteur", False, True)
+
+        Dim droits = Function(chemin As String)
+                         Dim lu As New PdfReader(chemin, System.Text.Encoding.ASCII.GetBytes("auteur"))
+                         lu.Close()
+                         Return lu.Permissions And PdfWriter.ALLOW_PRINTING
+                     End Function
+        Assert.Equal(PdfWriter.ALLOW_PRINTING, droits(imprimable))
+        Assert.Equal(0, droits(non_imprimable))
+    End Sub
+
+    <Fact>
+    Public Sub Pdf_opened_without_the_callers_key_is_left_alone_and_one_file_merges_as_a_copy()
+        Dim source As String = Pdf("source", 50, 80)
+        Dim traitement As New Pdf_Traitement()
+        traitement.Open_pdf(source, "", "autre clef")
+        Assert.Equal({source, Path.Combine(racine, "source.png")}, Directory.GetFiles(racine).OrderByDescending(Function(f) f.EndsWith(".pdf")))
+
+        Dim copie As String = Path.Combine(racine, "copie.pdf")
+        Assert.True(traitement.MergePdfFilesWithBookmarks({source}, copie))
+        Assert.Equal(File.ReadAllBytes(source), File.ReadAllBytes(copie))
+    End Sub
+
+End Class
