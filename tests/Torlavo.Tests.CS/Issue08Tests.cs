@@ -1,5 +1,12 @@
+using System;
 using System.Drawing;
+using System.IO;
+using System.Linq;
+using System.Threading;
+using System.Windows.Forms;
 using QRCoder;
+using Torlavo.Fonction_Communes;
+using Torlavo.lib.Impression;
 using Torlavo.mDPEImp;
 using Torlavo.Virtualisation;
 using Xunit;
@@ -65,6 +72,146 @@ namespace Torlavo.Tests.Impression007
                 for (int x = 0; x < image.Width; x++)
                     if (image.GetPixel(x, y).GetBrightness() < 0.5f) n++;
             return n;
+        }
+    }
+
+    /// <summary>
+    /// Part 007's printing program: its window lists the report models of the models' folder (its office
+    /// and field sub-folders), and the ticked office models are printed for the dossier loaded, into its
+    /// folder, as their Word file and a PDF (Word stand-in, converted by LibreOffice).
+    /// </summary>
+    public class Issue08ImpressionTests : IDisposable
+    {
+        readonly string racine = Path.Combine(Path.GetTempPath(), "impression_" + Guid.NewGuid().ToString("N"));
+
+        public Issue08ImpressionTests()
+        {
+            var programme = Mdp_Environnement_Logiciel.Ref_Variables_programme;
+            programme.Repertoire_Programme_Diag = racine;
+            programme.Repertoire_base_Clients = Path.Combine(racine, "Clients");
+            programme.Dossier_Client_Sous_Repertoire = null;
+            Modele("Administratif", "Ordre de mission.rtf", "Ordre de mission du dossier");
+            Modele("Administratif", "Attestation.rtf", "Attestation du dossier");
+            Modele("Administratif", "notes.txt", "pas un modèle");
+            Modele("Terrain", "DPE.rtf", "Rapport DPE");
+            Mdl_Variables_Impression.Erreur_impression_ou_anulation = false;
+            Mdl_Variables._CtrlMessagesImpression = null;
+        }
+
+        public void Dispose()
+        {
+            Mdl_Variables._CtrlMessagesImpression?.FindForm()?.Dispose();
+            Mdl_Variables._Frm_Impression?.Dispose();
+            Mdl_Variables._Frm_Impression = null;
+            Directory.Delete(racine, true);
+        }
+
+        void Modele(string partie, string nom, string texte)
+        {
+            Directory.CreateDirectory(Path.Combine(racine, "Modeles", partie));
+            File.WriteAllText(Path.Combine(racine, "Modeles", partie, nom), @"{\rtf1\ansi " + texte + @"\par}");
+        }
+
+        static string[] Noms(DataGridView grille) => grille.Rows.Cast<DataGridViewRow>().Select(l => (string)l.Cells[2].Value).ToArray();
+
+        static string Texte_pdf(string pdf)
+        {
+            using (var document = UglyToad.PdfPig.PdfDocument.Open(pdf)) return document.GetPage(1).Text;
+        }
+
+        // As the program starts (Main with the dossier's number): its window, with the models of each part.
+        [Fact]
+        public void The_program_starts_with_its_window_and_the_report_models()
+        {
+            var programme = new Thread(() => Mdl_Main_Impression.Main(new[] { "42" }));
+            programme.SetApartmentState(ApartmentState.STA);
+            programme.Start();
+            for (int i = 0; i < 300 && !(Mdl_Variables._Frm_Impression?.IsHandleCreated == true && Mdl_Variables._Frm_Impression.Visible); i++) Thread.Sleep(100);
+            Frm_Impression fenetre = Mdl_Variables._Frm_Impression;
+            string[] admin = null, terrain = null;
+            fenetre.Invoke(new Action(() => { admin = Noms(fenetre.DTGV_Modeles_Admin); terrain = Noms(fenetre.DTGV_Modeles_Terrain); }));
+            Assert.Equal(new[] { "Attestation", "Ordre de mission" }, admin);
+            Assert.Equal(new[] { "DPE" }, terrain);
+            Assert.Equal("42", Mdp_Environnement_Logiciel.Ref_Variables_programme.Dossier_Client_Sous_Repertoire);
+            fenetre.Invoke(new Action(fenetre.Close));
+            Assert.True(programme.Join(30000));
+        }
+
+        Frm_Impression Fenetre()
+        {
+            var fenetre = Mdl_Variables._Frm_Impression = new Frm_Impression();
+            fenetre.Show();
+            Application.DoEvents();
+            return fenetre;
+        }
+
+        static void Cocher(Frm_Impression fenetre, string nom) =>
+            fenetre.DTGV_Modeles_Admin.Rows.Cast<DataGridViewRow>().First(l => (string)l.Cells[2].Value == nom).Cells[0].Value = true;
+
+        // Until the progress control has produced every document.
+        static void Attendre_la_fin()
+        {
+            CtrlMessagesImpression ctrl = Mdl_Variables._CtrlMessagesImpression;
+            for (int i = 0; i < 1200 && ctrl.VCircularProgressBar1.Value != 100; i++) { Application.DoEvents(); Thread.Sleep(50); }
+        }
+
+        // The ticked office model is printed for dossier 42: its Word file and its PDF in the dossier's folder.
+        [Fact]
+        public void A_report_of_the_dossier_is_printed_to_pdf()
+        {
+            Mdl_Main_Impression.Chargement_du_dossier_administratif(42);
+            Frm_Impression fenetre = Fenetre();
+            Cocher(fenetre, "Ordre de mission");
+            fenetre.BtnGenrapportsAdmin.PerformClick();
+            string pdf = Path.Combine(racine, "Clients", "42", "Ordre de mission.pdf");
+            Attendre_la_fin();
+            Assert.Contains("Ordre de mission du dossier", Texte_pdf(pdf));
+            Assert.True(File.Exists(Path.ChangeExtension(pdf, ".rtf")));
+            Assert.False(File.Exists(Path.Combine(racine, "Clients", "42", "Attestation.pdf")));
+            Assert.False(Mdl_Variables_Impression.Erreur_impression_ou_anulation);
+        }
+
+        // A model gone from the folder is an error of its own: the next document is printed all the same.
+        [Fact]
+        public void A_missing_model_is_an_error_and_the_next_document_is_printed()
+        {
+            Mdl_Main_Impression.Chargement_du_dossier_administratif(7);
+            Frm_Impression fenetre = Fenetre();
+            Cocher(fenetre, "Attestation");
+            Cocher(fenetre, "Ordre de mission");
+            File.Delete(Path.Combine(racine, "Modeles", "Administratif", "Attestation.rtf"));
+            fenetre.BtnGenrapportsAdmin.PerformClick();
+            string dossier = Path.Combine(racine, "Clients", "7");
+            Attendre_la_fin();
+            Assert.True(File.Exists(Path.Combine(dossier, "Ordre de mission.pdf")));
+            Assert.False(File.Exists(Path.Combine(dossier, "Attestation.pdf")));
+            Assert.True(Mdl_Variables_Impression.Erreur_impression_ou_anulation);
+        }
+
+        // Without a dossier loaded nothing is printed.
+        [Fact]
+        public void Nothing_is_printed_without_a_dossier()
+        {
+            Frm_Impression fenetre = Fenetre();
+            Cocher(fenetre, "Ordre de mission");
+            fenetre.BtnGenrapportsAdmin.PerformClick();
+            Assert.Null(Mdl_Variables._CtrlMessagesImpression);
+            Assert.False(Directory.Exists(Path.Combine(racine, "Clients")));
+        }
+
+        // A click ticks a model; with several rows selected, a click on one of them gives them all its new tick.
+        [Fact]
+        public void A_click_ticks_the_model_or_every_selected_one()
+        {
+            Frm_Impression fenetre = Fenetre();
+            DataGridView grille = fenetre.DTGV_Modeles_Admin;
+            var clic = typeof(Frm_Impression).GetMethod("DTGV_Modeles_Admin_CellClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
+            grille.ClearSelection();
+            clic.Invoke(fenetre, new object[] { grille, new DataGridViewCellEventArgs(2, 0) });
+            Assert.Equal(new object[] { true, false }, grille.Rows.Cast<DataGridViewRow>().Select(l => l.Cells[0].Value).ToArray());
+            grille.Rows[0].Selected = grille.Rows[1].Selected = true;
+            clic.Invoke(fenetre, new object[] { grille, new DataGridViewCellEventArgs(2, 1) });
+            Assert.Equal(new object[] { true, true }, grille.Rows.Cast<DataGridViewRow>().Select(l => l.Cells[0].Value).ToArray());
         }
     }
 }

@@ -6,6 +6,12 @@ using System.Windows.Forms;
 
 namespace Torlavo.Fonction_Communes
 {
+    /// <summary>What a document to generate is (C_Modeles.TypeReel): a report, or a mail.</summary>
+    public enum E_Type_Reel { Rapport, Email }
+
+    /// <summary>Which part of the dossier a report prints (C_Modeles.TypeDeChantierEnnum): the office's, or the field's.</summary>
+    public enum E_TypeDeChantier { Gestion, Conception }
+
     public class C_Modeles
     {
         /// <summary>
@@ -203,6 +209,26 @@ namespace Torlavo.Fonction_Communes
         }
 
         #endregion playmobile_threads
+
+        // What the printing program's progress control (007's CtrlMessagesImpression) reads of each document
+        // it generates: a report or a mail, of the office (Gestion) or of the field (Conception), the data
+        // chosen for it (the dossier's number), whether its Word file is kept, whether it is sent by mail.
+        public E_Type_Reel TypeReel { get; set; }
+        public E_TypeDeChantier TypeDeChantierEnnum { get; set; }
+        public string DonneesSelectionnees { get; set; }
+        public bool Check_File_Docx { get; set; }
+        public bool Mode_envoi_par_mail { get; set; }
+        // What the direct printing (007's Frm_Impression_Directe) reads: the number of copies and the folder of the dossier.
+        public int Quantite { get; set; }
+        public string Repertoire_Dossier { get; set; }
+
+        /// <summary>
+        /// Brings back the Office window of the generated document once the printing ends. Office is reached
+        /// here through a stand-in that opens no window, so there is none to bring forward.
+        /// </summary>
+        public void RetournerLaBonneFenetreOffice()
+        {
+        }
 
         public C_Modeles()
         { }

@@ -39,6 +39,19 @@ internal partial class CtrlMessagesImpression : System.Windows.Forms.UserControl
         lbl_avancement = new System.Windows.Forms.Label();
         VCircularProgressBar1 = new VIBlend.WinForms.Controls.vCircularProgressBar();
         BtnAnnuler_grand = new System.Windows.Forms.Button();
+        SuspendLayout();
+        LblNomRapport.SetBounds(10, 10, 330, 20);
+        VCircularProgressBar1.SetBounds(10, 40, 330, 24);
+        lbl_avancement.SetBounds(10, 72, 330, 20);
+        BtnAnnuler.SetBounds(10, 100, 160, 28);
+        BtnAnnuler.Text = "Annuler";
+        BtnAnnuler.Click += BtnAnnuler_Click;
+        Btn_afficherWord.SetBounds(180, 100, 160, 28);
+        Btn_afficherWord.Text = "Afficher";
+        Controls.AddRange(new System.Windows.Forms.Control[] { LblNomRapport, VCircularProgressBar1, lbl_avancement, BtnAnnuler, Btn_afficherWord });
+        Name = "CtrlMessagesImpression";
+        Size = new System.Drawing.Size(350, 140);
+        ResumeLayout(false);
     }
 
     [AccessedThroughProperty("BtnAnnuler")]

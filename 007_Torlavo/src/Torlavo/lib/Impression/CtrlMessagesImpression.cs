@@ -57,8 +57,8 @@ internal partial class CtrlMessagesImpression : UserControl
 
     private void BtnAnnuler_Click(object sender, EventArgs e)
     {
-        if (Fenetre_parent is FenImpression)
-            (Fenetre_parent as FenImpression).Close();
+        if (Fenetre_parent is Frm_Impression)
+            (Fenetre_parent as Frm_Impression).Close();
         if (Fenetre_parent is Fen_Produire_Des_Documents)
             (Fenetre_parent as Fen_Produire_Des_Documents).Close();
     }
@@ -74,7 +74,7 @@ internal partial class CtrlMessagesImpression : UserControl
     private void CtrlMessages_Resize(object sender, EventArgs e)
     {
         // mise à jour du sizer lors du resize
-        cs.UpdateSizes();
+        cs.Redimensionne_Controle(this);
     }
 
     private void LblNomRapport_TextChanged(object sender, EventArgs e)
@@ -109,12 +109,12 @@ internal partial class CtrlMessagesImpression : UserControl
                 case E_TypeDeChantier.Gestion:
                     {
                         RapporAdministratif = new C_Rapport_Administratif();
-                        RapporAdministratif.Nom_Rapport = liste_des_documents_a_generer[index_liste_des_documents_a_generer].Name;
+                        RapporAdministratif.Nom_Rapport = liste_des_documents_a_generer[index_liste_des_documents_a_generer].Nom;
 
                         // The selected data is converted to an integer here, so an entry whose
                         // DonneesSelectionnees cannot be converted throws before any thread is
                         // started.
-                        latache = RapporAdministratif.CommencerImpressionThread(Conversions.ToInteger(liste_des_documents_a_generer[index_liste_des_documents_a_generer].DonneesSelectionnees), liste_des_documents_a_generer[index_liste_des_documents_a_generer].Check_File_Docx, liste_des_documents_a_generer[index_liste_des_documents_a_generer].Check_File_PDF);
+                        latache = RapporAdministratif.CommencerImpressionThread(Conversions.ToInteger(liste_des_documents_a_generer[index_liste_des_documents_a_generer].DonneesSelectionnees), liste_des_documents_a_generer[index_liste_des_documents_a_generer].Check_File_Docx, liste_des_documents_a_generer[index_liste_des_documents_a_generer].Impression_PDF);
 
                         break;
                     }
@@ -122,9 +122,9 @@ internal partial class CtrlMessagesImpression : UserControl
                 case E_TypeDeChantier.Conception:
                     {
                         RapporTerrain = new C_Rapport_Terrain();
-                        RapporTerrain.Nom_Rapport = liste_des_documents_a_generer[index_liste_des_documents_a_generer].Name;
+                        RapporTerrain.Nom_Rapport = liste_des_documents_a_generer[index_liste_des_documents_a_generer].Nom;
 
-                        latache = RapporTerrain.CommencerImpressionThread(Conversions.ToInteger(liste_des_documents_a_generer[index_liste_des_documents_a_generer].DonneesSelectionnees), liste_des_documents_a_generer[index_liste_des_documents_a_generer].Check_File_Docx, liste_des_documents_a_generer[index_liste_des_documents_a_generer].Check_File_PDF);
+                        latache = RapporTerrain.CommencerImpressionThread(Conversions.ToInteger(liste_des_documents_a_generer[index_liste_des_documents_a_generer].DonneesSelectionnees), liste_des_documents_a_generer[index_liste_des_documents_a_generer].Check_File_Docx, liste_des_documents_a_generer[index_liste_des_documents_a_generer].Impression_PDF);
 
                         break;
                     }
@@ -182,8 +182,8 @@ internal partial class CtrlMessagesImpression : UserControl
             // Only the files of entries sent by email are deleted, and only when they exist, so an
             // entry with no file on disk does not throw.
             if (modèles.Mode_envoi_par_mail == true)
-                if (File.Exists(modèles.FichierNameFull))
-                    File.Delete(modèles.FichierNameFull);
+                if (File.Exists(modèles.Info_Nom_fichier_genere))
+                    File.Delete(modèles.Info_Nom_fichier_genere);
         }
 
         if (this.InvokeRequired)

@@ -53,6 +53,7 @@ internal partial class Frm_Impression : Form
     [MethodImpl(MethodImplOptions.NoInlining)]
     public Frm_Impression()
     {
+        InitializeComponent();
     }
 
     
@@ -75,6 +76,8 @@ internal partial class Frm_Impression : Form
     [MethodImpl(MethodImplOptions.NoInlining)]
     private void CtrlImpressionV1_Load(object sender, EventArgs e)
     {
+        Chargement_et_MiseEnFormeCtrl();
+        _formLoaded = true;
     }
 
     [MethodImpl(MethodImplOptions.NoInlining)]
@@ -258,6 +261,9 @@ internal partial class Frm_Impression : Form
     [MethodImpl(MethodImplOptions.NoInlining)]
     private void Chargement_et_MiseEnFormeCtrl()
     {
+        CreationDesControles();
+        MdlChargement_listes_modeles.ActualiserListeAdministrative(Afficher_les_modeles_Exclus);
+        MdlChargement_listes_modeles.ActualiserListeTerrain(Afficher_les_modeles_Exclus);
     }
 
     [MethodImpl(MethodImplOptions.NoInlining)]
@@ -512,12 +518,27 @@ internal partial class Frm_Impression : Form
     [MethodImpl(MethodImplOptions.NoInlining)]
     private void Convertir_modeles_selectionnes()
     {
+        // The ticked models of the office's list become the documents that the progress window produces.
+        var documents = new System.Collections.Generic.List<Fonction_Communes.C_Modeles>();
+        foreach (DataGridViewRow ligne in DTGV_Modeles_Admin.Rows)
+            if (ligne.Cells["Chk_choix_admin"].Value as bool? == true && Convertir_modeles_selectionnes_tr((Fonction_Communes.C_Modeles)ligne.Tag))
+                documents.Add((Fonction_Communes.C_Modeles)ligne.Tag);
+        if (documents.Count == 0) return;
+        Document_Word_ou_PDF_genere = true;
+        new Fen_Produire_Des_Documents().Produire(documents);
     }
 
     [MethodImpl(MethodImplOptions.NoInlining)]
     private bool Convertir_modeles_selectionnes_tr(Fonction_Communes.C_Modeles model)
     {
-        return true;
+        // An office report of the dossier loaded, kept as a Word file and printed to PDF.
+        model.TypeReel = Fonction_Communes.E_Type_Reel.Rapport;
+        model.TypeDeChantierEnnum = Fonction_Communes.E_TypeDeChantier.Gestion;
+        model.DonneesSelectionnees = Fonction_Communes.Mdp_Environnement_Logiciel.Ref_Variables_programme.Dossier_Client_Id.ToString();
+        model.Check_File_Docx = true;
+        model.Impression_PDF = true;
+        // No report without a dossier loaded (the program started without one).
+        return !string.IsNullOrEmpty(Fonction_Communes.Mdp_Environnement_Logiciel.Ref_Variables_programme.Dossier_Client_Sous_Repertoire);
     }
 
     [MethodImpl(MethodImplOptions.NoInlining)]

@@ -37,7 +37,8 @@ namespace Torlavo.lib.Impression {
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static Type_Conversion_PDF Generer_Pdf_tr_0_Choix_Imprimante() {
-            return default;
+            // Word is the converter that this program reaches (through CreateObject); the others' stages are empty.
+            return Type_Conversion_PDF.Word;
         }
 
         /// <summary>
@@ -46,11 +47,29 @@ namespace Torlavo.lib.Impression {
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static object[] Generer_pdf_tr_1_Initialisation(object[] tbl_Entree_ouverture_PDF) {
-            return null;
+            // The converter chosen, then what its own stage 1 opened.
+            Type_Conversion_PDF choix = Generer_Pdf_tr_0_Choix_Imprimante();
+            switch (choix) {
+                case Type_Conversion_PDF.Word: return new object[] { choix, Generer_pdf_tr_1_Initialisation_word() };
+                case Type_Conversion_PDF.OpenOffice: return new object[] { choix, Generer_pdf_tr_1_Initialisation_Openoffice() };
+                case Type_Conversion_PDF.LibreOffice: return new object[] { choix, Generer_pdf_tr_1_Initialisation_LibreOffice() };
+                case Type_Conversion_PDF.Nova: return new object[] { choix, Generer_pdf_tr_1_Initialisation_Nova(tbl_Entree_ouverture_PDF) };
+                case Type_Conversion_PDF.SubSystem: return new object[] { choix, Generer_pdf_tr_1_Initialisation_SubSystem() };
+                default: return new object[] { choix, Mdl_Conversion_PDF_Pdf_Creator.Generer_pdf_tr_1_Initialisation_pdfcreator() };
+            }
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static void Generer_pdf_tr_2_Conversion(string _NomfichierEntree, string _NomFichierSortie, object[] tbl_retour_ouverture_PDF) {
+            object[] ouverture = (object[])tbl_retour_ouverture_PDF[1];
+            switch ((Type_Conversion_PDF)tbl_retour_ouverture_PDF[0]) {
+                case Type_Conversion_PDF.Word: Generer_pdf_tr_2_Conversion_Word(Mdl_Variables_Impression.Ref_Impression, _NomfichierEntree, _NomFichierSortie, ouverture); break;
+                case Type_Conversion_PDF.OpenOffice: Generer_pdf_tr_2_Conversion_Openoffice(Mdl_Variables_Impression.Ref_Impression, _NomfichierEntree, _NomFichierSortie, ouverture); break;
+                case Type_Conversion_PDF.LibreOffice: Generer_pdf_tr_2_Conversion_LibreOffice(Mdl_Variables_Impression.Ref_Impression, _NomfichierEntree, _NomFichierSortie, ouverture); break;
+                case Type_Conversion_PDF.Nova: Generer_pdf_tr_2_Conversion_Nova(_NomfichierEntree, _NomFichierSortie, ouverture); break;
+                case Type_Conversion_PDF.SubSystem: Generer_pdf_tr_2_Conversion_SubSystem(Mdl_Variables_Impression.Ref_Impression, _NomfichierEntree, _NomFichierSortie); break;
+                default: Mdl_Conversion_PDF_Pdf_Creator.Generer_pdf_tr_2_Conversion_pdfcreator(_NomfichierEntree, _NomFichierSortie, ouverture); break;
+            }
         }
 
         /// <summary>
@@ -58,6 +77,15 @@ namespace Torlavo.lib.Impression {
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static void Generer_Pdf_tr_3_Fin(object[] tbl_retour_ouverture_PDF, int nb_de_pdf) {
+            object[] ouverture = (object[])tbl_retour_ouverture_PDF[1];
+            switch ((Type_Conversion_PDF)tbl_retour_ouverture_PDF[0]) {
+                case Type_Conversion_PDF.Word: Generer_Pdf_tr_3_Fin_word(ouverture, nb_de_pdf); break;
+                case Type_Conversion_PDF.OpenOffice: Generer_Pdf_tr_3_Fin_Openoffice(ouverture, nb_de_pdf); break;
+                case Type_Conversion_PDF.LibreOffice: Generer_Pdf_tr_3_Fin_LibreOffice(ouverture, nb_de_pdf); break;
+                case Type_Conversion_PDF.Nova: Generer_Pdf_tr_3_Fin_Nova(ouverture, nb_de_pdf); break;
+                case Type_Conversion_PDF.SubSystem: Generer_Pdf_tr_3_Fin_SubSystem(ouverture, nb_de_pdf); break;
+                default: Mdl_Conversion_PDF_Pdf_Creator.Generer_Pdf_tr_3_Fin_pdfcreator(ouverture, nb_de_pdf); break;
+            }
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -83,11 +111,19 @@ namespace Torlavo.lib.Impression {
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static object[] Generer_pdf_tr_1_Initialisation_word() {
-            return null;
+            return new object[] { ClassMsWord.CreateWordInstance(true) };
         }
 
         [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
         private static void Generer_pdf_tr_2_Conversion_Word(C_Impression Ref_Impression, string _NomfichierEntree, string _NomFichierSortie, object[] tbl_retour_ouverture_PDF) {
+            var word = (Word.Application)tbl_retour_ouverture_PDF[0];
+            Word.Document document = word.Documents.Open(_NomfichierEntree, ReadOnly: true);
+            try {
+                document.SaveAs2(_NomFichierSortie, Word.WdSaveFormat.wdFormatPDF);
+            }
+            finally {
+                document.Close(false);
+            }
         }
 
         /// <summary>
@@ -95,6 +131,7 @@ namespace Torlavo.lib.Impression {
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void Generer_Pdf_tr_3_Fin_word(object[] tbl_retour_ouverture_PDF, int nb_de_pdf = 1) {
+            ClassMsWord.KillWord();
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]

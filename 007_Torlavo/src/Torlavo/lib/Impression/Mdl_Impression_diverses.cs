@@ -31,6 +31,11 @@ namespace Torlavo.lib.Impression
         /// </summary>
         public static bool Creer_document_a_generer(string _Fichier_source_modele, ref string _Fichier_destination_modele, bool champs_terrain, Torlavo.Fonction_Communes.C_Modeles _modele = null)
         {
+            // The document starts as a copy of its model, in the dossier's folder; false when the model is missing.
+            if (!System.IO.File.Exists(_Fichier_source_modele)) return false;
+            System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(_Fichier_destination_modele));
+            System.IO.File.Copy(_Fichier_source_modele, _Fichier_destination_modele, true);
+            if (_modele != null) _modele.Info_Nom_fichier_genere = _Fichier_destination_modele;
             return true;
         }
 

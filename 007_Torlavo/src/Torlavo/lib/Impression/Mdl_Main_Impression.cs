@@ -1,6 +1,9 @@
+using System;
 using System.Collections.Generic;
+using System.IO;
 using System.Windows.Forms;
 using Torlavo.lib.WordOOO;
+using static Torlavo.Fonction_Communes.Mdp_Environnement_Logiciel;
 
 namespace Torlavo.lib.Impression
 {
@@ -9,8 +12,17 @@ namespace Torlavo.lib.Impression
     /// </summary>
     public static class Mdl_Main_Impression
     {
+        [STAThread]
         public static void Main(string[] arg)
         {
+            // The first argument is the number of the dossier to print; without one the window opens on no dossier.
+            Application.EnableVisualStyles();
+            Ref_Variables_programme.Application_Parametres_lancement = arg;
+            if (string.IsNullOrEmpty(Ref_Variables_programme.Repertoire_Programme_Diag))
+                Ref_Variables_programme.Repertoire_Programme_Diag = Application.StartupPath;
+            if (arg.Length > 0 && int.TryParse(arg[0], out int numero))
+                Chargement_du_dossier_administratif(numero);
+            Main_partie_lancement(false, true, null);
         }
 
         public static void Main_impression_Web(string[] arg)
@@ -26,6 +38,8 @@ namespace Torlavo.lib.Impression
         /// </summary>
         private static void Main_partie_lancement(bool carillon_de_demarrage, bool premier_tread, List<Torlavo.Fonction_Communes.C_Modeles> lancement_directe)
         {
+            Mdl_Variables._Frm_Impression = new Frm_Impression();
+            Application.Run(Mdl_Variables._Frm_Impression);
         }
 
         /// <summary>
@@ -33,6 +47,13 @@ namespace Torlavo.lib.Impression
         /// </summary>
         internal static void Chargement_du_dossier_administratif(int _No)
         {
+            // The dossier's folder: its number under the clients' base (by default Clients beside the program).
+            // Its data (Mdl_000_Virtualiser_Dossier_Client) is not loaded: 016.b's dossier classes do not build yet.
+            if (string.IsNullOrEmpty(Ref_Variables_programme.Repertoire_base_Clients))
+                Ref_Variables_programme.Repertoire_base_Clients = Path.Combine(Ref_Variables_programme.Repertoire_Programme_Diag ?? "", "Clients");
+            Ref_Variables_programme.Dossier_Client_Id = _No;
+            Ref_Variables_programme.Dossier_Client_Repertoire_racine = Ref_Variables_programme.Repertoire_base_Clients;
+            Ref_Variables_programme.Dossier_Client_Sous_Repertoire = _No.ToString();
         }
 
         /// <summary>

@@ -94,6 +94,11 @@ namespace Torlavo.lib.Impression
 
         public static void Lbl_SetTextCallback_avencement(string text)
         {
+            // The progress control's label, written on its own thread.
+            CtrlMessagesImpression ctrl = Mdl_Variables._CtrlMessagesImpression;
+            if (ctrl == null || ctrl.IsDisposed) return;
+            if (ctrl.InvokeRequired) ctrl.BeginInvoke(new System.Action<string>(Lbl_SetTextCallback_avencement), text);
+            else ctrl.LblNomRapport.Text = text;
         }
 
         //recherche une concusion à la position donnée

@@ -43,12 +43,17 @@ namespace Torlavo.lib.WordOOO
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static Microsoft.Office.Interop.Word.Application CreateWordInstance(bool reuseExisting = true)
         {
-            return null;
+            if (!reuseExisting || _wordApp == null)
+                _wordApp = Microsoft.VisualBasic.Interaction.CreateObject("Word.Application");
+            return (Microsoft.Office.Interop.Word.Application)_wordApp;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static void KillWord()
         {
+            if (_wordApp == null) return;
+            ((Microsoft.Office.Interop.Word.Application)_wordApp).Quit(false);
+            _wordApp = null;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]

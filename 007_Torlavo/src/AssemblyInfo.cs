@@ -1,0 +1,4 @@
+using System.Runtime.CompilerServices;
+
+// The tests drive the printing window, whose classes are internal.
+[assembly: InternalsVisibleTo("Torlavo.Tests.CS")]
