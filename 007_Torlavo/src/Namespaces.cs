@@ -14,10 +14,8 @@ namespace RalsaLin.Word { }
 namespace RealEstate.Model.Build { }
 namespace RealEstate.TablesDefinitions.Enums._Impression { }
 namespace Recouvrement_Torlavo { }
-namespace RuntimeProtection { }
 namespace ServeurCOM { }
 namespace StringProtection { }
-namespace StringRuntime { }
 namespace Systemes_Gestion_docs { }
 namespace TorlavoAcces { }
 namespace Torlavo_desktop { }
