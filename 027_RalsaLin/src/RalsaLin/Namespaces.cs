@@ -1,7 +1,6 @@
 // Namespaces that files of this library name in a using directive but from which nothing is
 // used; they are declared empty here so those usings compile (none of them holds a type).
 namespace External.Collections { }
-namespace External.Jpeg.Classic { }
 namespace External.Jpeg2000 { }
 namespace External.Jpeg2000.Util { }
 namespace External.Linq { }
@@ -21,7 +20,6 @@ namespace External.Rendering.DocumentObjectModel.Shapes.Charts { }
 namespace External.Rendering.DocumentObjectModel.TableStructures { }
 namespace External.Rendering.DocumentObjectModel.Visitors { }
 namespace External.Rendering.Extensions { }
-namespace External.Svg { }
 namespace External.Utils { }
 namespace External.WordDocument.Layout { }
 namespace External.Xml { }
@@ -48,7 +46,6 @@ namespace RalsaLin.Document.Validation { }
 namespace RalsaLin.Documents { }
 namespace RalsaLin.Drawing.Maths { }
 namespace RalsaLin.Drawing.Text.FontManagement { }
-namespace RalsaLin.Drawing.Text.Fonts.FontFile { }
 namespace RalsaLin.Drawing.Text.Fonts.GlyphTypeface.TableCollections { }
 namespace RalsaLin.Drawing.Text.Fonts.OpenTypeFile { }
 namespace RalsaLin.Drawing.Text.Unicode { }
@@ -83,3 +80,8 @@ namespace RalsaLin.Shell { }
 namespace RalsaLin.Threading { }
 namespace RalsaLin.Utils { }
 namespace RalsaLin.WordprocessingML { }
+namespace ExDocument.Layout.Rendering.Lines { }
+namespace RalsaLin.Pdf.Objects.OptionalContent { }
+namespace RalsaLin.Pdf.Objects.ResourceDictionary { }
+namespace RalsaLin.Security.Cryptography.X509Certificates { }
+namespace CharacterCollections { }

@@ -1,4 +1,3 @@
-using External.Drawing;
 using External.Rendering.DocumentObjectModel;
 using External.Rendering;
 namespace External.Rendering

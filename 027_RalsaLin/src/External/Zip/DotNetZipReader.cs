@@ -10,18 +10,18 @@ namespace External.Zip
 
     internal sealed class DotNetZipReader : ZipReader
     {
-        private readonly Internal.ZipFile zipFile;
+        private readonly Ionic.Zip.ZipFile zipFile;
         /// <summary>
         /// Entries are keyed by their name in the archive, so lookups are exact and case-sensitive;
         /// a duplicate name makes the constructor throw.
         /// </summary>
-        private readonly IDictionary<string, Internal.ZipEntry> entries = new Dictionary<string, Internal.ZipEntry>();
+        private readonly IDictionary<string, Ionic.Zip.ZipEntry> entries = new Dictionary<string, Ionic.Zip.ZipEntry>();
 
         public DotNetZipReader(ZipStream stream)
         {
-            this.zipFile = Internal.ZipFile.Read(stream);
+            this.zipFile = Ionic.Zip.ZipFile.Read(stream);
 
-            foreach (Internal.ZipEntry entry in this.zipFile)
+            foreach (Ionic.Zip.ZipEntry entry in this.zipFile)
                 this.entries.Add(entry.FileName, entry);
         }
 
@@ -40,7 +40,7 @@ namespace External.Zip
 
         public override Stream GetEntry(string entryPath)
         {
-            Internal.ZipEntry entry;
+            Ionic.Zip.ZipEntry entry;
             // An unknown path returns null instead of throwing, so callers must check for null.
             if (!this.entries.TryGetValue(entryPath, out entry))
                 return (ZipStream)null;

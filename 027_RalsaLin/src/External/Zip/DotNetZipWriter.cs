@@ -5,7 +5,7 @@ namespace External.Zip
 {
     using System.IO;
     using FilePath = System.IO.Path;
-    using Zlib = Internal.Zlib;
+    using Zlib = Ionic.Zlib;
     using ZipStream = System.IO.Stream;
     using Encoding = System.Text.Encoding;
 
@@ -17,7 +17,7 @@ namespace External.Zip
         /// A threshold of -1 turns off parallel deflate, so every entry is compressed on the
         /// calling thread.
         /// </summary>
-        private readonly Internal.ZipFile zipFile = new Internal.ZipFile { ParallelDeflateThreshold = -1 /* never parallel */ };
+        private readonly Ionic.Zip.ZipFile zipFile = new Ionic.Zip.ZipFile { ParallelDeflateThreshold = -1 /* never parallel */ };
 
         public DotNetZipWriter(ZipStream stream)
         {

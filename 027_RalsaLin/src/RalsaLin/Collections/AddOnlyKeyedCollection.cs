@@ -6,7 +6,7 @@ namespace RalsaLin.Collections
 {
 	// Add only non modifiable KeyedCollection
 	// Actually add modifiable but not allowed modification
-	internal abstract class AddOnlyKeyedCollection<TKey, TItem> : KeyedCollection<TKey, TItem>
+	internal abstract class AddOnlyKeyedCollection<TKey, TItem> : System.Collections.ObjectModel.KeyedCollection<TKey, TItem>
 	{
 		/// <summary>
 		/// With 10 or fewer items no key dictionary exists, so TryGet falls back to a linear

@@ -100,7 +100,7 @@ namespace RalsaLin.Document
         /// instead of failing the cast. For example, an inline picture reports WrappingStyle as
         /// InLineWithText and WrapTextType as BothSides.
         /// </summary>
-        private static T GetFloatingProperty<T>(Layout layout, External.Func<FloatingLayout, T> getter, T @default)
+        private static T GetFloatingProperty<T>(Layout layout, Func<FloatingLayout, T> getter, T @default)
         {
             var floatingLayout = layout as FloatingLayout;
             return floatingLayout == null ? @default : getter(floatingLayout);

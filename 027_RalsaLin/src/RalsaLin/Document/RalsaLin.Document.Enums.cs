@@ -378,6 +378,32 @@ namespace RalsaLin.Document {
 		None,
 	}
 
+	/// <summary>Order follows the pixel format table of WpfBitmapWriter, which is indexed by it.</summary>
+	public enum PixelFormat {
+		Default,
+		Bgr101010,
+		Bgr24,
+		Bgr32,
+		Bgr555,
+		Bgr565,
+		Bgra32,
+		BlackWhite,
+		Cmyk32,
+		Gray16,
+		Gray2,
+		Gray32Float,
+		Gray4,
+		Gray8,
+		Pbgra32,
+		Prgba128Float,
+		Prgba64,
+		Rgb128Float,
+		Rgb24,
+		Rgb48,
+		Rgba128Float,
+		Rgba64,
+	}
+
 	/// <summary>Handed on as its number to the TIFF encoder's compression option.</summary>
 	public enum TiffCompression {
 		Default,

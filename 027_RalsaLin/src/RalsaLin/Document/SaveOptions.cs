@@ -1,7 +1,6 @@
 using System;
 using System.Diagnostics;
 using System.IO;
-using RalsaLin.Document.Layout;
 using RalsaLin.IO.NanoXps;
 using RalsaLin.Pagination;
 

@@ -14,7 +14,7 @@ namespace RalsaLin.Drawing
         /// Returned by ref, so callers get the stored identifier itself, not a copy of it.
         /// </summary>
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-        ref FontFamilyIdentifier Identifier { get; }
+        ref FontFamilyIdentifier _id { get; }
 
         /// <summary>
         /// DebuggerBrowsable Never keeps this member out of debugger variable views; the member
@@ -31,7 +31,7 @@ namespace RalsaLin.Drawing
     internal interface IGlyphTypeface : IEquatable<IGlyphTypeface>
     {
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-        GlyphTypefaceIdentifier Identifier { get; }
+        GlyphTypefaceIdentifier _id { get; }
 
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
         CanonicalGlyphTypeface _canonical { get; set; }

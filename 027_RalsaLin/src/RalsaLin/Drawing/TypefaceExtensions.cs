@@ -1,6 +1,6 @@
 using System;
 
-using IFontFamily = RalsaLin.Drawing.Text.IFontFamily;
+using IFontFamily = RalsaLin.Drawing.IFontFamily;
 
 namespace RalsaLin.Drawing
 {

@@ -3,6 +3,7 @@ using System.Diagnostics;
 using System.IO;
 using RalsaLin.Pagination;
 using RalsaLin.Pdf.Rendering;
+using RalsaLin.Document;
 
 namespace RalsaLin.Pdf
 {

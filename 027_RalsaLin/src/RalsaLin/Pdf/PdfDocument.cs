@@ -22,7 +22,7 @@ using RalsaLin.Pdf.Objects.IO.Serialization;
 using RalsaLin.Pdf.Portfolios;
 using RalsaLin.Pdf.Rendering;
 using RalsaLin.Pdf.Security;
-using Messages = RalsaLin.Pdf.Properties.Messages;
+using Messages = RalsaLin.Pdf.Messages;
 
 namespace RalsaLin.Pdf
 {

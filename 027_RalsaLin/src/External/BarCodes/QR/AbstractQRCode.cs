@@ -1,3 +1,4 @@
+using QRCodeData = QRCoder.QRCodeData;
 namespace External.BarCodes.QR
 {
     internal abstract class AbstractQRCode

@@ -1,3 +1,4 @@
+using QRCodeData = QRCoder.QRCodeData;
 using RalsaLin.Drawing;
 using System;
 

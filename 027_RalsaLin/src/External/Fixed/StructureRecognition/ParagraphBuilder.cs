@@ -1,6 +1,6 @@
 using System.Collections.Generic;
 using RalsaLin.Collections;
-using Partitioner = RalsaLin.Partitioning.Partitioner;
+using Partitioner = External.Fixed.StructureRecognition.Partitioner;
 
 namespace External.Fixed.StructureRecognition
 {

@@ -170,3 +170,14 @@ namespace External.Rendering
         None,
     }
 }
+
+namespace External.Rendering.DocumentObjectModel
+{
+    internal enum UnitType
+    {
+        Point,
+        Centimeter,
+        Inch,
+        Millimeter,
+    }
+}

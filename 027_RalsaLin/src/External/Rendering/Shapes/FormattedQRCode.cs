@@ -1,4 +1,6 @@
 using External.BarCodes.QR;
+using QRCodeGenerator = QRCoder.QRCodeGenerator;
+using QRCodeData = QRCoder.QRCodeData;
 using RalsaLin.Drawing;
 using External.Rendering.DocumentObjectModel.Shapes;
 using External.Rendering.DocumentObjectModel.Shapes.GeometryProviders;
@@ -16,7 +18,7 @@ namespace External.Rendering.Shapes
             QRCodeGenerator qrGenerator = new QRCodeGenerator();
             // Encoding is fixed at creation, so later changes to the barcode's data or settings
             // are not reflected in this instance.
-            QRCodeData qrCodeData = qrGenerator.CreateQrCode(drawingObject.Data, ConvertLevel(drawingObject.QrErrorCorrectionLevel), false, false, QRCodeGenerator.EciMode.Default, -1);
+            QRCodeData qrCodeData = qrGenerator.CreateQrCode(drawingObject.Data, (QRCodeGenerator.ECCLevel)ConvertLevel(drawingObject.QrErrorCorrectionLevel), false, false, QRCodeGenerator.EciMode.Default, -1);
             this.qrCode = new QRCode(qrCodeData);
             // Four modules of quiet zone are included in the computed full size, so Bounds covers
             // the margin around the symbol.

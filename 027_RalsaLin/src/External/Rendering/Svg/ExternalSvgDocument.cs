@@ -4,7 +4,7 @@ using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Drawing.Imaging;
 using System.IO;
-using External.Svg;
+using Svg;
 using Drawing = RalsaLin.Drawing;
 using Drawing2D = System.Drawing.Drawing2D;
 
@@ -16,9 +16,9 @@ namespace External.Rendering.Svg
     /// </summary>
     internal sealed class ExternalSvgDocument : SvgDocument
     {
-        private readonly External.Svg.SvgDocument document;
+        private readonly global::Svg.SvgDocument document;
 
-        internal ExternalSvgDocument(External.Svg.SvgDocument document)
+        internal ExternalSvgDocument(global::Svg.SvgDocument document)
         {
             this.document = document;
         }

@@ -9,7 +9,7 @@ namespace External.Rendering.Svg
     {
         private static ExternalSvgDocumentFactory CreateInstance()
         {
-            if (External.Svg.SvgDocument.SystemIsGdiPlusCapable())
+            if (global::Svg.SvgDocument.SystemIsGdiPlusCapable())
             {
                 return new ExternalSvgDocumentFactory();
             }
@@ -29,7 +29,7 @@ namespace External.Rendering.Svg
 
         public override SvgDocument CreateDocument(Stream stream)
         {
-            ExternalSvgDocument document = new ExternalSvgDocument(External.Svg.SvgDocument.Open<External.Svg.SvgDocument>(stream));
+            ExternalSvgDocument document = new ExternalSvgDocument(global::Svg.SvgDocument.Open<global::Svg.SvgDocument>(stream));
             // The stream is rewound after parsing so the caller can read it again from the start.
             stream.Seek(0, SeekOrigin.Begin);
             return document;

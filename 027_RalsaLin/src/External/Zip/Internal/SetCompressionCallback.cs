@@ -1,4 +1,5 @@
 using External.Zip.Internal.Zlib;
+using CompressionLevel = Ionic.Zlib.CompressionLevel;
 
 namespace External.Zip.Internal {
 

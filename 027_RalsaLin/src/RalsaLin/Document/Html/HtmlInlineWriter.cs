@@ -1,3 +1,4 @@
+using RalsaLin.OpenXml.Xml;
 namespace RalsaLin.Document.Html
 {
 	using System;

@@ -30,7 +30,7 @@ namespace RalsaLin.Document.OpenDocument
             }
         }
 
-        public override OpenXml.IO.Packaging.RelationshipCollection GetPartRelationships(string path)
+        public override RalsaLin.OpenXml.IO.Packaging.RelationshipCollection GetPartRelationships(string path)
         {
             throw new NotSupportedException();
         }

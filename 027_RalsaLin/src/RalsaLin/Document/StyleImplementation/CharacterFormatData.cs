@@ -2,7 +2,6 @@ using System;
 using System.Diagnostics;
 using System.Diagnostics.CodeAnalysis;
 using System.Globalization;
-using Rectangle = RalsaLin.Document.Drawing.Rectangle;
 using RalsaLin.Document.Tracking;
 using RalsaLin.Document.Utilities;
 using RalsaLin.Document.Utilities.Flyweight;

@@ -1,5 +1,4 @@
 using RalsaLin.Document.Tables;
-using Color = RalsaLin.Document.StyleImplementation.Color;
 
 namespace RalsaLin.Document.Tracking
 {

@@ -43,7 +43,7 @@ namespace RalsaLin.Document.WordML
             BlockContext.BeginBlockContent(currentSection.Blocks);
         }
 
-        protected override bool ReadSectionProperties(OpenXml.Xml.XElement pageSetupElement)
+        protected override bool ReadSectionProperties(RalsaLin.OpenXml.Xml.XElement pageSetupElement)
         {
             return this.ReadSectionProperties(pageSetupElement, currentSection.PageSetup, currentSection.HeadersFooters);
         }
@@ -52,13 +52,13 @@ namespace RalsaLin.Document.WordML
         /// Always returns false. Header and footer organisation runs only after every child has
         /// been read, because titlePg may come after hdr and ftr elements.
         /// </summary>
-        private bool ReadSectionProperties(OpenXml.Xml.XElement pageSetupElement, PageSetup pageSetup, HeaderFooterCollection headerFooters)
+        private bool ReadSectionProperties(RalsaLin.OpenXml.Xml.XElement pageSetupElement, PageSetup pageSetup, HeaderFooterCollection headerFooters)
         {
             // Without a titlePg element the section has no first-page header or footer, so any it
             // defines are removed later.
             bool titlePg = false;
 
-            foreach (OpenXml.Xml.XElement element in pageSetupElement.Elements)
+            foreach (RalsaLin.OpenXml.Xml.XElement element in pageSetupElement.Elements)
             {
                 switch (element.Name)
                 {
@@ -126,7 +126,7 @@ namespace RalsaLin.Document.WordML
             return false;
         }
 
-        private void ReadHeaderFooter(OpenXml.Xml.XElement element, bool isHeader, HeaderFooterCollection headerFooterCollection)
+        private void ReadHeaderFooter(RalsaLin.OpenXml.Xml.XElement element, bool isHeader, HeaderFooterCollection headerFooterCollection)
         {
             // Rejects a call whose flag disagrees with the element name, so a header is never
             // stored under a footer type.

@@ -1,6 +1,6 @@
 using RalsaLin.Collections;
 using RalsaLin.Drawing.Text.Fonts.CompositeFamily;
-using RalsaLin.Drawing.Text.Fonts.FontFile;
+using RalsaLin.Drawing.Text.Fonts.IO;
 using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;

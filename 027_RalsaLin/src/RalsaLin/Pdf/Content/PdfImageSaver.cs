@@ -14,7 +14,7 @@ namespace RalsaLin.Pdf.Content;
 
 internal sealed class PdfBitmapProcessor : BitmapProcessor
 {
-    internal PdfBitmapProcessor(Impl.BitmapProcessorImpl[] bitmapProcessorImpls) : base(bitmapProcessorImpls)
+    internal PdfBitmapProcessor(RalsaLin.Drawing.Imaging.Impl.BitmapProcessorImpl[] bitmapProcessorImpls) : base(bitmapProcessorImpls)
     {
     }
 

@@ -220,7 +220,7 @@ namespace RalsaLin.Pdf.Filters
             void Encode(Stream inputStream, Stream outputStream);
         }
 
-        private protected sealed class ReadOnlyStream : IO.ReadOnlyTransformStream
+        private protected sealed class ReadOnlyStream : RalsaLin.IO.ReadOnlyTransformStream
         {
             public ReadOnlyStream(Stream baseStream, IDecoder decoder) : base(baseStream, false)
             {
@@ -248,7 +248,7 @@ namespace RalsaLin.Pdf.Filters
             private readonly IDecoder decoder;
         }
 
-        private protected sealed class WriteOnlyStream : IO.WriteOnlyTransformStream
+        private protected sealed class WriteOnlyStream : RalsaLin.IO.WriteOnlyTransformStream
         {
             public WriteOnlyStream(Stream baseStream, IEncoder encoder) : base(baseStream, false)
             {

@@ -1,7 +1,7 @@
 using System;
 using System.Diagnostics;
 using System.IO;
-using External.Tiff.Classic;
+using BitMiracle.LibTiff.Classic;
 using RalsaLin.IO;
 using RalsaLin.Pdf.Content;
 using RalsaLin.Pdf.Objects;

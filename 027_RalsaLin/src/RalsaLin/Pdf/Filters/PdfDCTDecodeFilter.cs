@@ -1,6 +1,6 @@
 using System.Diagnostics;
 using System.IO;
-using External.Jpeg.Classic;
+using BitMiracle.LibJpeg.Classic;
 using RalsaLin.IO;
 using RalsaLin.Pdf.Content.Colors;
 using RalsaLin.Pdf.Objects;

@@ -96,7 +96,7 @@ namespace RalsaLin.Pdf.Rendering
 
         #endregion
         
-        public Drawing CreateDrawing(WpfRendererContext context)
+        public System.Windows.Media.Drawing CreateDrawing(WpfRendererContext context)
         {
             DrawingGroup drawing = new DrawingGroup();
 

@@ -6,7 +6,7 @@ namespace RalsaLin.Pdf.Text
     using RalsaLin.Binary;
     using RalsaLin.Collections;
     using RalsaLin.Drawing.Text.Fonts;
-    using static RalsaLin.Pdf.Text.UnicodeUtility;
+    using static RalsaLin.UnicodeUtility;
 
     internal sealed class PdfToUnicodeCMap : PdfCMap<ByteArraySegment> // CMap from a character code to a Unicode value or a sequence of Unicode values
     {

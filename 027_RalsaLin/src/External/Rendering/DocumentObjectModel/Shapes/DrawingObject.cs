@@ -2,7 +2,7 @@ namespace External.Rendering.DocumentObjectModel.Shapes
 {
     using WindowsMediaTransform = System.Windows.Media.Transform;
 
-    using External.Drawing;
+    using XSize = RalsaLin.Drawing.Size;
 
     /// <summary>
     /// Base class for the shape objects.

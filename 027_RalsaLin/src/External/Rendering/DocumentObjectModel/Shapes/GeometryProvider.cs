@@ -3,8 +3,7 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     using System;
     using System.Windows.Media;
 
-    using External.Drawing;
-    using Colors = External.Drawing.Colors;
+    using Colors = RalsaLin.Drawing.Colors;
     using Point = System.Windows.Point;
     using Rect = System.Windows.Rect;
     using Size = System.Windows.Size;

@@ -1,7 +1,8 @@
 using System;
 using System.Diagnostics;
 using System.Runtime.CompilerServices;
-using External.Drawing;
+using XPen = RalsaLin.Drawing.Pen;
+using XBrush = RalsaLin.Drawing.Color;
 
 namespace External.Rendering.DocumentObjectModel.Shapes
 {

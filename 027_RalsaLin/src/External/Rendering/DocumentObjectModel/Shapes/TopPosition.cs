@@ -1,5 +1,4 @@
 using System.Runtime.CompilerServices;
-using External.Drawing;
 
 namespace External.Rendering.DocumentObjectModel.Shapes
 {

@@ -1,3 +1,4 @@
+using BitMiracle.LibTiff.Classic;
 namespace External.Tiff.Classic.Internal {
 	/// <summary>
 	/// Holds one tag's raw bytes; count is kept apart from the length of the byte array.

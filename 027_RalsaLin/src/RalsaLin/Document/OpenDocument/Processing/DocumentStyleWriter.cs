@@ -3,9 +3,6 @@ using System.Collections.Generic;
 using System.Diagnostics.CodeAnalysis;
 using System.Linq;
 using RalsaLin.Document.Drawing;
-using RalsaLin.Document.Field;
-using RalsaLin.Document.Field.DateAndTime;
-using RalsaLin.Document.Padding;
 using RalsaLin.Document.StyleImplementation;
 using RalsaLin.Document.Tables;
 
@@ -186,7 +183,7 @@ namespace RalsaLin.Document.OpenDocument.Processing
 						}
 					}
 
-					foreach (var field in paragraph.Inlines.Where (x => x.ElementType == ElementType.Field).Cast<Field.Field> ()) {
+					foreach (var field in paragraph.Inlines.Where (x => x.ElementType == ElementType.Field).Cast<Field> ()) {
 						foreach (var run in field.ResultInlines.Where (x => x.ElementType == ElementType.Run).Cast<Run> ()) {
 							if (!IsCharacterFormatSame (run, field) && !IsCharacterFormatSame (run, context.Document)) {
 								var styleName = string.Format ("{0}T{1}", prefix, styleIndex);
@@ -297,7 +294,7 @@ namespace RalsaLin.Document.OpenDocument.Processing
 			}
 
 			styleIndex = 1;
-			foreach (var field in elements.Where (x => x.ElementType == ElementType.Field).Cast<Field.Field> ()) {
+			foreach (var field in elements.Where (x => x.ElementType == ElementType.Field).Cast<Field> ()) {
 				var styleName = string.Format ("{0}N{1}", prefix, styleIndex);
 				if (DateStyleWriter.WriteDateStyle(writer, context, styleName, field)) {
 					styleIndex++;

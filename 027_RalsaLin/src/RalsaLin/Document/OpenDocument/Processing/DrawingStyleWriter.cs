@@ -42,7 +42,7 @@ namespace RalsaLin.Document.OpenDocument.Processing
 
                 // The crop is relative, so the image's pixel size from its data is needed to turn
                 // it into absolute clip lengths.
-                if (picture.cropValue != Content.RelativePadding.None)
+                if (picture.cropValue != RelativePadding.None)
                 {
                     var size = picture.data.GetSizeFromStream();
                     writer.WithAttribute("fo:clip", picture.cropValue.ToPadding(size).FromPadding());

@@ -11,7 +11,7 @@ namespace RalsaLin.Document.OpenXml.Packaging
     {
         private readonly bool isReadOnly;
         private readonly Stream stream;
-        private readonly External.Zip.Internal.ZipFile zipFile;
+        private readonly Ionic.Zip.ZipFile zipFile;
         private readonly ZipFileEntryCollection entries = new ZipFileEntryCollection();
 
         public ZipArchive(bool isReadOnly, Stream stream)
@@ -22,9 +22,9 @@ namespace RalsaLin.Document.OpenXml.Packaging
             // Read mode loads every entry up front; write mode starts empty and saves on Dispose.
             if (this.isReadOnly)
             {
-                this.zipFile = External.Zip.Internal.ZipFile.Read(stream);
+                this.zipFile = Ionic.Zip.ZipFile.Read(stream);
 
-                foreach (External.Zip.Internal.ZipEntry entry in this.zipFile.Entries)
+                foreach (Ionic.Zip.ZipEntry entry in this.zipFile.Entries)
                 {
                     entries.AddCore(new ZipFileReadEntry(entry));
                 }
@@ -32,7 +32,7 @@ namespace RalsaLin.Document.OpenXml.Packaging
             else
             {
                 // -1 turns off parallel deflate in the zip library.
-                this.zipFile = new External.Zip.Internal.ZipFile { ParallelDeflateThreshold = -1 };
+                this.zipFile = new Ionic.Zip.ZipFile { ParallelDeflateThreshold = -1 };
             }
         }
 
@@ -41,11 +41,11 @@ namespace RalsaLin.Document.OpenXml.Packaging
         public IZipArchiveEntry CreateEntry(string entryName, bool compressed)
         {
             // Each new entry holds its content in memory until the archive is saved.
-            External.Zip.Internal.ZipEntry zipEntry = zipFile.AddEntry(entryName, new MemoryStream());
+            Ionic.Zip.ZipEntry zipEntry = zipFile.AddEntry(entryName, new MemoryStream());
 
             if (!compressed)
             {
-                zipEntry.CompressionLevel = External.Zip.Internal.Zlib.CompressionLevel.None;
+                zipEntry.CompressionLevel = Ionic.Zlib.CompressionLevel.None;
                 // Windows-format times are dropped for stored entries along with compression.
                 zipEntry.EmitTimesInWindowsFormatWhenSaving = false;
             }
@@ -73,7 +73,7 @@ namespace RalsaLin.Document.OpenXml.Packaging
             if (!isReadOnly)
             {
                 // We need to ensure that any streams on any existing entries are at position 0
-                foreach (External.Zip.Internal.ZipEntry zipEntry in zipFile.Entries)
+                foreach (Ionic.Zip.ZipEntry zipEntry in zipFile.Entries)
                 {
                     Stream entryStream = zipEntry.InputStream;
                     // Entry streams were written to and left at the end; saving from there would
@@ -102,9 +102,9 @@ namespace RalsaLin.Document.OpenXml.Packaging
 
         private sealed class ZipFileReadEntry : IZipArchiveEntry
         {
-            private readonly External.Zip.Internal.ZipEntry zipEntry;
+            private readonly Ionic.Zip.ZipEntry zipEntry;
 
-            public ZipFileReadEntry(External.Zip.Internal.ZipEntry zipEntry)
+            public ZipFileReadEntry(Ionic.Zip.ZipEntry zipEntry)
             {
                 this.zipEntry = zipEntry;
             }
@@ -135,9 +135,9 @@ namespace RalsaLin.Document.OpenXml.Packaging
 
         private sealed class ZipFileWriteEntry : IZipArchiveEntry
         {
-            private readonly External.Zip.Internal.ZipEntry zipEntry;
+            private readonly Ionic.Zip.ZipEntry zipEntry;
 
-            public ZipFileWriteEntry(External.Zip.Internal.ZipEntry zipEntry)
+            public ZipFileWriteEntry(Ionic.Zip.ZipEntry zipEntry)
             {
                 this.zipEntry = zipEntry;
             }

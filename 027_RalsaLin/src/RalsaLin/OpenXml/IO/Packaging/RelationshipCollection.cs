@@ -12,8 +12,6 @@ using System.Runtime.CompilerServices;
 using System.Xml;
 
 using Validation = MS.Internal.Packaging.Validation;
-using PackageXmlStringTable = MS.Internal.Packaging.PackageXmlStringTable;
-using PackageXmlEnumTable = MS.Internal.Packaging.PackageXmlEnumTable;
 
 
 using System.Collections.ObjectModel;
@@ -25,7 +23,7 @@ using External.Xml;
     ///     owned by a Part and it provides methods to manipulate
     ///     them - Add, Remove, Find.
     /// </summary>
-    internal sealed partial class RelationshipCollection : KeyedCollection<string, Relationship>
+    internal sealed partial class RelationshipCollection : System.Collections.ObjectModel.KeyedCollection<string, Relationship>
     {
         #region Public Methods
         [MethodImpl(MethodImplOptions.NoInlining)]

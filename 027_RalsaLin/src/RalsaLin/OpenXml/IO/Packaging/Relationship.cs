@@ -1,4 +1,4 @@
-namespace External.IO.Packaging {
+namespace RalsaLin.OpenXml.IO.Packaging {
 using System;
 using System.Runtime.CompilerServices;
 using External.Xml;

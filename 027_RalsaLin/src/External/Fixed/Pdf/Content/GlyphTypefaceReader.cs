@@ -1,4 +1,4 @@
-namespace External.Pdf.Fixed.Content
+namespace External.Fixed.Pdf.Content
 {
     using System;
     using System.IO;

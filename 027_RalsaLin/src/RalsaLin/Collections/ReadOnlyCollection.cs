@@ -1,7 +1,7 @@
 using System.Collections.Generic;
 using System.Runtime.CompilerServices;
 
-namespace External.Collections {
+namespace RalsaLin.Collections {
 	// External.Collections.ReadOnlyCollection`1
 	internal class ReadOnlyCollection<T> : System.Collections.ObjectModel.ReadOnlyCollection<T> {
 		[MethodImpl(MethodImplOptions.NoInlining)]

@@ -1,10 +1,11 @@
-namespace RalsaLin.Office.Vba.Streams
+namespace RalsaLin.Vba.Streams
 {
     using System.Collections.Generic;
     using System.Diagnostics;
     using System.IO;
     using System.Text;
-    using RalsaLin.Office.Vba.Records;
+    using RalsaLin.Vba.Records;
+    using RalsaLin.Document.Validation;
 
     /// <summary>
     /// The dir stream holds the information, references and modules records in that fixed order,

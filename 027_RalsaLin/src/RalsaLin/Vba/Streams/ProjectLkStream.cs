@@ -1,8 +1,8 @@
-namespace RalsaLin.Office.Vba.Streams
+namespace RalsaLin.Vba.Streams
 {
     using System.Collections.Generic;
     using System.IO;
-    using RalsaLin.Office.Vba.Records;
+    using RalsaLin.Vba.Records;
 
     /// <summary>
     /// PROJECTlk layout: a ushort version, a uint count, then that many license records.

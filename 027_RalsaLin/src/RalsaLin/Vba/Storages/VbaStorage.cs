@@ -1,6 +1,6 @@
-using RalsaLin.Office.Vba.Streams;
+using RalsaLin.Vba.Streams;
 
-namespace RalsaLin.Office.Vba.Storages
+namespace RalsaLin.Vba.Storages
 {
     /// <summary>
     /// The Modules collection is built with a reference back to this storage.

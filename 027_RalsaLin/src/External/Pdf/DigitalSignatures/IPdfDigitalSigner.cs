@@ -1,0 +1,13 @@
+// Written from its callers in this library (no copy of it stands in the sources).
+using System;
+using System.Collections.Generic;
+
+namespace External.Pdf.DigitalSignatures
+{
+    internal interface IPdfDigitalSigner
+    {
+        string SubFilter { get; }
+        int EstimatedSignatureLength { get; }
+        byte[] Sign(System.IO.Stream data);
+    }
+}

@@ -1,0 +1,34 @@
+// Written from its callers in this library (no copy of it stands in the sources).
+using System;
+using System.Collections.Generic;
+
+namespace RalsaLin.Characters
+{
+    internal enum BidiClass
+    {
+        LeftToRight,
+        RightToLeft,
+        ArabicLetter,
+        EuropeanNumber,
+        EuropeanSeparator,
+        EuropeanTerminator,
+        EuropeanNumberTerminator = EuropeanTerminator,
+        ArabicNumber,
+        CommonSeparator,
+        NonspacingMark,
+        BoundaryNeutral,
+        ParagraphSeparator,
+        SegmentSeparator,
+        WhiteSpace,
+        OtherNeutral,
+        LeftToRightEmbedding,
+        LeftToRightOverride,
+        RightToLeftEmbedding,
+        RightToLeftOverride,
+        PopDirectionalFormat,
+        LeftToRightIsolate,
+        RightToLeftIsolate,
+        FirstStrongIsolate,
+        PopDirectionalIsolate,
+    }
+}

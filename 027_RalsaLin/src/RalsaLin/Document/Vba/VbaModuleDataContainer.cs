@@ -1,0 +1,14 @@
+// Written from its callers in this library (no copy of it stands in the sources).
+using System;
+using System.Collections.Generic;
+
+namespace RalsaLin.Vba
+{
+    internal sealed class VbaModuleDataContainer
+    {
+    }
+
+    internal sealed class VbaModuleDataContainerCollection
+    {
+    }
+}

@@ -1,0 +1,10 @@
+// Written from its callers in this library (no copy of it stands in the sources).
+using System;
+using System.Collections.Generic;
+
+namespace RalsaLin.Drawing.Text.Fonts.TrueTypeOpen.Tables
+{
+    internal sealed class nameTable : TrueTypeOpenFontTable
+    {
+    }
+}

@@ -1,0 +1,14 @@
+// Written from its callers in this library (no copy of it stands in the sources).
+using System;
+using System.Collections.Generic;
+
+namespace RalsaLin.Pdf.Content
+{
+    internal sealed class PdfShadingContent : PdfContentElement
+    {
+    }
+
+    public sealed class PdfStrokeFormat
+    {
+    }
+}
