@@ -1,6 +1,5 @@
 // Namespaces that files of this library name in a using directive but from which nothing is
 // used; they are declared empty here so those usings compile (none of them holds a type).
-namespace External.Collections { }
 namespace External.Jpeg2000 { }
 namespace External.Jpeg2000.Util { }
 namespace External.Linq { }
@@ -85,3 +84,4 @@ namespace RalsaLin.Pdf.Objects.OptionalContent { }
 namespace RalsaLin.Pdf.Objects.ResourceDictionary { }
 namespace RalsaLin.Security.Cryptography.X509Certificates { }
 namespace CharacterCollections { }
+namespace Org.BouncyCastle.Asn1.X509.Extension { }

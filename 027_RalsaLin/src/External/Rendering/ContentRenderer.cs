@@ -4,7 +4,6 @@ using RalsaLin.Drawing;
 using System;
 using System.Collections;
 using External.Rendering;
-using RalsaLin.Document;
 
 namespace External.Rendering
 {

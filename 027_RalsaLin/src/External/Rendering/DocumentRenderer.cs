@@ -12,7 +12,7 @@ using External.Rendering.DocumentObjectModel.Fields;
 using External.Rendering.Hyphenation;
 using External.Rendering.Shapes;
 using External.Rendering;
-using RalsaLin.Document;
+using FormattedText = RalsaLin.Drawing.FormattedText;
 
 namespace External.Rendering
 {

@@ -131,7 +131,7 @@ namespace RalsaLin.Document
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)]
 		IDocumentPaginatorProperties IDocumentPaginator.Properties => impl.Properties;
 
-		Size IDocumentPaginator.GetPageSize(Int32 pageNumber)
+		RalsaLin.Drawing.Size IDocumentPaginator.GetPageSize(Int32 pageNumber)
 		{
 			return impl.GetPageSize(pageNumber);
 		}

@@ -50,4 +50,29 @@ namespace RalsaLin.Document
         UsingHeadings = 1,
         UsingBookmarks = 2,
     }
+
+    /// <summary>Margins given as parts of a size (a picture's crop): 0.1 is a tenth of the width or height.</summary>
+    internal readonly struct RelativePadding : IEquatable<RelativePadding>
+    {
+        public static readonly RelativePadding None = new RelativePadding(0, 0, 0, 0);
+
+        public RelativePadding(double left, double top, double right, double bottom)
+        {
+            Left = left;
+            Top = top;
+            Right = right;
+            Bottom = bottom;
+        }
+
+        public double Left { get; }
+        public double Top { get; }
+        public double Right { get; }
+        public double Bottom { get; }
+
+        public bool Equals(RelativePadding other) => Left == other.Left && Top == other.Top && Right == other.Right && Bottom == other.Bottom;
+        public override bool Equals(object obj) => obj is RelativePadding other && Equals(other);
+        public override int GetHashCode() => (Left, Top, Right, Bottom).GetHashCode();
+        public static bool operator ==(RelativePadding left, RelativePadding right) => left.Equals(right);
+        public static bool operator !=(RelativePadding left, RelativePadding right) => !left.Equals(right);
+    }
 }

@@ -404,6 +404,31 @@ namespace RalsaLin.Document {
 		Rgba64,
 	}
 
+	/// <summary>Order follows the image settings' format numbers (those of RalsaLin.Pdf.ImageSaveFormat).</summary>
+	public enum ImageSaveFormat {
+		Bmp,
+		Gif,
+		Jpeg,
+		Png,
+		Tiff,
+		Wmp,
+	}
+
+	/// <summary>The PDF user access permission bits, handed on as their number to the PDF writer.</summary>
+	[System.Flags]
+	public enum PdfPermissions {
+		None = 0,
+		Printing = 4,
+		ModifyingDocument = 8,
+		CopyingContent = 16,
+		EditingAnnotations = 32,
+		FillingForm = 256,
+		ContentAccessibility = 512,
+		DocumentAssembly = 1024,
+		HighResolutionPrinting = 2048,
+		All = Printing | ModifyingDocument | CopyingContent | EditingAnnotations | FillingForm | ContentAccessibility | DocumentAssembly | HighResolutionPrinting,
+	}
+
 	/// <summary>Handed on as its number to the TIFF encoder's compression option.</summary>
 	public enum TiffCompression {
 		Default,

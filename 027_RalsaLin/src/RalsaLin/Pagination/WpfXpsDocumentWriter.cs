@@ -11,6 +11,7 @@ using System.Windows.Xps.Packaging;
 using System.Windows.Xps.Serialization;
 using System.Xml;
 using System.Xml.Linq;
+using XName = System.Xml.Linq.XName;
 namespace RalsaLin.Pagination
 {
     internal sealed partial class WpfXpsDocumentWriter : WpfWriter

@@ -57,7 +57,7 @@ namespace External.Fixed.StructureRecognition
 		#endregion
 	}
 
-	sealed class VisualCollection<T> : Collection<T> where T : Visual
+	sealed class VisualCollection<T> : System.Collections.ObjectModel.Collection<T> where T : Visual
 	{
 		#region Instance Methods
 

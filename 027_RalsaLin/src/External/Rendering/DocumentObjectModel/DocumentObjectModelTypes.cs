@@ -13,16 +13,35 @@ namespace External.Rendering.DocumentObjectModel
     {
     }
 
+    /// <summary>An object that holds paragraph elements: a paragraph, a hyperlink, a formatted text, a footnote.</summary>
     internal interface IParagraphElementsContainer
     {
+        ParagraphElements Elements { get; }
     }
 
-    internal abstract class ParagraphElement : DocumentObject
+    /// <summary>An element of a paragraph, linked to its neighbours in the element list that holds it.</summary>
+    internal abstract class ParagraphElement : DocumentObjectLinkedListNode<ParagraphElement>
     {
+        private ParagraphElements parentCollection;
+
+        public ParagraphElements ParentCollection => parentCollection;
+
+        private protected sealed override DocumentObjectLinkedList<ParagraphElement> ParentLinkedList => parentCollection;
+
+        private protected sealed override DocumentObjectCollection ParentCollectionCore => parentCollection;
+
+        internal void SetParentCollection(ParagraphElements value) => parentCollection = value;
     }
 
+    /// <summary>A footnote: the elements of its text, kept in the paragraph where it is referenced.</summary>
     internal sealed class Footnote : ParagraphElement, IParagraphElementsContainer
     {
+        public Footnote()
+        {
+            Elements = new ParagraphElements(this);
+        }
+
+        public ParagraphElements Elements { get; }
     }
 
     internal sealed class ParagraphBorders : Borders

@@ -2,6 +2,7 @@ using System;
 using System.Runtime.CompilerServices;
 using External.Rendering.Extensions;
 using RalsaLin.Drawing.Legacy;
+using Color = RalsaLin.Drawing.Color;
 
 namespace External.Rendering.DocumentObjectModel
 {

@@ -6,7 +6,7 @@ namespace External.Rendering.DocumentObjectModel
     /// <summary>
     /// Represents a formatted text range.
     /// </summary>
-    internal sealed class FormattedText : DocumentObject
+    internal sealed class FormattedText : ParagraphElement, IParagraphElementsContainer
     {
         /// <summary>
         /// The only constructor takes no parent, unlike most document objects here.

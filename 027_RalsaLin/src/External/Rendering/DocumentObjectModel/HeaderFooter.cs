@@ -12,8 +12,10 @@ namespace External.Rendering.DocumentObjectModel
     /// One header or footer. IsHeader or IsFooter together with IsFirstPage, IsEvenPage or
     /// IsPrimary tell which slot of a section's HeadersFooters it fills.
     /// </summary>
-    internal sealed class HeaderFooter : DocumentObject, IBlockParent
+    internal sealed class HeaderFooter : DocumentObject, IBlockParent, IDocumentElementsContainer
     {
+        private protected override DocumentObjectCollection ParentCollectionCore => null;
+
         [MethodImpl(MethodImplOptions.NoInlining)]
         public HeaderFooter()
         {

@@ -11,6 +11,8 @@ namespace External.Rendering.DocumentObjectModel
     /// </summary>
     internal sealed class HeadersFooters : DocumentObject
     {
+        private protected override DocumentObjectCollection ParentCollectionCore => null;
+
         /// <summary>
         /// The header to use for the first page in a section.
         /// </summary>

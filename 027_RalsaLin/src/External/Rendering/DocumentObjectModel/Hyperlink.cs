@@ -13,7 +13,7 @@ namespace External.Rendering.DocumentObjectModel
     /// Name is the reference the link points to and Type its kind. Elements holds the link's
     /// paragraph-level content.
     /// </summary>
-    internal sealed class Hyperlink : DocumentObject
+    internal sealed class Hyperlink : ParagraphElement, IParagraphElementsContainer
     {
         [MethodImpl(MethodImplOptions.NoInlining)]
         public Hyperlink()

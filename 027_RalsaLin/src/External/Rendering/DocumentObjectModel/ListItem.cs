@@ -10,8 +10,10 @@ namespace External.Rendering.DocumentObjectModel
     /// A single list entry that carries paragraph-style settings (alignment and a trailing tab
     /// flag) plus its own inline elements.
     /// </summary>
-    internal sealed class ListItem : DocumentObject
+    internal sealed class ListItem : DocumentObject, IParagraphElementsContainer
     {
+        private protected override DocumentObjectCollection ParentCollectionCore => null;
+
         public ParagraphElements Elements
         {
             [MethodImpl(MethodImplOptions.NoInlining)]

@@ -5,8 +5,10 @@ namespace External.Rendering.DocumentObjectModel
     /// <summary>
     /// テキストの段落を表現するクラス
     /// </summary>
-    internal sealed class Paragraph : DocumentObject
+    internal sealed class Paragraph : DocumentElement, IParagraphElementsContainer
     {
+        public override Renderer CreateRenderer() => new ParagraphRenderer();
+
         // Fields
         ParagraphFormat format;
         ParagraphElements elements;

@@ -3,22 +3,28 @@ using System.Diagnostics.CodeAnalysis;
 namespace External.Rendering.DocumentObjectModel
 {
     /// <summary>
-    /// Children are held as DocumentObject, so any document object type can be added.
+    /// The elements of a paragraph or of an element that holds elements, linked to each other.
     /// </summary>
-    internal sealed class ParagraphElements : DocumentObjectCollection<DocumentObject>
+    internal sealed class ParagraphElements : DocumentObjectLinkedList<ParagraphElement>
     {
-        // Constructors
         public ParagraphElements()
         { }
 
-        /// <summary>
-        /// Internal, so only this assembly can create a collection tied to a parent.
-        /// </summary>
         internal ParagraphElements(DocumentObject parent)
-        { }
+            => Container = parent as IParagraphElementsContainer;
 
-        // Methods
+        public IParagraphElementsContainer Container { get; private set; }
+
+        private protected override DocumentObject ContainerCore
+            => (DocumentObject)Container;
+
         internal void SetListItemParent(ListItem listItem)
-        { }
+            => Container = listItem;
+
+        private protected override void AttachItem(ParagraphElement item)
+            => item.SetParentCollection(this);
+
+        private protected override void DetachItem(ParagraphElement item)
+            => item.SetParentCollection(null);
     }
 }

@@ -2,7 +2,6 @@ using System;
 using System.Diagnostics.CodeAnalysis;
 using System.Runtime.CompilerServices;
 using RalsaLin.Drawing;
-using RalsaLin.Document;
 
 namespace External.Rendering.DocumentObjectModel
 {

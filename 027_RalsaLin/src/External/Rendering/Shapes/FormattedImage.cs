@@ -4,6 +4,7 @@ using External.Rendering.DocumentObjectModel.Shapes;
 using External.Rendering.Svg;
 using RalsaLin.IO;
 using External.Rendering;
+using Image = External.Rendering.DocumentObjectModel.Shapes.Image;
 
 namespace External.Rendering.Shapes
 {

@@ -260,6 +260,31 @@ namespace External.Rendering.Svg
             {
             }
 
+            // The SVG package saves the state by reading Transform and the clip, and restores it by
+            // setting them back; here reading the transform pushes the drawing state and setting
+            // it pops that state again (the clip is part of it).
+            public Drawing2D::Matrix Transform
+            {
+                get
+                {
+                    Push();
+                    return new Drawing2D::Matrix();
+                }
+                set => Pop();
+            }
+
+            public Region GetClip() => null;
+
+            public void SetClip(Region region, CombineMode combineMode = CombineMode.Replace)
+            {
+            }
+
+            public void TranslateTransform(float dx, float dy, MatrixOrder order = MatrixOrder.Prepend) => TranslatePrepend(dx, dy);
+
+            public void RotateTransform(float fAngle, MatrixOrder order = MatrixOrder.Prepend) => RotatePrepend(fAngle);
+
+            public void ScaleTransform(float sx, float sy, MatrixOrder order = MatrixOrder.Prepend) => ScalePrepend(sx, sy);
+
             /// <summary>
             /// The image is encoded as PNG into a stream that is disposed when this method returns,
             /// so whatever the context does with the image must happen before then.

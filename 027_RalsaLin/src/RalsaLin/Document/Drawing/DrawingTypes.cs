@@ -23,8 +23,4 @@ namespace RalsaLin.Document.Drawing
     public struct RelativeSize
     {
     }
-
-    internal struct RelativePadding
-    {
-    }
 }

@@ -186,7 +186,7 @@ namespace RalsaLin.Document.StyleImplementation
         private ListLevelFormatCollection listLevelFormats;
 
 
-        private sealed class ListLevelFormatProvider : IListLevelFormatProvider
+        private sealed class ListLevelFormatProvider : IListLevelFormatProvider, IFlyweightProvider<ParagraphFormatData>, IFlyweightProvider<CharacterFormatData>
         {
             private readonly ListStyleInstance styleInstance;
             private readonly int index;

@@ -47,9 +47,10 @@ internal abstract class BitmapDecoder : IDisposable
 
     protected abstract ICollection<KeyValuePair<object, object>> GetMetadata(int frameIndex);
 
-    protected abstract void ReadPixels(int frameIndex, Action<ArraySegment<byte>> readAction,
+    protected virtual void ReadPixels(int frameIndex, Action<ArraySegment<byte>> readAction,
         BitmapPixelFormat pixelFormat = BitmapPixelFormat.Default, BitmapPixelFormatConverter pixelFormatConverter = null,
-        Int32Rect rect = default, ArrayPool<byte> arrayPool = null);
+        Int32Rect rect = default, ArrayPool<byte> arrayPool = null)
+        => throw new NotSupportedException("This decoder does not read pixels.");
 
     /// <summary>A decoder of the one frame, re-encoded in the given pixel format.</summary>
     internal abstract BitmapDecoder Clone(int frameIndex, BitmapPixelFormat pixelFormat);

@@ -17,14 +17,6 @@ namespace RalsaLin.Drawing.Text
         WpfFontPackage FontPackage { get; }
     }
 
-    internal struct FontStretch
-    {
-    }
-
-    internal static class FontStretches
-    {
-    }
-
     internal sealed class FontFamilyMap
     {
     }

@@ -45,7 +45,7 @@ namespace RalsaLin.OpenXml.Xml
         public string Prefix => element.GetPrefixOfNamespace(element.Name.Namespace);
 
         /// <summary>The child elements, in document order.</summary>
-        public IEnumerable<XElement> Elements => element.Elements().Select(e => new XElement(e, this));
+        public XEnumerable Elements => new XEnumerable(element.Elements().Select(e => new XElement(e, this)));
 
         public IEnumerable<XElement> GetElements(string name) => Elements.Where(e => e.Name == name);
 
@@ -135,5 +135,36 @@ namespace RalsaLin.OpenXml.Xml
                 return (T)Enum.Parse(type, value, true);
             return (T)System.Convert.ChangeType(value, type, CultureInfo.InvariantCulture);
         }
+    }
+
+    /// <summary>The child elements of an element, as the readers walk them.</summary>
+    internal sealed class XEnumerable : IEnumerable<XElement>
+    {
+        private readonly IEnumerable<XElement> elements;
+
+        public XEnumerable(IEnumerable<XElement> elements) => this.elements = elements;
+
+        public XEnumerator GetEnumerator() => new XEnumerator(elements.GetEnumerator());
+
+        IEnumerator<XElement> IEnumerable<XElement>.GetEnumerator() => GetEnumerator();
+
+        System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator() => GetEnumerator();
+    }
+
+    internal sealed class XEnumerator : IEnumerator<XElement>
+    {
+        private readonly IEnumerator<XElement> enumerator;
+
+        public XEnumerator(IEnumerator<XElement> enumerator) => this.enumerator = enumerator;
+
+        public XElement Current => enumerator.Current;
+
+        object System.Collections.IEnumerator.Current => Current;
+
+        public bool MoveNext() => enumerator.MoveNext();
+
+        public void Reset() => enumerator.Reset();
+
+        public void Dispose() => enumerator.Dispose();
     }
 }

@@ -11,6 +11,7 @@ using System.Text;
 using System.Windows;
 using System.Windows.Media;
 using StyleSimulations = RalsaLin.Drawing.StyleSimulations;
+using Point = System.Windows.Point;
 
 namespace RalsaLin.Pdf.Rendering
 {

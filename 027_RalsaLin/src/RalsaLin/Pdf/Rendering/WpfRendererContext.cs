@@ -10,6 +10,10 @@ using RalsaLin.Pdf.Content;
 using RalsaLin.Pdf.Content.Colors;
 using RalsaLin.Pdf.Content.Text;
 using StyleSimulations = RalsaLin.Drawing.StyleSimulations;
+using Pen = System.Windows.Media.Pen;
+using PenLineCap = System.Windows.Media.PenLineCap;
+using PenLineJoin = System.Windows.Media.PenLineJoin;
+using DashStyle = System.Windows.Media.DashStyle;
 
 namespace RalsaLin.Pdf.Rendering
 {

@@ -18,6 +18,14 @@ namespace System.Diagnostics.CodeAnalysis
 
     public bool ReturnValue { get; }
   }
+
+  [global::System.AttributeUsage(global::System.AttributeTargets.Parameter, Inherited = false)]
+  internal sealed class MaybeNullWhenAttribute : global::System.Attribute
+  {
+    public MaybeNullWhenAttribute(bool returnValue) => ReturnValue = returnValue;
+
+    public bool ReturnValue { get; }
+  }
 }
 
 #endif

@@ -7,8 +7,18 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     /// <summary>
     /// Base class for the shape objects.
     /// </summary>
-    internal abstract class DrawingObject : DocumentObject
+    internal abstract class DrawingObject : ParagraphElementLeaf
     {
+        public override ParagraphRenderer.FormatResult Format(ParagraphRenderer renderer) => renderer.FormatDrawingObject(this);
+
+        public override void Render(ParagraphRenderer renderer, RalsaLin.Drawing.DrawingContext drawingContext) => renderer.RenderDrawingObject(drawingContext, this);
+
+        public override double MeasureWidth(ParagraphRenderer renderer) => renderer.MeasureDrawingObject(this);
+
+        public override bool AppendWordPart(Hyphenation.Hyphenator hyphenator) => false;
+
+        public override bool IsFloatingLeaf => IsFloating;
+
         /// <summary>
         /// Gets or sets the location of the drawing object.
         /// </summary>

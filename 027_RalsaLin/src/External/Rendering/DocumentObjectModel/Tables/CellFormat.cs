@@ -2,7 +2,6 @@ using System;
 using System.Diagnostics;
 using External.Rendering.DocumentObjectModel.Internal;
 using RalsaLin.Drawing;
-using RalsaLin.Document;
 
 namespace External.Rendering.DocumentObjectModel.Tables
 {

@@ -1,13 +1,14 @@
 namespace External.Rendering.DocumentObjectModel.Tables
 {
-    using RalsaLin.Collections;
+    using External.Collections;
+    using RalsaLin;
     using System;
     using System.Collections.Generic;
     using System.Diagnostics;
     using System.Linq;
 
     [DebuggerDisplay("Rows = {Rows.Count}, Columns = {Columns.Count}")]
-    internal abstract class Table : DocumentObject
+    internal abstract class Table : DocumentElement
     {
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
         private readonly IList<Row> rows = new List<Row>();

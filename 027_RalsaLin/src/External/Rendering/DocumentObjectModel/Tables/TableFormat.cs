@@ -1,3 +1,4 @@
+using Color = RalsaLin.Drawing.Color;
 namespace External.Rendering.DocumentObjectModel.Tables
 {
 	using System.Diagnostics;

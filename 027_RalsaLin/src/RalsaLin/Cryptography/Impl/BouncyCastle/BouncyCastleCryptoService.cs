@@ -41,6 +41,7 @@ using SigPolicyQualifierInfo = RalsaLin.Cryptography.Etsi.SigPolicyQualifierInfo
 using X509Certificate = Org.BouncyCastle.X509.X509Certificate;
 using X509Extension = Org.BouncyCastle.Asn1.X509.X509Extension;
 using C = Org.BouncyCastle;
+using AttributeTable = Org.BouncyCastle.Asn1.Cms.AttributeTable;
 
 namespace RalsaLin.Cryptography.Impl.BouncyCastle
 {

@@ -15,6 +15,7 @@ using RalsaLin.Document.Drawing;
 
 using Point = RalsaLin.Document.Drawing.Point;
 using Brush = RalsaLin.Document.Drawing.Brush;
+using Pen = RalsaLin.Document.Drawing.Pen;
 
 #endregion
 

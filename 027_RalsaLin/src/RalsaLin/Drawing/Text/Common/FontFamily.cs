@@ -51,7 +51,7 @@ namespace RalsaLin.Drawing.Text.Common {
   #region IFontFamily.Identifier
 
   [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-  ref FontFamilyIdentifier IFontFamily.Identifier {
+  ref FontFamilyIdentifier IFontFamily._id {
    get {
     return ref this.id;
    }

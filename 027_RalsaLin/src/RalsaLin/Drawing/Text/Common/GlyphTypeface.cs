@@ -35,7 +35,7 @@ namespace RalsaLin.Drawing.Text.Common {
   #region IGlyphTypeface.Identifier
 
   [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-  GlyphTypefaceIdentifier IGlyphTypeface.Identifier {
+  GlyphTypefaceIdentifier IGlyphTypeface._id {
    get {
     return this.id;
    }

@@ -8,6 +8,7 @@ using System.Security;
 using RalsaLin.Drawing.Text.Common;
 using RalsaLin.Drawing.Text.Fonts;
 using RalsaLin.IO;
+using Font = System.Drawing.Font;
 
 namespace RalsaLin.Drawing.Text.Formatting {
     /// <summary>

@@ -359,17 +359,17 @@ namespace RalsaLin.Drawing.Text.Formatting
             /// A zero-length run means there is no preceding text. Runs that are not characters
             /// report their length with an empty character range.
             /// </summary>
-            public override TextSpan<CultureSpecificCharacterBufferRange> GetPrecedingText(int textParagraphCharacterIndexLimit)
+            public override System.Windows.Media.TextFormatting.TextSpan<CultureSpecificCharacterBufferRange> GetPrecedingText(int textParagraphCharacterIndexLimit)
             {
                 TextRun textRun = paragraph.GetPrecedingTextRun(textParagraphCharacterIndexLimit);
 
                 if (textRun.Length == 0)
-                    return new TextSpan<CultureSpecificCharacterBufferRange>(0, null);
+                    return new System.Windows.Media.TextFormatting.TextSpan<CultureSpecificCharacterBufferRange>(0, null);
 
                 if (textRun.RunType != TextRunType.Characters)
-                    return new TextSpan<CultureSpecificCharacterBufferRange>(textRun.Length, emptyCultureSpecificCharacterBufferRange);
+                    return new System.Windows.Media.TextFormatting.TextSpan<CultureSpecificCharacterBufferRange>(textRun.Length, emptyCultureSpecificCharacterBufferRange);
 
-                return new TextSpan<CultureSpecificCharacterBufferRange>(
+                return new System.Windows.Media.TextFormatting.TextSpan<CultureSpecificCharacterBufferRange>(
                     textRun.Length,
                     new CultureSpecificCharacterBufferRange(textRun.Properties.Language.CompatibleCulture, new CharacterBufferRange(textRun.Paragraph.Text, textRun.OffsetToFirstChar, textRun.Length))
                 );

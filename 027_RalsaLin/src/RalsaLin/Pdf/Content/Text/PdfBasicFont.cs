@@ -75,7 +75,6 @@ namespace RalsaLin.Pdf.Content.Text
 
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
         internal abstract bool IsSimple { get; }
-        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
         internal static PdfBasicFont FromDictionaryInternal(PdfDictionary dictionary)
         {
             if (dictionary.AttachedObject != null)

@@ -80,7 +80,7 @@ namespace RalsaLin.Drawing.Text.Fonts.TrueTypeOpen.Tables
 
 		internal static TrueTypeOpenFontTable Create() => new OS2Table();
 
-		public override uint TableTag => KnownTableTag.OS2.Value;
+		public override uint TableTag => ((uint)KnownTableTag.OS2);
 
 		protected override bool IsShareable => true;
 

@@ -25,7 +25,7 @@ namespace RalsaLin.Drawing.Text.Fonts.TrueTypeOpen.Tables
 
 		internal static TrueTypeOpenFontTable Create() => new postTable();
 
-		public override uint TableTag => KnownTableTag.post.Value;
+		public override uint TableTag => ((uint)KnownTableTag.post);
 
 		protected override bool IsShareable => true;
 
@@ -48,7 +48,7 @@ namespace RalsaLin.Drawing.Text.Fonts.TrueTypeOpen.Tables
 				case 0x00020000:
 				case 0x00025000:
 				case 0x00040000:
-					data = new TrueTypeOpenFontFileTableData(Font.File, KnownTableTag.post.Value, reader.Offset);
+					data = new TrueTypeOpenFontFileTableData(Font.File, ((uint)KnownTableTag.post), reader.Offset);
 					break;
 			}
 		}

@@ -6,7 +6,7 @@ namespace RalsaLin.Drawing.Text.Fonts.TrueTypeOpen.Tables
 	{
 		internal static TrueTypeOpenFontTable Create() => new prepTable();
 
-		public override uint TableTag => KnownTableTag.prep.Value;
+		public override uint TableTag => ((uint)KnownTableTag.prep);
 
 		protected override bool IsShareable => true;
 	}

@@ -21,7 +21,7 @@ namespace RalsaLin.Drawing.Text.Fonts.TrueTypeOpen.Tables
 
 		internal static TrueTypeOpenFontTable Create() => new vheaTable();
 
-		public override uint TableTag => KnownTableTag.vhea.Value;
+		public override uint TableTag => ((uint)KnownTableTag.vhea);
 
 		protected override bool IsShareable => true;
 

@@ -11,7 +11,7 @@ namespace RalsaLin.Drawing.Text.Fonts.TrueTypeOpen.Tables
 
 		internal static TrueTypeOpenFontTable Create() => new vmtxTable();
 
-		public override uint TableTag => KnownTableTag.vmtx.Value;
+		public override uint TableTag => ((uint)KnownTableTag.vmtx);
 
 		protected override bool IsShareable => true;
 
@@ -19,8 +19,8 @@ namespace RalsaLin.Drawing.Text.Fonts.TrueTypeOpen.Tables
 		{
 			get
 			{
-				yield return KnownTableTag.vhea.Value;
-				yield return KnownTableTag.maxp.Value;
+				yield return ((uint)KnownTableTag.vhea);
+				yield return ((uint)KnownTableTag.maxp);
 			}
 		}
 

@@ -1,7 +1,8 @@
+using System;
 using System.Collections.Generic;
 using System.Runtime.CompilerServices;
 
-namespace RalsaLin.Collections {
+namespace External.Collections {
 	// External.Collections.ReadOnlyCollection`1
 	internal class ReadOnlyCollection<T> : System.Collections.ObjectModel.ReadOnlyCollection<T> {
 		[MethodImpl(MethodImplOptions.NoInlining)]
