@@ -78,6 +78,24 @@ namespace External.Pdf
         }
     }
 
+    /// <summary>What the key info attribute of a key field says, and the key's value (its name). Written from DictionaryMeta.</summary>
+    internal sealed class KeyDescriptor
+    {
+        public KeyDescriptor(KeyInfoAttribute attribute)
+        {
+            Version = attribute.Version;
+            KeyType = attribute.KeyType;
+            ObjectType = attribute.ObjectType;
+            FixedValue = attribute.FixedValue;
+        }
+
+        public string Version { get; }
+        public KeyType KeyType { get; }
+        public Type ObjectType { get; }
+        public string FixedValue { get; }
+        public string KeyValue { get; set; }
+    }
+
     internal sealed class DictionaryMeta
     {
         readonly Dictionary<string, KeyDescriptor> keyDescriptors = new Dictionary<string, KeyDescriptor>();

@@ -6,6 +6,9 @@ namespace RalsaLin.CalculationEngine {
 		Full,
 		IgnoreString,
 		NumbersOnly,
-		NumbersOnlyZero
+		NumbersOnlyZero,
+		All,
+		Text,
+		NumberOnly,
 	}
 }

@@ -8,6 +8,7 @@ namespace RalsaLin.Compression {
 		Sub = 1,
 		Up = 2,
 		Average = 3,
-		Paeth = 4
+		Paeth = 4,
+		PaethPre,
 	}
 }

@@ -31,5 +31,11 @@ namespace RalsaLin.Document {
 		DashDotStroked,
 		Emboss3D,
 		Engrave3D,
+		Cleared,
+		Dot,
+		Dash,
+		LargeDash,
+		Nil,
+		Auto,
 	}
 }

@@ -30,6 +30,8 @@ namespace RalsaLin.Document {
 		/// <summary>Application</summary>
 		Application,
 		/// <summary>DateLastPrinted</summary>
-		DateLastPrinted
+		DateLastPrinted,
+		CreationDate,
+		LastSaveTime,
 	}
 }

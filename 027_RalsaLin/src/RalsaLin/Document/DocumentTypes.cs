@@ -4,8 +4,41 @@ using System.Collections.Generic;
 
 namespace RalsaLin.Document
 {
+    /// <summary>
+    /// How the footnotes or endnotes of a document (or a section) are numbered and placed; the
+    /// notes that are kept hidden are held by their id.
+    /// </summary>
     public sealed class NoteSettings
     {
+        internal NoteSettings(object owner, NoteType noteType)
+        {
+            Owner = owner;
+            NoteType = noteType;
+            NumberStyle = DefaultNumberStyle;
+        }
+
+        internal object Owner { get; }
+
+        public NoteType NoteType { get; }
+
+        public NoteLocation Location { get; set; }
+
+        public NoteNumbering Numbering { get; set; }
+
+        public NumberStyle NumberStyle { get; set; }
+
+        public int StartAt { get; set; } = 1;
+
+        internal Dictionary<int, Tuple<Note, bool>> HiddenNotes { get; set; }
+
+        private NumberStyle DefaultNumberStyle => NoteType == NoteType.Footnote ? NumberStyle.Decimal : NumberStyle.LowerRoman;
+
+        /// <summary>Whether nothing was set: the default location, numbering, style and start.</summary>
+        public bool AreDefault()
+            => Location == default && Numbering == NoteNumbering.Default && NumberStyle == DefaultNumberStyle && StartAt == 1;
+
+        internal NoteSettings Clone(object owner)
+            => new NoteSettings(owner, NoteType) { Location = Location, Numbering = Numbering, NumberStyle = NumberStyle, StartAt = StartAt, HiddenNotes = HiddenNotes };
     }
 
     public enum NoteLocation

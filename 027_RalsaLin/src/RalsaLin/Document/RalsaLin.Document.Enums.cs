@@ -49,6 +49,10 @@ namespace RalsaLin.Document {
 		Right,
 		Inside,
 		Outside,
+		LeftAlignInside,
+		RightAlignInside,
+		PositionValue,
+		Position,
 	}
 
 	/// <summary>Level1 to Level9 are 1 to 9 (OpenXmlConvert adds one to the file's 0-based level).</summary>
@@ -63,6 +67,7 @@ namespace RalsaLin.Document {
 		Level7,
 		Level8,
 		Level9,
+		None,
 	}
 
 	public enum NumberStyle {
@@ -83,6 +88,8 @@ namespace RalsaLin.Document {
 		Multiple,
 		Exactly,
 		AtLeast,
+		Fixed,
+		Minimum,
 	}
 
 	[System.Flags]
@@ -129,6 +136,7 @@ namespace RalsaLin.Document {
 		Bar,
 		List,
 		Clear,
+		None,
 	}
 
 	public enum StyleType {
@@ -153,6 +161,7 @@ namespace RalsaLin.Document {
 		NewPage,
 		NewSection,
 		Continuous,
+		None,
 	}
 
 	public enum Orientation {
@@ -249,6 +258,7 @@ namespace RalsaLin.Document {
 		CurrentDate,
 		CurrentTime,
 		Calculation,
+		RegularText,
 	}
 
 	public enum FieldType {
@@ -334,6 +344,7 @@ namespace RalsaLin.Document {
 		UserInitials,
 		UserName,
 		XE,
+		TextInput,
 	}
 
 	public enum FreeLimitReachedAction {
@@ -371,6 +382,7 @@ namespace RalsaLin.Document {
 		Paper11x17,
 		EnvelopeDL,
 		EnvelopeC5,
+		None,
 	}
 
 	/// <summary>Handed on as its number to the PDF writer's own conformance level.</summary>
@@ -461,6 +473,7 @@ namespace RalsaLin.Document.Drawing {
 		None,
 		ResizeShapeToFitText,
 		ShrinkTextOnOverflow,
+		FitShape,
 	}
 }
 
@@ -500,5 +513,6 @@ namespace RalsaLin.Document {
 		Horizontal,
 		Rotate90,
 		Rotate270,
+		LeftToRight,
 	}
 }

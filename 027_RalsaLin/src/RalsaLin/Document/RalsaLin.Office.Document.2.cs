@@ -18,6 +18,11 @@ namespace  RalsaLin.Document {
 		TopAndBottom,
 		BehindText,
 		InFrontOfText,
+		Inline,
+		Back,
+		Front,
+		Behind,
+		InFront,
 	} // end of RalsaLin.Document.TextWrappingStyle
 	/// <summary>
 	/// UnderlineNonSpaceCharactersOnly is a member like the other styles, not a flag to combine
@@ -49,6 +54,7 @@ namespace  RalsaLin.Document {
 		BottomMargin,
 		InsideMargin,
 		OutsideMargin,
+		TopLeftCorner,
 	} // end of RalsaLin.Document.VerticalPositionAnchor
 	public enum VerticalPositionType {
 		Absolute,
@@ -57,6 +63,8 @@ namespace  RalsaLin.Document {
 		Bottom,
 		Inside,
 		Outside,
+		PositionValue,
+		Position,
 	} // end of RalsaLin.Document.VerticalPositionType
 	public enum ViewType {
 		None,

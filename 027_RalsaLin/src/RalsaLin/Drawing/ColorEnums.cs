@@ -9,6 +9,8 @@ namespace RalsaLin.Drawing
         RelativeColorimetric,
         Saturation,
         AbsoluteColorimetric,
+        ColorSaturation,
+        ColorImage,
     }
 
     internal enum ColorSpaceType

@@ -22,5 +22,7 @@ namespace RalsaLin.DrawingML
         Scheme,
         [Xml.XEnum("prstClr")]
         Preset,
+        Color,
+        Rgb,
     }
 }

@@ -8,5 +8,6 @@ namespace RalsaLin.Html
         Rule,
         Group,
         Instruction,
+        Declaration,
     }
 }

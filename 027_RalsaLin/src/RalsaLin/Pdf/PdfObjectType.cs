@@ -47,6 +47,15 @@ namespace RalsaLin.Pdf
         DocTimeStamp,
         OCG,
         OCMD,
-        Transparency
+        Transparency,
+        Null,
+        Boolean,
+        Integer,
+        Real,
+        Name,
+        String,
+        Array,
+        Dictionary,
+        Resources,
     }
 }

@@ -13,6 +13,7 @@ namespace RalsaLin.Pdf
         UseThumbs,
         FullScreen,
         UseOC,
-        UseAttachments
+        UseAttachments,
+        None,
     }
 }

@@ -23,6 +23,10 @@ namespace RalsaLin.Pdf
         [PdfEnumName("1.7")]
         PDF_1_7 = 17,
         [PdfEnumName("2.0")]
-        PDF_2_0 = 20
+        PDF_2_0 = 20,
+        // Not versions: the tree nodes name with these the entries that every tree (or every number
+        // tree) holds, where other entries name the table of the specification that defines them.
+        All = -1,
+        AllNumberTrees = -2,
     }
 }

@@ -33,7 +33,7 @@ namespace RalsaLin.Vba
             set
             {
                 projectModule = value;
-                ModuleRecord.TypeRecord.Id = value.VbaModuleType == VbaModuleType.Docment
+                ModuleRecord.TypeRecord.Id = value.VbaModuleType == VbaModuleType.Document
                     ? (ushort)0x0021
                     : (ushort)0x0022;
             }

@@ -46,5 +46,7 @@ namespace External.Fixed.Structure
 		/// Diagonal border for across cells up
 		/// </summary>
 		DiagonalUp,
+		Horizontal = InsideHorizontal,
+		Vertical = InsideVertical,
 	} // SingleBorderType
 }

@@ -59,6 +59,7 @@ namespace External.Rendering.DocumentObjectModel
         Dots,
         Dashes,
         Lines,
+        Heavy,
     }
 
     internal enum ParagraphAlignment
@@ -76,6 +77,9 @@ namespace External.Rendering.DocumentObjectModel
         Words,
         Double,
         Dotted,
+        Dash,
+        DotDash,
+        DotDotDash,
     }
 
     internal enum BreakType
@@ -83,6 +87,8 @@ namespace External.Rendering.DocumentObjectModel
         BreakNextPage,
         BreakNextColumn,
         Continuous,
+        BreakEvenPage,
+        BreakOddPage,
     }
 
     internal enum HyperlinkType
@@ -150,6 +156,7 @@ namespace External.Rendering.DocumentObjectModel.Shapes
         None,
         TopBottom,
         InFrontOfText,
+        Square,
     }
 }
 

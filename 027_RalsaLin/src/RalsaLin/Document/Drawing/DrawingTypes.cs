@@ -18,6 +18,12 @@ namespace RalsaLin.Document.Drawing
 
     public enum PenCompoundType
     {
+        Double,
+        ThickThin,
+        ThinThick,
+        Triple,
+        Simple,
+        Single,
     }
 
     public struct RelativeSize

@@ -9,6 +9,7 @@ using RalsaLin.Document.CustomMarkups;
 using RalsaLin.Document.Rendering;
 using RalsaLin.Document.Drawing;
 using RalsaLin.Document.Fields;
+using External.Fixed.Structure;
 
 namespace RalsaLin.Document.Html
 {

@@ -28,5 +28,6 @@ namespace  RalsaLin.Document.MailMerging {
 		RemoveEmptyRanges = 2,
 		RemoveEmptyParagraphs = 4,
 		RemoveEmptyTableRows = 8,
+		RemoveEmptyTables = 16,
 	} // end of RalsaLin.Document.MailMerging.MailMergeClearOptions
 } // end of RalsaLin.Document.MailMerging

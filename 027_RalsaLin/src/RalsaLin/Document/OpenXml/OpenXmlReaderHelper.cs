@@ -749,10 +749,10 @@ namespace RalsaLin.Document.OpenXml
 					case "vMerge":
 						// Any vMerge or hMerge value other than "restart", including a missing
 						// one, means the cell continues an earlier merge.
-						verticalMergeState = item["val"] == "restart" ? Merge.Start : Merge.Continue;
+						verticalMergeState = item["val"] == "restart" ? Merge.Restart : Merge.Continue;
 						break;
 					case "hMerge":
-						horizontalMergeState = item["val"] == "restart" ? Merge.Start : Merge.Continue;
+						horizontalMergeState = item["val"] == "restart" ? Merge.Restart : Merge.Continue;
 						break;
 					case "gridSpan":
 						// gridSpan defaults to 1 when the element is absent.

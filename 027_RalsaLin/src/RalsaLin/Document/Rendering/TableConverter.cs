@@ -8,6 +8,7 @@ using External.Rendering.DocumentObjectModel.Tables;
 using RalsaLin.Document.CustomMarkups;
 using RalsaLin.Document.Tables;
 using RalsaLin.Document.Tracking;
+using External.Fixed.Structure;
 
 namespace RalsaLin.Document.Rendering
 {

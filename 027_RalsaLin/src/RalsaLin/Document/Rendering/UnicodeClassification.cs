@@ -19,5 +19,6 @@ namespace RalsaLin.Document.Rendering
 		HighANSIOrEastAsianIfHintEastAsia = 4,
 		HighANSIOrEastAsianIfHintEastAsiaAndEastAsiaLangZH = 5,
 		HighANSIOrEastAsianIfHintEastAsiaAndEastAsiaLangZHOrEastAsianCharSetIsBig5OrGB2312 = 6,
+		Unspecified,
 	}
 }

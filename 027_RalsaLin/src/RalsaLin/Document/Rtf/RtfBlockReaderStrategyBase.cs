@@ -9,6 +9,7 @@ namespace RalsaLin.Document.Rtf
 
     using RalsaLin.Document;
     using RalsaLin.Document.Drawing;
+    using External.Fixed.Structure;
     using RalsaLin.Document.StyleImplementation;
     using RalsaLin.Document.Tables;
     using RalsaLin.Document.Utility;

@@ -6,6 +6,7 @@ namespace RalsaLin.Document.Rtf
 	internal enum RtfIteratorFlowAction
 	{
 		Break,
-		Continue
+		Continue,
+		Return,
 	}
 }

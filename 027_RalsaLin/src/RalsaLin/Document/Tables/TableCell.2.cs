@@ -14,6 +14,7 @@ namespace RalsaLin.Document.Tables
         Auto,
         Point,
         Percentage,
+        Undefined,
     }
 
     public enum TableCellTextDirection

@@ -29,6 +29,8 @@ namespace RalsaLin.Document.Tracking
         /// Specifies any formatting change.
         /// </summary>  
         FormatChange,
+        Inserted,
+        None,
     }
 
     /// <summary>

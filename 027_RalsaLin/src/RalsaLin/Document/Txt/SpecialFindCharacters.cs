@@ -24,5 +24,6 @@ namespace RalsaLin.Document.Txt
         WriteFullTxtDocument,
         WritePartialTxtDocument,
         InsertSpecialFindCharacters,
+        ExportOnlyText,
     }
 }

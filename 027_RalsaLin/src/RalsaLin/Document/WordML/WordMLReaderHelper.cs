@@ -642,12 +642,12 @@ namespace RalsaLin.Document.WordML
                     case "vmerge":
                         // Only "restart" starts a merge. Any other val, including a missing one,
                         // continues the merge from the cell above.
-                        vMerge = (item["val"] == "restart") ? Merge.StartOrEnd : Merge.Continue;
+                        vMerge = (item["val"] == "restart") ? Merge.Restart : Merge.Continue;
                         break;
                     case "hmerge":
                         // The same rule applies horizontally: "restart" starts the merge, and
                         // anything else continues it.
-                        hMerge = (item["val"] == "restart") ? Merge.StartOrEnd : Merge.Continue;
+                        hMerge = (item["val"] == "restart") ? Merge.Restart : Merge.Continue;
                         break;
                     case "gridSpan":
                         gridSpan = item.AttributeAsInt("val");

@@ -17,5 +17,8 @@ namespace RalsaLin.Drawing.Imaging
         Wmf,
         Emf,
         Svg,
+        None,
+        GoogleNativePng,
+        AppleNativePng,
     }
 }

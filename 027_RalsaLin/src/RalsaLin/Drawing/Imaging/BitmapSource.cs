@@ -14,6 +14,8 @@ namespace RalsaLin.Drawing.Imaging
         Exif,
         Ico,
         Svg,
+        Icon,
+        MemoryBmp,
     }
 
     internal interface IImageSource

@@ -127,6 +127,7 @@ namespace RalsaLin.Pdf.Annotations
 
 		[PdfEnumName("U")]
 		Underlined,
+		Engraved,
 	}
 
 	/// <summary>
@@ -173,6 +174,8 @@ namespace RalsaLin.Pdf.Annotations
 		Redact,
 		Projection,
 		RichMedia,
+		None,
+		Undefined,
 	}
 
 	[System.Reflection.Obfuscation]
@@ -191,6 +194,7 @@ namespace RalsaLin.Pdf.Annotations
 		Attachment,
 
 		Tag,
+		None,
 	}
 
 	internal enum PdfHighlightMode
@@ -291,6 +295,7 @@ namespace RalsaLin.Pdf.Annotations
 
 		[PdfEnumName("N")]
 		Never,
+		IfBigger,
 	}
 
 	[System.Reflection.Obfuscation]
@@ -452,5 +457,6 @@ namespace RalsaLin.Pdf.Annotations
 		TextRightOfIcon,
 		TextLeftOfIcon,
 		TextOverIcon,
+		Center,
 	}
 }

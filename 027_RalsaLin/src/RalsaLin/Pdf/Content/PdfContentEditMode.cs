@@ -7,6 +7,8 @@ namespace RalsaLin.Pdf.Content
 	{
 		None = 0,
 		Explicit = 1,
-		Implicit = 2
+		Implicit = 2,
+		ReadModify,
+		Read,
 	}
 }

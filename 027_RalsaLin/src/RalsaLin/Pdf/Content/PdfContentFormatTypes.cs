@@ -17,6 +17,10 @@ namespace RalsaLin.Pdf.Content
 		DeviceIndependent = 16,
 		DeviceDependent = 32,
 		Device = 48,
-		All = 62
+		All = 62,
+		SoftMask = 64,
+		TransparencyGroupAlphaConstant = 128,
+		NonStrokeColorSpace = 256,
+		StrokeColorSpace = 512,
 	}
 }

@@ -103,5 +103,6 @@ namespace RalsaLin.Pdf.Content
 
 		BX = 0x5842,
 		EX = 0x5845,
+		Unknown,
 	}
 }

@@ -10,6 +10,10 @@ namespace RalsaLin.Pdf.Content
 		/// </summary>
 		Fix,
 		ReportInvalid,
-		ThrowException
+		ThrowException,
+		TryFix,
+		None,
+		Throw,
+		TryCorrect,
 	}
 }

@@ -11,6 +11,7 @@ namespace RalsaLin.Pdf.Content
 		None = 0,
 		Fill = 1,
 		Stroke = 2,
-		Clip = 4
+		Clip = 4,
+		NoRendering = 8,
 	}
 }

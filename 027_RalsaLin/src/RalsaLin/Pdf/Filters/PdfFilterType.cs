@@ -67,6 +67,7 @@ namespace RalsaLin.Pdf.Filters
 		PNGUpOnAllRows = 12, // PNG prediction (on encoding, PNG Up on all rows)
 		PNGAverageOnAllRows = 13, // PNG prediction (on encoding, PNG Average on all rows)
 		PNGPaethOnAllRows = 14, // PNG prediction (on encoding, PNG Paeth on all rows)
-		PNGOptimum = 15 // PNG prediction (on encoding, PNG optimum)
+		PNGOptimum = 15, // PNG prediction (on encoding, PNG optimum)
+		PNGNone,
 	}
 }

@@ -68,6 +68,19 @@ namespace RalsaLin.Pdf.Objects
 
         public void Add(PdfBasicObject item) => Insert(items.Count, item);
 
+        public static PdfArray Create(int capacity = 0) => new PdfArray(capacity);
+
+        public void AddRange(IEnumerable<PdfBasicObject> values)
+        {
+            foreach (var value in values)
+                Add(value);
+        }
+
+        /// <summary>Inserts a value that the item info describes (the info checks nothing more here).</summary>
+        internal void InsertValue(int index, PdfArrayItemInfo itemInfo, PdfBasicObject value) => Insert(index, value);
+
+        internal void RemoveValueAt(int index, PdfArrayItemInfo itemInfo) => RemoveAt(index);
+
         public void Insert(int index, PdfBasicObject item)
         {
             VerifyIsReadOnly();

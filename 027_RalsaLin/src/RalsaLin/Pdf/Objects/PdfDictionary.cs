@@ -38,6 +38,92 @@ namespace RalsaLin.Pdf.Objects
         {
         }
 
+        internal static readonly PdfDictionaryEntryInfo TypeEntryInfo = new PdfDictionaryEntryInfo("Type", PdfValueTypes.Name, 0, PdfVersion.PDF_1_0);
+        internal static readonly PdfDictionaryEntryInfo SubtypeEntryInfo = new PdfDictionaryEntryInfo("Subtype", PdfValueTypes.Name, 0, PdfVersion.PDF_1_0);
+        internal static readonly PdfDictionaryEntryInfo SEntryInfo = new PdfDictionaryEntryInfo("S", PdfValueTypes.Name, 0, PdfVersion.PDF_1_0);
+
+        public static PdfDictionary Create(int capacity = 0, int internalCapacity = 0) => new PdfDictionary(Math.Max(capacity, internalCapacity));
+
+        /// <summary>A new dictionary, already the value of a new indirect object.</summary>
+        internal static PdfDictionary CreateIndirect()
+        {
+            var dictionary = Create();
+            PdfIndirectObject.Create(dictionary);
+            return dictionary;
+        }
+
+        /// <summary>The stream whose dictionary this is, or null.</summary>
+        public PdfStream ParentStream => Parent as PdfStream;
+
+        public PdfStream Stream => ParentStream;
+
+        public bool IsStreamDictionary => ParentStream != null;
+
+        /// <summary>The stream whose dictionary this is, else the dictionary itself.</summary>
+        public PdfBasicContainer StreamOrSelf => (PdfBasicContainer)ParentStream ?? this;
+
+        /// <summary>The name of the Type entry, without its slash; null when there is none.</summary>
+        public string TypeValue
+        {
+            get => (this[TypeEntryInfo.Key] as PdfName)?.ToString();
+            set => this[TypeEntryInfo.Key] = value == null ? null : PdfName.Create(value);
+        }
+
+        /// <summary>
+        /// Whether the name entry is the expected name: false when it is another name or is
+        /// missing (a required entry that is missing fails); null, or an exception, when it is
+        /// not a name or a required entry is missing.
+        /// </summary>
+        internal bool? VerifyName(PdfDictionaryEntryInfo entryInfo, string expected, bool throwException)
+        {
+            int? index = VerifyName(entryInfo, new[] { expected }, throwException);
+            return index == null ? (bool?)null : index.Value >= 0;
+        }
+
+        /// <summary>The position of the entry's name among the expected names, -1 when none matches, null when it cannot be verified.</summary>
+        internal int? VerifyName(PdfDictionaryEntryInfo entryInfo, IEnumerable<string> expected, bool throwException)
+        {
+            PdfBasicObject value = this[entryInfo.Key];
+            if (value.IsIndirect)
+                value = ((PdfIndirectObject)value).Value;
+            if (value == null || value.IsNull)
+            {
+                if ((entryInfo.Options & PdfValueOptions.Required) == 0)
+                    return -1;
+                if (throwException)
+                    throw new InvalidOperationException("The required entry /" + entryInfo.Key + " is missing from the PDF dictionary.");
+                return null;
+            }
+            if (value is PdfName name)
+            {
+                string text = name.ToString();
+                int index = 0;
+                foreach (string candidate in expected)
+                {
+                    if (candidate == text)
+                        return index;
+                    index++;
+                }
+                return -1;
+            }
+            if (throwException)
+                throw new InvalidOperationException("The entry /" + entryInfo.Key + " of the PDF dictionary is not a name.");
+            return null;
+        }
+
+        /// <summary>Copies the entries into the destination (or into this dictionary when null), each indirect value replaced by a direct copy of it.</summary>
+        internal void CloneChildrenToDirect(PdfDictionary destination)
+        {
+            PdfDictionary target = destination ?? this;
+            foreach (var key in keys.ToArray())
+            {
+                PdfBasicObject value = items[key];
+                if (value.IsIndirect)
+                    value = ((PdfIndirectObject)value).Value;
+                target.Set(key, value is PdfBasicContainer container ? container.Clone(true) : value);
+            }
+        }
+
         public PdfDictionary(int capacity)
         {
             keys = new List<PdfName>(capacity);

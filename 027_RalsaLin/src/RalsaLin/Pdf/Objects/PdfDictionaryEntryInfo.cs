@@ -20,6 +20,11 @@ namespace RalsaLin.Pdf.Objects
 			PdfVersion = version;
 		}
 
+		public PdfDictionaryEntryInfo(string key, PdfValueTypes type, PdfVersion trees, PdfVersion version, PdfValueOptions options = PdfValueOptions.Optional, PdfValueOptions? setOptions = null)
+			: this(key, type, (int)trees, version, options, setOptions)
+		{
+		}
+
 		/// <summary>
 		/// Gets the minimum version of the PDF required to use this <see cref="PdfValueInfo"/>.
 		/// </summary>

@@ -5,7 +5,8 @@ namespace RalsaLin.Pdf.Objects {
     /// </summary>
     internal enum PdfStreamDataMode {
         Read,
-        Write
+        Write,
+        Decode,
     }
 
     internal enum PdfStreamDataState {

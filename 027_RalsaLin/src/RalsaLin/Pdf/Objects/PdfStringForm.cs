@@ -4,6 +4,8 @@ namespace RalsaLin.Pdf.Objects {
     /// </summary>
     internal enum PdfStringForm {
         Literal,
-        Hexadecimal
+        Hexadecimal,
+        CompositeFont,
+        SimpleFont,
     }
 }

@@ -45,6 +45,7 @@ namespace RalsaLin.Pdf.Security {
 
         [PdfEnumName("SHA512")]
         SHA512,
+        None,
     }
 
     internal enum PdfRSASignaturePaddingMode {
@@ -59,7 +60,8 @@ namespace RalsaLin.Pdf.Security {
         NotSet,
         Invalid,
         InvalidEncoding,
-        Correct
+        Correct,
+        None,
     }
 
     /// <summary>

@@ -5,6 +5,7 @@ using System.Linq;
 using RalsaLin.Document.Drawing;
 using RalsaLin.Document.StyleImplementation;
 using RalsaLin.Document.Tables;
+using External.Fixed.Structure;
 
 namespace RalsaLin.Document.OpenDocument.Processing
 {

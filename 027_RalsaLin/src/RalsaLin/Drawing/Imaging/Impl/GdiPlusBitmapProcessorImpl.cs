@@ -14,6 +14,7 @@ using Int32Rect = System.Windows.Int32Rect;
 
 namespace RalsaLin.Drawing.Imaging.Impl
 {
+    using Bitmap = System.Drawing.Bitmap;
     internal sealed class GdiPlusBitmapProcessorImpl : BitmapProcessorImpl
     {
         /// <summary>

@@ -11,6 +11,7 @@ namespace RalsaLin.Drawing.Imaging.NativeBitmapFrames
     using System.Runtime.InteropServices;
     using System.Runtime.Serialization;
     using RalsaLin.Drawing.Imaging.Impl;
+    using Bitmap = System.Drawing.Bitmap;
 
     /// <summary>
     /// The <see cref="NativeBitmapFrame"/> that uses <see cref="Bitmap"/>.

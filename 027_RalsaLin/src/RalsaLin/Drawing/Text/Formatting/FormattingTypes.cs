@@ -89,8 +89,21 @@ namespace RalsaLin.Drawing.Text.Formatting
         zero = 0x7A65726F,
     }
 
+    /// <summary>The measures of a line being built: counts, lengths in characters, sizes.</summary>
     internal struct TextLineMetrics
     {
+        public int ElementCount;
+        public int GlyphRunCount;
+        public int EmbeddedObjectCount;
+        public int Length;
+        public int NewlineLength;
+        public int TrailingWhitespaceLength;
+        public double Width;
+        public double TrailingWhitespaceWidth;
+        public double Height;
+        public double Baseline;
+        public double TextHeight;
+        public double TextBaseline;
     }
 
     internal sealed class BidiData

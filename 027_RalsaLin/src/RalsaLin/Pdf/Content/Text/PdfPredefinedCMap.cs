@@ -353,7 +353,10 @@ namespace RalsaLin.Pdf.Content.Text
 
 		[PdfEnumName("Identity-V")]
 		[PdfCharacterCollection("Adobe-Identity-0")]
-		Identity_V
+		Identity_V,
+		None,
+		IdentityV,
+		IdentityH,
 	}
 
 	/// <summary>
@@ -384,6 +387,7 @@ namespace RalsaLin.Pdf.Content.Text
 
 		[PdfEnumName("Adobe-Korea1-UCS2")]
 		[ManifestResourceInfo("RalsaLin.Pdf.Resources.mapping-resources-pdf-master.zip", "pdf2unicode/Adobe-Korea1-UCS2")]
-		Adobe_Korea1_UCS2
+		Adobe_Korea1_UCS2,
+		None,
 	}
 }

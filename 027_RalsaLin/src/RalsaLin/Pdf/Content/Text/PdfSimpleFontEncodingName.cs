@@ -14,6 +14,7 @@ namespace RalsaLin.Pdf.Content.Text
 		Unknown = 0,
 		MacRomanEncoding,
 		MacExpertEncoding,
-		WinAnsiEncoding
+		WinAnsiEncoding,
+		None,
 	}
 }

@@ -72,7 +72,9 @@ namespace RalsaLin.Pdf.Content.Text
 		Symbol,
 
 		[ManifestResourceInfo("RalsaLin.Pdf.Resources.Core14_AFMs.zip", "ZapfDingbats.afm")]
-		ZapfDingbats
+		ZapfDingbats,
+		Undefined,
+		None,
 	}
 
 	/// <summary>
