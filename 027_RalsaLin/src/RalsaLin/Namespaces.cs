@@ -53,7 +53,6 @@ namespace RalsaLin.ExRich { }
 namespace RalsaLin.Globalization { }
 namespace RalsaLin.IO.Compression { }
 namespace RalsaLin.IO.NanoXps { }
-namespace RalsaLin.Licensing.Ecc { }
 namespace RalsaLin.ObjectModel { }
 namespace RalsaLin.OpenXml.Diagrams { }
 namespace RalsaLin.OpenXml.Diagrams.Common { }
