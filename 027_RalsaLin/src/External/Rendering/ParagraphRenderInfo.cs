@@ -7,5 +7,8 @@ namespace External.Rendering
   /// </summary>
   internal sealed class ParagraphRenderInfo : RenderInfo<Paragraph, ParagraphFormatInfo>
   {
+    public ParagraphRenderInfo(Paragraph paragraph) : base(paragraph)
+    {
+    }
   }
 }

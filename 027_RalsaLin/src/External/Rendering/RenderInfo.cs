@@ -10,12 +10,17 @@ namespace External.Rendering
     internal abstract class RenderInfo<TDocumentObject, TFormatInfo> : RenderInfo where TDocumentObject : DocumentObject where TFormatInfo : FormatInfo, new()
     {
         public TDocumentObject DocumentObject { get; private set; }
-        public TFormatInfo FormatInfo { get; private set; }
+        public new TDocumentObject DocumentElement => DocumentObject;
+        public new TFormatInfo FormatInfo { get; private set; }
         /// <summary>
         /// Initializes a new instance of the <see cref="RenderInfo&lt;TDocumentObject,TFormatInfo&gt;"/> class.
         /// </summary>
         /// <param name="documentObject">The document object.</param>
-        protected RenderInfo(TDocumentObject documentObject) => DocumentObject = documentObject;
+        protected RenderInfo(TDocumentObject documentObject)
+        {
+            DocumentObject = documentObject;
+            FormatInfo = new TFormatInfo();
+        }
         /// <summary>
         /// Initializes a new instance of the <see cref="RenderInfo&lt;TDocumentObject,TFormatInfo&gt;"/> class.
         /// </summary>

@@ -9,6 +9,7 @@ namespace External.Rendering
     internal abstract class Renderer<TDocumentObject, TRenderInfo, TFormatInfo> : Renderer where TDocumentObject : DocumentObject where TRenderInfo : RenderInfo<TDocumentObject, TFormatInfo> where TFormatInfo : FormatInfo, new()
     {
         public TDocumentObject DocumentObject { get; private set; }
+        public new TDocumentObject DocumentElement => DocumentObject;
         public TRenderInfo RenderInfo { get; protected set; }
         protected sealed override DocumentObject DocumentObjectCore { get => DocumentObject; set => DocumentObject = (TDocumentObject)value; }
         protected sealed override RenderInfo RenderInfoCore { get => RenderInfo; set => RenderInfo = (TRenderInfo)value; }

@@ -5,8 +5,9 @@ using RalsaLin.Drawing;
 
 namespace External.Rendering.Shapes
 {
-    internal interface IFloatingDrawingsContainer
+    internal interface IFloatingDrawingsContainer : IFloatingDrawingArea
     {
+        bool HasAnyFloatingDrawing { get; }
         List<FormattedDrawingObject> FloatingDrawings { get; }
         Rect GetMaxRect(ref Rect sourceRect, double actualSourceWidth);
         bool DoesFit(ref Rect contentRect, out double? newX, out bool newLine);

@@ -151,6 +151,17 @@ namespace RalsaLin.Pdf.Objects
             set => this[PdfName.Create(key)] = value;
         }
 
+        /// <summary>The entry that the info describes (by its key).</summary>
+        public PdfBasicObject this[PdfDictionaryEntryInfo entryInfo]
+        {
+            get => this[entryInfo.Key];
+            set => this[entryInfo.Key] = value;
+        }
+
+        public bool ContainsKey(PdfDictionaryEntryInfo entryInfo) => ContainsKey(entryInfo.Key);
+
+        public bool Remove(PdfDictionaryEntryInfo entryInfo) => Remove(entryInfo.Key);
+
         public bool ContainsKey(PdfName key) => items.ContainsKey(key);
 
         public bool ContainsKey(string key) => ContainsKey(PdfName.Create(key));
