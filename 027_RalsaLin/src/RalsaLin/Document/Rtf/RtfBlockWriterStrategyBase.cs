@@ -6,6 +6,7 @@ using System.Collections.Generic;
 using System.Globalization;
 using System.IO;
 using System.Linq;
+using External.Fixed.Structure;
 
 namespace RalsaLin.Document.Rtf
 {

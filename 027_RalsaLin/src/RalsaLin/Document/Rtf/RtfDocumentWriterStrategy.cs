@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Globalization;
 using RalsaLin.Document.StyleImplementation;
 using RalsaLin.Document.Tables;
+using External.Fixed.Structure;
 
 namespace RalsaLin.Document.Rtf
 {

@@ -49,6 +49,24 @@ namespace RalsaLin.OpenXml.Xml
 
         public IEnumerable<XElement> GetElements(string name) => Elements.Where(e => e.Name == name);
 
+        /// <summary>The child elements that the selector returns, those it skips left out, and in place of those it opens their own children (selected the same way).</summary>
+        public IEnumerable<XElement> GetElements(Func<XElement, XEnumerableAction> selector)
+        {
+            foreach (XElement child in Elements)
+            {
+                switch (selector(child))
+                {
+                    case XEnumerableAction.Return:
+                        yield return child;
+                        break;
+                    case XEnumerableAction.ReturnChildren:
+                        foreach (XElement grandChild in child.GetElements(selector))
+                            yield return grandChild;
+                        break;
+                }
+            }
+        }
+
         public IEnumerable<KeyValuePair<string, string>> Attributes =>
             element.Attributes().Where(a => !a.IsNamespaceDeclaration).Select(a => new KeyValuePair<string, string>(a.Name.LocalName, a.Value));
 
@@ -58,7 +76,19 @@ namespace RalsaLin.OpenXml.Xml
         public string GetAttribute(string attributeName) =>
             element.Attributes().FirstOrDefault(a => !a.IsNamespaceDeclaration && a.Name.LocalName == attributeName)?.Value;
 
-        public T GetAttribute<T>(string attributeName) => Convert<T>(GetAttribute(attributeName));
+        /// <summary>The attribute converted, or null when the element has none.</summary>
+        public T? GetAttribute<T>(string attributeName) where T : struct
+        {
+            var value = GetAttribute(attributeName);
+            return value == null ? (T?)null : Convert<T>(value);
+        }
+
+        public bool TryGetAttribute<T>(string attributeName, out T value) where T : struct
+        {
+            T? result = GetAttribute<T>(attributeName);
+            value = result.GetValueOrDefault();
+            return result.HasValue;
+        }
 
         public T GetAttribute<T>(string attributeName, T defaultValue)
         {
@@ -75,6 +105,12 @@ namespace RalsaLin.OpenXml.Xml
             return value == null ? defaultValue : ToBoolean(value);
         }
 
+        public long AttributeAsLong(string attributeName, long defaultValue = 0)
+        {
+            var value = GetAttribute(attributeName);
+            return value == null ? defaultValue : (long)Math.Round(double.Parse(value, NumberStyles.Float, CultureInfo.InvariantCulture));
+        }
+
         public int AttributeAsInt(string attributeName, int defaultValue = 0)
         {
             var value = GetAttribute(attributeName);
@@ -86,7 +122,7 @@ namespace RalsaLin.OpenXml.Xml
 
         public string Value => element.Value;
 
-        public int ContentAsInt => int.Parse(element.Value.Trim(), CultureInfo.InvariantCulture);
+        public int ContentAsInt() => int.Parse(element.Value.Trim(), CultureInfo.InvariantCulture);
 
         /// <summary>The element's outer XML.</summary>
         public string Xml => element.ToString(Linq.SaveOptions.DisableFormatting);
