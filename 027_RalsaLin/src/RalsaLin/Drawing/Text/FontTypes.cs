@@ -312,4 +312,12 @@ namespace RalsaLin.Drawing.Text
 
         internal FamilyTypeface(CanonicalTypeface canonical) => this.canonical = canonical;
     }
+
+    /// <summary>The index of a face among a Win32 family's four (regular, bold, italic, bold italic).</summary>
+    internal enum Win32FontStyles
+    {
+        None = 0,
+        Bold = 1,
+        Italic = 2,
+    }
 }

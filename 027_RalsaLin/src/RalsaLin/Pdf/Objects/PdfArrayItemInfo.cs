@@ -10,5 +10,11 @@ namespace RalsaLin.Pdf.Objects
             : base(type, options, setOptions ?? options, page)
         {
         }
+
+        /// <summary>The same, with the page given as one of the enum values that callers name it by.</summary>
+        public PdfArrayItemInfo(PdfValueTypes type, System.Enum page, PdfValueOptions options, PdfValueOptions? setOptions = null)
+            : this(type, System.Convert.ToInt32(page, System.Globalization.CultureInfo.InvariantCulture), options, setOptions)
+        {
+        }
     }
 }

@@ -13,15 +13,17 @@ namespace RalsaLin.Pdf.Objects
 		/// </value>
 		public PdfName Key { get; }
 
-		public PdfDictionaryEntryInfo(string key, PdfValueTypes type, int page, PdfVersion version, PdfValueOptions options = PdfValueOptions.Optional, PdfValueOptions? setOptions = null)
-			: base(type, options, setOptions ?? options, page)
+		/// <param name="modificationFlags">The page of the specification that describes the entry (for the help link).</param>
+		public PdfDictionaryEntryInfo(string key, PdfValueTypes type, int modificationFlags, PdfVersion introducedVersion, PdfValueOptions options = PdfValueOptions.Optional, PdfValueOptions? setOptions = null)
+			: base(type, options, setOptions ?? options, modificationFlags)
 		{
 			Key = PdfName.Create(key);
-			PdfVersion = version;
+			PdfVersion = introducedVersion;
 		}
 
-		public PdfDictionaryEntryInfo(string key, PdfValueTypes type, PdfVersion trees, PdfVersion version, PdfValueOptions options = PdfValueOptions.Optional, PdfValueOptions? setOptions = null)
-			: this(key, type, (int)trees, version, options, setOptions)
+		/// <summary>The same, with the page given as one of the enum values that callers name it by.</summary>
+		public PdfDictionaryEntryInfo(string key, PdfValueTypes type, System.Enum modificationFlags, PdfVersion introducedVersion, PdfValueOptions options = PdfValueOptions.Optional, PdfValueOptions? setOptions = null)
+			: this(key, type, System.Convert.ToInt32(modificationFlags, System.Globalization.CultureInfo.InvariantCulture), introducedVersion, options, setOptions)
 		{
 		}
 
