@@ -5,6 +5,10 @@ using System;
 
 namespace RalsaLin.Document.Drawing {
   public partial class Shape {
+    /// <summary>The model has no read-only drawings, so nothing refuses a change here.</summary>
+    private void ThrowIfReadOnlyApplied() {
+    }
+
     internal Shape(DocumentModel document)
       : base(document) {
     }
@@ -67,5 +71,14 @@ namespace RalsaLin.Document.Drawing {
     public const Double DefaultWidth = 1;
 
     public const Boolean RoundLineJoin = false;
+  }
+
+  /// <summary>The read-only check of the fills and outlines: the model has no read-only ones, so nothing refuses a change.</summary>
+  internal static class ReadOnlyCheck {
+    internal static void ThrowIfReadOnlyApplied(this Pen pen) {
+    }
+
+    internal static void ThrowIfReadOnlyApplied(this Brush brush) {
+    }
   }
 }

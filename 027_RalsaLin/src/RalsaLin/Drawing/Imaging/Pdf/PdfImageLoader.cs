@@ -4,6 +4,7 @@ using System;
 using System.Buffers;
 using System.IO;
 using RalsaLin.Drawing.Imaging;
+using Int32Rect = System.Windows.Int32Rect;
 
 namespace RalsaLin.Drawing.Imaging.Pdf
 {

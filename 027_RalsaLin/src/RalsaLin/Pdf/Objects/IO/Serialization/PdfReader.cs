@@ -7,6 +7,9 @@ using RalsaLin.IO;
 
 namespace RalsaLin.Pdf.Objects.IO.Serialization {
     abstract class PdfReader : IDisposable {
+        /// <summary>What the byte readers return at the end of the data.</summary>
+        protected const int EOF = -1;
+
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
         readonly PdfReaderSettings settings;
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
