@@ -8,6 +8,9 @@ namespace RalsaLin
     /// </summary>
     internal abstract class UnicodeUtility
     {
+        // Written from its callers (PDF form and annotation appearances): any line break.
+        internal static readonly System.Text.RegularExpressions.Regex NewLineRegex = new System.Text.RegularExpressions.Regex("\r\n|\n|\r");
+
         /// <summary>
         /// Reads the code point starting at <paramref name="index"/>, combining a well-formed
         /// high-low surrogate pair into a single scalar value.

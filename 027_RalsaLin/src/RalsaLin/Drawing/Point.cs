@@ -21,6 +21,12 @@ namespace RalsaLin.Drawing
 
         public double Y { get; set; }
 
+        public void Offset(double offsetX, double offsetY)
+        {
+            X += offsetX;
+            Y += offsetY;
+        }
+
         public override int GetHashCode() => X.GetHashCode() ^ Y.GetHashCode();
 
         public bool Equals(Point other) => X == other.X && Y == other.Y;

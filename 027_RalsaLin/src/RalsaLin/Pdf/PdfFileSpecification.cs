@@ -7,6 +7,11 @@ namespace RalsaLin.Pdf
 {
     internal sealed class PdfFileSpecification : PdfObject
     {
+        // Specification pages named by the trailer's entry infos, used only for help links; the
+        // values are unknown (written from the callers).
+        internal const int ISO_32000_2008 = 0;
+        internal const int ISO_32000_2008_HybridReference = 0;
+
         #region Entries
 
         private static readonly global::RalsaLin.Pdf.Objects.PdfDictionaryEntryInfo FSEntryInfo = new __LPO.PdfDictionaryEntryInfo(

@@ -46,7 +46,7 @@ namespace RalsaLin.Drawing.Imaging
 		/// Rounds up to whole bytes: 1 bpp at width 10 gives (10 + 7) / 8 = 2 bytes; 24 bpp at
 		/// width 3 gives 9.
 		/// </summary>
-		public static int GetStride(int bitsPerPixel, int width) { return (bitsPerPixel * width + 7) / 8; }
+		public static int GetStride(this int bitsPerPixel, int width) { return (bitsPerPixel * width + 7) / 8; }
 
 		public static int GetStride(this BitmapPixelFormat pixelFormat, int width)
 		{

@@ -10,6 +10,8 @@ namespace RalsaLin.Html.Internal
     /// </summary>
     internal abstract class CharReader : IDisposable
     {
+        public const int NotFound = -1;
+
         private Queue<int> cache = new Queue<int>();
 
         public int Index { get; protected set; }

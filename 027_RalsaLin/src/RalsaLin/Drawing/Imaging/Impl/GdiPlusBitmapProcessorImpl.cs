@@ -15,6 +15,8 @@ using Int32Rect = System.Windows.Int32Rect;
 namespace RalsaLin.Drawing.Imaging.Impl
 {
     using Bitmap = System.Drawing.Bitmap;
+    using Image = System.Drawing.Image;
+    using ImageFormat = System.Drawing.Imaging.ImageFormat;
     internal sealed class GdiPlusBitmapProcessorImpl : BitmapProcessorImpl
     {
         /// <summary>
