@@ -102,7 +102,4 @@ namespace RalsaLin.Document.Rtf
     {
     }
 
-    internal sealed class RtfInlineReadContext
-    {
-    }
 }
