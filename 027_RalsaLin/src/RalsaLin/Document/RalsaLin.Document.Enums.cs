@@ -49,6 +49,10 @@ namespace RalsaLin.Document {
 		Right,
 		Inside,
 		Outside,
+		LeftAlignInside,
+		RightAlignInside,
+		PositionValue,
+		Position,
 	}
 
 	/// <summary>Level1 to Level9 are 1 to 9 (OpenXmlConvert adds one to the file's 0-based level).</summary>
@@ -63,6 +67,7 @@ namespace RalsaLin.Document {
 		Level7,
 		Level8,
 		Level9,
+		None,
 	}
 
 	public enum NumberStyle {
@@ -83,6 +88,8 @@ namespace RalsaLin.Document {
 		Multiple,
 		Exactly,
 		AtLeast,
+		Fixed,
+		Minimum,
 	}
 
 	[System.Flags]
@@ -129,6 +136,7 @@ namespace RalsaLin.Document {
 		Bar,
 		List,
 		Clear,
+		None,
 	}
 
 	public enum StyleType {
@@ -153,6 +161,7 @@ namespace RalsaLin.Document {
 		NewPage,
 		NewSection,
 		Continuous,
+		None,
 	}
 
 	public enum Orientation {
@@ -249,6 +258,7 @@ namespace RalsaLin.Document {
 		CurrentDate,
 		CurrentTime,
 		Calculation,
+		RegularText,
 	}
 
 	public enum FieldType {
@@ -334,6 +344,7 @@ namespace RalsaLin.Document {
 		UserInitials,
 		UserName,
 		XE,
+		TextInput,
 	}
 
 	public enum FreeLimitReachedAction {
@@ -371,11 +382,63 @@ namespace RalsaLin.Document {
 		Paper11x17,
 		EnvelopeDL,
 		EnvelopeC5,
+		None,
 	}
 
 	/// <summary>Handed on as its number to the PDF writer's own conformance level.</summary>
 	public enum PdfConformanceLevel {
 		None,
+	}
+
+	/// <summary>Order follows the pixel format table of WpfBitmapWriter, which is indexed by it.</summary>
+	public enum PixelFormat {
+		Default,
+		Bgr101010,
+		Bgr24,
+		Bgr32,
+		Bgr555,
+		Bgr565,
+		Bgra32,
+		BlackWhite,
+		Cmyk32,
+		Gray16,
+		Gray2,
+		Gray32Float,
+		Gray4,
+		Gray8,
+		Pbgra32,
+		Prgba128Float,
+		Prgba64,
+		Rgb128Float,
+		Rgb24,
+		Rgb48,
+		Rgba128Float,
+		Rgba64,
+	}
+
+	/// <summary>Order follows the image settings' format numbers (those of RalsaLin.Pdf.ImageSaveFormat).</summary>
+	public enum ImageSaveFormat {
+		Bmp,
+		Gif,
+		Jpeg,
+		Png,
+		Tiff,
+		Wmp,
+	}
+
+	/// <summary>The PDF user access permission bits, handed on as their number to the PDF writer.</summary>
+	[System.Flags]
+	public enum PdfPermissions {
+		None = 0,
+		Printing = 4,
+		ModifyingDocument = 8,
+		CopyingContent = 16,
+		EditingAnnotations = 32,
+		FillingForm = 256,
+		ContentAccessibility = 512,
+		DocumentAssembly = 1024,
+		HighResolutionPrinting = 2048,
+		All = Printing | ModifyingDocument | CopyingContent | EditingAnnotations | FillingForm | ContentAccessibility | DocumentAssembly | HighResolutionPrinting,
 	}
 
 	/// <summary>Handed on as its number to the TIFF encoder's compression option.</summary>
@@ -410,6 +473,7 @@ namespace RalsaLin.Document.Drawing {
 		None,
 		ResizeShapeToFitText,
 		ShrinkTextOnOverflow,
+		FitShape,
 	}
 }
 
@@ -449,5 +513,6 @@ namespace RalsaLin.Document {
 		Horizontal,
 		Rotate90,
 		Rotate270,
+		LeftToRight,
 	}
 }

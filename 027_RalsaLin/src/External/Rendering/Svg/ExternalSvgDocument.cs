@@ -4,7 +4,7 @@ using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Drawing.Imaging;
 using System.IO;
-using External.Svg;
+using Svg;
 using Drawing = RalsaLin.Drawing;
 using Drawing2D = System.Drawing.Drawing2D;
 
@@ -16,9 +16,9 @@ namespace External.Rendering.Svg
     /// </summary>
     internal sealed class ExternalSvgDocument : SvgDocument
     {
-        private readonly External.Svg.SvgDocument document;
+        private readonly global::Svg.SvgDocument document;
 
-        internal ExternalSvgDocument(External.Svg.SvgDocument document)
+        internal ExternalSvgDocument(global::Svg.SvgDocument document)
         {
             this.document = document;
         }
@@ -259,6 +259,31 @@ namespace External.Rendering.Svg
             public void Dispose()
             {
             }
+
+            // The SVG package saves the state by reading Transform and the clip, and restores it by
+            // setting them back; here reading the transform pushes the drawing state and setting
+            // it pops that state again (the clip is part of it).
+            public Drawing2D::Matrix Transform
+            {
+                get
+                {
+                    Push();
+                    return new Drawing2D::Matrix();
+                }
+                set => Pop();
+            }
+
+            public Region GetClip() => null;
+
+            public void SetClip(Region region, CombineMode combineMode = CombineMode.Replace)
+            {
+            }
+
+            public void TranslateTransform(float dx, float dy, MatrixOrder order = MatrixOrder.Prepend) => TranslatePrepend(dx, dy);
+
+            public void RotateTransform(float fAngle, MatrixOrder order = MatrixOrder.Prepend) => RotatePrepend(fAngle);
+
+            public void ScaleTransform(float sx, float sy, MatrixOrder order = MatrixOrder.Prepend) => ScalePrepend(sx, sy);
 
             /// <summary>
             /// The image is encoded as PNG into a stream that is disposed when this method returns,
