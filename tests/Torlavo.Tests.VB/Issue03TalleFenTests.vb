@@ -38,7 +38,7 @@ Public Class Issue03TalleFenTests
     Private Sub Arreter_serveur()
         Dim lighttpd As Process = Process.GetProcessById(CInt(File.ReadAllText(racine & ".pid").Trim()))
         lighttpd.Kill()
-        lighttpd.WaitForExit()
+        lighttpd.WaitForExit(10000)
         File.Delete(racine & ".pid")
     End Sub
 
