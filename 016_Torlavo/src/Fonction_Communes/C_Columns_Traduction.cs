@@ -16,6 +16,13 @@ namespace Torlavo.Fonction_Communes
 		// Espagnol
 		public string Trad_ES;
 
+    /// <summary>A grid column as C_Detail_Chiffrage_Batiprix.List_columns gives it: its caption, the
+    /// property shown, and its share of the grid's width.</summary>
+    public C_Columns_Traduction() { }
+    public string Caption { get; set; }
+    public string Fieldname { get; set; }
+    public double Percent { get; set; }
+
     public C_Columns_Traduction(string _Trad_FR, string _Trad_US, string _Trad_ES)
 		{
 		}

@@ -5,6 +5,8 @@ namespace Torlavo.Fonction_Communes
         /// <summary>The texts object of one language, as 012's explorer makes it for its Traduction.</summary>
         public C_Langues_Logiciel(C_Langue_Logiciel langue) { Langue_des_textes = langue; }
         public readonly C_Langue_Logiciel Langue_des_textes;
+        /// <summary>The language's name ("Francais", "Anglais", "Espagnol"), as the keyboards compare it.</summary>
+        public string Langue_Texte => Langue_des_textes.ToString();
 
         /// <summary>
         /// Adding members at the end keeps the numeric values of existing ones, which matters if

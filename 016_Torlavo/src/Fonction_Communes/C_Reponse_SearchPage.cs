@@ -34,5 +34,13 @@ namespace Torlavo.Fonction_Communes
         public string ExpirationDate { get => _expirationDate; set => _expirationDate = value; }
         public bool Expired { get => _expired; set => _expired = value; }
         public string Url { get => _url; set => _url = value; }
+        /// <summary>The entries of the service's answer, each with its link (Mdl_ChiffrageBatiprix
+        /// takes the first).</summary>
+        public System.Collections.Generic.List<C_Reponse_SearchPage_Lien> data { get; set; }
+        }
+
+    public class C_Reponse_SearchPage_Lien
+        {
+        public string link { get; set; }
         }
     }

@@ -21,5 +21,9 @@ namespace Torlavo.Fonction_Communes
 
         public HttpStatusCode StatusCode { get => _statusCode; set => _statusCode = value; }
         public string Retour { get => _retour; set => _retour = value; }
+        /// <summary>The search page's link, and the message of the costing service's error, as
+        /// Mdl_ChiffrageBatiprix.GetUrlBatiprix fills them.</summary>
+        public string url { get; set; }
+        public string MessageBatiprix { get; set; }
         }
     }

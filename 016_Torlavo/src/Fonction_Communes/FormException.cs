@@ -1,0 +1,10 @@
+// The error window that ClassException.ShowDialogInternal_tr is handed; declared nowhere in the parts,
+// and no member of it is used: a plain form.
+using System.Windows.Forms;
+
+namespace Torlavo.Fonction_Communes
+{
+    public class FormException : Form
+    {
+    }
+}
