@@ -156,5 +156,64 @@ namespace Torlavo.Tests.Part016
             Assert.Equal(703, Mdl_Excel.Transfomer_nom_colonne_A_Z_en_numero("aaa"));
             Assert.Equal(28, Mdl_Excel.Transfomer_nom_colonne_A_Z_en_numero("AB"));
         }
+        [Fact]
+        public void The_logs_window_lists_the_last_action_of_each_log_and_filters_them_by_type()
+        {
+            string dossier = Path.Combine(Application.StartupPath, "Logs_" + Fonction_Communes.C_GetAppVersion.GetAppVersionFormated());
+            Directory.CreateDirectory(dossier);
+            File.WriteAllLines(Path.Combine(dossier, "Logs_1.txt"), new[] { "2024-05-08 | OM | id1 | F0 | D0 | vieux", "2024-05-09 | OM | id1 | F1 | D1 | {x}" });
+            File.WriteAllText(Path.Combine(dossier, "Logs_2.txt"), "2024-05-10 | EM | id2 | F2 | D2 | y");
+            File.WriteAllText(Path.Combine(dossier, "Logs_2_Pointeur.txt"), "ignore");
+            try
+            {
+                using (var fenetre = new Frm_Logs_logiciel())
+                {
+                    fenetre.Show();
+                    Assert.Equal(new[] { " id1 ", " id2 " }, fenetre.DTGV.Rows.Cast<DataGridViewRow>().Select(r => (string)r.Cells[2].Value).OrderBy(v => v));
+                    fenetre.Chk_OM.Checked = true;
+                    fenetre.Btn_Filtrer.PerformClick();
+                    Assert.Equal(" F1 ", Assert.Single(fenetre.DTGV.Rows.Cast<DataGridViewRow>()).Cells[4].Value);
+                }
+            }
+            finally { Directory.Delete(dossier, true); }
+        }
+
+        [Fact]
+        public void The_available_update_is_taken_from_the_settings_and_kept_for_the_upgrade()
+        {
+            LIC_SETTINGS.Fichier = Dossier() + "Settings.txt";
+            LIC_SETTINGS.Save("Release", "V_Stable_7|http://127.0.0.1/installe|http://127.0.0.1/lance|Notes");
+            Globals.GB___DOSSIER_13_Server = true;
+            using (var fenetre = new Frm_MAJ_disponibles())
+            {
+                fenetre.Show();
+                fenetre.Chk_Ne_plus_afficher_apres_MAJ.Checked = true;
+            }
+            string[] lignes = File.ReadAllLines(LIC_SETTINGS.Fichier);
+            Assert.Contains("UpgradeServer=http://127.0.0.1/installe", lignes);
+            Assert.Contains("UpgradeServer_tr=http://127.0.0.1/lance", lignes);
+            Assert.Contains("UpdateLater=1", lignes);
+            Assert.Contains("FORM_MAJ_DISPO_SHOW=2", lignes);
+        }
+
+        [Fact]
+        public void The_keyboard_works_out_what_was_typed()
+        {
+            using (var clavier = new Frm_Clavier_ES())
+            {
+                clavier.Show();
+                clavier.Txt_Clavier.Text = "2+3*4,5";
+                clavier.Btn_calculer.PerformClick();
+                Assert.Equal("15.5", clavier.Txt_Clavier.Text.Replace(',', '.'));
+            }
+        }
+
+        [Fact]
+        public void An_unknown_activation_key_is_refused()
+        {
+            string complete = "", texte = "", jeton = "";
+            Assert.Equal("0001", Mdl_Gestion_Licence.Demande_activation("LIC-INCONNUE", ref complete, ref texte, ref jeton, "", "Logiciel"));
+            Assert.Equal("", Mdl_Gestion_Licence.Verifier_Clef_Moteur("LIC-INCONNUE", "A", ""));
+        }
     }
 }

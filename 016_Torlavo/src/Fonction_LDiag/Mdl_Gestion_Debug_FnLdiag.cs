@@ -12,20 +12,22 @@ using Torlavo.Plugins;
 namespace Torlavo.Fonction_LDiag
 {
 	/// <summary>
-	/// Holds the debug helper. The getter always returns null and the setter discards its value, so
-	/// assignments do not persist.
+	/// Holds the debug helper that opened the debug window.
 	/// </summary>
 	[StandardModule]
 	public sealed class Mdl_Gestion_Debug_FnLdiag
 	{
+		private static C_Fonction_Debug_Fn_LDiag_TR _C_Fonction_Debug_Fn_LDiag;
+
 		public static C_Fonction_Debug_Fn_LDiag_TR C_Fonction_Debug_Fn_LDiag
 		{
 			get
 			{
-				return null;
+				return _C_Fonction_Debug_Fn_LDiag;
 			}
 			set
 			{
+				_C_Fonction_Debug_Fn_LDiag = value;
 			}
 		}
 	}
