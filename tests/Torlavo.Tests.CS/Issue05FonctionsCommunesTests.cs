@@ -215,5 +215,19 @@ namespace Torlavo.Tests.Part016
             Assert.Equal("0001", Mdl_Gestion_Licence.Demande_activation("LIC-INCONNUE", ref complete, ref texte, ref jeton, "", "Logiciel"));
             Assert.Equal("", Mdl_Gestion_Licence.Verifier_Clef_Moteur("LIC-INCONNUE", "A", ""));
         }
+        [Fact]
+        public void A_folder_is_zipped_with_a_password_and_unzipped_only_with_it()
+        {
+            string d = Dossier(), source = Path.Combine(d, "source");
+            Directory.CreateDirectory(Path.Combine(source, "photos"));
+            File.WriteAllText(Path.Combine(source, "a.txt"), "A");
+            File.WriteAllText(Path.Combine(source, "photos", "b.txt"), "B");
+            Assert.True(Mdl_Compression_ACEZip.ZIPPER_un_dossier(d + "dossier.zip", source, true, "secret"));
+            string message = "";
+            Assert.False(Mdl_Compression_ACEZip.DEZIPPER_un_dossier(d + "dossier.zip", d + "faux", true, "autre", ref message));
+            Assert.NotEqual("", message);
+            Assert.True(Mdl_Compression_ACEZip.DEZIPPER_un_dossier(d + "dossier.zip", d + "copie", true, "secret", ref message));
+            Assert.Equal("B", File.ReadAllText(Path.Combine(d, "copie", "photos", "b.txt")));
+        }
     }
 }
