@@ -368,5 +368,11 @@ namespace Torlavo.Fonction_Communes
       get { return _isRead; }
       set { _isRead = value; }
     }
+
+    /// <summary>The channel of the news (Mdl_Actualite keeps LBC_ACTUALISE and ALL_TORLAVO), whether it
+    /// was not in the news saved before, and whether it is a developer's refresh.</summary>
+    public string application { get; set; }
+    public bool nouvelle { get; set; }
+    public bool dev_refresh { get; set; }
   }
 }

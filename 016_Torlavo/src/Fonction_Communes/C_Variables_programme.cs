@@ -906,6 +906,9 @@ namespace Torlavo.Fonction_Communes
         /// <summary>
         /// Permet de gérer la procédure sous surveillance
         /// </summary>
+        /// <summary>The developers' debug mode (news of the development server): off.</summary>
+        public bool DEBUG_GALVENIX { get; set; }
+
         public bool Procedures_sous_surveillance_activee
         {
             // ---- Gets ----`
