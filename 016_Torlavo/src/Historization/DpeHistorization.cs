@@ -22,6 +22,9 @@ using static Torlavo.Controles.DpeForm;
 
 namespace Torlavo.Historization
 {
+    // Torlavo.File (a namespace this project imports elsewhere) would hide System.IO.File here.
+    using File = System.IO.File;
+
     public static class DpeHistorization
     {
         private static readonly string[] transientTags = { "" };
