@@ -4,7 +4,9 @@ using System.IO;
 using System.Linq;
 using System.Threading;
 using System.Windows.Forms;
+using System.Collections.Generic;
 using Torlavo.Odm;
+using Torlavo.Virtualisation;
 using Xunit;
 using Timer = System.Windows.Forms.Timer;
 
@@ -33,9 +35,9 @@ namespace Torlavo.Tests.Part032
         static DataGridView Grille(Form f, string nom) => (DataGridView)Ctl(f, nom);
         static double Nombre(Form f, string nom) => double.Parse(Ctl(f, nom).Text.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture);
 
-        static Frm_Ordre_de_Mission Ouvrir(string onglet)
+        static Frm_Ordre_de_Mission Ouvrir(string onglet, string dossier = "D42")
         {
-            var odm = new Frm_Ordre_de_Mission { id_dossier_a_ouvrir = "D42" };
+            var odm = new Frm_Ordre_de_Mission { id_dossier_a_ouvrir = dossier };
             odm.Show();
             var onglets = (TabControl)Ctl(odm, "VTabControl_Principale");
             onglets.SelectedTab = (TabPage)Ctl(odm, onglet);
@@ -169,6 +171,61 @@ namespace Torlavo.Tests.Part032
             Assert.Equal(0, Mdl_Variables_ODM._montant_remise);
             Assert.Equal(96, Nombre(odm, "Txt_CA_TTC"));
             odm.Close();
+        }
+
+        // A saved dossier opens with its client, operator, lines and payments; what is changed is saved back into it.
+        [Fact]
+        public void The_mission_order_shows_the_saved_dossier_and_saves_its_changes_into_it()
+        {
+            var programme = Torlavo.Fonction_Communes.Mdp_Environnement_Logiciel.Ref_Variables_programme;
+            string clients = Path.Combine(Path.GetTempPath(), "t032_" + Guid.NewGuid().ToString("N"));
+            programme.Repertoire_base_Clients = clients;
+            try
+            {
+                var dossier = new C__Dossier
+                {
+                    Admin = new C_Donnees_Dossier { No_dossier = 77, Commanditaire_Tutelle = "Agence Sud", Proprietaire_Nom = "Durand", Rep_Absolu_dossier_client = Path.Combine(clients, "D77") + Path.DirectorySeparatorChar },
+                    LignesFacture = new List<C_Donnees_Facture_Prestations> { new C_Donnees_Facture_Prestations { No = 1, Nomproduit = "DPE", PrixUnitaire = 100, TauxTVA = 20, Quantité = 1 } },
+                    LignesPaiement = new List<C_Donnees_Facture_Paiements> { new C_Donnees_Facture_Paiements { No = 1, Quantite_payee = 50 } },
+                };
+                C_Sauvegarde_Base_Centrale.Sauvegarder_Partie_Admin_dans_Dossier_Terrain_direct(clients, "D77", "Base_DB_General", dossier, true, true);
+                Mdl_000_Virtualiser_Dossier_Client.VDossier_Client = new C__Dossier_Client { Generalbien = new C_General_Bien { Gen_Nom_operateur = "EXEMPLE DIAG GESTION" } };
+                Mdl_000_Virtualiser_Dossier_Client.Sauvegarder_VDossier_Client_General_Bien(dossier.Admin.Rep_Absolu_dossier_client, "Base_DB_General.accdb");
+
+                var odm = Ouvrir("TabFacturation", "D77");
+                Assert.Equal(new[] { "Agence Sud", "Durand", "EXEMPLE DIAG GESTION" }, new[] { "Txt_DO_Societe", "Txt_Prop_Contact", "Cmb_nom_operateur" }.Select(n => Ctl(odm, n).Text));
+                Assert.Equal(120, Nombre(odm, "Txt_CA_TTC"));
+                Assert.Equal(70, Nombre(odm, "Txt_restant_a_payer"));
+                Ctl(odm, "Txt_Prop_Contact").Text = "Martin";
+                Ligne(odm, "50", "10", "2");
+                ((Button)Ctl(odm, "Btn_enregistrer")).PerformClick();
+                odm.Close();
+                Assert.True(Mdl_Chargement_Sauvegarde.modifications_faites_sur_dossier);
+
+                odm = Ouvrir("TabFacturation", "D77");
+                Assert.Equal("Martin", Ctl(odm, "Txt_Prop_Contact").Text);
+                Assert.Equal("Agence Sud", Ctl(odm, "Txt_DO_Societe").Text);
+                Assert.Equal("EXEMPLE DIAG GESTION", Ctl(odm, "Cmb_nom_operateur").Text);
+                Assert.Equal(2, Grille(odm, "DTGV_Facturation").Rows.Count);
+                Assert.Equal(230, Nombre(odm, "Txt_CA_TTC"));
+                Assert.Equal(180, Nombre(odm, "Txt_restant_a_payer"));
+                Assert.False(Mdl_Chargement_Sauvegarde.modifications_faites_sur_dossier);
+                odm.Close();
+
+                // A new dossier opens empty; it gets a folder only when a save may make one.
+                odm = Ouvrir("TabClient", "D78");
+                Assert.Equal("", Ctl(odm, "Txt_Prop_Contact").Text);
+                Assert.Equal(0, Grille(odm, "DTGV_Facturation").Rows.Count);
+                Mdl_Chargement_Sauvegarde.ODM_Sauvegarder_les_donnees(false, false);
+                Assert.False(Directory.Exists(Path.Combine(clients, "D78")));
+                ((Button)Ctl(odm, "Btn_enregistrer")).PerformClick();
+                Assert.True(File.Exists(Path.Combine(clients, "D78", "DONNEES_ADMINISTRATIVES.XML")));
+                odm.Close();
+            }
+            finally
+            {
+                programme.Repertoire_base_Clients = null;
+            }
         }
 
         // The unlock code form keeps its licence check: no code passes it, well formed or not.

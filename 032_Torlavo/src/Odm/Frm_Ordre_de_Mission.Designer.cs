@@ -1021,7 +1021,30 @@ namespace Torlavo.Odm {
             this._Txt_CA_paye = new System.Windows.Forms.TextBox();
             this._Txt_restant_a_payer = new System.Windows.Forms.TextBox();
             this._Txt_Notes_libres = new System.Windows.Forms.TextBox();
+            this._Btn_enregistrer = new vButton();
             this.SuspendLayout();
+            //
+            // TabClient (the ordering client and the owner) and TabImmeuble (the property): the fields of the dossier's card
+            //
+            this.Placer(this._TabClient, this._Txt_DO_Societe = new System.Windows.Forms.TextBox(), "Txt_DO_Societe", "Client", 12, 12);
+            this.Placer(this._TabClient, this._Txt_DO_contact = new System.Windows.Forms.TextBox(), "Txt_DO_contact", "A l'attention de", 12, 40);
+            this.Placer(this._TabClient, this._Txt_DO_Adresse = new System.Windows.Forms.TextBox(), "Txt_DO_Adresse", "Adresse", 12, 68);
+            this.Placer(this._TabClient, this._Txt_DO_CP = new System.Windows.Forms.TextBox(), "Txt_DO_CP", "Code postal", 12, 96);
+            this.Placer(this._TabClient, this._Txt_Prop_Contact = new System.Windows.Forms.TextBox(), "Txt_Prop_Contact", "Propriétaire", 500, 12);
+            this.Placer(this._TabClient, this._Txt_Prop_Adresse = new System.Windows.Forms.TextBox(), "Txt_Prop_Adresse", "Adresse", 500, 40);
+            this.Placer(this._TabClient, this._Txt_Prop_CP = new System.Windows.Forms.TextBox(), "Txt_Prop_CP", "Code postal", 500, 68);
+            this.Placer(this._TabClient, this._Txt_Prop_Ville = new System.Windows.Forms.ComboBox(), "Txt_Prop_Ville", "Ville", 500, 96);
+            this.Placer(this._TabClient, this._Txt_Prop_Tel = new System.Windows.Forms.TextBox(), "Txt_Prop_Tel", "Téléphone", 500, 124);
+            this.Placer(this._TabClient, this._Txt_Prop_Mail = new System.Windows.Forms.TextBox(), "Txt_Prop_Mail", "Mail", 500, 152);
+            this.Placer(this._TabImmeuble, this._Txt_bien_Adresse = new System.Windows.Forms.TextBox(), "Txt_bien_Adresse", "Adresse", 12, 12);
+            this.Placer(this._TabImmeuble, this._Txt_bien_CP = new System.Windows.Forms.TextBox(), "Txt_bien_CP", "Code postal", 12, 40);
+            this.Placer(this._TabImmeuble, this._Txt_bien_Ville = new System.Windows.Forms.ComboBox(), "Txt_bien_Ville", "Ville", 12, 68);
+            this.Placer(this._TabImmeuble, this._Txt_cadastre = new System.Windows.Forms.TextBox(), "Txt_cadastre", "Cadastre", 12, 96);
+            this._Btn_enregistrer.Name = "Btn_enregistrer";
+            this._Btn_enregistrer.Text = "Enregistrer";
+            this._Btn_enregistrer.Dock = DockStyle.Bottom;
+            this._Btn_enregistrer.Size = new Size(120, 28);
+            this._Btn_enregistrer.Click += new System.EventHandler(this.Btn_enregistrer_Click);
             //
             // VTabControl_Principale
             //
@@ -1184,11 +1207,22 @@ namespace Torlavo.Odm {
             //
             // Frm_Ordre_de_Mission
             //
-            this.ClientSize = new Size(1030, 460);
+            this.ClientSize = new Size(1030, 490);
             this.Controls.Add(this._VTabControl_Principale);
+            this.Controls.Add(this._Btn_enregistrer);
             this.Name = "Frm_Ordre_de_Mission";
             this.Text = "Ordre de mission";
             this.ResumeLayout(false);
+        }
+
+        /// <summary>A field of the dossier on a tab, with its label on its left.</summary>
+        private void Placer(vTabPage onglet, Control champ, string nom, string libelle, int x, int y)
+        {
+            champ.Name = nom;
+            champ.Location = new Point(x + 110, y);
+            champ.Size = new Size(330, 20);
+            onglet.SurfaceArea.Controls.Add(new System.Windows.Forms.Label { Text = libelle, Location = new Point(x, y + 3), Size = new Size(105, 20) });
+            onglet.SurfaceArea.Controls.Add(champ);
         }
 
         private void DTGV_Paiement_CellDoubleClick(object sender, DataGridViewCellEventArgs e)
