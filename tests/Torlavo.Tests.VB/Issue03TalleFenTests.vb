@@ -67,11 +67,13 @@ Public Class Issue03TalleFenTests
         Dim programme As New Thread(Sub() Mdl_Main.Main({serveur & "rapport.txt"})) With {.IsBackground = True}
         programme.SetApartmentState(ApartmentState.STA)
         programme.Start()
-        Attendre(Function() TORLAVO_WebDAV.Formulaire IsNot Nothing AndAlso TORLAVO_WebDAV.Formulaire.DTGV_Dossiers.Rows.Count = 1)
+        ' The grid is read on the window's own thread, which refreshes it (clears, then fills) every second.
+        Dim Ligne = Function(f As Frm_TORLAVO_WebDAV) CStr(f.Invoke(Function() If(f.DTGV_Dossiers.Rows.Count = 1, f.DTGV_Dossiers.Rows(0).Cells(2).Value, "")))
+        Attendre(Function() TORLAVO_WebDAV.Formulaire IsNot Nothing AndAlso TORLAVO_WebDAV.Formulaire.IsHandleCreated AndAlso Ligne(TORLAVO_WebDAV.Formulaire) <> "")
         Dim fenetre As Frm_TORLAVO_WebDAV = TORLAVO_WebDAV.Formulaire
         Assert.True(fenetre.Visible)
         Assert.True(fenetre.NotifyIcon_TORLAVOCloud.Visible)
-        Assert.Equal("rapport.txt", fenetre.DTGV_Dossiers.Rows(0).Cells(2).Value)
+        Assert.Equal("rapport.txt", Ligne(fenetre))
         Dim local As String = Fichiers()(0).Chemin_local
         Assert.Equal("Rapport v1", File.ReadAllText(local))
 
