@@ -77,7 +77,6 @@ namespace VIBLib { }
 
 // Classes named only by `using static` lines, from which the files use no member.
 namespace WindowsApp2 { static class Torlavo_Admin { } static class Log { } }
-namespace Torlavo.mDPEImp { static class Mdl_Statique { } }
 namespace Torlavo.lib.Impression { static class Globals_0_Variables { } }
 namespace Torlavo.ExportExcelCalc { static class WS_Excel { } }
 namespace Interop.Office { static class WS_Ouvrir_Ext { } static class TorlavoOfficeLib { } }

@@ -57,6 +57,11 @@ namespace Torlavo.Virtualisation
         private static void liste_EP_Pb_rencontres(string sSQL) => _EP_Pb_rencontres = Mdl_Chargement_EP.Lire(sSQL, (r, n) => new C_EP_Pb_rencontres(r, n));
     }
 
+    public partial class Liste_EP_Incdices_Force
+    {
+        private static void liste_EP_Incdices_Force(string sSQL) => _EP_Incdices_Force = Mdl_Chargement_EP.Lire(sSQL, (r, n) => new C_EP_Incdices_Force(r, n));
+    }
+
     public partial class Liste_EP_Sondages
     {
         private static void liste_EP_Sondages(string sSQL) => _EP_Sondages = Mdl_Chargement_EP.Lire(sSQL, (r, n) => new C_EP_Sondages(r, n));

@@ -2,6 +2,72 @@ namespace Torlavo.mDPEImp
 {
     public partial class C_DPE_Enum : C_DPE_Enum_Perso
     {
+        // The classes below come from C_DPE_Enum.9.cs, which is not built: its enum_type_generateur_ecs_id
+        // repeats C_DPE_Enum.8.cs's (built from .8); what it adds is built here.
+        /// <summary>
+        /// Appellation des bouclages de réseaux ECS
+        /// </summary>
+        public class enum_bouclage_reseau_ecs_id
+        {
+            /// <summary>
+            /// The hot-water loop types, numbered 1 to 3. Entry 3 means a heating tracer cable on a
+            /// network, as distinct from a looped network.
+            /// </summary>
+            public static string _1_reseau_d_ECS_non_boucle = "1.réseau d'ECS non bouclé";
+            public static string _2_reseau_d_ECS_boucle = "2.réseau d'ECS bouclé";
+            public static string _3_reseau_d_ECS_avec_presence_d_un_traceur_chauffant = "3.réseau d'ECS avec présence d'un traceur chauffant";
+        }
+
+        /// <summary>
+        /// Type de stockage ecs
+        /// </summary>
+        public class enum_type_stockage_ecs_id
+        {
+            /// <summary>
+            /// The field name is spelled "abscence", but its text is spelled "absence". Code that
+            /// compares by the field's value sees "absence".
+            /// </summary>
+            public static string _1_abscence_de_stockage_d_ECS_production_instantanee = "1.absence de stockage d'ECS (production instantanée)";
+            /// <summary>
+            /// Separate storage (2) and storage built into the generator (3) are distinct choices.
+            /// Instantaneous production (1) means there is no storage.
+            /// </summary>
+            public static string _2_stockage_independant_de_la_production = "2.stockage indépendant de la production";
+            public static string _3_stockage_integre_a_la_production = "3.stockage intégré à la production";
+        }
+
+        /// <summary>
+        /// Période d'installation thermodynamique ECS
+        /// </summary>
+        public class enum_periode_installation_ecs_thermo_id
+        {
+            /// <summary>
+            /// The periods are numbered 1 to 3. The last one is inclusive from 2015, which
+            /// corresponds to the "après 2014" label on the generator entries.
+            /// </summary>
+            public static string _1_Avant_2010 = "1.Avant 2010";
+            public static string _2_2010_2014 = "2.2010-2014";
+            public static string _3_A_partir_de_2015 = "3.A partir de 2015";
+        }
+
+        public partial class enum_type_enr_id
+        {
+            /// <summary>
+            /// The on-site production types combine three sources: photovoltaic, wind and
+            /// cogeneration. Entries 3, 5, 6 and 7 are the combinations, joined with " + ".
+            /// </summary>
+            public static string _1_Solaire_Photovoltaique="1.Solaire Photovoltaique";
+            public static string _2_Eolien = "2.Eolien";
+            /// <summary>
+            /// Capitalisation varies between entries ("Photovoltaique" versus "photovoltaique"), so
+            /// a case-sensitive match must use each label exactly as written.
+            /// </summary>
+            public static string _3_Solaire_Photovoltaique_Eolien = "3.Solaire Photovoltaique + Eolien";
+            public static string _4_Cogeneration = "4.Cogeneration";
+            public static string _5_Solaire_photovoltaique_Cogeneration = "5.Solaire photovoltaique + Cogeneration";
+            public static string _6_Eolien_Cogeneration = "6.Eolien + Cogeneration";
+            public static string _7_Solaire_photovoltaique_Eolien_Cogeneration = "7.Solaire photovoltaique + Eolien + Cogeneration";          
+        }
 
         public partial class enum_type_enr_id
         {

@@ -36,6 +36,13 @@ namespace Torlavo.mDPEImp
             public string[] Intitules;
 
             public double[] Valeurs;
+
+            // The names C_Chart_DPE fills: Labels are the Intitules, with each loss's surface and colour.
+            public string[] Labels { get => Intitules; set => Intitules = value; }
+
+            public double[] Surface;
+
+            public Color[] Couleurs;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]

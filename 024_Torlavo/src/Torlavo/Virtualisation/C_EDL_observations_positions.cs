@@ -7,7 +7,7 @@ namespace Torlavo.Virtualisation
 	/// A reference string and a name string. Both are null after the parameterless constructor, and
 	/// neither is checked.
 	/// </summary>
-	class C_EDL_observations_positions
+	public class C_EDL_observations_positions
 	{
 
 		private string _ref_parties;
