@@ -17,3 +17,6 @@ namespace Torlavo.Extended_WinForms { }
 namespace Torlavo.Toolbox { }
 namespace DraviRen.Scene.Elements { }
 namespace BibliothequeCG { }
+
+// A class named only by a `using static` line (C_Shape_Text.cs), from which the file uses no member.
+namespace Torlavo.Virtualisation { static class V_Projet { internal static class xxV_Donnees { } } }
