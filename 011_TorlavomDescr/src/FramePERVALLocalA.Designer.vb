@@ -16,7 +16,38 @@ Partial Class FramePERVALLocalA
     'Ne la modifiez pas à l'aide de l'éditeur de code.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-
+        ' The plainest form (the first commit leaves this empty): the premises' address, the observation and the buttons.
+        Me.SuspendLayout()
+        Me.Txt_Perval_L_Adresse_numero = New System.Windows.Forms.TextBox With {.Name = "Txt_Perval_L_Adresse_numero", .Location = New System.Drawing.Point(150, 12), .Size = New System.Drawing.Size(260, 20)}
+        Me.Controls.Add(New System.Windows.Forms.Label With {.Text = "numéro", .Location = New System.Drawing.Point(12, 15), .AutoSize = True})
+        Me.Controls.Add(Me.Txt_Perval_L_Adresse_numero)
+        Me.Txt_Perval_L_Adresse_adresse = New System.Windows.Forms.TextBox With {.Name = "Txt_Perval_L_Adresse_adresse", .Location = New System.Drawing.Point(150, 38), .Size = New System.Drawing.Size(260, 20)}
+        Me.Controls.Add(New System.Windows.Forms.Label With {.Text = "adresse", .Location = New System.Drawing.Point(12, 41), .AutoSize = True})
+        Me.Controls.Add(Me.Txt_Perval_L_Adresse_adresse)
+        Me.Txt_Perval_L_Adresse_complement = New System.Windows.Forms.TextBox With {.Name = "Txt_Perval_L_Adresse_complement", .Location = New System.Drawing.Point(150, 64), .Size = New System.Drawing.Size(260, 20)}
+        Me.Controls.Add(New System.Windows.Forms.Label With {.Text = "complément", .Location = New System.Drawing.Point(12, 67), .AutoSize = True})
+        Me.Controls.Add(Me.Txt_Perval_L_Adresse_complement)
+        Me.Txt_Perval_L_Adresse_complementAdresse = New System.Windows.Forms.TextBox With {.Name = "Txt_Perval_L_Adresse_complementAdresse", .Location = New System.Drawing.Point(150, 90), .Size = New System.Drawing.Size(260, 20)}
+        Me.Controls.Add(New System.Windows.Forms.Label With {.Text = "complément d'adresse", .Location = New System.Drawing.Point(12, 93), .AutoSize = True})
+        Me.Controls.Add(Me.Txt_Perval_L_Adresse_complementAdresse)
+        Me.Txt_Perval_L_Adresse_CP = New System.Windows.Forms.TextBox With {.Name = "Txt_Perval_L_Adresse_CP", .Location = New System.Drawing.Point(150, 116), .Size = New System.Drawing.Size(260, 20)}
+        Me.Controls.Add(New System.Windows.Forms.Label With {.Text = "code postal", .Location = New System.Drawing.Point(12, 119), .AutoSize = True})
+        Me.Controls.Add(Me.Txt_Perval_L_Adresse_CP)
+        Me.Txt_Perval_L_Adresse_Ville = New System.Windows.Forms.TextBox With {.Name = "Txt_Perval_L_Adresse_Ville", .Location = New System.Drawing.Point(150, 142), .Size = New System.Drawing.Size(260, 20)}
+        Me.Controls.Add(New System.Windows.Forms.Label With {.Text = "ville", .Location = New System.Drawing.Point(12, 145), .AutoSize = True})
+        Me.Controls.Add(Me.Txt_Perval_L_Adresse_Ville)
+        Me.Txt_PERVAL_L_Observation = New System.Windows.Forms.TextBox With {.Name = "Txt_PERVAL_L_Observation", .Multiline = True, .Location = New System.Drawing.Point(12, 168), .Size = New System.Drawing.Size(398, 60)}
+        Me.Controls.Add(Me.Txt_PERVAL_L_Observation)
+        Me.Btn_PERVAL_L_Valider = New VIBlend.WinForms.Controls.vButton With {.Name = "Btn_PERVAL_L_Valider", .Text = "Valider", .Location = New System.Drawing.Point(12, 240), .Size = New System.Drawing.Size(112, 24)}
+        Me.Controls.Add(Me.Btn_PERVAL_L_Valider)
+        Me.Btn_PERVAL_L_Recuperer = New VIBlend.WinForms.Controls.vButton With {.Name = "Btn_PERVAL_L_Recuperer", .Text = "Récupérer", .Location = New System.Drawing.Point(142, 240), .Size = New System.Drawing.Size(112, 24)}
+        Me.Controls.Add(Me.Btn_PERVAL_L_Recuperer)
+        Me.Btn_PERVAL_L_Imprimer = New VIBlend.WinForms.Controls.vButton With {.Name = "Btn_PERVAL_L_Imprimer", .Text = "Imprimer", .Location = New System.Drawing.Point(272, 240), .Size = New System.Drawing.Size(112, 24)}
+        Me.Controls.Add(Me.Btn_PERVAL_L_Imprimer)
+        Me.ClientSize = New System.Drawing.Size(424, 276)
+        Me.Name = "FramePERVALLocalA"
+        Me.Text = "PERVAL - Local d'activité"
+        Me.ResumeLayout(False)
     End Sub
     Friend WithEvents Chk_PERVAL_L_viager_non As System.Windows.Forms.CheckBox
     Friend WithEvents Label38 As System.Windows.Forms.Label
