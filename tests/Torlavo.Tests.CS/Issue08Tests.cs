@@ -171,6 +171,17 @@ namespace Torlavo.Tests.Impression007
             Assert.False(Mdl_Variables_Impression.Erreur_impression_ou_anulation);
         }
 
+        // The dossier's data, saved in its folder, is loaded for its reports.
+        [Fact]
+        public void The_dossier_data_is_loaded_for_its_reports()
+        {
+            var admin = new C__Dossier { Admin = new C_Donnees_Dossier { No_dossier = 42, Proprietaire_Nom = "Durand" } };
+            C_Sauvegarde_Base_Centrale.Sauvegarder_Partie_Admin_dans_Dossier_Terrain_direct(Path.Combine(racine, "Clients"), "42", "Base_DB_General", admin, false, true);
+            Mdl_000_Virtualiser_Dossier_Client.VDossier_Administratif.Admin = new C_Donnees_Dossier();
+            Mdl_Main_Impression.Chargement_du_dossier_administratif(42);
+            Assert.Equal("Durand", Mdl_000_Virtualiser_Dossier_Client.VDossier_Administratif.Admin.Proprietaire_Nom);
+        }
+
         // A model gone from the folder is an error of its own: the next document is printed all the same.
         [Fact]
         public void A_missing_model_is_an_error_and_the_next_document_is_printed()

@@ -48,12 +48,15 @@ namespace Torlavo.lib.Impression
         internal static void Chargement_du_dossier_administratif(int _No)
         {
             // The dossier's folder: its number under the clients' base (by default Clients beside the program).
-            // Its data (Mdl_000_Virtualiser_Dossier_Client) is not loaded: 016.b's dossier classes do not build yet.
             if (string.IsNullOrEmpty(Ref_Variables_programme.Repertoire_base_Clients))
                 Ref_Variables_programme.Repertoire_base_Clients = Path.Combine(Ref_Variables_programme.Repertoire_Programme_Diag ?? "", "Clients");
             Ref_Variables_programme.Dossier_Client_Id = _No;
             Ref_Variables_programme.Dossier_Client_Repertoire_racine = Ref_Variables_programme.Repertoire_base_Clients;
             Ref_Variables_programme.Dossier_Client_Sous_Repertoire = _No.ToString();
+            // Its data: the admin part kept in that folder (identity file, DONNEES_ADMINISTRATIVES.XML, lines).
+            Torlavo.Virtualisation.Mdl_000_Virtualiser_Dossier_Client.VDossier_Administratif.Admin.Rep_Absolu_dossier_client =
+                Path.Combine(Ref_Variables_programme.Repertoire_base_Clients, _No.ToString()) + Path.DirectorySeparatorChar;
+            Torlavo.Virtualisation.Mdl_000_Virtualiser_Dossier_Client.Charger_VDossier_Administratif(true, true);
         }
 
         /// <summary>
