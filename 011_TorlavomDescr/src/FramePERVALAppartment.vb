@@ -22,7 +22,7 @@ Partial Public Class FramePERVALAppartment
     End Sub
 
     Private Sub OnLoadFramePrint(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-
+        LoadConfig()
     End Sub
 
 #End Region
@@ -30,7 +30,7 @@ Partial Public Class FramePERVALAppartment
 #Region "Méthodes"
 
     Private Sub LoadConfig()
-
+        Remonte_Donnees_PERVAL(Me, "PVAappartement")
     End Sub
 
 #End Region
@@ -64,7 +64,7 @@ Partial Public Class FramePERVALAppartment
 #Region "Sélectionner Modèle d'email"
 
     Private Sub Btn_PERVAL_A_Valider_Click(sender As Object, e As EventArgs) Handles Btn_PERVAL_A_Valider.Click
-
+        Sauver_Donnees_PERVAL(Me, "PVAappartement")
     End Sub
 
     Private Sub Generer_PDF()

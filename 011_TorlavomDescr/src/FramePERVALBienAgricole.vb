@@ -59,7 +59,7 @@ Public Class FramePERVALBienAgricole
     End Sub
 
     Private Sub LoadConfig()
-
+        Remonte_Donnees_PERVAL(Me, "PVAGagricole")
     End Sub
 
 #End Region
@@ -95,8 +95,8 @@ Public Class FramePERVALBienAgricole
 #End Region
 
 #Region "GeneratePDF"
-    Private Sub Btn_PERVAL_M_Valider_Click(sender As Object, e As EventArgs)
-
+    Private Sub Btn_PERVAL_M_Valider_Click(sender As Object, e As EventArgs) Handles Btn_PERVAL_AG_Valider.Click
+        Sauver_Donnees_PERVAL(Me, "PVAGagricole")
         Generer_PDF()
 
 

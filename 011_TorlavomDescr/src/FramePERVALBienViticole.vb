@@ -14,14 +14,14 @@ Public Class FramePERVALBienViticole
     Private MenuPriveList_Actualiser_Modele As System.Windows.Forms.ContextMenuStrip
 
 
-    Private Sub OnLoadFramePrint(ByVal sender As Object, ByVal e As System.EventArgs)
-
+    Private Sub OnLoadFramePrint(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        LoadConfig()
     End Sub
 
     '#### Gestion des paramétrages
 
     Private Sub LoadConfig()
-
+        Remonte_Donnees_PERVAL(Me, "PVVviticole")
     End Sub
 
     Private Sub Btn_ListeDechet_Impression_Click(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
@@ -32,8 +32,8 @@ Public Class FramePERVALBienViticole
 
     End Sub
 
-    Private Sub Btn_PERVAL_M_Valider_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-
+    Private Sub Btn_PERVAL_M_Valider_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_PERVAL_V_Valider.Click
+        Sauver_Donnees_PERVAL(Me, "PVVviticole")
     End Sub
 
 

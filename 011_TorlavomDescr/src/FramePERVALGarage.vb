@@ -10,10 +10,11 @@ Public Class FramePERVALGarage
 
 
     Private Sub OnLoadFramePrint(sender As Object, e As EventArgs) Handles Me.Load
-
+        LoadConfig()
     End Sub
 
     Private Sub LoadConfig()
+        Remonte_Donnees_PERVAL(Me, "PVGgarage")
     End Sub
 
 
@@ -33,8 +34,7 @@ Public Class FramePERVALGarage
     ''' The Handles clause, not the method name, ties this to the Valider button.
     ''' </summary>
     Private Sub Btn_PERVAL_M_Valider_Click(sender As Object, e As EventArgs) Handles Btn_PERVAL_G_Valider.Click
-
-
+        Sauver_Donnees_PERVAL(Me, "PVGgarage")
     End Sub
 
 

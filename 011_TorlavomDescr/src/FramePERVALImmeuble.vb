@@ -19,6 +19,7 @@ Public Class FramePERVALImmeuble
         LoadConfig()
     End Sub
     Private Sub LoadConfig()
+        Remonte_Donnees_PERVAL(Me, "PVIimmeuble")
     End Sub
     Private Sub Btn_ListeDechet_Impression_Click(sender As Object, e As System.Windows.Forms.MouseEventArgs)
 
@@ -28,7 +29,7 @@ Public Class FramePERVALImmeuble
     End Sub
 
     Private Sub Btn_PERVAL_I_Valider_Click(sender As Object, e As EventArgs) Handles Btn_PERVAL_I_Valider.Click
-
+        Sauver_Donnees_PERVAL(Me, "PVIimmeuble")
     End Sub
 
     Private Sub Generer_PDF()

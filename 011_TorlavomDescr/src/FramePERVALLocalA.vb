@@ -53,8 +53,8 @@ Public Class FramePERVALLocalA
     End Sub
 
 
-    Private Sub Btn_PERVAL_M_Valider_Click(sender As Object, e As EventArgs)
-
+    Private Sub Btn_PERVAL_M_Valider_Click(sender As Object, e As EventArgs) Handles Btn_PERVAL_L_Valider.Click
+        Sauver_Donnees_PERVAL(Me, "PVLlocal")
     End Sub
 
     Private Sub Generer_PDF()

@@ -21,10 +21,11 @@ Public Class FramePERVALMaison
 
     '----------------------------------------------
     Private Sub OnLoadFramePrint(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
-
+        LoadConfig()
     End Sub
     '----------------------------------------------
     Private Sub LoadConfig()
+        Remonte_Donnees_PERVAL(Me, "PVMmaison")
         Exit Sub
     End Sub
     '----------------------------------------------
@@ -37,8 +38,8 @@ Public Class FramePERVALMaison
         Exit Sub
     End Sub
 
-    Private Sub Btn_PERVAL_M_Valider_Click(sender As Object, e As EventArgs)
-
+    Private Sub Btn_PERVAL_M_Valider_Click(sender As Object, e As EventArgs) Handles Btn_PERVAL_M_Valider.Click
+        Sauver_Donnees_PERVAL(Me, "PVMmaison")
     End Sub
 
     Private Sub Generer_PDF()

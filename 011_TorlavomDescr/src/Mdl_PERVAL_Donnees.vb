@@ -7,7 +7,8 @@ Imports Torlavo.Fonction_Communes
 ''' What the PERVAL frames of the land (FramePERVALTerrain), the premises (FramePERVALLocalA) and the farm
 ''' (FramePERVALBienAgricole) use and that no part declares, written from those callers. The dossier's PERVAL
 ''' data (sdb, UInstance.dbV) stands in SQLite bases in the dossier's folder, one file a base that the frames
-''' name (AdE.db, DDI.db), each table holding one row: the description of the dossier's property.
+''' name (AdE.db, DDI.db), each table holding one row: the description of the dossier's property. The land frame
+''' names its fields; the other frames keep theirs in a table of AdE each, a column a field of the frame.
 ''' </summary>
 Module Mdl_PERVAL_Donnees
 
@@ -88,6 +89,76 @@ Module Mdl_PERVAL_Donnees
             End If
             document.Close()
         End Using
+    End Sub
+
+    ''' <summary>The fields of a PERVAL frame: its named text boxes, lists and check boxes, inside its groups too.</summary>
+    Private Function Champs_PERVAL(f As Control) As List(Of Control)
+        Dim champs As New List(Of Control)
+        For Each c As Control In f.Controls
+            If TypeOf c Is TextBox OrElse TypeOf c Is ComboBox OrElse TypeOf c Is CheckBox Then
+                If c.Name <> "" Then champs.Add(c)
+            Else
+                champs.AddRange(Champs_PERVAL(c))
+            End If
+        Next
+        Return champs
+    End Function
+
+    ''' <summary>
+    ''' Fills each field of the frame from the column of its name in the row of the frame's table of the dossier's
+    ''' base AdE (a check box is ticked by "1"), where that base holds it.
+    ''' </summary>
+    Friend Sub Remonte_Donnees_PERVAL(f As Control, table As String)
+        If Not File.Exists(Fichier_base_PERVAL("AdE")) Then Exit Sub
+        Using connexion = Connexion_PERVAL("AdE"),
+              commande As New SQLiteCommand("SELECT * FROM sqlite_master WHERE name = @table", connexion)
+            commande.Parameters.AddWithValue("@table", table)
+            If commande.ExecuteScalar() Is Nothing Then Exit Sub
+            commande.CommandText = "SELECT * FROM [" & table & "] LIMIT 1"
+            Using lecteur = commande.ExecuteReader()
+                If Not lecteur.Read() Then Exit Sub
+                For i As Integer = 0 To lecteur.FieldCount - 1
+                    For Each c As Control In f.Controls.Find(lecteur.GetName(i), True)
+                        If TypeOf c Is CheckBox Then
+                            CType(c, CheckBox).Checked = lecteur(i).ToString() = "1"
+                        Else
+                            c.Text = lecteur(i).ToString()
+                        End If
+                    Next
+                Next
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Saves each field of the frame (what Remonte_Donnees_PERVAL reads) in the one row of the frame's table of the
+    ''' dossier's base AdE, made with a column a field where missing, as the land frame's VALIDER saves its own.
+    ''' </summary>
+    Friend Sub Sauver_Donnees_PERVAL(f As Control, table As String)
+        Dim champs As List(Of Control) = Champs_PERVAL(f)
+        sdb.EmmcreUsrDB()
+        Using connexion = Connexion_PERVAL("AdE"), commande As New SQLiteCommand("CREATE TABLE IF NOT EXISTS [" & table & "] (id INTEGER)", connexion)
+            commande.ExecuteNonQuery()
+            Dim colonnes As New List(Of String)
+            commande.CommandText = "PRAGMA table_info([" & table & "])"
+            Using lecteur = commande.ExecuteReader()
+                While lecteur.Read()
+                    colonnes.Add(lecteur("name").ToString().ToUpperInvariant())
+                End While
+            End Using
+            For Each c As Control In champs.Where(Function(x) Not colonnes.Contains(x.Name.ToUpperInvariant()))
+                commande.CommandText = "ALTER TABLE [" & table & "] ADD COLUMN [" & c.Name & "] TEXT"
+                commande.ExecuteNonQuery()
+            Next
+            commande.CommandText = "INSERT INTO [" & table & "] (id) SELECT 1 WHERE NOT EXISTS (SELECT 1 FROM [" & table & "])"
+            commande.ExecuteNonQuery()
+        End Using
+        sdb.InitLoadFld("AdE", table)
+        For Each c As Control In champs
+            sdb.LoadFld(c.Name, If(TypeOf c Is CheckBox, If(CType(c, CheckBox).Checked, "1", "0"), c.Text))
+        Next
+        If IsNothing(UInstance.dbV.DbDt6) Then UInstance.dbV.init_adresse()
+        UInstance.dbV.DbDt6.ExecuteNonQuery(CommandType.Text, "UPDATE [" & table & "] SET " & sdb.SetFld() & ";")
     End Sub
 
     ''' <summary>
@@ -181,30 +252,9 @@ End Class
 ''' <summary>The PERVAL premises: brings the saved description of the dossier's premises up into their frame.</summary>
 Public Class Class_PERVAL_L
 
-    ''' <summary>
-    ''' Fills each text box, list and check box of the frame from the column of its name in the row of the premises'
-    ''' table (PVLlocal) of the dossier's base AdE, where that base holds it (nothing in the parts writes it yet: the
-    ''' premises frame's Valider is empty).
-    ''' </summary>
+    ''' <summary>The premises' saved description (the row of PVLlocal in the dossier's base AdE) back in their frame.</summary>
     Friend Sub PERVAL_L_Remonte_Donnees_Installations(f As FramePERVALLocalA)
-        If Not File.Exists(Fichier_base_PERVAL("AdE")) Then Exit Sub
-        Using connexion = Connexion_PERVAL("AdE"),
-              commande As New SQLiteCommand("SELECT * FROM sqlite_master WHERE name = 'PVLlocal'", connexion)
-            If commande.ExecuteScalar() Is Nothing Then Exit Sub
-            commande.CommandText = "SELECT * FROM PVLlocal LIMIT 1"
-            Using lecteur = commande.ExecuteReader()
-                If Not lecteur.Read() Then Exit Sub
-                For i As Integer = 0 To lecteur.FieldCount - 1
-                    For Each c As Control In f.Controls.Find(lecteur.GetName(i), True)
-                        If TypeOf c Is CheckBox Then
-                            CType(c, CheckBox).Checked = lecteur(i).ToString() = "1"
-                        Else
-                            c.Text = lecteur(i).ToString()
-                        End If
-                    Next
-                Next
-            End Using
-        End Using
+        Remonte_Donnees_PERVAL(f, "PVLlocal")
     End Sub
 
 End Class

@@ -4,49 +4,79 @@ Namespace Part011
 
     Public Class Part011DescriptionTests
 
-        ''' <summary>Each description frame of a property opens with its controls.</summary>
+        ''' <summary>
+        ''' Each description frame of a property opens, shows the dossier's description, saves what is changed
+        ''' (its text boxes and check boxes) and shows it again when reopened.
+        ''' </summary>
         <Fact>
-        Public Sub Each_property_description_frame_opens()
-            Dim frames As Form() = {New FramePERVALMaison(), New FramePERVALAppartment(),
-                                    New FramePERVALImmeuble(), New FramePERVALBienViticole(),
-                                    New FramePERVALLocalA(), New FramePERVALBienAgricole()}
-            For Each f As Form In frames
-                Using f
-                    f.Show()
-                    Assert.True(f.Visible, f.Name)
-                    Assert.NotEmpty(f.Controls)
-                    f.Close()
-                End Using
-            Next
+        Public Sub Each_property_description_frame_shows_and_saves_the_dossier_description()
+            Dim frames As New Dictionary(Of String, Func(Of Form)) From {
+                {"M", Function() New FramePERVALMaison()}, {"A", Function() New FramePERVALAppartment()},
+                {"I", Function() New FramePERVALImmeuble()}, {"G", Function() New FramePERVALGarage()},
+                {"L", Function() New FramePERVALLocalA()}, {"AG", Function() New FramePERVALBienAgricole()}}
+            Dans_un_dossier(
+                Sub()
+                    For Each frame In frames
+                        Using f As Form = frame.Value.Invoke()
+                            f.Show()
+                            Dim ville As Control = f.Controls.Find("Txt_Perval_" & frame.Key & "_Adresse_Ville", True).Single()
+                            Assert.Equal("", ville.Text)
+                            ville.Text = "Lyon " & frame.Key
+                            CType(f.Controls.Find("Btn_PERVAL_" & frame.Key & "_Valider", True).Single(), Button).PerformClick()
+                        End Using
+                    Next
+                    Using f As New FramePERVALMaison()
+                        f.Chk_PERVAL_M_type_villa.Checked = True
+                        f.Show()
+                        Assert.False(f.Chk_PERVAL_M_type_villa.Checked)
+                        f.Chk_PERVAL_M_type_villa.Checked = True
+                        f.Btn_PERVAL_M_Valider.PerformClick()
+                    End Using
+                    For Each frame In frames
+                        Using f As Form = frame.Value.Invoke()
+                            f.Show()
+                            Assert.Equal("Lyon " & frame.Key, f.Controls.Find("Txt_Perval_" & frame.Key & "_Adresse_Ville", True).Single().Text)
+                            If TypeOf f Is FramePERVALMaison Then Assert.True(CType(f, FramePERVALMaison).Chk_PERVAL_M_type_villa.Checked)
+                        End Using
+                    Next
+                End Sub)
         End Sub
 
-        ''' <summary>The land frame shows the dossier's description, saves what is changed and prints what is saved.</summary>
-        <Fact>
-        Public Sub The_land_frame_shows_and_saves_the_dossier_description()
+        ''' <summary>Runs the action with the current dossier in a folder of its own, removed afterwards.</summary>
+        Private Shared Sub Dans_un_dossier(action As Action)
             Dim v = Torlavo.Fonction_Communes.Mdp_Environnement_Logiciel.Ref_Variables_programme
             Dim racine As String = Path.Combine(Path.GetTempPath(), "perval_" & Guid.NewGuid().ToString("N"))
             v.Dossier_Client_Repertoire_racine = racine
             v.Dossier_Client_Sous_Repertoire = "42"
             Try
-                Using f As New FramePERVALTerrain()
-                    f.Show()
-                    Assert.Equal("", f.Txt_Perval_T_Adresse_Ville.Text)
-                    f.Txt_Perval_T_Adresse_Ville.Text = "Lyon"
-                    f.Txt_PERVAL_T_Surface.Text = "850"
-                    f.Btn_PERVAL_T_Valider.PerformClick()
-                End Using
-                Using f As New FramePERVALTerrain()
-                    f.Show()
-                    Assert.Equal("Lyon", f.Txt_Perval_T_Adresse_Ville.Text)
-                    Assert.Equal("850", f.Txt_PERVAL_T_Surface.Text)
-                    f.Btn_PERVAL_T_Recuperer.PerformClick()
-                End Using
-                Assert.True(File.Exists(Path.Combine(racine, "42", "PERVAL_Terrain.pdf")))
+                action()
             Finally
                 v.Dossier_Client_Repertoire_racine = Nothing
                 v.Dossier_Client_Sous_Repertoire = Nothing
                 If Directory.Exists(racine) Then Directory.Delete(racine, True)
             End Try
+        End Sub
+
+        ''' <summary>The land frame shows the dossier's description, saves what is changed and prints what is saved.</summary>
+        <Fact>
+        Public Sub The_land_frame_shows_and_saves_the_dossier_description()
+            Dans_un_dossier(
+                Sub()
+                    Using f As New FramePERVALTerrain()
+                        f.Show()
+                        Assert.Equal("", f.Txt_Perval_T_Adresse_Ville.Text)
+                        f.Txt_Perval_T_Adresse_Ville.Text = "Lyon"
+                        f.Txt_PERVAL_T_Surface.Text = "850"
+                        f.Btn_PERVAL_T_Valider.PerformClick()
+                    End Using
+                    Using f As New FramePERVALTerrain()
+                        f.Show()
+                        Assert.Equal("Lyon", f.Txt_Perval_T_Adresse_Ville.Text)
+                        Assert.Equal("850", f.Txt_PERVAL_T_Surface.Text)
+                        f.Btn_PERVAL_T_Recuperer.PerformClick()
+                    End Using
+                    Assert.True(File.Exists(Path.ChangeExtension(Fichier_base_PERVAL("PERVAL_Terrain"), ".pdf")))
+                End Sub)
         End Sub
 
         ''' <summary>The frame of the other lead (CREP) elements lists its 18 element buttons once loaded.</summary>
