@@ -101,7 +101,7 @@ Partial Friend Class FrameDescription_Crep
     End Sub
 #Region "Evénements du Formulaire"
     Private Sub Frm_Description_Crep_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-      
+        afficher_description()
     End Sub
 #End Region
 
@@ -126,6 +126,7 @@ Partial Friend Class FrameDescription_Crep
     End Sub
 
     Private Sub BtnEnregistrer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnEnregistrer.Click
+        Enregistrer_Description()
     End Sub
 
 
@@ -149,8 +150,32 @@ Partial Friend Class FrameDescription_Crep
 #End Region
 
 #Region "Affichage des infos"
+    ''' <summary>
+    ''' Shows the element's description (Description_Pieces_CREP); where none is handed in, the dossier's saved
+    ''' description is read and its first CREP line shown (a new line when it has none).
+    ''' </summary>
     Friend Sub afficher_description()
-
+        If Description_Pieces_CREP Is Nothing Then
+            Charger_General_Description()
+            Description_Pieces_CREP = If(Mdl_000_Virtualiser_Dossier_Client.VDossier_Client.General_Liste_Desciption_CREP?.FirstOrDefault(), New C_General_Desciption_Pieces_CREP())
+        End If
+        With Description_Pieces_CREP
+            Cmb_Localisation_element.Text = .Piece
+            Cmb_Repere.Text = .Repere_plan
+            Cmb_Nom_UD.Text = .Nom_UD
+            Cmb_No_UD.Text = .Num_UD
+            Cmb_Partie.Text = .Partie_mesuree
+            Cmb_Hauteur.Text = .Hauteur
+            Cmb_Subsrtat.Text = .Substrat
+            Cmb_Revetement.Text = .Revetement_apparent
+            Cmb_mesure.Text = .Mesure
+            Txt_Precision.Text = .Precision_de_la_mesure
+            Cmb_Type_Degradation.Text = .Type_degradation
+            Cmb_Nature_Degradation.Text = .Nature_degradation
+            Cmb_Classement_Auto.Text = .Classement
+            Cmb_Observation.Text = .Raison_non_mesure
+            Cmb_Facteurs_degradation_bati.Text = .Degradation_du_bati
+        End With
     End Sub
 #End Region
 #End Region
@@ -162,10 +187,33 @@ Partial Friend Class FrameDescription_Crep
 
 
 #Region "Gestion de la suppression de la sélection dans une liste de type checkbox"
+    ''' <summary>
+    ''' Puts what the frame shows back in the element's description, adds it to the dossier's CREP lines where it is
+    ''' new, and saves the dossier's descriptions in its base.
+    ''' </summary>
     Private Sub Enregistrer_Description()
-
-
-
+        With Description_Pieces_CREP
+            .Piece = Cmb_Localisation_element.Text
+            .Repere_plan = Cmb_Repere.Text
+            .Nom_UD = Cmb_Nom_UD.Text
+            .Num_UD = Cmb_No_UD.Text
+            .Partie_mesuree = Cmb_Partie.Text
+            .Hauteur = Cmb_Hauteur.Text
+            .Substrat = Cmb_Subsrtat.Text
+            .Revetement_apparent = Cmb_Revetement.Text
+            .Mesure = Cmb_mesure.Text
+            .Precision_de_la_mesure = Txt_Precision.Text
+            .Type_degradation = Cmb_Type_Degradation.Text
+            .Nature_degradation = Cmb_Nature_Degradation.Text
+            .Classement = Cmb_Classement_Auto.Text
+            .Raison_non_mesure = Cmb_Observation.Text
+            .Degradation_du_bati = Cmb_Facteurs_degradation_bati.Text
+        End With
+        With Mdl_000_Virtualiser_Dossier_Client.VDossier_Client
+            If .General_Liste_Desciption_CREP Is Nothing Then .General_Liste_Desciption_CREP = New List(Of C_General_Desciption_Pieces_CREP)
+            If Not .General_Liste_Desciption_CREP.Contains(Description_Pieces_CREP) Then .General_Liste_Desciption_CREP.Add(Description_Pieces_CREP)
+        End With
+        Sauvegarde_description(Mdl_000_Virtualiser_Dossier_Client.VDossier_Administratif.Admin.Rep_Absolu_dossier_client, Mdl_000_Virtualiser_Dossier_Client.Base_Dossier_Client)
     End Sub
 
 #End Region

@@ -88,7 +88,10 @@ Module Mdl_Chargement_Descriptions
     Friend Sub Charger_General_Description_General()
     End Sub
 
+    ''' <summary>Reads the dossier's descriptions (its rooms' and its CREP lines) from its base, in its folder.</summary>
     Friend Sub Charger_General_Description()
+        C_Base_Dossier.Charger(Mdl_000_Virtualiser_Dossier_Client.VDossier_Client, Mdl_000_Virtualiser_Dossier_Client.VDossier_Administratif.Admin.Rep_Absolu_dossier_client,
+                               Mdl_000_Virtualiser_Dossier_Client.Base_Dossier_Client, Parties_Descriptions)
     End Sub
 
     Friend Sub Charger_Liste_description_Pieces_M_3()

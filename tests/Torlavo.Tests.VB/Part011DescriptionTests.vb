@@ -79,6 +79,39 @@ Namespace Part011
                 End Sub)
         End Sub
 
+        ''' <summary>
+        ''' The lead (CREP) description frame shows the dossier's CREP line, saves what is changed in the dossier's base,
+        ''' and shows it again once the dossier is opened again.
+        ''' </summary>
+        <Fact>
+        Public Sub The_lead_description_frame_shows_and_saves_the_dossier_description()
+            Dim admin = Torlavo.Virtualisation.Mdl_000_Virtualiser_Dossier_Client.VDossier_Administratif.Admin
+            Dim dossier As String = Path.Combine(Path.GetTempPath(), "crep_" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+            admin.Rep_Absolu_dossier_client = dossier
+            Try
+                Torlavo.Virtualisation.Mdl_000_Virtualiser_Dossier_Client.Charger_VDossier_Client(True)
+                Using f As New FrameDescription_Crep()
+                    f.Show()
+                    Assert.Equal("", f.Cmb_Subsrtat.Text)
+                    f.Cmb_Localisation_element.Text = "Cuisine"
+                    f.Cmb_Subsrtat.Text = "Plâtre"
+                    f.Cmb_mesure.Text = "1,2"
+                    f.BtnEnregistrer.PerformClick()
+                End Using
+                Torlavo.Virtualisation.Mdl_000_Virtualiser_Dossier_Client.Charger_VDossier_Client(True)
+                Assert.Equal("Plâtre", Torlavo.Virtualisation.Mdl_000_Virtualiser_Dossier_Client.VDossier_Client.General_Liste_Desciption_CREP.Single().Substrat)
+                Using f As New FrameDescription_Crep()
+                    f.Show()
+                    Assert.Equal("Cuisine", f.Cmb_Localisation_element.Text)
+                    Assert.Equal("1,2", f.Cmb_mesure.Text)
+                End Using
+            Finally
+                admin.Rep_Absolu_dossier_client = Nothing
+                Torlavo.Virtualisation.Mdl_000_Virtualiser_Dossier_Client.VDossier_Client = New Torlavo.Virtualisation.C__Dossier_Client()
+                If Directory.Exists(dossier) Then Directory.Delete(dossier, True)
+            End Try
+        End Sub
+
         ''' <summary>The frame of the other lead (CREP) elements lists its 18 element buttons once loaded.</summary>
         <Fact>
         Public Sub The_other_lead_elements_frame_lists_its_buttons_when_it_opens()
