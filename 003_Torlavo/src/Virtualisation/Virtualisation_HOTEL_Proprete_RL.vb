@@ -20,7 +20,8 @@ Friend Class C_HOTEL_Proprete_RL
     End Sub
 
     Sub New(__ref_parties As String, __NomParties As String)
-
+        _ref_parties = __ref_parties
+        _NomParties = __NomParties
     End Sub
 
     ''' <summary>

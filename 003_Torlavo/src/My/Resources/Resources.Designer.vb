@@ -55,6 +55,13 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property voir() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("voir", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
+            End Get
+        End Property
+
         Friend ReadOnly Property Checked() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Checked", resourceCulture)
@@ -384,6 +391,16 @@ Namespace My.Resources
             Get
                 Dim obj As Object = ResourceManager.GetObject("torlavo_NetWork", resourceCulture)
                 Return CType(obj, System.Drawing.Icon)
+            End Get
+        End Property
+    End Module
+
+    ''' <summary>The images that the keyboard's designer asks of My.Resources.Image2, kept in the same resources.</summary>
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()>
+    Friend Module Image2
+        Friend ReadOnly Property EFFACER() As System.Drawing.Bitmap
+            Get
+                Return CType(Resources.ResourceManager.GetObject("EFFACER", Nothing), System.Drawing.Bitmap)
             End Get
         End Property
     End Module

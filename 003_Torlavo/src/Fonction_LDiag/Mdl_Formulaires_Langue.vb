@@ -1,0 +1,87 @@
+Imports System.Runtime.CompilerServices
+Imports Torlavo.Fonction_Communes
+
+Namespace Fonction_LDiag
+''' <summary>
+''' Written here: the form helpers and language texts that the windows of Fonction_LDiag, MsOutlook and
+''' Virtualisation call and that the parts declare nowhere. The language of the windows is the program's
+''' (C_Langues_Logiciel.Langue_Programme); no translation of their texts ships with the sources, so each
+''' text asked of the language is empty and the callers keep their designer texts where they test for it.
+''' </summary>
+Friend Module Mdl_Formulaires_Langue
+
+    ''' <summary>The language the windows are shown in.</summary>
+    Friend ReadOnly Property Frm_Langue As C_Langues_Logiciel.C_Langue_Logiciel
+        Get
+            Return C_Langues_Logiciel.Langue_Programme
+        End Get
+    End Property
+
+    Friend ReadOnly Property Global_CH_Langue As C_Langues_Logiciel.C_Langue_Logiciel
+        Get
+            Return C_Langues_Logiciel.Langue_Programme
+        End Get
+    End Property
+
+    ''' <summary>The font given, sized in points so that the screen's scaling does not enlarge it again.</summary>
+    Friend Function getFixedFont(ByVal _Font As Font) As Font
+        If _Font.Unit = GraphicsUnit.Point Then Return _Font
+        Return New Font(_Font.FontFamily, _Font.SizeInPoints, _Font.Style, GraphicsUnit.Point)
+    End Function
+
+    ''' <summary>The open window named _Nom (its Name), or Nothing: one window of each kind.</summary>
+    Friend Function Getone_GetFormByName(ByVal _Nom As String) As Form
+        Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Name = _Nom)
+    End Function
+
+    Friend Sub Getone_ShowForm(ByVal _Frm As Form, Optional ByVal _Position As FormStartPosition = FormStartPosition.CenterScreen)
+        _Frm.StartPosition = _Position
+        If Not _Frm.Visible Then _Frm.Show()
+        _Frm.BringToFront()
+    End Sub
+
+    Friend Sub Getone_ShowFontManagedForm(ByVal _Frm As Form, Optional ByVal _Position As FormStartPosition = FormStartPosition.CenterScreen, Optional ByVal _FrmParent As Form = Nothing)
+        _Frm.Font = getFixedFont(_Frm.Font)
+        _Frm.StartPosition = _Position
+        If Not _Frm.Visible Then
+            If _FrmParent Is Nothing Then _Frm.Show() Else _Frm.Show(_FrmParent)
+        End If
+        _Frm.BringToFront()
+    End Sub
+
+    ' The texts asked of the language (none ships: empty).
+    <Extension> Friend Function Item(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel, ByVal _Numero As Integer) As String
+        Return ""
+    End Function
+    <Extension> Friend Function Information_Importante_1(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As String
+        Return ""
+    End Function
+    <Extension> Friend Function Information_Importante_2(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As String
+        Return ""
+    End Function
+End Module
+
+End Namespace
+
+Namespace Virtualisation
+''' <summary>The texts that Frm_Edition_Precision_lieux asks of the language (none ships: empty).</summary>
+Friend Module Mdl_Textes_Langue_Virtualisation
+    <Extension> Friend Function Parametres_BDD(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As C_Textes_Parametres_BDD
+        Return New C_Textes_Parametres_BDD
+    End Function
+    <Extension> Friend Function Modeles(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As C_Textes_Modeles
+        Return New C_Textes_Modeles
+    End Function
+End Module
+
+Friend Class C_Textes_Parametres_BDD
+    Public Localite As String = ""
+End Class
+
+Friend Class C_Textes_Modeles
+    Public Batiment As String = ""
+    Public Escalier As String = ""
+    Public Etage As String = ""
+    Public Porte As String = ""
+End Class
+End Namespace
