@@ -5,8 +5,9 @@ Namespace Fonction_LDiag
 ''' <summary>
 ''' Written here: the form helpers and language texts that the windows of Fonction_LDiag, MsOutlook and
 ''' Virtualisation call and that the parts declare nowhere. The language of the windows is the program's
-''' (C_Langues_Logiciel.Langue_Programme); no translation of their texts ships with the sources, so each
-''' text asked of the language is empty and the callers keep their designer texts where they test for it.
+''' (C_Langues_Logiciel.Langue_Programme). No translation of their texts ships with the sources: a text asked
+''' of the language fails as a translation that cannot be loaded, and the windows keep their designer texts
+''' (their Traduction catches that failure).
 ''' </summary>
 Friend Module Mdl_Formulaires_Langue
 
@@ -49,15 +50,18 @@ Friend Module Mdl_Formulaires_Langue
         _Frm.BringToFront()
     End Sub
 
-    ' The texts asked of the language (none ships: empty).
+    ' The texts asked of the language (none ships).
+    Private Function Texte_non_traduit() As String
+        Throw New InvalidOperationException("Aucune traduction des textes n'est chargée.")
+    End Function
     <Extension> Friend Function Item(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel, ByVal _Numero As Integer) As String
-        Return ""
+        Return Texte_non_traduit()
     End Function
     <Extension> Friend Function Information_Importante_1(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As String
-        Return ""
+        Return Texte_non_traduit()
     End Function
     <Extension> Friend Function Information_Importante_2(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As String
-        Return ""
+        Return Texte_non_traduit()
     End Function
 End Module
 

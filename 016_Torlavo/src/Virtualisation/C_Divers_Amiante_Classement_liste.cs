@@ -39,6 +39,10 @@ namespace Torlavo.Virtualisation
 		/// adding to it.
 		/// </summary>
 		public List<string> Classe_liste13_9_lst;
+		/// <summary>The generic support, code and class of a work of the standard lists (003's Liste_Amiante_Norme*).</summary>
+		public string Support_Generique { get; set; }
+		public string Codif_Ouvrage { get; set; }
+		public string Ouvrage_Classe { get; set; }
 
 		public string Categorie
 		{
