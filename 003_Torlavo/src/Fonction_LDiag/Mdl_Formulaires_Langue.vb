@@ -24,6 +24,19 @@ Friend Module Mdl_Formulaires_Langue
         End Get
     End Property
 
+    ''' <summary>The screen's size, to which the input boxes scale their 1280x1024 layout.</summary>
+    Friend ReadOnly Property resolution_optimale_largeur As Integer
+        Get
+            Return Screen.PrimaryScreen.Bounds.Width
+        End Get
+    End Property
+
+    Friend ReadOnly Property resolution_optimale_hauteur As Integer
+        Get
+            Return Screen.PrimaryScreen.Bounds.Height
+        End Get
+    End Property
+
     ''' <summary>The font given, sized in points so that the screen's scaling does not enlarge it again.</summary>
     Friend Function getFixedFont(ByVal _Font As Font) As Font
         If _Font.Unit = GraphicsUnit.Point Then Return _Font
@@ -65,6 +78,22 @@ Friend Module Mdl_Formulaires_Langue
     End Function
 End Module
 
+''' <summary>
+''' The translation of a text written in French (the program's language) into the language given: no
+''' translation ships with the sources, so the text stays as written.
+''' </summary>
+Friend Class VIBlend_Utilities
+    Friend Shared Function Traduction(ByVal _Texte As String, ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As String
+        Return _Texte
+    End Function
+End Class
+End Namespace
+
+Namespace Fonction_Communes
+''' <summary>The prefix that the input boxes put before a button's text: a non-breaking space.</summary>
+Friend Class C_Prefixes
+    Friend Shared ReadOnly Prefixe_Str_hard_space As String = ChrW(160)
+End Class
 End Namespace
 
 Namespace Virtualisation

@@ -36,6 +36,8 @@ namespace Torlavo.Fonction_Communes
         /// once.
         /// </summary>
         public static C_Langue_Logiciel Langue_Programme = C_Langue_Logiciel.Francais;
+        /// <summary>The program's language under the name 003's input boxes read.</summary>
+        public static C_Langue_Logiciel Langue_Logiciel_utilisee => Langue_Programme;
         public static C_Pays_Logiciel Pays_Programme = C_Pays_Logiciel.France;
     }
 }

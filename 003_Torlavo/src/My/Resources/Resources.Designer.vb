@@ -55,6 +55,20 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property Refresh_32() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("Refresh_32", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Search_32() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("Search_32", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
+            End Get
+        End Property
+
         Friend ReadOnly Property voir() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("voir", resourceCulture)
