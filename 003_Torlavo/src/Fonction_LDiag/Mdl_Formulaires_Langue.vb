@@ -63,6 +63,11 @@ Friend Module Mdl_Formulaires_Langue
         _Frm.BringToFront()
     End Sub
 
+    ''' <summary>Gives the control the menu shown by a right click.</summary>
+    <Extension> Friend Sub AddContextMenuStrip(ByVal _Control As Control, ByVal _Menu As ContextMenuStrip)
+        _Control.ContextMenuStrip = _Menu
+    End Sub
+
     ' The texts asked of the language (none ships).
     Private Function Texte_non_traduit() As String
         Throw New InvalidOperationException("Aucune traduction des textes n'est chargée.")

@@ -39,5 +39,26 @@ namespace Torlavo.Fonction_Communes
         /// <summary>The program's language under the name 003's input boxes read.</summary>
         public static C_Langue_Logiciel Langue_Logiciel_utilisee => Langue_Programme;
         public static C_Pays_Logiciel Pays_Programme = C_Pays_Logiciel.France;
+
+        /// <summary>The languages of the texts objects (MyLangue).</summary>
+        public enum Langue { Fr, En, Es }
+
+        /// <summary>
+        /// The texts of 003's input box of many choices (Input_Long_texte_Choix_multiples), as it asks them:
+        /// MyLangue.Create[set, language]. No translation ships with the sources: every language has the
+        /// program's own texts, those of the menu that the box dispatches on.
+        /// </summary>
+        public class MyLangue
+        {
+            public static MyLangue Create => new MyLangue();
+            public C_Textes_Boutons this[int jeu, Langue langue] => new C_Textes_Boutons();
+        }
+
+        public class C_Textes_Boutons
+        {
+            public string Editer_Texte_Bouton => "Editer texte bouton";
+            public string Supprimer_Texte_Bouton => "Supprimer texte bouton";
+            public string Entrez_un_text => "Entrez un texte";
+        }
     }
 }

@@ -419,3 +419,16 @@ Namespace My.Resources
         End Property
     End Module
 End Namespace
+
+' What Fonction_LDiag's windows ask of their My.Resources (Torlavo.Fonction_LDiag.My.Resources), merged into the
+' same resources.
+Namespace Fonction_LDiag.My.Resources
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()>
+    Friend Module Resources
+        Friend ReadOnly Property icône_LMC_2018() As System.Drawing.Icon
+            Get
+                Return CType(Global.Torlavo.My.Resources.Resources.ResourceManager.GetObject("icône_LMC_2018"), System.Drawing.Icon)
+            End Get
+        End Property
+    End Module
+End Namespace
