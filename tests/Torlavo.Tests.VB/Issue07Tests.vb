@@ -210,6 +210,24 @@ Public Class Issue07Tests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Une_boite_de_saisie_rend_le_texte_valide_ou_a_son_delai_la_valeur_d_annulation()
+        Dim boite As New Input_texte_simple("Nom du dossier :", "Saisie", "D-001")
+        boite.Show()
+        Application.DoEvents()
+        Assert.False(boite.IsDisposed)
+        boite.TextBox1.Text = "D-002"
+        boite.Btn_Valider.PerformClick()
+        Assert.Equal("D-002", boite.Tag)
+        Dim minutee As New Input_texte_simple("Nom du dossier :", "Saisie", "D-001", 100, "annulé")
+        Try
+            minutee.Show()
+        Catch ex As ObjectDisposedException
+        End Try
+        Assert.True(minutee.IsDisposed)
+        Assert.Equal("annulé", minutee.Tag)
+    End Sub
+
     Private Function Demarrer_serveur_de_mise_a_jour(ByVal racine As String) As Process
         Dim depot As String = AppDomain.CurrentDomain.BaseDirectory
         Do Until File.Exists(Path.Combine(depot, "Torlavo.sln"))

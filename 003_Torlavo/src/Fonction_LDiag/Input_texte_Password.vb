@@ -100,6 +100,7 @@ Friend Class Input_texte_Password
     End Sub
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
+        If timout_fenetre = -1 Then Exit Sub ' -1 (the default): no time-out
         ' Timer1.Interval is not set, so it keeps the default 100 ms. Example: a limit of 5000
         ' becomes 4900 at load, then cancels after 49 more ticks.
         timout_fenetre = timout_fenetre - Timer1.Interval

@@ -98,6 +98,7 @@ Friend Class Input_texte_simple
     End Sub
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
+        If timout_fenetre = -1 Then Exit Sub ' -1 (the default): no time-out
         timout_fenetre = timout_fenetre - Timer1.Interval
 
         If timout_fenetre <= 0 Then
