@@ -87,8 +87,13 @@ namespace Torlavo.Fonction_Communes
             get { return _ajout_force; }
             set { _ajout_force = value; }
         }
+        /// <summary>Whether the column is among those shown (003's FrameParam_Liste_Colonnes saves it).</summary>
+        public enum_Etat_selection Selectionne { get; set; }
         #endregion
 
 
     }
+
+    /// <summary>The selection state of a column of a list.</summary>
+    public enum enum_Etat_selection { Non_selectionne, Selectionne }
 }
