@@ -7,7 +7,7 @@ Module Mdl_Clavier
     Friend Clavier As Frm_Clavier
     Friend Clavier_US As Frm_Clavier_US
     Friend Clavier_ES As Frm_Clavier_ES
-    Friend location_Frm_Clavier As Drawing.Point
+    Friend location_Frm_Clavier As System.Drawing.Point
     Public Sub Input_Clavier(MonControl As Control)
 
     End Sub
