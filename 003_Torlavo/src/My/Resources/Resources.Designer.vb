@@ -55,6 +55,62 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property flecheHaute() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("flecheHaute", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property flecheBasse() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("flecheBasse", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Save_and_ok() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("Save_and_ok", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property DeleteBtn() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("DeleteBtn", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Logo_Torlavo_Euro_Diag() As System.Drawing.Icon
+            Get
+                Dim obj As Object = ResourceManager.GetObject("Logo_Torlavo_Euro_Diag", resourceCulture)
+                Return CType(obj, System.Drawing.Icon)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Refresh_32() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("Refresh_32", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Search_32() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("Search_32", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property voir() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("voir", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
+            End Get
+        End Property
+
         Friend ReadOnly Property Checked() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Checked", resourceCulture)
@@ -384,6 +440,29 @@ Namespace My.Resources
             Get
                 Dim obj As Object = ResourceManager.GetObject("torlavo_NetWork", resourceCulture)
                 Return CType(obj, System.Drawing.Icon)
+            End Get
+        End Property
+    End Module
+
+    ''' <summary>The images that the keyboard's designer asks of My.Resources.Image2, kept in the same resources.</summary>
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()>
+    Friend Module Image2
+        Friend ReadOnly Property EFFACER() As System.Drawing.Bitmap
+            Get
+                Return CType(Resources.ResourceManager.GetObject("EFFACER", Nothing), System.Drawing.Bitmap)
+            End Get
+        End Property
+    End Module
+End Namespace
+
+' What Fonction_LDiag's windows ask of their My.Resources (Torlavo.Fonction_LDiag.My.Resources), merged into the
+' same resources.
+Namespace Fonction_LDiag.My.Resources
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()>
+    Friend Module Resources
+        Friend ReadOnly Property icône_LMC_2018() As System.Drawing.Icon
+            Get
+                Return CType(Global.Torlavo.My.Resources.Resources.ResourceManager.GetObject("icône_LMC_2018"), System.Drawing.Icon)
             End Get
         End Property
     End Module
