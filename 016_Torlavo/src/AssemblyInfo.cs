@@ -2,3 +2,5 @@ using System.Runtime.CompilerServices;
 
 // The C# tests open 016's common windows (logs, available updates, keyboards…), which are internal.
 [assembly: InternalsVisibleTo("Torlavo.Tests.CS")]
+// 003 (VB) builds on 016's copies of the common windows it names (the Spanish keyboard of Mdl_Clavier…).
+[assembly: InternalsVisibleTo("Torlavo003")]

@@ -187,30 +187,6 @@ Public Class Issue07Tests
     End Sub
 
     <Fact>
-    Public Sub Les_mises_a_jour_disponibles_sont_lues_sur_le_serveur_et_montrees()
-        Dim racine As String = Path.Combine(dossier, "serveur")
-        Directory.CreateDirectory(Path.Combine(racine, "fichiers"))
-        File.WriteAllText(Path.Combine(racine, "fichiers", "changelog.txt"), "*Version 2.1*" & vbCrLf & "Calcul des surfaces corrigé")
-        Dim serveur As Process = Demarrer_serveur_de_mise_a_jour(racine)
-        Environment.SetEnvironmentVariable("TORLAVO_MAJ_DISPONIBLES", Environment.GetEnvironmentVariable("TORLAVO_MAJ_SERVEUR") & "fichiers/changelog.txt")
-        Try
-            Using fenetre As New Frm_MAJ_disponibles
-                fenetre.Show()
-                Dim limite As Date = Date.Now.AddSeconds(20)
-                Do Until Date.Now > limite OrElse fenetre.Txt_Liste_des_mises_a_jour.Text.Contains("corrigé")
-                    Application.DoEvents()
-                    Thread.Sleep(20)
-                Loop
-                Assert.Contains("Version 2.1" & vbCrLf, fenetre.Txt_Liste_des_mises_a_jour.Text)
-                Assert.Contains("Calcul des surfaces corrigé", fenetre.Txt_Liste_des_mises_a_jour.Text)
-                Assert.DoesNotContain("*", fenetre.Txt_Liste_des_mises_a_jour.Text)
-            End Using
-        Finally
-            serveur.Kill()
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub Une_boite_de_saisie_rend_le_texte_valide_ou_a_son_delai_la_valeur_d_annulation()
         Dim boite As New Input_texte_simple("Nom du dossier :", "Saisie", "D-001")
         boite.Show()

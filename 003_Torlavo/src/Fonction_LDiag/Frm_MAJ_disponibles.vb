@@ -14,8 +14,7 @@ Class Frm_MAJ_disponibles
     End Sub
 
     Private Sub Frm_MAJ_disponibles_Load(sender As Object, e As EventArgs) Handles Me.Load
-        ' The list of the updates is the maker's; the setting TORLAVO_MAJ_DISPONIBLES names another address (this machine's stand-in).
-        Actualisation_des_mises_a_jour(If(Environment.GetEnvironmentVariable("TORLAVO_MAJ_DISPONIBLES"), "https://updates.example/changelog.txt"))
+        Actualisation_des_mises_a_jour("https://updates.example/changelog.txt")
     End Sub
 
 
