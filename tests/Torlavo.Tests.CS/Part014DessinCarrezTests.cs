@@ -214,5 +214,121 @@ namespace Torlavo.Tests.Part014
                 Assert.False(f.Visible);
             }
         }
+
+        // Answers the next dialog of type T that the action opens (a keypad entry, a choice), then runs the action.
+        private static void Repondre<T>(System.Action<T> reponse, System.Action action) where T : Form
+        {
+            using (var minuterie = new Timer { Interval = 50 })
+            {
+                minuterie.Tick += (s, e) =>
+                {
+                    T f = Application.OpenForms.OfType<T>().FirstOrDefault(x => x.Visible);
+                    if (f == null) return;
+                    minuterie.Stop();
+                    reponse(f);
+                };
+                minuterie.Start();
+                action();
+            }
+        }
+
+        private static void Saisir(C_Carrez_Forme_Main_Levee outil, int ligne, string longueur) =>
+            Repondre<FrameCarrez_Saisie>(f => { f.Txt_Longueur.Text = longueur; f.Btn_Saisie_CalculerEnvoyer.PerformClick(); },
+                () => { outil.DTGV_Triangulation_Longueurs.CurrentCell = outil.DTGV_Triangulation_Longueurs.Rows[ligne].Cells[0]; outil.DTGV_Triangulation_Longueurs__CellDoubleClick(); });
+
+        private static C_Carrez_Forme_Main_Levee Contour(params int[] xy)
+        {
+            var outil = new C_Carrez_Forme_Main_Levee(null)
+            {
+                DTGV_Triangulation_Longueurs = new DataGridView { AllowUserToAddRows = false },
+                Txt_Triangulation_Surface = new TextBox(),
+                Lbl_Triangulation_en_Erreur = new Label(),
+            };
+            for (int i = 0; i < xy.Length; i += 2)
+                outil.Pct_Triangulation__MouseDown(new MouseEventArgs(MouseButtons.Left, 1, xy[i], xy[i + 1], 0));
+            outil.Btn_Triangulation_Triangulation__Click_btn();
+            return outil;
+        }
+
+        [Fact]
+        public void The_Carrez_surface_of_a_room_is_computed_from_the_lengths_entered()
+        {
+            // A room drawn by hand, then measured: four walls and the diagonal AC.
+            var outil = Contour(10, 10, 110, 10, 110, 90, 10, 90);
+            var grille = outil.DTGV_Triangulation_Longueurs;
+            Assert.Equal(new[] { "AB", "BC", "CD", "DA" }, grille.Rows.Cast<DataGridViewRow>().Take(4).Select(r => (string)r.Cells[0].Value));
+            Assert.Equal(5, grille.RowCount);
+            string[] mesures = { "4", "3", "4", "3", "5" };
+            for (int i = 0; i < 5; i++)
+                Saisir(outil, i, mesures[i]);
+            Assert.Equal(12d.ToString("0.00"), outil.Txt_Triangulation_Surface.Text);
+            Assert.False(outil.Lbl_Triangulation_en_Erreur.Visible);
+        }
+
+        [Fact]
+        public void Lengths_missing_or_unable_to_close_a_triangle_show_the_error_and_count_for_nothing()
+        {
+            var outil = Contour(0, 0, 100, 0, 50, 80);
+            outil.Lbl_Triangulation_en_Erreur.Visible = false;
+            Saisir(outil, 0, "1");
+            Saisir(outil, 1, "1");
+            Assert.True(outil.Lbl_Triangulation_en_Erreur.Visible);
+            Saisir(outil, 2, "3");
+            Assert.True(outil.Lbl_Triangulation_en_Erreur.Visible);
+            Assert.Equal(0d.ToString("0.00"), outil.Txt_Triangulation_Surface.Text);
+            // Stopping the entry leaves the length as it was.
+            Repondre<FrameCarrez_Saisie>(f => f.Btn_Saisie_Stop.PerformClick(), () => Assert.Equal(DialogResult.Cancel, outil.Modifier_valeur_longueur(2)));
+            Assert.Equal(3d.ToString("0.00"), outil.DTGV_Triangulation_Longueurs.Rows[2].Cells[1].Value);
+        }
+
+        private static void Mesurer(C_Carrez_Forme_Avancement outil, int point1, string mesure1, int point2, string mesure2, System.Action<FrameCarrez_PieceEncombree> choix)
+        {
+            outil.Txt_Encombre_Mesure1.Text = mesure1;
+            outil.Txt_Encombre_Mesure2.Text = mesure2;
+            outil.Cmb_Encombre_Mesure1Point.SelectedIndex = point1;
+            outil.Cmb_Encombre_Mesure2Point.SelectedIndex = point2;
+            Repondre(choix, outil.Btn_Encombre_Mesure_Valider__Click);
+        }
+
+        [Fact]
+        public void A_cluttered_room_is_measured_corner_by_corner_from_two_points_and_its_surface_shown()
+        {
+            var outil = new C_Carrez_Forme_Avancement(null)
+            {
+                Txt_Encombre_Mesure1 = new TextBox(), Txt_Encombre_Mesure2 = new TextBox(),
+                Cmb_Encombre_Mesure1Point = new ComboBox(), Cmb_Encombre_Mesure2Point = new ComboBox(),
+                Txt_carrezetudepagedecalculpiece = new TextBox(),
+            };
+            outil.Btn_Encombre_Mesure_Valider__Click();
+            outil.Txt_Encombre_Mesure1.Text = "4,00";
+            outil.Btn_Encombre_Mesure_Valider__Click();
+            // C: 5 m from A, 3 m from B; D: 3 m from A, 4 m from C. The green corner each time.
+            Mesurer(outil, 0, "5", 1, "3", f => f.Btn_Vert.PerformClick());
+            Mesurer(outil, 0, "3", 2, "4", f => f.Btn_Vert.PerformClick());
+            Assert.Equal(new object[] { "A", "B", "C", "D" }, outil.Cmb_Encombre_Mesure1Point.Items.Cast<object>());
+            Assert.Equal(12d.ToString("0.00"), outil.Txt_carrezetudepagedecalculpiece.Text);
+        }
+
+        [Fact]
+        public void A_corner_is_placed_on_the_side_chosen_and_measures_that_cannot_meet_place_none()
+        {
+            var outil = new C_Carrez_Forme_Avancement(null)
+            {
+                Txt_Encombre_Mesure1 = new TextBox { Text = "4" }, Txt_Encombre_Mesure2 = new TextBox(),
+                Cmb_Encombre_Mesure1Point = new ComboBox(), Cmb_Encombre_Mesure2Point = new ComboBox(),
+                Txt_carrezetudepagedecalculpiece = new TextBox(),
+            };
+            outil.Btn_Encombre_Mesure_Valider__Click();
+            outil.Btn_Encombre_Mesure_Valider__Click();
+            // 1 m from A and 1 m from B, 4 m apart: no corner, and no question asked.
+            Mesurer(outil, 0, "1", 1, "1", f => Assert.Fail("asked"));
+            Assert.Equal(2, outil.Cmb_Encombre_Mesure1Point.Items.Count);
+            // The blue corner of the 3-4-5 triangle lies on the other side: the same surface (6 m²).
+            Mesurer(outil, 0, "5", 1, "3", f => f.Btn_Bleu.PerformClick());
+            Assert.Equal(6d.ToString("0.00"), outil.Txt_carrezetudepagedecalculpiece.Text);
+            // Closing the question places nothing.
+            Mesurer(outil, 0, "3", 2, "4", f => f.Close());
+            Assert.Equal(3, outil.Cmb_Encombre_Mesure1Point.Items.Count);
+        }
     }
 }

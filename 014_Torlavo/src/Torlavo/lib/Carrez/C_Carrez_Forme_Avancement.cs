@@ -209,12 +209,14 @@ namespace Torlavo.lib.Carrez
 
 
         /// <summary>
-        /// The argument is not stored here, so Formes_ComplexesEnCours on the base keeps its
-        /// default null until assigned.
+        /// Works on the room given (a new one when none is), on its first triangulation: the outline.
         /// </summary>
         public C_Carrez_Forme_Avancement(C_Formes_Complexes __Formes_ComplexesEnCours)
         {
+            Formes_ComplexesEnCours = __Formes_ComplexesEnCours ?? new C_Formes_Complexes();
         }
+
+        private C_Triangulation TriangulationEnCours => Formes_ComplexesEnCours.Triangulations[0];
 
 
         //////////////////////////////////////////////////////////////
@@ -251,12 +253,13 @@ namespace Torlavo.lib.Carrez
 
 
         /// <summary>
-        /// Returns a new Point, which is (0,0); callers cannot tell that value apart from a real
-        /// reference point at the origin.
+        /// Where the first point is drawn: the middle of the drawing, (0,0) without one.
         /// </summary>
         public Point Derterminer_point_refecence_pour_trace()
         {
-            return new Point();
+            if (Pct_Etude_PiecesEncombrees == null)
+                return new Point();
+            return new Point(Pct_Etude_PiecesEncombrees.Width / 2, Pct_Etude_PiecesEncombrees.Height / 2);
         }
 
 
@@ -336,9 +339,14 @@ namespace Torlavo.lib.Carrez
 
         }
 
+        /// <summary>Adds a point to the drawing and to the lists of points to measure from; returns its letter.</summary>
         private string PiecesEncombrees_Ajouter_le_point(System.Drawing.Point NouveauPoint)
         {
-            return "";
+            TriangulationEnCours.Points.Add(NouveauPoint);
+            string nom = C_Triangulation.Nom_Point(TriangulationEnCours.Points.Count - 1);
+            foreach (ComboBox liste in new[] { Cmb_Encombre_Mesure1Point, Cmb_Encombre_Mesure2Point, Cmb_Encombre_Choix_Pt_ref })
+                liste?.Items.Add(nom);
+            return nom;
         }
 
 
@@ -387,8 +395,67 @@ namespace Torlavo.lib.Carrez
         }
 
       
+        /// <summary>
+        /// Places the next corner from its measures: the first at the start, the second at its
+        /// distance (Mesure1) from the first, each further one at its distances from two points already
+        /// placed (Mesure1 from the point of Cmb_Encombre_Mesure1Point, Mesure2 from that of
+        /// Cmb_Encombre_Mesure2Point). Two places fit those: FrameCarrez_PieceEncombree asks which, the
+        /// green one (left of the line from the first point to the second) or the blue one. Measures
+        /// that no place fits add nothing. The surface is then worked out again.
+        /// </summary>
         public void Btn_Encombre_Mesure_Valider__Click()
         {
+            C_Triangulation t = TriangulationEnCours;
+            double d1 = Transformer_Points_En_Double(Txt_Encombre_Mesure1?.Text);
+            PointF reel;
+            int i1 = 0, i2 = -1;
+            if (t.Points.Count == 0)
+                reel = PointF.Empty;
+            else if (t.Points.Count == 1)
+            {
+                if (d1 <= 0d)
+                    return;
+                reel = new PointF((float)d1, 0f);
+            }
+            else
+            {
+                i1 = Cmb_Encombre_Mesure1Point.SelectedIndex;
+                i2 = Cmb_Encombre_Mesure2Point.SelectedIndex;
+                double d2 = Transformer_Points_En_Double(Txt_Encombre_Mesure2?.Text);
+                if (i1 < 0 || i2 < 0 || i1 == i2 || d1 <= 0d || d2 <= 0d)
+                    return;
+                PointF p1 = t.Points_Reels[i1], p2 = t.Points_Reels[i2];
+                double dx = p2.X - p1.X, dy = p2.Y - p1.Y, d = Math.Sqrt(dx * dx + dy * dy);
+                double a = (d1 * d1 - d2 * d2 + d * d) / (2d * d);
+                double h2 = d1 * d1 - a * a;
+                if (h2 < 0d)
+                    return;
+                double h = Math.Sqrt(h2);
+                double cx = p1.X + a * dx / d, cy = p1.Y + a * dy / d;
+                using (FrameCarrez_PieceEncombree choix = new FrameCarrez_PieceEncombree())
+                {
+                    DialogResult reponse = choix.ShowDialog();
+                    if (reponse == DialogResult.Yes)
+                        reel = new PointF((float)(cx - h * dy / d), (float)(cy + h * dx / d));
+                    else if (reponse == DialogResult.No)
+                        reel = new PointF((float)(cx + h * dy / d), (float)(cy - h * dx / d));
+                    else
+                        return;
+                }
+            }
+            double echelle = Calculer_Echelle_Basee_sur_1ere_longueure(0);
+            Point depart = t.Points.Count == 0 ? Derterminer_point_refecence_pour_trace() : t.Points[0];
+            t.Points_Reels.Add(reel);
+            PiecesEncombrees_Ajouter_le_point(new Point(depart.X + (int)Math.Round(reel.X * echelle), depart.Y + (int)Math.Round(reel.Y * echelle)));
+            int nouveau = t.Points.Count - 1;
+            if (nouveau > 0)
+            {
+                t.Ajouter_Longueur(i1, nouveau).Longueur = d1;
+                if (i2 >= 0)
+                    t.Ajouter_Longueur(i2, nouveau).Longueur = Transformer_Points_En_Double(Txt_Encombre_Mesure2.Text);
+            }
+            Actualiser_DTGV_Etude_PiecesEncombrees_Longueurs();
+            Actualiser_DTGV_Etude_PiecesEncombrees_Formes();
         }
 
         //
@@ -447,30 +514,68 @@ namespace Torlavo.lib.Carrez
         }
 
 
+        /// <summary>Lists the lengths measured (name, metres).</summary>
         public void Actualiser_DTGV_Etude_PiecesEncombrees_Longueurs()
         {
+            DataGridView grille = DTGV_Etude_PiecesEncombrees_Longueurs;
+            if (grille == null)
+                return;
+            if (grille.ColumnCount == 0)
+            {
+                grille.Columns.Add("Nom", "");
+                grille.Columns.Add("Longueur", "");
+            }
+            grille.Rows.Clear();
+            foreach (LongueursCarrez l in TriangulationEnCours.Longueurs)
+                grille.Rows.Add(l.Nom, l.Longueur.ToString("0.00"));
         }
         /// <summary>
-        /// Returns 0.0; any division by this scale needs a zero guard.
+        /// Pixels a metre: those of the first length (from the first point to the second) over its
+        /// measure; before it, the scale typed in Txt_Triangulation_Echelle, else 100 (a pixel a centimetre).
         /// </summary>
         private double Calculer_Echelle_Basee_sur_1ere_longueure(int index_triagulation)
         {
-            return 0.0;
+            C_Triangulation t = Formes_ComplexesEnCours.Triangulations[index_triagulation];
+            if (t.Points.Count >= 2 && t.Points_Reels[1].X > 0f)
+                return Torlavo.Logiciel_Dessin.Mdl_Plan_FonctionsPublics.Calculer_LongueurTrait(t.Points[0], t.Points[1]) / t.Points_Reels[1].X;
+            double echelle = Transformer_Points_En_Double(Txt_Triangulation_Echelle?.Text);
+            return echelle > 0d ? echelle : 100d;
         }
 
 
 
+        /// <summary>
+        /// The room's surface from its corners as measured, in the shapes' grid (letters, m²) and in
+        /// the room's calculation box.
+        /// </summary>
         public void Actualiser_DTGV_Etude_PiecesEncombrees_Formes()
         {
+            C_Triangulation t = TriangulationEnCours;
+            string surface = t.Calculer_Surface_Points_Reels().ToString("0.00");
+            if (Txt_carrezetudepagedecalculpiece != null)
+                Txt_carrezetudepagedecalculpiece.Text = surface;
+            DataGridView grille = DTGV_Etude_PiecesEncombrees_Formes;
+            if (grille == null)
+                return;
+            if (grille.ColumnCount == 0)
+            {
+                grille.Columns.Add("Nom", "");
+                grille.Columns.Add("Surface", "");
+            }
+            grille.Rows.Clear();
+            string nom = "";
+            for (int i = 0; i < t.Points.Count; i++)
+                nom += C_Triangulation.Nom_Point(i);
+            grille.Rows.Add(nom, surface);
         }
 
 
         /// <summary>
-        /// Returns 0 whatever the input string.
+        /// A measure typed with a point or a comma, in metres; 0 when it is not a number.
         /// </summary>
         public double Transformer_Points_En_Double(string _points)
         {
-            return 0;
+            return Microsoft.VisualBasic.Conversion.Val((_points ?? "").Trim().Replace(',', '.'));
         }
 
         /// <summary>

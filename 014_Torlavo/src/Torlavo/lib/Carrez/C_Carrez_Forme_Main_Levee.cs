@@ -60,10 +60,13 @@ namespace Torlavo.lib.Carrez {
         private Image _temp_image;
 
         /// <summary>
-        /// The complex-shape argument is not stored in any field.
+        /// Works on the room given (a new one when none is), on its first triangulation: the outline.
         /// </summary>
         public C_Carrez_Forme_Main_Levee(C_Formes_Complexes __Formes_ComplexesEnCours) {
+            Formes_ComplexesEnCours = __Formes_ComplexesEnCours ?? new C_Formes_Complexes();
         }
+
+        private C_Triangulation TriangulationEnCours => Formes_ComplexesEnCours.Triangulations[0];
 
         public string ClefComposantCalculEnCours {
             get { return _ClefComposantCalculEnCours; }
@@ -143,29 +146,50 @@ namespace Torlavo.lib.Carrez {
         public void Pct_Triangulation__DoubleClick() {
         }
 
+        /// <summary>A left click adds a corner of the room's outline where it falls.</summary>
         public void Pct_Triangulation__MouseDown(MouseEventArgs e) {
+            MouseEventArgs pointeur = Graphic_Zoom_Mouse_Pointer(e);
+            if (pointeur.Button == MouseButtons.Left)
+                TriangulationEnCours.Points.Add(pointeur.Location);
         }
 
 
 
         /// <summary>
-        /// Returns DialogResult.None, so a caller cannot tell this result from a dialog closed
-        /// without a choice.
+        /// The length is entered on the keypad (FrameCarrez_Saisie); OK once a length is handed back,
+        /// Cancel when the entry is stopped.
         /// </summary>
         public System.Windows.Forms.DialogResult Modifier_valeur_longueur(int numero_longueur) {
-            return System.Windows.Forms.DialogResult.None;
+            double longueur;
+            using (FrameCarrez_Saisie saisie = new FrameCarrez_Saisie(Mdl_Fonctions_Triangulation.Size_FrameCarrez_Saisie.Y, Mdl_Fonctions_Triangulation.Size_FrameCarrez_Saisie.X)) {
+                saisie.ShowDialog();
+                longueur = saisie._Restultat_Longeur;
+            }
+            if (longueur <= 0d)
+                return System.Windows.Forms.DialogResult.Cancel;
+            Modifier_la_valeur_longueur(numero_longueur, longueur, true);
+            return System.Windows.Forms.DialogResult.OK;
         }
 
         private void Modifier_la_valeur_longueur(int numero_longueur, double longueur12, bool Contrainte_manuelle) {
+            LongueursCarrez longueur = TriangulationEnCours.Longueurs[numero_longueur];
+            longueur.Longueur = longueur12;
+            longueur.Contrainte_manuelle = Contrainte_manuelle;
+            Actualiser_DTGV_Triangulation_Longueurs(true);
+            Calculer_Surface();
         }
 
         public void Actualiser_Surface() {
+            if (Txt_Triangulation_Surface != null)
+                Txt_Triangulation_Surface.Text = TriangulationEnCours.Surface.ToString("0.00");
         }
 
         public void Btn_Triangulation_Triangulation__Click_btn() {
+            Btn_Triangulation_Triangulation__Click();
         }
 
         private void Btn_Triangulation_Triangulation__Click() {
+            Trianguler(false);
         }
 
         public void Btn_Triangulation_ReinitialiserGraphique__Click() {
@@ -207,7 +231,12 @@ namespace Torlavo.lib.Carrez {
         public void FN_Triangulation_ReinitialiserGraphique_Click(bool Reinitialisation_integrale) {
         }
 
+        /// <summary>The surface from the lengths entered; a triangle not measured, or impossible, shows the error.</summary>
         public void Calculer_Surface() {
+            bool complet = TriangulationEnCours.Calculer_Surface();
+            if (Lbl_Triangulation_en_Erreur != null)
+                Lbl_Triangulation_en_Erreur.Visible = !complet;
+            Actualiser_Surface();
         }
 
         private void Dessiner_Points(int index_triagulation, string prefix_lettreage, Graphics _Graphic, bool Is_forme_atenuee) {
@@ -228,7 +257,21 @@ namespace Torlavo.lib.Carrez {
         private void MettreEnRelief_Ligne(string _ligne) {
         }
 
+        /// <summary>Lists the lengths (name, metres) in the grid, the current line kept when asked.</summary>
         private void Actualiser_DTGV_Triangulation_Longueurs(bool _np_selectionner_la_ligne_en_cours) {
+            DataGridView grille = DTGV_Triangulation_Longueurs;
+            if (grille == null)
+                return;
+            int ligne = grille.CurrentCell?.RowIndex ?? 0;
+            if (grille.ColumnCount == 0) {
+                grille.Columns.Add("Nom", "");
+                grille.Columns.Add("Longueur", "");
+            }
+            grille.Rows.Clear();
+            foreach (LongueursCarrez l in TriangulationEnCours.Longueurs)
+                grille.Rows.Add(l.Nom, l.Longueur.ToString("0.00"));
+            if (_np_selectionner_la_ligne_en_cours && ligne < grille.RowCount)
+                grille.CurrentCell = grille.Rows[ligne].Cells[0];
         }
 
         public void Actualiser_DTGV_Triangulation_Formes() {
@@ -237,7 +280,10 @@ namespace Torlavo.lib.Carrez {
         public void DTGV_Triangulation_Longueurs__CellClick() {
         }
 
+        /// <summary>A double click on a length opens its entry.</summary>
         public void DTGV_Triangulation_Longueurs__CellDoubleClick() {
+            if (DTGV_Triangulation_Longueurs?.CurrentCell != null && DTGV_Triangulation_Longueurs.CurrentCell.RowIndex < TriangulationEnCours.Longueurs.Count)
+                Modifier_valeur_longueur(DTGV_Triangulation_Longueurs.CurrentCell.RowIndex);
         }
 
         /// <summary>
@@ -272,7 +318,46 @@ namespace Torlavo.lib.Carrez {
             return null;
         }
 
+        /// <summary>
+        /// Cuts the outline into triangles (TriangleNet) and lists the lengths to measure: each side and
+        /// each diagonal. Lengths already entered stay unless Reinitialiser_Longueurs. An outline of fewer
+        /// than three points, or one the mesh cannot cut, shows the error.
+        /// </summary>
         public void Trianguler(bool Reinitialiser_Longueurs) {
+            C_Triangulation t = TriangulationEnCours;
+            TriangleNet.Geometry.InputGeometry contour = new TriangleNet.Geometry.InputGeometry();
+            foreach (System.Drawing.Point p in t.Points)
+                contour.AddPoint(p.X, p.Y);
+            TriangleNet.Mesh maillage = new TriangleNet.Mesh();
+            try {
+                maillage.Triangulate(contour);
+            }
+            catch (System.ArgumentException) {
+                if (Lbl_Triangulation_en_Erreur != null)
+                    Lbl_Triangulation_en_Erreur.Visible = true;
+                return;
+            }
+            List<LongueursCarrez> anciennes = t.Longueurs;
+            t.Longueurs = new List<LongueursCarrez>();
+            t.Triangles.Clear();
+            for (int i = 0; i < t.Points.Count; i++)
+                t.Ajouter_Longueur(i, (i + 1) % t.Points.Count);
+            foreach (TriangleNet.Data.Triangle tri in maillage.Triangles) {
+                int[] sommets = { tri.vertices[0].id, tri.vertices[1].id, tri.vertices[2].id };
+                t.Triangles.Add(sommets);
+                for (int k = 0; k < 3; k++)
+                    t.Ajouter_Longueur(sommets[k], sommets[(k + 1) % 3]);
+            }
+            if (!Reinitialiser_Longueurs)
+                foreach (LongueursCarrez l in t.Longueurs) {
+                    LongueursCarrez ancienne = anciennes.Find(a => a.Nom == l.Nom);
+                    if (ancienne != null) {
+                        l.Longueur = ancienne.Longueur;
+                        l.Contrainte_manuelle = ancienne.Contrainte_manuelle;
+                    }
+                }
+            Actualiser_DTGV_Triangulation_Longueurs(false);
+            Calculer_Surface();
         }
 
         /// <summary>

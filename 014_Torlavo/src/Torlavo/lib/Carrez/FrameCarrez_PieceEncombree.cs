@@ -60,6 +60,24 @@ namespace Torlavo.lib.Carrez {
             this.Btn_Vert = new System.Windows.Forms.Button();
             this.Btn_Bleu = new System.Windows.Forms.Button();
             this.Lbl_Choix = new System.Windows.Forms.Label();
+            this.SuspendLayout();
+            this.Btn_Vert.Name = "Btn_Vert";
+            this.Btn_Vert.BackColor = System.Drawing.Color.Green;
+            this.Btn_Vert.Location = new System.Drawing.Point(12, 40);
+            this.Btn_Vert.Click += new System.EventHandler(this.Btn_Vert_Click);
+            this.Btn_Bleu.Name = "Btn_Bleu";
+            this.Btn_Bleu.BackColor = System.Drawing.Color.Blue;
+            this.Btn_Bleu.Location = new System.Drawing.Point(100, 40);
+            this.Btn_Bleu.Click += new System.EventHandler(this.Btn_Bleu_Click);
+            this.Lbl_Choix.Name = "Lbl_Choix";
+            this.Lbl_Choix.Location = new System.Drawing.Point(12, 9);
+            this.Controls.Add(this.Btn_Vert);
+            this.Controls.Add(this.Btn_Bleu);
+            this.Controls.Add(this.Lbl_Choix);
+            this.ClientSize = new System.Drawing.Size(190, 75);
+            this.Name = "FrameCarrez_PieceEncombree";
+            this.Load += new System.EventHandler(this.FrameCarrez_PieceEncombree_Load);
+            this.ResumeLayout(false);
         }
 
         /// <summary>
@@ -108,10 +126,14 @@ namespace Torlavo.lib.Carrez {
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void Btn_Vert_Click(object sender, System.EventArgs e) {
+            // The point drawn in green: Yes.
+            this.DialogResult = DialogResult.Yes;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void Btn_Bleu_Click(object sender, System.EventArgs e) {
+            // The point drawn in blue: No.
+            this.DialogResult = DialogResult.No;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
