@@ -400,7 +400,7 @@ namespace Torlavo.lib.Carrez
         /// distance (Mesure1) from the first, each further one at its distances from two points already
         /// placed (Mesure1 from the point of Cmb_Encombre_Mesure1Point, Mesure2 from that of
         /// Cmb_Encombre_Mesure2Point). Two places fit those: FrameCarrez_PieceEncombree asks which, the
-        /// green one (left of the line from the first point to the second) or the blue one. Measures
+        /// green one (right of the line from the first point to the second, as drawn) or the blue one. Measures
         /// that no place fits add nothing. The surface is then worked out again.
         /// </summary>
         public void Btn_Encombre_Mesure_Valider__Click()
