@@ -1,4 +1,3 @@
-using Torlavo.Fonctions;
 using Torlavo.OutilsADP.Common.BDD.Controlleur;
 using System.Collections.Generic;
 using System.Linq;

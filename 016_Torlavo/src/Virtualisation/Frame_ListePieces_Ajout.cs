@@ -1,0 +1,10 @@
+// The room-adding window of the room list: not in the repository. Only its type is used
+// (Mdl_Frame_ListePieces.FormulaireAjout), so it is a plain empty form.
+using System.Windows.Forms;
+
+namespace Torlavo.Virtualisation
+{
+    public class Frame_ListePieces_Ajout : Form
+    {
+    }
+}
