@@ -169,7 +169,6 @@ internal static class Mdl_Erreur_Detrompeur { }
 internal static class Mdl_Identification { }
 internal static class Modulte_GeneriqueFonctions { }
 namespace LorbeNex { internal static class Gestion_BD { } }
-namespace Torlavo.BoiteOutils { internal static class C_Logging { } }
 namespace Torlavo.Controles { internal static class Tools { } }
 namespace Torlavo.Fonction_Communes { internal static class Fonction_Commune { } }
 namespace Torlavo.VariableGlobals { internal static class Modulte_Liste_Des_Variables_Globales { } }

@@ -20,6 +20,7 @@ public abstract partial class Liste_DPE_Photo
 
     [MethodImpl(MethodImplOptions.NoInlining)]
     protected Liste_DPE_Photo(string nomTable) {
+        this.nomTable = nomTable;
     }
     [MethodImpl(MethodImplOptions.NoInlining)]
      private void CreerListeInterne() {
@@ -61,6 +62,7 @@ public abstract partial class Liste_DPE_Photo
         [MethodImpl(MethodImplOptions.NoInlining)]
         set
         {
+            listeInterne = value;
         }
     }
 
@@ -78,6 +80,7 @@ public abstract partial class Liste_DPE_Photo
         [MethodImpl(MethodImplOptions.NoInlining)]
         set
         {
+            listeInterne = value;
         }
     }
 
@@ -117,12 +120,13 @@ public partial class Liste_DPE_Pathologies_Photo : Liste_DPE_Photo
         [MethodImpl(MethodImplOptions.NoInlining)]
         get
         {
-            return null;
+            return _Instance;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         set
         {
+            _Instance = value;
         }
     }
 }
@@ -141,12 +145,13 @@ public partial class Liste_DPE_Observations_Photo : Liste_DPE_Photo
         [MethodImpl(MethodImplOptions.NoInlining)]
         get
         {
-            return null;
+            return _Instance;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         set
         {
+            _Instance = value;
         }
     }
 }

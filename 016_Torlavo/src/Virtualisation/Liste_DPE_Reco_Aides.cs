@@ -46,12 +46,15 @@ public class Liste_DPE_Reco_Aides
         [MethodImpl(MethodImplOptions.NoInlining)]
         get
         {
-            return null;
+            if (_DPE_Reco_Aides == null)
+                Creer_Liste_DPE_Reco_Aides();
+            return _DPE_Reco_Aides;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         set
         {
+            _DPE_Reco_Aides = value;
         }
     }
 
@@ -63,12 +66,13 @@ public class Liste_DPE_Reco_Aides
         [MethodImpl(MethodImplOptions.NoInlining)]
         get
         {
-            return null;
+            return _DPE_Reco_Aides;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         set
         {
+            _DPE_Reco_Aides = value;
         }
     }
 }
