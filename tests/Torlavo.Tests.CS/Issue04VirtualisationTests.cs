@@ -191,5 +191,31 @@ namespace Torlavo.Tests.Part016
             Assert.Null(new C_DPE_Type_transaction { nom_donnee = C_DPE_Autres_Type_transaction_Nom.Code }.nom_donnee_to_txt());
             Assert.Equal("duplex", new C_DPE_Habitation { type = C_DPE_Habitation_Type.Duplex }.Type_to_txt());
         }
+    
+
+        [Fact]
+        public void The_postal_code_lookup_and_the_towns_lists_read_the_common_base()
+        {
+            string baseCommun = Path.Combine(Path.GetTempPath(), "t016cp_" + Guid.NewGuid().ToString("N") + ".db");
+            string schema = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Fonction_Communes", "BDD", "Commun_SQLite.sql"));
+            using (var connexion = new SQLiteConnection("Data Source=" + baseCommun))
+            {
+                connexion.Open();
+                new SQLiteCommand(schema + "INSERT INTO liste_commune_cp VALUES ('69001', 'Lyon 1er', 'france', ''), ('69001', 'Caluire', 'france', ''), ('1000', 'Bruxelles', 'belgium', '');"
+                    + "INSERT INTO pour_general_cp (id, nom_ville, nom, tbase, HH_hiverJ_maisonInt_maisonBasse_appInt_appBas, DH_hiverJ_maisonInt_maisonBasse_appInt_appBas, Cdeg_ref_hive_maisonInt_maisonBasse_appInt_appBas, valeurcirconebh, valeurcirconeh, valeurcirconemh, valeurcirconemt, valeurcirconet)"
+                    + " VALUES (7, 'LYON', 'Lyon', '-10', '2,5', '1', '1', '', '', '', '', '');"
+                    + "CREATE TABLE DPE_Reco_Aides (ref TEXT, montant TEXT, Resume_BugVB TEXT, aidelocale TEXT); INSERT INTO DPE_Reco_Aides VALUES ('A1', '500', 'Isolation', 'non');", connexion).ExecuteNonQuery();
+            }
+            Fonctions_BDD.OU.Chemin_Base_Commun = baseCommun;
+            // A French code gives its towns in order; a code unknown in the country is searched in every country.
+            Assert.Equal(new[] { "Caluire", "Lyon 1er" }, Mdl_Diag_Codep.Retourne_ville_fonction_CP(" 69001", "France"));
+            Assert.Equal(new[] { "Bruxelles" }, Mdl_Diag_Codep.Retourne_ville_fonction_CP("1000", "France"));
+            Liste_General_CP_FR.General_CP = null;
+            var ville = Assert.Single(Liste_General_CP_FR.General_CP);
+            Assert.Equal(new object[] { "cp7", "LYON", -10.0, "2.5" }, new object[] { ville.Champ, ville.Nom, ville.Tbase, ville.HH_hiverJ_maisonInt_maisonBasse_appInt_appBas });
+            Liste_DPE_Reco_Aides.DPE_Reco_Aides = null;
+            Assert.Equal("Isolation", Assert.Single(Liste_DPE_Reco_Aides.DPE_Reco_Aides).Resume_BugVB);
+            Assert.Equal("LOCATAIRE", Mdl_Traduction_Type_DO_Destinataire.Conversion_Champs_Type_DO(" Locataire "));
+        }
     }
 }

@@ -31,12 +31,13 @@ public class C_DPE_Reco_Aides : ICloneable
         [MethodImpl(MethodImplOptions.NoInlining)]
         get
         {
-            return null;
+            return _ref;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         set
         {
+            _ref = value;
         }
     }
 
@@ -45,12 +46,13 @@ public class C_DPE_Reco_Aides : ICloneable
         [MethodImpl(MethodImplOptions.NoInlining)]
         get
         {
-            return null;
+            return _montant;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         set
         {
+            _montant = value;
         }
     }
 
@@ -59,12 +61,13 @@ public class C_DPE_Reco_Aides : ICloneable
         [MethodImpl(MethodImplOptions.NoInlining)]
         get
         {
-            return null;
+            return _resume;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         set
         {
+            _resume = value;
         }
     }
 
@@ -73,12 +76,13 @@ public class C_DPE_Reco_Aides : ICloneable
         [MethodImpl(MethodImplOptions.NoInlining)]
         get
         {
-            return null;
+            return _aidelocale;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         set
         {
+            _aidelocale = value;
         }
     }
 

@@ -102,9 +102,9 @@ namespace Torlavo.Virtualisation
                     _liste_bdd_villes.Add(_cp);
                 }
 
+                dataReader.Close();
                 // The stored state stays connected if disconnecting fails.
                 data_connexion = DB_Deconnexion((SQLiteConnection)cmd.Connection) ? ado_connexion.fermer : ado_connexion.connecter;
-                dataReader.Close();
             }
         }
 
