@@ -217,5 +217,23 @@ namespace Torlavo.Tests.Part016
             Assert.Equal("Isolation", Assert.Single(Liste_DPE_Reco_Aides.DPE_Reco_Aides).Resume_BugVB);
             Assert.Equal("LOCATAIRE", Mdl_Traduction_Type_DO_Destinataire.Conversion_Champs_Type_DO(" Locataire "));
         }
+    
+
+        [Fact]
+        public void The_lists_of_the_query_object_and_of_the_internal_base_read_the_MySQL_reference_server()
+        {
+            Sql_MySQL("DROP TABLE IF EXISTS Rapport_Case_Dpe; CREATE TABLE Rapport_Case_Dpe (caseid VARCHAR(20), variable VARCHAR(40)); INSERT INTO Rapport_Case_Dpe VALUES ('C1', 'chauffage');"
+                + "DROP TABLE IF EXISTS interfaces_empoussierement_operateur_nomevenement; CREATE TABLE interfaces_empoussierement_operateur_nomevenement (ref_parties VARCHAR(10), NomParties VARCHAR(40));"
+                + "INSERT INTO interfaces_empoussierement_operateur_nomevenement VALUES ('E2', 'Sciage'), ('E1', ' Perçage\t');"
+                + "DROP TABLE IF EXISTS ROBIEN_criteres; CREATE TABLE ROBIEN_criteres (ref VARCHAR(10), Criteres VARCHAR(40)); INSERT INTO ROBIEN_criteres VALUES ('R1', 'Surface habitable');");
+            Liste_Donnees_Cases_a_cocher.Creer_Donnees_Cases_a_cocher();
+            var cases = Assert.Single(Liste_Donnees_Cases_a_cocher.Donnees_Cases_a_cocher);
+            Assert.Equal("C1:chauffage", cases.caseid + ":" + cases.variable);
+            // Rows come sorted by name and cleaned of blanks and control characters.
+            Liste_Empoussierement_Operateur_NomEvenement.Creer_Liste_Empoussierement_Operateur_NomEvenement();
+            Assert.Equal(new[] { "E1:Perçage", "E2:Sciage" }, Liste_Empoussierement_Operateur_NomEvenement.Empoussierement_Operateur_NomEvenement.Select(e => e.ref_parties + ":" + e.NomParties));
+            Liste_ROBIEN_criteres.Creer_ROBIEN_criteres();
+            Assert.Equal("Surface habitable", Assert.Single(Liste_ROBIEN_criteres.ROBIEN_criteres).Criteres);
+        }
     }
 }
