@@ -37,5 +37,7 @@ namespace Torlavo.Fonction_Communes
         /// </summary>
         public static C_Langue_Logiciel Langue_Programme = C_Langue_Logiciel.Francais;
         public static C_Pays_Logiciel Pays_Programme = C_Pays_Logiciel.France;
+        /// <summary>The key of the program's language (0 French, 1 English, 2 Spanish).</summary>
+        public static int KEY_LANGUE => (int)Langue_Programme;
     }
 }
