@@ -235,5 +235,19 @@ namespace Torlavo.Tests.Part016
             Liste_ROBIEN_criteres.Creer_ROBIEN_criteres();
             Assert.Equal("Surface habitable", Assert.Single(Liste_ROBIEN_criteres.ROBIEN_criteres).Criteres);
         }
+    
+
+        [Fact]
+        public void The_room_list_finds_a_room_by_its_key_and_keeps_the_number_given_to_a_room()
+        {
+            var pieces = new List<C_General_Pieces_Toutes> { new C_General_Pieces_Toutes { ClefComposant = "P1", Local = "Cuisine" }, new C_General_Pieces_Toutes { ClefComposant = "P2", Local = "Salon" } };
+            Assert.Equal("Salon", Mdl_Frame_ListePieces.Recuperer_PiceceFromClef(pieces, "P2").Local);
+            Assert.Null(Mdl_Frame_ListePieces.Recuperer_PiceceFromClef(pieces, "P9"));
+            Mdl_Frame_ListePieces.Collection_Piece_Et_Numero.Clear();
+            Mdl_Frame_ListePieces.Attribuer_NumeroFromPiece_Collection_Piece_Et_Numero("Chambre", "2");
+            Mdl_Frame_ListePieces.Attribuer_NumeroFromPiece_Collection_Piece_Et_Numero("Chambre", "3");
+            Assert.Equal(3, Mdl_Frame_ListePieces.Recuperer_NumeroFromPiece_Collection_Piece_Et_Numero("Chambre"));
+            Assert.Equal(0, Mdl_Frame_ListePieces.Recuperer_NumeroFromPiece_Collection_Piece_Et_Numero("Bureau"));
+        }
     }
 }

@@ -112,26 +112,34 @@ namespace Torlavo.Virtualisation
         }
 
         /// <summary>
-        /// Returns null for every key, so callers must handle a missing room without relying on a
-        /// match.
+        /// The room of the list whose key is given; null when none has it.
         /// </summary>
         internal static C_General_Pieces_Toutes Recuperer_PiceceFromClef(List<C_General_Pieces_Toutes> TableauBrut, string ClefComposant)
         {
-            return null;
+            return TableauBrut?.Find(p => p.ClefComposant == ClefComposant);
         }
         /// <summary>
-        /// Returns 0 for any room name, including one never passed to the assigning method.
+        /// The number last given to a room name; 0 for a room never given one.
         /// </summary>
         internal static int Recuperer_NumeroFromPiece_Collection_Piece_Et_Numero(string _piece)
         {
-            return 0;
+            Piece_Et_Numero piece = Collection_Piece_Et_Numero.Find(p => p.Struct_Piece == _piece);
+            return piece == null ? 0 : piece.Struct_NumeroPiece;
         }
 
         /// <summary>
-        /// Stores nothing, so a later lookup of the same room still yields 0.
+        /// Gives a room name its number (0 when the text is not a number), so that a later lookup
+        /// of the same room yields it.
         /// </summary>
         internal static void Attribuer_NumeroFromPiece_Collection_Piece_Et_Numero(string _piece, string _numero)
         {
+            int numero;
+            int.TryParse(_numero, out numero);
+            Piece_Et_Numero piece = Collection_Piece_Et_Numero.Find(p => p.Struct_Piece == _piece);
+            if (piece == null)
+                Collection_Piece_Et_Numero.Add(new Piece_Et_Numero { Struct_Piece = _piece, Struct_NumeroPiece = numero });
+            else
+                piece.Struct_NumeroPiece = numero;
         }
     }
 
