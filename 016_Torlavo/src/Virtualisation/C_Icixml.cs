@@ -28,6 +28,15 @@ namespace Torlavo.Virtualisation
 
     public static class C_Langue_Textes
     {
+        /// <summary>The texts of the dossier-number and base-migration windows (the same in every language: no translation table ships).</summary>
+        extension(C_Langues_Logiciel.C_Langue_Logiciel langue)
+        {
+            public string btnchanger_num => "Générer un numéro";
+            public string Ctc_lbl_nouveau_num_dossier => "Nouveau numéro de dossier";
+            public string Ctc_lbl_nouveau_num_dossier_attention => "Attention : le dossier changera de numéro";
+            public string lbl_traduction1 => "Migration de la base vers SQLite en cours";
+        }
+
         /// <summary>The texts of a control of a window in the language (index 1: its text); null when there is no translation.</summary>
         public static string[] GetArray(this C_Langues_Logiciel.C_Langue_Logiciel langue, string fenetre, string controle, string filtre) => null;
     }

@@ -8,6 +8,7 @@ namespace Torlavo.Virtualisation
         private string _Dossier_ID;
         private string _Dossier_NDossier;
         public string Temp_var_pour_changement_num_dossier;
+        private Torlavo.Fonction_Communes.C_Langues_Logiciel.C_Langue_Logiciel __Langue;
 
         /// <summary>
         /// Keeps the case id and the current case number for this dialog's handlers.

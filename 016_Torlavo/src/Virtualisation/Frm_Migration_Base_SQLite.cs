@@ -7,6 +7,9 @@ namespace Torlavo.Virtualisation
 {
     public partial class Frm_Migration_Base_SQLite : global::System.Windows.Forms.Form
     {
+        private string m_chemin_database;
+        private Torlavo.Fonction_Communes.C_Langues_Logiciel.C_Langue_Logiciel __Langue;
+
         public Frm_Migration_Base_SQLite(string _chemin_database)
         {
             m_chemin_database = _chemin_database;
