@@ -11,6 +11,15 @@ namespace Torlavo.Virtualisation
     /// </summary>
     public class C_Z_HomeInspection_Criteres
     {
+        public C_Z_HomeInspection_Criteres() { }
+        /// <summary>A technical criterion of the lists, by its name and description.</summary>
+        public C_Z_HomeInspection_Criteres(string __Nom_Criteres, string __Description)
+        {
+            Nom_Criteres = __Nom_Criteres;
+            Description = __Description;
+        }
+        /// <summary>The criterion's name, as the lists sort it.</summary>
+        public string Nom => Nom_Criteres;
         public string ClefComposant { get => _ClefComposant; set => _ClefComposant = value; }
         public string ClefComposant_Section { get => _ClefComposant_Section; set => _ClefComposant_Section = value; }
         public string Nom_Criteres { get => _Nom_Criteres; set => _Nom_Criteres = value; }
