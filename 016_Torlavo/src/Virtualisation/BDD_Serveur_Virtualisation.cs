@@ -25,7 +25,7 @@ namespace Torlavo.Virtualisation
     }
 
     /// <summary>One connection to the reference server.</summary>
-    public class C_Connexion_BDD
+    public partial class C_Connexion_BDD
     {
         public en_type_base Type_base = en_type_base.BDD_TorlaVo;
 
@@ -57,6 +57,25 @@ namespace Torlavo.Virtualisation
                     Mdl_Debug.Message_erreur(ex.Message, ex);
                 return false;
             }
+        }
+    }
+
+    public partial class C_Connexion_BDD
+    {
+        /// <summary>
+        /// Writes the picture of a column of the first row that Code_MySql.Sql selects to a file: the column holds the
+        /// picture itself (bytes) or the path of its file.
+        /// </summary>
+        public void GetAllDataToBMP(object controle, bool afficher_erreur, string colonne, string fichier)
+        {
+            DataTable table = TableBDD(afficher_erreur);
+            if (table.Rows.Count == 0 || table.Rows[0][colonne] == DBNull.Value)
+                return;
+            object valeur = table.Rows[0][colonne];
+            if (valeur is byte[] octets)
+                File.WriteAllBytes(fichier, octets);
+            else if (File.Exists(Convert.ToString(valeur)) && Path.GetFullPath(Convert.ToString(valeur)) != Path.GetFullPath(fichier))
+                File.Copy(Convert.ToString(valeur), fichier, true);
         }
     }
 
@@ -103,6 +122,12 @@ namespace Torlavo.Virtualisation
     {
         /// <summary>The work folder (its Modele folder holds the models): the program's data folder.</summary>
         public static readonly C_Repertoire_Logiciel RepertoireTravaux = new C_Repertoire_Logiciel(() => Mdp_Environnement_Logiciel.Ref_Variables_programme.Repertoire_Programme_Diag);
+
+        /// <summary>The program's folder (where the sketch pictures are kept).</summary>
+        public static readonly C_Repertoire_Logiciel RepertoireLogiciel = new C_Repertoire_Logiciel(() => System.Windows.Forms.Application.StartupPath);
+
+        /// <summary>The folder of the record cards' files: the program's data folder.</summary>
+        public static readonly C_Repertoire_Logiciel RepertoireFiches = new C_Repertoire_Logiciel(() => Mdp_Environnement_Logiciel.Ref_Variables_programme.Repertoire_Programme_Diag);
     }
 
     /// <summary>Fixed texts of the asbestos lists.</summary>

@@ -26,7 +26,11 @@ namespace Torlavo.Virtualisation
 		Image_General = 6,
 		Image_PbEau = 8,
 		Image_Hand,
-		Image_divers = -1
+		Image_divers = -1,
+		// The markers that 016's sketch list skips (no image): none, an inserted image, the list's XML file.
+		Aucun = -2,
+		Insere = -3,
+		Type_fichier_XML_TorlaVo = -4
 	}
 
 	public enum C_DPE_Autres_Type_transaction_Nom
