@@ -191,5 +191,63 @@ namespace Torlavo.Tests.Part016
             Assert.Null(new C_DPE_Type_transaction { nom_donnee = C_DPE_Autres_Type_transaction_Nom.Code }.nom_donnee_to_txt());
             Assert.Equal("duplex", new C_DPE_Habitation { type = C_DPE_Habitation_Type.Duplex }.Type_to_txt());
         }
+    
+
+        [Fact]
+        public void The_postal_code_lookup_and_the_towns_lists_read_the_common_base()
+        {
+            string baseCommun = Path.Combine(Path.GetTempPath(), "t016cp_" + Guid.NewGuid().ToString("N") + ".db");
+            string schema = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Fonction_Communes", "BDD", "Commun_SQLite.sql"));
+            using (var connexion = new SQLiteConnection("Data Source=" + baseCommun))
+            {
+                connexion.Open();
+                new SQLiteCommand(schema + "INSERT INTO liste_commune_cp VALUES ('69001', 'Lyon 1er', 'france', ''), ('69001', 'Caluire', 'france', ''), ('1000', 'Bruxelles', 'belgium', '');"
+                    + "INSERT INTO pour_general_cp (id, nom_ville, nom, tbase, HH_hiverJ_maisonInt_maisonBasse_appInt_appBas, DH_hiverJ_maisonInt_maisonBasse_appInt_appBas, Cdeg_ref_hive_maisonInt_maisonBasse_appInt_appBas, valeurcirconebh, valeurcirconeh, valeurcirconemh, valeurcirconemt, valeurcirconet)"
+                    + " VALUES (7, 'LYON', 'Lyon', '-10', '2,5', '1', '1', '', '', '', '', '');"
+                    + "CREATE TABLE DPE_Reco_Aides (ref TEXT, montant TEXT, Resume_BugVB TEXT, aidelocale TEXT); INSERT INTO DPE_Reco_Aides VALUES ('A1', '500', 'Isolation', 'non');", connexion).ExecuteNonQuery();
+            }
+            Fonctions_BDD.OU.Chemin_Base_Commun = baseCommun;
+            // A French code gives its towns in order; a code unknown in the country is searched in every country.
+            Assert.Equal(new[] { "Caluire", "Lyon 1er" }, Mdl_Diag_Codep.Retourne_ville_fonction_CP(" 69001", "France"));
+            Assert.Equal(new[] { "Bruxelles" }, Mdl_Diag_Codep.Retourne_ville_fonction_CP("1000", "France"));
+            Liste_General_CP_FR.General_CP = null;
+            var ville = Assert.Single(Liste_General_CP_FR.General_CP);
+            Assert.Equal(new object[] { "cp7", "LYON", -10.0, "2.5" }, new object[] { ville.Champ, ville.Nom, ville.Tbase, ville.HH_hiverJ_maisonInt_maisonBasse_appInt_appBas });
+            Liste_DPE_Reco_Aides.DPE_Reco_Aides = null;
+            Assert.Equal("Isolation", Assert.Single(Liste_DPE_Reco_Aides.DPE_Reco_Aides).Resume_BugVB);
+            Assert.Equal("LOCATAIRE", Mdl_Traduction_Type_DO_Destinataire.Conversion_Champs_Type_DO(" Locataire "));
+        }
+    
+
+        [Fact]
+        public void The_lists_of_the_query_object_and_of_the_internal_base_read_the_MySQL_reference_server()
+        {
+            Sql_MySQL("DROP TABLE IF EXISTS Rapport_Case_Dpe; CREATE TABLE Rapport_Case_Dpe (caseid VARCHAR(20), variable VARCHAR(40)); INSERT INTO Rapport_Case_Dpe VALUES ('C1', 'chauffage');"
+                + "DROP TABLE IF EXISTS interfaces_empoussierement_operateur_nomevenement; CREATE TABLE interfaces_empoussierement_operateur_nomevenement (ref_parties VARCHAR(10), NomParties VARCHAR(40));"
+                + "INSERT INTO interfaces_empoussierement_operateur_nomevenement VALUES ('E2', 'Sciage'), ('E1', ' Perçage\t');"
+                + "DROP TABLE IF EXISTS ROBIEN_criteres; CREATE TABLE ROBIEN_criteres (ref VARCHAR(10), Criteres VARCHAR(40)); INSERT INTO ROBIEN_criteres VALUES ('R1', 'Surface habitable');");
+            Liste_Donnees_Cases_a_cocher.Creer_Donnees_Cases_a_cocher();
+            var cases = Assert.Single(Liste_Donnees_Cases_a_cocher.Donnees_Cases_a_cocher);
+            Assert.Equal("C1:chauffage", cases.caseid + ":" + cases.variable);
+            // Rows come sorted by name and cleaned of blanks and control characters.
+            Liste_Empoussierement_Operateur_NomEvenement.Creer_Liste_Empoussierement_Operateur_NomEvenement();
+            Assert.Equal(new[] { "E1:Perçage", "E2:Sciage" }, Liste_Empoussierement_Operateur_NomEvenement.Empoussierement_Operateur_NomEvenement.Select(e => e.ref_parties + ":" + e.NomParties));
+            Liste_ROBIEN_criteres.Creer_ROBIEN_criteres();
+            Assert.Equal("Surface habitable", Assert.Single(Liste_ROBIEN_criteres.ROBIEN_criteres).Criteres);
+        }
+    
+
+        [Fact]
+        public void The_room_list_finds_a_room_by_its_key_and_keeps_the_number_given_to_a_room()
+        {
+            var pieces = new List<C_General_Pieces_Toutes> { new C_General_Pieces_Toutes { ClefComposant = "P1", Local = "Cuisine" }, new C_General_Pieces_Toutes { ClefComposant = "P2", Local = "Salon" } };
+            Assert.Equal("Salon", Mdl_Frame_ListePieces.Recuperer_PiceceFromClef(pieces, "P2").Local);
+            Assert.Null(Mdl_Frame_ListePieces.Recuperer_PiceceFromClef(pieces, "P9"));
+            Mdl_Frame_ListePieces.Collection_Piece_Et_Numero.Clear();
+            Mdl_Frame_ListePieces.Attribuer_NumeroFromPiece_Collection_Piece_Et_Numero("Chambre", "2");
+            Mdl_Frame_ListePieces.Attribuer_NumeroFromPiece_Collection_Piece_Et_Numero("Chambre", "3");
+            Assert.Equal(3, Mdl_Frame_ListePieces.Recuperer_NumeroFromPiece_Collection_Piece_Et_Numero("Chambre"));
+            Assert.Equal(0, Mdl_Frame_ListePieces.Recuperer_NumeroFromPiece_Collection_Piece_Et_Numero("Bureau"));
+        }
     }
 }

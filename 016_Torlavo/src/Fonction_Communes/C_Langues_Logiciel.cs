@@ -62,5 +62,7 @@ namespace Torlavo.Fonction_Communes
             public string Supprimer_Texte_Bouton => "Supprimer texte bouton";
             public string Entrez_un_text => "Entrez un texte";
         }
+        /// <summary>The key of the program's language (0 French, 1 English, 2 Spanish).</summary>
+        public static int KEY_LANGUE => (int)Langue_Programme;
     }
 }
