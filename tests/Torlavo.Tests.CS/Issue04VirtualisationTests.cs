@@ -249,5 +249,23 @@ namespace Torlavo.Tests.Part016
             Assert.Equal(3, Mdl_Frame_ListePieces.Recuperer_NumeroFromPiece_Collection_Piece_Et_Numero("Chambre"));
             Assert.Equal(0, Mdl_Frame_ListePieces.Recuperer_NumeroFromPiece_Collection_Piece_Et_Numero("Bureau"));
         }
+
+        [Fact]
+        public void A_DPE_costing_gives_its_components_and_lots_and_finds_a_lot_without_its_type_of_works()
+        {
+            string xml = "<Chiffrage xmlns='urn:fr:ademe:names:dpe:arrete_3_cl_23_v8_20211001'><ListeComposants>"
+                + "<Composant Code='rcB16_MenuCodeLot01'><Type>rcBRG16_TITRE_TABLEAU_LES_LOTS_DE_TRAVAUX</Type><Prix>12.5</Prix><PrixMax>0</PrixMax><Coef>0.2</Coef><Total>250</Total></Composant>"
+                + "<Composant Code='C2'><Type>rcBRG16_TITRE_TABLEAU_LES_LOTS_DE_TRAVAUX</Type><Prix>8</Prix><Coef>1</Coef><Total>80</Total><TypeTravaux>Isolation</TypeTravaux></Composant>"
+                + "</ListeComposants><TravauxMontantsCategories><Categorie Famille='1'><NomCategorie>Murs</NomCategorie><Montant>1500,50</Montant></Categorie></TravauxMontantsCategories></Chiffrage>";
+            var lignes = C_DPE2020_Detail_Chiffrage.Get_List_composant(xml, true);
+            Assert.Equal(new[] { "rcB16_MenuCodeLot01:12,5", "C2:8", "Murs:" }, lignes.Select(l => l.Designation + ":" + l.Prix));
+            Assert.Equal("12,5", lignes[0].PrixMax_PrixSiZero());
+            Assert.Equal(xml, lignes[0].xmltxt);
+            Assert.Equal("LOT_ISOLEMENT:1500.50", lignes[2].Type + ":" + lignes[2].Total);
+            // The first lot has no type of works; a costing that cannot be read misses none.
+            Assert.True(C_DPE2020_Detail_Chiffrage.IsTypeTravauxManquant(xml));
+            Assert.Equal("rcB16_MenuCodeLot01", Mdl_C_Detail_Chiffrage.GetComposantTypetravauxManquant(xml, ""));
+            Assert.False(C_DPE2020_Detail_Chiffrage.IsTypeTravauxManquant(""));
+        }
     }
 }

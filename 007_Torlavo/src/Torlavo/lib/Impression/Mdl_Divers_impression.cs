@@ -66,6 +66,12 @@ namespace Torlavo.lib.Impression
         }
 
         /// <summary>
+        /// The kind of break that Tblxxx99_Spacing reads from a text, one a code of C_Tbl99_Code_Break
+        /// (written: no part declared it).
+        /// </summary>
+        internal enum C_type_Break { No, Ligne, Page, Spacexx }
+
+        /// <summary>
         /// Extraire_civilite, Civilite_saisie and Supprimer_civilite all work on the salutation
         /// title of a name or header string.
         /// </summary>
