@@ -72,5 +72,18 @@ namespace Torlavo.Virtualisation
         public String NumTelOperateur { get { return _NumTelOperateur; } set { _NumTelOperateur = value; } }
         public String PhotoOperateur { get { return _PhotoOperateur; } set { _PhotoOperateur = value; } }
 
+        // The names under which the diagnostician choice of the DPE regeneration (Frm_RegenerationDPE_SelDiag) reads an operator.
+        public int ID { get; set; }
+        public String Date_debut { get; set; }
+        public String Nom { get { return NomOperateur; } set { NomOperateur = value; } }
+        public String Libelle_Demarches { get { return TypePrestation; } set { TypePrestation = value; } }
+        public String Service_certificateur { get { return SocieteCertification; } set { SocieteCertification = value; } }
+        public String Num_certificat { get { return NumeroCertification; } set { NumeroCertification = value; } }
+        public String Signature { get { return SignatureOperateur; } set { SignatureOperateur = value; } }
+        public String Date_obtention { get { return Date_ObtentionCertification; } set { Date_ObtentionCertification = value; } }
+        public String Attestation { get { return Certification; } set { Certification = value; } }
+        public String Num_tel { get { return NumTelOperateur; } set { NumTelOperateur = value; } }
+        public String ImageBase64 { get { return PhotoOperateur; } set { PhotoOperateur = value; } }
+
     }
 }
