@@ -6,7 +6,7 @@ namespace Torlavo.Fonction_Communes
     /// Describes one optional add-on module. Several setters fall back on Module_Module_url or
     /// Module_Module_chemin, so set those paths before the dependent properties.
     /// </summary>
-    public  class C_modules_Supplementaire
+    public  partial class C_modules_Supplementaire
     {
 		
         public  string  Source;

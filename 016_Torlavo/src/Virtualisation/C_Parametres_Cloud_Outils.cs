@@ -16,6 +16,19 @@ namespace Torlavo.Virtualisation
         internal static string CheminDossierLocal => Mdp_Environnement_Logiciel.Ref_Variables_programme.Repertoire_Programme_Diag ?? "";
 
         internal const string Fichier_Ini_Local = "Parametres_logiciel.ini";
+
+        /// <summary>The invoice in hand, whose dossier and establishment an external module is run on (Frm_Modif_Missions_Suppl_Liste).</summary>
+        internal static readonly C_E_Facture E_Facture = new C_E_Facture();
+
+        /// <summary>The number of the user of the program.</summary>
+        internal static int User_id;
+    }
+
+    /// <summary>The invoice in hand: the numbers of its dossier and of its establishment.</summary>
+    internal class C_E_Facture
+    {
+        internal long _Ptr_E_dossier;
+        internal long _Ptr_E_etablissement;
     }
 
     internal class C_Traduction_Chaines

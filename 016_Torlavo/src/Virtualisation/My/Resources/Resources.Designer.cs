@@ -82,6 +82,13 @@ namespace Torlavo.Virtualisation.My.Resources {
             }
         }
         
+        public static global::System.Drawing.Bitmap Valide {
+            get {
+                object obj = ResourceManager.GetObject("Valide", resourceCulture);
+                return ((global::System.Drawing.Bitmap)(obj));
+            }
+        }
+
         public static global::System.Drawing.Bitmap Parametres {
             get {
                 object obj = ResourceManager.GetObject("Parametres", resourceCulture);
