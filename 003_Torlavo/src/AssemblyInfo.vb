@@ -7,3 +7,5 @@ Imports System.Runtime.CompilerServices
 ' 010's ClassEmail sends through MsOutlook's ClassMsOutlook and FormMAPI; 002's address book uses ClassMsOutlook.
 <Assembly: InternalsVisibleTo("TorlavoMsOutlook010")>
 <Assembly: InternalsVisibleTo("TorlavoContacts002")>
+' 016.b's Mdl_Clavier holds the keyboards of Fonction_LDiag, two of which (Frm_Clavier, Frm_Clavier_US) are 003's Friend classes.
+<Assembly: InternalsVisibleTo("Torlavo016.b")>

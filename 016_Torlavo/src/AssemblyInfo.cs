@@ -4,3 +4,5 @@ using System.Runtime.CompilerServices;
 [assembly: InternalsVisibleTo("Torlavo.Tests.CS")]
 // 003 (VB) builds on 016's copies of the common windows it names (the Spanish keyboard of Mdl_Clavier…).
 [assembly: InternalsVisibleTo("Torlavo003")]
+// 016.b's Mdl_Clavier holds the Spanish keyboard, internal here.
+[assembly: InternalsVisibleTo("Torlavo016.b")]
