@@ -249,5 +249,28 @@ namespace Torlavo.Tests.Part016
             Assert.Equal(3, Mdl_Frame_ListePieces.Recuperer_NumeroFromPiece_Collection_Piece_Et_Numero("Chambre"));
             Assert.Equal(0, Mdl_Frame_ListePieces.Recuperer_NumeroFromPiece_Collection_Piece_Et_Numero("Bureau"));
         }
+
+        [Fact]
+        public void The_additional_missions_list_runs_the_module_chosen_on_the_invoice_in_hand_with_its_configuration()
+        {
+            string dossier = Path.Combine(Path.GetTempPath(), "t016m_" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(dossier);
+            string module = Path.Combine(dossier, "Module_Ext.sh"), sortie = Path.Combine(dossier, "args.txt");
+            File.WriteAllText(module, "#!/bin/sh\necho \"$@\" > '" + sortie + "'\n");
+            File.WriteAllText(module + ".config", "cfg");
+            System.Diagnostics.Process.Start("chmod", "+x " + module).WaitForExit();
+            Variables.E_Facture._Ptr_E_dossier = 42; Variables.E_Facture._Ptr_E_etablissement = 7; Variables.User_id = 3;
+            var modules = new Torlavo.Fonction_Communes.C_modules_Supplementaire();
+            modules.ListeModule.Add(new Torlavo.Fonction_Communes.C_modules_Supplementaire._CModuleInfosSuppl { Id = module, Libelle = "Module" });
+            using (var liste = new Frm_Modif_Missions_Suppl_Liste { _C_modules_Supplementaire = modules })
+            {
+                var prive = System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance;
+                typeof(Frm_Modif_Missions_Suppl_Liste).GetMethod("Actualiser_DTGV", prive).Invoke(liste, null);
+                Assert.Equal(module, liste.DTGV_Liste.Rows[0].Cells["DTGV_Liste_Source"].Value);
+                typeof(Frm_Modif_Missions_Suppl_Liste).GetMethod("DTGV_Liste_CellClick", prive)
+                    .Invoke(liste, new object[] { liste.DTGV_Liste, new System.Windows.Forms.DataGridViewCellEventArgs(4, 0) });
+            }
+            Assert.Equal("42 7 3 cfg", File.ReadAllText(sortie).Trim());
+        }
     }
 }

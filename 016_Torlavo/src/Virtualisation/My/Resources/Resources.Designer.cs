@@ -82,10 +82,10 @@ namespace Torlavo.Virtualisation.My.Resources {
             }
         }
         
+        // The mark of a module of the additional missions' list: the picture is not in the sources, a blank placeholder.
         public static global::System.Drawing.Bitmap Valide {
             get {
-                object obj = ResourceManager.GetObject("Valide", resourceCulture);
-                return ((global::System.Drawing.Bitmap)(obj));
+                return new global::System.Drawing.Bitmap(16, 16);
             }
         }
 
