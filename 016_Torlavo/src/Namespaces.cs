@@ -14,8 +14,6 @@ namespace Input_Conflit_Dossier { }
 namespace Interop.DAO { }
 namespace LicIA_UI { }
 namespace Light { }
-namespace Logiciel.C_Base.Defines { }
-namespace Logiciel.C_Base.Fonctions { }
 namespace LorbeNex { }
 namespace LorbeNex.DPE_2006 { }
 namespace LorbeNex.Diagnostic_Technique { }
@@ -176,6 +174,5 @@ namespace Torlavo.Virtualisation { internal static class Accueil { } }
 namespace Torlavo.Virtualisation { internal static class Form_Envoie_MSI { } }
 namespace Torlavo.Virtualisation { internal static class Mdl_CREP_Catalogues { } }
 namespace Torlavo.Virtualisation { internal static class volume_Famille_Carrez { } }
-namespace Torlavo.Virtualisation.Globale { internal static class Variables_locales { } }
 namespace Torlavo.Virtualisation.Virtualisation_2012 { internal static class Divers_DPE2012 { } }
 namespace Torlavo.Virtualisation.Virtualisation_2012 { internal static class Variables_DPE2012 { } }

@@ -272,5 +272,26 @@ namespace Torlavo.Tests.Part016
             }
             Assert.Equal("42 7 3 cfg", File.ReadAllText(sortie).Trim());
         }
+
+        [Fact]
+        public void The_exchange_zone_window_lists_the_zones_and_the_one_chosen_names_the_base_to_connect_to()
+        {
+            Torlavo.Virtualisation.Globale.Variables_locales.ReturnListe_ZE = new List<Logiciel.C_Base.Defines.C_ZECHANGE>
+            {
+                new Logiciel.C_Base.Defines.C_ZECHANGE { ZE = "ze_nord", ZE_LIB = "Nord", ZE_MDP = "n", ZE_ACTIVE = true },
+                new Logiciel.C_Base.Defines.C_ZECHANGE { ZE = "ze_sud", ZE_LIB = "Sud", ZE_MDP = "s" },
+            };
+            using (var fenetre = new Frm_ChangerZone(false))
+            {
+                var prive = System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance;
+                typeof(System.Windows.Forms.Form).GetMethod("OnLoad", prive).Invoke(fenetre, new object[] { EventArgs.Empty });
+                Assert.Equal(new object[] { "Active", "À activer" }, fenetre.DTGV_Zone_Echange.Rows.Cast<System.Windows.Forms.DataGridViewRow>()
+                    .Where(r => !r.IsNewRow).Select(r => r.Cells["DTGV_Zone_Echange_Active"].Value));
+                fenetre.DTGV_Zone_Echange.CurrentCell = fenetre.DTGV_Zone_Echange.Rows[1].Cells[0];
+                typeof(Frm_ChangerZone).GetMethod("OnClickButton", prive).Invoke(fenetre, new object[] { null, EventArgs.Empty });
+            }
+            Assert.Equal("Sud", Torlavo.Virtualisation.Globale.Variables_locales.Config_Nom_ZE);
+            Assert.Equal("ze_sud", Constantes.BDSchema);
+        }
     }
 }

@@ -36,6 +36,7 @@ namespace Torlavo.Virtualisation
         {
             Mode_Import = _Mode_Import;
             InitializeComponent();
+            Load += OnLoadFrameChangerZone;
         }
 
         public void Traduction(C_Langue_Logiciel _Langue)
@@ -64,6 +65,7 @@ namespace Torlavo.Virtualisation
         }
         private void LoadResources()
         {
+            MAJ_DTGV_Zone_Echange();
         }
 
         private void MAJ_DTGV_Zone_Echange()

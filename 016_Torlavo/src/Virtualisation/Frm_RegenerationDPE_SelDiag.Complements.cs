@@ -16,7 +16,7 @@ namespace Torlavo.Virtualisation
     }
 
     /// <summary>Values of the current session.</summary>
-    internal static class Constantes
+    internal static partial class Constantes
     {
         /// <summary>The operator number (C_Informations_operateurs.ID) of the user of the program.</summary>
         internal static int ID_Utilisateur;
