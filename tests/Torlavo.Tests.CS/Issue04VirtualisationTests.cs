@@ -267,5 +267,49 @@ namespace Torlavo.Tests.Part016
             Assert.Equal("rcB16_MenuCodeLot01", Mdl_C_Detail_Chiffrage.GetComposantTypetravauxManquant(xml, ""));
             Assert.False(C_DPE2020_Detail_Chiffrage.IsTypeTravauxManquant(""));
         }
+
+        [Fact]
+        public void The_additional_missions_list_runs_the_module_chosen_on_the_invoice_in_hand_with_its_configuration()
+        {
+            string dossier = Path.Combine(Path.GetTempPath(), "t016m_" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(dossier);
+            string module = Path.Combine(dossier, "Module_Ext.sh"), sortie = Path.Combine(dossier, "args.txt");
+            File.WriteAllText(module, "#!/bin/sh\necho \"$@\" > '" + sortie + "'\n");
+            File.WriteAllText(module + ".config", "cfg");
+            System.Diagnostics.Process.Start("chmod", "+x " + module).WaitForExit();
+            Variables.E_Facture._Ptr_E_dossier = 42; Variables.E_Facture._Ptr_E_etablissement = 7; Variables.User_id = 3;
+            var modules = new Torlavo.Fonction_Communes.C_modules_Supplementaire();
+            modules.ListeModule.Add(new Torlavo.Fonction_Communes.C_modules_Supplementaire._CModuleInfosSuppl { Id = module, Libelle = "Module" });
+            using (var liste = new Frm_Modif_Missions_Suppl_Liste { _C_modules_Supplementaire = modules })
+            {
+                var prive = System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance;
+                typeof(Frm_Modif_Missions_Suppl_Liste).GetMethod("Actualiser_DTGV", prive).Invoke(liste, null);
+                Assert.Equal(module, liste.DTGV_Liste.Rows[0].Cells["DTGV_Liste_Source"].Value);
+                typeof(Frm_Modif_Missions_Suppl_Liste).GetMethod("DTGV_Liste_CellClick", prive)
+                    .Invoke(liste, new object[] { liste.DTGV_Liste, new System.Windows.Forms.DataGridViewCellEventArgs(4, 0) });
+            }
+            Assert.Equal("42 7 3 cfg", File.ReadAllText(sortie).Trim());
+        }
+
+        [Fact]
+        public void The_exchange_zone_window_lists_the_zones_and_the_one_chosen_names_the_base_to_connect_to()
+        {
+            Torlavo.Virtualisation.Globale.Variables_locales.ReturnListe_ZE = new List<Logiciel.C_Base.Defines.C_ZECHANGE>
+            {
+                new Logiciel.C_Base.Defines.C_ZECHANGE { ZE = "ze_nord", ZE_LIB = "Nord", ZE_MDP = "n", ZE_ACTIVE = true },
+                new Logiciel.C_Base.Defines.C_ZECHANGE { ZE = "ze_sud", ZE_LIB = "Sud", ZE_MDP = "s" },
+            };
+            using (var fenetre = new Frm_ChangerZone(false))
+            {
+                var prive = System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance;
+                typeof(System.Windows.Forms.Form).GetMethod("OnLoad", prive).Invoke(fenetre, new object[] { EventArgs.Empty });
+                Assert.Equal(new object[] { "Active", "À activer" }, fenetre.DTGV_Zone_Echange.Rows.Cast<System.Windows.Forms.DataGridViewRow>()
+                    .Where(r => !r.IsNewRow).Select(r => r.Cells["DTGV_Zone_Echange_Active"].Value));
+                fenetre.DTGV_Zone_Echange.CurrentCell = fenetre.DTGV_Zone_Echange.Rows[1].Cells[0];
+                typeof(Frm_ChangerZone).GetMethod("OnClickButton", prive).Invoke(fenetre, new object[] { null, EventArgs.Empty });
+            }
+            Assert.Equal("Sud", Torlavo.Virtualisation.Globale.Variables_locales.Config_Nom_ZE);
+            Assert.Equal("ze_sud", Constantes.BDSchema);
+        }
     }
 }

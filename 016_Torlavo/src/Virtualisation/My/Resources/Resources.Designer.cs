@@ -82,6 +82,13 @@ namespace Torlavo.Virtualisation.My.Resources {
             }
         }
         
+        // The mark of a module of the additional missions' list: the picture is not in the sources, a blank placeholder.
+        public static global::System.Drawing.Bitmap Valide {
+            get {
+                return new global::System.Drawing.Bitmap(16, 16);
+            }
+        }
+
         public static global::System.Drawing.Bitmap Parametres {
             get {
                 object obj = ResourceManager.GetObject("Parametres", resourceCulture);
