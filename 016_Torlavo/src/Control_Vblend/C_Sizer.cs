@@ -69,7 +69,12 @@ namespace Torlavo.Control_Vblend
         public C_Sizer(Control conteneur, bool Ajuste_Polices = false, bool Forcer_Resize = false)
         {
             conteneur.Resize += (sender, e) => DoResize(conteneur, Ajuste_Polices, 1, Forcer_Resize);
+            _ResizeControls = () => DoResize(conteneur, Ajuste_Polices, 1, Forcer_Resize);
         }
+
+        /// <summary>Resizes the window's controls now (003's FrmGestion_Colonnes_DTGV).</summary>
+        private readonly Action _ResizeControls;
+        public void ResizeControls() => _ResizeControls?.Invoke();
 
         /// <summary>Records the children of the container (geometry and font size), recursively.</summary>
         public void ControleSizer_Ajouter_Controle_WidthHeight(Control conteneur)

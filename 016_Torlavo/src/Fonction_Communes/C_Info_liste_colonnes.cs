@@ -89,6 +89,10 @@ namespace Torlavo.Fonction_Communes
         }
         /// <summary>Whether the column is among those shown (003's FrameParam_Liste_Colonnes saves it).</summary>
         public enum_Etat_selection Selectionne { get; set; }
+        /// <summary>The grid's column, its width and whether it is shown (003's column managers of a grid).</summary>
+        public System.Windows.Forms.DataGridViewColumn Colonne { get; set; }
+        public int Largeur { get; set; }
+        public bool Visible { get; set; } = true;
         #endregion
 
 

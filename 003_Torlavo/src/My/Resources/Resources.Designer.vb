@@ -465,5 +465,11 @@ Namespace Fonction_LDiag.My.Resources
                 Return CType(Global.Torlavo.My.Resources.Resources.ResourceManager.GetObject("icône_LMC_2018"), System.Drawing.Icon)
             End Get
         End Property
+
+        Friend ReadOnly Property Icone_Time_Start() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Icone_Time_Start"), System.Drawing.Bitmap)
+            End Get
+        End Property
     End Module
 End Namespace
