@@ -442,6 +442,11 @@ Namespace My.Resources
                 Return CType(obj, System.Drawing.Icon)
             End Get
         End Property
+        Friend ReadOnly Property Icone_Time_Start() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Icone_Time_Start", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
     End Module
 
     ''' <summary>The images that the keyboard's designer asks of My.Resources.Image2, kept in the same resources.</summary>
@@ -463,12 +468,6 @@ Namespace Fonction_LDiag.My.Resources
         Friend ReadOnly Property icône_LMC_2018() As System.Drawing.Icon
             Get
                 Return CType(Global.Torlavo.My.Resources.Resources.ResourceManager.GetObject("icône_LMC_2018"), System.Drawing.Icon)
-            End Get
-        End Property
-
-        Friend ReadOnly Property Icone_Time_Start() As System.Drawing.Bitmap
-            Get
-                Return CType(ResourceManager.GetObject("Icone_Time_Start"), System.Drawing.Bitmap)
             End Get
         End Property
     End Module
