@@ -299,4 +299,70 @@ Public Class Issue07Tests
         End Try
     End Sub
 
+    ' The columns of a list: a saved layout is applied to the grid, the column window drops one, and the layout it
+    ' hands back, applied to the grid of the next start, shows the same columns with their widths.
+    <Fact>
+    Public Sub Les_colonnes_choisies_sont_enregistrees_puis_appliquees_a_la_grille()
+        Dim grille As Func(Of DataGridView) = Function()
+                                                  Dim g As New DataGridView
+                                                  For Each titre As String In {"N°", "Date", "Lieu", "Client"}
+                                                      g.Columns.Add(titre, titre)
+                                                  Next
+                                                  Return g
+                                              End Function
+        Dim liste As DataGridView = grille()
+        Dim disposition As String = "0¤N°¤60¤1§1¤Date¤90¤1§3¤Client¤120¤1§"
+        C_Gestion_Colonnes_DTGV.DTGV_Modifier_Affichage_Colonnes(liste, disposition, New List(Of String))
+        Assert.False(liste.Columns(2).Visible)
+        Assert.Equal(120, liste.Columns(3).Width)
+
+        DTGV_Utilise.Dtg_listing = liste
+        Dim toutes As Dictionary(Of String, Torlavo.Fonction_Communes.C_Info_liste_colonnes) = liste.Columns.Cast(Of DataGridViewColumn)().ToDictionary(
+            Function(c) c.Index.ToString(), Function(c) New Torlavo.Fonction_Communes.C_Info_liste_colonnes With {.index = c.Index.ToString(), .Colonne = c})
+        Pendant(Of FrmGestion_Colonnes_DTGV)(Sub(fenetre)
+                                                  Assert.Equal(3, fenetre.Dtgv_Toutes.Rows.Count)
+                                                  fenetre.Dtgv_Actuel.ClearSelection()
+                                                  fenetre.Dtgv_Actuel.Rows(1).Selected = True
+                                                  fenetre.Btn_effacer.PerformClick()
+                                                  fenetre.Btn_enregistrer.PerformClick()
+                                              End Sub)
+        Ouvrir_Fenetre_Liste_Colonnes(disposition, toutes)
+        Assert.Equal("0¤N°¤60¤1§3¤Client¤120¤1§", disposition)
+        Assert.False(liste.Columns(1).Visible)
+
+        Dim suivante As DataGridView = grille()
+        C_Gestion_Colonnes_DTGV.Actualiser_Largeur_Colonne_fn_charger(suivante, disposition)
+        Assert.Equal({True, False, False, True}, suivante.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.Visible).ToArray())
+        Assert.Equal(60, suivante.Columns(0).Width)
+    End Sub
+
+    ' The cloud options: what is ticked and validated, and this computer set as the billing one, are kept once the
+    ' options window closes, and shown again on the next opening.
+    <Fact>
+    Public Sub Les_options_du_cloud_validees_sont_gardees_a_la_fermeture()
+        Mdl_Options_Cloud.Class_Params_Enc = Nothing
+        Dim ouvrir As Action(Of Action(Of Frm_Options_Synchronisation_Cloud)) =
+            Sub(agir)
+                Pendant(Of Frm_Options_Synchronisation_Cloud)(Sub(fenetre)
+                                                                   agir(fenetre)
+                                                                   fenetre.MdiParent.Close()
+                                                               End Sub)
+                Using options As New Frm_Param_Options
+                    options.ShowDialog()
+                End Using
+                Mdl_Options_Cloud.Class_Params_Enc = Nothing
+            End Sub
+        ouvrir(Sub(fenetre)
+                   Assert.False(fenetre.Chk_Syncro_Dossiers_Stats.Checked)
+                   fenetre.Chk_Syncro_Dossiers_Stats.Checked = True
+                   fenetre.Btn_EtatDossier_Valider_cases.PerformClick()
+                   fenetre.Btn_Definir_ce_poste.PerformClick()
+               End Sub)
+        ouvrir(Sub(fenetre)
+                   Assert.True(fenetre.Chk_Syncro_Dossiers_Stats.Checked)
+                   Assert.Equal(New Torlavo.Fonction_Communes.C_Chiffrement().Get_Cle_du_poste(), fenetre.InfoPosteFacturationMaster.Text)
+               End Sub)
+        Assert.True(File.Exists(Path.Combine(dossier, "Parametres", "Options_Cloud.xml")))
+    End Sub
+
 End Class
