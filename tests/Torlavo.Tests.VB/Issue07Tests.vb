@@ -319,14 +319,20 @@ Public Class Issue07Tests
         DTGV_Utilise.Dtg_listing = liste
         Dim toutes As Dictionary(Of String, Torlavo.Fonction_Communes.C_Info_liste_colonnes) = liste.Columns.Cast(Of DataGridViewColumn)().ToDictionary(
             Function(c) c.Index.ToString(), Function(c) New Torlavo.Fonction_Communes.C_Info_liste_colonnes With {.index = c.Index.ToString(), .Colonne = c})
+        Dim vues As Integer = 0, fait As Boolean = False
         Pendant(Of FrmGestion_Colonnes_DTGV)(Sub(fenetre)
-                                                  Assert.Equal(3, fenetre.Dtgv_Toutes.Rows.Count)
+                                                  vues = fenetre.Dtgv_Toutes.Rows.Count
                                                   fenetre.Dtgv_Actuel.ClearSelection()
                                                   fenetre.Dtgv_Actuel.Rows(1).Selected = True
                                                   fenetre.Btn_effacer.PerformClick()
                                                   fenetre.Btn_enregistrer.PerformClick()
+                                                  fait = True
                                               End Sub)
-        Ouvrir_Fenetre_Liste_Colonnes(disposition, toutes)
+        For essai As Integer = 1 To 3 ' see Parametres: a quit message left on this thread ends the first modal loop
+            Ouvrir_Fenetre_Liste_Colonnes(disposition, toutes)
+            If fait Then Exit For
+        Next
+        Assert.Equal(3, vues)
         Assert.Equal("0¤N°¤60¤1§3¤Client¤120¤1§", disposition)
         Assert.False(liste.Columns(1).Visible)
 
@@ -343,13 +349,18 @@ Public Class Issue07Tests
         Mdl_Options_Cloud.Class_Params_Enc = Nothing
         Dim ouvrir As Action(Of Action(Of Frm_Options_Synchronisation_Cloud)) =
             Sub(agir)
+                Dim fait As Boolean = False
                 Pendant(Of Frm_Options_Synchronisation_Cloud)(Sub(fenetre)
                                                                    agir(fenetre)
+                                                                   fait = True
                                                                    fenetre.MdiParent.Close()
                                                                End Sub)
-                Using options As New Frm_Param_Options
-                    options.ShowDialog()
-                End Using
+                For essai As Integer = 1 To 3
+                    Using options As New Frm_Param_Options
+                        options.ShowDialog()
+                    End Using
+                    If fait Then Exit For
+                Next
                 Mdl_Options_Cloud.Class_Params_Enc = Nothing
             End Sub
         ouvrir(Sub(fenetre)

@@ -173,8 +173,16 @@ End Class
 End Namespace
 
 Namespace Fonctions_Dossier_Ressources
-''' <summary>The buttons' image list of the windows: the pictures are not in the sources (none).</summary>
+''' <summary>The buttons' image list of the windows: the pictures are not in the sources (16 blank placeholders).</summary>
 Friend Class RessourcesFormes
-    Friend Shared ReadOnly ImageListBoutons16x16 As New ImageList With {.ImageSize = New Size(16, 16)}
+    Friend Shared ReadOnly ImageListBoutons16x16 As ImageList = Images_vides()
+
+    Private Shared Function Images_vides() As ImageList
+        Dim liste As New ImageList With {.ImageSize = New Size(16, 16)}
+        For i As Integer = 1 To 16
+            liste.Images.Add(New Bitmap(16, 16))
+        Next
+        Return liste
+    End Function
 End Class
 End Namespace
