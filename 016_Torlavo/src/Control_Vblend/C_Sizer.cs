@@ -68,8 +68,8 @@ namespace Torlavo.Control_Vblend
         /// </summary>
         public C_Sizer(Control conteneur, bool Ajuste_Polices = false, bool Forcer_Resize = false)
         {
-            conteneur.Resize += (sender, e) => DoResize(conteneur, Ajuste_Polices, 1, Forcer_Resize);
             _ResizeControls = () => DoResize(conteneur, Ajuste_Polices, 1, Forcer_Resize);
+            conteneur.Resize += (sender, e) => _ResizeControls();
         }
 
         /// <summary>Resizes the window's controls now (003's FrmGestion_Colonnes_DTGV).</summary>
