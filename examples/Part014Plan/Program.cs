@@ -1,9 +1,11 @@
 // Example: a plan of one room (outer walls, an inner wall, a line and the room's Carrez surface)
 // drawn from its shapes by part 014's drawing engine, its layers saved as PNG images in the folder
-// given (default: the current folder); "carrez" also draws the Carrez surface.
+// given (default: the current folder); "carrez" also draws the Carrez surface. "mainlevee" and
+// "encombree" open the Carrez tool instead (Carrez.cs).
 using System;
 using System.Drawing;
 using System.IO;
+using System.Linq;
 using Torlavo.Logiciel_Dessin;
 
 internal static class Program
@@ -20,6 +22,8 @@ internal static class Program
 
     private static int Main(string[] args)
     {
+        if (args.Length > 0 && args[0] == "mainlevee") return Carrez.Main_Levee(args.Skip(1).ToArray());
+        if (args.Length > 0 && args[0] == "encombree") return Carrez.Encombree(args.Skip(1).ToArray());
         string dossier = args.Length > 0 && args[0] != "carrez" ? args[0] : ".";
         bool carrez = Array.IndexOf(args, "carrez") >= 0;
 

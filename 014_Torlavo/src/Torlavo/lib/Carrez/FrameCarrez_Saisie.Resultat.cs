@@ -16,10 +16,16 @@ namespace Torlavo.lib.Carrez
             _Restultat_Longeur = 0d;
         }
 
-        /// <summary>The form is put away; a dialog returns to its caller.</summary>
+        /// <summary>
+        /// The form is put away; a dialog returns to its caller through its result (under Mono, a dialog
+        /// ended by hiding it leaves its caller's window disabled).
+        /// </summary>
         private void Destroy_This_Frame()
         {
-            Hide();
+            if (Modal)
+                DialogResult = DialogResult.OK;
+            else
+                Hide();
         }
     }
 }
