@@ -1,4 +1,5 @@
 Imports System.Runtime.CompilerServices
 
-' The VB test project reaches the description frames, which are Friend.
+' The VB test project and the example Part011Description reach the description frames, which are Friend.
 <Assembly: InternalsVisibleTo("Torlavo.Tests.VB")>
+<Assembly: InternalsVisibleTo("Part011Description")>

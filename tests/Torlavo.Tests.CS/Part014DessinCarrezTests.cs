@@ -253,16 +253,22 @@ namespace Torlavo.Tests.Part014
         [Fact]
         public void The_Carrez_surface_of_a_room_is_computed_from_the_lengths_entered()
         {
-            // A room drawn by hand, then measured: four walls and the diagonal AC.
-            var outil = Contour(10, 10, 110, 10, 110, 90, 10, 90);
-            var grille = outil.DTGV_Triangulation_Longueurs;
-            Assert.Equal(new[] { "AB", "BC", "CD", "DA" }, grille.Rows.Cast<DataGridViewRow>().Take(4).Select(r => (string)r.Cells[0].Value));
-            Assert.Equal(5, grille.RowCount);
-            string[] mesures = { "4", "3", "4", "3", "5" };
-            for (int i = 0; i < 5; i++)
-                Saisir(outil, i, mesures[i]);
-            Assert.Equal(12d.ToString("0.00"), outil.Txt_Triangulation_Surface.Text);
-            Assert.False(outil.Lbl_Triangulation_en_Erreur.Visible);
+            // A room drawn by hand, then measured: four walls and a diagonal, in the tool's window.
+            using (var fenetre = new Form())
+            {
+                fenetre.Show();
+                var outil = Contour(10, 10, 110, 10, 110, 90, 10, 90);
+                var grille = outil.DTGV_Triangulation_Longueurs;
+                Assert.Equal(new[] { "AB", "BC", "CD", "DA" }, grille.Rows.Cast<DataGridViewRow>().Take(4).Select(r => (string)r.Cells[0].Value));
+                Assert.Equal(5, grille.RowCount);
+                string[] mesures = { "4", "3", "4", "3", "5" };
+                for (int i = 0; i < 5; i++)
+                    Saisir(outil, i, mesures[i]);
+                Assert.Equal(12d.ToString("0.00"), outil.Txt_Triangulation_Surface.Text);
+                Assert.False(outil.Lbl_Triangulation_en_Erreur.Visible);
+                // The keypad gone, the window takes input again.
+                Assert.True(fenetre.Enabled);
+            }
         }
 
         [Fact]
