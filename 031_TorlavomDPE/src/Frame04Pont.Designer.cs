@@ -24,6 +24,54 @@ namespace Torlavo.mDPE
         [System.Diagnostics.DebuggerStepThrough()]
         private void InitializeComponent()
         {
+            // The designer code is not in the repository: the plainest form of the controls that the
+            // screen's code uses, the eight rows of the thermal-bridge results and the windows' grid.
+            _VTabControl1 = new VIBlend.WinForms.Controls.vTabControl { Name = "VTabControl1", Location = new System.Drawing.Point(0, 0), Size = new System.Drawing.Size(800, 450), Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right };
+            _VTabPageDefinition = new VIBlend.WinForms.Controls.vTabPage { Name = "VTabPageDefinition", Text = "Définition" };
+            _VTabPageMenuiseries = new VIBlend.WinForms.Controls.vTabPage { Name = "VTabPageMenuiseries", Text = "Menuiseries" };
+            _VTabPageCommentaires = new VIBlend.WinForms.Controls.vTabPage { Name = "VTabPageCommentaires", Text = "Commentaires" };
+            _Composants = new System.Windows.Forms.DataGridViewTextBoxColumn { Name = "Composants", HeaderText = "Composants", ReadOnly = true, Width = 300 };
+            _DTGVPonts_thermiques = new System.Windows.Forms.DataGridView { Name = "DTGVPonts_thermiques", Dock = System.Windows.Forms.DockStyle.Fill, AllowUserToAddRows = false, RowHeadersVisible = false };
+            _DTGVPonts_thermiques.Columns.AddRange(_Composants, new System.Windows.Forms.DataGridViewTextBoxColumn { Name = "Valeur", HeaderText = "Valeur", Width = 150 });
+            foreach (string ligne in new[] { "Linéaire (m)", "Plancher bas - Mur (W/K)", "Plancher intermédiaire lourd - Mur (W/K)", "Plancher haut lourd - Mur (W/K)", "Refend - Mur (W/K)", "Menuiserie - Mur (W/K)", "Déperdition (W/K)", "PSI (W/(m.K))" })
+                _DTGVPonts_thermiques.Rows.Add(ligne, null);
+            _DTGV_Menuiserie_Nom = new System.Windows.Forms.DataGridViewTextBoxColumn { Name = "DTGV_Menuiserie_Nom", HeaderText = "Menuiserie", Width = 200 };
+            _DTGV_Menuiserie_Lineaire = new System.Windows.Forms.DataGridViewTextBoxColumn { Name = "DTGV_Menuiserie_Lineaire", HeaderText = "Linéaire" };
+            _DTGV_Menuiserie_PSI = new System.Windows.Forms.DataGridViewTextBoxColumn { Name = "DTGV_Menuiserie_PSI", HeaderText = "PSI" };
+            _DTGV_Menuiserie_Coeffb = new System.Windows.Forms.DataGridViewTextBoxColumn { Name = "DTGV_Menuiserie_Coeffb", HeaderText = "b" };
+            _DTGV_Menuiserie_Résultat = new System.Windows.Forms.DataGridViewTextBoxColumn { Name = "DTGV_Menuiserie_Résultat", HeaderText = "Résultat" };
+            _DTGV_Menuiserie_Paroie = new System.Windows.Forms.DataGridViewTextBoxColumn { Name = "DTGV_Menuiserie_Paroie", HeaderText = "Paroi" };
+            _DTGV_Menuiserie = new System.Windows.Forms.DataGridView { Name = "DTGV_Menuiserie", Dock = System.Windows.Forms.DockStyle.Fill, AllowUserToAddRows = false, RowHeadersVisible = false };
+            // The rows are made with a first empty cell before the name: a narrow first column.
+            _DTGV_Menuiserie.Columns.AddRange(new System.Windows.Forms.DataGridViewTextBoxColumn { Name = "DTGV_Menuiserie_Selection", HeaderText = "", Width = 20 }, _DTGV_Menuiserie_Nom, _DTGV_Menuiserie_Lineaire, _DTGV_Menuiserie_PSI, _DTGV_Menuiserie_Coeffb, _DTGV_Menuiserie_Résultat, _DTGV_Menuiserie_Paroie);
+            _Txt_Descriptif_Composants = new System.Windows.Forms.TextBox { Name = "Txt_Descriptif_Composants", Multiline = true, Location = new System.Drawing.Point(10, 10), Size = new System.Drawing.Size(500, 120) };
+            _Txt_Descriptif_ADEME = new System.Windows.Forms.TextBox { Name = "Txt_Descriptif_ADEME", Multiline = true, Location = new System.Drawing.Point(10, 140), Size = new System.Drawing.Size(500, 120) };
+            _Btn_Txt_Descriptif_Composants = new VIBlend.WinForms.Controls.vButton { Name = "Btn_Txt_Descriptif_Composants", Text = "Commentaires", Location = new System.Drawing.Point(520, 10), Size = new System.Drawing.Size(120, 25) };
+            _Txt_nom_photo = new System.Windows.Forms.TextBox { Name = "Txt_nom_photo", Location = new System.Drawing.Point(10, 270), Size = new System.Drawing.Size(360, 20) };
+            _btn_lier_photo = new VIBlend.WinForms.Controls.vButton { Name = "btn_lier_photo", Text = "Lier une photo", Location = new System.Drawing.Point(380, 268), Size = new System.Drawing.Size(120, 25) };
+            _PictureBox1 = new System.Windows.Forms.PictureBox { Name = "PictureBox1", Location = new System.Drawing.Point(520, 140), Size = new System.Drawing.Size(200, 150) };
+            _TextBox1 = new System.Windows.Forms.TextBox { Name = "TextBox1", ReadOnly = true, Location = new System.Drawing.Point(10, 460), Size = new System.Drawing.Size(40, 20) };
+            _TextBox2 = new System.Windows.Forms.TextBox { Name = "TextBox2", Visible = false };
+            _Btn_importation_Lineaire_murs = new VIBlend.WinForms.Controls.vButton { Name = "Btn_importation_Lineaire_murs", Text = "Linéaires des murs", Location = new System.Drawing.Point(60, 458), Size = new System.Drawing.Size(140, 25) };
+            _Btnvalider = new VIBlend.WinForms.Controls.vButton { Name = "Btnvalider", Text = "Valider", Location = new System.Drawing.Point(350, 445), Size = new System.Drawing.Size(100, 30) };
+            SuspendLayout();
+
+            _VTabPageDefinition.Controls.Add(_DTGVPonts_thermiques);
+            _VTabPageMenuiseries.Controls.Add(_DTGV_Menuiserie);
+            _VTabPageCommentaires.Controls.AddRange(new System.Windows.Forms.Control[] { _Txt_Descriptif_Composants, _Txt_Descriptif_ADEME, _Btn_Txt_Descriptif_Composants, _Txt_nom_photo, _btn_lier_photo, _PictureBox1, _TextBox2 });
+            _VTabControl1.TabPages.Add(_VTabPageDefinition);
+            _VTabControl1.TabPages.Add(_VTabPageMenuiseries);
+            _VTabControl1.TabPages.Add(_VTabPageCommentaires);
+            Controls.AddRange(new System.Windows.Forms.Control[] { _VTabControl1, _Btnvalider, _TextBox1, _Btn_importation_Lineaire_murs });
+            _Btnvalider.Click += Btnvalider_Click;
+            _btn_lier_photo.Click += btn_lier_photo_Click;
+            _Btn_Txt_Descriptif_Composants.Click += btn_commentaires;
+            _Btn_importation_Lineaire_murs.Click += Btn_importation_Lineaire_murs_Click;
+            Resize += Frame04Pont_Resize;
+            Name = "Frame04Pont";
+            Text = "Ponts thermiques";
+            ClientSize = new System.Drawing.Size(800, 600);
+            ResumeLayout(false);
         }
         private System.Windows.Forms.DataGridView _DTGVPonts_thermiques;
 

@@ -5,7 +5,8 @@ namespace Torlavo.mDPE
 {
     // The designer part of FrameDPE is not in the repository: this is its plainest form, the
     // window with its main tabs (management, building, recommendations, detailed results), the
-    // grid of the building's components and the result tab with the energy and CO2 labels.
+    // grid of the building's components, the button of the thermal bridges and the result tab with
+    // the energy and CO2 labels.
     internal partial class FrameDPE
     {
         private void InitializeComponent()
@@ -24,10 +25,12 @@ namespace Torlavo.mDPE
             _VTabResultatsPageResultats = new vTabPage { Name = "VTabResultatsPageResultats", Text = "Résultats" };
             _PictureEnergie_resume = new PictureBox { Name = "PictureEnergie_resume", Dock = DockStyle.Left, Width = 300 };
             _PictureCO2_resume = new PictureBox { Name = "PictureCO2_resume", Dock = DockStyle.Fill };
+            btnPont = new vButton { Name = "btnPont", Text = "Ponts thermiques", Dock = DockStyle.Top };
             SuspendLayout();
 
             _Grp_composants_batiment.Controls.Add(_DTGVComposantDPE);
             _VTabPageParamBati.Controls.Add(_Grp_composants_batiment);
+            _VTabPageParamBati.Controls.Add(btnPont);
             _VTabResultatsPageEtiquettes.Controls.Add(_PictureCO2_resume);
             _VTabResultatsPageEtiquettes.Controls.Add(_PictureEnergie_resume);
             _VTabResultats.TabPages.Add(_VTabResultatsPageEtiquettes);

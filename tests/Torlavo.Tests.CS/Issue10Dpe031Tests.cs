@@ -134,6 +134,28 @@ namespace Torlavo.Tests.DPE031
         }
 
         [Fact]
+        public void The_thermal_bridge_screen_opened_from_the_DPE_window_computes_and_saves_the_PSI()
+        {
+            Configuration.Data = new DonneesComposants();
+            Configuration.Tables("Composants")["PT1"] = new TableComposant { Clef = "PT1", Type = Configuration.Type_Dessin, Type_Elem = Configuration.Type_Pont };
+            // plancher bas 12.5 m · 0.39, refend 10 m · 0.73 at 50 %, menuiserie 20.5 m · 0.38
+            foreach (string[] j in new[] { new[] { "1", "12.5", "0.39", "" }, new[] { "4", "10", "0,73", "50" }, new[] { "5", "20.5", "0.38", "" } })
+                Configuration.Data.PontsThermiques.Add(new C_Z_DPE_2020_PontThermiquesManuels { ClefComposant = "PT1", enum_type_liaison_id = j[0], Lineaire = j[1], Psi = j[2], Pourcentage = j[3] });
+            var dpe = new FrameDPE();
+            dpe.Show();
+            ((VIBlend.WinForms.Controls.vTabPage)dpe.btnPont.Parent).Active = true;
+            dpe.btnPont.PerformClick();
+            Frame04Pont f = Application.OpenForms.OfType<Frame04Pont>().Single();
+            double[] lignes = f.DTGVPonts_thermiques.Rows.Cast<DataGridViewRow>().Select(r => double.Parse((string)r.Cells[1].Value)).ToArray();
+            Assert.Equal(new[] { 43, 4.875, 0, 0, 3.65, 7.79, 16.315, 0.379 }, lignes);
+            f.Btnvalider.PerformClick();
+            TableComposant enregistre = Configuration.Data.ListeComposantsSaisis.Single();
+            Assert.Equal(0.379, enregistre.ListeChamps[TableComposant.Champs.T_PSI].Valeur);
+            Assert.False(f.Visible);
+            dpe.Close();
+        }
+
+        [Fact]
         public void The_height_dialog_weights_the_heights_of_the_rooms_by_their_surfaces()
         {
             var f = new Frame00CalculHSP();
