@@ -230,6 +230,10 @@ namespace RalsaLin.PDF.Core
     private int PrevFontFileIdx;
     private string PrevFontTypeFace;
     private int PrevFontCharSet;
+    // The PDF being written: iTextSharp (package iTextSharp.LGPLv2.Core) writes the file's objects.
+    private iTextSharp.text.Document PdfOut;
+    private iTextSharp.text.pdf.PdfWriter PdfOutWriter;
+    private System.IO.MemoryStream PdfOutData;
 
     /// <summary>
     /// The base constructor runs first. CommonInit then runs on the fully constructed base, so any
@@ -613,19 +617,26 @@ namespace RalsaLin.PDF.Core
     }
 
     public bool PdcStartDoc(string OutputFile)
-    { return true; }
+    {
+        OutFile = OutputFile;
+        PdfOutData = new System.IO.MemoryStream();
+        PdfOut = new iTextSharp.text.Document();
+        PdfOutWriter = iTextSharp.text.pdf.PdfWriter.GetInstance(PdfOut, PdfOutData);
+        TotalFonts = 0;
+        return true;
+    }
     public bool PdcAddRadioRec(int left, int right, int top, int bottom)
     { return true; }
     public bool PdcNewTEDoc()
     { return true; }
     public bool PdcEndDoc()
-    { return true; }
+    { return PdcEndDoc(false, out _, false, out _); }
     /// <summary>
     /// C# requires every out parameter to be assigned before return, so the buffer is set on every
     /// path, even when no data is produced.
     /// </summary>
     public bool PdcEndDoc(out byte[] buffer)
-    { buffer = null; return true; }
+    { return PdcEndDoc(true, out buffer, false, out _); }
     /// <summary>
     /// The string buffer, like the byte overload, must be assigned on every return path because it
     /// is an out parameter.
@@ -637,11 +648,27 @@ namespace RalsaLin.PDF.Core
     /// set. This lets callers that want only one kind of output ignore the other.
     /// </summary>
     internal bool PdcEndDoc(bool DoOutBytes, out byte[] OutBytes, bool DoOutStr, out string OutStr)
-    { OutBytes = null; OutStr = null; return true; }
+    {
+        OutBytes = null; OutStr = null;
+        if (PdfOut == null || !PdfOut.IsOpen()) return false;   // no page was started
+        PdfOut.Close();
+        byte[] data = PdfOutData.ToArray();
+        if (DoOutBytes) OutBytes = data;
+        if (DoOutStr) OutStr = System.Text.Encoding.GetEncoding(28591).GetString(data);
+        if (!string.IsNullOrEmpty(OutFile)) System.IO.File.WriteAllBytes(OutFile, data);
+        return true;
+    }
     private bool InsertSignature()
     { return true; }
+    /// <summary>Starts a page of the given size in points (1/72 inch).</summary>
     public bool PdcStartPage(int width, int height)
-    { return true; }
+    {
+        PageWidth = width; PageHeight = height;
+        PdfOut.SetPageSize(new iTextSharp.text.Rectangle(width, height));
+        if (!PdfOut.IsOpen()) PdfOut.Open();
+        else PdfOut.NewPage();
+        return true;
+    }
     public bool PdcEndPage()
     { return true; }
     public bool PdcSetHlinkBase(string BaseUrl)
@@ -691,16 +718,41 @@ namespace RalsaLin.PDF.Core
     internal float ReadFloat(IntPtr ptr)
     { return (Single)0.0; }
     internal IntPtr IntPtrOffset(IntPtr ptr, int offset)
-    { return IntPtr.Zero; }
+    { return new IntPtr(ptr.ToInt64() + offset); }
     internal bool PreProcess(bool UsableInPath)
     { return true; }
     internal bool ApplyMatrix(Matrix xm, ref ConverterBase.OP_POINT pt)
     { return true; }
     internal bool PostProcess()
     { return (bool)true; }
+    /// <summary>
+    /// Writes the text of an EMR_EXTTEXTOUTW record (pData: the record after its 8-byte header) at its
+    /// reference point (the baseline, in points from the page's top left) in the current font (ExtFontId).
+    /// </summary>
     internal bool DoExtTextOut(EmfPlusRecordType type, int DataSize, IntPtr pData)
     {
+        var rec = (PdfContext.StrExtTextOut)System.Runtime.InteropServices.Marshal.PtrToStructure(pData, typeof(PdfContext.StrExtTextOut));
+        string text = System.Runtime.InteropServices.Marshal.PtrToStringUni(IntPtrOffset(pData, (int)rec.offString - 8), (int)rec.nChars);
+        var cb = PdfOutWriter.DirectContent;
+        cb.BeginText();
+        cb.SetFontAndSize(GetPdfBaseFont(font[ExtFontId]), -font[ExtFontId].lFont.lfHeight);
+        cb.SetTextMatrix(rec.RefPointX, PageHeight - rec.RefPointY);
+        cb.ShowText(text);
+        cb.EndText();
         return true;
+    }
+
+    /// <summary>The PDF standard font that stands for a font of the table (Times, Courier or Helvetica, bold, italic).</summary>
+    private iTextSharp.text.pdf.BaseFont GetPdfBaseFont(PdfContext.ClsPdfFont f)
+    {
+        string face = (f.typeface ?? "").ToLowerInvariant();
+        bool bold = f.lFont.lfWeight >= 700, italic = f.lFont.lfItalic != 0;
+        string name = face.Contains("times") || face.Contains("roman") || face.Contains("garamond")
+            ? (bold ? (italic ? "Times-BoldItalic" : "Times-Bold") : (italic ? "Times-Italic" : "Times-Roman"))
+            : face.Contains("courier") || face.Contains("mono")
+            ? (bold ? (italic ? "Courier-BoldOblique" : "Courier-Bold") : (italic ? "Courier-Oblique" : "Courier"))
+            : (bold ? (italic ? "Helvetica-BoldOblique" : "Helvetica-Bold") : (italic ? "Helvetica-Oblique" : "Helvetica"));
+        return iTextSharp.text.pdf.BaseFont.CreateFont(name, iTextSharp.text.pdf.BaseFont.CP1252, false);
     }
     internal int UniscribeCharacterPlacement(IntPtr hDC, UInt16[] text, int count, int[] dx, IntPtr order, int[] CaretPos, IntPtr glyphs, ref int NumGlyphs, int[] pGlyphWidth)
     {
@@ -827,10 +879,24 @@ namespace RalsaLin.PDF.Core
         return (UInt32)0;
     }
 
+    /// <summary>The index of the font in the table, added when it is not there yet.</summary>
     internal int AddToFontTable(string typeface, ConverterBase.LOGFONT lFont, bool IsUnicode, int FontFileIdx)
-    { return (int)0; }
+    {
+        int idx = FontExists(typeface, lFont, IsUnicode, FontFileIdx);
+        if (idx >= 0) return idx;
+        if (font == null || TotalFonts == font.Length) System.Array.Resize(ref font, TotalFonts + 10);
+        MaxFonts = font.Length;
+        font[TotalFonts] = new PdfContext.ClsPdfFont { typeface = typeface, lFont = lFont, IsUnicode = IsUnicode, FontFileIdx = FontFileIdx, PointSize2 = -2 * lFont.lfHeight };
+        return TotalFonts++;
+    }
+    /// <summary>The index of the font with that face, height, weight and slant in the table, or -1.</summary>
     internal int FontExists(string typeface, ConverterBase.LOGFONT lFont, bool IsUnicode, int FontFileIdx)
-    { return 0; }
+    {
+        for (int i = 0; i < TotalFonts; i++)
+            if (font[i].typeface == typeface && font[i].lFont.lfHeight == lFont.lfHeight && font[i].lFont.lfWeight == lFont.lfWeight
+                && font[i].lFont.lfItalic == lFont.lfItalic && font[i].IsUnicode == IsUnicode) return i;
+        return -1;
+    }
     internal bool CompressFontFile(int idx)
     {
         return true;
@@ -1047,7 +1113,10 @@ namespace RalsaLin.PDF.Core
     /// </summary>
     internal void GetTextExtentPoint(UInt16[] ptr, int len, out ConverterBase.SIZE size)
     {
-        size = new ConverterBase.SIZE();
+        var chars = new char[len];
+        for (int i = 0; i < len; i++) chars[i] = (char)ptr[i];
+        int height = -font[ExtFontId].lFont.lfHeight;
+        size = new ConverterBase.SIZE { cx = (int)Math.Ceiling(GetPdfBaseFont(font[ExtFontId]).GetWidthPoint(new string(chars), height)), cy = height };
     }
     internal ConverterBase.TEXTMETRIC GetTextMetric()
     {

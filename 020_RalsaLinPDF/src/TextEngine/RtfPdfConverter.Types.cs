@@ -1,7 +1,7 @@
 namespace RalsaLin.PDF.TextEngine
 {
-    // Records of the converter that no copy holds: its callers use them as field and parameter
-    // types only (the reading and writing members that would fill them are empty in this part).
+    // Records of the converter that no copy holds: most are used as field and parameter types only;
+    // StrFont and ClsLinePtr hold the script that the RTF reader fills (RtfReader.ImportRtfTextLine).
     public partial class RtfPdfConverter
     {
         internal struct StrRtfColor { }
@@ -16,7 +16,13 @@ namespace RalsaLin.PDF.TextEngine
 
         internal struct StrRtfOutGroup { }
 
-        internal struct StrFont { }
+        /// <summary>A font of the script: its face, size (twips) and styles (FontStyle bits).</summary>
+        internal struct StrFont
+        {
+            internal string TypeFace;
+            internal int TwipsSize;
+            internal int style;
+        }
 
         internal struct StrRtfTableLevel { }
 
@@ -40,6 +46,11 @@ namespace RalsaLin.PDF.TextEngine
 
         internal class ClsExp { }
 
-        internal class ClsLinePtr { }
+        /// <summary>A paragraph of the script: its pieces of text and the font id of each.</summary>
+        internal class ClsLinePtr
+        {
+            internal readonly System.Collections.Generic.List<string> text = new System.Collections.Generic.List<string>();
+            internal readonly System.Collections.Generic.List<int> font = new System.Collections.Generic.List<int>();
+        }
     }
 }

@@ -3,29 +3,31 @@ using System.Drawing;
 using System.Security.Cryptography; 
 using System.Collections.Generic; 
 using System.Runtime.CompilerServices; 
+using System.IO;
+using System.Text;
 
 
 namespace RalsaLin.PDF.TextEngine
 {
 	/// <summary>
-	/// Reads rich-text input into the document model. Every member here returns a fixed result and
-	/// does not read its arguments. Bool methods always return true. Int methods always return 0.
-	/// Methods returning a string, a byte array or an expression object always return null. Every
-	/// out parameter is set to zero, null or PaperKind.Custom before the method returns. A caller
-	/// that branches on these results therefore always takes the success path, and any string or
-	/// buffer result it gets back must be null-checked before use.
+	/// Reads rich-text input into the document model: the script (lines, one a paragraph, of text
+	/// pieces, each with a font of fonts). RtfRead and the members it runs (characters, control words,
+	/// groups, the font table, text and fonts of the pieces) read for real; the other members return a
+	/// fixed result: bool methods true, int methods 0, strings, byte arrays and expressions null, out
+	/// parameters zero, null or PaperKind.Custom.
 	/// </summary>
 	class RtfReader : ConverterBase{
+
+		internal readonly List<RtfPdfConverter.ClsLinePtr> lines = new List<RtfPdfConverter.ClsLinePtr>();
+		internal readonly List<RtfPdfConverter.StrFont> fonts = new List<RtfPdfConverter.StrFont>();
 
 		/// <summary>
 		/// NoInlining keeps each method a separate call that the JIT cannot fold into its caller,
 		/// so replacing a body changes what callers get without changing the call sites. RtfCmp
-		/// always returns 0 whatever x and y are, including null or empty strings. A caller that
-		/// treats 0 as a match will therefore find every pair of names equal, and a search driven
-		/// by it will stop at the first entry it tries.
+		/// compares two control words (0 when equal).
 		/// </summary>
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal int RtfCmp(string x, string y){return 0;} 
+		internal int RtfCmp(string x, string y){return string.CompareOrdinal(x, y);} 
 
 		/***************************************************************************/
 		// Name:       ClsTer::InsertRtfBuf
@@ -77,7 +79,24 @@ namespace RalsaLin.PDF.TextEngine
 		// Returns:   FALSE - iff error
 		/***************************************************************************/
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal bool RtfRead(int input, string InFile, string StrBuf, int BufLen){return true;} 
+		internal bool RtfRead(int input, string InFile, string StrBuf, int BufLen){
+			var rtf = new RtfPdfConverter.RtfDocument();
+			string data = input != 0 ? File.ReadAllText(InFile, Encoding.GetEncoding(1252)) : StrBuf.Substring(0, Math.Min(BufLen, StrBuf.Length));
+			rtf.buf = data.ToCharArray(); rtf.BufLen = rtf.buf.Length;
+			rtf.font = new RtfPdfConverter.StrRtfFont[0];
+			rtf.group = new RtfPdfConverter.StrRtfGroup[16];
+			rtf.group[0].rtf = rtf; rtf.group[0].PointSize2 = 24;
+			rtf.OutBuf = "";
+			lines.Add(new RtfPdfConverter.ClsLinePtr());
+			while (GetRtfWord(rtf)) {
+				if (rtf.GroupBegin) { SendRtfText(rtf); InitRtfGroup(rtf, rtf.GroupLevel + 1); }
+				else if (rtf.GroupEnd) { SendRtfText(rtf); ExitRtfGroup(rtf, rtf.GroupLevel); if (--rtf.GroupLevel < 0) break; }
+				else if (rtf.IsControlWord) { if (ProcessRtfControl(rtf) < 0) return false; }
+				else rtf.OutBuf += rtf.CurChar;
+			}
+			SendRtfText(rtf);
+			return true;
+		} 
 
 		/***************************************************************************/
 		// Name:		ClsTer::CopyToOutBuf
@@ -141,7 +160,46 @@ namespace RalsaLin.PDF.TextEngine
 		// Returns:    0 iff success, <0 otherwise
 		/***************************************************************************/
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal int ProcessRtfControl(RtfPdfConverter.RtfDocument rtf){return 0;} 
+		internal int ProcessRtfControl(RtfPdfConverter.RtfDocument rtf){
+			ref RtfPdfConverter.StrRtfGroup group = ref rtf.group[rtf.GroupLevel];
+			bool on = rtf.param != "0";
+			switch (rtf.CurWord) {
+				case "fonttbl": return ReadRtfFontTable(rtf);
+				case "colortbl": case "stylesheet": case "info": case "*": case "pict": case "object": case "header": case "footer":
+				case "headerl": case "headerr": case "headerf": case "footerl": case "footerr": case "footerf": case "listtable": case "listoverridetable":
+					return SkipRtfGroup(rtf);
+				case "deff": group.DefFont = rtf.IntParam; break;
+				case "par": case "line": case "sect": case "page":
+					SendRtfText(rtf); lines.Add(new RtfPdfConverter.ClsLinePtr()); break;
+				case "tab": rtf.OutBuf += ' '; break;
+				case "emdash": rtf.OutBuf += '\u2014'; break;
+				case "endash": rtf.OutBuf += '\u2013'; break;
+				case "bullet": rtf.OutBuf += '\u2022'; break;
+				case "lquote": rtf.OutBuf += '\u2018'; break;
+				case "rquote": rtf.OutBuf += '\u2019'; break;
+				case "ldblquote": rtf.OutBuf += '\u201C'; break;
+				case "rdblquote": rtf.OutBuf += '\u201D'; break;
+				case "_": rtf.OutBuf += '-'; break;
+				case "u": return DoRtfUnicodeChar(rtf, rtf.GroupLevel) ? 0 : -1;
+				default:
+					// A change of font or style ends the text read so far, which keeps the former one.
+					SendRtfText(rtf);
+					switch (rtf.CurWord) {
+						case "f":
+							group.TypeFace = null;
+							for (int i = 0; i < rtf.TotalRtfFonts; i++) if (rtf.font[i].FontId == rtf.IntParam) group.TypeFace = rtf.font[i].name;
+							break;
+						case "fs": group.PointSize2 = rtf.IntParam; break;
+						case "b": group.style = on ? group.style | (int)FontStyle.Bold : group.style & ~(int)FontStyle.Bold; break;
+						case "i": group.style = on ? group.style | (int)FontStyle.Italic : group.style & ~(int)FontStyle.Italic; break;
+						case "ul": group.style = on ? group.style | (int)FontStyle.Underline : group.style & ~(int)FontStyle.Underline; break;
+						case "ulnone": group.style &= ~(int)FontStyle.Underline; break;
+						case "plain": group.style = 0; group.PointSize2 = 24; group.TypeFace = null; break;
+					}
+					break;
+			}
+			return 0;
+		} 
 		/***************************************************************************/
 		// Name:       ClsTer::ImportRtfTextLine
 		// Purpose:    Import line(s) of RTF text into script text as a line piece.
@@ -152,7 +210,12 @@ namespace RalsaLin.PDF.TextEngine
 		//              equivalent.
 		/***************************************************************************/
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal bool ImportRtfTextLine(ref RtfPdfConverter.StrRtfGroup group, string text){return true;} 
+		internal bool ImportRtfTextLine(ref RtfPdfConverter.StrRtfGroup group, string text){
+			var line = lines[lines.Count - 1];
+			line.text.Add(text);
+			line.font.Add(GetRtfFontId(group.rtf, ref group));
+			return true;
+		} 
 
 		/***************************************************************************/
 		// Name:         ClsTer::GetRtfFontId
@@ -162,7 +225,14 @@ namespace RalsaLin.PDF.TextEngine
 		// Returns:      Font ID
 		/***************************************************************************/
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal int GetRtfFontId(RtfPdfConverter.RtfDocument rtf, ref RtfPdfConverter.StrRtfGroup group){return 0;} 
+		internal int GetRtfFontId(RtfPdfConverter.RtfDocument rtf, ref RtfPdfConverter.StrRtfGroup group){
+			string face = group.TypeFace;
+			if (face == null) for (int i = 0; i < rtf.TotalRtfFonts; i++) if (rtf.font[i].FontId == group.DefFont) face = rtf.font[i].name;
+			var font = new RtfPdfConverter.StrFont { TypeFace = face ?? "", TwipsSize = group.PointSize2 * 10, style = group.style };
+			int id = fonts.IndexOf(font);
+			if (id < 0) { fonts.Add(font); id = fonts.Count - 1; }
+			return id;
+		} 
 
 		/***************************************************************************/
 		// Name:       ClsTer::ImportRtfPicture
@@ -521,7 +591,14 @@ namespace RalsaLin.PDF.TextEngine
 		//              actual unicode character.  The skip is also significant.
 		/***************************************************************************/
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal bool DoRtfUnicodeChar(RtfPdfConverter.RtfDocument rtf, int CurGroup){return true;} 
+		internal bool DoRtfUnicodeChar(RtfPdfConverter.RtfDocument rtf, int CurGroup){
+			rtf.OutBuf += (char)(rtf.IntParam < 0 ? rtf.IntParam + 65536 : rtf.IntParam);
+			// The character that stands for it in ANSI follows: a hex one (\'hh) or a plain one.
+			if (!GetRtfChar(rtf)) return true;
+			if (rtf.CurChar == '\\') { if (GetRtfChar(rtf) && rtf.CurChar == '\'') { GetRtfChar(rtf); GetRtfChar(rtf); } else { PushRtfChar(rtf); PushRtfChar(rtf); } }
+			else if (rtf.CurChar == '{' || rtf.CurChar == '}') PushRtfChar(rtf);
+			return true;
+		} 
 
 		/***************************************************************************/
 		// Name:      ClsTer::SendRtfText
@@ -536,7 +613,12 @@ namespace RalsaLin.PDF.TextEngine
 		//               from another app, the text would be junk.
 		/***************************************************************************/
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal bool SendRtfText(RtfPdfConverter.RtfDocument rtf){return true;} 
+		internal bool SendRtfText(RtfPdfConverter.RtfDocument rtf){
+			if (rtf.OutBuf.Length == 0) return true;
+			bool ok = ImportRtfTextLine(ref rtf.group[rtf.GroupLevel], rtf.OutBuf);
+			rtf.OutBuf = "";
+			return ok;
+		} 
 
 		/***************************************************************************/
 		// Name:       ClsTer::GetRtfDefaultFont
@@ -560,7 +642,13 @@ namespace RalsaLin.PDF.TextEngine
 		// Notes:      Only called if current group is to be ignored.
 		/***************************************************************************/
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal int SkipRtfGroup(RtfPdfConverter.RtfDocument rtf){return 0;} 
+		internal int SkipRtfGroup(RtfPdfConverter.RtfDocument rtf){
+			for (int depth = 0; GetRtfWord(rtf); ) {
+				if (rtf.GroupBegin) depth++;
+				else if (rtf.GroupEnd && depth-- == 0) { ExitRtfGroup(rtf, rtf.GroupLevel); rtf.GroupLevel--; break; }
+			}
+			return 0;
+		} 
 
 		/***************************************************************************/
 		// Name:       ClsTer::ReadRtfFontTable
@@ -570,7 +658,21 @@ namespace RalsaLin.PDF.TextEngine
 		// Notes:      Returns 0 if OK, and if not, an error message number.
 		/***************************************************************************/
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal int ReadRtfFontTable(RtfPdfConverter.RtfDocument rtf){return 0;} 
+		internal int ReadRtfFontTable(RtfPdfConverter.RtfDocument rtf){
+			int id = 0; string name = "";
+			for (int depth = 0; GetRtfWord(rtf); ) {
+				if (rtf.GroupBegin) depth++;
+				else if (rtf.GroupEnd) { if (depth-- == 0) { ExitRtfGroup(rtf, rtf.GroupLevel); rtf.GroupLevel--; break; } }
+				else if (rtf.IsControlWord) { if (rtf.CurWord == "f") { id = rtf.IntParam; name = ""; } }
+				else if (rtf.CurChar == ';') {
+					Array.Resize(ref rtf.font, rtf.TotalRtfFonts + 1);
+					rtf.font[rtf.TotalRtfFonts++] = new RtfPdfConverter.StrRtfFont { InUse = true, FontId = id, name = name.Trim() };
+					name = "";
+				}
+				else if (depth <= 1) name += rtf.CurChar;   // deeper groups (\*\panose, \*\falt) are not the name
+			}
+			return 0;
+		} 
 
 		/***************************************************************************/
 		// Name:       ClsTer::ReadRtfFormField
@@ -764,7 +866,29 @@ namespace RalsaLin.PDF.TextEngine
 		// Returns:    TRUE iff success,  FALSE return if control text is invalid.
 		/***************************************************************************/
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal bool GetRtfWord(RtfPdfConverter.RtfDocument rtf){return true;} 
+		internal bool GetRtfWord(RtfPdfConverter.RtfDocument rtf){
+			rtf.GroupBegin = rtf.GroupEnd = rtf.IsControlWord = false;
+			rtf.CurWord = rtf.param = ""; rtf.IntParam = 0;
+			do { if (!GetRtfChar(rtf)) return false; } while (rtf.CurChar == '\r' || rtf.CurChar == '\n');
+			if (rtf.CurChar == '{') { rtf.GroupBegin = true; return true; }
+			if (rtf.CurChar == '}') { rtf.GroupEnd = true; return true; }
+			if (rtf.CurChar != '\\') return true;   // a character of text
+			if (!GetRtfChar(rtf)) return false;
+			if (!char.IsLetter(rtf.CurChar)) {
+				if (rtf.CurChar == '\'') return GetRtfHexChar(rtf);
+				if (rtf.CurChar == '\\' || rtf.CurChar == '{' || rtf.CurChar == '}') return true;
+				if (rtf.CurChar == '~') { rtf.CurChar = '\u00A0'; return true; }
+				rtf.IsControlWord = true;
+				rtf.CurWord = rtf.CurChar == '\r' || rtf.CurChar == '\n' ? "par" : rtf.CurChar.ToString();
+				return true;
+			}
+			rtf.IsControlWord = true;
+			while (char.IsLetter(rtf.CurChar)) { rtf.CurWord += rtf.CurChar; if (!GetRtfChar(rtf)) return true; }
+			while (rtf.CurChar == '-' && rtf.param.Length == 0 || char.IsDigit(rtf.CurChar)) { rtf.param += rtf.CurChar; if (!GetRtfChar(rtf)) break; }
+			if (rtf.CurChar != ' ' && !rtf.eof) PushRtfChar(rtf);   // a space ends the word and is not text
+			int.TryParse(rtf.param, out rtf.IntParam);
+			return true;
+		} 
 		/***************************************************************************/
 		// Name:       ClsTer::GetRtfChar
 		// Purpose:    Get next character from the file buffer.  This function
@@ -773,7 +897,11 @@ namespace RalsaLin.PDF.TextEngine
 		// Returns:    TRUE iff success
 		/***************************************************************************/
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal bool GetRtfChar(RtfPdfConverter.RtfDocument rtf){return true;} 
+		internal bool GetRtfChar(RtfPdfConverter.RtfDocument rtf){
+			if (rtf.BufIndex >= rtf.BufLen) { rtf.eof = true; return false; }
+			rtf.CurChar = rtf.buf[rtf.BufIndex++];
+			return true;
+		} 
 		/***************************************************************************/
 		// Name:       ClsTer::GetRtfHexChar
 		// Purpose:    Get a single hex character
@@ -781,7 +909,13 @@ namespace RalsaLin.PDF.TextEngine
 		// Returns:    TRUE iff success
 		/***************************************************************************/
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal bool GetRtfHexChar(RtfPdfConverter.RtfDocument rtf){return true;} 
+		internal bool GetRtfHexChar(RtfPdfConverter.RtfDocument rtf){
+			if (rtf.BufIndex + 2 > rtf.BufLen) { rtf.eof = true; return false; }
+			byte b = Convert.ToByte(new string(rtf.buf, rtf.BufIndex, 2), 16);
+			rtf.BufIndex += 2;
+			rtf.CurChar = Encoding.GetEncoding(1252).GetString(new[] { b })[0];
+			return true;
+		} 
 		/***************************************************************************/
 		//Name:       ClsTer::PushRtfChar
 		//Purpose:     Push back the most recent character so we can read it again.
@@ -789,7 +923,11 @@ namespace RalsaLin.PDF.TextEngine
 		//Returns:    TRUE iff success
 		/***************************************************************************/
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal bool PushRtfChar(RtfPdfConverter.RtfDocument rtf){return true;} 
+		internal bool PushRtfChar(RtfPdfConverter.RtfDocument rtf){
+			if (rtf.BufIndex == 0) return false;
+			rtf.BufIndex--;
+			return true;
+		} 
 
 		/***************************************************************************/
 		// Name:            ClsTer::XlateRtfHex
@@ -958,7 +1096,13 @@ namespace RalsaLin.PDF.TextEngine
 		// Returns:   TRUE iff success
 		/***************************************************************************/
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal bool InitRtfGroup(RtfPdfConverter.RtfDocument rtf, int RtfGroup){return true;} 
+		internal bool InitRtfGroup(RtfPdfConverter.RtfDocument rtf, int RtfGroup){
+			// A new group starts with the formatting of the one around it.
+			if (RtfGroup >= rtf.group.Length) Array.Resize(ref rtf.group, rtf.group.Length * 2);
+			rtf.group[RtfGroup] = rtf.group[RtfGroup - 1];
+			rtf.GroupLevel = RtfGroup;
+			return true;
+		} 
 
 		/***************************************************************************/
 		// Name:       ClsTer::ExitRtfGroup
@@ -1092,7 +1236,7 @@ namespace RalsaLin.PDF.TextEngine
 		// Notes:		Append line and column where buffer starts
 		/***************************************************************************/
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		public bool TerInsertRtfFile(string FileName, int line, int col, bool repaint){return true;} 
+		public bool TerInsertRtfFile(string FileName, int line, int col, bool repaint){return RtfRead(1, FileName, null, 0);} 
 
 		/***************************************************************************/
 		// Name:       ClsTer::SetRtfLineOrient
