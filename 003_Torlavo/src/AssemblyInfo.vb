@@ -2,8 +2,10 @@ Imports System.Runtime.CompilerServices
 
 ' The VB test project reaches TalleFen's and MsOutlook's modules and classes, which are Friend.
 <Assembly: InternalsVisibleTo("Torlavo.Tests.VB")>
-' The example that opens the settings window (examples/Parametres) reaches Param's Friend module.
+' The examples that open the settings window (examples/Parametres) and the activation, licences, unpaid invoices,
+' keyboard and DPE test cases windows (examples/Activation) reach their Friend modules and classes.
 <Assembly: InternalsVisibleTo("ParametresExemple")>
+<Assembly: InternalsVisibleTo("ActivationExemple")>
 ' 010's ClassEmail sends through MsOutlook's ClassMsOutlook and FormMAPI; 002's address book uses ClassMsOutlook.
 <Assembly: InternalsVisibleTo("TorlavoMsOutlook010")>
 <Assembly: InternalsVisibleTo("TorlavoContacts002")>

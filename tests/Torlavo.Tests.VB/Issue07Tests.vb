@@ -273,14 +273,20 @@ Public Class Issue07Tests
         Assert.Equal(0, fenetre.DTGV_UPL.Rows.Count)
     End Sub
 
-    <Fact>
-    Public Sub Une_licence_inconnue_est_refusee_par_l_ecran_d_activation()
+    ' Starts the licence server stand-in, which refuses every licence, and points the setting at it.
+    Private Shared Function Serveur_de_licences() As Process
         Dim depot As String = AppDomain.CurrentDomain.BaseDirectory
         Do Until File.Exists(Path.Combine(depot, "Torlavo.sln"))
             depot = Path.GetDirectoryName(depot)
         Loop
         Dim serveur As Process = Process.Start(New ProcessStartInfo("python3", $"""{Path.Combine(depot, "stubs", "LicenceServer", "server.py")}""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Environment.SetEnvironmentVariable("TORLAVO_LICENCE_SERVEUR", "http://127.0.0.1:" & serveur.StandardOutput.ReadLine() & "/")
+        Return serveur
+    End Function
+
+    <Fact>
+    Public Sub Une_licence_inconnue_est_refusee_par_l_ecran_d_activation()
+        Dim serveur As Process = Serveur_de_licences()
         Try
             Using ecran As New Frm_ActivationV3
                 ecran.Show()
@@ -297,6 +303,111 @@ Public Class Issue07Tests
         Finally
             serveur.Kill()
         End Try
+    End Sub
+
+    ' The older activation window, as the program opens it (modal), offers a technician the cleaning of earlier
+    ' activations: the licence it asks of the server is refused, and none is recorded.
+    <Fact>
+    Public Sub L_ancien_ecran_d_activation_s_ouvre_et_la_licence_demandee_est_refusee()
+        Dim reglages As String = LIC_SETTINGS.Fichier
+        LIC_SETTINGS.Fichier = Path.Combine(dossier, "Settings.txt")
+        File.WriteAllText(LIC_SETTINGS.Fichier, "Config_vendeur=Technicien" & vbLf)
+        Dim serveur As Process = Serveur_de_licences()
+        Try
+            Dim propose As Boolean = False
+            Pendant(Of Frm_Activation)(Sub(fenetre)
+                                           propose = fenetre.Proposer_nettoyer_activation_precedentes AndAlso fenetre.BtnNettoyerActivationsPrecedentes.Visible
+                                           fenetre.BtnNettoyerActivationsPrecedentes.PerformClick()
+                                           fenetre.Close()
+                                       End Sub)
+            Lancer_Frm_Activation(True)
+            Assert.True(propose)
+            Assert.Equal("/licence?serie=", serveur.StandardOutput.ReadLine())
+            Assert.Equal("", C_CGlicencePersonnalise.Num_serie)
+        Finally
+            serveur.Kill()
+            LIC_SETTINGS.Fichier = reglages
+        End Try
+    End Sub
+
+    ' The licences' window, opened over the main window: a licence added goes through the activation window, whose
+    ' serial number the server refuses; the licence base stays empty.
+    <Fact>
+    Public Sub La_gestion_des_licences_n_ajoute_pas_une_licence_refusee()
+        Dim serveur As Process = Serveur_de_licences()
+        Try
+            Using principale As New Form
+                principale.Show()
+                Lancer_GestionLicences(principale)
+                Dim licences As Frm_Activation_GestionLicences = Application.OpenForms.OfType(Of Frm_Activation_GestionLicences)().Single()
+                Pendant(Of Frm_ActivationV3)(Sub(ecran)
+                                                 ecran.TextSerie1.Text = "ABCD" : ecran.TextSerie2.Text = "EFGH" : ecran.TextSerie3.Text = "IJKL"
+                                                 ecran.TextSerie4.Text = "MNOP" : ecran.TextSerie5.Text = "QRST"
+                                                 ecran.btn_chercher_serie.PerformClick()
+                                                 ecran.btn_continuer.PerformClick()
+                                                 ecran.Close()
+                                             End Sub)
+                licences.Btn_Ajouter_Licence.PerformClick()
+                Assert.Equal("/licence?serie=ABCD-EFGH-IJKL-MNOP-QRST", serveur.StandardOutput.ReadLine())
+                Assert.Equal(0, licences.DTGV_Gestion_Licences.Rows.Count)
+                Assert.False(File.Exists(Path.Combine(dossier, "Parametres", "Licences.xml")))
+                licences.Close()
+            End Using
+        Finally
+            serveur.Kill()
+        End Try
+    End Sub
+
+    ' The unpaid invoices downloaded with the licence: their number is given and their list opens.
+    <Fact>
+    Public Sub La_liste_des_impayes_s_ouvre_sur_les_factures_telechargees()
+        path_comptes = dossier & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(Path.Combine(dossier, "Site Torlavo"))
+        Using image As New System.Drawing.Bitmap(16, 16)
+            image.Save(Path.Combine(dossier, "Site Torlavo", "pdf.gif"), System.Drawing.Imaging.ImageFormat.Gif)
+        End Using
+        ' The window reads "Site Torlavo\pdf.gif": Mono's IOMAP finds it, but libgdiplus, which loads it, takes the
+        ' backslash as a character of the name.
+        Process.Start("cp", $"""{Path.Combine(dossier, "Site Torlavo", "pdf.gif")}"" ""{dossier}/Site Torlavo\pdf.gif""").WaitForExit()
+        Donnees_factures_impayees_nombre = New List(Of String) From {"2"}
+        Donnees_factures_impayees_montant = New List(Of String) From {"150,00"}
+        Donnees_factures_impayees = New List(Of String()) From {
+            New String() {"Numero", "Date", "Impaye", "Paye", "Description", "CB", "PDF"},
+            New String() {"F-001", "01/02/2026", "100,00", "0", "Licence", "", ""},
+            New String() {"F-002", "01/03/2026", "50,00", "0", "Module", "", ""}}
+        Try
+            Assert.Equal(2, Lancer_Liste_Impayes(True, False, False))
+            Using fenetre As Frm_Gestion_Impayes = Application.OpenForms.OfType(Of Frm_Gestion_Impayes)().Single()
+                Assert.Equal({"F-001", "F-002"}, fenetre.DTGV_Gestion_Factures.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells("DTGV_Gestion_Factures_Numero").Value)).ToArray())
+                Assert.Equal("Vous avez  2 facture(s) en impayée(s) pour un montant total de 150,00 €.", fenetre.Lbl_impayes_rouge.Text)
+            End Using
+        Finally
+            Donnees_factures_impayees = Nothing : Donnees_factures_impayees_nombre = Nothing : Donnees_factures_impayees_montant = Nothing
+        End Try
+    End Sub
+
+    ' The US keyboard: the keys pressed (a capital after Maj) stand in its text, which stays there once sent.
+    <Fact>
+    Public Sub Le_clavier_americain_donne_ce_qui_est_tape()
+        Using clavier As New Frm_Clavier_US
+            clavier.Show()
+            clavier.Btn_H.PerformClick() : clavier.Btn_I.PerformClick()
+            clavier.Btn_Maj.PerformClick() : clavier.Btn_E.PerformClick()
+            clavier.Btn_Envoyer.PerformClick()
+            Assert.False(clavier.Visible)
+            Assert.Equal("HIE", clavier.Txt_Clavier.Text)
+        End Using
+    End Sub
+
+    ' The DPE test cases' window lists the test cases that it shares with its host window.
+    <Fact>
+    Public Sub La_fenetre_des_cas_test_DPE_liste_les_cas_de_sa_fenetre_hote()
+        Using fenetre As New Frm_DPE_CasTest
+            fenetre.Show()
+            Dim lignes As List(Of DataGridViewRow) = fenetre.DTGV_CasTest.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).ToList()
+            Assert.Equal(MDI_Parent_Bases.DTGV_CasTest_Type.Count, lignes.Count)
+            Assert.Equal({"test Type", "Valeur 01", "test Description", "test conso"}, lignes.Last().Cells.Cast(Of DataGridViewCell)().Take(4).Select(Function(c) CStr(c.Value)))
+        End Using
     End Sub
 
     ' The columns of a list: a saved layout is applied to the grid, the column window drops one, and the layout it

@@ -54,9 +54,14 @@ Friend Module Mdl_Formulaires_Langue
         _Frm.BringToFront()
     End Sub
 
-    Friend Sub Getone_ShowFontManagedForm(ByVal _Frm As Form, Optional ByVal _Position As FormStartPosition = FormStartPosition.CenterScreen, Optional ByVal _FrmParent As Form = Nothing)
+    ''' <summary>
+    ''' Fixes the window's font; told where (a position or a parent), it also shows the window. With neither, the
+    ''' window keeps its placement and stays hidden, for a caller that opens it itself (Lancer_Frm_Activation's ShowDialog).
+    ''' </summary>
+    Friend Sub Getone_ShowFontManagedForm(ByVal _Frm As Form, Optional ByVal _Position As FormStartPosition? = Nothing, Optional ByVal _FrmParent As Form = Nothing)
         _Frm.Font = getFixedFont(_Frm.Font)
-        _Frm.StartPosition = _Position
+        If Not _Position.HasValue AndAlso _FrmParent Is Nothing Then Return
+        If _Position.HasValue Then _Frm.StartPosition = _Position.Value
         If Not _Frm.Visible Then
             If _FrmParent Is Nothing Then _Frm.Show() Else _Frm.Show(_FrmParent)
         End If
@@ -80,6 +85,65 @@ Friend Module Mdl_Formulaires_Langue
     End Function
     <Extension> Friend Function Information_Importante_2(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As String
         Return Texte_non_traduit()
+    End Function
+    ' Those of the activation window (Frm_Activation).
+    <Extension> Friend Function Onglet_emplacement_titre7_1(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As String
+        Return Texte_non_traduit()
+    End Function
+    <Extension> Friend Function Onglet_emplacement_titre7_3(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As String
+        Return Texte_non_traduit()
+    End Function
+    <Extension> Friend Function Onglet_emplacement_titre7_4(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As String
+        Return Texte_non_traduit()
+    End Function
+    <Extension> Friend Function Onglet_emplacement_titre7_5(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As String
+        Return Texte_non_traduit()
+    End Function
+    <Extension> Friend Function Onglet_emplacement_titre7_6(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As String
+        Return Texte_non_traduit()
+    End Function
+    <Extension> Friend Function Onglet_emplacement_titre7_7(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As String
+        Return Texte_non_traduit()
+    End Function
+    <Extension> Friend Function Option_Etats_Generaux_BorneFiscale_lbl1(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As String
+        Return Texte_non_traduit()
+    End Function
+    <Extension> Friend Function Bouton_Continuer(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As String
+        Return Texte_non_traduit()
+    End Function
+    <Extension> Friend Function EnTete_intro_18(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As String
+        Return Texte_non_traduit()
+    End Function
+
+    ''' <summary>The language's number in the translation table (0 French, 1 English, 2 Spanish, 3 Italian).</summary>
+    <Extension> Friend Function Num(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As Integer
+        Return CInt(_Langue)
+    End Function
+    Friend ReadOnly Property _Langue_du_logiciel As C_Langues_Logiciel.C_Langue_Logiciel
+        Get
+            Return C_Langues_Logiciel.Langue_Programme
+        End Get
+    End Property
+    Friend ReadOnly _Langue_Francais As C_Langues_Logiciel.C_Langue_Logiciel = C_Langues_Logiciel.C_Langue_Logiciel.Francais
+    Friend ReadOnly _Langue_Anglais As C_Langues_Logiciel.C_Langue_Logiciel = C_Langues_Logiciel.C_Langue_Logiciel.Anglais
+    Friend ReadOnly _Langue_Espagnol As C_Langues_Logiciel.C_Langue_Logiciel = C_Langues_Logiciel.C_Langue_Logiciel.Espagnol
+    ''' <summary>The enum names no Italian: its number in the translation table.</summary>
+    Friend ReadOnly _Langue_Italien As C_Langues_Logiciel.C_Langue_Logiciel = CType(3, C_Langues_Logiciel.C_Langue_Logiciel)
+
+    ''' <summary>
+    ''' The translation table, numbered texts by language: the table is not in the sources, only the French texts
+    ''' that the windows' designers carry (and the licence kinds their comments name) are; other languages get them.
+    ''' </summary>
+    Private ReadOnly Textes_francais As New Dictionary(Of Integer, String) From {
+        {554, "N° de facture"}, {555, "Date facture"}, {556, "Montant (€)"}, {557, "Description"},
+        {558, "Licence(s) principale(s)"}, {559, "Numéro de série"}, {560, "Numéro(s) de série à renouveller"},
+        {561, "Modules couverts"}, {562, "MAJ - Date(s) d'échéance"},
+        {6185, "Complémentaire"}, {6186, "Location longue durée"}, {6187, "Banc"}}
+    Friend Function Tableau_des_traductions(ByVal _Numero As Integer, ByVal _Num_Langue As Integer) As String
+        Return Textes_francais(_Numero)
+    End Function
+    Friend Function GetTradFromID(ByVal _Numero As Integer, ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As String
+        Return Tableau_des_traductions(_Numero, _Langue.Num)
     End Function
 End Module
 

@@ -113,9 +113,19 @@ Module Mdl_Intro_Activation
 
     End Sub
 
+    ''' <summary>
+    ''' The number of unpaid invoices downloaded with the licence; the unpaid invoices' window opens when there are
+    ''' some, or when forced.
+    ''' </summary>
     Public Function Lancer_Liste_Impayes(toutes_les_factures As Boolean, forcer_lancement_popup_facture As Boolean, masquer_pnl_facture_possible As Boolean) As Integer
 
-        Return 0
+        Dim nombre As Integer = If(Donnees_factures_impayees_nombre Is Nothing OrElse Donnees_factures_impayees_nombre.Count = 0, 0, CInt(Donnees_factures_impayees_nombre(0)))
+        If nombre > 0 OrElse forcer_lancement_popup_facture Then
+            Dim fenetre As Form = Getone_GetFormByName("Frm_Gestion_Impayes")
+            If fenetre Is Nothing Then fenetre = New Frm_Gestion_Impayes(masquer_pnl_facture_possible)
+            Getone_ShowFontManagedForm(fenetre, FormStartPosition.CenterScreen)
+        End If
+        Return nombre
 
     End Function
 
@@ -152,7 +162,7 @@ Module Mdl_Intro_Activation
         If _Fenetre_Frm_Presentation Is Nothing OrElse _Fenetre_Frm_Presentation.IsDisposed = True Then
 
 
-            _Fenetre_Frm_Presentation = New Frm_Presentation
+            _Fenetre_Frm_Presentation = New Frm_Presentation(Application.ProductVersion)
 
 
             Getone_ShowForm(_Fenetre_Frm_Presentation)

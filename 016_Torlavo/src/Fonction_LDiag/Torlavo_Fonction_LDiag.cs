@@ -293,7 +293,7 @@ namespace Torlavo.Fonction_LDiag
     #endregion
     #region Classe_XML_Correspondance_attributs_to_lettre
 
-    public class C_OCR
+    public partial class C_OCR
     {
         private float[,] modX;
         private float[,] modY;

@@ -447,6 +447,26 @@ Namespace My.Resources
                 Return CType(ResourceManager.GetObject("Icone_Time_Start", resourceCulture), System.Drawing.Bitmap)
             End Get
         End Property
+        Friend ReadOnly Property licence() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("licence", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
+        Friend ReadOnly Property cb() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("cb", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
+        Friend ReadOnly Property Action() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Action", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
+        Friend ReadOnly Property Oxygen_Icons_File_extension_PDF_icon() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Oxygen_Icons_File_extension_PDF_icon", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
     End Module
 
     ''' <summary>The images that the keyboard's designer asks of My.Resources.Image2, kept in the same resources.</summary>
