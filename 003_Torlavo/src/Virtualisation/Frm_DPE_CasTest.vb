@@ -30,7 +30,7 @@ Partial Class Frm_DPE_CasTest
 
         DTGV_CasTest.CurrentCell = DTGV_CasTest.Rows(e.RowIndex).Cells(e.ColumnIndex)
 
-        Critere_lecture = DTGV_CasTest.Item("indice", e.RowIndex).Value
+        Critere_lecture = DTGV_CasTest.Item("DTGV_CasTest_indice", e.RowIndex).Value
 
         LogHelper.LogInfo("référence composant : " & Critere_lecture)
 
