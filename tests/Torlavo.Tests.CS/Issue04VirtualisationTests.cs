@@ -311,5 +311,23 @@ namespace Torlavo.Tests.Part016
             Assert.Equal("Sud", Torlavo.Virtualisation.Globale.Variables_locales.Config_Nom_ZE);
             Assert.Equal("ze_sud", Constantes.BDSchema);
         }
+
+        [Fact]
+        public void The_MySQL_settings_window_accepts_settings_that_open_the_server()
+        {
+            var reglages = new MySqlConnectionStringBuilder(BDD.Chaine_Connexion);
+            using (var fenetre = new Frm_Data_MySQL())
+            {
+                fenetre.Show();
+                fenetre.Txt_Host.Text = reglages.Server;
+                fenetre.Txt_Port.Text = reglages.Port.ToString();
+                fenetre.Txt_Identifant.Text = reglages.UserID;
+                fenetre.Txt_Password.Text = reglages.Password;
+                fenetre.Txt_Base_de_donnee.Text = reglages.Database;
+                fenetre.BtnValider.PerformClick();
+                Assert.Equal(System.Windows.Forms.DialogResult.OK, fenetre.resultat);
+                Assert.False(fenetre.Visible);
+            }
+        }
     }
 }

@@ -229,5 +229,47 @@ namespace Torlavo.Tests.Part016
             Assert.True(Mdl_Compression_ACEZip.DEZIPPER_un_dossier(d + "dossier.zip", d + "copie", true, "secret", ref message));
             Assert.Equal("B", File.ReadAllText(Path.Combine(d, "copie", "photos", "b.txt")));
         }
+
+        [Fact]
+        public void A_window_takes_the_texts_of_the_language_and_keeps_those_the_table_lacks()
+        {
+            using (var fenetre = new Frm_Changer_Langue())
+            {
+                fenetre.Traduction(C_Langues_Logiciel.C_Langue_Logiciel.Espagnol);
+                Assert.Equal(("Cambiar idioma", "Seleccionar", "Idioma"), (fenetre.Text, fenetre.Btn_selectionner.Text, fenetre.DTGV_Langue_Valeur.HeaderText));
+                fenetre.Traduction(C_Langues_Logiciel.C_Langue_Logiciel.Francais);
+                Assert.Equal(("Changer de langue", "Sélectionner", "Pays"), (fenetre.Text, fenetre.Btn_selectionner.Text, fenetre.DTGV_Pays_Value.HeaderText));
+                fenetre.PictureBox_FR.Text = "drapeau";
+                fenetre.Traduction(C_Langues_Logiciel.C_Langue_Logiciel.Anglais);
+                Assert.Equal("drapeau", fenetre.PictureBox_FR.Text);
+            }
+        }
+
+        [Fact]
+        public void The_language_window_sets_the_language_and_country_checked_and_shows_its_texts_in_it()
+        {
+            try
+            {
+                using (var fenetre = new Frm_Changer_Langue())
+                {
+                    fenetre.Show();
+                    Assert.Equal(new object[] { true, false, false }, fenetre.DTGV_Langue.Rows.Cast<DataGridViewRow>().Select(r => r.Cells[0].Value));
+                    var clic = typeof(Frm_Changer_Langue).GetMethod("DTGV_Langue_CellContentClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
+                    clic.Invoke(fenetre, new object[] { fenetre.DTGV_Langue, new DataGridViewCellEventArgs(0, 1) });
+                    typeof(Frm_Changer_Langue).GetMethod("DTGV_Pays_CellContentClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+                        .Invoke(fenetre, new object[] { fenetre.DTGV_Pays, new DataGridViewCellEventArgs(1, 1) });
+                    Assert.Equal(new object[] { false, true, false }, fenetre.DTGV_Langue.Rows.Cast<DataGridViewRow>().Select(r => r.Cells[0].Value));
+                    fenetre.Btn_selectionner.PerformClick();
+                    Assert.Equal(C_Langues_Logiciel.C_Langue_Logiciel.Anglais, C_Langues_Logiciel.Langue_Programme);
+                    Assert.Equal(C_Langues_Logiciel.C_Pays_Logiciel.USA, C_Langues_Logiciel.Pays_Programme);
+                    Assert.Equal(("Change language", DialogResult.OK), (fenetre.Text, fenetre.DialogResult));
+                }
+            }
+            finally
+            {
+                C_Langues_Logiciel.Langue_Programme = C_Langues_Logiciel.C_Langue_Logiciel.Francais;
+                C_Langues_Logiciel.Pays_Programme = C_Langues_Logiciel.C_Pays_Logiciel.France;
+            }
+        }
     }
 }

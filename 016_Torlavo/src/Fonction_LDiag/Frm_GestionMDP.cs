@@ -59,7 +59,9 @@ namespace Torlavo.Fonction_LDiag
         }
 
         public void Traduction(Torlavo.Fonction_Communes.C_Langues_Logiciel.C_Langue_Logiciel _Langue)
-        {            
+        {
+            // Traduction du logiciel (003's copy)
+            _Langue.Traduire(this, "Frm_GestionMDP");
         }
 
         private void Frm_GestionMDP_Load(object sender, EventArgs e)

@@ -2,31 +2,29 @@ using System.Runtime.CompilerServices;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using System.Windows.Forms;
+using Torlavo.Fonction_Communes;
 
 namespace Torlavo.Fonction_LDiag
 {
     /// <summary>
     /// StandardModule gives this sealed class the Visual Basic module form, in which all members
-    /// are static and callers can use them without naming the class.
+    /// are static and callers can use them without naming the class. Each form entry point gives
+    /// the form the texts of the program's language (C_Traduction_Formulaires.Traduire, keyed by
+    /// the form's class name); the forms that no part holds are taken as plain forms.
     /// </summary>
     [StandardModule]
     public sealed class Mdl_Traduction
     {
-        /// <summary>
-        /// The form is passed by ref but never read or reassigned, so the caller's form and its
-        /// control texts come back exactly as they went in.
-        /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Frm_Activation(ref Frm_Activation _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Frm_Activation");
         }
 
-        /// <summary>
-        /// Like every form entry point here, this body makes no change to the form passed in.
-        /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Frm_ActivationV3(ref Frm_ActivationV3 _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Frm_ActivationV3");
         }
 
         /// <summary>
@@ -37,75 +35,85 @@ namespace Torlavo.Fonction_LDiag
         internal static void Traduction_Frm_Activation_GestionLicences_AjoutNSerie(
             ref Frm_Activation_GestionLicences_AjoutNSerie _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Frm_Activation_GestionLicences_AjoutNSerie");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Frm_Activation_GestionLicences(ref Frm_Activation_GestionLicences _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Frm_Activation_GestionLicences");
         }
 
-        /// <summary>
-        /// NoInlining keeps this empty method as a real call, so it still appears in stack traces
-        /// and can be intercepted as its own frame.
-        /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Frm_GestionMDP(ref Frm_GestionMDP _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Frm_GestionMDP");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Frm_Logs_logiciel(ref Frm_Logs_logiciel _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Frm_Logs_logiciel");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void Traduction_Frm_Gestion_Impayes(ref Frm_Gestion_Impayes _Frm)
+        internal static void Traduction_Frm_Gestion_Impayes(ref Form _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Frm_Gestion_Impayes");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Frm_MAJ_disponibles(ref Frm_MAJ_disponibles _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Frm_MAJ_disponibles");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Frm_Presentation(ref Frm_Presentation _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Frm_Presentation");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Frm_Presentation_About(ref Frm_Presentation_About _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Frm_Presentation_About");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void Traduction_Frm_Signature_Prop(ref Frm_Signature_Modifier _Frm)
+        internal static void Traduction_Frm_Signature_Prop(ref Form _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Frm_Signature_Modifier");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Frame_Mini_Clavier_Num(ref Frame_Mini_Clavier_Num _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Frame_Mini_Clavier_Num");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Input_texte_Recherche(ref Input_texte_Recherche _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Input_texte_Recherche");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Input_texte_simple(ref Input_texte_simple _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Input_texte_simple");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void Traduction_Input_texte_double(ref Input_texte_double _Frm)
+        internal static void Traduction_Input_texte_double(ref Form _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Input_texte_double");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void Traduction_Input_texte_double_long(ref Input_texte_double_long _Frm)
+        internal static void Traduction_Input_texte_double_long(ref Form _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Input_texte_double_long");
         }
 
         /// <summary>
@@ -113,71 +121,84 @@ namespace Torlavo.Fonction_LDiag
         /// the name exactly as written here.
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void Input_texte_double_long_checkbox(ref Input_texte_double_long_checkbox _Frm)
+        internal static void Input_texte_double_long_checkbox(ref Form _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Input_texte_double_long_checkbox");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Input_texte_Password(ref Input_texte_Password _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Input_texte_Password");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Input_texte_nombre(ref Input_texte_nombre _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Input_texte_nombre");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Input_texte_size(ref Input_texte_size _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Input_texte_size");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void Traduction_Input_texte_Listebox(ref Input_texte_Listebox _Frm)
+        internal static void Traduction_Input_texte_Listebox(ref Form _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Input_texte_Listebox");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Input_texte_Liste_of_String_in_DTGV(
             ref Input_texte_Liste_of_String_in_DTGV _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Input_texte_Liste_of_String_in_DTGV");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Frm_Changer_Langue(ref Frm_Changer_Langue _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Frm_Changer_Langue");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Input_texte_combo(ref Input_texte_combo _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Input_texte_combo");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void Traduction_Input_texte_Choix_multiples(ref Input_texte_Choix_multiples _Frm)
+        internal static void Traduction_Input_texte_Choix_multiples(ref Form _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Input_texte_Choix_multiples");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Input_texte_Choix_multiples_nombreux(
             ref Input_texte_Choix_multiples_nombreux _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Input_texte_Choix_multiples_nombreux");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Input_Long_texte_Choix_multiples(
             ref Input_Long_texte_Choix_multiples _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Input_Long_texte_Choix_multiples");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void Traduction_Input_texte(ref Input_texte _Frm)
+        internal static void Traduction_Input_texte(ref Form _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Input_texte");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Input_date(ref Input_date _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Input_date");
         }
 
         /// <summary>
@@ -187,26 +208,31 @@ namespace Torlavo.Fonction_LDiag
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_Input_date(ref Input_date_US _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Input_date_US");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void Traduction_Input_Couleur(ref Input_Couleur _Frm)
+        internal static void Traduction_Input_Couleur(ref Form _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Input_Couleur");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void Traduction_Frm_Erreur_Version(ref Frm_Erreur_Version _Frm)
+        internal static void Traduction_Frm_Erreur_Version(ref Form _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "Frm_Erreur_Version");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_FrmGestion_Colonnes_DTGV(ref FrmGestion_Colonnes_DTGV _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "FrmGestion_Colonnes_DTGV");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Traduction_FrameParam_Liste_Colonnes(ref FrameParam_Liste_Colonnes _Frm)
         {
+            C_Langues_Logiciel.Langue_Programme.Traduire(_Frm, "FrameParam_Liste_Colonnes");
         }
 
         /// <summary>

@@ -55,7 +55,7 @@ namespace Torlavo.Virtualisation
                     {
                         global::System.Windows.Forms.MessageBox.Show("Veuillez verifier votre nom d'utilisateur et mot de passe.");
                     }
-                    else if (ex.Number == (int)MySql.Data.MySqlClient.MySqlErrorCode.HandshakeNotImplemented)
+                    else if (ex.Number == (int)MySql.Data.MySqlClient.MySqlErrorCode.NotSupportedAuthMode)
                     {
                         global::System.Windows.Forms.MessageBox.Show("Veuillez mettre à jour votre version de MySQL");
                     }
@@ -63,7 +63,7 @@ namespace Torlavo.Virtualisation
                     {
                         global::System.Windows.Forms.MessageBox.Show("Veuillez vérifier le nom de la base de donnée");
                     }
-                    else if (ex.Number == (int)MySql.Data.MySqlClient.MySqlErrorCode.UnverifiedPeer)
+                    else if (ex.Number == (int)MySql.Data.MySqlClient.MySqlErrorCode.HostNotPrivileged)
                     {
                         global::System.Windows.Forms.MessageBox.Show("Pair non vérifié.");
                     }
@@ -103,7 +103,7 @@ namespace Torlavo.Virtualisation
                     {
                         global::System.Windows.Forms.MessageBox.Show("Veuillez verifier votre nom d'utilisateur et mot de passe.");
                     }
-                    else if (ex.Number == (int)MySql.Data.MySqlClient.MySqlErrorCode.HandshakeNotImplemented)
+                    else if (ex.Number == (int)MySql.Data.MySqlClient.MySqlErrorCode.NotSupportedAuthMode)
                     {
                         global::System.Windows.Forms.MessageBox.Show("Veuillez mettre à jour votre version de MySQL");
                     }
@@ -111,7 +111,7 @@ namespace Torlavo.Virtualisation
                     {
                         global::System.Windows.Forms.MessageBox.Show("Veuillez vérifier le nom de la base de donnée");
                     }
-                    else if (ex.Number == (int)MySql.Data.MySqlClient.MySqlErrorCode.UnverifiedPeer)
+                    else if (ex.Number == (int)MySql.Data.MySqlClient.MySqlErrorCode.HostNotPrivileged)
                     {
                         global::System.Windows.Forms.MessageBox.Show("Pair non vérifié.");
                     }
