@@ -6,3 +6,5 @@ using System.Runtime.CompilerServices;
 [assembly: InternalsVisibleTo("Torlavo003")]
 // 016.b's Mdl_Clavier holds the Spanish keyboard, internal here.
 [assembly: InternalsVisibleTo("Torlavo016.b")]
+// examples/Langue opens the language change window (internal).
+[assembly: InternalsVisibleTo("LangueExemple")]

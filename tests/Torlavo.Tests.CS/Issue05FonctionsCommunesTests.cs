@@ -271,5 +271,26 @@ namespace Torlavo.Tests.Part016
                 C_Langues_Logiciel.Pays_Programme = C_Langues_Logiciel.C_Pays_Logiciel.France;
             }
         }
+
+        [Fact]
+        public void The_performance_window_sums_up_the_durations_of_each_procedure_traced()
+        {
+            string sep = Module3.Envoi.separateur[0];
+            Module3.Envoi.tab_interne.Clear();
+            Module3.Envoi.tab_interne.Add(new System.Collections.Generic.Dictionary<string, string> { { "Compteur", "1" }, { "Info", "Charger: 1" + sep + "Sauver: 3" } });
+            Module3.Envoi.tab_interne.Add(new System.Collections.Generic.Dictionary<string, string> { { "Compteur", "2" }, { "Info", "Charger: 5" } });
+            using (var fenetre = new Frm_Performance())
+            {
+                fenetre.Show();
+                fenetre.Button2.PerformClick();
+                var grille = fenetre.DataGridView1;
+                int charger = grille.Columns["Charger"].Index, sauver = grille.Columns["Sauver"].Index, n = grille.Rows.Count;
+                // The rows from the end: count, mean, maximum, minimum.
+                Assert.Equal(new object[] { 2.0, 3.0, 5.0, 1.0 }, Enumerable.Range(1, 4).Select(i => grille[charger, n - i].Value));
+                Assert.Equal(new object[] { 1.0, 3.0, 3.0, 3.0 }, Enumerable.Range(1, 4).Select(i => grille[sauver, n - i].Value));
+                Assert.Equal(System.Drawing.Color.FromArgb(255, 0, 0), grille[charger, n - 1].Style.BackColor);
+                Assert.Equal(System.Drawing.Color.Empty, grille[sauver, n - 1].Style.BackColor);
+            }
+        }
     }
 }

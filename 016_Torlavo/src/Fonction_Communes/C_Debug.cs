@@ -70,8 +70,7 @@ namespace Torlavo.Fonction_Communes
 
         internal static Frm_Creation_Classes Frm_Creation_Classes_Debug;
 
-        // Frm_Performance stays out of the build (it calls a Module3/Utils framework found nowhere).
-        internal static Form Frm_Assisance_Performance;
+        internal static Frm_Performance Frm_Assisance_Performance;
 
         public static Object Frm_Assisance_Depanage;
 
