@@ -329,5 +329,20 @@ namespace Torlavo.Tests.Part016
                 Assert.False(fenetre.Visible);
             }
         }
+
+        [Fact]
+        public void The_window_of_dossiers_to_import_hands_the_dossier_chosen_to_its_caller()
+        {
+            using (var fenetre = new Frm_importer_dossier { Mode_externe = true })
+            {
+                fenetre.Show();
+                // No query text is given (its text is hidden): the list stays as it was.
+                Assert.Empty(fenetre.DTGV_liste_contact_rensanor.Rows);
+                fenetre.DTGV_liste_contact_rensanor.Rows.Add(7L, "D-2024-7", "Maison", "Dupont", "Paris");
+                typeof(Frm_importer_dossier).GetMethod("DTGV_liste_contact_rensanor_CellClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+                    .Invoke(fenetre, new object[] { fenetre, new System.Windows.Forms.DataGridViewCellEventArgs(fenetre.Columnchoisir.Index, 0) });
+                Assert.Equal("D-2024-7", fenetre.Id_dossier_a_importer);
+            }
+        }
     }
 }
