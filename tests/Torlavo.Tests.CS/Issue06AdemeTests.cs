@@ -144,5 +144,18 @@ namespace Torlavo.Tests.Issue06
             Assert.Equal("", Ctrltransmission.RecupererDpeQrCode(false, "2169E9999999Z", "operateur.dev@mail.example", "secret", ref message));
             Assert.Equal("status : Erreur de récupération", message);
         }
+
+        [Fact]
+        public void The_QR_code_command_prints_the_QR_code_of_a_number_given_with_the_account_in_use()
+        {
+            string numero = Transmettre(Xml(Dpe(1962, "69003"))).Txt_num_ademe_v2.Text;
+            Torlavo.Preferences.mdl_GestionMDP.Courant = new Torlavo.Preferences.mdl_GestionMDP.C_Information_Mdp { login = "operateur.dev@mail.example", password = "secret" };
+            var sortie = new StringWriter();
+            TextWriter avant = Console.Out;
+            Console.SetOut(sortie);
+            try { new C_Command_line_qr_code("", "", numero).Execute(); }
+            finally { Console.SetOut(avant); }
+            Assert.EndsWith("/dpe/" + numero, sortie.ToString().Trim());
+        }
     }
 }

@@ -1,9 +1,9 @@
 namespace Torlavo.Virtualisation
 {
     /// <summary>
-    /// Names of the data-model tables.
+    /// Names of the data-model tables (an instance is what 016.b's QR-code command asks the ADEME service through).
     /// </summary>
-    public static class C_Virtualisation
+    public class C_Virtualisation
     {
         /// <summary>
         /// The name of the table that holds the given class's data: the class name without its

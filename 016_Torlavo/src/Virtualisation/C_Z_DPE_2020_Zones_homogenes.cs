@@ -3,7 +3,7 @@ using System.Collections.Generic;
 
 namespace Torlavo.Virtualisation
 {
-    public class C_Z_DPE_2020_Zones_homogenes
+    public partial class C_Z_DPE_2020_Zones_homogenes
     {
         public string Clef { get; set; }
         /// <summary>The key (Cles) of the DPE 2020 component this zone belongs to.</summary>
