@@ -344,5 +344,29 @@ namespace Torlavo.Tests.Part016
                 Assert.Equal("D-2024-7", fenetre.Id_dossier_a_importer);
             }
         }
+
+        [Fact]
+        public void The_perimeter_window_puts_the_choices_made_into_the_callers_field()
+        {
+            // The lists are the caller's, loaded already (their master file is an Access base: no provider here).
+            V_Constante_public_generale.m_Chargement_En_Cours = true;
+            var champ = new System.Windows.Forms.TextBox();
+            try
+            {
+                using (var fenetre = new Frm_Edition_Perimetre_reperage { Txt_Perimetre_du_reperage = champ })
+                {
+                    fenetre.Show();
+                    foreach (var (liste, choix) in new[] { (fenetre.Cmb_Reperage, "Nord"), (fenetre.ComboBox30, "Bon"), (fenetre.ComboBox31, "Oui"), (fenetre.ComboBox32, "Non"), (fenetre.ComboBox33, "Oui") })
+                    {
+                        liste.Items.Add(choix);
+                        liste.SelectedIndex = 0;
+                    }
+                    fenetre.Btn_Valider.PerformClick();
+                    Assert.False(fenetre.Visible);
+                }
+            }
+            finally { V_Constante_public_generale.m_Chargement_En_Cours = false; }
+            Assert.Equal("(No mur-rectangle recommandé [Nord], Mur Fenêtreurouvert [Bon], Ch oui [Oui], CFT oui [Non], ECS oui [Oui])", champ.Text);
+        }
     }
 }

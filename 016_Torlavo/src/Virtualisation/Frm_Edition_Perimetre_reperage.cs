@@ -16,7 +16,7 @@ using VIBlend.WinForms.Controls;
 namespace Torlavo.Virtualisation;
 
 [DesignerGenerated]
-internal class Frm_Edition_Perimetre_reperage : Form
+internal partial class Frm_Edition_Perimetre_reperage : Form
 {
 	private IContainer components;
 
@@ -281,12 +281,37 @@ internal class Frm_Edition_Perimetre_reperage : Form
 	[DebuggerStepThrough]
 	private void InitializeComponent()
 	{
+		// The plainest form of the window (empty in the sources): the wall list and the four state lists with their
+		// labels, the check, the quick save and load buttons and Valider.
+		Cmb_Reperage = new ComboBox { Name = "Cmb_Reperage", DropDownStyle = ComboBoxStyle.DropDownList, Location = new Point(170, 12), Width = 300 };
+		ComboBox30 = new ComboBox { Name = "ComboBox30", DropDownStyle = ComboBoxStyle.DropDownList, Location = new Point(170, 42), Width = 300 };
+		ComboBox31 = new ComboBox { Name = "ComboBox31", DropDownStyle = ComboBoxStyle.DropDownList, Location = new Point(170, 72), Width = 300 };
+		ComboBox32 = new ComboBox { Name = "ComboBox32", DropDownStyle = ComboBoxStyle.DropDownList, Location = new Point(170, 102), Width = 300 };
+		ComboBox33 = new ComboBox { Name = "ComboBox33", DropDownStyle = ComboBoxStyle.DropDownList, Location = new Point(170, 132), Width = 300 };
+		Label127 = new Label { Name = "Label127", Text = "Mur-rectangle", Location = new Point(12, 15), AutoSize = true };
+		Label128 = new Label { Name = "Label128", Text = "Mur fenêtre ouvert", Location = new Point(12, 45), AutoSize = true };
+		Label129 = new Label { Name = "Label129", Text = "Chauffage", Location = new Point(12, 75), AutoSize = true };
+		Label130 = new Label { Name = "Label130", Text = "CFT", Location = new Point(12, 105), AutoSize = true };
+		Label131 = new Label { Name = "Label131", Text = "ECS sans chauffage", Location = new Point(12, 135), AutoSize = true };
+		CheckBox1 = new CheckBox { Name = "CheckBox1", Text = "Mur gardé si", Location = new Point(12, 165), AutoSize = true };
+		btnQuickPeriModeleSave = new vButton { Name = "btnQuickPeriModeleSave", Text = "Enregistrer", Location = new Point(12, 200), Width = 100 };
+		btnQuickPeriModeleLoad = new vButton { Name = "btnQuickPeriModeleLoad", Text = "Charger", Location = new Point(120, 200), Width = 100 };
+		Btn_Valider = new vButton { Name = "Btn_Valider", Text = "Valider", Location = new Point(370, 200), Width = 100 };
+		btnQuickPeriModeleSave.Click += btnQuickPeriModeleSave_Click;
+		btnQuickPeriModeleLoad.Click += Btn_Ecart_ajouter_Click;
+		Btn_Valider.Click += Btn_Valider_lettre_Click;
+		Cmb_Reperage.KeyDown += Txt_Prochaine_lettre_KeyDown;
+		Name = "Frm_Edition_Perimetre_reperage";
+		Text = "Périmètre du repérage";
+		ClientSize = new Size(484, 240);
+		Controls.AddRange(new Control[] { Cmb_Reperage, ComboBox30, ComboBox31, ComboBox32, ComboBox33, Label127, Label128, Label129, Label130, Label131, CheckBox1, btnQuickPeriModeleSave, btnQuickPeriModeleLoad, Btn_Valider });
 	}
 
 	[MethodImpl(MethodImplOptions.NoInlining)]
 	public Frm_Edition_Perimetre_reperage()
 	{
 		Load += Frm_Parametres_Lettrage_Load;
+		InitializeComponent();
 	}
 
 	[MethodImpl(MethodImplOptions.NoInlining)]
