@@ -37,8 +37,15 @@ namespace Torlavo.Virtualisation
             public string lbl_traduction1 => "Migration de la base vers SQLite en cours";
         }
 
-        /// <summary>The texts of a control of a window in the language (index 1: its text); null when there is no translation.</summary>
-        public static string[] GetArray(this C_Langues_Logiciel.C_Langue_Logiciel langue, string fenetre, string controle, string filtre) => null;
+        /// <summary>
+        /// The texts of a control of a window in the language (index 1: its text), from the windows' translation table
+        /// (C_Traduction_Formulaires, key "window.control"); null when there is no translation.
+        /// </summary>
+        public static string[] GetArray(this C_Langues_Logiciel.C_Langue_Logiciel langue, string fenetre, string controle, string filtre)
+        {
+            string texte = langue.Texte(fenetre + "." + controle);
+            return texte == null ? null : new[] { controle, texte };
+        }
     }
 
     public static class C_Icixml
