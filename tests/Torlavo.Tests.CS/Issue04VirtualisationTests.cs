@@ -311,5 +311,62 @@ namespace Torlavo.Tests.Part016
             Assert.Equal("Sud", Torlavo.Virtualisation.Globale.Variables_locales.Config_Nom_ZE);
             Assert.Equal("ze_sud", Constantes.BDSchema);
         }
+
+        [Fact]
+        public void The_MySQL_settings_window_accepts_settings_that_open_the_server()
+        {
+            var reglages = new MySqlConnectionStringBuilder(BDD.Chaine_Connexion);
+            using (var fenetre = new Frm_Data_MySQL())
+            {
+                fenetre.Show();
+                fenetre.Txt_Host.Text = reglages.Server;
+                fenetre.Txt_Port.Text = reglages.Port.ToString();
+                fenetre.Txt_Identifant.Text = reglages.UserID;
+                fenetre.Txt_Password.Text = reglages.Password;
+                fenetre.Txt_Base_de_donnee.Text = reglages.Database;
+                fenetre.BtnValider.PerformClick();
+                Assert.Equal(System.Windows.Forms.DialogResult.OK, fenetre.resultat);
+                Assert.False(fenetre.Visible);
+            }
+        }
+
+        [Fact]
+        public void The_window_of_dossiers_to_import_hands_the_dossier_chosen_to_its_caller()
+        {
+            using (var fenetre = new Frm_importer_dossier { Mode_externe = true })
+            {
+                fenetre.Show();
+                // No query text is given (its text is hidden): the list stays as it was.
+                Assert.Empty(fenetre.DTGV_liste_contact_rensanor.Rows);
+                fenetre.DTGV_liste_contact_rensanor.Rows.Add(7L, "D-2024-7", "Maison", "Dupont", "Paris");
+                typeof(Frm_importer_dossier).GetMethod("DTGV_liste_contact_rensanor_CellClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+                    .Invoke(fenetre, new object[] { fenetre, new System.Windows.Forms.DataGridViewCellEventArgs(fenetre.Columnchoisir.Index, 0) });
+                Assert.Equal("D-2024-7", fenetre.Id_dossier_a_importer);
+            }
+        }
+
+        [Fact]
+        public void The_perimeter_window_puts_the_choices_made_into_the_callers_field()
+        {
+            // The lists are the caller's, loaded already (their master file is an Access base: no provider here).
+            V_Constante_public_generale.m_Chargement_En_Cours = true;
+            var champ = new System.Windows.Forms.TextBox();
+            try
+            {
+                using (var fenetre = new Frm_Edition_Perimetre_reperage { Txt_Perimetre_du_reperage = champ })
+                {
+                    fenetre.Show();
+                    foreach (var (liste, choix) in new[] { (fenetre.Cmb_Reperage, "Nord"), (fenetre.ComboBox30, "Bon"), (fenetre.ComboBox31, "Oui"), (fenetre.ComboBox32, "Non"), (fenetre.ComboBox33, "Oui") })
+                    {
+                        liste.Items.Add(choix);
+                        liste.SelectedIndex = 0;
+                    }
+                    fenetre.Btn_Valider.PerformClick();
+                    Assert.False(fenetre.Visible);
+                }
+            }
+            finally { V_Constante_public_generale.m_Chargement_En_Cours = false; }
+            Assert.Equal("(No mur-rectangle recommandé [Nord], Mur Fenêtreurouvert [Bon], Ch oui [Oui], CFT oui [Non], ECS oui [Oui])", champ.Text);
+        }
     }
 }
