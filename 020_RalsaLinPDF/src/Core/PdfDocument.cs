@@ -1109,7 +1109,7 @@ namespace RalsaLin.PDF.Core
         return (ConverterBase.LOGFONT)null;
     }
     /// <summary>
-    /// size is an out struct and is always assigned a new default instance before return.
+    /// size: the width and height, in points, of the first len characters in the current font (ExtFontId).
     /// </summary>
     internal void GetTextExtentPoint(UInt16[] ptr, int len, out ConverterBase.SIZE size)
     {

@@ -24,10 +24,12 @@ namespace RalsaLin.PDF.TextEngine
 		/// <summary>
 		/// NoInlining keeps each method a separate call that the JIT cannot fold into its caller,
 		/// so replacing a body changes what callers get without changing the call sites. RtfCmp
-		/// compares two control words (0 when equal).
+		/// always returns 0 whatever x and y are, including null or empty strings. A caller that
+		/// treats 0 as a match will therefore find every pair of names equal, and a search driven
+		/// by it will stop at the first entry it tries.
 		/// </summary>
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		internal int RtfCmp(string x, string y){return string.CompareOrdinal(x, y);} 
+		internal int RtfCmp(string x, string y){return 0;} 
 
 		/***************************************************************************/
 		// Name:       ClsTer::InsertRtfBuf
