@@ -1,0 +1,53 @@
+using System.Runtime.CompilerServices;
+
+namespace External.Rendering.DocumentObjectModel.Shapes
+{
+  /// <summary>
+  /// Represents the left property of the Shape.
+  /// </summary>
+  internal struct LeftPosition
+  {
+    /// <summary>
+    /// This checks whether a ShapePosition is allowed as a horizontal placement for the left edge.
+    /// </summary>
+    [MethodImpl(MethodImplOptions.NoInlining)]
+static bool IsValid(ShapePosition shapePosition) => true;
+
+    /// <summary>
+    /// This holds an explicit offset. The ShapePosition field keeps its default value.
+    /// </summary>
+    [MethodImpl(MethodImplOptions.NoInlining)]
+LeftPosition(Unit value) : this() { }
+
+    /// <summary>
+    /// This holds a symbolic placement instead of an offset. The two constructors decide which
+    /// field carries the meaning.
+    /// </summary>
+    [MethodImpl(MethodImplOptions.NoInlining)]
+LeftPosition(ShapePosition value) : this() { }
+
+    public Unit Position
+    {
+      [MethodImpl(MethodImplOptions.NoInlining)]
+get { return default(Unit); }
+    }
+    private readonly Unit position;
+
+    public ShapePosition ShapePosition
+    {
+      [MethodImpl(MethodImplOptions.NoInlining)]
+get { return default(ShapePosition); }
+    }
+    private readonly ShapePosition shapePosition;
+
+    [MethodImpl(MethodImplOptions.NoInlining)]
+public static implicit operator LeftPosition(ShapePosition value) => default(LeftPosition);
+    [MethodImpl(MethodImplOptions.NoInlining)]
+public static implicit operator LeftPosition(Unit value) => default(LeftPosition);
+    /// <summary>
+    /// A plain double converts the same way as a Unit offset, so 72 is read as a numeric position.
+    /// </summary>
+    [MethodImpl(MethodImplOptions.NoInlining)]
+public static implicit operator LeftPosition(double value) => default(LeftPosition);
+  }
+}

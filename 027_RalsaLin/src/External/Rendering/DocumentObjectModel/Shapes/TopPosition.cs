@@ -1,0 +1,53 @@
+using System.Runtime.CompilerServices;
+
+namespace External.Rendering.DocumentObjectModel.Shapes
+{
+  /// <summary>
+  /// Represents the top property of the Shape.
+  /// </summary>
+  internal struct TopPosition
+  {
+    /// <summary>
+    /// The conversions mirror LeftPosition, so top and left can be given as a ShapePosition, a Unit
+    /// or a double.
+    /// </summary>
+    [MethodImpl(MethodImplOptions.NoInlining)]
+public static implicit operator TopPosition(ShapePosition value) => default(TopPosition);
+    [MethodImpl(MethodImplOptions.NoInlining)]
+public static implicit operator TopPosition(Unit val) => default(TopPosition);
+    [MethodImpl(MethodImplOptions.NoInlining)]
+public static implicit operator TopPosition(double value) => default(TopPosition);
+
+    /// <summary>
+    /// This checks whether a ShapePosition is allowed for vertical placement of the top edge.
+    /// </summary>
+    [MethodImpl(MethodImplOptions.NoInlining)]
+static bool IsValid(ShapePosition shapePosition) => true;
+
+    /// <summary>
+    /// This holds an explicit offset. ShapePosition keeps its default value.
+    /// </summary>
+    [MethodImpl(MethodImplOptions.NoInlining)]
+TopPosition(Unit value) : this() { }
+
+    /// <summary>
+    /// This holds a symbolic vertical placement instead of an offset.
+    /// </summary>
+    [MethodImpl(MethodImplOptions.NoInlining)]
+TopPosition(ShapePosition value) : this() { }
+
+    public Unit Position
+    {
+      [MethodImpl(MethodImplOptions.NoInlining)]
+get { return default(Unit); }
+    }
+    readonly Unit position;
+
+    public ShapePosition ShapePosition
+    {
+      [MethodImpl(MethodImplOptions.NoInlining)]
+get { return default(ShapePosition); }
+    }
+    readonly ShapePosition shapePosition;
+  }
+}

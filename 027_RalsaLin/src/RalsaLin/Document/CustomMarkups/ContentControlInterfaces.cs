@@ -1,0 +1,18 @@
+// Written from its callers in this library (no copy of it stands in the sources).
+using System;
+using System.Collections.Generic;
+
+namespace RalsaLin.Document.CustomMarkups
+{
+    public interface IContentControl
+    {
+    }
+
+    internal interface IContentControlInternal
+    {
+        object PreservationData { get; }
+        void SetContent(string value, CharacterFormat format, bool preserveExistingStyle);
+        bool ContainsValue(string value);
+        bool IsContentEmpty { get; }
+    }
+}

@@ -1,0 +1,18 @@
+using System.Collections.Generic;
+
+namespace RalsaLin.Document
+{
+    /// <summary>An element that holds child element collections. Written from its implementers.</summary>
+    internal interface IContentElement
+    {
+        IEnumerable<ElementCollection> Content { get; }
+    }
+
+    /// <summary>What an element hangs from: the document itself or the collection that holds it. Written from its implementers.</summary>
+    internal interface IDocumentOrCollection
+    {
+        DocumentModel Document { get; }
+
+        ElementCollection Collection { get; }
+    }
+}

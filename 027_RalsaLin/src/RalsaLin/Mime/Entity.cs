@@ -1,0 +1,87 @@
+// Written from its callers in this library (ContentEntity, MultipartEntity, EntitySerializer,
+// MimeResourceResolver): no copy of it stands in the sources.
+using System.Collections.Generic;
+using System.ComponentModel;
+
+namespace RalsaLin.Mime
+{
+    /// <summary>
+    /// A MIME entity: its headers, of which Content-Type is read through a cached structure, and
+    /// the source bytes it was read from (written back unchanged when it was signed).
+    /// </summary>
+    internal abstract class Entity
+    {
+        private HeaderStructures.ContentType contentType;
+
+        protected Entity()
+            : this(new List<Header>())
+        {
+        }
+
+        protected Entity(IList<Header> headers)
+        {
+            Headers = new HeaderCollection(headers);
+            Headers.Changed += HeadersChangedCore;
+        }
+
+        public HeaderCollection Headers { get; }
+
+        internal byte[] SourceData { get; set; }
+
+        internal bool WasOriginallySigned { get; set; }
+
+        internal HeaderStructures.ContentType ContentTypeStructure
+        {
+            get
+            {
+                if (contentType == null)
+                    contentType = (HeaderStructures.ContentType)Headers.TryGetStructure(HeaderId.ContentType);
+                return contentType;
+            }
+        }
+
+        public MediaType ContentType => ContentTypeStructure?.MediaType;
+
+        public abstract bool IsMultipart { get; }
+
+        internal abstract bool IsSigned { get; }
+
+        internal abstract bool IsSMIMEAttachedSignature { get; }
+
+        internal abstract bool IsSMIMEDetachedSignature { get; }
+
+        public abstract Entity Clone();
+
+        public abstract Entity Find(MediaType contentType);
+
+        public abstract Entity Find(string topLevelMediaType);
+
+        internal abstract Entity Canonicalize();
+
+        internal abstract IEnumerable<Entity> Enumerate();
+
+        /// <summary>Sets the media type of the Content-Type header, adding the header if there is none.</summary>
+        internal void UpdateOrCreateContentType(MediaType value)
+        {
+            if (ContentTypeStructure != null)
+            {
+                ContentTypeStructure.MediaType = value;
+                return;
+            }
+
+            Headers.Add(new Header(HeaderId.ContentType, new HeaderStructures.ContentType(value)));
+            contentType = null;
+        }
+
+        protected virtual void HeadersChanged(object sender, CollectionChangeEventArgs e)
+        {
+        }
+
+        private void HeadersChangedCore(object sender, CollectionChangeEventArgs e)
+        {
+            if (e.Action == CollectionChangeAction.Remove && ((Header)e.Element).Id == HeaderId.ContentType)
+                contentType = null;
+            HeadersChanged(sender, e);
+        }
+    }
+}
