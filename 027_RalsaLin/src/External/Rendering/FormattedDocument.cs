@@ -18,7 +18,7 @@ namespace External.Rendering
         private readonly Document document;
         private readonly DocumentRenderer documentRenderer;
         private readonly List<Page> pages = new List<Page>();
-        private readonly Dictionary<string, BookmarkField> bookmarks = new Dictionary<string, BookmarkField>();
+        private readonly Dictionary<string, BookmarkInfo> bookmarks = new Dictionary<string, BookmarkInfo>();
         private int sectionNumber;
         private Section currentSection;
         private int firstPageOfSection;
@@ -104,7 +104,7 @@ namespace External.Rendering
             => page == 1 || (GetPage(page) is Page current && GetPage(page - 1) is Page previous && current.FieldInfos.section != previous.FieldInfos.section);
 
         /// <summary>The bookmark field met on a page during formatting, with the page it was on.</summary>
-        public bool TryGetBookmarkInfo(string name, out BookmarkField bookmarkField) => bookmarks.TryGetValue(name, out bookmarkField);
+        public bool TryGetBookmarkInfo(string name, out BookmarkInfo bookmarkInfo) => bookmarks.TryGetValue(name, out bookmarkInfo);
 
         public FormattedHeaderFooter GetFormattedHeader(int page) => FormatHeaderFooter(page, true);
 

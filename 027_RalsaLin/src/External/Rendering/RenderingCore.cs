@@ -187,9 +187,9 @@ namespace External.Rendering
         internal int sectionPages;
         internal int numPages;
         internal DateTime date;
-        private readonly Dictionary<string, BookmarkField> bookmarks;
+        private readonly Dictionary<string, BookmarkInfo> bookmarks;
 
-        public FieldInfos(Dictionary<string, BookmarkField> bookmarks)
+        public FieldInfos(Dictionary<string, BookmarkInfo> bookmarks)
         {
             this.bookmarks = bookmarks;
         }
@@ -197,14 +197,32 @@ namespace External.Rendering
         public void AddBookmark(BookmarkField bookmarkField)
         {
             if (physicalPageNr > 0)
-                bookmarks[bookmarkField.Name] = bookmarkField;
+                bookmarks[bookmarkField.Name] = new BookmarkInfo(bookmarkField, displayPageNr, physicalPageNr);
         }
 
         public int GetShownPageNumber(string bookmarkName)
-            => bookmarks.TryGetValue(bookmarkName, out BookmarkField field) ? field.ShownPageNumber : -1;
+            => bookmarks.TryGetValue(bookmarkName, out BookmarkInfo info) ? info.shownPageNumber : -1;
 
         public int GetPhysicalPageNumber(string bookmarkName)
-            => bookmarks.TryGetValue(bookmarkName, out BookmarkField field) ? field.PhysicalPageNumber : -1;
+            => bookmarks.TryGetValue(bookmarkName, out BookmarkInfo info) ? info.physicalPageNumber : -1;
+
+        /// <summary>The bookmark met on a page of this formatting pass, with the numbers of that page.</summary>
+        public bool TryGetBookmarkInfo(string bookmarkName, out BookmarkInfo info) => bookmarks.TryGetValue(bookmarkName, out info);
+    }
+
+    /// <summary>A bookmark field and the page numbers (shown and physical) of the page it was formatted on.</summary>
+    internal sealed class BookmarkInfo
+    {
+        internal readonly BookmarkField bookmark;
+        internal readonly int shownPageNumber;
+        internal readonly int physicalPageNumber;
+
+        public BookmarkInfo(BookmarkField bookmark, int shownPageNumber, int physicalPageNumber)
+        {
+            this.bookmark = bookmark;
+            this.shownPageNumber = shownPageNumber;
+            this.physicalPageNumber = physicalPageNumber;
+        }
     }
 
     /// <summary>Hands out the areas that the top-down formatter fills.</summary>

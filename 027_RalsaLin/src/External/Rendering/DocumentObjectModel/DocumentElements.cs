@@ -23,6 +23,12 @@ namespace External.Rendering.DocumentObjectModel
         /// Only direct Paragraph children are changed; other elements, and nested containers, are
         /// left alone.
         /// </summary>
+        /// <summary>
+        /// Puts the separator paragraph of notes in: first for footnotes, last for endnotes.
+        /// </summary>
+        public void InsertNoteSeparator(bool isEndnote)
+            => RendererUtilities.InsertNoteSeparator(this, isEndnote);
+
         public void ReduceLineSpacing(double factor)
         {
             foreach (var item in this)

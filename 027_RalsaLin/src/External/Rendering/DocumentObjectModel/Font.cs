@@ -1,5 +1,5 @@
 using System;
-using System.Runtime.CompilerServices;
+using System.Globalization;
 using External.Rendering.Extensions;
 using RalsaLin.Drawing.Legacy;
 using Color = RalsaLin.Drawing.Color;
@@ -12,225 +12,243 @@ namespace External.Rendering.DocumentObjectModel
     internal sealed class Font : IEquatable<Font>
     {
         /// <summary>
-        /// Takes name, bold and italic as loose values where the public constructor takes a
-        /// TypefaceKey. Being private, only Font itself (for example the private Clone) can build a
-        /// font from those parts.
+        /// Creates a new font with specified format. Spacing (added after each character) and
+        /// position (raise of the baseline) are in points.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private Font(bool superscript, bool subscript, bool bold, bool italic, bool strikeThrough,
-                     bool doubleStrikeThrough, double size, string name, Color color, Color highlightColor,
-                     Color underlineColor, Underline underline)
-        {
-        }
-
-        /// <summary>
-        /// Creates a new font with specified format.
-        /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public Font(bool superscript, bool subscript, bool strikeThrough,
-                    bool doubleStrikeThrough, double size,
+                    bool doubleStrikeThrough, bool isEastAsiaHint, double size,
                     TypefaceKey typefaceKey, Color color, Color highlightColor,
-                    Color underlineColor, Underline underline)
+                    Color underlineColor, Underline underline,
+                    double spacing = 0, double position = 0, CultureInfo language = null)
         {
+            this.superscript = superscript;
+            this.subscript = subscript;
+            this.strikeThrough = strikeThrough;
+            this.doubleStrikeThrough = doubleStrikeThrough;
+            this.isEastAsiaHint = isEastAsiaHint;
+            this.size = size;
+            this.typefaceKey = typefaceKey;
+            this.color = color;
+            this.highlightColor = highlightColor;
+            this.underlineColor = underlineColor;
+            this.underline = underline;
+            this.spacing = spacing;
+            this.position = position;
+            this.language = language;
         }
 
         /// <summary>
         /// Gets a value indicating whether the formatted text range is superscripted.
         /// </summary>
-        public bool Superscript
-        {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return true; }
-        }
+        public bool Superscript => superscript;
 
         /// <summary>
         /// Gets a value indicating whether the formatted text range is subscripted.
         /// </summary>
-        public bool Subscript
-        {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return true; }
-        }
+        public bool Subscript => subscript;
 
         /// <summary>
         /// Gets a value indicating whether the formatted text range is bolded.
         /// </summary>
-        public bool Bold
-        {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return true; }
-        }
+        public bool Bold => typefaceKey.IsBold;
 
         /// <summary>
         /// Gets a value indicating whether the formatted text range is italicized.
         /// </summary>
-        public bool Italic
-        {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return true; }
-        }
+        public bool Italic => typefaceKey.IsItalic;
 
         /// <summary>
         /// Gets a value indicating whether the formatted text range is struck through.
         /// </summary>
-        public bool StrikeThrough
-        {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return true; }
-        }
+        public bool StrikeThrough => strikeThrough;
 
         /// <summary>
         /// Gets a value indicating whether the formatted text range is double struck through.
         /// </summary>
-        public bool DoubleStrikeThrough
-        {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return true; }
-        }
+        public bool DoubleStrikeThrough => doubleStrikeThrough;
+
+        /// <summary>
+        /// Gets a value indicating whether East Asian characters of the range take the East Asian font.
+        /// </summary>
+        public bool IsEastAsiaHint => isEastAsiaHint;
 
         /// <summary>
         /// Gets a value indicating the font size of the formatted text range.
         /// </summary>
-        public double Size
-        {
-            // Stored as a double, so fractional sizes are kept as given rather than rounded to
-            // whole points.
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return 0; }
-        }
+        public double Size => size;
 
         /// <summary>
         /// Gets a value indicating the font name of the formatted text range.
         /// </summary>
-        public string Name
+        public string Name => typefaceKey.FontName;
+
+        /// <summary>
+        /// Gets a value indicating whether the font is a symbol font, whose glyphs stand in the
+        /// private use area from U+F000.
+        /// </summary>
+        public bool IsSymbol
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return null; }
+            get
+            {
+                var name = Name;
+                return name != null &&
+                       (string.Equals(name, "Symbol", StringComparison.OrdinalIgnoreCase) ||
+                        name.StartsWith("Wingdings", StringComparison.OrdinalIgnoreCase) ||
+                        string.Equals(name, "Webdings", StringComparison.OrdinalIgnoreCase) ||
+                        name.StartsWith("MT Extra", StringComparison.OrdinalIgnoreCase));
+            }
         }
 
         /// <summary>
         /// Gets a value indicating the color of the formatted text range.
         /// </summary>
-        public Color Color
-        {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return default(Color); }
-        }
+        public Color Color => color;
 
         /// <summary>
         /// Gets a value indicating the highlight color of the formatted text range.
         /// </summary>
-        public Color HighlightColor
-        {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return default(Color); }
-        }
+        public Color HighlightColor => highlightColor;
 
         /// <summary>
         /// Gets a value indicating the underline color of the formatted text range.
         /// </summary>
-        public Color UnderlineColor
-        {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return default(Color); }
-        }
+        public Color UnderlineColor => underlineColor;
 
         /// <summary>
         /// Gets a value indicating the underline format of the formatted text range.
         /// </summary>
-        public Underline Underline
-        {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return default(Underline); }
-        }
+        public Underline Underline => underline;
+
+        /// <summary>
+        /// Gets the space added after each character, in points.
+        /// </summary>
+        public double Spacing => spacing;
+
+        /// <summary>
+        /// Gets how far the baseline is raised (negative: lowered), in points.
+        /// </summary>
+        public double Position => position;
+
+        /// <summary>
+        /// Gets the language of the range (used for hyphenation), or null.
+        /// </summary>
+        public CultureInfo Language => language;
 
         /// <summary>
         /// Gets the typeface key of the current font.
         /// </summary>
-        public TypefaceKey TypefaceKey
-        {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return default(TypefaceKey); }
-        }
+        public TypefaceKey TypefaceKey => typefaceKey;
 
         /// <summary>
         /// Returns an identical font.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public Font Clone()
-        {
-            return null;
-        }
+            => (Font)MemberwiseClone();
 
         /// <summary>
-        /// Returns a copy of the font with a new typeface.
+        /// Returns a copy of the font with a new typeface, or this font when the typeface is the same.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public Font Clone(TypefaceKey newTypeface)
         {
-            return null;
+            if (newTypeface.Equals(typefaceKey))
+                return this;
+            var font = Clone();
+            font.typefaceKey = newTypeface;
+            return font;
         }
 
         /// <summary>
         /// Returns a copy of the font with a new size.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public Font Clone(double newSize)
         {
-            return null;
+            var font = Clone();
+            font.size = newSize;
+            return font;
         }
 
         /// <summary>
-        /// Mirrors the private constructor: changes name, italic, bold and size together, leaving
-        /// every other attribute as it was.
+        /// Returns a copy of the font with a new name and size; bold and italic stay.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private Font Clone(string newName, bool newItalic, bool newBold, double newSize)
+        public Font Clone(string newName, double newSize)
         {
-            return null;
+            var font = Clone(TypefaceKey.Create(newName, Italic, Bold));
+            if (ReferenceEquals(font, this))
+                font = Clone();
+            font.size = newSize;
+            return font;
         }
 
         /// <summary>
-        /// Overridden together with both Equals methods. Two fonts that compare equal must return
-        /// the same hash code, or dictionaries and hash sets keyed by Font will miss entries.
+        /// Returns a copy of the font with its size and spacing multiplied by the factor.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
+        public Font Scale(double factor)
+        {
+            var font = Clone();
+            font.size = size * factor;
+            font.spacing = spacing * factor;
+            font.position = position * factor;
+            return font;
+        }
+
         public override int GetHashCode()
         {
-            return 0;
+            unchecked
+            {
+                int hash = typefaceKey.GetHashCode();
+                hash = hash * 31 + size.GetHashCode();
+                hash = hash * 31 + color.GetHashCode();
+                hash = hash * 31 + (int)underline;
+                hash = hash * 31 + (superscript ? 1 : 0) + (subscript ? 2 : 0) + (strikeThrough ? 4 : 0) + (doubleStrikeThrough ? 8 : 0) + (isEastAsiaHint ? 16 : 0);
+                return hash;
+            }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public override bool Equals(object obj)
-        {
-            return true;
-        }
+            => Equals(obj as Font);
 
         /// <summary>
         /// The IEquatable&lt;Font&gt; overload, used by EqualityComparer&lt;Font&gt;.Default in
-        /// generic collections. It must give the same answer as Equals(object).
+        /// generic collections. It gives the same answer as Equals(object).
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public bool Equals(Font font)
         {
-            return true;
+            if (ReferenceEquals(font, this))
+                return true;
+            return font != null &&
+                   superscript == font.superscript &&
+                   subscript == font.subscript &&
+                   strikeThrough == font.strikeThrough &&
+                   doubleStrikeThrough == font.doubleStrikeThrough &&
+                   isEastAsiaHint == font.isEastAsiaHint &&
+                   size == font.size &&
+                   typefaceKey.Equals(font.typefaceKey) &&
+                   color.Equals(font.color) &&
+                   highlightColor.Equals(font.highlightColor) &&
+                   underlineColor.Equals(font.underlineColor) &&
+                   underline == font.underline &&
+                   spacing == font.spacing &&
+                   position == font.position &&
+                   Equals(language, font.language);
         }
 
         /// <summary>
-        /// Every field is readonly, so a Font never changes after construction. Any variant is a
-        /// new instance made through one of the Clone overloads.
+        /// Only the Clone overloads change the fields, on a fresh copy, so a Font never changes
+        /// after it is handed out.
         /// </summary>
         private readonly bool superscript;
         private readonly bool subscript;
-        private readonly bool bold;
-        private readonly bool italic;
         private readonly bool strikeThrough;
         private readonly bool doubleStrikeThrough;
-        private readonly double size;
-        private readonly string name;
+        private readonly bool isEastAsiaHint;
+        private double size;
+        private TypefaceKey typefaceKey;
         private readonly Color color;
         private readonly Color highlightColor;
         private readonly Color underlineColor;
         private readonly Underline underline;
+        private double spacing;
+        private double position;
+        private readonly CultureInfo language;
     }
 }

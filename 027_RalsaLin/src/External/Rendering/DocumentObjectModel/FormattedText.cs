@@ -11,9 +11,9 @@ namespace External.Rendering.DocumentObjectModel
         /// <summary>
         /// The only constructor takes no parent, unlike most document objects here.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public FormattedText()
         {
+            this.elements = new ParagraphElements(this);
         }
 
         /// <summary>
@@ -21,18 +21,14 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public Font Font
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return null; }
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            set { }
+            get { return this.font; }
+            set { this.font = value; }
         }
 
         public ParagraphElements Elements
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return null; }
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            set { }
+            get { return this.elements; }
+            set { this.elements = value; }
         }
 
         /// <summary>

@@ -19,33 +19,31 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public bool IsFrozen
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return true; }
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            private set { }
+            get { return this.isFrozen; }
+            private set { this.isFrozen = value; }
         }
 
         /// <summary>
         /// Provides no further changes.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public void Freeze()
         {
+            this.isFrozen = true;
         }
 
         /// <summary>
         /// Protected, so it is reachable only from Freezable and its derived classes.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         protected void ExceptionIfFrozen()
         {
+            if (this.isFrozen)
+                throw new System.InvalidOperationException("The object is frozen and cannot be changed.");
         }
 
         /// <summary>
         /// A protected constructor on an abstract class means instances exist only as derived
         /// types.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         protected Freezable()
         {
         }

@@ -15,7 +15,6 @@ namespace External.Rendering.DocumentObjectModel
     /// </summary>
     internal sealed class Hyperlink : ParagraphElement, IParagraphElementsContainer
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public Hyperlink()
         {
         }
@@ -23,7 +22,6 @@ namespace External.Rendering.DocumentObjectModel
         /// <summary>
         /// An internal overload taking the owning object; the public constructor takes none.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal Hyperlink(DocumentObject parent)
         {
         }
@@ -33,10 +31,8 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public string Name
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return null; }
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            set { }
+            get { return this.name; }
+            set { this.name = value; }
         }
 
         /// <summary>
@@ -45,18 +41,14 @@ namespace External.Rendering.DocumentObjectModel
         public HyperlinkType Type
         {
             // Until set, this holds default(HyperlinkType), the enum value zero.
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return default(HyperlinkType); }
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            set { }
+            get { return this.type; }
+            set { this.type = value; }
         }
 
         public ParagraphElements Elements
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return null; }
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            set { }
+            get { return this.elements; }
+            set { this.elements = value; }
         }
 
         private ParagraphElements elements;

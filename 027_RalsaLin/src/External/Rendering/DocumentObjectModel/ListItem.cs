@@ -16,12 +16,10 @@ namespace External.Rendering.DocumentObjectModel
 
         public ParagraphElements Elements
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return null; }
+            get { return this.elements; }
             // The private setter lets callers edit the contents of Elements but never replace the
             // list itself, unlike FormattedText and Hyperlink.
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            private set { }
+            private set { this.elements = value; }
         }
 
         /// <summary>
@@ -29,10 +27,8 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public ParagraphAlignment Alignment
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return default(ParagraphAlignment); }
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            set { }
+            get { return this.alignment; }
+            set { this.alignment = value; }
         }
 
         /// <summary>
@@ -40,16 +36,39 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public bool HasTrailingTab
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return true; }
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            set { }
+            get { return this.hasTrailingTab; }
+            set { this.hasTrailingTab = value; }
         }
-
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public ListItem()
         {
+            this.elements = new ParagraphElements();
+            this.elements.SetListItemParent(this);
         }
+
+        /// <summary>
+        /// Gets or sets the numbers of the list item at each level, the outermost first.
+        /// </summary>
+        public System.Collections.Generic.IList<int> Numbers { get; set; }
+
+        /// <summary>
+        /// Gets or sets the list level of the item (0 for the outermost).
+        /// </summary>
+        public int Level { get; set; }
+
+        /// <summary>
+        /// Gets or sets the number format of the item's level, as field number formats name it.
+        /// </summary>
+        public string NumberStyle { get; set; }
+
+        /// <summary>
+        /// Gets or sets the least width of the label; 0 lets the label take its own width.
+        /// </summary>
+        public double MinWidth { get; set; }
+
+        /// <summary>
+        /// Gets or sets a value indicating whether justified alignment leaves the label's space out.
+        /// </summary>
+        public bool ExcludeFromJustifyAlignment { get; set; }
 
         /// <summary>
         /// Until set, alignment holds the enum value zero and hasTrailingTab is false.

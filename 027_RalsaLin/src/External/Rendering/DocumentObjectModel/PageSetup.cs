@@ -63,61 +63,61 @@ namespace External.Rendering.DocumentObjectModel
         public PageSetup()
         { }
 
-        public double LineNumberDistanceFromText { get { return 0; } set { } }
-        public LineNumberRestartSetting LineNumberRestartSetting { get { return default(LineNumberRestartSetting); } set { } }
-        public int LineStartingNumber { get { return 0; } set { } }
-        public int LineNumberCountBy { get { return 0; } set { } }
-        public BreakType SectionStart { get { return default(BreakType); } set { } }
-        public Unit PageWidth { get { return default(Unit); } set { } }
-        public Unit PageHeight { get { return default(Unit); } set { } }
+        public double LineNumberDistanceFromText { get { return this.lineNumberDistanceFromText; } set { this.lineNumberDistanceFromText = value; } }
+        public LineNumberRestartSetting LineNumberRestartSetting { get { return this.lineNumberRestartSetting; } set { this.lineNumberRestartSetting = value; } }
+        public int LineStartingNumber { get { return this.lineStartingNumber; } set { this.lineStartingNumber = value; } }
+        public int LineNumberCountBy { get { return this.lineNumberCountBy; } set { this.lineNumberCountBy = value; } }
+        public BreakType SectionStart { get { return this.sectionStart; } set { this.sectionStart = value; } }
+        public Unit PageWidth { get { return this.pageWidth; } set { this.pageWidth = value; } }
+        public Unit PageHeight { get { return this.pageHeight; } set { this.pageHeight = value; } }
         /// <summary>
         /// Auto-implemented, so this property keeps its own hidden value apart from the
         /// startingNumber field.
         /// </summary>
         public int? StartingNumber { get; set; }
-        public Unit TopMargin { get { return default(Unit); } set { } }
-        public Unit BottomMargin { get { return default(Unit); } set { } }
-        public Unit LeftMargin { get { return default(Unit); } set { } }
-        public Unit RightMargin { get { return default(Unit); } set { } }
-        public bool OddAndEvenPagesHeaderFooter { get { return true; } set { } }
-        public bool DifferentFirstPageHeaderFooter { get { return true; } set { } }
-        public Unit HeaderDistance { get { return default(Unit); } set { } }
-        public Unit FooterDistance { get { return default(Unit); } set { } }
-        public bool MirrorMargins { get { return true; } set { } }
+        public Unit TopMargin { get { return this.topMargin; } set { this.topMargin = value; } }
+        public Unit BottomMargin { get { return this.bottomMargin; } set { this.bottomMargin = value; } }
+        public Unit LeftMargin { get { return this.leftMargin; } set { this.leftMargin = value; } }
+        public Unit RightMargin { get { return this.rightMargin; } set { this.rightMargin = value; } }
+        public bool OddAndEvenPagesHeaderFooter { get { return this.oddAndEvenPagesHeaderFooter; } set { this.oddAndEvenPagesHeaderFooter = value; } }
+        public bool DifferentFirstPageHeaderFooter { get { return this.differentFirstPageHeaderFooter; } set { this.differentFirstPageHeaderFooter = value; } }
+        public Unit HeaderDistance { get { return this.headerDistance; } set { this.headerDistance = value; } }
+        public Unit FooterDistance { get { return this.footerDistance; } set { this.footerDistance = value; } }
+        public bool MirrorMargins { get { return this.mirrorMargins; } set { this.mirrorMargins = value; } }
         /// <summary>
         /// Vertical and horizontal breaks are kept in two separate dictionaries with the same int
         /// key shape.
         /// </summary>
-        public Dictionary<int, object> VerticalPageBreaks { get { return null; } set { } }
-        public Dictionary<int, object> HorizontalPageBreaks { get { return null; } set { } }
-        public bool PrintGridlines { get { return true; } set { } }
-        public bool PrintHeadings { get { return true; } set { } }
+        public Dictionary<int, object> VerticalPageBreaks { get { return this.verticalPageBreaks; } set { this.verticalPageBreaks = value; } }
+        public Dictionary<int, object> HorizontalPageBreaks { get { return this.horizontalPageBreaks; } set { this.horizontalPageBreaks = value; } }
+        public bool PrintGridlines { get { return this.printGridlines; } set { this.printGridlines = value; } }
+        public bool PrintHeadings { get { return this.printHeadings; } set { this.printHeadings = value; } }
         /// <summary>
         /// Fit-to-page is kept next to the fit counts and ScaleFactor; all of them are stored and
         /// none is chosen here.
         /// </summary>
-        public bool FitToPage { get { return true; } set { } }
-        public int FitWidthToPages { get { return 0; } set { } }
-        public int FitHeightToPages { get { return 0; } set { } }
-        public double ScaleFactor { get { return 0; } set { } }
+        public bool FitToPage { get { return this.fitToPage; } set { this.fitToPage = value; } }
+        public int FitWidthToPages { get { return this.fitWidthToPages; } set { this.fitWidthToPages = value; } }
+        public int FitHeightToPages { get { return this.fitHeightToPages; } set { this.fitHeightToPages = value; } }
+        public double ScaleFactor { get { return this.scaleFactor; } set { this.scaleFactor = value; } }
 
-        public bool IsGrid { get { return true; } set { } }
+        public bool IsGrid { get { return this.isGrid; } set { this.isGrid = value; } }
 
-        public TextColumn[] TextColumns { get { return null; } set { } }
+        public TextColumn[] TextColumns { get { return this.textColumns; } set { this.textColumns = value; } }
 
-        public bool LandscapeOrientation { get { return true; } set { } }
-        public int PaperType { get { return 0; } set { } }
-        public bool DraftQuality { get { return true; } set { } }
-        public bool PrintBlackWhite { get { return true; } set { } }
-        public int HorizontalPrintResolution { get { return 0; } set { } }
-        public int VerticalPrintResolution { get { return 0; } set { } }
-        public PageOrder PageOrder { get { return default(PageOrder); } set { } }
-        public Color PageColor { get { return default(Color); } set { } }
+        public bool LandscapeOrientation { get { return this.landscapeOrientation; } set { this.landscapeOrientation = value; } }
+        public int PaperType { get { return this.paperType; } set { this.paperType = value; } }
+        public bool DraftQuality { get { return this.draftQuality; } set { this.draftQuality = value; } }
+        public bool PrintBlackWhite { get { return this.printBlackWhite; } set { this.printBlackWhite = value; } }
+        public int HorizontalPrintResolution { get { return this.horizontalPrintResolution; } set { this.horizontalPrintResolution = value; } }
+        public int VerticalPrintResolution { get { return this.verticalPrintResolution; } set { this.verticalPrintResolution = value; } }
+        public PageOrder PageOrder { get { return this.pageOrder; } set { this.pageOrder = value; } }
+        public Color PageColor { get { return this.pageColor; } set { this.pageColor = value; } }
 
-        public byte[] DevMode { get { return null; } set { } }
+        public byte[] DevMode { get { return this.devMode; } set { this.devMode = value; } }
         /// <summary>
         /// The print ticket is a System.Printing type, so this class depends on that assembly.
         /// </summary>
-        public PrintTicket PrintTicket { get { return null; } set { } }
+        public PrintTicket PrintTicket { get { return this.printTicket; } set { this.printTicket = value; } }
     }
 }

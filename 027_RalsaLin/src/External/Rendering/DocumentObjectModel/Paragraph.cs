@@ -28,34 +28,26 @@ namespace External.Rendering.DocumentObjectModel
         // Properties
         public object Tag
         {
-            get { return null; }
-            set
-            {
-            }
+            get { return this.tag; }
+            set { this.tag = value; }
         }
 
         public ParagraphFormat Format
         {
-            get { return null; }
-            set
-            {
-            }
+            get { return this.format; }
+            set { this.format = value; }
         }
 
         public ParagraphElements Elements
         {
-            get { return null; }
-            set
-            {
-            }
+            get { return this.elements; }
+            set { this.elements = value; }
         }
 
         public ListItem ListItem
         {
-            get { return null; }
-            set
-            {
-            }
+            get { return this.listItem; }
+            set { this.listItem = value; }
         }
 
         /// <summary>

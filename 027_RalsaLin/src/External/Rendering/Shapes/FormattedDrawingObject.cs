@@ -30,7 +30,7 @@ namespace External.Rendering.Shapes
     /// </summary>
     internal abstract class FormattedDrawingObject
     {
-        protected FormattedDrawingObject(External.Rendering.DocumentObjectModel.Shapes.DrawingObject drawing, External.Rendering.DocumentObjectModel.Shapes.GeometryProvider geometryProvider)
+        protected FormattedDrawingObject(External.Rendering.DocumentObjectModel.Shapes.DrawingObject drawing, External.Rendering.DocumentObjectModel.Shapes.GeometryProviders.GeometryProvider geometryProvider)
         {
             DrawingCore = drawing;
             GeometryProvider = geometryProvider;
@@ -40,7 +40,7 @@ namespace External.Rendering.Shapes
 
         public External.Rendering.DocumentObjectModel.Shapes.DrawingObject Drawing => DrawingCore;
 
-        protected External.Rendering.DocumentObjectModel.Shapes.GeometryProvider GeometryProvider { get; }
+        protected External.Rendering.DocumentObjectModel.Shapes.GeometryProviders.GeometryProvider GeometryProvider { get; }
 
         public Rect Bounds { get; set; }
 
@@ -111,7 +111,7 @@ namespace External.Rendering.Shapes
 
     internal abstract class FormattedDrawingObject<TDrawingObject> : FormattedDrawingObject where TDrawingObject : External.Rendering.DocumentObjectModel.Shapes.DrawingObject
     {
-        protected FormattedDrawingObject(TDrawingObject drawing, External.Rendering.DocumentObjectModel.Shapes.GeometryProvider geometryProvider)
+        protected FormattedDrawingObject(TDrawingObject drawing, External.Rendering.DocumentObjectModel.Shapes.GeometryProviders.GeometryProvider geometryProvider)
             : base(drawing, geometryProvider)
         {
         }

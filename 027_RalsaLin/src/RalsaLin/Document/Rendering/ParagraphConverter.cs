@@ -16,6 +16,11 @@ using RalsaLin.Document.Tracking;
 using RalsaLin.Document.Utilities.Flyweight;
 using External.Rendering.DocumentObjectModel;
 using External.Rendering.DocumentObjectModel.Shapes;
+using External.Rendering;
+using External.Rendering.DocumentObjectModel.Fields;
+using External.Rendering.DocumentObjectModel.Shapes.GeometryProviders;
+using External.Rendering.Rtl;
+using External.Rendering.Svg;
 
 using Break = External.Rendering.DocumentObjectModel.Break;
 using Character = External.Rendering.DocumentObjectModel.Character;

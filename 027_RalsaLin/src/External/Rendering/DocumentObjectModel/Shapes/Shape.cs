@@ -1,6 +1,7 @@
 using System;
 using System.Diagnostics;
 using System.Runtime.CompilerServices;
+using External.Rendering.DocumentObjectModel.Shapes.GeometryProviders;
 using XPen = RalsaLin.Drawing.Pen;
 using XBrush = RalsaLin.Drawing.Color;
 
@@ -16,13 +17,8 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     /// </summary>
     public XPen Outline
     {
-      [MethodImpl(MethodImplOptions.NoInlining)]
-get
-      {
-        return null;
-      }
-      [MethodImpl(MethodImplOptions.NoInlining)]
-set { }
+      get { return this.outline; }
+      set { this.outline = value; }
     }
     private XPen outline;
 
@@ -31,13 +27,8 @@ set { }
     /// </summary>
     public XBrush Fill
     {
-      [MethodImpl(MethodImplOptions.NoInlining)]
-get
-      {
-        return null;
-      }
-      [MethodImpl(MethodImplOptions.NoInlining)]
-set { }
+      get { return this.fill; }
+      set { this.fill = value; }
     }
     private XBrush fill;
 
@@ -48,19 +39,25 @@ set { }
     [DebuggerBrowsable(DebuggerBrowsableState.Never)]
     private Func<GeometryProvider> geometryProviderCreator;
 
-    [MethodImpl(MethodImplOptions.NoInlining)]
-public GeometryProvider CreateGeometryProvider()
+    public GeometryProvider CreateGeometryProvider()
     {
-      return null;
+      // Without a factory the shape is drawn as a plain rectangle.
+      return this.geometryProviderCreator != null ? this.geometryProviderCreator() : new GeometryProvider();
     }
 
     /// <summary>
     /// This replaces the factory used by CreateGeometryProvider. It does not rebuild providers that
     /// were already created.
     /// </summary>
-    [MethodImpl(MethodImplOptions.NoInlining)]
-public void SetGeometryProvider(Func<GeometryProvider> gpc)
+    public void SetGeometryProvider(Func<GeometryProvider> gpc)
     {
+      this.geometryProviderCreator = gpc;
     }
+
+    /// <summary>
+    /// Gets or sets a value indicating whether the shape is a horizontal rule, stretched to the
+    /// width of its area when it has no width of its own.
+    /// </summary>
+    public bool IsHorizontalRule { get; set; }
   }
 }
