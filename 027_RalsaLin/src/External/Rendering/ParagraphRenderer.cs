@@ -16,6 +16,7 @@ namespace External.Rendering
   using External.Rendering.DocumentObjectModel.Shapes;
   using External.Rendering.DocumentObjectModel.Tables;
   using External.Rendering.Shapes;
+  using FormattedText = External.Rendering.DocumentObjectModel.FormattedText;
 
   /// <summary>
   /// Represents the renderer for a paragraph.

@@ -32,6 +32,11 @@ namespace External.Rendering.DocumentObjectModel
         }
 
         /// <summary>
+        /// Gets or sets a value indicating whether the range is right-to-left text.
+        /// </summary>
+        public bool RightToLeft { get; set; }
+
+        /// <summary>
         /// Both Font and Elements have public setters, so either can be replaced after the range is
         /// built.
         /// </summary>

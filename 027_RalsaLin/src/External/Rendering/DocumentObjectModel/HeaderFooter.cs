@@ -15,8 +15,6 @@ namespace External.Rendering.DocumentObjectModel
     internal sealed class HeaderFooter : DocumentObject, IBlockParent, IDocumentElementsContainer
     {
         private protected override DocumentObjectCollection ParentCollectionCore => null;
-
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public HeaderFooter()
         {
         }
@@ -24,7 +22,6 @@ namespace External.Rendering.DocumentObjectModel
         /// <summary>
         /// An internal overload taking the owning object; the public constructor takes none.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal HeaderFooter(DocumentObject parent)
         {
         }
@@ -34,7 +31,6 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public bool IsHeader
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return true; }
         }
 
@@ -43,7 +39,6 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public bool IsFooter
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return true; }
         }
 
@@ -52,7 +47,6 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public bool IsFirstPage
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return true; }
         }
 
@@ -61,7 +55,6 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public bool IsEvenPage
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return true; }
         }
 
@@ -72,7 +65,6 @@ namespace External.Rendering.DocumentObjectModel
         {
             // By its doc comment, the primary entry covers every page not taken by a first-page or
             // even-page entry.
-            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return true; }
         }
 
@@ -81,10 +73,8 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public DocumentElements Elements
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return null; }
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            set { }
+            get { return this.elements; }
+            set { this.elements = value; }
         }
 
         private DocumentElements elements;

@@ -32,12 +32,9 @@ namespace External.Rendering.DocumentObjectModel
         /// The three slots are internal fields as well as properties. Code in this assembly can
         /// read or assign them directly without going through the accessors.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public HeadersFooters()
         {
         }
-
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public HeadersFooters(DocumentObject parent)
         {
         }
@@ -48,7 +45,6 @@ namespace External.Rendering.DocumentObjectModel
         public bool IsHeader
         {
             // IsHeader and IsFooter are asked of the container as a whole, not of one slot.
-            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return true; }
         }
 
@@ -57,7 +53,6 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public bool IsFooter
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return true; }
         }
 
@@ -68,10 +63,8 @@ namespace External.Rendering.DocumentObjectModel
         {
             // Neither constructor assigns a slot, so a slot that has not been set holds null and
             // readers must allow for that.
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return null; }
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            set { }
+            get { return this.evenPage; }
+            set { this.evenPage = value; }
         }
 
         /// <summary>
@@ -79,10 +72,8 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public HeaderFooter FirstPage
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return null; }
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            set { }
+            get { return this.firstPage; }
+            set { this.firstPage = value; }
         }
 
         /// <summary>
@@ -90,10 +81,8 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public HeaderFooter Primary
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return null; }
-            [MethodImpl(MethodImplOptions.NoInlining)]
-            set { }
+            get { return this.primary; }
+            set { this.primary = value; }
         }
     }
 }

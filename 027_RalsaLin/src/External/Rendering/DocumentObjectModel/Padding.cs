@@ -1,6 +1,6 @@
 using System;
 using System.Diagnostics.CodeAnalysis;
-using System.Windows;
+using Thickness = RalsaLin.Drawing.Thickness;
 
 namespace External.Rendering.DocumentObjectModel
 {
@@ -17,13 +17,13 @@ namespace External.Rendering.DocumentObjectModel
         double top;
         double bottom;
 
-        public double Left { get { return 0; } private set { } }
-        public double Right { get { return 0; } private set { } }
-        public double Top { get { return 0; } private set { } }
-        public double Bottom { get { return 0; } private set { } }
+        public double Left { get { return left; } private set { left = value; } }
+        public double Right { get { return right; } private set { right = value; } }
+        public double Top { get { return top; } private set { top = value; } }
+        public double Bottom { get { return bottom; } private set { bottom = value; } }
 
         public Padding(double @default)
-            : this()
+            : this(@default, @default, @default, @default)
         { }
         /// <summary>
         /// Parameters run left, top, right, bottom, the same order as the WPF Thickness
@@ -31,7 +31,12 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public Padding(double left, double top, double right, double bottom)
             : this()
-        { }
+        {
+            this.left = left;
+            this.top = top;
+            this.right = right;
+            this.bottom = bottom;
+        }
 
         /// <summary>
         /// Read-only lookup of one side by Side, for code that picks a side at run time.
@@ -40,28 +45,38 @@ namespace External.Rendering.DocumentObjectModel
         {
             get
             {
-                return default(double);
+                switch (side)
+                {
+                    case Side.Left:
+                        return left;
+                    case Side.Top:
+                        return top;
+                    case Side.Right:
+                        return right;
+                    default:
+                        return bottom;
+                }
             }
         }
 
         // Methods
         public bool Equals(Padding other)
-        { return true; }
+        { return left == other.left && top == other.top && right == other.right && bottom == other.bottom; }
 
         public override bool Equals(object obj)
-        { return true; }
+        { return obj is Padding other && Equals(other); }
 
         public override int GetHashCode()
-        { return default(int); }
+        { return left.GetHashCode() ^ (top.GetHashCode() << 7) ^ (right.GetHashCode() << 14) ^ (bottom.GetHashCode() << 21); }
 
         public override string ToString()
         {
-            return default(string);
+            return string.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},{2},{3}", left, top, right, bottom);
         }
 
         public Padding Negate()
         {
-            return default(Padding);
+            return new Padding(-left, -top, -right, -bottom);
         }
 
         // Operators
@@ -69,7 +84,7 @@ namespace External.Rendering.DocumentObjectModel
         {
             // Implicit, so a Padding can be passed wherever WPF expects a Thickness without a
             // cast.
-            return default(Thickness);
+            return new Thickness(value.left, value.top, value.right, value.bottom);
         }
 
         static Padding()

@@ -1,13 +1,15 @@
 using System.Collections.Generic;
 using System.Printing;
 using RalsaLin.Document;
+using RalsaLin.Pagination;
+using Color = RalsaLin.Drawing.Color;
 
 namespace External.Rendering.DocumentObjectModel
 {
     /// <summary>
     /// Settings for one page layout; this class holds values only and does no layout itself.
     /// </summary>
-    internal sealed class PageSetup
+    internal sealed class PageSetup : IPageSetup
     {
         double lineNumberDistanceFromText;
         LineNumberRestartSetting lineNumberRestartSetting;
@@ -119,5 +121,52 @@ namespace External.Rendering.DocumentObjectModel
         /// The print ticket is a System.Printing type, so this class depends on that assembly.
         /// </summary>
         public PrintTicket PrintTicket { get { return this.printTicket; } set { this.printTicket = value; } }
+
+        /// <summary>
+        /// Gets or sets a value indicating whether the section runs right to left (columns from the right).
+        /// </summary>
+        public bool RightToLeft { get; set; }
+
+        /// <summary>
+        /// Gets or sets the borders drawn around the pages of the section, or null.
+        /// </summary>
+        public PageBorders PageBorders { get; set; }
+
+        /// <summary>
+        /// Gets or sets a value indicating whether a line is drawn between the text columns.
+        /// </summary>
+        public bool LineBetweenColumns { get; set; }
+
+        /// <summary>
+        /// Gets or sets the number format of the page numbers, as field number formats name it.
+        /// </summary>
+        public string PageNumberFormat { get; set; }
+
+        /// <summary>
+        /// Gets or sets the heading level whose list number prefixes page numbers; -1 for none.
+        /// </summary>
+        public int ChapterHeadingStyleIndex { get; set; } = -1;
+
+        /// <summary>
+        /// Gets or sets the text between the chapter number and the page number; null when page
+        /// numbers hold no chapter number.
+        /// </summary>
+        public string ChapterNumberSeparator { get; set; }
+
+        int IPageSetup.PageOrder => (int)PageOrder;
+
+        object IPageSetup.PrintTicket => PrintTicket;
+
+        bool IPageSetup.IsLandscapeOrientation => LandscapeOrientation;
+
+        double IPageSetup.PageWidth => PageWidth.Point;
+
+        double IPageSetup.PageHeight => PageHeight.Point;
+
+        bool IPageSetup.IsDraftQuality => DraftQuality;
+
+        bool IPageSetup.IsBlackWhite => PrintBlackWhite;
+
+        int? IPageSetup.NumberOfCopies => null;
     }
 }

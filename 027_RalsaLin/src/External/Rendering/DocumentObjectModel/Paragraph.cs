@@ -54,11 +54,47 @@ namespace External.Rendering.DocumentObjectModel
         /// Read-only, like SpaceBefore and SpaceAfter, so spacing cannot be set on the paragraph
         /// directly.
         /// </summary>
-        public double DrawingSpaceBefore { get { return default(double); } }
+        public double DrawingSpaceBefore { get { return this.SpaceBefore + this.BorderSpaceBefore; } }
 
-        public double SpaceBefore { get { return default(double); } }
+        public double SpaceBefore { get { return this.format == null ? 0 : this.format.SpaceBefore; } }
 
-        public double SpaceAfter { get { return default(double); } }
+        public double SpaceAfter { get { return this.format == null ? 0 : this.format.SpaceAfter; } }
+
+        /// <summary>
+        /// Gets the room the top border takes above the text: its width and its space, unless the
+        /// paragraph joins the border of the paragraph before.
+        /// </summary>
+        public double BorderSpaceBefore
+        {
+            get
+            {
+                var borders = this.format?.Borders;
+                if (borders == null || borders.IsInTheMiddleOfBorderGroup || borders.IsLastInBorderGroup)
+                    return 0;
+                return new BordersRenderer(borders).GetOffset(BorderType.Top);
+            }
+        }
+
+        /// <summary>
+        /// Gets the room the bottom border takes below the text: its width and its space, unless
+        /// the paragraph joins the border of the paragraph after.
+        /// </summary>
+        public double BorderSpaceAfter
+        {
+            get
+            {
+                var borders = this.format?.Borders;
+                if (borders == null || borders.IsInTheMiddleOfBorderGroup || borders.IsFirstInBorderGroup)
+                    return 0;
+                return new BordersRenderer(borders).GetOffset(BorderType.Bottom);
+            }
+        }
+
+        /// <summary>
+        /// Gets or sets a value indicating whether the paragraph holds right-to-left text, so its
+        /// lines are laid out by direction runs.
+        /// </summary>
+        public bool ContainsRtlText { get; set; }
 
         // Methods
         private DocumentElements GetParentCollection()

@@ -2,6 +2,7 @@ using ExDocument.Layout.Rendering;
 using External.Rendering.DocumentObjectModel;
 using RalsaLin.Drawing;
 using System.Linq;
+using FormattedText = External.Rendering.DocumentObjectModel.FormattedText;
 using System;
 using ExDocument.Layout.Rendering.Lines;
 

@@ -8,6 +8,7 @@ using External.WordDocument.Layout;
 using RalsaLin.Drawing;
 using RalsaLin.ExRich;
 using External.Rendering;
+using FormattedText = External.Rendering.DocumentObjectModel.FormattedText;
 
 namespace External.Rendering.Shapes
 {

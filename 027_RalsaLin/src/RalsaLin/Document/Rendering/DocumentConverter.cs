@@ -206,7 +206,7 @@ namespace RalsaLin.Document.Rendering
 				RelativeHorizontal = RelativeHorizontal.Page,
 				RelativeVertical = RelativeVertical.Page,
 				WrapStyle = WrapStyle.InFrontOfText,
-				DistanceFromText = Padding.None
+				DistanceFromText = External.Rendering.DocumentObjectModel.Padding.None
 			};
 			paragraph.Elements.Add(result);
 			return new Tuple<External.Rendering.DocumentObjectModel.Document, DrawingObject>(document, result);

@@ -25,6 +25,7 @@ using External.Rendering.Svg;
 using Break = External.Rendering.DocumentObjectModel.Break;
 using Character = External.Rendering.DocumentObjectModel.Character;
 using Font = External.Rendering.DocumentObjectModel.Font;
+using FormattedText = External.Rendering.DocumentObjectModel.FormattedText;
 using Image = External.Rendering.DocumentObjectModel.Shapes.Image;
 using ImageFormat = RalsaLin.Drawing.Imaging.ImageFormat;
 using Paragraph = RalsaLin.Document.Paragraph;

@@ -83,5 +83,15 @@ namespace External.Rendering.DocumentObjectModel.Shapes
             }
         }
         Hyperlink hyperlink;
+
+        /// <summary>
+        /// Gets or sets a value indicating whether the width follows the content instead of Size.
+        /// </summary>
+        public bool IsWidthAuto { get; set; }
+
+        /// <summary>
+        /// Gets or sets the element of the source document that the drawing was made from.
+        /// </summary>
+        public object Source { get; set; }
     }
 }

@@ -1,3 +1,4 @@
+using System;
 using System.Runtime.CompilerServices;
 
 namespace External.Rendering.DocumentObjectModel.Shapes
@@ -5,7 +6,7 @@ namespace External.Rendering.DocumentObjectModel.Shapes
   /// <summary>
   /// Represents a container with document objects such as paragraphs or tables.
   /// </summary>
-  internal sealed class TextFrame : Shape, IBlockParent
+  internal sealed class TextFrame : Shape, IBlockParent, IDocumentElementsContainer
   {
     /// <summary>
     /// Gets or sets the container for the paragraphs that are in this text frame.
@@ -13,12 +14,8 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     public DocumentElements Elements
     {
       // The blocks placed inside the frame. The frame acts as their IBlockParent.
-      [MethodImpl(MethodImplOptions.NoInlining)]
-get { return null; }
-      [MethodImpl(MethodImplOptions.NoInlining)]
-set
-      {
-      }
+      get { return this.elements; }
+      set { this.elements = value; }
     }
     DocumentElements elements;
 
@@ -28,14 +25,26 @@ set
     public TextFrameFormat Format
     {
       // Alignment, direction, margins, wrapping and rotation options for the frame's content.
-      [MethodImpl(MethodImplOptions.NoInlining)]
-get
-      {
-        return null;
-      }
-      [MethodImpl(MethodImplOptions.NoInlining)]
-set { }
+      get { return this.format; }
+      set { this.format = value; }
     }
     TextFrameFormat format;
+
+    public TextFrame()
+    {
+      this.elements = new DocumentElements(this);
+      this.format = new TextFrameFormat();
+    }
+
+    /// <summary>
+    /// Called with the frame's height once it is formatted, to hand it back to the source
+    /// document; null when nobody asks.
+    /// </summary>
+    public Action<double> HeightSetter { get; set; }
+
+    /// <summary>
+    /// Gets or sets a value indicating whether the frame only carries a floating table.
+    /// </summary>
+    public bool IsFloatingTableContainer { get; set; }
   }
 }

@@ -14,10 +14,8 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     {
       // This positions the content within the frame's height when the text is shorter than the
       // frame.
-      [MethodImpl(MethodImplOptions.NoInlining)]
-get { return default(VerticalAlignment); }
-      [MethodImpl(MethodImplOptions.NoInlining)]
-set { }
+      get { return this.verticalAlignment; }
+      set { this.verticalAlignment = value; }
     }
     VerticalAlignment verticalAlignment;
 
@@ -28,10 +26,8 @@ set { }
     {
       // This sets the flow direction of the text inside the frame, for example to run it
       // vertically.
-      [MethodImpl(MethodImplOptions.NoInlining)]
-get { return default(TextDirection); }
-      [MethodImpl(MethodImplOptions.NoInlining)]
-set { }
+      get { return this.textDirection; }
+      set { this.textDirection = value; }
     }
     TextDirection textDirection;
 
@@ -42,10 +38,8 @@ set { }
     {
       // This space is taken from the shape's bounds before the content is laid out. For a 100-wide
       // frame with 5 on each side, the text gets 90.
-      [MethodImpl(MethodImplOptions.NoInlining)]
-get { return default(Padding); }
-      [MethodImpl(MethodImplOptions.NoInlining)]
-set { }
+      get { return this.internalMargin; }
+      set { this.internalMargin = value; }
     }
     Padding internalMargin;
 
@@ -55,10 +49,8 @@ set { }
     public bool WrapTextInShape
     {
       // When this is false, lines do not break at the shape's width.
-      [MethodImpl(MethodImplOptions.NoInlining)]
-get { return true; }
-      [MethodImpl(MethodImplOptions.NoInlining)]
-set { }
+      get { return this.wrapTextInShape; }
+      set { this.wrapTextInShape = value; }
     }
     bool wrapTextInShape;
 
@@ -68,10 +60,8 @@ set { }
     public bool ResizeShapeToFitText
     {
       // When this is true, the shape's size follows the laid-out text instead of a fixed size.
-      [MethodImpl(MethodImplOptions.NoInlining)]
-get { return true; }
-      [MethodImpl(MethodImplOptions.NoInlining)]
-set { }
+      get { return this.resizeShapeToFitText; }
+      set { this.resizeShapeToFitText = value; }
     }
     bool resizeShapeToFitText;
 
@@ -82,11 +72,50 @@ set { }
     {
       // Despite the summary's wording, true means the text does not follow the shape's Transform
       // rotation.
-      [MethodImpl(MethodImplOptions.NoInlining)]
-get { return true; }
-      [MethodImpl(MethodImplOptions.NoInlining)]
-set { }
+      get { return this.doNotRotateText; }
+      set { this.doNotRotateText = value; }
     }
     bool doNotRotateText;
+
+    /// <summary>
+    /// Space kept between the frame and the text around it, or null for none.
+    /// </summary>
+    public Padding? ExternalMargin { get; set; }
+
+    /// <summary>
+    /// Space between the frame's text area and its content when rendered.
+    /// </summary>
+    public Padding Margin { get; set; }
+
+    /// <summary>
+    /// When this is true, the text is shrunk to fit the frame.
+    /// </summary>
+    public bool FitText { get; set; }
+
+    /// <summary>
+    /// When this is true, the frame's height shrinks to a text shorter than the frame.
+    /// </summary>
+    public bool FitTextHeight { get; set; }
+
+    /// <summary>
+    /// When this is true, text that does not fit is drawn past the frame's bottom.
+    /// </summary>
+    public bool AllowOverflow { get; set; }
+
+    /// <summary>
+    /// When this is true, the font size is searched so the text fills the frame's width (text
+    /// paths).
+    /// </summary>
+    public bool PreciselyFitFontSize { get; set; }
+
+    /// <summary>
+    /// The number of text columns in the frame.
+    /// </summary>
+    public int ColumnNumber { get; set; } = 1;
+
+    /// <summary>
+    /// The space between the frame's text columns.
+    /// </summary>
+    public double ColumnSpacing { get; set; }
   }
 }

@@ -13,10 +13,8 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     public double Rotation
     {
       // This is the shape's rotation angle. It is applied together with the flips below.
-      [MethodImpl(MethodImplOptions.NoInlining)]
-get { return 0; }
-      [MethodImpl(MethodImplOptions.NoInlining)]
-set { }
+      get { return this.rotation; }
+      set { this.rotation = value; }
     }
     double rotation;
 
@@ -26,10 +24,8 @@ set { }
     public bool FlipHorizontal
     {
       // This mirrors the shape across its vertical axis.
-      [MethodImpl(MethodImplOptions.NoInlining)]
-get { return true; }
-      [MethodImpl(MethodImplOptions.NoInlining)]
-set { }
+      get { return this.flipHorizontal; }
+      set { this.flipHorizontal = value; }
     }
     bool flipHorizontal;
 
@@ -40,17 +36,19 @@ set { }
     {
       // This mirrors the shape across its horizontal axis. Setting both flips gives the same
       // result as a 180 degree rotation.
-      [MethodImpl(MethodImplOptions.NoInlining)]
-get { return true; }
-      [MethodImpl(MethodImplOptions.NoInlining)]
-set { }
+      get { return this.flipVertical; }
+      set { this.flipVertical = value; }
     }
     bool flipVertical;
 
     /// <summary>
     /// This gives a readable summary of rotation and flips for debugging.
     /// </summary>
-    [MethodImpl(MethodImplOptions.NoInlining)]
-public override string ToString() { return null; }
+    /// <summary>
+    /// The drawing object the transform belongs to.
+    /// </summary>
+    internal DrawingObject parent;
+
+public override string ToString() { return string.Format(System.Globalization.CultureInfo.InvariantCulture, "Rotation={0}, FlipHorizontal={1}, FlipVertical={2}", rotation, flipHorizontal, flipVertical); }
   }
 }
