@@ -17,14 +17,27 @@ namespace External.Rendering.DocumentObjectModel
     {
         public Hyperlink()
         {
+            this.elements = new ParagraphElements(this);
         }
 
         /// <summary>
         /// An internal overload taking the owning object; the public constructor takes none.
         /// </summary>
         internal Hyperlink(DocumentObject parent)
+            : this()
         {
+            this.parent = parent;
         }
+
+        /// <summary>
+        /// The object that holds the link when it is not an element of a paragraph (a drawing).
+        /// </summary>
+        internal DocumentObject parent;
+
+        /// <summary>
+        /// Gets or sets the text shown as tip of the link.
+        /// </summary>
+        public string ScreenTip { get; set; }
 
         /// <summary>
         /// Gets or sets the name of the reference pointing to.

@@ -3,6 +3,7 @@ namespace External.Rendering.Tables
     using DocumentObjectModel;
     using DocumentObjectModel.Shapes;
     using DocumentObjectModel.Tables;
+    using External.Rendering.Shapes;
     using RalsaLin.Collections;
     using RalsaLin.Drawing;
     using System;
