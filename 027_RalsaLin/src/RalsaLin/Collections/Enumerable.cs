@@ -42,7 +42,7 @@ namespace RalsaLin.Collections
             }
         }
 
-        public static IEnumerable<T> GetRange<T>(IList<T> list, int offset, int count)
+        public static IEnumerable<T> GetRange<T>(this IList<T> list, int offset, int count)
         {
             // Clamps to the end of the list, so an offset or count past the end yields fewer items
             // or none rather than throwing.
@@ -92,7 +92,7 @@ namespace RalsaLin.Collections
             return anyItem;
         }
 
-        public static bool TryGetMax<T, TValue>(IEnumerable<T> sequence, Func<T, TValue> selector, TValue @default,
+        public static bool TryGetMax<T, TValue>(this IEnumerable<T> sequence, Func<T, TValue> selector, TValue @default,
             out TValue max, out T maxItem)
             where TValue : IComparable<TValue>
         {
@@ -108,7 +108,7 @@ namespace RalsaLin.Collections
             return max;
         }
 
-        public static TValue Max<T, TValue>(IEnumerable<T> sequence, Func<T, TValue> selector, TValue @default)
+        public static TValue Max<T, TValue>(this IEnumerable<T> sequence, Func<T, TValue> selector, TValue @default)
             where TValue : IComparable<TValue>
         {
             return Max(sequence, selector, @default, Comparer<TValue>.Default);
@@ -122,7 +122,7 @@ namespace RalsaLin.Collections
             return min;
         }
 
-        public static TValue Min<T, TValue>(IEnumerable<T> sequence, Func<T, TValue> selector, TValue @default)
+        public static TValue Min<T, TValue>(this IEnumerable<T> sequence, Func<T, TValue> selector, TValue @default)
             where TValue : IComparable<TValue>
         {
             return Min(sequence, selector, @default, Comparer<TValue>.Default);

@@ -18,6 +18,41 @@ namespace External.Rendering.DocumentObjectModel
         private protected override DocumentObject ContainerCore
             => (DocumentObject)Container;
 
+        /// <summary>
+        /// The first leaf of the elements, looking into containers (formatted texts, hyperlinks);
+        /// null when there is none.
+        /// </summary>
+        public ParagraphElementLeaf GetFirstLeaf()
+        {
+            for (var element = First; element != null; element = element.Next)
+            {
+                if (element is ParagraphElementLeaf leaf)
+                    return leaf;
+                var inner = (element as IParagraphElementsContainer)?.Elements?.GetFirstLeaf();
+                if (inner != null)
+                    return inner;
+            }
+
+            return null;
+        }
+
+        /// <summary>
+        /// The last leaf of the elements, looking into containers; null when there is none.
+        /// </summary>
+        public ParagraphElementLeaf GetLastLeaf()
+        {
+            for (var element = Last; element != null; element = element.Previous)
+            {
+                if (element is ParagraphElementLeaf leaf)
+                    return leaf;
+                var inner = (element as IParagraphElementsContainer)?.Elements?.GetLastLeaf();
+                if (inner != null)
+                    return inner;
+            }
+
+            return null;
+        }
+
         internal void SetListItemParent(ListItem listItem)
             => Container = listItem;
 

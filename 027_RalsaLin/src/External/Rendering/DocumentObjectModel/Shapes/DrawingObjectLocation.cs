@@ -103,5 +103,11 @@ namespace External.Rendering.DocumentObjectModel.Shapes
             set { this.relativeImplicitHeight = value; }
         }
         int relativeImplicitHeight;
+
+        /// <summary>
+        /// Gets or sets a value indicating whether a drawing anchored in a table cell is laid out
+        /// against the page rather than inside the cell.
+        /// </summary>
+        public bool LayoutOutsideCell { get; set; }
     }
 }

@@ -379,6 +379,14 @@ namespace External.Rendering.DocumentObjectModel.Tables
             return new Cell(row, column, data);
         }
 
+        /// <summary>
+        /// The data behind the cell, for the table that keeps the merges in it.
+        /// </summary>
+        internal static CellData GetData(Cell cell)
+        {
+            return cell.data;
+        }
+
         #region cell spacing properties
 
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]

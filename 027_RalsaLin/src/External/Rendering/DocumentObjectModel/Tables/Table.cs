@@ -1,9 +1,12 @@
+// Brought from 026_External (External\Rendering\DocumentObjectModel\Tables\Table.cs) and set on
+// 027's cell model: cells are views (Cell) over their data (CellData), merges are kept in the data
+// (the origin counts the cells it covers, covered cells hold the negative offset to the origin).
 namespace External.Rendering.DocumentObjectModel.Tables
 {
-    using External.Collections;
     using RalsaLin;
     using System;
     using System.Collections.Generic;
+    using System.Collections.ObjectModel;
     using System.Diagnostics;
     using System.Linq;
 
@@ -11,14 +14,15 @@ namespace External.Rendering.DocumentObjectModel.Tables
     internal abstract class Table : DocumentElement
     {
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-        private readonly IList<Row> rows = new List<Row>();
+        private readonly List<Row> rows = new List<Row>();
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-        private readonly IList<Column> columns = new List<Column>();
-        private readonly IList<IList<CellData>> cells = new List<IList<CellData>>();
+        private readonly List<Column> columns = new List<Column>();
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-        private readonly CalculatedValue<double> actualWidth = new CalculatedValue<double>();
+        private readonly List<List<Cell>> cells = new List<List<Cell>>();
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-        private readonly CalculatedValue<double> actualHeight = new CalculatedValue<double>();
+        private readonly CalculatedValue<double> actualWidth;
+        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
+        private readonly CalculatedValue<double> actualHeight;
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
         private bool cacheCalculations;
 
@@ -34,107 +38,84 @@ namespace External.Rendering.DocumentObjectModel.Tables
 
         public abstract double GetFirstRowContentPadding(Side side);
 
-        public ReadOnlyCollection<Row> Rows { get; private set; }
+        /// <summary>
+        /// Both collections read through to the private lists, so they always show the current
+        /// rows and columns rather than a copy.
+        /// </summary>
+        public ReadOnlyCollection<Row> Rows { get; }
 
-        public ReadOnlyCollection<Column> Columns { get; private set; }
-
-        protected Table(DocumentObject parent)
-            : base(parent)
-        {
-            // Both collections read through to the private lists on each access, so they always
-            // show the current rows and columns rather than a copy.
-            this.Rows = new ReadOnlyCollection<Row>(i => this.rows[i], () => this.rows.Count);
-            this.Columns = new ReadOnlyCollection<Column>(i => this.columns[i], () => this.columns.Count);
-        }
+        public ReadOnlyCollection<Column> Columns { get; }
 
         protected Table()
         {
-            this.Rows = new ReadOnlyCollection<Row>(i => this.rows[i], () => this.rows.Count);
-            this.Columns = new ReadOnlyCollection<Column>(i => this.columns[i], () => this.columns.Count);
+            this.Rows = new ReadOnlyCollection<Row>(this.rows);
+            this.Columns = new ReadOnlyCollection<Column>(this.columns);
+            this.actualWidth = new CalculatedValue<double>(this.CalculateActualWidth, () => this.cacheCalculations);
+            this.actualHeight = new CalculatedValue<double>(this.CalculateActualHeight, () => this.cacheCalculations);
         }
 
+        /// <summary>
+        /// While on, the sizes of the table and of its rows are computed once and kept; turning it
+        /// off drops what was kept.
+        /// </summary>
         public bool CacheCalculations
         {
             get { return this.cacheCalculations; }
             set
             {
-                // Turning caching off clears every cached value on the table, its columns and its
-                // rows. Turning it back on then recomputes from current data instead of returning
-                // stale results.
                 if (this.cacheCalculations != value)
                 {
-                    if (!value)
-                    {
-                        this.actualWidth.Value = null;
-                        this.actualHeight.Value = null;
-                        foreach (Column column in this.Columns)
-                            column.CacheCalculations = false;
-                        foreach (Row row in this.Rows)
-                            row.CacheCalculations = false;
-                    }
-
                     this.cacheCalculations = value;
+                    this.actualWidth.Invalidate();
+                    this.actualHeight.Invalidate();
+                    foreach (Row row in this.rows)
+                        row.CacheCalculations = value;
                 }
             }
         }
 
         public double ActualWidth
         {
-            get
-            {
-                // With caching on, the value is computed once and kept until caching is turned
-                // off.
-                return this.CacheCalculations ? this.actualWidth.GetValue(this.CalculateActualWidth) : this.CalculateActualWidth();
-            }
+            get { return this.actualWidth.GetValue(); }
         }
 
         public double ActualHeight
         {
-            get
-            {
-                return this.CacheCalculations ? this.actualHeight.GetValue(this.CalculateActualHeight) : this.CalculateActualHeight();
-            }
+            get { return this.actualHeight.GetValue(); }
         }
 
         private double CalculateActualWidth()
         {
-            // The width is the sum of the column widths plus the first row's top and bottom edge
-            // widths. With columns of 50 and 30 and edges of 1 and 1, the width is 82. An empty
-            // table gives only the column sum.
-            double actualWidth = this.Columns.Sum(c => c.ActualWidth);
-            if (this.Rows.Any())
-            {
-                Row firstRow = this.Rows[0];
-                actualWidth += firstRow.TopEdgeWidth + firstRow.BottomEdgeWidth;
-            }
-            return actualWidth;
+            double width = this.columns.Sum(c => c.ActualWidth);
+            if (this.rows.Count > 0)
+                width += this.GetPadding(Side.Left) + this.GetPadding(Side.Right);
+            return width;
         }
 
         private double CalculateActualHeight()
         {
-            double actualHeight = this.Rows.Sum(r => r.ActualHeight);
-            return actualHeight;
+            double height = this.rows.Sum(r => r.ActualHeight);
+            if (this.rows.Count > 0)
+                height += this.GetPadding(Side.Top) + this.GetPadding(Side.Bottom);
+            return height;
         }
 
         public bool IsEmpty
         {
-            // A table with rows but no columns, or with columns but no rows, still counts as
-            // empty.
-            get { return this.Rows.Count == 0 || this.Columns.Count == 0; }
+            get { return this.rows.Count == 0 || this.columns.Count == 0; }
         }
 
         /// <summary>
-        /// Borders collapse only when cell spacing is exactly zero. Any positive spacing keeps
-        /// separate borders.
+        /// Cells share their borders when the table has no spacing between them.
         /// </summary>
         public bool CollapsedBorders
         {
-            get { return this.Format.GetCellSpacing() == 0; }
+            get { return this.CellSpacing == 0; }
         }
 
         public double CellSpacing
         {
-            get { return this.Format.GetCellSpacing(); }
+            get { return this.Format.CellSpacing; }
         }
 
         public Cell this[int row, int column]
@@ -142,259 +123,201 @@ namespace External.Rendering.DocumentObjectModel.Tables
             get { return this.GetOrCreateCell(row, column); }
         }
 
-        private void InsertColumn(int index)
-        {
-            this.columns.Insert(index, new Column(this, index) { CacheCalculations = this.CacheCalculations });
-            // Columns after the inserted one shift right, so their stored index must be increased
-            // to stay equal to their position.
-            foreach (Column column in this.Columns.Skip(index + 1))
-                column.Index++;
-
-            // Every row gets an empty slot at the new index, so that cells stay aligned with the
-            // columns.
-            foreach (IList<CellData> row in this.cells)
-                row.Insert(index, null);
-
-            this.ResizeColumns(this.Columns.Count);
-        }
-
-        private void ResizeColumns(int columnCount)
-        {
-            foreach (Column column in this.Columns.Skip(columnCount))
-                if (column != null)
-                    column.Parent = null;
-
-            int oldLength = this.columns.Count;
-            while (this.columns.Count > columnCount)
-                this.columns.RemoveAt(this.columns.Count - 1);
-            for (int i = oldLength; i < columnCount; i++)
-                this.columns.Add(new Column(this, i){ CacheCalculations = this.CacheCalculations });
-        }
-
-        private Row InsertRow(int index, Func<int, CellData> cellDataCreator)
-        {
-            Row row = Row.Create(this, index);
-            row.CacheCalculations = this.CacheCalculations;
-            // Inserting shifts every later row by one. Their Previous and Next rows change, so any
-            // cached edge widths and paddings are out of date. Turning caching off for those rows
-            // discards the cached values.
-            this.rows.Insert(index, row);
-            foreach (Row laterRow in this.Rows.Skip(index + 1))
-            {
-                laterRow.CacheCalculations = false;
-                Row.IncrementIndex(laterRow);
-            }
-
-            // There is one cell slot per existing column. The creator receives the column index,
-            // and it may return null to leave the cell to be created lazily.
-            this.cells.Insert(index, Enumerable.Range(0, this.Columns.Count).Select(cellDataCreator).ToList());
-
-            // The row count has already grown, so this call adds no rows. It only trims the cell
-            // grid to match.
-            this.ResizeRows(this.Rows.Count);
-            return row;
-        }
-
-        private void ResizeRows(int rowCount)
-        {
-            // Rows that are cut off are detached from the table before they leave the list.
-            foreach (Row row in this.Rows.Skip(rowCount))
-                Row.Delete(row);
-
-            int oldLength = this.rows.Count;
-            while (this.rows.Count > rowCount)
-                this.rows.RemoveAt(this.rows.Count - 1);
-            for (int i = oldLength; i < rowCount; i++)
-            {
-                Row row = Row.Create(this, i);
-                row.CacheCalculations = this.CacheCalculations;
-                this.rows.Add(row);
-            }
-
-            // Cells are trimmed together with the rows, so that cells[i] always belongs to
-            // rows[i].
-            this.cells.ReduceTo(rowCount);
-            for (int i = oldLength; i < rowCount; i++)
-                this.cells.Add(new List<CellData>());
-        }
-
-        private void Resize(int rowCount, int columnCount)
-        {
-            if (rowCount != this.Rows.Count || columnCount != this.Columns.Count)
-            {
-                this.ResizeRows(rowCount);
-                this.ResizeColumns(columnCount);
-
-                // Cells added while resizing are tied to the first row. The method returns early
-                // when the size is unchanged.
-                foreach (IList<CellData> cellsInRow in this.cells)
-                {
-                    cellsInRow.ReduceTo(columnCount);
-                    for (int i = cellsInRow.Count; i < columnCount; i++)
-                        cellsInRow.Add(new CellData(this, this.rows[0], this.columns[i]));
-                }
-            }
-        }
+        private Cell CreateCell(int row, int column, CellData data)
+            => Cell.Create(this.rows[row], this.columns[column], data ?? CellData.Create(this.CacheCellFormat(CellFormat.Empty)));
 
         public Column GetOrCreateColumn(int index)
         {
-            while (index >= this.Columns.Count)
-                this.InsertColumn(this.Columns.Count);
+            while (index >= this.columns.Count)
+            {
+                int columnIndex = this.columns.Count;
+                this.columns.Add(Column.Create(this, columnIndex));
+                for (int row = 0; row < this.rows.Count; row++)
+                    this.cells[row].Add(null);
+            }
 
-            return this.Columns[index];
+            return this.columns[index];
         }
 
         public Row GetOrCreateRow(int index)
         {
-            while (index >= this.Rows.Count)
-                this.InsertRow(this.Rows.Count, _ => null);
+            while (index >= this.rows.Count)
+                this.InsertRow(this.rows.Count, _ => null);
 
-            return this.Rows[index];
+            return this.rows[index];
         }
 
         public Cell GetOrCreateCell(int row, int column)
         {
             this.GetOrCreateRow(row);
             this.GetOrCreateColumn(column);
-            // A cell is created only on first access. Later accesses return the same CellData.
-            return this.cells[row][column] ?? (this.cells[row][column] = new CellData(this, this.rows[row], this.columns[column]));
+            return this.cells[row][column] ?? (this.cells[row][column] = this.CreateCell(row, column, null));
         }
 
-        /// <summary>
-        /// Columns and cell data after index move left by one, and each moved cell is re-pointed at
-        /// its new column. The last slot is emptied, and Resize then drops it.
-        /// </summary>
-        private void RemoveColumnAt(int index)
+        private Row InsertRow(int index, Func<int, CellData> cellDataCreator)
         {
-            this.columns[index].Parent = null;
-            for (int i = index + 1; i < this.columns.Count; i++)
+            Row row = Row.Create(this, index);
+            row.CacheCalculations = this.cacheCalculations;
+            this.rows.Insert(index, row);
+            for (int i = index + 1; i < this.rows.Count; i++)
             {
-                this.columns[i].Index--;
-                this.columns[i - 1] = this.columns[i];
+                this.rows[i].CacheCalculations = false;
+                this.rows[i].CacheCalculations = this.cacheCalculations;
+                Row.IncrementIndex(this.rows[i]);
             }
-            this.columns[this.columns.Count - 1] = null;
-            for (int j = 0; j < this.cells.Count; j++)
+
+            var rowCells = new List<Cell>(this.columns.Count);
+            this.cells.Insert(index, rowCells);
+            for (int column = 0; column < this.columns.Count; column++)
             {
-                for (int i = index + 1; i < this.cells[j].Count; i++)
-                {
-                    this.cells[j][i].Column = this.columns[i - 1];
-                    this.cells[j][i - 1] = this.cells[j][i];
-                }
-                this.cells[j][this.cells[j].Count - 1] = null;
+                CellData data = cellDataCreator(column);
+                rowCells.Add(data == null ? null : this.CreateCell(index, column, data));
             }
-            this.Resize(this.Rows.Count, this.Columns.Count - 1);
+
+            return row;
         }
 
         public void RemoveLastColumn()
         {
-            if (this.Columns.Count > 0)
-                this.RemoveColumnAt(this.Columns.Count - 1);
-        }
+            if (this.columns.Count == 0)
+                return;
 
-        private void RemoveRowAt(int index)
-        {
-            Row.Delete(this.rows[index]);
-            this.rows.RemoveAt(index);
-            this.cells.RemoveAt(index);
-            // Rows after the removed one now have different neighbours, so their cached values are
-            // discarded. Their indices are not decreased here.
-            foreach (Row laterRow in this.Rows.Skip(index))
-                laterRow.CacheCalculations = false;
+            int index = this.columns.Count - 1;
+            Column.Delete(this.columns[index]);
+            this.columns.RemoveAt(index);
+            foreach (List<Cell> rowCells in this.cells)
+                rowCells.RemoveAt(index);
         }
 
         public void RemoveLastRow()
         {
-            if (this.Rows.Count > 0)
-                this.RemoveRowAt(this.Rows.Count - 1);
-        }
+            if (this.rows.Count == 0)
+                return;
 
-        private Row InsertRow(int index, Row sourceRow, Func<CellData, CellData> cellDataImporter)
-        {
-            IList<CellData> sourceRowCells = sourceRow.Cells.Cast<CellData>().ToList();
-            return this.InsertRow(index, i => cellDataImporter(sourceRowCells[i]));
-        }
-
-        public Row AddRow(Row sourceRow)
-        {
-            return this.InsertRow(this.Rows.Count, sourceRow, Table.ImportAddedCellData);
+            int index = this.rows.Count - 1;
+            Row.Delete(this.rows[index]);
+            this.rows.RemoveAt(index);
+            this.cells.RemoveAt(index);
         }
 
         /// <summary>
-        /// New rows go after the first row, or at index 0 when the table is empty. The sources are
-        /// walked in reverse so that they keep their order. Prepending A and B to rows [H, X] gives
-        /// [H, A, B, X].
+        /// Adds a row that shows the content and format of the source row's cells; merges are set
+        /// on the new table by its own SetMerge.
+        /// </summary>
+        public Row AddRow(Row sourceRow)
+        {
+            Row row = this.InsertRow(this.rows.Count, i => i < sourceRow.Cells.Count ? ImportCellData(sourceRow.Cells[i]) : null);
+            row.Format = sourceRow.Format;
+            return row;
+        }
+
+        /// <summary>
+        /// Puts the source rows (repeated header rows) above the rows of the table, in their order.
         /// </summary>
         public void PrependRows(IEnumerable<Row> sourceRows)
         {
-            int rowIndex = Math.Min(1, this.Rows.Count);
             foreach (Row sourceRow in sourceRows.Reverse())
-                this.InsertRow(rowIndex, sourceRow, Table.ImportPrependedCellData);
-        }
-
-        /// <summary>
-        /// Merges a block of mergeRight extra columns and mergeDown extra rows starting at topLeft.
-        /// Each covered cell gets MergedTo set to topLeft, so a lookup from any covered cell
-        /// reaches the anchor in one step. Cells outside the new block are created on demand, so
-        /// the table grows to fit it.
-        /// </summary>
-        public void SetMerge(Cell topLeft, int mergeRight, int mergeDown)
-        {
-            CellData topLeftData = (CellData)topLeft;
-            // The remainders come from the anchor's previous MergeRight and MergeDown, which count
-            // the anchor itself. A previous 1x1 anchor has a MergeRight of 1, so its remainder
-            // starts from 0.
-            int mergeRightRemainder = (topLeftData.MergeRight - 1).ReduceTo(mergeRight);
-            int mergeDownRemainder = (topLeftData.MergeDown - 1).ReduceTo(mergeDown);
-            CellData prevCell = topLeftData;
-            // The first pass chains each cell in the old extent to its neighbour. The loop below
-            // then points every cell in the new block straight at the anchor.
-            for (int i = 1; i <= mergeRightRemainder; i++)
             {
-                CellData cell = (CellData)this.GetOrCreateCell(topLeft.Row.Index, topLeft.Column.Index + i);
-                // A cell that already belongs to a merge is first merged again from its own
-                // extents before it is pointed at a new target.
-                if (cell.MergedTo != null)
-                    this.SetMerge(cell, cell.MergeRight - 1, cell.MergeDown - 1);
-                cell.MergedTo = prevCell;
-                prevCell = cell;
-            }
-            prevCell = topLeftData;
-            for (int i = 1; i <= mergeDownRemainder; i++)
-            {
-                CellData cell = (CellData)this.GetOrCreateCell(topLeft.Row.Index + i, topLeft.Column.Index);
-                if (cell.MergedTo != null)
-                    this.SetMerge(cell, cell.MergeRight - 1, cell.MergeDown - 1);
-                cell.MergedTo = prevCell;
-                prevCell = cell;
-            }
-            // MergeRight and MergeDown include the anchor. A call with mergeRight = 2 stores 3,
-            // meaning the anchor plus two columns.
-            topLeftData.MergeRight = mergeRight + 1;
-            topLeftData.MergeDown = mergeDown + 1;
-
-            for (int i = 0; i <= mergeRight; i++)
-            {
-                for (int j = 0; j <= mergeDown; j++)
+                Row row = this.InsertRow(0, i => i < sourceRow.Cells.Count ? ImportCellData(sourceRow.Cells[i]) : null);
+                row.Format = sourceRow.Format;
+                for (int column = 0; column < sourceRow.Cells.Count && column < this.columns.Count; column++)
                 {
-                    if (i > 0 || j > 0)
-                    {
-                        CellData cell = (CellData)this.GetOrCreateCell(topLeft.Row.Index + j, topLeft.Column.Index + i);
-                        if (cell.MergedTo != null)
-                            this.SetMerge(cell, cell.MergeRight - 1, cell.MergeDown - 1);
-                        cell.MergedTo = topLeftData;
-                    }
+                    Cell source = sourceRow.Cells[column];
+                    if (source.MergeRight > 0)
+                        this.SetMerge(this[0, column], source.MergeRight, 0);
                 }
             }
         }
 
-        private static CellData ImportAddedCellData(CellData sourceCellData)
+        private static CellData ImportCellData(Cell sourceCell)
         {
-            return sourceCellData;
+            var data = CellData.Create(sourceCell.Format);
+            data.Content = sourceCell.Content;
+            return data;
         }
 
-        private static CellData ImportPrependedCellData(CellData sourceCellData)
+        /// <summary>
+        /// Merges the block of cells that starts at topLeft and spans mergeRight more columns and
+        /// mergeDown more rows. Merges that the block cuts through are undone first.
+        /// </summary>
+        public void SetMerge(Cell topLeft, int mergeRight, int mergeDown)
         {
-            return sourceCellData;
+            int row = topLeft.Row.Index;
+            int column = topLeft.Column.Index;
+            this.ClearMerge(this[row, column]);
+
+            for (int j = 0; j <= mergeDown; j++)
+            {
+                for (int i = 0; i <= mergeRight; i++)
+                {
+                    if (i == 0 && j == 0)
+                        continue;
+                    Cell cell = this[row + j, column + i];
+                    if (cell.IsMerged)
+                        this.ClearMerge(cell.MergeOriginOrSelf);
+                }
+            }
+
+            for (int j = 0; j <= mergeDown; j++)
+            {
+                for (int i = 0; i <= mergeRight; i++)
+                {
+                    Cell cell = this[row + j, column + i];
+                    if (i == 0 && j == 0)
+                        SetMergeData(cell, mergeRight, mergeDown);
+                    else
+                        SetMergeData(cell, -i, -j);
+                }
+            }
+        }
+
+        private void ClearMerge(Cell origin)
+        {
+            if (!origin.IsMerged)
+                return;
+
+            int row = origin.Row.Index;
+            int column = origin.Column.Index;
+            int mergeRight = Math.Max(0, origin.MergeRight);
+            int mergeDown = Math.Max(0, origin.MergeDown);
+            for (int j = 0; j <= mergeDown && row + j < this.rows.Count; j++)
+            {
+                for (int i = 0; i <= mergeRight && column + i < this.columns.Count; i++)
+                    SetMergeData(this[row + j, column + i], 0, 0);
+            }
+        }
+
+        private static void SetMergeData(Cell cell, int mergeRight, int mergeDown)
+        {
+            CellData data = Cell.GetData(cell);
+            data.MergeRight = mergeRight;
+            data.MergeDown = mergeDown;
+        }
+
+        /// <summary>
+        /// The paragraphs of the table's cells, row by row, nested tables included.
+        /// </summary>
+        public IEnumerable<Paragraph> GetParagraphs()
+        {
+            foreach (Row row in this.rows.ToList())
+            {
+                foreach (Cell cell in row.Cells)
+                {
+                    if (cell.IsMergeCovered || cell.Content.Elements == null)
+                        continue;
+
+                    foreach (DocumentElement element in cell.Content.Elements)
+                    {
+                        if (element is Paragraph paragraph)
+                            yield return paragraph;
+                        else if (element is Table table)
+                        {
+                            foreach (Paragraph nested in table.GetParagraphs())
+                                yield return nested;
+                        }
+                    }
+                }
+            }
         }
     }
 }
