@@ -34,6 +34,14 @@ namespace RalsaLin.Drawing
             return clone;
         }
 
+        /// <summary>A copy of the path drawn through the given transform after its own.</summary>
+        public Path SetTransform(Matrix transform)
+        {
+            var clone = Clone();
+            clone.Transform = Transform * transform;
+            return clone;
+        }
+
         /// <summary>The bounds of all points (control points included) after the transform.</summary>
         public Rect Bounds
         {
@@ -124,11 +132,11 @@ namespace RalsaLin.Drawing
 
             public abstract Context SetFillRule(FillRule value);
 
-            public abstract Context BeginFigure(Point startPoint, bool isFilled = true, bool isClosed = false);
+            public abstract Context BeginFigure(Point startPoint, bool filled = true, bool closed = false);
 
             public abstract Context CloseFigure();
 
-            public abstract Context LineTo(Point endPoint, bool isStroked = true, bool isSmoothJoin = false);
+            public abstract Context LineTo(Point endPoint, bool filled = true, bool closed = false);
 
             public abstract Context BezierTo(Point controlPoint1, Point controlPoint2, Point endPoint, bool isStroked = true, bool isSmoothJoin = false);
 

@@ -144,6 +144,23 @@ namespace RalsaLin.Drawing
             return rect;
         }
 
+        /// <summary>Grows each side by the thickness of that side (a negative thickness shrinks it).</summary>
+        public void Inflate(Thickness thickness)
+        {
+            if (IsEmpty)
+                return;
+            X -= thickness.Left;
+            Y -= thickness.Top;
+            Width = Math.Max(0, Width + thickness.Left + thickness.Right);
+            Height = Math.Max(0, Height + thickness.Top + thickness.Bottom);
+        }
+
+        public static Rect Inflate(Rect rect, Thickness thickness)
+        {
+            rect.Inflate(thickness);
+            return rect;
+        }
+
         public static Rect Offset(Rect rect, double offsetX, double offsetY)
         {
             rect.Offset(offsetX, offsetY);

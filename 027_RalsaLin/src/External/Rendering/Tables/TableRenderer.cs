@@ -598,7 +598,7 @@ namespace External.Rendering.Tables
 
             if (cell.Content.Elements == null)
             {
-                Width cellWidth = cell.Format.Width;
+                var cellWidth = cell.Format.Width;
                 switch (cellWidth.Unit)
                 {
                     case WidthUnit.Point:
@@ -613,8 +613,7 @@ namespace External.Rendering.Tables
             if (cell.Format.TextDirection == TextDirection.LeftToRight)
             {
                 FormattedCellFloatingDrawingsContainer floatingDrawingsContainer = cell.Content.HasAnyFloatingDrawing ? new FormattedCellFloatingDrawingsContainer(double.MaxValue, leftPadding, rightPadding) : null;
-                bool hasAnyRotatedTextParagraph;
-                contentRenderer.FormatMinMaxWidth(cell.Content.Elements, double.MaxValue, floatingDrawingsContainer: floatingDrawingsContainer, minWidth: out min, maxWidth: out max, hasAnyRotatedTextParagraph: out hasAnyRotatedTextParagraph);
+                contentRenderer.FormatMinMaxWidth(cell.Content.Elements, double.MaxValue, floatingDrawingsContainer: floatingDrawingsContainer, minWidth: out min, maxWidth: out max, hasMoreThanOneLine: out _);
             }
             else
             {

@@ -54,5 +54,10 @@ namespace External.Rendering.DocumentObjectModel.Tables
 		/// Gets or sets a value indicating the background color of the whole table.
 		/// </summary>
 		public Color Background { get; set; }
+
+		/// <summary>
+		/// Gets or sets a value indicating whether the columns run from right to left.
+		/// </summary>
+		public bool RightToLeft { get; set; }
 	}
 }
