@@ -12,7 +12,7 @@ namespace External.Rendering
     /// </summary>
     internal sealed class ContentRenderer
     {
-        public ContentRenderer(FieldInfos fieldInfos, DocumentRenderer documentRenderer, IFloatingDrawingsContainer rootFloatingDrawingsContainer)
+        public ContentRenderer(FieldInfos fieldInfos, DocumentRenderer documentRenderer, IFloatingDrawingsContainer rootFloatingDrawingsContainer = null)
         {
             this.fieldInfos = fieldInfos;
             this.documentRenderer = documentRenderer;
@@ -39,7 +39,7 @@ namespace External.Rendering
         /// <summary>
         /// Formats the content.
         /// </summary>
-        public RenderInfo[] Format(DocumentElements elements, Size availableSize, RenderInfo previousRenderInfo, bool? shouldBePlacedInArea, IFloatingDrawingsContainer floatingDrawingsContainer)
+        public RenderInfo[] Format(DocumentElements elements, Size availableSize, RenderInfo previousRenderInfo, bool? shouldBePlacedInArea, IFloatingDrawingsContainer floatingDrawingsContainer = null)
         {
             Area formattedArea;
             return this.Format(elements, availableSize, previousRenderInfo, shouldBePlacedInArea, floatingDrawingsContainer, out formattedArea);
@@ -143,7 +143,7 @@ namespace External.Rendering
         /// Renders content.
         /// </summary>
         internal void Render(DrawingContext drawingContext, RenderInfo[] content, Size contentSize, Rect availableArea, 
-            Thickness? clipPadding, VerticalAlignment verticalAlignment, TextDirection textDirection, bool fitText, bool fitFrame, IFloatingDrawingsContainer floatingDrawingsContainer)
+            Thickness? clipPadding, VerticalAlignment verticalAlignment, TextDirection textDirection, bool fitText, bool fitFrame, IFloatingDrawingsContainer floatingDrawingsContainer = null)
         {
             double scaleFactor = 1;
             // When the content is shrunk, the scaled size is used for the vertical offset below,

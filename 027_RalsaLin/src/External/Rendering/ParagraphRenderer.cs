@@ -2374,7 +2374,7 @@ namespace External.Rendering
         case TabAlignment.Center:
           // Relative to the page, the center is the area's middle. Otherwise it is the middle
           // between the left indent and the area's right edge.
-          var center = tab.RelativeTo == AnchorRelativeHorizontal.Page
+          var center = tab.RelativeTo == TabPositioningBase.Margin
             ? this.formattingArea.X + this.formattingArea.Width / 2
             : this.formattingArea.X + this.LeftIndent + (this.formattingArea.Width - this.LeftIndent) / 2;
           if (oldWordsWidth > center + this.Tolerance)

@@ -79,7 +79,7 @@ namespace External.Rendering
         /// Puts a separator line and a line break before the given leaf, so that the leaf starts
         /// the line below the separator.
         /// </summary>
-        public static void InsertNoteSeparatorShape(ParagraphElements elements, ParagraphElementLeaf before, double areaWidth)
+        public static void InsertNoteSeparatorShape(ParagraphElements elements, ParagraphElement before, double areaWidth)
         {
             var shape = CreateSeparatorShape(System.Math.Min(NoteSeparatorWidth, areaWidth));
             var lineBreak = new Character(SymbolName.LineBreak);

@@ -109,6 +109,38 @@ namespace External.Rendering
         public double GetTotalHeight() => LayoutInfo.MarginTop + LayoutInfo.ContentArea.Height + LayoutInfo.MarginBottom;
         public double GetTotalWidth() => LayoutInfo.MarginLeft + LayoutInfo.ContentArea.Width + LayoutInfo.MarginRight;
         public double GetTotalBottom() => LayoutInfo.ContentArea.Y + LayoutInfo.ContentArea.Height + LayoutInfo.MarginBottom;
+
+        /// <summary>
+        /// The height that render infos stacked in one area take: from the top of the first (its
+        /// top margin included) to the lowest bottom; 0 for none.
+        /// </summary>
+        public static double GetTotalHeight(RenderInfo[] renderInfos)
+        {
+            if (renderInfos == null || renderInfos.Length == 0)
+                return 0;
+            var first = renderInfos[0].LayoutInfo;
+            return GetTotalBottom(renderInfos) - (first.ContentArea.Y - first.MarginTop);
+        }
+
+        /// <summary>The widest of the render infos, margins included; 0 for none.</summary>
+        public static double GetTotalWidth(RenderInfo[] renderInfos)
+        {
+            double width = 0;
+            if (renderInfos != null)
+                foreach (var renderInfo in renderInfos)
+                    width = System.Math.Max(width, renderInfo.GetTotalWidth());
+            return width;
+        }
+
+        /// <summary>The lowest bottom of the render infos, bottom margins included; 0 for none.</summary>
+        public static double GetTotalBottom(RenderInfo[] renderInfos)
+        {
+            double bottom = 0;
+            if (renderInfos != null)
+                foreach (var renderInfo in renderInfos)
+                    bottom = System.Math.Max(bottom, renderInfo.GetTotalBottom());
+            return bottom;
+        }
     }
 
     /// <summary>Formats a document object into areas and renders what was formatted.</summary>
@@ -151,6 +183,11 @@ namespace External.Rendering
         }
 
         /// <summary>Renders what was formatted, each render info by a renderer of its element, moved by the given offsets.</summary>
+        /// <summary>Renders one formatted render info by a renderer of its element.</summary>
+        public static void Render(DrawingContext drawingContext, RenderInfo renderInfo, DocumentRenderer documentRenderer, FieldInfos fieldInfos,
+            IFloatingDrawingsContainer floatingDrawingsContainer = null, IFloatingDrawingsContainer rootFloatingDrawingsContainer = null)
+            => RenderByInfos(drawingContext, new[] { renderInfo }, 0, 0, documentRenderer, fieldInfos, floatingDrawingsContainer, rootFloatingDrawingsContainer);
+
         public static void RenderByInfos(DrawingContext drawingContext, RenderInfo[] renderInfos, double xShift, double yShift,
             DocumentRenderer documentRenderer, FieldInfos fieldInfos,
             IFloatingDrawingsContainer floatingDrawingsContainer = null, IFloatingDrawingsContainer rootFloatingDrawingsContainer = null)

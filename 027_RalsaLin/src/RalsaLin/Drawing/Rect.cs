@@ -78,6 +78,8 @@ namespace RalsaLin.Drawing
 
         public bool Contains(Point point) => !IsEmpty && point.X >= X && point.X <= Right && point.Y >= Y && point.Y <= Bottom;
 
+        public bool Contains(Rect rect) => !IsEmpty && !rect.IsEmpty && rect.Left >= Left && rect.Right <= Right && rect.Top >= Top && rect.Bottom <= Bottom;
+
         public bool IntersectsWith(Rect rect) => !IsEmpty && !rect.IsEmpty && rect.Left <= Right && rect.Right >= Left && rect.Top <= Bottom && rect.Bottom >= Top;
 
         public void Union(Rect rect)

@@ -66,7 +66,7 @@ namespace External.Rendering.Shapes
         /// Draws either the drawings in front of text or those behind it, from both containers, in
         /// the order given by their sort comparison.
         /// </summary>
-        public static void RenderFloatingDrawings(this IFloatingDrawingsContainer floatingDrawingsContainer, Drawing.DrawingContext drawingContext, DocumentRenderer documentRenderer, FieldInfos fieldInfos, bool renderDrawingsInFrontOfText, Predicate<FormattedDrawingObject> predicate = null, IFloatingDrawingsContainer otherFloatingDrawingsContainer = null)
+        public static void RenderFloatingDrawings(this IFloatingDrawingsContainer floatingDrawingsContainer, Drawing.DrawingContext drawingContext, DocumentRenderer documentRenderer, FieldInfos fieldInfos, bool renderInFrontOfTextAndLayoutDrawings, Predicate<FormattedDrawingObject> predicate = null, IFloatingDrawingsContainer otherFloatingDrawingsContainer = null)
         {
             // Returns early when neither container has anything to draw.
             if ((floatingDrawingsContainer == null || !floatingDrawingsContainer.HasAnyFloatingDrawing) &&
@@ -78,7 +78,7 @@ namespace External.Rendering.Shapes
             {
                 foreach (FormattedDrawingObject floatingDrawing in floatingDrawingsContainer.FloatingDrawings)
                 {
-                    if (renderDrawingsInFrontOfText == floatingDrawing.IsInFrontOfText &&
+                    if (renderInFrontOfTextAndLayoutDrawings == floatingDrawing.IsInFrontOfText &&
                         (predicate == null || predicate(floatingDrawing)))
                         drawings.Add(floatingDrawing);
                 }
@@ -88,7 +88,7 @@ namespace External.Rendering.Shapes
             {
                 foreach (FormattedDrawingObject floatingDrawing in otherFloatingDrawingsContainer.FloatingDrawings)
                 {
-                    if (renderDrawingsInFrontOfText == floatingDrawing.IsInFrontOfText &&
+                    if (renderInFrontOfTextAndLayoutDrawings == floatingDrawing.IsInFrontOfText &&
                         (predicate == null || predicate(floatingDrawing)))
                         drawings.Add(floatingDrawing);
                 }

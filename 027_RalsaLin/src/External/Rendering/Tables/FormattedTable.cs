@@ -4,6 +4,7 @@ using External.Rendering.DocumentObjectModel;
 using External.Rendering.DocumentObjectModel.Tables;
 using RalsaLin.Drawing;
 using External.Rendering;
+using External.Rendering.Shapes;
 
 namespace External.Rendering.Tables
 {

@@ -84,7 +84,7 @@ namespace External.Rendering.DocumentObjectModel.Fields
             var headerfooter = obj.GetAncestor<HeaderFooter>();
             if (headerfooter != null)
             {
-                DocumentElements elementCollection = headerfooter.ParentCollection.Container.Elements;
+                DocumentElements elementCollection = headerfooter.Elements;
 
                 for (int i = 0; i < elementCollection.Count; i++)
                 {
