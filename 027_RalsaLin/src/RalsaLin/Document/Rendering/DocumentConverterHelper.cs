@@ -9,7 +9,7 @@ namespace RalsaLin.Document.Rendering
 
     internal static class DocumentConverterHelper
     {
-        public static External.Rendering.DocumentObjectModel.PageSetup Convert(PageSetup pageSetup, bool hasFirstHeaderFooter, bool hasEvenHeaderFooter)
+        public static External.Rendering.DocumentObjectModel.PageSetup Convert(this PageSetup pageSetup, bool hasFirstHeaderFooter, bool hasEvenHeaderFooter)
         {
             PageMargins margin = pageSetup.PageMargins;
             var exPageSetup = new External.Rendering.DocumentObjectModel.PageSetup
@@ -180,7 +180,7 @@ namespace RalsaLin.Document.Rendering
         }
 
         public static External.Rendering.DocumentObjectModel.ParagraphFormat Convert(
-            ParagraphFormat paraFormat, CharacterFormat characterFormat, CharacterFormat characterFormatForParagraphMark, Element parent, bool pageBreakBefore, SimpleFlyweight<External.Rendering.DocumentObjectModel.Font> fontsStorage, FontFallbackResolver fontFallbackResolver)
+            this ParagraphFormat paraFormat, CharacterFormat characterFormat, CharacterFormat characterFormatForParagraphMark, Element parent, bool pageBreakBefore, SimpleFlyweight<External.Rendering.DocumentObjectModel.Font> fontsStorage, FontFallbackResolver fontFallbackResolver)
         {
             var lineSpacing = paraFormat.LineSpacing;
 
@@ -520,7 +520,7 @@ namespace RalsaLin.Document.Rendering
         }
 
         public static External.Rendering.DocumentObjectModel.Font Convert(
-            CharacterFormat format, CharCategory charCategory, SimpleFlyweight<External.Rendering.DocumentObjectModel.Font> fontsStorage, FontFallbackResolver fontFallbackResolver)
+            this CharacterFormat format, CharCategory charCategory, SimpleFlyweight<External.Rendering.DocumentObjectModel.Font> fontsStorage, FontFallbackResolver fontFallbackResolver)
         {
             // 32 is the space character code, used as the default test character for font
             // fallback.
@@ -610,7 +610,7 @@ namespace RalsaLin.Document.Rendering
             }
         }
 
-        public static External.Rendering.DocumentObjectModel.Paragraph Convert(External.Rendering.DocumentObjectModel.Tables.Table table, RalsaLin.Document.Tables.TablePositioning tablePositioning, int relativeImplicitHeight)
+        public static External.Rendering.DocumentObjectModel.Paragraph Convert(this External.Rendering.DocumentObjectModel.Tables.Table table, RalsaLin.Document.Tables.TablePositioning tablePositioning, int relativeImplicitHeight)
         {
             // A floating table is wrapped in a text frame with a fixed 1000 by 1000 size that
             // resizes to fit its content and does not wrap text. The frame is placed in a
@@ -861,7 +861,7 @@ namespace RalsaLin.Document.Rendering
         {
             // An InvalidOperationException is returned, not thrown, so callers use "throw
             // NewNotSupportedException(...)". notSupportedValue must not be null.
-            return new InvalidOperationException(Messages.NotSupportedInRenderingError(
+            return new InvalidOperationException(RalsaLin.Document.Messages.NotSupportedInRenderingError(
                 notSupportedValue.ToString(), notSupportedValue.GetType().Name));
         }
 
