@@ -344,6 +344,17 @@ namespace External.Rendering
                         if (renderInfo.FormatInfo.IsEnding)
                         {
                             previousFormatInfo = null;
+                            // A page or column break ends the area: what follows goes on in the next one.
+                            if (renderInfo is BreakRenderInfo && index < elements.Count - 1)
+                            {
+                                areaProvider.StoreRenderInfos(renderInfos);
+                                renderInfos = new ArrayList();
+                                Area nextArea = areaProvider.GetNextArea();
+                                if (nextArea == null)
+                                    return new Rectangle(area.X, top, maxWidth, y - top);
+                                area = nextArea;
+                                top = y = area.Y;
+                            }
                             break;
                         }
                         previousFormatInfo = renderInfo.FormatInfo;

@@ -182,12 +182,12 @@ namespace External.Rendering
             return renderer;
         }
 
-        /// <summary>Renders what was formatted, each render info by a renderer of its element, moved by the given offsets.</summary>
         /// <summary>Renders one formatted render info by a renderer of its element.</summary>
         public static void Render(DrawingContext drawingContext, RenderInfo renderInfo, DocumentRenderer documentRenderer, FieldInfos fieldInfos,
             IFloatingDrawingsContainer floatingDrawingsContainer = null, IFloatingDrawingsContainer rootFloatingDrawingsContainer = null)
             => RenderByInfos(drawingContext, new[] { renderInfo }, 0, 0, documentRenderer, fieldInfos, floatingDrawingsContainer, rootFloatingDrawingsContainer);
 
+        /// <summary>Renders what was formatted, each render info by a renderer of its element, moved by the given offsets.</summary>
         public static void RenderByInfos(DrawingContext drawingContext, RenderInfo[] renderInfos, double xShift, double yShift,
             DocumentRenderer documentRenderer, FieldInfos fieldInfos,
             IFloatingDrawingsContainer floatingDrawingsContainer = null, IFloatingDrawingsContainer rootFloatingDrawingsContainer = null)

@@ -175,6 +175,8 @@ namespace External.Rendering
     internal enum BlockBreakType
     {
         None,
+        Page,
+        Column,
     }
 }
 
