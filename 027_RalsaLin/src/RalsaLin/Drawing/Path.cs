@@ -62,6 +62,35 @@ namespace RalsaLin.Drawing
         /// <summary>The bounds widened by half the pen width on every side.</summary>
         public Rect GetRenderBounds(Pen pen) => Rect.Inflate(Bounds, pen.IsEmpty ? 0 : pen.Width / 2);
 
+        /// <summary>The figures of a GDI+ path (as the SVG package draws them), point types read as start, line and Bezier.</summary>
+        public static implicit operator Path(System.Drawing.Drawing2D.GraphicsPath value)
+        {
+            if (value == null)
+                return null;
+            var path = new Path { FillRule = value.FillMode == System.Drawing.Drawing2D.FillMode.Winding ? FillRule.Nonzero : FillRule.EvenOdd };
+            if (value.PointCount == 0)
+                return path;
+            var points = value.PathPoints;
+            var types = value.PathTypes;
+            var context = path.Open();
+            for (int i = 0; i < points.Length; i++)
+            {
+                var type = (System.Drawing.Drawing2D.PathPointType)(types[i] & (byte)System.Drawing.Drawing2D.PathPointType.PathTypeMask);
+                if (type == System.Drawing.Drawing2D.PathPointType.Start)
+                    context.BeginFigure(points[i], true, false);
+                else if (type == System.Drawing.Drawing2D.PathPointType.Bezier && i + 2 < points.Length)
+                {
+                    context.BezierTo(points[i], points[i + 1], points[i + 2]);
+                    i += 2;
+                }
+                else
+                    context.LineTo(points[i]);
+                if ((types[i] & (byte)System.Drawing.Drawing2D.PathPointType.CloseSubpath) != 0)
+                    context.CloseFigure();
+            }
+            return context.Close();
+        }
+
         public static implicit operator Media.Geometry(Path path)
         {
             if (path == null)

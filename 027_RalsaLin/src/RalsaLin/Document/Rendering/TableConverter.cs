@@ -360,7 +360,7 @@ namespace RalsaLin.Document.Rendering
         }
         // Rows holding rotated text cannot break across pages, and this extends to all rows a
         // rotated cell spans.
-        if (cell.Format.TextDirection != TextDirection.LeftToRight)
+        if (cell.Format.TextDirection != External.Rendering.DocumentObjectModel.TextDirection.LeftToRight)
         {
           for (int i = 0; i <= cell.MergeDown; i++)
             row.Table.Rows[row.Index + i].Format.IsBreakable = false;
