@@ -14,7 +14,16 @@ namespace External.Rendering.DocumentObjectModel
     /// </summary>
     internal sealed class HeaderFooter : DocumentObject, IBlockParent, IDocumentElementsContainer
     {
-        private protected override DocumentObjectCollection ParentCollectionCore => null;
+        private protected override DocumentObjectCollection ParentCollectionCore => this.parentSlot;
+
+        private DocumentObjectSlot parentSlot;
+
+        private HeadersFooters Parent => this.parentSlot?.Container as HeadersFooters;
+
+        internal void SetParent(HeadersFooters parent)
+        {
+            this.parentSlot = new DocumentObjectSlot(parent, this);
+        }
         public HeaderFooter()
         {
         }
@@ -31,7 +40,7 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public bool IsHeader
         {
-            get { return true; }
+            get { return this.Parent?.IsHeader == true; }
         }
 
         /// <summary>
@@ -39,7 +48,7 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public bool IsFooter
         {
-            get { return true; }
+            get { return this.Parent?.IsFooter == true; }
         }
 
         /// <summary>
@@ -47,7 +56,7 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public bool IsFirstPage
         {
-            get { return true; }
+            get { return ReferenceEquals(this.Parent?.FirstPage, this); }
         }
 
         /// <summary>
@@ -55,7 +64,7 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public bool IsEvenPage
         {
-            get { return true; }
+            get { return ReferenceEquals(this.Parent?.EvenPage, this); }
         }
 
         /// <summary>
@@ -65,7 +74,7 @@ namespace External.Rendering.DocumentObjectModel
         {
             // By its doc comment, the primary entry covers every page not taken by a first-page or
             // even-page entry.
-            get { return true; }
+            get { return ReferenceEquals(this.Parent?.Primary, this); }
         }
 
         /// <summary>

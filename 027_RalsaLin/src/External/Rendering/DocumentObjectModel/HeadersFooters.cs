@@ -11,7 +11,9 @@ namespace External.Rendering.DocumentObjectModel
     /// </summary>
     internal sealed class HeadersFooters : DocumentObject
     {
-        private protected override DocumentObjectCollection ParentCollectionCore => null;
+        private protected override DocumentObjectCollection ParentCollectionCore => this.parentSlot;
+
+        private readonly DocumentObjectSlot parentSlot;
 
         /// <summary>
         /// The header to use for the first page in a section.
@@ -37,6 +39,8 @@ namespace External.Rendering.DocumentObjectModel
         }
         public HeadersFooters(DocumentObject parent)
         {
+            if (parent != null)
+                this.parentSlot = new DocumentObjectSlot(parent, this);
         }
 
         /// <summary>
@@ -45,7 +49,7 @@ namespace External.Rendering.DocumentObjectModel
         public bool IsHeader
         {
             // IsHeader and IsFooter are asked of the container as a whole, not of one slot.
-            get { return true; }
+            get { return this.parentSlot?.Container is Section section && ReferenceEquals(section.Headers, this); }
         }
 
         /// <summary>
@@ -53,7 +57,7 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public bool IsFooter
         {
-            get { return true; }
+            get { return this.parentSlot?.Container is Section section && ReferenceEquals(section.Footers, this); }
         }
 
         /// <summary>
@@ -64,7 +68,7 @@ namespace External.Rendering.DocumentObjectModel
             // Neither constructor assigns a slot, so a slot that has not been set holds null and
             // readers must allow for that.
             get { return this.evenPage; }
-            set { this.evenPage = value; }
+            set { this.evenPage = value; value?.SetParent(this); }
         }
 
         /// <summary>
@@ -73,7 +77,7 @@ namespace External.Rendering.DocumentObjectModel
         public HeaderFooter FirstPage
         {
             get { return this.firstPage; }
-            set { this.firstPage = value; }
+            set { this.firstPage = value; value?.SetParent(this); }
         }
 
         /// <summary>
@@ -82,7 +86,7 @@ namespace External.Rendering.DocumentObjectModel
         public HeaderFooter Primary
         {
             get { return this.primary; }
-            set { this.primary = value; }
+            set { this.primary = value; value?.SetParent(this); }
         }
     }
 }
