@@ -33,6 +33,27 @@ namespace RalsaLin.Document.Drawing
 
         internal void Add(DrawingElement drawing) => DrawingsInternal.Add(drawing);
 
+        /// <summary>
+        /// The room that the outlines of the group's shapes take past their boxes (half the widest
+        /// line, nested groups included), kept around the group when it is drawn as a picture.
+        /// </summary>
+        internal Padding CalculateRenderingPadding()
+            => new Padding(GetOutlineExtent(this));
+
+        private static double GetOutlineExtent(Group group)
+        {
+            double extent = 0;
+            foreach (var drawing in group.DrawingsInternal)
+            {
+                if (drawing is Shape shape && shape.Outline != null)
+                    extent = System.Math.Max(extent, shape.Outline.Width / 2);
+                else if (drawing is Group nested)
+                    extent = System.Math.Max(extent, GetOutlineExtent(nested));
+            }
+
+            return extent;
+        }
+
         internal override Element CreateCloneInstance(DocumentModel destinationDocument)
         {
             var clone = Layout != null ? new Group(destinationDocument, Layout) : new Group(destinationDocument);
