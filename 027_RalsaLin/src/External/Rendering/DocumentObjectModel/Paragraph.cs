@@ -100,7 +100,7 @@ namespace External.Rendering.DocumentObjectModel
         private DocumentElements GetParentCollection()
         {
             // Private; the parent collection is looked up only inside the paragraph.
-            return default(DocumentElements);
+            return ParentCollection as DocumentElements;
         }
     }
 }
