@@ -219,8 +219,8 @@ namespace External.Rendering.Shapes
         }
 
         /// <summary>
-        /// Same as DoesFit for lines laid out from the right: newX is where the content ends up
-        /// before (to the left of) the drawing.
+        /// Same as DoesFit for lines laid out from the right: newX is where the content, put
+        /// before (to the left of) the drawing, ends on the right.
         /// </summary>
         public bool DoesFitInRtl(ref Rect contentRect, double width, IFloatingDrawingsContainer floatingDrawingsContainer, out double? newX, out bool newLine)
         {
@@ -232,7 +232,7 @@ namespace External.Rendering.Shapes
 
             double columnLeft = floatingDrawingsContainer.CurrentTextColumnLeft;
             if (WrapStyle != External.Rendering.DocumentObjectModel.Shapes.WrapStyle.TopBottom && wrap.Left - width >= columnLeft)
-                newX = wrap.Left - width;
+                newX = wrap.Left;
             else
                 newLine = true;
             return false;
