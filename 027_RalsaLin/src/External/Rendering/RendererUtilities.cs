@@ -18,6 +18,11 @@ namespace External.Rendering
         public const double NoteSeparatorWidth = 144;
 
         /// <summary>
+        /// Marks the paragraphs that hold a note separator.
+        /// </summary>
+        private static readonly object NoteSeparatorTag = new object();
+
+        /// <summary>
         /// The text repeated to fill the space of a tab with a leader; null for a blank tab.
         /// </summary>
         public static string ConvertTabLeaderToString(TabLeader leader)
@@ -62,10 +67,16 @@ namespace External.Rendering
         /// </summary>
         public static void InsertNoteSeparator(DocumentElements elements, bool isEndnote)
         {
+            // A note formatted again keeps the one separator it got the first time.
+            var present = isEndnote ? elements.Last : elements.First;
+            if (present is Paragraph presentParagraph && ReferenceEquals(presentParagraph.Tag, NoteSeparatorTag))
+                return;
+
             var document = (elements.Container as DocumentObject)?.GetAncestor<Document>();
             var paragraph = new Paragraph
             {
                 Format = document?.DefaultSeparatorFormat ?? GetDefaultSeparatorFormat(null),
+                Tag = NoteSeparatorTag,
             };
             paragraph.Elements.Add(CreateSeparatorShape(NoteSeparatorWidth));
 
