@@ -92,6 +92,10 @@ namespace External.Rendering
         /// </summary>
         public static void InsertNoteSeparatorShape(ParagraphElements elements, ParagraphElement before, double areaWidth)
         {
+            // A paragraph formatted again keeps the one separator it got the first time.
+            if (before?.Previous is Character && before.Previous.Previous is NoteSeparatorShape)
+                return;
+
             var shape = CreateSeparatorShape(System.Math.Min(NoteSeparatorWidth, areaWidth));
             var lineBreak = new Character(SymbolName.LineBreak);
             if (before == null)
@@ -106,9 +110,16 @@ namespace External.Rendering
             }
         }
 
+        /// <summary>
+        /// The line drawn above notes.
+        /// </summary>
+        private sealed class NoteSeparatorShape : Shape
+        {
+        }
+
         private static Shape CreateSeparatorShape(double width)
         {
-            var shape = new Shape
+            var shape = new NoteSeparatorShape
             {
                 Size = new Size(width, 0),
                 Outline = new Pen(Colors.Black, 0.5),
