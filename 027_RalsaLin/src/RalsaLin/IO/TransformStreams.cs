@@ -6,10 +6,16 @@ namespace RalsaLin.IO
 {
     internal abstract class NonSeekableTransformStream : TransformStream
     {
+        protected NonSeekableTransformStream(System.IO.Stream baseStream, bool leaveOpen) : base(baseStream, leaveOpen)
+        {
+        }
     }
 
     internal abstract class ReadOnlyTransformStream : NonSeekableTransformStream
     {
+        protected ReadOnlyTransformStream(System.IO.Stream baseStream, bool leaveOpen) : base(baseStream, leaveOpen)
+        {
+        }
     }
 
     internal sealed class NonDisposableStream : TransformStream

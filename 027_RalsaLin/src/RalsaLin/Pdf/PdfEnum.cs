@@ -47,6 +47,9 @@ namespace RalsaLin.Pdf
             return enumValue;
         }
 
+        public static TEnum? GetEnum<TEnum>(string name) where TEnum : struct, Enum
+            => name is null ? null : GetEnum<TEnum>(PdfName.Create(name));
+
         public static TEnum? GetEnum<TEnum>(PdfInteger integer) where TEnum : struct, Enum
         {
             if (integer is null || !PdfEnumInteger<TEnum>.Instance.integerMap.TryGetValue(integer, out var enumValue))

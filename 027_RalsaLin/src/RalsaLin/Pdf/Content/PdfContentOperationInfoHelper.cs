@@ -16,12 +16,12 @@ namespace RalsaLin.Pdf.Content
             dictionary = new Dictionary<PdfContentOperator, IPdfContentOperationInfo>
             {
                 // graphics state
-                { PdfContentOperator.w, new w() }, { PdfContentOperator.J, new J() }, { PdfContentOperator.j, new j() }, { PdfContentOperator.M, new M() }, { PdfContentOperator.d, new d() }, { PdfContentOperator.ri, new ri() }, { PdfContentOperator.i, new i() }, { PdfContentOperator.gs, new gs() },
-                { PdfContentOperator.q, new q() }, { PdfContentOperator.Q, new Q() }, { PdfContentOperator.cm, new cm() },
+                { PdfContentOperator.w, new SetLineWidthOperation() }, { PdfContentOperator.J, new SetLineCapOperation() }, { PdfContentOperator.j, new SetLineJoinOperation() }, { PdfContentOperator.M, new SetMiterLimitOperation() }, { PdfContentOperator.d, new SetDashPatternOperation() }, { PdfContentOperator.ri, new SetRenderingIntentOperation() }, { PdfContentOperator.i, new SetFlatnessOperation() }, { PdfContentOperator.gs, new SetExtendedGraphicsStateOperation() },
+                { PdfContentOperator.q, new SaveGraphicsStateOperation() }, { PdfContentOperator.Q, new RestoreGraphicsStateOperation() }, { PdfContentOperator.cm, new ConcatenateMatrixOperation() },
                 // path construction
-                { PdfContentOperator.m, new m() }, { PdfContentOperator.l, new l() }, { PdfContentOperator.c, new c() }, { PdfContentOperator.v, new v() }, { PdfContentOperator.y, new y() }, { PdfContentOperator.h, new h() }, { PdfContentOperator.re, new re() },
+                { PdfContentOperator.m, new MoveToOperation() }, { PdfContentOperator.l, new LineToOperation() }, { PdfContentOperator.c, new CurveToOperation() }, { PdfContentOperator.v, new CurveToFromCurrentOperation() }, { PdfContentOperator.y, new CurveToEndOperation() }, { PdfContentOperator.h, new ClosePathOperation() }, { PdfContentOperator.re, new AppendRectangleOperation() },
                 // path painting
-                { PdfContentOperator.S, new S() }, { PdfContentOperator.s, new s() }, { PdfContentOperator.f, new f() }, { PdfContentOperator.F, new F() }, { PdfContentOperator.f_star, new f_star() }, { PdfContentOperator.B, new B() }, { PdfContentOperator.B_star, new B_star() }, { PdfContentOperator.b, new b() }, { PdfContentOperator.b_star, new b_star() }, { PdfContentOperator.n, new n() },
+                { PdfContentOperator.S, new StrokePathOperation() }, { PdfContentOperator.s, new CloseAndStrokePathOperation() }, { PdfContentOperator.f, new FillPathOperation() }, { PdfContentOperator.F, new FillPathLegacyOperation() }, { PdfContentOperator.f_star, new f_star() }, { PdfContentOperator.B, new FillAndStrokePathOperation() }, { PdfContentOperator.B_star, new B_star() }, { PdfContentOperator.b, new CloseFillAndStrokePathOperation() }, { PdfContentOperator.b_star, new b_star() }, { PdfContentOperator.n, new n() },
                 // clipping path
                 { PdfContentOperator.W, new W() }, { PdfContentOperator.W_star, new W_star() },
                 // text

@@ -105,6 +105,12 @@ namespace RalsaLin.Pdf.Content
             set => provider.StrokeDashPattern = value;
         }
 
+        public bool IsAdjusted
+        {
+            get => provider.StrokeIsAdjusted;
+            set => provider.StrokeIsAdjusted = value;
+        }
+
         internal static void SetData(IPdfContentFormatProvider provider, IPdfContentFormatProvider strokeFormatProvider)
         {
             PdfStrokeFormatData data;

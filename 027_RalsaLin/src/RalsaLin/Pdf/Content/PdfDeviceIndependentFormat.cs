@@ -1,3 +1,4 @@
+using System;
 using System.Diagnostics;
 using RalsaLin.Pdf.Content.Colors;
 using RalsaLin.Pdf.Objects;

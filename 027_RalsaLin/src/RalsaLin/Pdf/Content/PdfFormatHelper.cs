@@ -42,11 +42,11 @@ namespace RalsaLin.Pdf.Content
                 new BM(),
                 new SMask(),
                 new CA(),
-                new ca(),
-                new AIS(),
-                new TK(),
+                new FillAlphaEntry(),
+                new AlphaSourceEntry(),
+                new TextKnockoutEntry(),
                 new UseBlackPTComp(),
-                new HTO()
+                new HalftoneOriginEntry()
             }.ToDictionary(entry => entry.EntryInfo.Key, entry => entry);
 
         #endregion

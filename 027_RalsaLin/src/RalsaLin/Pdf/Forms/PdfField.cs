@@ -131,12 +131,12 @@ namespace RalsaLin.Pdf.Forms
                 if (value != Name)
                 {
                     var fields = Form.Fields;
-                    PdfField field = this;
-                    var type = field.FieldType;
+                    PdfField @field = this;
+                    var type = @field.FieldType;
                     fields.ValidateNewFieldName(value, type);
 
-                    fields.RemoveField(field);
-                    fields.AddField(field, value);
+                    fields.RemoveField(@field);
+                    fields.AddField(@field, value);
                 }
             }
         }

@@ -118,7 +118,7 @@ namespace RalsaLin.Pdf.Forms
         /// </summary>
         public string Name
         {
-            get { return name ?? field.Value?.Name; }
+            get { return name ?? this.field.Value?.Name; }
             set
             {
                 if (Name != value)
@@ -162,7 +162,7 @@ namespace RalsaLin.Pdf.Forms
 
         public string Reason
         {
-            get { return reason ?? field.Value?.Reason; }
+            get { return reason ?? this.field.Value?.Reason; }
             set
             {
                 if (Reason != value)
@@ -184,7 +184,7 @@ namespace RalsaLin.Pdf.Forms
 
         public string Location
         {
-            get { return location ?? field.Value?.Location; }
+            get { return location ?? this.field.Value?.Location; }
             set
             {
                 if (Location != value)
@@ -206,7 +206,7 @@ namespace RalsaLin.Pdf.Forms
 
         public DateTimeOffset? Date
         {
-            get { return date ?? field.Value?.Date; }
+            get { return date ?? this.field.Value?.Date; }
             set
             {
                 if (Date != value)
@@ -549,7 +549,7 @@ namespace RalsaLin.Pdf.Forms
             {
                 if (signatureLayer == null)
                 {
-                    if (field.Value == null)
+                    if (this.field.Value == null)
                         return null;
                     PdfFormContent dummy;
                     return GetLayer(n2Name, out dummy);

@@ -66,6 +66,13 @@ namespace RalsaLin.Pdf.Objects
             }
         }
 
+        /// <summary>The item that the item info describes (the info checks nothing more here).</summary>
+        public PdfBasicObject this[int index, PdfArrayItemInfo itemInfo]
+        {
+            get => this[index];
+            set => this[index] = value;
+        }
+
         public void Add(PdfBasicObject item) => Insert(items.Count, item);
 
         public static PdfArray Create(int capacity = 0) => new PdfArray(capacity);
@@ -213,6 +220,10 @@ namespace RalsaLin.Pdf.Objects
             }
             return count;
         }
+
+        public new PdfArray Clone(bool shallowIndirect) => (PdfArray)base.Clone(shallowIndirect);
+
+        public new PdfArray Clone(Func<PdfIndirectObject, PdfBasicObject> indirectObjectClone) => (PdfArray)base.Clone(indirectObjectClone);
 
         private protected override PdfBasicContainer CloneCore(Func<PdfIndirectObject, PdfBasicObject> indirectObjectClone)
         {

@@ -117,7 +117,7 @@ namespace RalsaLin.Pdf.Objects
 			return basicObj;
 		}
 
-		internal static PdfBasicObject CloneIfNeeded(PdfBasicObject value, IPdfDocumentProvider documentProvider)
+		internal static PdfBasicObject CloneIfNeeded(this PdfBasicObject value, IPdfDocumentProvider documentProvider)
 		{
 			if (value == null)
 			{

@@ -80,6 +80,12 @@ namespace RalsaLin.Pdf.Objects
             return index == null ? (bool?)null : index.Value >= 0;
         }
 
+        internal bool? VerifyName(PdfDictionaryEntryInfo entryInfo, PdfName expected, bool throwException)
+            => VerifyName(entryInfo, expected?.ToString(), throwException);
+
+        internal int? VerifyName(PdfDictionaryEntryInfo entryInfo, IEnumerable<PdfName> expected, bool throwException)
+            => VerifyName(entryInfo, expected.Select(name => name?.ToString()), throwException);
+
         /// <summary>The position of the entry's name among the expected names, -1 when none matches, null when it cannot be verified.</summary>
         internal int? VerifyName(PdfDictionaryEntryInfo entryInfo, IEnumerable<string> expected, bool throwException)
         {
@@ -152,7 +158,7 @@ namespace RalsaLin.Pdf.Objects
         }
 
         /// <summary>The entry that the info describes (by its key).</summary>
-        public PdfBasicObject this[PdfDictionaryEntryInfo entryInfo]
+        public PdfBasicObject this[in PdfDictionaryEntryInfo entryInfo]
         {
             get => this[entryInfo.Key];
             set => this[entryInfo.Key] = value;
@@ -331,6 +337,10 @@ namespace RalsaLin.Pdf.Objects
             }
             return count;
         }
+
+        public new PdfDictionary Clone(bool shallowIndirect) => (PdfDictionary)base.Clone(shallowIndirect);
+
+        public new PdfDictionary Clone(Func<PdfIndirectObject, PdfBasicObject> indirectObjectClone) => (PdfDictionary)base.Clone(indirectObjectClone);
 
         private protected override PdfBasicContainer CloneCore(Func<PdfIndirectObject, PdfBasicObject> indirectObjectClone)
         {

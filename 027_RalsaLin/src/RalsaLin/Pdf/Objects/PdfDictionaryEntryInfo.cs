@@ -14,7 +14,7 @@ namespace RalsaLin.Pdf.Objects
 		public PdfName Key { get; }
 
 		/// <param name="modificationFlags">The page of the specification that describes the entry (for the help link).</param>
-		public PdfDictionaryEntryInfo(string key, PdfValueTypes type, int modificationFlags, PdfVersion introducedVersion, PdfValueOptions options = PdfValueOptions.Optional, PdfValueOptions? setOptions = null)
+		public PdfDictionaryEntryInfo(string key, PdfValueTypes type, int modificationFlags, PdfVersion introducedVersion = PdfVersion.PDF_1_0, PdfValueOptions options = PdfValueOptions.Optional, PdfValueOptions? setOptions = null)
 			: base(type, options, setOptions ?? options, modificationFlags)
 		{
 			Key = PdfName.Create(key);

@@ -296,6 +296,9 @@ namespace RalsaLin.Pdf.Objects
             return this.Value.GetHashCode();
         }
 
+        /// <summary>The enum member that this name stands for, or null when none does.</summary>
+        internal TEnum? GetEnum<TEnum>() where TEnum : struct, Enum => PdfEnum.GetEnum<TEnum>(this);
+
         public sealed override string ToString()
         {
             return PdfEncoding.UTF8.GetString(this.Value);

@@ -81,7 +81,7 @@ namespace RalsaLin.Pdf.Objects
         /// Walks up the base types until a known type is found, so subclasses get the name of their
         /// nearest mapped ancestor; returns null when none matches.
         /// </summary>
-        public static string ToPdfString(Type type)
+        public static string ToPdfString(this Type type)
         {
             do
             {

@@ -95,7 +95,7 @@ namespace RalsaLin.Pdf.Content.Text
             return true;
         }
 
-        private static readonly PdfStandardFontInfo[] infos = new PdfStandardFontInfo[EnumHelper.GetLength<PdfStandardFontName>()];
+        private static readonly PdfStandardFontInfo[] infos = new PdfStandardFontInfo[global::RalsaLin.EnumHelper.GetLength<PdfStandardFontName>()];
 
         public static PdfStandardFontInfo GetInfo(this PdfStandardFontName name)
         {

@@ -1,0 +1,10 @@
+// Written from its callers in this library (no copy of it stands in the sources).
+namespace RalsaLin.Pdf.Content.IO
+{
+    /// <summary>How many fractional digits the numbers of written content keep.</summary>
+    internal static class PdfFormatOptions
+    {
+        /// <summary>The digits that the file writer keeps too.</summary>
+        internal const int Recommended = 7;
+    }
+}
