@@ -23,6 +23,8 @@ using RalsaLin.Pdf.Portfolios;
 using RalsaLin.Pdf.Rendering;
 using RalsaLin.Pdf.Security;
 using Messages = RalsaLin.Pdf.Messages;
+using DrawingContext = System.Windows.Media.DrawingContext;
+using StyleSimulations = RalsaLin.Drawing.StyleSimulations;
 
 namespace RalsaLin.Pdf
 {

@@ -104,8 +104,8 @@ namespace RalsaLin.Pdf
         }
         internal override PdfObjectType Type
         {
-            get { return this.GetTypeValue(defaultValue: PdfObjectType.EmbeddedFile); }
-            set { this.SetTypeValue(value, defaultValue: PdfObjectType.EmbeddedFile); }
+            get { return this.GetTypeValue(false, PdfObjectType.EmbeddedFile); }
+            set { this.SetTypeValue(value, false, PdfObjectType.EmbeddedFile); }
         }
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
         private static readonly PdfDictionaryEntryInfo ParamsEntryInfo = new PdfDictionaryEntryInfo(nameof(Params), PdfValueTypes.Dictionary, 112, PdfVersion.PDF_1_0, PdfValueOptions.Optional);

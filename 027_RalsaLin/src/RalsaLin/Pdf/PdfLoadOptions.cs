@@ -67,10 +67,10 @@ namespace RalsaLin.Pdf
 			switch (result)
 			{
 				case PdfSetPasswordResult.Invalid:
-					throw new InvalidPdfPasswordException(EncryptionDocumentOpenPasswordInvalid(event_ ? $"{nameof(PdfLoadingEncryptedEventArgs)}.{nameof(PdfLoadingEncryptedEventArgs.SetPassword)} method" : $"{nameof(PdfLoadOptions)}.{nameof(this.Password)} property"));
+					throw new InvalidPdfPasswordException(Messages.EncryptionDocumentOpenPasswordInvalid(event_ ? $"{nameof(PdfLoadingEncryptedEventArgs)}.{nameof(PdfLoadingEncryptedEventArgs.SetPassword)} method" : $"{nameof(PdfLoadOptions)}.{nameof(this.Password)} property"));
 
 				case PdfSetPasswordResult.InvalidEncoding:
-					throw new InvalidPdfPasswordException(EncryptionRevision4OrLessPasswordInvalid($"Document Open password (supplied via {(event_ ? $"{nameof(PdfLoadingEncryptedEventArgs)}.{nameof(PdfLoadingEncryptedEventArgs.SetPassword)} method" : $"{nameof(PdfLoadOptions)}.{nameof(this.Password)} property")})"));
+					throw new InvalidPdfPasswordException(Messages.EncryptionRevision4OrLessPasswordInvalid($"Document Open password (supplied via {(event_ ? $"{nameof(PdfLoadingEncryptedEventArgs)}.{nameof(PdfLoadingEncryptedEventArgs.SetPassword)} method" : $"{nameof(PdfLoadOptions)}.{nameof(this.Password)} property")})"));
 			}
 		}
 

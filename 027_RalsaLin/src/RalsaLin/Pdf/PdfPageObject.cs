@@ -290,7 +290,7 @@ namespace RalsaLin.Pdf
                 var container = (PdfBasicContainer)value;
                 // Indirect containers are shared by reference; direct ones are deep-copied so the
                 // detached node and the old parent never share one direct object.
-                if (!container.IsValueOfIndirect) { value = container.Clone(recursive: true); }
+                if (!container.IsValueOfIndirect) { value = container.Clone(true); }
             }
             dictionary[entryInfo] = value;
         }

@@ -4,6 +4,7 @@ using System.IO.Packaging;
 using RalsaLin.Drawing;
 using RalsaLin.Pagination;
 using RalsaLin.Pdf.Rendering;
+using Path = System.IO.Path;
 
 namespace RalsaLin.Pdf
 {

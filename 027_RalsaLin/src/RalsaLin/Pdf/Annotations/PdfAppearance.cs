@@ -7,6 +7,7 @@ using Drawing;
 using Content;
 using Content.Colors;
 using Objects;
+using Messages = RalsaLin.Pdf.Messages;
 
 /// <summary>
 /// Represents PDF appearance that an annotation may have when it is displayed or printed.

@@ -14,30 +14,30 @@ namespace RalsaLin.Pdf.Annotations
 internal sealed class PdfLinkAnnotation: PdfAnnotation,IPdfActionProvider,IPdfDestinationOrActionsProvider
 {
 [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-private static readonly PdfDictionaryEntryInfo AEntryInfo=new PdfDictionaryEntryInfo(name: "A",
-valueTypes: PdfValueTypes.Dictionary,
-flags: 402,
-version: PdfVersion.PDF_1_1);
+private static readonly PdfDictionaryEntryInfo AEntryInfo=new PdfDictionaryEntryInfo("A",
+PdfValueTypes.Dictionary,
+402,
+PdfVersion.PDF_1_1);
 [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-private static readonly PdfDictionaryEntryInfo DestEntryInfo=new PdfDictionaryEntryInfo(name: "Dest",
-valueTypes: PdfValueTypes.Name|PdfValueTypes.String|PdfValueTypes.Array,
-flags: 403,
-version: PdfVersion.PDF_1_0);
+private static readonly PdfDictionaryEntryInfo DestEntryInfo=new PdfDictionaryEntryInfo("Dest",
+PdfValueTypes.Name|PdfValueTypes.String|PdfValueTypes.Array,
+403,
+PdfVersion.PDF_1_0);
 [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-private static readonly PdfDictionaryEntryInfo HEntryInfo=new PdfDictionaryEntryInfo(name: "H",
-valueTypes: PdfValueTypes.Name,
-flags: 403,
-version: PdfVersion.PDF_1_2);
+private static readonly PdfDictionaryEntryInfo HEntryInfo=new PdfDictionaryEntryInfo("H",
+PdfValueTypes.Name,
+403,
+PdfVersion.PDF_1_2);
 [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-private static readonly PdfDictionaryEntryInfo PAEntryInfo=new PdfDictionaryEntryInfo(name: "PA",
-valueTypes: PdfValueTypes.Dictionary,
-flags: 403,
-version: PdfVersion.PDF_1_3);
+private static readonly PdfDictionaryEntryInfo PAEntryInfo=new PdfDictionaryEntryInfo("PA",
+PdfValueTypes.Dictionary,
+403,
+PdfVersion.PDF_1_3);
 [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-private static readonly PdfDictionaryEntryInfo QuadPointsEntryInfo=new PdfDictionaryEntryInfo(name: "QuadPoints",
-valueTypes: PdfValueTypes.Array,
-flags: 403,
-version: PdfVersion.PDF_1_6);
+private static readonly PdfDictionaryEntryInfo QuadPointsEntryInfo=new PdfDictionaryEntryInfo("QuadPoints",
+PdfValueTypes.Array,
+403,
+PdfVersion.PDF_1_6);
 
 [DebuggerBrowsable(DebuggerBrowsableState.Never)]
 private PdfLinkAppearance appearance;

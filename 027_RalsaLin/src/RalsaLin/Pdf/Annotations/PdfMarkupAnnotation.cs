@@ -10,20 +10,20 @@ namespace RalsaLin.Pdf.Annotations
 internal abstract class PdfMarkupAnnotation: PdfAnnotation
 {
 [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-private static readonly PdfDictionaryEntryInfo TEntryInfo=new PdfDictionaryEntryInfo(name: "T",
-valueTypes: PdfValueTypes.String,
-flags: 399,
-version: PdfVersion.PDF_1_1);
+private static readonly PdfDictionaryEntryInfo TEntryInfo=new PdfDictionaryEntryInfo("T",
+PdfValueTypes.String,
+399,
+PdfVersion.PDF_1_1);
 [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-private static readonly PdfDictionaryEntryInfo SubjEntryInfo=new PdfDictionaryEntryInfo(name: "Subj",
-valueTypes: PdfValueTypes.String,
-flags: 400,
-version: PdfVersion.PDF_1_5);
+private static readonly PdfDictionaryEntryInfo SubjEntryInfo=new PdfDictionaryEntryInfo("Subj",
+PdfValueTypes.String,
+400,
+PdfVersion.PDF_1_5);
 [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-private static readonly PdfDictionaryEntryInfo ITEntryInfo=new PdfDictionaryEntryInfo(name: "IT",
-valueTypes: PdfValueTypes.Name,
-flags: 400,
-version: PdfVersion.PDF_1_6);
+private static readonly PdfDictionaryEntryInfo ITEntryInfo=new PdfDictionaryEntryInfo("IT",
+PdfValueTypes.Name,
+400,
+PdfVersion.PDF_1_6);
 
 
 private protected PdfMarkupAnnotation(PdfDictionary dictionary): base(dictionary)

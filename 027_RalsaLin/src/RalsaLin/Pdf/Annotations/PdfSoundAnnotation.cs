@@ -10,21 +10,21 @@ namespace RalsaLin.Pdf.Annotations
 internal sealed class PdfSoundAnnotation: PdfMarkupAnnotation
 {
 [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-private static readonly PdfDictionaryEntryInfo SoundEntryInfo=new PdfDictionaryEntryInfo(name: "Sound",
-valueTypes: PdfValueTypes.Stream,
-flags: 415,
-version: PdfVersion.PDF_1_0,
+private static readonly PdfDictionaryEntryInfo SoundEntryInfo=new PdfDictionaryEntryInfo("Sound",
+PdfValueTypes.Stream,
+415,
+PdfVersion.PDF_1_0,
 PdfValueOptions.Required);
 [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-private static readonly PdfDictionaryEntryInfo NameEntryInfo=new PdfDictionaryEntryInfo(name: "Name",
-valueTypes: PdfValueTypes.Name,
-flags: 415,
-version: PdfVersion.PDF_1_0);
+private static readonly PdfDictionaryEntryInfo NameEntryInfo=new PdfDictionaryEntryInfo("Name",
+PdfValueTypes.Name,
+415,
+PdfVersion.PDF_1_0);
 [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-internal static readonly PdfDictionaryEntryInfo SoundREntryInfo=new PdfDictionaryEntryInfo(name: "R",
-valueTypes: PdfValueTypes.Number,
-flags: 514,
-version: PdfVersion.PDF_1_0,
+internal static readonly PdfDictionaryEntryInfo SoundREntryInfo=new PdfDictionaryEntryInfo("R",
+PdfValueTypes.Number,
+514,
+PdfVersion.PDF_1_0,
 PdfValueOptions.Required);
 
 [DebuggerBrowsable(DebuggerBrowsableState.Never)]

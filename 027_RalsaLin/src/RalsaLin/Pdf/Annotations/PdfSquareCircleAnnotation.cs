@@ -12,10 +12,10 @@ namespace RalsaLin.Pdf.Annotations
 internal sealed class PdfSquareCircleAnnotation: PdfMarkupAnnotation
 {
 [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-internal static readonly PdfDictionaryEntryInfo RDEntryInfo=new PdfDictionaryEntryInfo(name: "RD",
-valueTypes: PdfValueTypes.Array,
-flags: 410,
-version: PdfVersion.PDF_1_5);
+internal static readonly PdfDictionaryEntryInfo RDEntryInfo=new PdfDictionaryEntryInfo("RD",
+PdfValueTypes.Array,
+410,
+PdfVersion.PDF_1_5);
 
 
 [DebuggerBrowsable(DebuggerBrowsableState.Never)]

@@ -86,6 +86,25 @@ namespace RalsaLin.Pdf.Content
             return null;
         }
 
+        /// <summary>
+        /// The properties operand (the second operand of DP and BDC), when its form passes the filter.
+        /// </summary>
+        internal PdfContentMarkProperties Get(PdfBasicObject dictionaryOrName, PdfContentMarkPropertiesTypeFilter filter, out string message)
+        {
+            var accepted = dictionaryOrName.ObjectType switch
+            {
+                PdfBasicObjectType.Name => (filter & PdfContentMarkPropertiesTypeFilter.Name) != 0,
+                PdfBasicObjectType.Dictionary => (filter & PdfContentMarkPropertiesTypeFilter.Dictionary) != 0,
+                _ => true,
+            };
+            if (!accepted)
+            {
+                message = null;
+                return null;
+            }
+            return Get(dictionaryOrName, 1, out message);
+        }
+
         #endregion
     }
 }

@@ -199,7 +199,6 @@ namespace RalsaLin.Pdf.Content
                 targetBasicContext,
                 contentProvider.Resources,
                 invalidOperationAction: invalidOperationAction,
-                unsupportedOperationsAllowed: true,
                 state: PdfContentContextState.PageDescriptionLevel))
             {
                 contentProvider.ReadBasicContent(validatingContext, settings);
@@ -264,7 +263,6 @@ namespace RalsaLin.Pdf.Content
             contentProvider.OpenBasicContentWriter(),
             contentProvider.Resources,
             invalidOperationAction: invalidOperationAction,
-            unsupportedOperationsAllowed: true,
             state: PdfContentContextState.PageDescriptionLevel);
 
         public static IPdfContentContext OpenContentWriter(

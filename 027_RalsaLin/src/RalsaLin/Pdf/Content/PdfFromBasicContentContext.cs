@@ -1501,7 +1501,7 @@ namespace RalsaLin.Pdf.Content
                 PdfInvalidContentOperationCode.InvalidOperandValue,
                 message,
                 operandIndex,
-                GetInfo(@operator).Page);
+                PdfContentOperationInfoHelper.GetInfo(@operator).Page);
 
             // TryCorrect reaches this point only for faults it has no correction for, such as a
             // wrong array item type or a missing resource, so those throw rather than being

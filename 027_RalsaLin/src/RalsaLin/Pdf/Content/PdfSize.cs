@@ -19,6 +19,13 @@ namespace RalsaLin.Pdf.Content
         public static PdfSize GetTransformedSize(PdfSize size, int rotate) =>
             ((rotate % 360) + 360) % 180 == 90 ? new PdfSize(size.Height, size.Width) : size;
 
+        /// <summary>The same, with both sides scaled by the user unit (the size of one default user space unit).</summary>
+        public static PdfSize GetTransformedSize(PdfSize size, int rotate, double userUnit)
+        {
+            var rotated = GetTransformedSize(size, rotate);
+            return new PdfSize(rotated.Width * userUnit, rotated.Height * userUnit);
+        }
+
         public override string ToString() => "(" + Width.ToString(provider: null) + "; " + Height.ToString(provider: null) + ")";
 
         public bool Equals(PdfSize other) => PdfDoubleComparer.Default.Equals(Width, other.Width) && PdfDoubleComparer.Default.Equals(Height, other.Height);

@@ -1,5 +1,6 @@
 using RalsaLin.Drawing;
 using RalsaLin.Drawing.Text;
+using RalsaLin.Drawing.Text.Fonts.IO;
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
@@ -125,18 +126,18 @@ namespace RalsaLin.Pdf.Content
 
         public bool Equals(PdfFontFamily other)
         {
-            return this.EqualsCore(other);
+            return FontFamilyExtensions.EqualsCore(this, other);
         }
 
         public override bool Equals(object obj)
         {
             var other = obj as PdfFontFamily;
-            return other != null && this.EqualsCore(other);
+            return other != null && FontFamilyExtensions.EqualsCore(this, other);
         }
 
         public override int GetHashCode()
         {
-            return this.GetHashCodeCore();
+            return FontFamilyExtensions.GetHashCodeCore(this);
         }
 
         public override string ToString()
@@ -153,7 +154,7 @@ namespace RalsaLin.Pdf.Content
         /// </summary>
         bool IEquatable<IFontFamily>.Equals(IFontFamily other)
         {
-            return this.EqualsCore(other);
+            return FontFamilyExtensions.EqualsCore(this, other);
         }
         #endregion IEquatable<IFontFamily> members
 

@@ -7,6 +7,7 @@ using System.Collections.ObjectModel;
 using System.Diagnostics;
 using System.IO;
 using System.Reflection;
+using Path = System.IO.Path;
 
 namespace RalsaLin.Pdf.Content
 {

@@ -5,6 +5,6 @@ internal sealed class InvalidPdfFilterEncodedDataException : PdfException
 	internal InvalidPdfFilterEncodedDataException(string message, int page)
 		: base(message, null)
 	{
-		base.HelpLink = Messages.GetHelpLink(page, external: false);
+		base.HelpLink = Messages.GetHelpLink(page, false);
 	}
 }

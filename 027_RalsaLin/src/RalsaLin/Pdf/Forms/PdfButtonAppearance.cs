@@ -189,7 +189,7 @@ namespace RalsaLin.Pdf.Forms
 
                 PdfAppearance.DrawTextAndIcon(appearanceContent, size,
                     formattedLabelText, icon, coercedTextPlacement,
-                    fontSize: double.NaN, borderPadding: this.GetBorderPadding(ignoreBorderWidth: false),
+                    fontSize: double.NaN, borderPadding: this.GetBorderPadding(false),
                     iconFitToBounds: this.IconFitToBounds,
                     labelPadding: !this.IconFitToBounds ? GetLabelPadding(coercedTextPlacement, this.BorderWidth) : new Thickness(),
                     scaleCondition: this.FontSize != 0 ? PdfScaleCondition.Never : PdfScaleCondition.Always,
@@ -200,7 +200,7 @@ namespace RalsaLin.Pdf.Forms
             }
 
             // The graphics are not disposed when editing ends.
-            appearanceContent.EndEdit(disposeGraphics: false);
+            appearanceContent.EndEdit(false);
 
             this.Set(trigger, PdfAppearanceState.Empty, appearanceForm);
         }

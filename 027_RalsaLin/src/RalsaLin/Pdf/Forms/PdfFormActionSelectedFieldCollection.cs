@@ -15,14 +15,14 @@ namespace RalsaLin.Pdf.Forms
 		static readonly PdfDictionaryEntryInfo FieldsEntryInfo = new PdfDictionaryEntryInfo(
 			key: "Fields",
 			type: PdfValueTypes.Array,
-			modificationFlags: PdfObjectModificationFlags.Form,
+			page: PdfObjectModificationFlags.Form,
 			introducedVersion: PdfVersion.PDF_1_0,
 			options: PdfValueOptions.Optional);
 
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)]
 		static readonly PdfArrayItemInfo ItemInfo = new PdfArrayItemInfo(
 			type: PdfValueTypes.String | PdfValueTypes.Dictionary,
-			modificationFlags: PdfObjectModificationFlags.Form,
+			page: PdfObjectModificationFlags.Form,
 			options: PdfValueOptions.Required);
 
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)]

@@ -43,7 +43,7 @@ namespace RalsaLin.Pdf.Forms
                 return PdfSignatureValidationResult.Invalid;
 
             PdfSignatureContent content = signature.Content;
-            if (content.Format == PdfSignatureContentFormat.Unknown)
+            if (content.Format == PdfSignatureFormat.Unknown)
                 return PdfSignatureValidationResult.Invalid;
 
             // An RFC3161 signature is itself a timestamp token, so there are no file bytes to

@@ -1,6 +1,7 @@
 namespace RalsaLin.Pdf.Forms
 {
     using System;
+    using Messages = RalsaLin.Pdf.Messages;
     using System.Collections.Generic;
     using System.Diagnostics;
     using Drawing;

@@ -77,6 +77,25 @@ namespace RalsaLin.Pdf.Objects
 
         public static PdfArray Create(int capacity = 0) => new PdfArray(capacity);
 
+        public static PdfArray Create(params PdfBasicObject[] items) => new PdfArray(items);
+
+        public static PdfArray Create(IEnumerable<PdfBasicObject> items) => new PdfArray(items);
+
+        /// <summary>Setting a larger count appends null items; a smaller one removes the last items.</summary>
+        public new int Count
+        {
+            get => items.Count;
+            set
+            {
+                if (value < 0)
+                    throw new ArgumentOutOfRangeException(nameof(value));
+                while (items.Count > value)
+                    RemoveAt(items.Count - 1);
+                while (items.Count < value)
+                    Add(Null);
+            }
+        }
+
         public void AddRange(IEnumerable<PdfBasicObject> values)
         {
             foreach (var value in values)
@@ -202,7 +221,7 @@ namespace RalsaLin.Pdf.Objects
             return count;
         }
 
-        internal override int ReplaceAllDirect(Func<PdfBasicObject, PdfBasicObject> replacer, bool reset)
+        internal override int ReplaceAllDirect(Func<PdfBasicObject, PdfBasicObject> replacer, bool reset = false)
         {
             int count = 0;
             for (int i = 0; i < items.Count; i++)

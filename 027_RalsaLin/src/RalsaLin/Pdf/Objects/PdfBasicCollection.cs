@@ -104,7 +104,7 @@ namespace RalsaLin.Pdf.Objects
 
         private protected abstract int RemoveAll(Predicate<PdfBasicObject> match);
 
-        internal abstract int ReplaceAllDirect(Func<PdfBasicObject, PdfBasicObject> replacer, bool reset);
+        internal abstract int ReplaceAllDirect(Func<PdfBasicObject, PdfBasicObject> replacer, bool reset = false);
 
         internal int RemoveAllTransparent(Predicate<PdfBasicObject> match)
         {
@@ -115,7 +115,7 @@ namespace RalsaLin.Pdf.Objects
             {
                 foreach (PdfBasicContainer descendant in GetDescendantContainerItems(
                     markedObjectCollection,
-                    includeRoot: false))
+                    readIndirectValue: false))
                 {
                     // Only arrays and dictionaries are collections here; other container kinds are
                     // skipped.
@@ -147,7 +147,7 @@ namespace RalsaLin.Pdf.Objects
 
         internal bool HasIndirectChild()
         {
-            foreach (PdfBasicContainer child in GetContainerItems(includeRoot: false))
+            foreach (PdfBasicContainer child in GetContainerItems(readIndirectValue: false))
             {
                 // Only direct children are checked, not deeper descendants.
                 if (child.IsIndirect)

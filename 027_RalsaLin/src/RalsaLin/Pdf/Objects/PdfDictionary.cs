@@ -185,6 +185,8 @@ namespace RalsaLin.Pdf.Objects
 
         public void Add(string key, PdfBasicObject value) => Add(PdfName.Create(key), value);
 
+        public void Add(PdfDictionaryEntry entry) => Add(entry.Key, entry.Value);
+
         private void Set(PdfName key, PdfBasicObject value)
         {
             if (key == null)
@@ -311,7 +313,7 @@ namespace RalsaLin.Pdf.Objects
             return removed.Count;
         }
 
-        internal override int ReplaceAllDirect(Func<PdfBasicObject, PdfBasicObject> replacer, bool reset)
+        internal override int ReplaceAllDirect(Func<PdfBasicObject, PdfBasicObject> replacer, bool reset = false)
         {
             int count = 0;
             foreach (var key in keys.ToArray())
@@ -341,6 +343,16 @@ namespace RalsaLin.Pdf.Objects
         public new PdfDictionary Clone(bool shallowIndirect) => (PdfDictionary)base.Clone(shallowIndirect);
 
         public new PdfDictionary Clone(Func<PdfIndirectObject, PdfBasicObject> indirectObjectClone) => (PdfDictionary)base.Clone(indirectObjectClone);
+
+        /// <summary>A clone that keeps only the entries whose key the filter accepts.</summary>
+        internal PdfDictionary Clone(Func<PdfIndirectObject, PdfBasicObject> indirectObjectClone, Func<PdfName, bool> keyFilter)
+        {
+            var result = new PdfDictionary(keys.Count);
+            foreach (var key in keys)
+                if (keyFilter(key))
+                    result.Set(key, CloneItem(items[key], indirectObjectClone));
+            return result;
+        }
 
         private protected override PdfBasicContainer CloneCore(Func<PdfIndirectObject, PdfBasicObject> indirectObjectClone)
         {

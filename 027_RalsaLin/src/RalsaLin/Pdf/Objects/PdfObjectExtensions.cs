@@ -89,18 +89,18 @@ namespace RalsaLin.Pdf.Objects
 
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
         private static readonly PdfDictionaryEntryInfo RequiredTypeEntryInfo = new PdfDictionaryEntryInfo(
-            key: "Type", value: PdfValueTypes.Name, version: PdfVersion.PDF_1_0,
-            options: PdfValueOptions.Required);
+            "Type", PdfValueTypes.Name, 0, PdfVersion.PDF_1_0,
+            PdfValueOptions.Required);
 
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
         private static readonly PdfDictionaryEntryInfo RequiredSubtypeEntryInfo = new PdfDictionaryEntryInfo(
-            key: "Subtype", value: PdfValueTypes.Name, version: PdfVersion.PDF_1_0,
-            options: PdfValueOptions.Required);
+            "Subtype", PdfValueTypes.Name, 0, PdfVersion.PDF_1_0,
+            PdfValueOptions.Required);
 
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
         private static readonly PdfDictionaryEntryInfo RequiredSEntryInfo = new PdfDictionaryEntryInfo(
-            key: "S", value: PdfValueTypes.Name, version: PdfVersion.PDF_1_0,
-            options: PdfValueOptions.Required);
+            "S", PdfValueTypes.Name, 0, PdfVersion.PDF_1_0,
+            PdfValueOptions.Required);
 
         internal static PdfObjectType GetTypeValue(this PdfObject obj, bool required, PdfObjectType expectedType)
         {

@@ -279,6 +279,9 @@ namespace RalsaLin.Pdf.Objects
             get { return new PdfStreamFileFilterCollection(this); }
         }
 
+        /// <summary>Opens the decoded data for the mode.</summary>
+        public Stream Open(PdfStreamDataMode mode) => Open(mode, PdfStreamDataState.Decoded);
+
         public Stream Open(PdfStreamDataMode mode, PdfStreamDataState state)
         {
             // Reading encoded bytes keeps the decoded copy by default, so a later decoded read

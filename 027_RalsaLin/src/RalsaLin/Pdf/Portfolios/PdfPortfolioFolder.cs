@@ -275,7 +275,7 @@ namespace RalsaLin.Pdf.Portfolios
             return null;
         }
 
-        internal void RemoveFilesAndResetInitialFileNameIfNeeded(bool includeCurrent = true)
+        internal void RemoveFilesAndResetInitialFileNameIfNeeded(bool deletionMode = true)
         {
             // Collects the numbers of this folder, its following siblings and all folders below
             // them, in the same order as GetFolderFromId.
@@ -294,7 +294,7 @@ namespace RalsaLin.Pdf.Portfolios
             }
             // This folder is always the first number collected, so removing index 0 drops only
             // this folder's own files from the set.
-            if(!includeCurrent)
+            if(!deletionMode)
                 folderIds.RemoveAt(0);
             // The array is sorted to satisfy the precondition of the call to BinarySearch in the for loop
             folderIds.Sort();

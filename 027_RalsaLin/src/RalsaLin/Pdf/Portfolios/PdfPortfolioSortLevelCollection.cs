@@ -307,7 +307,7 @@ namespace RalsaLin.Pdf.Portfolios {
           // An A array longer than S is cut to S's length. It is cloned first so the document's
           // array is left unchanged until SyncBack writes it.
           if (this.a.Count > this.s.Count) {
-            this.a = this.a.Clone(deep: true);
+            this.a = this.a.Clone(true);
             while (this.a.Count > this.s.Count) {
               this.a.RemoveAt(this.a.Count - 1);
             }
@@ -316,7 +316,7 @@ namespace RalsaLin.Pdf.Portfolios {
           // document's own. For example [false, true, true] becomes [false].
           if (this.a.Count > 0 && this.a[this.a.Count - 1]!.Direct == PdfBoolean.True) {
             if (this.a == aValue) {
-              this.a = (PdfArray)this.a.Clone(deep: true);
+              this.a = (PdfArray)this.a.Clone(true);
             }
             while (this.a.Count > 0) {
               this.a.RemoveAt(this.a.Count - 1);

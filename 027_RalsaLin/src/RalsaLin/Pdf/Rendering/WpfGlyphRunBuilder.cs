@@ -12,6 +12,9 @@ using System.Windows;
 using System.Windows.Media;
 using StyleSimulations = RalsaLin.Drawing.StyleSimulations;
 using Point = System.Windows.Point;
+using DrawingContext = System.Windows.Media.DrawingContext;
+using FlowDirection = System.Windows.FlowDirection;
+using FormattedText = System.Windows.Media.FormattedText;
 
 namespace RalsaLin.Pdf.Rendering
 {

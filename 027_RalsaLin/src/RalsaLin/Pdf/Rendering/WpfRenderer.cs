@@ -125,7 +125,7 @@ namespace RalsaLin.Pdf.Rendering
                                 PdfMatrix formMatrix;
                                 // When printing, fields use their appearance orientation in place
                                 // of the form's own matrix.
-                                if (this.context.OutputDevice == PdfOutputDevice.Print)
+                                if (this.context.OutputDevice == PdfOutputDeviceType.Printer)
                                 {
                                     PdfField field = annotation as PdfField;
                                     formMatrix = field != null

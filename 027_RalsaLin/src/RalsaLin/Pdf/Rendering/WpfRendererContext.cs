@@ -14,6 +14,9 @@ using Pen = System.Windows.Media.Pen;
 using PenLineCap = System.Windows.Media.PenLineCap;
 using PenLineJoin = System.Windows.Media.PenLineJoin;
 using DashStyle = System.Windows.Media.DashStyle;
+using FontStyles = System.Windows.FontStyles;
+using FontWeights = System.Windows.FontWeights;
+using FontStretches = System.Windows.FontStretches;
 
 namespace RalsaLin.Pdf.Rendering
 {

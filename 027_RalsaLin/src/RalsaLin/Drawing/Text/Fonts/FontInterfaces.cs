@@ -8,8 +8,14 @@ namespace RalsaLin.Drawing.Text.Fonts
     {
     }
 
-    internal interface ICharacterToGlyphProvider
+    /// <summary>A font's map from Unicode code points to glyph indexes (the cmap subtable data implements it).</summary>
+    internal interface ICharacterToGlyphProvider : IEnumerable<KeyValuePair<int, int>>
     {
+        int Count { get; }
+
+        IDictionary<int, ushort> Map { get; }
+
+        bool TryGet(int codePoint, out int glyphIndex);
     }
 
     internal interface IFontDescriptor

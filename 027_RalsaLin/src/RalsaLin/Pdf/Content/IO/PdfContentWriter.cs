@@ -749,7 +749,7 @@ internal sealed class PdfContentWriter : PdfWriter, IPdfBasicContentContext
                             {
                                 return val;
                             }
-                        }, recursive: false);
+                        }, false);
                         break;
                     }
             }
@@ -791,7 +791,7 @@ internal sealed class PdfContentWriter : PdfWriter, IPdfBasicContentContext
                             {
                                 return val;
                             }
-                        }, recursive: false);
+                        }, false);
                         break;
                     }
             }

@@ -4,6 +4,7 @@ using RalsaLin.Pdf.Objects;
 using System;
 using System.Diagnostics;
 using RalsaLin.Pdf.Text;
+using RalsaLin.Pdf.Text.Fonts;
 
 namespace RalsaLin.Pdf.Content.Text
 {
@@ -137,9 +138,9 @@ namespace RalsaLin.Pdf.Content.Text
 
         internal sealed override PdfObjectType Type
         {
-            get => this.GetTypeValue(required: true, defaultValue: PdfObjectType.Font);
+            get => this.GetTypeValue(true, PdfObjectType.Font);
 
-            set => this.SetTypeValue(value, required: true, defaultValue: PdfObjectType.Font);
+            set => this.SetTypeValue(value, true, PdfObjectType.Font);
         }
 
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]

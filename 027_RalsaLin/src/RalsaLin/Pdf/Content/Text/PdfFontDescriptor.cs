@@ -4,6 +4,7 @@ using RalsaLin.Drawing;
 using RalsaLin.Drawing.Text.Fonts;
 using RalsaLin.Pdf.Objects;
 using RalsaLin.Pdf.Text;
+using RalsaLin.Pdf.Text.Fonts;
 
 namespace RalsaLin.Pdf.Content.Text
 {

@@ -32,7 +32,7 @@ namespace RalsaLin.Pdf.Content.Text
 
         public PdfFontDescriptor CreateFontDescriptor()
         {
-            return this.FontDescriptor.Dictionary.Clone(deep: true).GetOrCreateAttachedObject<PdfFontDescriptor>();
+            return this.FontDescriptor.Dictionary.Clone(true).GetOrCreateAttachedObject<PdfFontDescriptor>();
         }
     }
 

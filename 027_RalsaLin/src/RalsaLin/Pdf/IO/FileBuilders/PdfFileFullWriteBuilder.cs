@@ -173,7 +173,7 @@ namespace RalsaLin.Pdf.IO.FileBuilders
 
         private void CalculateNewObjects()
         {
-            using (var collection = this.Root.GetDescendantIndirectObjects(analyzeAttachedObjects: true))
+            using (var collection = this.Root.GetDescendantIndirectObjects(readIndirectValue: true))
             {
                 this.NewObjects = collection.AsReadOnly();
             }

@@ -7,6 +7,7 @@ namespace RalsaLin.Pdf.Content.Text.Formatting
     using System.Linq;
     using Binary;
     using Collections;
+    using Drawing.Text;
     using Drawing.Text.Fonts;
     using Pdf.Filters;
     using Pdf.Objects;
