@@ -29,6 +29,11 @@ internal readonly struct CryptoAttributeObject : IEquatable<CryptoAttributeObjec
         this.Values = values;
     }
 
+    /// <summary>Holds a single value that is already encoded.</summary>
+    public CryptoAttributeObject(string? oidValue, byte[] value) : this(oidValue, new[] { value })
+    {
+    }
+
     /// <summary>
     /// Holds a single value encoded by cryptoService.
     /// </summary>

@@ -17,7 +17,7 @@ namespace RalsaLin.Pdf
     {
         private readonly PdfDictionaryEntryInfo entryInfo;
 
-        public static IPdfDictionaryProvider Create(PdfObject source, PdfDictionaryEntryInfo entryInfo)
+        public static IPdfDictionaryProvider Create(PdfObject source, in PdfDictionaryEntryInfo entryInfo)
         {
             return new PdfDictionaryEntryProvider(source, entryInfo);
         }

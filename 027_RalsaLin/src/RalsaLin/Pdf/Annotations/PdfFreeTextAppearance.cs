@@ -44,7 +44,7 @@ internal sealed class PdfFreeTextAppearance : PdfAppearance
     public PdfLineDashPattern? BorderDashPattern
     {
         get { return BorderDashPatternCore; }
-        set { BorderDashPatternCore = value; }
+        set { BorderDashPatternCore = value ?? PdfLineDashPatterns.Solid; }
     }
 
     public PdfColor BorderColor
@@ -223,7 +223,7 @@ internal sealed class PdfFreeTextAppearance : PdfAppearance
                     path.StrokeWidth = borderWidth;
                     path.StrokeColor = borderColor;
                     if (BorderStyle == PdfBorderStyle.Dashed)
-                        path.StrokeDashPattern = BorderDashPattern;
+                        path.StrokeDashPattern = BorderDashPatternCore;
                     path.StrokeOpacity = opacity;
                 }
             }
@@ -251,7 +251,7 @@ internal sealed class PdfFreeTextAppearance : PdfAppearance
                         path.StrokeWidth = borderWidth;
                         path.StrokeColor = borderColor;
                         if (BorderStyle == PdfBorderStyle.Dashed)
-                            path.StrokeDashPattern = BorderDashPattern;
+                            path.StrokeDashPattern = BorderDashPatternCore;
                     }
                     else
                     {

@@ -33,7 +33,7 @@ namespace RalsaLin.Pdf.Annotations
         /// the document.
         /// </summary>
         internal PdfTextAppearanceFromContentContext(PdfDocument document)
-            : base(document, resources: null)
+            : base(document, null)
         {
         }
         #endregion

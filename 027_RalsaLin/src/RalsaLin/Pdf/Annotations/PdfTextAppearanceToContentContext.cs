@@ -23,7 +23,7 @@ namespace RalsaLin.Pdf.Annotations
 
         #region Constructors
         internal PdfTextAppearanceToContentContext(IPdfContentContext context, bool preferOperators, PdfGraphicsStateResourceDictionary graphicsStateResources, PdfDocument document)
-            : base(document, resources: null)
+            : base(document, null)
         {
             this.context = context;
             this.preferOperators = preferOperators;

@@ -11,6 +11,9 @@ namespace RalsaLin.Pdf.Content
 {
     internal sealed class PdfTextContent : PdfVisualContentElement
     {
+        /// <summary>The character that stands for a character code with no Unicode value.</summary>
+        internal const char ReplacementCharacter = '\uFFFD';
+
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
         internal PdfEncodedContentString encodedText;
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]

@@ -699,7 +699,7 @@ namespace RalsaLin.Pdf.Content
 			// actually changed, and the element must not be a group. A group whose format is
 			// replaced raises no OnChanged from here. An assignment that the helper treats as
 			// unchanged raises nothing either.
-			if (PdfFormatHelper.SetFormatData(this, ref field, value) && base.ElementType != PdfContentElementType.Group)
+			if (PdfFormatHelper.SetFormatData(this, ref field, value) && this.ElementType != PdfContentElementType.Group)
 			{
 				base.OnChanged();
 			}

@@ -33,6 +33,19 @@ namespace RalsaLin.Pdf.Content
         {
         }
 
+        /// <summary>
+        /// A new form of the document: its stream is an indirect object bound to the document, and
+        /// the bounding box is the given rectangle.
+        /// </summary>
+        public PdfForm(PdfDocument document, PdfRectangle boundingBox) : this(PdfStream.CreateIndirect().Dictionary)
+        {
+            if (document == null) throw new ArgumentNullException(nameof(document));
+            if (boundingBox == null) throw new ArgumentNullException(nameof(boundingBox));
+            document.Dictionary.VerifyOrSetTopmostIndirectDescendantsParent(this.dictionary.ParentStream.Indirect);
+            Initialize();
+            BoundingBox = boundingBox;
+        }
+
         private PdfForm(PdfDictionary dictionary) : base(dictionary)
         {
         }

@@ -15,7 +15,7 @@ namespace RalsaLin.Pdf.Forms
 		static readonly PdfDictionaryEntryInfo FieldsEntryInfo = new PdfDictionaryEntryInfo(
 			key: "Fields",
 			type: PdfValueTypes.Array,
-			page: PdfObjectModificationFlags.Form,
+			modificationFlags: PdfObjectModificationFlags.Form,
 			introducedVersion: PdfVersion.PDF_1_0,
 			options: PdfValueOptions.Optional);
 

@@ -19,7 +19,7 @@ namespace RalsaLin.Pdf.Forms
             // CloseOutput is false so that disposing the writer leaves the caller's stream open.
             using (var writer = XWriter.Create(XmlWriter.Create(stream, new XmlWriterSettings { CloseOutput = false })))
             {
-                writer.WriteStartDocument("1.0", "UTF-8");
+                writer.WriteStartDocument("1.0", "UTF-8", null);
                 Write(writer);
             }
         }

@@ -153,7 +153,7 @@ namespace RalsaLin.Pdf.Forms
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)]
 		internal PdfString ContentsEntry
 		{
-			get { return dictionary.GetValue(ContentsEntryInfo); }
+			get { return dictionary.GetValue<PdfString>(ContentsEntryInfo); }
 			private set
 			{
 				dictionary[ContentsEntryInfo] = value;
@@ -171,7 +171,7 @@ namespace RalsaLin.Pdf.Forms
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)]
 		PdfArray ByteRangeEntry
 		{
-			get { return dictionary.GetValue(ByteRangeEntryInfo); }
+			get { return dictionary.GetValue<PdfArray>(ByteRangeEntryInfo); }
 			set { dictionary[ByteRangeEntryInfo] = value; }
 		}
 

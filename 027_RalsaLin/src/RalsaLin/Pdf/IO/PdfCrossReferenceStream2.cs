@@ -418,6 +418,13 @@ namespace RalsaLin.Pdf.IO
           value |= data[position++] << ((--length) * 8);
         return (ushort)value;
       }
+      private long ReadInt64(int length)
+      {
+        long value = 0;
+        while (length > 0)
+          value |= (long)data[position++] << ((--length) * 8);
+        return value;
+      }
       public void WriteEntry(PdfCrossReferenceEntry entry)
       {
         WriteByte((byte)(entry.EntryType - 1), w[0]);

@@ -12,8 +12,8 @@ namespace RalsaLin.Pdf.Objects
         }
 
         /// <summary>The same, with the page given as one of the enum values that callers name it by.</summary>
-        public PdfArrayItemInfo(PdfValueTypes type, System.Enum page, PdfValueOptions options, PdfValueOptions? setOptions = null)
-            : this(type, System.Convert.ToInt32(page, System.Globalization.CultureInfo.InvariantCulture), options, setOptions)
+        public PdfArrayItemInfo(PdfValueTypes type, System.Enum modificationFlags, PdfValueOptions options, PdfValueOptions? setOptions = null)
+            : this(type, System.Convert.ToInt32(modificationFlags, System.Globalization.CultureInfo.InvariantCulture), options, setOptions)
         {
         }
     }

@@ -360,7 +360,7 @@ namespace RalsaLin.Pdf.Objects {
 
         #region Read-only setting and getting methods
 
-        private void SetReadOnly(PdfReadOnlyLevel level) {
+        internal void SetReadOnly(PdfReadOnlyLevel level) {
             // The levels move one way. None only clears Shallow, Shallow never downgrades Deep,
             // and Deep can never be removed. Deep spreads to every container item, including
             // indirect values. The recursion stops at items that are already Deep, which also ends

@@ -305,6 +305,18 @@ namespace RalsaLin.Pdf.Objects
             throw new ArgumentException("The container is not a value of the current PDF dictionary.", nameof(containedContainer));
         }
 
+        /// <summary>Moves the container value of the key into a new indirect object and returns it.</summary>
+        internal PdfIndirectObject MakeIndirect(PdfName key)
+        {
+            if (!items.TryGetValue(key, out var value))
+                throw new ArgumentException("The key is not in the current PDF dictionary.", nameof(key));
+            if (value.IsIndirect)
+                return (PdfIndirectObject)value;
+            if (!(value is PdfBasicContainer container))
+                throw new InvalidOperationException("Only a container value can be made indirect.");
+            return MakeIndirect(container);
+        }
+
         private protected override int RemoveAll(Predicate<PdfBasicObject> match)
         {
             var removed = keys.Where(k => match(items[k])).ToList();

@@ -160,7 +160,7 @@ namespace RalsaLin.Pdf.Objects
             if (typedValue != null)
                 return typedValue;
 
-            if (value == null)
+            if (value == null || value.IsNull)
                 return null;
 
             throw new InvalidPdfDictionaryEntryException(Messages.PdfDictionaryEntryValueIsNotOfType(ToPdfString(typeof(T))), entryInfo, dictionary, dictionary.GetValue(entryInfo));
@@ -194,7 +194,7 @@ namespace RalsaLin.Pdf.Objects
             if (typedValue != null)
                 return typedValue;
 
-            if (value == null)
+            if (value == null || value.IsNull)
                 return null;
 
             throw new InvalidPdfArrayItemException(Messages.PdfArrayItemIsNotOfType(ToPdfString(typeof(T))), itemInfo, array, index, array.GetValue(index, itemInfo));

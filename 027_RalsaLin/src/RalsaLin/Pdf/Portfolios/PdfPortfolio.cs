@@ -258,7 +258,7 @@ namespace RalsaLin.Pdf.Portfolios
                             navigatorSource.Add(NavigatorLayoutEntryInfo.Key, PdfEnum.GetName(distinctValues[0]));
                         else
                         {
-                            PdfArray layoutSource = PdfArray.Create(length: distinctValues.Length);
+                            PdfArray layoutSource = PdfArray.Create(capacity: distinctValues.Length);
                             for (var index = 0; index < distinctValues.Length; index++)
                                 layoutSource.Add(PdfEnum.GetName(distinctValues[index]));
                             navigatorSource.Add(NavigatorLayoutEntryInfo.Key, layoutSource);

@@ -81,7 +81,7 @@ namespace RalsaLin.Pdf.Security
         PdfTimestamper timestamper;
 
         public PdfGlobalSignDSSDigitalId(X509Certificate2Collection clientCertificates, string apiKey, string apiSecret, string identityRequestJson = "{\"subject_dn\":{}}", int estimatedTimestampTokenLength = 0, Func<string, Type, object> jsonDeserializer = null, int maxIdentityRequestsPerSec = 1, int maxSignRequestsPerSec = 5, int maxTimestampRequestsPerSec = 5, string baseUrl = "https://emea.api.dss.globalsign.com:8443/v2", IWebRequestCreate webRequestCreate = null)
-            : base(issuer: null)
+            : base((PdfCertificate)null)
         {
             if (clientCertificates == null || clientCertificates.Count <= 0)
                 throw new ArgumentNullException(nameof(clientCertificates));
@@ -138,7 +138,7 @@ namespace RalsaLin.Pdf.Security
                 validationInfo = new PdfSignatureValidationInfo(new[]
                 {
                     issuer
-                }, crls: null, new[]
+                }, certificateRevocationLists: null, new[]
                 {
                     ocspResponse
                 });
@@ -160,7 +160,7 @@ namespace RalsaLin.Pdf.Security
                 ocspResponses.Add(ocspResponse);
                 foreach (string ocspResponse in response.ocsp_revocation_info)
                     ocspResponses.Add(ToOnlineCertificateStatusProtocolResponse(ocspResponse));
-                longTermValidationInfo = new PdfSignatureValidationInfo(certificates, crls: null, ocspResponses.ToArray());
+                longTermValidationInfo = new PdfSignatureValidationInfo(certificates, certificateRevocationLists: null, ocspResponses.ToArray());
             }
             return longTermValidationInfo;
         }

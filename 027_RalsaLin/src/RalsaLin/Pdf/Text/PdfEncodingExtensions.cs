@@ -106,11 +106,11 @@ namespace RalsaLin.Pdf.Text
         /// Called from the fallback buffers before the wrapped fallback runs; charUnknownHigh is
         /// default(char) for a single unknown char.
         /// </summary>
-        internal static void OnEncoderFallback(IPdfEncoding encoding, char charUnknownHigh, char charUnknown, int index)
+        internal static void OnEncoderFallback(this IPdfEncoding encoding, char charUnknownHigh, char charUnknown, int index)
         {
         }
 
-        internal static void OnDecoderFallback(IPdfEncoding encoding, byte[] bytesUnknown, int index)
+        internal static void OnDecoderFallback(this IPdfEncoding encoding, byte[] bytesUnknown, int index)
         {
         }
 

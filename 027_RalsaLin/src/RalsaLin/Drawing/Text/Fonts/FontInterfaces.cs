@@ -4,8 +4,10 @@ using System.Collections.Generic;
 
 namespace RalsaLin.Drawing.Text.Fonts
 {
+    /// <summary>A metric of each glyph (advance, bearing...), in font units, read by glyph index.</summary>
     internal interface IGlyphMetricsProvider
     {
+        int this[int glyphIndex] { get; }
     }
 
     /// <summary>A font's map from Unicode code points to glyph indexes (the cmap subtable data implements it).</summary>

@@ -43,7 +43,7 @@ namespace RalsaLin.Pdf.Content.Colors
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
         private PdfDictionary Parameters
         {
-            get { return array[1, DictionaryItemInfo]; }
+            get { return array.GetValue<PdfDictionary>(1, DictionaryItemInfo); }
         }
 
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]

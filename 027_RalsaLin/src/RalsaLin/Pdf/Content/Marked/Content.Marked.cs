@@ -36,7 +36,7 @@ namespace RalsaLin.Pdf.Content.Marked
 		/// </summary>
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)]
 		private PdfDictionary DictionaryOrDefault
-			=> source.ObjectType == PdfBasicObjectType.Dictionary ? (PdfDictionary)source : EmptyReadOnly.source;
+			=> source.ObjectType == PdfBasicObjectType.Dictionary ? (PdfDictionary)source : (PdfDictionary)EmptyReadOnly.source;
 
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)]
 		internal bool CanBeInlined

@@ -114,7 +114,7 @@ namespace RalsaLin.Pdf.Content.Text
                     return PdfIdentityEncodingCMap.Vertical;
 
                 default:
-                    using (PdfEncodingCMapReader reader = new PdfEncodingCMapReader(EnumHelper.GetManifestResourceStream(name), null, null))
+                    using (PdfEncodingCMapReader reader = new PdfEncodingCMapReader(RalsaLin.Compression.EnumHelper.GetManifestResourceStream(name), null, null))
                         return reader.Read();
             }
         }

@@ -96,7 +96,7 @@ namespace RalsaLin.Pdf.Content.Text
         private static PdfToUnicodeCMap ReadPredefinedCMap(PdfPredefinedToUnicodeCMapName name)
         {
             using (var reader = new PdfToUnicodeCMapReader(
-                EnumHelper.GetManifestResourceStream(name), null, null))
+                RalsaLin.Compression.EnumHelper.GetManifestResourceStream(name), null, null))
                 return reader.Read();
         }
     }

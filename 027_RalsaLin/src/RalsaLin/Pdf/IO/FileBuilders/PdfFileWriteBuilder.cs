@@ -250,7 +250,7 @@ namespace RalsaLin.Pdf.IO.FileBuilders
         protected static void InitializeTrailerDictionary(
             PdfDictionary trailer,
             PdfDictionary document,
-            PdfIndirectObject encrypt)
+            PdfIndirectObject encrypt = null)
         {
             var fileObjects = trailer.AttachedObject.FileObjects;
             foreach (var subItem in document)

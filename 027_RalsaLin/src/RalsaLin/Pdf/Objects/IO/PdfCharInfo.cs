@@ -7,7 +7,8 @@ namespace RalsaLin.Pdf.Objects.IO
         public const byte Null = 0x00;
         public const byte Backspace = 0x08;
         public const byte HorizontalTab = 0x09;
-        public const byte Lf = 0x0A;
+        /// <summary>The end of line that the writers put (a line feed).</summary>
+        public static readonly byte[] Lf = { 0x0A };
         public const byte FormFeed = 0x0C;
         public const byte Space = 0x20;
         public const byte ExclamationMark = (byte)'!';

@@ -76,6 +76,9 @@ internal sealed class PdfEncodingCMapReader : PdfCMapReader
     }
 
     /// <inheritdoc />
+    /// <summary>Reads the whole CMap (this reader always makes an encoding CMap).</summary>
+    public new PdfEncodingCMap Read() => (PdfEncodingCMap)base.Read();
+
     protected override PdfCMap CreateCMap() => new PdfEncodingCMap(
                      new PdfEncodingCMapName((PdfName)this.CMapDictionary[PdfEmbeddedCMap.CMapNameEntryInfo]),
                      ((PdfDictionary)this.CMapDictionary[PdfEmbeddedCMap.CIDSystemInfoEntryInfo]).GetOrCreateAttachedObject<PdfCIDSystemInfo>(),

@@ -71,6 +71,9 @@ internal sealed class PdfToUnicodeCMapReader : PdfCMapReader
     }
 
     /// <inheritdoc />
+    /// <summary>Reads the whole CMap (this reader always makes a ToUnicode CMap).</summary>
+    public new PdfToUnicodeCMap Read() => (PdfToUnicodeCMap)base.Read();
+
     protected override PdfCMap CreateCMap() => new PdfToUnicodeCMap(
                      (PdfToUnicodeCMap)this.UseCMap,
                      this.GetCodespaceRanges(),

@@ -12,7 +12,7 @@ namespace RalsaLin.Pdf.Objects.IO.Serialization
         /// decoded and were not encrypted are written unfiltered.
         /// </summary>
         internal PdfFileWriterSettings(
-            byte endOfLine,
+            byte[] endOfLine,
             int numberMaxFractionalDigits,
             bool escapeNonPrintableCharactersInNames,
             bool uppercaseHexadecimalDigits,

@@ -24,10 +24,6 @@ namespace RalsaLin.Pdf.Objects.IO.Serialization {
 		[DebuggerBrowsable( DebuggerBrowsableState.Never )]
 		internal Boolean formatOutput;
 
-		internal PdfWriterSettings( Byte endOfLine, Int32 numberMaxFractionalDigits, Boolean escapeNonPrintableCharactersInNames, Boolean uppercaseHexadecimalDigits, Boolean escapeNonPrintableCharactersInStrings, Boolean writeLastHexadecimalStringZero, Boolean enforceLineLengthLimitation, Boolean formatOutput )
-			: this( new[] { endOfLine }, numberMaxFractionalDigits, escapeNonPrintableCharactersInNames, uppercaseHexadecimalDigits, escapeNonPrintableCharactersInStrings, writeLastHexadecimalStringZero, enforceLineLengthLimitation, formatOutput ) {
-		}
-
 		internal PdfWriterSettings( Byte[] endOfLine, Int32 numberMaxFractionalDigits, Boolean escapeNonPrintableCharactersInNames, Boolean uppercaseHexadecimalDigits, Boolean escapeNonPrintableCharactersInStrings, Boolean writeLastHexadecimalStringZero, Boolean enforceLineLengthLimitation, Boolean formatOutput ) {
 			this.endOfLine = endOfLine;
 			this.numberMaxFractionalDigits = numberMaxFractionalDigits;
