@@ -14,6 +14,9 @@ namespace RalsaLin.Binary {
         private readonly double thresholdFactor;
         internal int Offset;
         internal int NextOffset;
+
+        /// <summary>The count of bytes built since the offset.</summary>
+        public int ByteCount => this.NextOffset - this.Offset;
         internal ByteArrayRef ArrayRef;
 
         /// <summary>

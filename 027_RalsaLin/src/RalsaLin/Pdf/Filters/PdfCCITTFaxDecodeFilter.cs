@@ -44,7 +44,7 @@ internal sealed class PdfCCITTFaxDecodeFilter : PdfFilter
 			{
 				writer.SetField(TiffTag.IMAGEWIDTH, columns);
 				writer.SetField(TiffTag.IMAGELENGTH, rows);
-				writer.SetField(TiffTag.COMPRESSION, (k < 0) ? Compression.CCITTFAX4 : Compression.CCITTFAX3);
+				writer.SetField(TiffTag.COMPRESSION, (k < 0) ? BitMiracle.LibTiff.Classic.Compression.CCITTFAX4 : BitMiracle.LibTiff.Classic.Compression.CCITTFAX3);
 				writer.SetField(TiffTag.BITSPERSAMPLE, 1);
 				writer.SetField(TiffTag.SAMPLESPERPIXEL, 1);
 				writer.WriteRawStrip(0, encodedData, encodedData.Length);

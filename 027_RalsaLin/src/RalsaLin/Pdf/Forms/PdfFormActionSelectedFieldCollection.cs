@@ -22,7 +22,7 @@ namespace RalsaLin.Pdf.Forms
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)]
 		static readonly PdfArrayItemInfo ItemInfo = new PdfArrayItemInfo(
 			type: PdfValueTypes.String | PdfValueTypes.Dictionary,
-			page: PdfObjectModificationFlags.Form,
+			modificationFlags: PdfObjectModificationFlags.Form,
 			options: PdfValueOptions.Required);
 
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)]

@@ -229,6 +229,8 @@ namespace RalsaLin.Pdf.Objects {
             }
         }
 
+        private protected bool IsTransparent => transparent;
+
         internal void ResetVersion() {
             Version = 0;
         }

@@ -19,6 +19,8 @@ namespace RalsaLin.Pdf.Objects
 
         private static PdfDictionary emptyReadOnly;
 
+        private HashSet<PdfName> readOnlyKeys;
+
         /// <summary>A shared empty dictionary that cannot be changed.</summary>
         public static PdfDictionary EmptyReadOnly
         {
@@ -187,10 +189,23 @@ namespace RalsaLin.Pdf.Objects
 
         public void Add(PdfDictionaryEntry entry) => Add(entry.Key, entry.Value);
 
+        /// <summary>The entries of these keys can no longer be set or removed (the others stay editable).</summary>
+        internal void SetReadOnly(ICollection<PdfName> keys)
+        {
+            (readOnlyKeys ??= new HashSet<PdfName>()).UnionWith(keys);
+        }
+
+        private void VerifyKeyIsReadOnly(PdfName key)
+        {
+            if (readOnlyKeys != null && !IsTransparent && readOnlyKeys.Contains(key))
+                throw new InvalidOperationException("The entry /" + key + " of the PDF dictionary is read-only.");
+        }
+
         private void Set(PdfName key, PdfBasicObject value)
         {
             if (key == null)
                 throw new ArgumentNullException(nameof(key));
+            VerifyKeyIsReadOnly(key);
             if (value == null || value.IsNull)
             {
                 Remove(key);
@@ -212,6 +227,7 @@ namespace RalsaLin.Pdf.Objects
             if (!items.TryGetValue(key, out var old))
                 return false;
             VerifyIsReadOnly();
+            VerifyKeyIsReadOnly(key);
             items.Remove(key);
             keys.Remove(key);
             DetachItem(old);

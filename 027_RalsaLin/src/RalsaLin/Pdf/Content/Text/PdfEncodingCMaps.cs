@@ -88,7 +88,7 @@ namespace RalsaLin.Pdf.Content.Text
                     case PdfBasicObjectType.Stream:
                         // The parsed CMap is cached on the stream's dictionary, so repeated
                         // lookups do not parse again.
-                        return ((PdfStream)nameOrStream).Dictionary.GetOrCreateAttachedObject<PdfEmbeddedCMap>().EncodingCMap;
+                        return ((PdfStream)nameOrStream).Dictionary.GetOrCreateAttachedObject<PdfEmbeddedCMap>().EncodingCMap as PdfEncodingCMap;
                 }
             }
 
@@ -98,7 +98,7 @@ namespace RalsaLin.Pdf.Content.Text
         public static PdfEncodingCMap ReadEmbeddedCMap(PdfStream stream, PdfFileObjectCollection fileObjects)
         {
             using (Stream cmap = stream.Open(PdfStreamDataMode.Read, PdfStreamDataState.Decoded))
-            using (PdfEncodingCMapReader reader = new PdfEncodingCMapReader(cmap, stream.Dictionary.GetOrCreateAttachedObject<PdfEmbeddedCMap>().UseEncodingCMap, fileObjects))
+            using (PdfEncodingCMapReader reader = new PdfEncodingCMapReader(cmap, stream.Dictionary.GetOrCreateAttachedObject<PdfEmbeddedCMap>().UseEncodingCMap as PdfEncodingCMap, fileObjects))
                 return reader.Read();
         }
 

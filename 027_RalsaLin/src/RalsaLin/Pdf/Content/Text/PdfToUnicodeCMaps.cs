@@ -88,7 +88,7 @@ namespace RalsaLin.Pdf.Content.Text
             using (var source = stream.Open(PdfStreamDataMode.Read, PdfStreamDataState.Decoded))
             using (var reader = new PdfToUnicodeCMapReader(source,
                 stream.Dictionary
-                    .GetOrCreateAttachedObject<PdfEmbeddedCMap>().UseToUnicodeCMap,
+                    .GetOrCreateAttachedObject<PdfEmbeddedCMap>().UseToUnicodeCMap as PdfToUnicodeCMap,
                 fileObjects))
                 return reader.Read();
         }
