@@ -194,7 +194,7 @@ namespace External.Fixed.Content
 
             using (var dc = group.Open())
             {
-                dc.DrawText(ft, new Point());
+                dc.DrawText(ft, new System.Windows.Point());
             }
 
             foreach (var glyphRun in GetContentDrawings<GlyphRunDrawing>(group))
@@ -209,7 +209,7 @@ namespace External.Fixed.Content
         /// Walks nested groups depth first. Every leaf drawing is cast to T, which throws if a leaf
         /// is some other drawing type.
         /// </summary>
-        private static IEnumerable<T> GetContentDrawings<T>(DrawingGroup group) where T : Drawing
+        private static IEnumerable<T> GetContentDrawings<T>(DrawingGroup group) where T : System.Windows.Media.Drawing
         {
             foreach (var contentDrawing in group.Children)
             {

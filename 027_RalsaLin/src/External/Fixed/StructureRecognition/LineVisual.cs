@@ -30,7 +30,7 @@ namespace External.Fixed.StructureRecognition
 		{
 			get 
 			{
-				return this.Children.Max(content =>
+				return RalsaLin.Collections.Enumerable.Max(this.Children, content =>
 					content.VisualType == VisualType.Text ? ((TextVisual)content).Ascent : 0d, 0d);
 			}
 		}
@@ -39,7 +39,7 @@ namespace External.Fixed.StructureRecognition
 		{
 			get
 			{
-				return this.Children.Max(content =>
+				return RalsaLin.Collections.Enumerable.Max(this.Children, content =>
 					content.VisualType == VisualType.Text ? ((TextVisual)content).Descent : 0d, 0d);
 			}
 		}
