@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Text;
 using External.Pdf;
 using External.Pdf.Advanced;
-using RalsaLin.Pdf;
 
 namespace External.Fixed.Pdf
 {

@@ -8,7 +8,6 @@ using External.Fixed.Pdf.Content;
 using External.Pdf;
 using External.Pdf.Content.Objects;
 using External.Pdf.IO;
-using RalsaLin.Pdf;
 
 namespace External.Fixed.Pdf
 {
