@@ -4,8 +4,16 @@ using System.Collections.Generic;
 
 namespace External.Pdf
 {
+    /// <summary>The PDF/A level that the written file keeps to (None: plain PDF).</summary>
     internal enum PdfConformanceLevel
     {
+        None,
+        PdfA1a,
+        PdfA1b,
+        PdfA2a,
+        PdfA2b,
+        PdfA3a,
+        PdfA3b,
     }
 
     internal enum KeyType

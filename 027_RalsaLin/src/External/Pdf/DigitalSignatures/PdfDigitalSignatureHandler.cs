@@ -3,6 +3,7 @@ namespace External.Pdf.DigitalSignatures
     using System;
     using System.Diagnostics;
     using System.IO;
+    using System.Runtime.InteropServices;
     using System.Security;
     using System.Security.Cryptography.X509Certificates;
     using External.Pdf.Advanced;
