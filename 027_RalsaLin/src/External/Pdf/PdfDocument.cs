@@ -14,5 +14,13 @@ namespace External.Pdf
         public int Version { get; set; } = 14;
 
         public PdfConformanceLevel ConformanceLevel { get; set; }
+
+        public PdfDocumentOptions Options { get; } = new PdfDocumentOptions();
+
+        public PdfFontTable FontTable { get; } = new PdfFontTable();
+
+        public PdfFormTable FormTable { get; } = new PdfFormTable();
+
+        public PdfExtGStateTable ExtGStateTable { get; } = new PdfExtGStateTable();
     }
 }

@@ -93,7 +93,16 @@ namespace External.Pdf
     {
         public PdfString(string value) => Value = value;
 
+        public PdfString(string value, PdfStringEncoding encoding)
+        {
+            Value = value;
+            Encoding = encoding;
+        }
+
         public string Value { get; }
+
+        /// <summary>How the text is written into the file.</summary>
+        public PdfStringEncoding Encoding { get; } = PdfStringEncoding.PDFDocEncoding;
 
         public override PdfItemType ItemType => PdfItemType.String;
 
@@ -236,6 +245,9 @@ namespace External.Pdf
                     entries.Add(new KeyValuePair<string, PdfItem>(key, value));
             }
         }
+
+        /// <summary>The entries (the dictionary itself).</summary>
+        public PdfDictionary Elements => this;
 
         private static string Normalize(string key) => key.StartsWith("/", System.StringComparison.Ordinal) ? key : "/" + key;
 

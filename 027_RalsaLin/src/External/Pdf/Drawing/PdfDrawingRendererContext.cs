@@ -2,6 +2,7 @@
 using System;
 using System.Collections.Generic;
 using RalsaLin.Drawing;
+using RalsaLin.Drawing.Imaging;
 
 namespace External.Pdf.Drawing
 {
@@ -91,6 +92,19 @@ namespace External.Pdf.Drawing
         bool TransparencyUsed { get; set; }
 
         bool CanAddLink { get; }
+
+        /// <summary>The resources that the content names.</summary>
+        PdfResources Resources { get; }
+
+        /// <summary>A link annotation on the surface, to the path or else to the page.</summary>
+        PdfLinkAnnotation AddLink(string path, bool isFile, int pageNumber);
+
+        /// <summary>The resource name of the font, with the document's font object for it.</summary>
+        string GetFontName(Win32Font font, out PdfFont realizedFont);
+
+        string GetImageName(Bitmap bitmap);
+
+        string GetFormName(PdfDrawingImage image);
 
         void BeginDrawing();
 
