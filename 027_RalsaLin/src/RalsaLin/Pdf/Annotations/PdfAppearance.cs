@@ -1302,7 +1302,7 @@ internal abstract class PdfAppearance
         Thickness textPadding, PdfScaleCondition textScaleCondition, bool textScaleProportional,
         PdfPoint textAlignment, PdfPoint textOverflownAlignment, PdfPoint textOffset,
         Thickness iconPadding, PdfScaleCondition iconScaleCondition, bool iconScaleProportional,
-        PdfPoint iconAlignment, PdfPoint iconOverflownAlignment, PdfPoint iconOffset)
+        PdfPoint iconAlignment, PdfPoint iconOverflownAlignment, PdfPoint iconOffset = default)
     {
         // Padding is doubled unless fitToBounds is set, in which case content uses the whole area.
         // Available size is clamped at 0.

@@ -79,6 +79,15 @@ namespace RalsaLin.Pdf.Content
 
         public void Inflate(double size) => Inflate(size, size);
 
+        /// <summary>Grows each side by its padding (shrinks it with a negative one).</summary>
+        public void Inflate(PdfPadding padding)
+        {
+            left -= padding.Left;
+            bottom -= padding.Bottom;
+            width += padding.Left + padding.Right;
+            height += padding.Bottom + padding.Top;
+        }
+
         public static explicit operator PdfRect(PdfRectangle rectangle) =>
             new PdfRect(rectangle.Left, rectangle.Bottom, rectangle.Width, rectangle.Height);
 

@@ -189,14 +189,14 @@ namespace RalsaLin.Pdf.Forms
 
                 PdfAppearance.DrawTextAndIcon(appearanceContent, size,
                     formattedLabelText, icon, coercedTextPlacement,
-                    fontSize: double.NaN, borderPadding: this.GetBorderPadding(false),
-                    iconFitToBounds: this.IconFitToBounds,
-                    labelPadding: !this.IconFitToBounds ? GetLabelPadding(coercedTextPlacement, this.BorderWidth) : new Thickness(),
-                    scaleCondition: this.FontSize != 0 ? PdfScaleCondition.Never : PdfScaleCondition.Always,
-                    multiline: true, labelAlignment: GetLabelAlignment(coercedTextPlacement),
-                    iconScaleType: PdfIconFit.CenterAlignment, iconFitToBoundsScale: new PdfPoint(), iconFitToBoundsPadding: new Thickness(),
-                    iconScaleCondition: this.IconScaleCondition, iconScaleProportional: this.IconScaleProportional,
-                    iconAlignmentX: this.IconAlignment, iconAlignmentY: this.IconAlignment, iconOffset: new PdfPoint());
+                    double.NaN, this.GetBorderPadding(false),
+                    this.IconFitToBounds,
+                    !this.IconFitToBounds ? GetLabelPadding(coercedTextPlacement, this.BorderWidth) : new Thickness(),
+                    this.FontSize != 0 ? PdfScaleCondition.Never : PdfScaleCondition.Always,
+                    true, GetLabelAlignment(coercedTextPlacement),
+                    PdfIconFit.CenterAlignment, new PdfPoint(), new Thickness(),
+                    this.IconScaleCondition, this.IconScaleProportional,
+                    this.IconAlignment, this.IconAlignment, new PdfPoint());
             }
 
             // The graphics are not disposed when editing ends.

@@ -450,7 +450,7 @@ namespace RalsaLin.Pdf.Forms
 					// no error.
 					if (tstInfo != null && tstInfo.Length > 0)
 					{
-						cmsSignedData = PdfCryptoService.Default.AddFirstCmsSignerInfoUnsignedAttributes(cmsSignedData, new CryptoAttributeObject("1.2.840.113549.1.9.16.2.14", tstInfo));
+						cmsSignedData = PdfCryptoService.Default.AddFirstCmsSignerInfoUnsignedAttributes(cmsSignedData, new[] { new CryptoAttributeObject("1.2.840.113549.1.9.16.2.14", tstInfo) });
 					}
 				}
 			}
