@@ -7,6 +7,7 @@ using Drawing;
 using Content;
 using Content.Colors;
 using Objects;
+using Messages = RalsaLin.Pdf.Messages;
 
 /// <summary>
 /// Represents PDF appearance that an annotation may have when it is displayed or printed.
@@ -1301,7 +1302,7 @@ internal abstract class PdfAppearance
         Thickness textPadding, PdfScaleCondition textScaleCondition, bool textScaleProportional,
         PdfPoint textAlignment, PdfPoint textOverflownAlignment, PdfPoint textOffset,
         Thickness iconPadding, PdfScaleCondition iconScaleCondition, bool iconScaleProportional,
-        PdfPoint iconAlignment, PdfPoint iconOverflownAlignment, PdfPoint iconOffset)
+        PdfPoint iconAlignment, PdfPoint iconOverflownAlignment, PdfPoint iconOffset = default)
     {
         // Padding is doubled unless fitToBounds is set, in which case content uses the whole area.
         // Available size is clamped at 0.

@@ -19,6 +19,13 @@ namespace RalsaLin.Pdf.Content
         public static PdfSize GetTransformedSize(PdfSize size, int rotate) =>
             ((rotate % 360) + 360) % 180 == 90 ? new PdfSize(size.Height, size.Width) : size;
 
+        /// <summary>The same, with both sides scaled by the user unit (the size of one default user space unit).</summary>
+        public static PdfSize GetTransformedSize(PdfSize size, int rotate, double userUnit)
+        {
+            var rotated = GetTransformedSize(size, rotate);
+            return new PdfSize(rotated.Width * userUnit, rotated.Height * userUnit);
+        }
+
         public override string ToString() => "(" + Width.ToString(provider: null) + "; " + Height.ToString(provider: null) + ")";
 
         public bool Equals(PdfSize other) => PdfDoubleComparer.Default.Equals(Width, other.Width) && PdfDoubleComparer.Default.Equals(Height, other.Height);
@@ -71,6 +78,15 @@ namespace RalsaLin.Pdf.Content
         }
 
         public void Inflate(double size) => Inflate(size, size);
+
+        /// <summary>Grows each side by its padding (shrinks it with a negative one).</summary>
+        public void Inflate(PdfPadding padding)
+        {
+            left -= padding.Left;
+            bottom -= padding.Bottom;
+            width += padding.Left + padding.Right;
+            height += padding.Bottom + padding.Top;
+        }
 
         public static explicit operator PdfRect(PdfRectangle rectangle) =>
             new PdfRect(rectangle.Left, rectangle.Bottom, rectangle.Width, rectangle.Height);

@@ -66,9 +66,35 @@ namespace RalsaLin.Pdf.Objects
             }
         }
 
+        /// <summary>The item that the item info describes (the info checks nothing more here).</summary>
+        public PdfBasicObject this[int index, PdfArrayItemInfo itemInfo]
+        {
+            get => this[index];
+            set => this[index] = value;
+        }
+
         public void Add(PdfBasicObject item) => Insert(items.Count, item);
 
         public static PdfArray Create(int capacity = 0) => new PdfArray(capacity);
+
+        public static PdfArray Create(params PdfBasicObject[] items) => new PdfArray(items);
+
+        public static PdfArray Create(IEnumerable<PdfBasicObject> items) => new PdfArray(items);
+
+        /// <summary>Setting a larger count appends null items; a smaller one removes the last items.</summary>
+        public new int Count
+        {
+            get => items.Count;
+            set
+            {
+                if (value < 0)
+                    throw new ArgumentOutOfRangeException(nameof(value));
+                while (items.Count > value)
+                    RemoveAt(items.Count - 1);
+                while (items.Count < value)
+                    Add(Null);
+            }
+        }
 
         public void AddRange(IEnumerable<PdfBasicObject> values)
         {
@@ -195,7 +221,7 @@ namespace RalsaLin.Pdf.Objects
             return count;
         }
 
-        internal override int ReplaceAllDirect(Func<PdfBasicObject, PdfBasicObject> replacer, bool reset)
+        internal override int ReplaceAllDirect(Func<PdfBasicObject, PdfBasicObject> replacer, bool reset = false)
         {
             int count = 0;
             for (int i = 0; i < items.Count; i++)
@@ -213,6 +239,10 @@ namespace RalsaLin.Pdf.Objects
             }
             return count;
         }
+
+        public new PdfArray Clone(bool shallowIndirect) => (PdfArray)base.Clone(shallowIndirect);
+
+        public new PdfArray Clone(Func<PdfIndirectObject, PdfBasicObject> indirectObjectClone) => (PdfArray)base.Clone(indirectObjectClone);
 
         private protected override PdfBasicContainer CloneCore(Func<PdfIndirectObject, PdfBasicObject> indirectObjectClone)
         {

@@ -19,6 +19,8 @@ namespace RalsaLin.Pdf.Objects
 
         private static PdfDictionary emptyReadOnly;
 
+        private HashSet<PdfName> readOnlyKeys;
+
         /// <summary>A shared empty dictionary that cannot be changed.</summary>
         public static PdfDictionary EmptyReadOnly
         {
@@ -79,6 +81,12 @@ namespace RalsaLin.Pdf.Objects
             int? index = VerifyName(entryInfo, new[] { expected }, throwException);
             return index == null ? (bool?)null : index.Value >= 0;
         }
+
+        internal bool? VerifyName(PdfDictionaryEntryInfo entryInfo, PdfName expected, bool throwException)
+            => VerifyName(entryInfo, expected?.ToString(), throwException);
+
+        internal int? VerifyName(PdfDictionaryEntryInfo entryInfo, IEnumerable<PdfName> expected, bool throwException)
+            => VerifyName(entryInfo, expected.Select(name => name?.ToString()), throwException);
 
         /// <summary>The position of the entry's name among the expected names, -1 when none matches, null when it cannot be verified.</summary>
         internal int? VerifyName(PdfDictionaryEntryInfo entryInfo, IEnumerable<string> expected, bool throwException)
@@ -152,7 +160,7 @@ namespace RalsaLin.Pdf.Objects
         }
 
         /// <summary>The entry that the info describes (by its key).</summary>
-        public PdfBasicObject this[PdfDictionaryEntryInfo entryInfo]
+        public PdfBasicObject this[in PdfDictionaryEntryInfo entryInfo]
         {
             get => this[entryInfo.Key];
             set => this[entryInfo.Key] = value;
@@ -179,10 +187,25 @@ namespace RalsaLin.Pdf.Objects
 
         public void Add(string key, PdfBasicObject value) => Add(PdfName.Create(key), value);
 
+        public void Add(PdfDictionaryEntry entry) => Add(entry.Key, entry.Value);
+
+        /// <summary>The entries of these keys can no longer be set or removed (the others stay editable).</summary>
+        internal void SetReadOnly(ICollection<PdfName> keys)
+        {
+            (readOnlyKeys ??= new HashSet<PdfName>()).UnionWith(keys);
+        }
+
+        private void VerifyKeyIsReadOnly(PdfName key)
+        {
+            if (readOnlyKeys != null && !IsTransparent && readOnlyKeys.Contains(key))
+                throw new InvalidOperationException("The entry /" + key + " of the PDF dictionary is read-only.");
+        }
+
         private void Set(PdfName key, PdfBasicObject value)
         {
             if (key == null)
                 throw new ArgumentNullException(nameof(key));
+            VerifyKeyIsReadOnly(key);
             if (value == null || value.IsNull)
             {
                 Remove(key);
@@ -204,6 +227,7 @@ namespace RalsaLin.Pdf.Objects
             if (!items.TryGetValue(key, out var old))
                 return false;
             VerifyIsReadOnly();
+            VerifyKeyIsReadOnly(key);
             items.Remove(key);
             keys.Remove(key);
             DetachItem(old);
@@ -297,6 +321,18 @@ namespace RalsaLin.Pdf.Objects
             throw new ArgumentException("The container is not a value of the current PDF dictionary.", nameof(containedContainer));
         }
 
+        /// <summary>Moves the container value of the key into a new indirect object and returns it.</summary>
+        internal PdfIndirectObject MakeIndirect(PdfName key)
+        {
+            if (!items.TryGetValue(key, out var value))
+                throw new ArgumentException("The key is not in the current PDF dictionary.", nameof(key));
+            if (value.IsIndirect)
+                return (PdfIndirectObject)value;
+            if (!(value is PdfBasicContainer container))
+                throw new InvalidOperationException("Only a container value can be made indirect.");
+            return MakeIndirect(container);
+        }
+
         private protected override int RemoveAll(Predicate<PdfBasicObject> match)
         {
             var removed = keys.Where(k => match(items[k])).ToList();
@@ -305,7 +341,7 @@ namespace RalsaLin.Pdf.Objects
             return removed.Count;
         }
 
-        internal override int ReplaceAllDirect(Func<PdfBasicObject, PdfBasicObject> replacer, bool reset)
+        internal override int ReplaceAllDirect(Func<PdfBasicObject, PdfBasicObject> replacer, bool reset = false)
         {
             int count = 0;
             foreach (var key in keys.ToArray())
@@ -330,6 +366,20 @@ namespace RalsaLin.Pdf.Objects
                 count++;
             }
             return count;
+        }
+
+        public new PdfDictionary Clone(bool shallowIndirect) => (PdfDictionary)base.Clone(shallowIndirect);
+
+        public new PdfDictionary Clone(Func<PdfIndirectObject, PdfBasicObject> indirectObjectClone) => (PdfDictionary)base.Clone(indirectObjectClone);
+
+        /// <summary>A clone that keeps only the entries whose key the filter accepts.</summary>
+        internal PdfDictionary Clone(Func<PdfIndirectObject, PdfBasicObject> indirectObjectClone, Func<PdfName, bool> keyFilter)
+        {
+            var result = new PdfDictionary(keys.Count);
+            foreach (var key in keys)
+                if (keyFilter(key))
+                    result.Set(key, CloneItem(items[key], indirectObjectClone));
+            return result;
         }
 
         private protected override PdfBasicContainer CloneCore(Func<PdfIndirectObject, PdfBasicObject> indirectObjectClone)

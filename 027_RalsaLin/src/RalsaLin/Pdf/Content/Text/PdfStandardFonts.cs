@@ -32,7 +32,7 @@ namespace RalsaLin.Pdf.Content.Text
 
         public PdfFontDescriptor CreateFontDescriptor()
         {
-            return this.FontDescriptor.Dictionary.Clone(deep: true).GetOrCreateAttachedObject<PdfFontDescriptor>();
+            return this.FontDescriptor.Dictionary.Clone(true).GetOrCreateAttachedObject<PdfFontDescriptor>();
         }
     }
 
@@ -95,7 +95,7 @@ namespace RalsaLin.Pdf.Content.Text
             return true;
         }
 
-        private static readonly PdfStandardFontInfo[] infos = new PdfStandardFontInfo[EnumHelper.GetLength<PdfStandardFontName>()];
+        private static readonly PdfStandardFontInfo[] infos = new PdfStandardFontInfo[global::RalsaLin.EnumHelper.GetLength<PdfStandardFontName>()];
 
         public static PdfStandardFontInfo GetInfo(this PdfStandardFontName name)
         {
