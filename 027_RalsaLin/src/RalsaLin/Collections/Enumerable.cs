@@ -128,7 +128,7 @@ namespace RalsaLin.Collections
             return Min(sequence, selector, @default, Comparer<TValue>.Default);
         }
 
-        public static TKey Max<TKey, TValue>(IEnumerable<KeyValuePair<TKey, TValue>> sequence, out TValue maxValue)
+        public static TKey Max<TKey, TValue>(this IEnumerable<KeyValuePair<TKey, TValue>> sequence, out TValue maxValue)
             where TValue : IComparable<TValue>
         {
             TValue max;
@@ -167,7 +167,7 @@ namespace RalsaLin.Collections
             return dic;
         }
 
-        public static void Increment<TKey>(IDictionary<TKey, Int32> dictionary, TKey key, int increment)
+        public static void Increment<TKey>(this IDictionary<TKey, Int32> dictionary, TKey key, int increment)
         {
             int value;
             // A missing key starts at the increment itself, for example Increment(d, k, 3) on an

@@ -130,7 +130,7 @@ namespace RalsaLin.Document
 				// rather than null.
 				if (Next != null)
 				{
-					return (ParagraphStyle)base.Document.Styles[Next];
+					return (ParagraphStyle)this.Document.Styles[Next];
 				}
 				return this;
 			}
@@ -140,7 +140,7 @@ namespace RalsaLin.Document
 				{
 					throw new InvalidOperationException();
 				}
-				if (base.Document != null && !base.Document.Styles.Contains(value))
+				if (this.Document != null && !this.Document.Styles.Contains(value))
 				{
 					throw new InvalidOperationException("StyleCollection needs to contain next paragraph style. First add next paragraph style.");
 				}
@@ -208,7 +208,7 @@ namespace RalsaLin.Document
 			{
 				// Clearing never leaves null: a detached style gets a fresh empty instance, an
 				// attached one shares the document's cached empty instance.
-				paragraphFormatData = value ?? ((base.Document == null) ? new ParagraphFormatData() : base.Document.FormatCache.EmptyParagraphFormatData);
+				paragraphFormatData = value ?? ((this.Document == null) ? new ParagraphFormatData() : this.Document.FormatCache.EmptyParagraphFormatData);
 			}
 		}
 
@@ -217,7 +217,7 @@ namespace RalsaLin.Document
 		{
 			get
 			{
-				DocumentModel document = base.Document;
+				DocumentModel document = this.Document;
 				return document?.FormatCache.ParagraphFormatDataCache;
 			}
 		}
@@ -237,7 +237,7 @@ namespace RalsaLin.Document
 			{
 				return true;
 			}
-			if (!listRemoved && ParagraphFormatVisitor<U>.TryResolveFromList(listFormatData, this, resolverFunc, base.Document, out listRemoved, out value))
+			if (!listRemoved && ParagraphFormatVisitor<U>.TryResolveFromList(listFormatData, this, resolverFunc, this.Document, out listRemoved, out value))
 			{
 				return true;
 			}
@@ -257,7 +257,7 @@ namespace RalsaLin.Document
 			}
 			set
 			{
-				characterFormatData = value ?? ((base.Document == null) ? new CharacterFormatData() : base.Document.FormatCache.EmptyCharacterFormatData);
+				characterFormatData = value ?? ((this.Document == null) ? new CharacterFormatData() : this.Document.FormatCache.EmptyCharacterFormatData);
 			}
 		}
 
@@ -266,7 +266,7 @@ namespace RalsaLin.Document
 		{
 			get
 			{
-				DocumentModel document = base.Document;
+				DocumentModel document = this.Document;
 				return document?.FormatCache.CharacterFormatDataCache;
 			}
 		}
@@ -318,7 +318,7 @@ namespace RalsaLin.Document
 			{
 				ListStyleInstance value = Format.ResolveValue<ListFormatData, ListStyleInstance>(this, (ListFormatData data) => data.Num);
 				// No list, no document or the "no numbering" instance all mean level 0.
-				if (value == null || base.Document == null || value == base.Document.Styles.NoNum)
+				if (value == null || this.Document == null || value == this.Document.Styles.NoNum)
 				{
 					return 0;
 				}
@@ -347,7 +347,7 @@ namespace RalsaLin.Document
 				});
 				// Reads listFormatData straight after the modify call, which is expected to have
 				// set it.
-				if (listFormatData.Num != null && base.Document != null && listFormatData.Num != base.Document.Styles.NoNum)
+				if (listFormatData.Num != null && this.Document != null && listFormatData.Num != this.Document.Styles.NoNum)
 				{
 					listFormatData.Num.SetAssociatedParagraphStyleLevel(this, value);
 				}
@@ -374,7 +374,7 @@ namespace RalsaLin.Document
 		{
 			get
 			{
-				DocumentModel document = base.Document;
+				DocumentModel document = this.Document;
 				return document?.FormatCache.ListFormatDataCache;
 			}
 		}

@@ -115,7 +115,7 @@ namespace RalsaLin.Document
 			}
 			// The serial number length is halved, treating it as a hex string of two characters
 			// per byte.
-			cmsSigner.EstimatedSignedCmsLength = cmsSigner.CalculateEstimatedSignedCmsLength(includeTime: true, certificateData.RawData.Length, 0, certificateData.Issuer.Length, certificateData.SerialNumber.Length / 2, certificateData.GetCmsSignatureValueLength(PublicKeySize));
+			cmsSigner.EstimatedSignedCmsLength = cmsSigner.CalculateEstimatedSignedCmsLength(true, certificateData.RawData.Length, 0, certificateData.Issuer.Length, certificateData.SerialNumber.Length / 2, certificateData.GetCmsSignatureValueLength(PublicKeySize));
 			return cmsSigner;
 		}
 

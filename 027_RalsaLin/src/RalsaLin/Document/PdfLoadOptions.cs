@@ -25,7 +25,7 @@ namespace RalsaLin.Document
 			{
 				return LoadHighFidelity(stream);
 			}
-			WpfInterop.VerifyWpfUsage(verifyOnCurrentThread: true);
+			WpfInterop.VerifyWpfUsage(true);
 			return LoadWithWpf(stream, path);
 		}
 

@@ -216,5 +216,8 @@ namespace RalsaLin.Document
 			}
 		}
 		private string documentName;
+
+		// The name a print job gets when the caller sets none.
+		private const string DefaultDocumentName = "Document";
 	}
 }

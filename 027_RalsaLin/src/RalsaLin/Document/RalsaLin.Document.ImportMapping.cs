@@ -134,7 +134,7 @@ public sealed class ImportMapping
             {
                 // A list style that is not in the source collection is only attached to the
                 // destination document and is not added to its style collection.
-                value.SetDocument(DestinationDocument, resolveRevisionProperties: false, sourceStyle.BaseStyle != null && SourceDocument.Styles.Contains(sourceStyle.BaseStyle));
+                value.SetDocument(DestinationDocument, false, sourceStyle.BaseStyle != null && SourceDocument.Styles.Contains(sourceStyle.BaseStyle));
             }
             else
             {
@@ -199,7 +199,7 @@ public sealed class ImportMapping
     {
         if (!bulletPictures.TryGetValue(sourceBulletPicture, out var value))
         {
-            bulletPictures.Add(sourceBulletPicture, value = DestinationDocument.Import(sourceBulletPicture, inSameFile: false, this));
+            bulletPictures.Add(sourceBulletPicture, value = DestinationDocument.Import(sourceBulletPicture, false, this));
         }
         return value;
     }
@@ -232,8 +232,8 @@ public sealed class ImportMapping
                     ImportFormatData<CharacterFormatData>(paragraphStyle, destinationParagraphStyle, setDocument: false);
                     if (resolveFormatValues)
                     {
-                        destinationParagraphStyle.CharacterFormat = paragraphStyle.CharacterFormat.Clone(deep: true);
-                        destinationParagraphStyle.ParagraphFormat = paragraphStyle.ParagraphFormat.Clone(deep: true);
+                        destinationParagraphStyle.CharacterFormat = paragraphStyle.CharacterFormat.Clone(true);
+                        destinationParagraphStyle.ParagraphFormat = paragraphStyle.ParagraphFormat.Clone(true);
                         // For a default paragraph style, space after, line spacing and its rule
                         // are copied explicitly even after the deep clone.
                         if (paragraphStyle.Default)
@@ -282,11 +282,11 @@ public sealed class ImportMapping
                     ImportFormatData<CharacterFormatData>(tableStyle, tableStyle2, setDocument: false);
                     if (resolveFormatValues)
                     {
-                        tableStyle2.TableFormat = tableStyle.TableFormat.Clone(deep: true);
-                        tableStyle2.RowFormat = tableStyle.RowFormat.Clone(deep: true);
-                        tableStyle2.CellFormat = tableStyle.CellFormat.Clone(deep: true);
-                        tableStyle2.ParagraphFormat = tableStyle.ParagraphFormat.Clone(deep: true);
-                        tableStyle2.CharacterFormat = tableStyle.CharacterFormat.Clone(deep: true);
+                        tableStyle2.TableFormat = tableStyle.TableFormat.Clone(true);
+                        tableStyle2.RowFormat = tableStyle.RowFormat.Clone(true);
+                        tableStyle2.CellFormat = tableStyle.CellFormat.Clone(true);
+                        tableStyle2.ParagraphFormat = tableStyle.ParagraphFormat.Clone(true);
+                        tableStyle2.CharacterFormat = tableStyle.CharacterFormat.Clone(true);
                     }
                     foreach (RalsaLin.Document.Tables.TableStyleFormat conditionalFormat in tableStyle.ConditionalFormats)
                     {
@@ -298,11 +298,11 @@ public sealed class ImportMapping
                         ImportFormatData<CharacterFormatData>(conditionalFormat, tableStyleFormat, setDocument: false);
                         if (resolveFormatValues)
                         {
-                            tableStyleFormat.TableFormat = conditionalFormat.TableFormat.Clone(deep: true);
-                            tableStyleFormat.RowFormat = conditionalFormat.RowFormat.Clone(deep: true);
-                            tableStyleFormat.CellFormat = conditionalFormat.CellFormat.Clone(deep: true);
-                            tableStyleFormat.ParagraphFormat = conditionalFormat.ParagraphFormat.Clone(deep: true);
-                            tableStyleFormat.CharacterFormat = conditionalFormat.CharacterFormat.Clone(deep: true);
+                            tableStyleFormat.TableFormat = conditionalFormat.TableFormat.Clone(true);
+                            tableStyleFormat.RowFormat = conditionalFormat.RowFormat.Clone(true);
+                            tableStyleFormat.CellFormat = conditionalFormat.CellFormat.Clone(true);
+                            tableStyleFormat.ParagraphFormat = conditionalFormat.ParagraphFormat.Clone(true);
+                            tableStyleFormat.CharacterFormat = conditionalFormat.CharacterFormat.Clone(true);
                         }
                     }
                     break;
@@ -431,7 +431,7 @@ public sealed class ImportMapping
         {
             if (!documentPreservationData2.DocumentRels.ContainsKey(relationship.Key))
             {
-                documentPreservationData2.AddDocumentRelationship(relationship.Key, relationship.Value, preserveExternal: true);
+                documentPreservationData2.AddDocumentRelationship(relationship.Key, relationship.Value, true);
                 documentPreservationData2.AddPreservedElementRelationship(targetElement, relationship.Key, relationship.Value.Clone());
                 // Matches a preserved part by a case-insensitive substring of its name hint
                 // against the relationship target.

@@ -4,7 +4,7 @@ namespace RalsaLin.Document {
 
   public sealed class RtfSaveOptions: SaveOptions {
     [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    System.Text.Encoding encoding = System.Text.Encoding.UTF8;
+    System.Text.Encoding encoding = new System.Text.UTF8Encoding(false);
     bool cep;
 
     /// <summary>
@@ -27,21 +27,18 @@ namespace RalsaLin.Document {
 
     internal override void Save(DocumentModel document, System.IO.Stream stream, string path) {
       if(document == null)
-        Error.ArgumentNull("document");
-      if(path == null)
-        Error.ArgumentNull("path");
-      // The shared instance is overwritten on every save, so both settings are copied in again
-      // each time rather than carried over from an earlier call.
-      var options = RtfExportOptions.Instance;
-      options.Encoding = this.encoding;
-      options.ExportPictureWithMetafile = this.ExportPictureWithMetafile;
-      RtfExporter exporter = new RtfExporter(document, stream, options);
-      exporter.Export();
+        throw new System.ArgumentNullException("document");
+      if(stream == null)
+        throw new System.ArgumentNullException("stream");
+      // The writer is flushed, not disposed, so the caller's stream stays open.
+      var textWriter = new System.IO.StreamWriter(stream, this.encoding);
+      new RtfDocumentWriterStrategy(new RtfWriter(textWriter), document, this).Write();
+      textWriter.Flush();
     }
 
     public override string ContentType {
       get {
-        return DocumentFormatFilter.GetDialogFilter(DocumentFormat.Rtf);
+        return "application/rtf";
       }
     }
 

@@ -35,7 +35,7 @@ namespace RalsaLin.Document.Fields
             // The default right tab sits at the full text width, which is the page width minus the
             // left and right margins.
             tabStop = new TabStop(pageSetup.PageWidth - pageSetup.PageMargins.Left - pageSetup.PageMargins.Right, TabStopAlignment.Right, tabLeader);
-            listItems = document.CalculateListItems(calculateNumberText: false);
+            listItems = document.CalculateListItems(false);
             tocStylesTabStops = new Dictionary<ParagraphStyle, List<TabStop>>();
 
             tocEntryBookmarks = new HashSet<string>();

@@ -304,7 +304,7 @@ namespace RalsaLin.Document.Fixed {
 			double wMod;
 			// A zero remainder means the size matches a known paper type exactly, so the named
 			// type is stored. Otherwise the raw width and height are kept.
-			PaperType paperType = (PaperType)PaperTypeToValueConverter.ConvertToPaperType(w, h, out wMod);
+			PaperType paperType = (PaperType)PaperTypeToValueConverter.ConvertBack(w, h, out wMod);
 			if (DoubleComparer.Equals(wMod, 0d)) {
 				pageSetup.PaperType = paperType;
 			}

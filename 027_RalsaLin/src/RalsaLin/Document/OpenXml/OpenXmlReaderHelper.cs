@@ -1360,7 +1360,7 @@ namespace RalsaLin.Document.OpenXml
                 borderStyle,
                 OpenXmlConvert.ToColor(borderElement["color"]),
                 width: borderStyle == BorderStyle.None ? width : CoerceBorderWidth(width),
-                padding: borderElement.AttributeAsInt("space", 0),
+                borderElement.AttributeAsInt("space", 0),
                 shadow: borderElement.AttributeAsBoolean("shadow", false),
                 originalStyle: toNone ? null : val);
         }

@@ -81,7 +81,7 @@ namespace RalsaLin.Document.StyleImplementation
             if (tableFormat.Style != null &&
                 GetConditionalFormatProvider(tableFormat.Style).TryResolve(
                     tableFormat.StyleOptions, 
-                    conditionalFormattingState: null, 
+                    null, 
                     func: this.resolverFunc, 
                     value: out resolvedValue))
             {

@@ -77,7 +77,7 @@ namespace RalsaLin.Document.StyleImplementation
             if (tableFormat.Style != null &&
                 GetConditionalFormatProvider(tableFormat.Style).TryResolve(
                     tableFormat.StyleOptions,
-                    conditionalFormattingState: this.currentRow,
+                    this.currentRow,
                     func: this.resolverFunc,
                     value: out resolvedValue))
             {

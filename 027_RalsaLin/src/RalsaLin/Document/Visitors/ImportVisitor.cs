@@ -30,8 +30,8 @@ namespace RalsaLin.Document.Visitors
                 map.GetOrAddDestinationStyle(style);
             }
 
-            map.ImportFormatData<CharacterFormatData>(source, destination, recursive: true);
-            map.ImportFormatData<ParagraphFormatData>(source, destination, recursive: true);
+            map.ImportFormatData<CharacterFormatData>(source, destination, true);
+            map.ImportFormatData<ParagraphFormatData>(source, destination, true);
         }
 
         /// <summary>
@@ -40,19 +40,19 @@ namespace RalsaLin.Document.Visitors
         /// </summary>
         protected override void ImportData(Paragraph source, Paragraph destination)
         {
-            map.ImportFormatData<ParagraphFormatData>(source, destination, recursive: true);
+            map.ImportFormatData<ParagraphFormatData>(source, destination, true);
             if (source.listFormatData != null)
             {
                 map.ImportListFormatData(source, destination, true);
             }
-            map.ImportFormatData<CharacterFormatData>(source, destination, recursive: true);
+            map.ImportFormatData<CharacterFormatData>(source, destination, true);
             map.ImportPreservedElementsRelationships(source, destination);
 
         }
 
         protected override void ImportData(Tables.Table source, Tables.Table destination)
         {
-            map.ImportFormatData<TableFormatData>(source, destination, recursive: true);
+            map.ImportFormatData<TableFormatData>(source, destination, true);
             // Metadata is cloned instead of shared, so editing the copy cannot change the source
             // table.
             if (source.HasMetadata)
@@ -62,14 +62,14 @@ namespace RalsaLin.Document.Visitors
 
         protected override void ImportData(TableRow source, TableRow destination)
         {
-            map.ImportFormatData<TableRowFormatData>(source, destination, recursive: true);
-            map.ImportFormatData<TableOverrideFormatData>(source, destination, recursive: true);
+            map.ImportFormatData<TableRowFormatData>(source, destination, true);
+            map.ImportFormatData<TableOverrideFormatData>(source, destination, true);
             map.ImportPreservedElementsRelationships(source, destination);
         }
 
         protected override void ImportData(TableCell source, TableCell destination)
         {
-            map.ImportFormatData<TableCellFormatData>(source, destination, recursive: true);
+            map.ImportFormatData<TableCellFormatData>(source, destination, true);
             map.ImportPreservedElementsRelationships(source, destination);
         }
 
@@ -84,37 +84,37 @@ namespace RalsaLin.Document.Visitors
             destination.IsLocked = source.IsLocked;
             destination.PreservedCustomData = source.PreservedCustomData;
             CloneChildren(source.InstructionInlines, destination.InstructionInlines);
-            map.ImportFormatData<CharacterFormatData>(source, destination, recursive: true);
+            map.ImportFormatData<CharacterFormatData>(source, destination, true);
             map.ImportPreservedElementsRelationships(source, destination);
         }
 
         protected override void ImportData(Run source, Run destination)
         {
-            map.ImportFormatData<CharacterFormatData>(source, destination, recursive: true);
+            map.ImportFormatData<CharacterFormatData>(source, destination, true);
             map.ImportPreservedElementsRelationships(source, destination);
         }
 
         protected override void ImportData(SpecialCharacter source, SpecialCharacter destination)
         {
-            map.ImportFormatData<CharacterFormatData>(source, destination, recursive: true);
+            map.ImportFormatData<CharacterFormatData>(source, destination, true);
             map.ImportPreservedElementsRelationships(source, destination);
         }
 
         protected override void ImportData(Note source, Note destination)
         {
-            map.ImportFormatData<CharacterFormatData>(source, destination, recursive: true);
+            map.ImportFormatData<CharacterFormatData>(source, destination, true);
             map.ImportPreservedElementsRelationships(source, destination);
         }
 
         protected override void ImportData(PreservedInline source, PreservedInline destination)
         {
-            map.ImportFormatData<CharacterFormatData>(source, destination, recursive: true);
+            map.ImportFormatData<CharacterFormatData>(source, destination, true);
             map.ImportPreservedElementsRelationships(source, destination);
         }
 
         private void ImportDrawingData(DrawingElement source, DrawingElement destination)
         {
-            map.ImportFormatData<CharacterFormatData>(source, destination, recursive: true);
+            map.ImportFormatData<CharacterFormatData>(source, destination, true);
             // Layout is cloned per drawing so the copy's position can change independently of the
             // source.
             destination.Layout = source.Layout.Clone();
@@ -221,7 +221,7 @@ namespace RalsaLin.Document.Visitors
 
         protected override void ImportData(AlignmentTab source, AlignmentTab destination)
         {
-            map.ImportFormatData<CharacterFormatData>(source, destination, recursive: true);
+            map.ImportFormatData<CharacterFormatData>(source, destination, true);
             map.ImportPreservedElementsRelationships(source, destination);
         }
 

@@ -208,7 +208,7 @@ namespace RalsaLin.Document.OpenDocument.Processing
             string textName = field.GetFieldSwitches().FirstOrDefault(x => x.FieldSwitchType == FieldSwitchType.None).FieldArgument;
 
             InlineContentWriter.WriteSpan(writer, context, run,
-                startElement: () => writer.StartElement("text:user-defined")
+                () => writer.StartElement("text:user-defined")
                     .WithAttribute("text:name", textName),
                 endElement: () => writer.EndElement());
         }

@@ -25,7 +25,7 @@ namespace RalsaLin.Document.OpenXml.Drawing
         {
             var res = new DrawingIdManager();
 
-            foreach (PreservedInline preservedInline in document.GetChildElements(recursive: true, ElementType.PreservedInline))
+            foreach (PreservedInline preservedInline in document.GetChildElements(true, ElementType.PreservedInline))
             {
                 // Collects every ID already in preserved content so that new IDs avoid them.
                 res.AddPreservedDrawing(preservedInline);
