@@ -29,6 +29,12 @@ namespace RalsaLin.Caching
         int lockCount;
         private static readonly Dictionary<TKey, TValue> empty = new Dictionary<TKey, TValue>();
 
+        // A cache that keeps every entry (no upper count), with the default key comparer.
+        public ConcurrentCache(int maxLockCount)
+            : this(maxLockCount, 0, int.MaxValue, 0, null, null)
+        {
+        }
+
         public ConcurrentCache(int maxLockCount, int minCount, int maxCount, int capacity, IEnumerable<KeyValuePair<TKey, TValue>> collection, IEqualityComparer<TKey> comparer)
         {
             this.maxLockCount = maxLockCount;

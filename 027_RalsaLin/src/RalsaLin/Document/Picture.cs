@@ -9,20 +9,71 @@ namespace RalsaLin.Document
     using RalsaLin.Document.Visitors;
 
     /// <summary>
-    /// An embedded image shape. Besides the image data, it keeps the legacy sizing, wrapping and
-    /// position properties, which read from and write to the Layout model.
+    /// A picture shape: an image (embedded, or linked to a file) drawn in the shape's layout.
     /// </summary>
     public sealed class Picture : Shape
     {
+        /// <summary>The picture's data; a field the readers and the field resolver set in place.</summary>
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-        private readonly PictureData data;
+        internal PictureData data;
 
+        /// <summary>
+        /// The raster image that stands in for an SVG picture where vector data cannot be shown; empty
+        /// (no stream) when the picture has none.
+        /// </summary>
+        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
+        internal PictureData bitmapData;
+
+        /// <summary>The parts of the picture cut away on each side, as fractions of its size.</summary>
+        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
+        internal RelativePadding cropValue = RelativePadding.None;
+
+        internal Picture(DocumentModel document)
+            : base(document)
+        {
+        }
+
+        internal Picture(DocumentModel document, PictureData data, Layout layout, ShapeType shapeType)
+            : base(document, shapeType, layout)
+        {
+            this.data = data;
+        }
+
+        internal Picture(DocumentModel document, PictureData data, Size size)
+            : this(document, data, new InlineLayout(size), ShapeType.Rectangle)
+        {
+        }
+
+        /// <summary>An inline picture of its own size.</summary>
+        internal Picture(DocumentModel document, PictureData data)
+            : this(document, data, data.GetSizeFromStream())
+        {
+        }
+
+        /// <summary>An inline picture of its own size; the format is told by the stream's content.</summary>
+        public Picture(DocumentModel document, Stream stream)
+            : this(document, PictureData.Create(stream, null, false, null, false, true, null).Item1)
+        {
+        }
+
+        /// <summary>An inline picture of the given size; the format is told by the stream's content.</summary>
+        public Picture(DocumentModel document, Stream stream, Size size)
+            : this(document, PictureData.Create(stream, null, false, null, false, true, null).Item1, size)
+        {
+        }
+
+        public Picture(DocumentModel document, Stream stream, PictureFormat format, Layout layout)
+            : this(document, PictureData.Create(stream, format), layout, ShapeType.Rectangle)
+        {
+        }
+
+        /// <summary>The picture's bytes (for a linked picture, those of its file; null when it cannot be read).</summary>
         public MemoryStream PictureStream
         {
             [DebuggerStepThrough]
             get
             {
-                return this.data.PictureStream;
+                return this.data.GetStream();
             }
         }
 
@@ -31,10 +82,32 @@ namespace RalsaLin.Document
             [DebuggerStepThrough]
             get
             {
-                // Each call wraps the same picture data in a new PictureFormat object, so two
-                // reads give separate wrapper instances over one data source.
-                return new PictureFormat(this.data);
+                return this.data.Format;
             }
+        }
+
+        /// <summary>The path or URI of the file a linked picture stands for; null for an embedded picture.</summary>
+        internal string Link => this.data.ExternalPath;
+
+        /// <summary>The brightness change, from -1 to 1 (0 leaves the picture as it is).</summary>
+        internal float Brightness { get; set; }
+
+        /// <summary>The contrast change, from -1 to 1 (0 leaves the picture as it is).</summary>
+        internal float Contrast { get; set; }
+
+        /// <summary>The online video the picture stands for, if any.</summary>
+        internal OnlineVideo OnlineVideo { get; set; }
+
+        /// <summary>The picture's data of its source format that the model does not hold (e.g. the blip data of DOCX).</summary>
+        internal object PictureTag { get; set; }
+
+        /// <summary>The parts of the picture cut away on each side, as fractions of its size.</summary>
+        internal RelativePadding Crop => this.cropValue;
+
+        /// <summary>The picture format of an image format of the imaging module.</summary>
+        internal static bool TryGetPictureFormatFromDataFormat(RalsaLin.Drawing.Imaging.ImageFormat imageFormat, out PictureFormat pictureFormat)
+        {
+            return PictureData.TryGetPictureFormatFromImageFormat(imageFormat, out pictureFormat);
         }
 
         /// <summary>
@@ -91,212 +164,7 @@ namespace RalsaLin.Document
             get
             {
                 // Appends the picture format to the base shape text for the debugger display.
-                return base.DebuggerDisplay + "Format=\"" + this.Format.PictureFormat + "\", ";
-            }
-        }
-
-        /// <summary>
-        /// An inline layout has no floating settings, so the getter returns the caller's default
-        /// instead of failing the cast. For example, an inline picture reports WrappingStyle as
-        /// InLineWithText and WrapTextType as BothSides.
-        /// </summary>
-        private static T GetFloatingProperty<T>(Layout layout, Func<FloatingLayout, T> getter, T @default)
-        {
-            var floatingLayout = layout as FloatingLayout;
-            return floatingLayout == null ? @default : getter(floatingLayout);
-        }
-
-        /// <summary>
-        /// This always returns a FloatingLayout. An existing floating layout is changed in place
-        /// and returned. An inline layout is replaced by a new floating one with default positions,
-        /// Square wrapping, false, and BothSides, and only the requested setting is then applied.
-        /// Setting any one floating property on an inline picture therefore makes it floating.
-        /// </summary>
-        private static Layout SetFloatingProperty(Layout layout, Action<FloatingLayout> setter)
-        {
-            var floatingLayout = layout as FloatingLayout ?? new FloatingLayout(
-                new HorizontalPosition(),
-                new VerticalPosition(),
-                TextWrappingStyle.Square,
-                false,
-                WrapTextType.BothSides);
-            setter(floatingLayout);
-            return floatingLayout;
-        }
-
-        [Obsolete("Use 'RalsaLin.Document.Picture.Layout' property instead. " + "If value is 'RalsaLin.Document.TextWrappingStyle.InLineWithText', set it to instance of 'RalsaLin.Document.InlineLayout', " + "otherwise cast or set it to instance of 'RalsaLin.Document.FloatingLayout' and set 'RalsaLin.Document.FloatingLayout.WrappingStyle' property instead.")]
-        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-        [EditorBrowsable(EditorBrowsableState.Never)]
-        public TextWrappingStyle WrappingStyle
-        {
-            [SuppressMessage("Microsoft.Design", "CA1024:UsePropertiesWhereAppropriate")]
-            [DebuggerStepThrough]
-            get
-            {
-                // An inline layout reports InLineWithText here, even though FloatingLayout itself
-                // is never created for that case by this getter.
-                return GetFloatingProperty(this.Layout, l => l.WrappingStyle, TextWrappingStyle.InLineWithText);
-            }
-
-            [DebuggerStepThrough]
-            set
-            {
-                // The result is assigned back to Layout because an inline picture gets a different
-                // layout instance from the helper.
-                this.Layout = SetFloatingProperty(this.Layout, l => l.WrappingStyle = value);
-            }
-        }
-
-        [Obsolete("Use 'RalsaLin.Document.Picture.Layout.Size.Width' property instead. " + "To change a width, use new instance of 'RalsaLin.Document.Size' struct.")]
-        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-        [EditorBrowsable(EditorBrowsableState.Never)]
-        public double Width
-        {
-            [DebuggerStepThrough]
-            get
-            {
-                return this.Layout.Size.Width;
-            }
-
-            [DebuggerStepThrough]
-            set
-            {
-#pragma warning disable 612
-                // This rebuilds the whole layout through the obsolete seven-argument constructor.
-                // It carries over height, wrapping and both positions, which are read through the
-                // obsolete getters above, so warning 612 is suppressed. All arguments are
-                // evaluated from the current layout before the new one is assigned.
-                this.Layout = new Layout(value, this.Layout.Size.Height, this.WrappingStyle, this.HorizontalPosition, this.HorizontalRelativeTo, this.VerticalPosition, this.VerticalRelativeTo);
-#pragma warning restore 612
-            }
-        }
-
-        [Obsolete("Use 'RalsaLin.Document.Picture.Layout.Size.Height' property instead. " + "To change a height, use new instance of 'RalsaLin.Document.Size' struct.")]
-        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-        [EditorBrowsable(EditorBrowsableState.Never)]
-        public double Height
-        {
-            [DebuggerStepThrough]
-            get
-            {
-                return this.Layout.Size.Height;
-            }
-
-            [DebuggerStepThrough]
-            set
-            {
-#pragma warning disable 612
-                // This mirrors the Width setter. Width is read from the current layout before it
-                // is replaced, so only the height changes.
-                this.Layout = new Layout(this.Layout.Size.Width, value, this.WrappingStyle, this.HorizontalPosition, this.HorizontalRelativeTo, this.VerticalPosition, this.VerticalRelativeTo);
-#pragma warning restore 612
-            }
-        }
-
-        [Obsolete("Use 'RalsaLin.Document.Picture.Layout' property instead. " + "Cast or set it to instance of 'RalsaLin.Document.FloatingLayout' and use 'RalsaLin.Document.FloatingLayout.HorizontalPosition' property instead.")]
-        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-        [EditorBrowsable(EditorBrowsableState.Never)]
-        public HorizontalPosition HorizontalPosition
-        {
-            [SuppressMessage("Microsoft.Design", "CA1024:UsePropertiesWhereAppropriate")]
-            [DebuggerStepThrough]
-            get
-            {
-                // A new default HorizontalPosition is built on each read for an inline picture; it
-                // is not stored in the layout.
-                return GetFloatingProperty(this.Layout, l => l.HorizontalPosition, new HorizontalPosition());
-            }
-
-            [DebuggerStepThrough]
-            set
-            {
-                this.Layout = SetFloatingProperty(this.Layout, l => l.HorizontalPosition = value);
-            }
-        }
-
-        [Obsolete("Use 'RalsaLin.Document.Picture.Layout' property instead. " + "Cast or set it to instance of 'RalsaLin.Document.FloatingLayout' and use 'RalsaLin.Document.FloatingLayout.HorizontalPosition' property instead. " + "To change horizontal position base, use new instance of 'RalsaLin.Document.HorizontalPosition' struct.")]
-        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-        [EditorBrowsable(EditorBrowsableState.Never)]
-        public HorizontalPositionAnchor HorizontalRelativeTo
-        {
-            [SuppressMessage("Microsoft.Design", "CA1024:UsePropertiesWhereAppropriate")]
-            [DebuggerStepThrough]
-            get
-            {
-                return GetFloatingProperty(this.Layout, l => l.HorizontalPosition.Anchor, new HorizontalPositionAnchor());
-            }
-
-            [DebuggerStepThrough]
-            set
-            {
-                // The position is rebuilt with its existing Offset and Align and only the anchor
-                // is swapped. On an inline picture the offset and align come from the default
-                // HorizontalPosition the helper creates.
-                this.Layout = SetFloatingProperty(this.Layout, l => l.HorizontalPosition = new HorizontalPosition(l.HorizontalPosition.Offset, l.HorizontalPosition.Align, value));
-            }
-        }
-
-        [Obsolete("Use 'RalsaLin.Document.Picture.Layout' property instead. " + "Cast or set it to instance of 'RalsaLin.Document.FloatingLayout' and use 'RalsaLin.Document.FloatingLayout.VerticalPosition' property instead.")]
-        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-        [EditorBrowsable(EditorBrowsableState.Never)]
-        public VerticalPosition VerticalPosition
-        {
-            [SuppressMessage("Microsoft.Design", "CA1024:UsePropertiesWhereAppropriate")]
-            [DebuggerStepThrough]
-            get
-            {
-                // A new default VerticalPosition is built on each read for an inline picture; it
-                // is not stored in the layout.
-                return GetFloatingProperty(this.Layout, l => l.VerticalPosition, new VerticalPosition());
-            }
-
-            [DebuggerStepThrough]
-            set
-            {
-                this.Layout = SetFloatingProperty(this.Layout, l => l.VerticalPosition = value);
-            }
-        }
-
-        [Obsolete("Use 'RalsaLin.Document.Picture.Layout' property instead. " + "Cast or set it to instance of 'RalsaLin.Document.FloatingLayout' and use 'RalsaLin.Document.FloatingLayout.VerticalPosition' property instead. " + "To change vertical position base, use new instance of 'RalsaLin.Document.VerticalPosition' struct.")]
-        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-        [EditorBrowsable(EditorBrowsableState.Never)]
-        public VerticalPositionAnchor VerticalRelativeTo
-        {
-            [SuppressMessage("Microsoft.Design", "CA1024:UsePropertiesWhereAppropriate")]
-            [DebuggerStepThrough]
-            get
-            {
-                return GetFloatingProperty(this.Layout, l => l.VerticalPosition.Anchor, new VerticalPositionAnchor());
-            }
-
-            [DebuggerStepThrough]
-            set
-            {
-                // The position is rebuilt with its existing Offset and Align and only the anchor
-                // is swapped. On an inline picture the offset and align come from the default
-                // VerticalPosition the helper creates.
-                this.Layout = SetFloatingProperty(this.Layout, l => l.VerticalPosition = new VerticalPosition(l.VerticalPosition.Offset, l.VerticalPosition.Align, value));
-            }
-        }
-
-        [Obsolete("Use 'RalsaLin.Document.Picture.Layout' property instead. Cast or set it to instance of 'RalsaLin.Document.FloatingLayout' and use 'RalsaLin.Document.FloatingLayout.WrapText' property instead.")]
-        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-        [EditorBrowsable(EditorBrowsableState.Never)]
-        public WrapTextType WrapTextType
-        {
-            [SuppressMessage("Microsoft.Design", "CA1024:UsePropertiesWhereAppropriate")]
-            [DebuggerStepThrough]
-            get
-            {
-                // Any assignment through the setter below turns an inline picture into a floating
-                // one.
-                return GetFloatingProperty(this.Layout, l => l.WrapText, WrapTextType.BothSides);
-            }
-
-            [DebuggerStepThrough]
-            set
-            {
-                this.Layout = SetFloatingProperty(this.Layout, l => l.WrapText = value);
+                return base.DebuggerDisplay + "Format=\"" + this.Format + "\", ";
             }
         }
 
@@ -342,9 +210,15 @@ namespace RalsaLin.Document
         [DebuggerStepThrough]
         internal override Element CreateCloneInstance(DocumentModel destinationDocument)
         {
-            // Returns a blank Picture for the cloning process to populate. The destination
-            // document is not used here.
-            return new Picture();
+            // The import fills in the shape, layout and picture settings; the data, which the
+            // import does not copy, is shared with this picture (its streams are not changed in
+            // place).
+            return new Picture(destinationDocument)
+            {
+                data = this.data,
+                bitmapData = this.bitmapData,
+                PictureTag = this.PictureTag
+            };
         }
 
         [DebuggerStepThrough]
@@ -372,7 +246,7 @@ namespace RalsaLin.Document
         {
             // Double dispatch lets the visitor run its picture-specific handling without type
             // checks.
-            visitor.ProcessPicture(this);
+            visitor.Visit(this);
         }
     }
 }

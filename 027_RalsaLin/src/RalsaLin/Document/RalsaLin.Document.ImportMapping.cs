@@ -1,6 +1,7 @@
 using RalsaLin.Document.StyleImplementation;
 using RalsaLin.Document.OpenXml.Preservation;
 using RalsaLin.Packaging.Preservation;
+using PreservedPart = RalsaLin.Packaging.Preservation.PreservedPart;
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;

@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Globalization;
 using RalsaLin.CalculationEngine;
 using RalsaLin.CalculationEngine.Expressions;
+using RalsaLin.Document.CalculationEngine.Expressions;
 using RalsaLin.Document.CalculationEngine.Functions;
 
 namespace RalsaLin.Document.CalculationEngine

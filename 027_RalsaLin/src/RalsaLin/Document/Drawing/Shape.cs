@@ -189,7 +189,7 @@ namespace RalsaLin.Document.Drawing {
     }
 
     internal override void Accept(IElementVisitor visitor) {
-      visitor.VisitShape( this );
+      visitor.Visit( this );
     }
 
     /// <summary>
@@ -202,17 +202,8 @@ namespace RalsaLin.Document.Drawing {
     /// A clone of this object.
     /// </returns>
     public Shape Clone(Boolean cloneDescendants) {
-      var clone = (Shape)Clone();
-      // Goes through the checked setter, so a type that passed only SetShapeTypeUnsafe throws
-      // here.
-      clone.ShapeType  = ShapeType;
-      // Fill and outline are deep-copied; the new pen has no Parent.
-      clone.Fill       = Fill?.Clone();
-      clone.Outline    = Outline?.Clone();
-      // The same dictionary instance is assigned, so changes made through either shape are seen by
-      // both.
-      clone.AdjustValues = AdjustValues;
-      return clone;
+      // The import behind Element.Clone copies the type, fill, outline (deep) and adjust values.
+      return (Shape)base.Clone( cloneDescendants );
     }
 
     #region ::  IFillableElement  ::

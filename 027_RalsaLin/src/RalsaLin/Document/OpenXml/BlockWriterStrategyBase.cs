@@ -892,7 +892,7 @@ namespace RalsaLin.Document.OpenXml
             // Outer revisions are opened from the end of the list backward, so the last entry
             // becomes the outermost element. WriteEndInlineRevision closes all of them plus the
             // main one.
-            foreach (var outerRevision in Enumerable.Reverse<Revision>(revision.PreservedOuterRevisions))
+            foreach (var outerRevision in System.Linq.Enumerable.Reverse<Revision>(revision.PreservedOuterRevisions))
             {
                 WriteStartInlineRevisionElement(writer, outerRevision);
             }

@@ -130,7 +130,7 @@ namespace RalsaLin.Document.OpenXml {
 				}
 				PicturePaths.Add(relativeDocumentRelationship, pictureData);
 			}
-			if(!relationship.IsExternal && (pictureData == null || pictureData.Stream == null)) return null;
+			if(!relationship.IsExternal && pictureData.Stream == null) return null;
 			return new Picture(Document, pictureData);
 		}
 

@@ -82,7 +82,7 @@ namespace RalsaLin.Document.StyleImplementation
                 GetConditionalFormatProvider(tableFormat.Style).TryResolve(
                     tableFormat.StyleOptions, 
                     null, 
-                    func: this.resolverFunc, 
+                    this.resolverFunc, 
                     value: out resolvedValue))
             {
                 this.resolvedValue = resolvedValue;

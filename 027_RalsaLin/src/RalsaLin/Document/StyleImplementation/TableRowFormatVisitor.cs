@@ -78,7 +78,7 @@ namespace RalsaLin.Document.StyleImplementation
                 GetConditionalFormatProvider(tableFormat.Style).TryResolve(
                     tableFormat.StyleOptions,
                     this.currentRow,
-                    func: this.resolverFunc,
+                    this.resolverFunc,
                     value: out resolvedValue))
             {
                 this.resolvedValue = resolvedValue;

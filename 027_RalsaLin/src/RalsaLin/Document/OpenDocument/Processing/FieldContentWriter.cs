@@ -210,7 +210,7 @@ namespace RalsaLin.Document.OpenDocument.Processing
             InlineContentWriter.WriteSpan(writer, context, run,
                 () => writer.StartElement("text:user-defined")
                     .WithAttribute("text:name", textName),
-                endElement: () => writer.EndElement());
+                () => writer.EndElement());
         }
 
         /// <summary>

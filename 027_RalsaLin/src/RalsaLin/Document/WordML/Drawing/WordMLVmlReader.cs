@@ -1067,7 +1067,7 @@ namespace RalsaLin.Document.WordML.Drawing
 				}
 				else
 				{
-					pictureData = PictureData.Create(stream);
+					pictureData = PictureData.Create(stream).Item1;
 					picture = new Picture(this.context.Document, pictureData);
 				}
 
