@@ -129,7 +129,7 @@ namespace RalsaLin.Document
         /// <param name="current">The element of which parent of type 'ancestorType' has to be found</param>
         /// <param name="ancestorType">The type of parent to be found</param>
         /// <returns>The found parent of type 'ancestorType'</returns>
-		internal static Element GetParentOfType(Element current, ElementType ancestorType)
+		internal static Element GetParentOfType(this Element current, ElementType ancestorType)
 		{
             // Get the first parent that has EelementType:ancestorType
             return GetParentElementsInternal(current, new[]{ancestorType}).FirstOrDefault();
@@ -148,7 +148,7 @@ namespace RalsaLin.Document
         /// <summary>
         /// Gets the bool value , which indicates whether the provided element has child that matches the selector
         /// </summary>
-        internal static bool HasChild(Element current, Func<Element, bool> selector)
+        internal static bool HasChild(this Element current, Func<Element, bool> selector)
         {
             IContentElement contentElement = current as IContentElement;
             if (contentElement != null)

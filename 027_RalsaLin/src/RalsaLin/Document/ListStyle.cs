@@ -461,7 +461,7 @@ namespace RalsaLin.Document
                         // level at all, is frozen before it is returned so it cannot be changed in
                         // place.
                         if (data == null || data.PPr != ret)
-                            ret.FreezeObject();
+                            Freezable.FreezeObject(ret);
                     }
 
                     return ret;
@@ -519,7 +519,7 @@ namespace RalsaLin.Document
                         // Same rule as for the paragraph format: character data not owned by this
                         // level is frozen before it is returned.
                         if (data == null || data.RPr != ret)
-                            ret.FreezeObject();
+                            Freezable.FreezeObject(ret);
                     }
 
                     return ret;

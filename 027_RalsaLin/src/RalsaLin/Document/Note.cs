@@ -85,7 +85,7 @@ namespace RalsaLin.Document {
 			// matching its mark.
 			CharacterFormat = new CharacterFormat {
 				Style = (CharacterStyle) StyleFactory.FindOrAddAdequateStyle(
-					noteType == NoteType.FootNote ? StyleTemplateType.FootnoteReference : StyleTemplateType.EndnoteReference,
+					noteType == NoteType.Footnote ? StyleTemplateType.FootnoteReference : StyleTemplateType.EndnoteReference,
 					document,
 					false
 				)
@@ -195,7 +195,7 @@ namespace RalsaLin.Document {
 		// Methods
 		private static ParagraphStyle GetParagraphStyle(DocumentModel document, NoteType noteType) {
 			return (ParagraphStyle) StyleFactory.FindOrAddAdequateStyle(
-				noteType == NoteType.FootNote ? StyleTemplateType.FootnoteText : StyleTemplateType.EndnoteText,
+				noteType == NoteType.Footnote ? StyleTemplateType.FootnoteText : StyleTemplateType.EndnoteText,
 				document,
 				false
 			);
@@ -211,7 +211,7 @@ namespace RalsaLin.Document {
 			return new SpecialCharacter(document, SpecialCharacterType.NoteMark) {
 				CharacterFormat = new CharacterFormat {
 					Style = (CharacterStyle) StyleFactory.FindOrAddAdequateStyle(
-						noteType == NoteType.FootNote ? StyleTemplateType.FootnoteReference : StyleTemplateType.EndnoteReference,
+						noteType == NoteType.Footnote ? StyleTemplateType.FootnoteReference : StyleTemplateType.EndnoteReference,
 						document,
 						false
 					)

@@ -45,7 +45,7 @@ namespace RalsaLin.Document
                 parent = value;
                 // Any restart mode other than the default needs the line-number style, so it is
                 // added once the section is attached to a document.
-                if (parent != null && lineNumberRestartSetting != LineNumberRestartSetting.Default)
+                if (parent != null && lineNumberRestartSetting != LineNumberRestartSetting.None)
                 {
                     parent.Document.Styles.GetOrAdd(StyleTemplateType.LineNumber);
                 }
@@ -184,7 +184,7 @@ namespace RalsaLin.Document
             set
             {
                 lineNumberRestartSetting = value;
-                if (lineNumberRestartSetting != LineNumberRestartSetting.Default)
+                if (lineNumberRestartSetting != LineNumberRestartSetting.None)
                 {
                     Parent?.Document.Styles.GetOrAdd(StyleTemplateType.LineNumber);
                 }

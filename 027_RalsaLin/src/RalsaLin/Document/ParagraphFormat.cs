@@ -378,7 +378,7 @@ namespace RalsaLin.Document
             Dictionary<double, TabStop> tabStops = new Dictionary<double, TabStop>();
             foreach (IList<TabStop> list in tabStopCollections)
                 foreach (TabStop tabStop in list)
-                    if (tabStop.Alignment == TabAlignment.Clear)
+                    if (tabStop.Alignment == TabStopAlignment.Clear)
                     {
                         // A clear stop removes an inherited stop at the same position; when
                         // nothing was there to remove, the smallest such position is remembered in

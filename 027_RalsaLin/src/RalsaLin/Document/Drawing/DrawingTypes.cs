@@ -60,10 +60,12 @@ namespace RalsaLin.Document.Drawing
     }
 
     /// <summary>A size relative to a page part, horizontally and vertically.</summary>
-    public struct RelativeSize
+    public sealed class RelativeSize
     {
         public HorizontalPosition Horizontal { get; set; }
 
         public VerticalPosition Vertical { get; set; }
+
+        internal RelativeSize Clone() => (RelativeSize)MemberwiseClone();
     }
 }

@@ -117,9 +117,10 @@ namespace RalsaLin.Document.Drawing {
       }
       set {
         this.ThrowIfReadOnlyApplied();
-        // The value is passed through WithExpectedOption with the default width and the range 0 to
-        // Double.MaxValue before it is stored.
-        width = value.WithExpectedOption( ShapeLineInformation.DefaultWidth, 0, Double.MaxValue, Double.MaxValue, nameof( value ) );
+        // A width outside 0 to Double.MaxValue is refused; the default width is stored as unset.
+        if ( Double.IsNaN( value ) || value < 0 || value > Double.MaxValue )
+          throw new ArgumentOutOfRangeException( nameof( value ), value, "Width must be between 0 and " + Double.MaxValue + "." );
+        width = value == ShapeLineInformation.DefaultWidth ? (Double?)null : value;
       }
     }
 
@@ -136,9 +137,25 @@ namespace RalsaLin.Document.Drawing {
         this.ThrowIfReadOnlyApplied();
         // Only true is stored; any other result is kept as null, so a false value leaves the field
         // unset and matches a fresh pen.
-        roundLineJoin = true == value.WithExpectedOption( ShapeLineInformation.RoundLineJoin, nameof( value ) ) ? (Boolean?)true : null;
+        roundLineJoin = value != ShapeLineInformation.RoundLineJoin && value ? (Boolean?)true : null;
       }
     }
+
+    /// <summary>
+    /// <i>Default is <see cref="PenCompoundType.Single"/>.</i><br />
+    /// The number and widths of the lines the outline is drawn with.
+    /// </summary>
+    internal PenCompoundType CompoundType {
+      get {
+        return compoundType;
+      }
+      set {
+        this.ThrowIfReadOnlyApplied();
+        compoundType = value;
+      }
+    }
+
+    private PenCompoundType compoundType = PenCompoundType.Single;
 
     /// <summary>
     /// Determines whether at least a single property of this pen uses a value other than the default.
@@ -150,7 +167,7 @@ namespace RalsaLin.Document.Drawing {
       get {
         // Checks the backing fields rather than Width, so a width set equal to the default still
         // counts as non-default.
-        if ( RoundLineJoin != ShapeLineInformation.RoundLineJoin || width != null || this.fill != null ) return false;
+        if ( RoundLineJoin != ShapeLineInformation.RoundLineJoin || width != null || this.fill != null || compoundType != PenCompoundType.Single ) return false;
         return true;
       }
     }
@@ -166,6 +183,7 @@ namespace RalsaLin.Document.Drawing {
       var clone = new Pen();
       clone.width         = width;
       clone.roundLineJoin = roundLineJoin;
+      clone.compoundType  = compoundType;
       // The fresh clone has no read-only state yet, so the setter's check passes; the brush is
       // cloned, not shared.
       if ( fill != null ) clone.Fill = fill.Clone();
@@ -178,7 +196,7 @@ namespace RalsaLin.Document.Drawing {
       var result = Width.ToString();
       // A missing brush and a transparent brush both skip the marker. Example: width 2 with an
       // opaque fill and round joins gives "2:FILLED:ROUND".
-      if ( fill?.PrimaryColor.IsTransparent == false ) result += ":FILLED";
+      if ( fill != null && fill.PrimaryColor.A != 0 ) result += ":FILLED";
       if ( RoundLineJoin != ShapeLineInformation.RoundLineJoin ) result += ":ROUND";
       return result;
     }

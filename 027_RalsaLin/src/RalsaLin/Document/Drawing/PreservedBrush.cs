@@ -10,6 +10,10 @@ namespace RalsaLin.Document.Drawing {
     /// </summary>
     private Object tag;
 
+    internal PreservedBrush()
+      : base( BrushType.Preserved ) {
+    }
+
     /// <summary>
     /// <i>Default is <c>null</c>.</i><br />
     /// An object that serves as a placeholder for custom user information.

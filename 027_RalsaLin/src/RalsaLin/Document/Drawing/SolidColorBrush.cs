@@ -8,9 +8,13 @@ namespace RalsaLin.Document.Drawing {
   /// <seealso cref="Pen"/>
   public sealed class SolidColorBrush: Brush {
     /// <summary>
-    /// The <see cref="Color"/> of this brush. The default value is <see cref="Color.Transparent"/>.
+    /// The <see cref="Color"/> of this brush. The default value is <see cref="Color.Empty"/> (no colour, fully transparent).
     /// </summary>
-    private Color color = Color.Transparent;
+    private Color color = Color.Empty;
+
+    public SolidColorBrush()
+      : base( BrushType.SolidColor ) {
+    }
 
     /// <summary>Gets or sets the <see cref="Color" /> of this <see cref="SolidColorBrush" />.</summary>
     /// <returns>The <see cref="Color" /> of this <see cref="SolidColorBrush" />.</returns>

@@ -535,11 +535,11 @@ namespace RalsaLin.Document.OpenXml
 		/// <exclude/>
 		public static void WritePageNumberType(XWriter writer, PageSetup pageSetup)
 		{
-			if (pageSetup.PageNumberStyle != PageNumberStyle.None || pageSetup.PageStartingNumber != null)
+			if (pageSetup.PageNumberStyle != NumberStyle.None || pageSetup.PageStartingNumber != null)
 			{
 				writer.WriteStartElement("w:pgNumType");
 
-				if (pageSetup.PageNumberStyle != PageNumberStyle.None)
+				if (pageSetup.PageNumberStyle != NumberStyle.None)
 					writer.WriteAttribute("w:fmt", NumberingPartWriter.ConvertFromNumberStyle(pageSetup.PageNumberStyle));
 				if (pageSetup.PageStartingNumber != null)
 					writer.WriteAttribute("w:start", (int)pageSetup.PageStartingNumber);

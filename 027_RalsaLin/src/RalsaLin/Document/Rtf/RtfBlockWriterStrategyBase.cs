@@ -672,7 +672,7 @@ namespace RalsaLin.Document.Rtf
             {
                 WriteTableOrCellPreferredWidth("trftsWidth", "trwWidth", tableFormat.PreferredWidth);
             }
-            if (tableFormat.Alignment != TableHorizontalAlignment.Left)
+            if (tableFormat.Alignment != HorizontalAlignment.Left)
             {
                 this.writer.WriteControl(RtfConvert.FromTableHorizontalAlignment(tableFormat.Alignment));
             }
@@ -869,7 +869,7 @@ namespace RalsaLin.Document.Rtf
 
         private void WriteTableCellFormat(TableCell cell, TableCellFormat cellFormat, TableFormat tableFormat)
         {
-            if (cellFormat.VerticalAlignment != TableVerticalAlignment.Top)
+            if (cellFormat.VerticalAlignment != VerticalAlignment.Top)
             {
                 this.writer.WriteControl(RtfConvert.FromTableCellVerticalAlignment(cellFormat.VerticalAlignment));
             }
@@ -901,7 +901,7 @@ namespace RalsaLin.Document.Rtf
             {
                 this.writer.WriteControl("clcbpat", colorIndex);
             }
-            if (cellFormat.TextDirection != TableTextDirection.Horizontal)
+            if (cellFormat.TextDirection != TableCellTextDirection.LeftToRight)
             {
                 this.writer.WriteControl(RtfConvert.FromTableCellTextDirection(cellFormat.TextDirection));
             }
@@ -929,7 +929,7 @@ namespace RalsaLin.Document.Rtf
 
         protected void WriteTableStyleCellFormat(TableCellFormat cellFormat)
         {
-            if (cellFormat.VerticalAlignment != TableVerticalAlignment.Top)
+            if (cellFormat.VerticalAlignment != VerticalAlignment.Top)
             {
                 this.writer.WriteControl(RtfConvert.FromTableStyleCellVerticalAlignment(cellFormat.VerticalAlignment));
             }

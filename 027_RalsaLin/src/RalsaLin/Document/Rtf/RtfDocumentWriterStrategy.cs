@@ -999,7 +999,7 @@ namespace RalsaLin.Document.Rtf
 
             // Line numbering controls are only written when numbering restarts in some way.
             // \linemod is always present in that case.
-            if (pageSetup.LineNumberRestartSetting != SectionLineNumberRestart.None)
+            if (pageSetup.LineNumberRestartSetting != LineNumberRestartSetting.None)
             {
                 Writer.WriteControl("linemod", pageSetup.LineNumberCountBy);
                 // A distance of 360 twips (a quarter inch) from the text is not written.

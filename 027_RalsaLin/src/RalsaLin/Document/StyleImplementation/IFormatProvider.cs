@@ -1,3 +1,4 @@
+using System;
 using RalsaLin.Document.Utilities.Flyweight;
 
 namespace RalsaLin.Document.StyleImplementation
@@ -8,5 +9,17 @@ namespace RalsaLin.Document.StyleImplementation
     /// </summary>
     internal interface IFormatProvider<T> : IResolver<T>, IFlyweightProvider<T> where T : Flyweight<T>
     {
+    }
+
+    /// <summary>
+    /// The value reading that the providers' callers use in the form provider.ResolveValue(...).
+    /// </summary>
+    internal static class FormatProviderExtensions
+    {
+        /// <summary>The value resolved through the provider's chain, or default(U) when none gives one.</summary>
+        public static U ResolveValue<T, U>(this IFormatProvider<T> provider, Func<T, U> resolverFunc) where T : FormatData<T>
+        {
+            return Format.ResolveValue(provider, resolverFunc);
+        }
     }
 }

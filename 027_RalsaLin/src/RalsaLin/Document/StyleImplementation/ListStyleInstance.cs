@@ -143,7 +143,7 @@ namespace RalsaLin.Document.StyleImplementation
 
                     if(baseListStyle.lvl[i] != null)
                     {
-                        FlyweightUtilities.ExecuteModify(baseListStyle[i], data => data.PStyle = paragraphStyle);
+                        FlyweightUtilities.ExecuteModify<ListLevelFormatData>(baseListStyle[i], data => data.PStyle = paragraphStyle);
                     }
                 }
                 else
@@ -155,7 +155,7 @@ namespace RalsaLin.Document.StyleImplementation
 
                     if(baseListStyle.lvl[i]?.PStyle == paragraphStyle)
                     {
-                        FlyweightUtilities.ExecuteModify(baseListStyle[i], data => data.PStyle = null);
+                        FlyweightUtilities.ExecuteModify<ListLevelFormatData>(baseListStyle[i], data => data.PStyle = null);
                     }
                 }
             }
@@ -186,7 +186,7 @@ namespace RalsaLin.Document.StyleImplementation
         private ListLevelFormatCollection listLevelFormats;
 
 
-        private sealed class ListLevelFormatProvider : IListLevelFormatProvider, IFlyweightProvider<ParagraphFormatData>, IFlyweightProvider<CharacterFormatData>
+        private sealed class ListLevelFormatProvider : IListLevelFormatProvider, IFormatProvider<ParagraphFormatData>, IFlyweightProvider<ParagraphFormatData>, IFormatProvider<CharacterFormatData>, IFlyweightProvider<CharacterFormatData>
         {
             private readonly ListStyleInstance styleInstance;
             private readonly int index;

@@ -191,10 +191,10 @@ namespace RalsaLin.Document.WordML
             // mismatch clears the merged cell's border.
             if (originBorder != cellBorder)
             {
-                if (originBorder != null && originBorder.Value.Style == SingleBorderLineStyle.None)
+                if (originBorder != null && originBorder.Value.Style == BorderStyle.None)
                     return;
 
-                if (cellBorder != null && cellBorder.Value.Style == SingleBorderLineStyle.None)
+                if (cellBorder != null && cellBorder.Value.Style == BorderStyle.None)
                 {
                     originBorders.SetBorder(side, cellBorder);
                 }

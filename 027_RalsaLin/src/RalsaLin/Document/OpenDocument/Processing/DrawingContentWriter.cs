@@ -522,10 +522,10 @@ namespace RalsaLin.Document.OpenDocument.Processing {
             if(layout is FloatingLayout floatingLayout) {
                 // Positions of other types, such as alignment values, are not distances, so they
                 // are left at 0 here.
-                if(floatingLayout.HorizontalPosition.PositionType == RelativeHorizontalPositionType.Distance) {
+                if(floatingLayout.HorizontalPosition.PositionType == HorizontalPositionType.Absolute) {
                     x1 = floatingLayout.HorizontalPosition.Value;
                 }
-                if(floatingLayout.VerticalPosition.PositionType == RelativeVerticalPositionType.Distance) {
+                if(floatingLayout.VerticalPosition.PositionType == VerticalPositionType.Absolute) {
                     y1 = floatingLayout.VerticalPosition.Value;
                 }
             }

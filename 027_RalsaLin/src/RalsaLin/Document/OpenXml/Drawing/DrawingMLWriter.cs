@@ -140,7 +140,7 @@ namespace RalsaLin.Document.OpenXml.Drawing
             writer.WriteStartElement("wp:positionH");
             writer.WriteAttribute("relativeFrom", DrawingMLConvert.FromHorizontalPositionAnchor(positionH.RelativeTo));
 
-            if (positionH.PositionType == PositionType.Absolute)
+            if (positionH.PositionType == HorizontalPositionType.Absolute)
             {
                 // An absolute position writes a posOffset from the anchor. Any other position type
                 // writes the matching align keyword instead.
@@ -169,7 +169,7 @@ namespace RalsaLin.Document.OpenXml.Drawing
             writer.WriteStartElement("wp:positionV");
             writer.WriteAttribute("relativeFrom", DrawingMLConvert.FromVerticalPositionAnchor(positionV.RelativeTo));
 
-            if (positionV.PositionType == PositionType.Absolute)
+            if (positionV.PositionType == VerticalPositionType.Absolute)
             {
                 writer.WriteElement("wp:posOffset", DrawingMLConvert.FromPoint(positionV.Value));
             }

@@ -8,7 +8,7 @@ namespace RalsaLin.Document.Utilities.Flyweight
 		/// Allows a property or a method that deals with an immutable property to be invoked with no knowledge of whether
 		///	the property is open or closed.
 		/// </summary>
-		public static void ExecuteModify<T>(IFlyweightProvider<T> provider, Action<T> action) where T : Flyweight<T>
+		public static void ExecuteModify<T>(this IFlyweightProvider<T> provider, Action<T> action) where T : Flyweight<T>
 		{
 			var propertyValue = provider.Item;
 			//If the property is frozen, it means the item may have been shared and any further updates should be made to a copy.
