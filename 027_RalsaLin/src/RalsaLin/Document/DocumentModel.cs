@@ -27,6 +27,10 @@ using RalsaLin.IO;
 using RalsaLin.Pagination;
 using RalsaLin.Web;
 using FormattedText = RalsaLin.Drawing.FormattedText;
+using DocumentRenderer = External.Rendering.DocumentRenderer;
+using FieldInfos = External.Rendering.FieldInfos;
+using Hyphenator = External.Rendering.Hyphenation.Hyphenator;
+using Path = System.IO.Path;
 
 namespace RalsaLin.Document
 {
@@ -464,7 +468,7 @@ namespace RalsaLin.Document
             if (loadOptions == null)
                 throw new ArgumentException("No document file format was recognized from the stream", "stream");
 
-            return loadOptions.Load(stream);
+            return loadOptions.Load(stream, null);
         }
 
         /// <summary>
@@ -487,7 +491,7 @@ namespace RalsaLin.Document
             // chosen options must cope with it.
             if (stream.CanSeek)
                 stream.Position = 0;
-            return options.Load(stream);
+            return options.Load(stream, null);
         }
 
         /// <summary>
@@ -542,7 +546,7 @@ namespace RalsaLin.Document
             if (options == null)
                 throw new ArgumentNullException("options");
 
-            options.Save(this, stream);
+            options.Save(this, stream, null);
             // After saving, a seekable stream is rewound to the start so the caller can read the
             // result right away.
             if (stream.CanSeek)

@@ -45,7 +45,7 @@ namespace RalsaLin.Document
 				// so the other getter will not ask again.
 				if (Double.IsNaN(width))
 				{
-					Size pageSize = documentPaginator.GetPageSize(pageNumber);
+					var pageSize = documentPaginator.GetPageSize(pageNumber);
 					width = pageSize.Width;
 					height = pageSize.Height;
 				}
@@ -59,7 +59,7 @@ namespace RalsaLin.Document
 			{
 				if (Double.IsNaN(height))
 				{
-					Size pageSize = documentPaginator.GetPageSize(pageNumber);
+					var pageSize = documentPaginator.GetPageSize(pageNumber);
 					width = pageSize.Width;
 					height = pageSize.Height;
 				}

@@ -8,6 +8,7 @@ using System.Windows.Xps.Packaging;
 using RalsaLin.Cryptography;
 using RalsaLin.Drawing;
 using RalsaLin.Drawing.Imaging;
+using BitmapCache = RalsaLin.Drawing.BitmapCache;
 using RalsaLin.Pagination;
 
 namespace RalsaLin.Document

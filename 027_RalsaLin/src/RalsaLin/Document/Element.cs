@@ -166,10 +166,10 @@ namespace RalsaLin.Document
 		/// <returns>The cloned element.</returns>
 		public Element Clone(bool cloneDescendants)
 		{
-			// A document (ElementType.None) is cloned into a fresh DocumentModel from
+			// A document (ElementType.Document) is cloned into a fresh DocumentModel from
 			// CreateCloneInstance(null); any other element is cloned within its own document and
 			// returns without a parent.
-			return ImportVisitor.Import(this, cloneDescendants, new ImportMapping(this.Document, this.ElementType == ElementType.None ? (DocumentModel)this.CreateCloneInstance(null) : this.Document, true));
+			return ImportVisitor.Import(this, cloneDescendants, new ImportMapping(this.Document, this.ElementType == ElementType.Document ? (DocumentModel)this.CreateCloneInstance(null) : this.Document, true));
 		}
 
 		/// <summary>

@@ -7,6 +7,7 @@ namespace RalsaLin.Document
     using System.Collections.ObjectModel;
     using System.IO;
     using System.Linq;
+    using Path = System.IO.Path;
 
     /// <summary>
     /// Process-wide font configuration shared by every document.
@@ -26,8 +27,8 @@ namespace RalsaLin.Document
                 // faces under FontsBaseUri.
                 if (fonts == null)
                 {
-                    IEnumerable<FontFile> fontsFromSystem = FontFile.GetFontFiles(Drawing.Text.Common.Fonts.SystemTypefaces);
-                    IEnumerable<FontFile> fontsFromBase = fontsBaseUri != null ? FontFile.GetFontFiles(Drawing.Text.Common.Fonts.GetTypefaces(fontsBaseUri)) : Enumerable.Empty<FontFile>();
+                    IEnumerable<FontFile> fontsFromSystem = FontFile.GetFontFiles(RalsaLin.Drawing.Text.Common.Fonts.SystemTypefaces);
+                    IEnumerable<FontFile> fontsFromBase = fontsBaseUri != null ? FontFile.GetFontFiles(RalsaLin.Drawing.Text.Common.Fonts.GetTypefaces(fontsBaseUri)) : Enumerable.Empty<FontFile>();
                     // Copied to an array so the lazy sequences are enumerated only once.
                     fonts = Array.AsReadOnly(fontsFromSystem.Concat(fontsFromBase).ToArray());
                 }

@@ -10,6 +10,10 @@ namespace RalsaLin.Document.CustomMarkups
 
     internal interface IContentControlInternal
     {
+        DocumentModel Document { get; }
+        ContentControlType ContentControlType { get; }
+        ContentControlProperties Properties { get; }
+        ContentRange Content { get; }
         object PreservationData { get; }
         void SetContent(string value, CharacterFormat format, bool preserveExistingStyle);
         bool ContainsValue(string value);

@@ -7,6 +7,7 @@ using RalsaLin.Document.CalculationEngine;
 using RalsaLin.Document.Drawing;
 using RalsaLin.Document.Tables;
 using RalsaLin.Drawing;
+using Path = System.IO.Path;
 
 namespace RalsaLin.Document.Fields
 {

@@ -8,7 +8,7 @@ namespace RalsaLin.Document.Rtf
 		/// Created once in the constructor and never replaced. Callers fill this same instance
 		/// through ShapeProperties, and its values are untyped objects.
 		/// </summary>
-		private readonly Dictionary<string, object> shapeProperties;
+		private readonly RtfShapeProperties shapeProperties;
 
 		/// <summary>
 		/// The nullable position, link and order values stay null until set, so an unset value can
@@ -65,7 +65,7 @@ namespace RalsaLin.Document.Rtf
 
 		public RtfPreservedShapeInstruction()
 		{
-			this.shapeProperties = new Dictionary<string, object>();
+			this.shapeProperties = new RtfShapeProperties();
 		}
 
 		public int? Left
@@ -324,7 +324,7 @@ namespace RalsaLin.Document.Rtf
 		/// There is no setter, so the dictionary can be filled or cleared but never swapped for
 		/// another instance.
 		/// </summary>
-		public Dictionary<string, object> ShapeProperties
+		public RtfShapeProperties ShapeProperties
 		{
 			get
 			{

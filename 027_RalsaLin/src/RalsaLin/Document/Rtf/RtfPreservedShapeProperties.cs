@@ -3,19 +3,19 @@ using System.Collections.Generic;
 namespace RalsaLin.Document.Rtf
 {
 	/// <summary>
-	/// Holds properties as strings. The dictionary is created once and exposed without a setter, so
+	/// Holds the shape properties that were read. The dictionary is created once and exposed without a setter, so
 	/// callers change only its contents.
 	/// </summary>
 	internal sealed class RtfPreservedShapeProperties
 	{
-		private readonly Dictionary<string, string> shapeProperties;
+		private readonly RtfShapeProperties shapeProperties;
 
 		public RtfPreservedShapeProperties()
 		{
-			this.shapeProperties = new Dictionary<string, string>();
+			this.shapeProperties = new RtfShapeProperties();
 		}
 
-		public Dictionary<string, string> ShapeProperties
+		public RtfShapeProperties ShapeProperties
 		{
 			get
 			{

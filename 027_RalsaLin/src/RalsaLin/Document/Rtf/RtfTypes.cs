@@ -94,12 +94,18 @@ namespace RalsaLin.Document.Rtf
         public string FontName { get; }
     }
 
-    internal sealed class RtfShapeProperties
+    /// <summary>
+    /// The shape properties (\sp: \sn name, \sv value) of a shape or picture as they were read; a
+    /// value is the text of the property, or a picture for the picture-valued ones.
+    /// </summary>
+    internal sealed class RtfShapeProperties : Dictionary<string, object>
     {
     }
 
+    /// <summary>An inline RTF group the reader does not model, kept as its text so the writer can write it back.</summary>
     internal sealed class RtfPreservedInlineContent
     {
+        public string Content { get; set; }
     }
 
 }
