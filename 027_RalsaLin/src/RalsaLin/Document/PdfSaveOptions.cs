@@ -8,6 +8,7 @@ using RalsaLin.Drawing;
 using RalsaLin.Drawing.Imaging;
 using RalsaLin.Pagination;
 using External.Pdf;
+using PictureResampledCache = RalsaLin.Document.OpenXml.PictureResampledCache;
 using External.Pdf.DigitalSignatures;
 using External.Pdf.Drawing;
 using External.Pdf.Security;

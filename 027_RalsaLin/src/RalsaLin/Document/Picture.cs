@@ -11,7 +11,7 @@ namespace RalsaLin.Document
     /// <summary>
     /// A picture shape: an image (embedded, or linked to a file) drawn in the shape's layout.
     /// </summary>
-    public sealed class Picture : Shape
+    public sealed class Picture : Shape, RalsaLin.Drawing.Imaging.IImageSource
     {
         /// <summary>The picture's data; a field the readers and the field resolver set in place.</summary>
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
@@ -103,6 +103,27 @@ namespace RalsaLin.Document
 
         /// <summary>The parts of the picture cut away on each side, as fractions of its size.</summary>
         internal RelativePadding Crop => this.cropValue;
+
+        // The imaging module's formats in the order of PictureFormat.
+        private static readonly RalsaLin.Drawing.Imaging.ImageFormat[] imageFormats =
+        {
+            RalsaLin.Drawing.Imaging.ImageFormat.Jpeg, RalsaLin.Drawing.Imaging.ImageFormat.Gif, RalsaLin.Drawing.Imaging.ImageFormat.Png, RalsaLin.Drawing.Imaging.ImageFormat.Tiff,
+            RalsaLin.Drawing.Imaging.ImageFormat.Emf, RalsaLin.Drawing.Imaging.ImageFormat.Wmf, RalsaLin.Drawing.Imaging.ImageFormat.Svg
+        };
+
+        // The picture as an image source of the renderer: its bytes are the key, its size that of
+        // its layout, and its resolution unknown (0).
+        object RalsaLin.Drawing.Imaging.IImageSource.DataKey => this.PictureStream;
+
+        RalsaLin.Drawing.Imaging.ImageFormat RalsaLin.Drawing.Imaging.IImageSource.DataFormat => imageFormats[(int)this.Format];
+
+        Stream RalsaLin.Drawing.Imaging.IImageSource.DataStream => this.PictureStream;
+
+        double RalsaLin.Drawing.Imaging.IImageSource.Width => this.Layout.Size.Width;
+
+        double RalsaLin.Drawing.Imaging.IImageSource.Height => this.Layout.Size.Height;
+
+        double RalsaLin.Drawing.Imaging.IImageSource.Dpi => 0;
 
         /// <summary>The picture format of an image format of the imaging module.</summary>
         internal static bool TryGetPictureFormatFromDataFormat(RalsaLin.Drawing.Imaging.ImageFormat imageFormat, out PictureFormat pictureFormat)

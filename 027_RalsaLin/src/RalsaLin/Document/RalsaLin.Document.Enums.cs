@@ -183,13 +183,16 @@ namespace RalsaLin.Document {
 		Bottom,
 	}
 
+	/// <summary>
+	/// The renderer's format table is indexed by this order, so new members go at the end.
+	/// </summary>
 	public enum PictureFormat {
-		Png,
 		Jpeg,
 		Gif,
+		Png,
 		Tiff,
-		Wmf,
 		Emf,
+		Wmf,
 		Svg,
 	}
 

@@ -25,6 +25,14 @@ namespace RalsaLin.Packaging
 		{
 			this.zipArchive = zipArchive;
 		}
+
+		/// <summary>A package that is signed with the given signatures when it is written.</summary>
+		public ZipPackage(IZipArchive zipArchive, bool isReadOnly, string displayName, ICollection<XmlSignatureProperties> xmlSignaturePropertiesCollection)
+			: this(zipArchive, isReadOnly, displayName)
+		{
+			if (xmlSignaturePropertiesCollection != null)
+				this.xmlSignaturePropertiesCollection = xmlSignaturePropertiesCollection;
+		}
 	
 		/// <summary>
 		/// Lazily yields parts. The content types entry must exist, otherwise GetEntry returns null

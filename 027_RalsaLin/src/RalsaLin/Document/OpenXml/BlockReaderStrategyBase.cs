@@ -2566,7 +2566,7 @@ namespace RalsaLin.Document.OpenXml
                 switch (item.Name)
                 {
                     case OpenXmlNames.w.trPr:
-                        TableRowFormatRevision rowFormatRevision;
+                        TableRowFormat rowFormatRevision;
                         var rowFormat = OpenXmlReaderHelper.ReadTableRowFormat(item, out rowFormatRevision);
                         if (rowFormat != null)
                         {
@@ -2823,7 +2823,7 @@ namespace RalsaLin.Document.OpenXml
 
             Func<XElement, bool> tcPrElementReader = (tcPrElement) =>
             {
-                TableCellFormatRevision revision;
+                TableCellFormat revision;
                 var cellFormat = OpenXmlReaderHelper.ReadTableCellFormat(tcPrElement, out mergeState, out revision);
 
                 // Implements MSO behavior: if CellMerge element appears after the cells that it should merge,

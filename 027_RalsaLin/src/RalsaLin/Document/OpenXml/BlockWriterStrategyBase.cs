@@ -681,7 +681,7 @@ namespace RalsaLin.Document.OpenXml
             ParagraphFormatData paragraphFormatData = OpenXmlUtilities.GetFormatData<ParagraphFormatData>(paragraph);
             CharacterFormatData characterFormatData = OpenXmlUtilities.GetFormatData<CharacterFormatData>(paragraph);
             ParagraphFormat paragraphFormat = paragraph.ParagraphFormat;
-            TextFrameFormat textFrameFormat = (paragraph.Parent as TextBox)?.TextFrameFormat;
+            TextFrameFormatData textFrameFormat = (paragraph.Parent as TextBox)?.TextFrameFormat;
             OpenXmlWriterHelper.WriteParagraphFormat(
                 writer,
                 paragraphFormatData,

@@ -73,14 +73,14 @@ namespace RalsaLin.Document.OpenXml
                 }
             }
             writer.WriteAttribute("w:id", id);
-            WriteBlocks(writer, note.Blocks);
+            WriteBlocks(writer, note.Blocks, null);
             writer.WriteEndElement();
         }
 
         public void WriteEnd()
         {
             // Writing the relationships is postponed to run after the note elements are written.
-            PostponedActions.Push(new Action(() => WriteRels(fileName)));
+            PostponedActions.Push(new Action(() => WriteRels(fileName, null)));
         }
 
         /// <summary>

@@ -316,7 +316,7 @@ namespace RalsaLin.Document.OpenXml
 			}
 		}
 
-		public static Color ToColor(string value, bool supportAuto)
+		public static Color ToColor(this string value, bool supportAuto = false)
 		{
 			// The value is upper-cased and any leading '#' is removed before every check, so
 			// "#ff0000", "FF0000" and "ff0000" all parse to the same colour.
@@ -469,7 +469,7 @@ namespace RalsaLin.Document.OpenXml
 			}
 		}
 
-		public static SpecialCharacterType ToInlineCharacterType(string value)
+		public static SpecialCharacterType ToInlineCharacterType(this string value)
 		{
 			switch (value)
 			{
@@ -1026,7 +1026,7 @@ namespace RalsaLin.Document.OpenXml
 			}
 		}
 
-		public static TabStopAlignment ToTabStopAlignment(string value)
+		public static TabStopAlignment ToTabStopAlignment(this string value)
 		{
 			switch (value)
 			{
@@ -1080,7 +1080,7 @@ namespace RalsaLin.Document.OpenXml
 		/// Heavy and middle-dot leaders are folded into Underscore and Dot, and any unlisted leader
 		/// throws instead of getting a default.
 		/// </summary>
-		public static TabStopLeader ToTabStopLeader(string value)
+		public static TabStopLeader ToTabStopLeader(this string value)
 		{
 			switch (value)
 			{
@@ -1120,7 +1120,7 @@ namespace RalsaLin.Document.OpenXml
 			}
 		}
 
-		public static TabPositioningBase ToTabPositioningBase(string value)
+		public static TabPositioningBase ToTabPositioningBase(this string value)
 		{
 			switch (value)
 			{

@@ -1362,7 +1362,8 @@ namespace RalsaLin.Document.OpenXml
                 width: borderStyle == BorderStyle.None ? width : CoerceBorderWidth(width),
                 borderElement.AttributeAsInt("space", 0),
                 shadow: borderElement.AttributeAsBoolean("shadow", false),
-                originalStyle: toNone ? null : val);
+                openXmlStyle: toNone ? null : val,
+                borderLineWidth: null);
         }
 
         private static double CoerceBorderWidth(double width)
@@ -1724,7 +1725,7 @@ namespace RalsaLin.Document.OpenXml
 				LengthUnitConverter.Convert(textFrameFormat.Height, LengthUnit.Twip, LengthUnit.Point)))
 			{ WrappingStyle = OpenXmlConvert.ToFrameTextWrappingStyle(textFrameFormat.TextWrap), AnchorLock = textFrameFormat.AnchorLock.GetValueOrDefault() }, textFrameFormat, paragraph);
 
-			textBox.TextBoxFormat.InternalMargin = new Padding(2, 0);
+			textBox.TextBoxFormat.InternalMargin = new Padding(2d, 0d);
 			// The height fits the text unless an exact non-zero height is given.
 			textBox.TextBoxFormat.FitTextHeight = textFrameFormat.Height == 0 || textFrameFormat.HorizontalSpacingRule != TableRowHeightRule.Exact;
 			textBox.Fill.SetEmpty();

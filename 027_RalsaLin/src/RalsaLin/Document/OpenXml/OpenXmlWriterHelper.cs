@@ -180,7 +180,7 @@ namespace RalsaLin.Document.OpenXml
 			WriteValElement(writer, "w:sz", formatData.Size, 2);
 			WriteValElement(writer, "w:szCs", formatData.Size, 2);
 			if (formatData.HighlightColor != null)
-				WriteValElement(writer, "w:highlight", OpenXmlConvert.FromHighlightColor((HighlightColor)formatData.HighlightColor));
+				WriteValElement(writer, "w:highlight", OpenXmlConvert.FromHighlightColor(formatData.HighlightColor.Value));
 			if (formatData.UnderlineStyle != null || formatData.UnderlineColor != null)
 				WriteRunUnderline(writer, formatData);
 			if (formatData.Border != null)
@@ -919,7 +919,7 @@ namespace RalsaLin.Document.OpenXml
 			{
 				// Border values are looked up by each type's index in the owning borders object,
 				// not by their order in SupportedBorderTypes.
-				SingleBorder? border = bordersData[borders.GetIndex(type)];
+				SingleBorder? border = bordersData[borders.GetIndex(type, true)];
 				if (border != null)
 					WriteSingleBorder(writer, OpenXmlConvert.FromSingleBorderType(type, isParagraph), (SingleBorder)border);
 			}
@@ -1417,7 +1417,7 @@ namespace RalsaLin.Document.OpenXml
 			if ((frame.AdjustValues != null && frame.AdjustValues.Count > 0) ||
 				 (frame.HasMetadata && !frame.Metadata.IsEmpty) ||
 				 !frame.Layout.IsFloating ||
-				 frame.TextBoxFormat.InternalMargin != new Padding(2, 0))
+				 frame.TextBoxFormat.InternalMargin != new Padding(2d, 0d))
 				return false;
 
 			FloatingLayout layout = ((FloatingLayout)frame.Layout);

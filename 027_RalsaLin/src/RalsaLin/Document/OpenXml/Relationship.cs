@@ -10,7 +10,7 @@ namespace RalsaLin.Document.OpenXml {
 		///<summary>Indicates whether the target is external to the package</summary>
 		public bool IsExternal { get; private set; }
 
-		public Relationship(string target, string type, bool isExternal) {
+		public Relationship(string target, string type, bool isExternal = false) {
 			if(string.IsNullOrEmpty(type)) throw new System.ArgumentException(string.Empty, nameof(type)); 
 			Target = target;
 			Type = type;

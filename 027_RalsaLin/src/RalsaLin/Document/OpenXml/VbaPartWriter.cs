@@ -30,7 +30,7 @@ internal static class VbaPartWriter
         writer.WriteStartElement("Relationships");
         writer.WriteAttribute("xmlns", "http://schemas.openxmlformats.org/package/2006/relationships");
         OpenXmlWriterHelper.WriteRelationship(writer, "rId1", "vbaData.xml",
-            "http://schemas.microsoft.com/office/2006/relationships/wordVbaData");
+            "http://schemas.microsoft.com/office/2006/relationships/wordVbaData", false);
         writer.WriteEndElement();
     }
 

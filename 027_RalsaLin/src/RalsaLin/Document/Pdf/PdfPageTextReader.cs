@@ -303,7 +303,7 @@ namespace RalsaLin.Document.Pdf
             }, new TextFrameFormatData() { Width = (int)LengthUnitConverter.Convert(width, LengthUnit.Point, LengthUnit.Twip),
                 Height = 0, X = (int)LengthUnitConverter.Convert(textBoxLeft, LengthUnit.Point, LengthUnit.Twip),
                 Y = (int)LengthUnitConverter.Convert(textBoxTop, LengthUnit.Point, LengthUnit.Twip)});
-            textBox.TextBoxFormat.InternalMargin = new Padding(2, 0);
+            textBox.TextBoxFormat.InternalMargin = new Padding(2d, 0d);
             textBox.TextBoxFormat.FitTextHeight = true;
             textBox.Fill.SetEmpty();
             textBox.Outline = null;

@@ -83,6 +83,28 @@ namespace RalsaLin.OpenXml.Xml
             return value == null ? (T?)null : Convert<T>(value);
         }
 
+        /// <summary>
+        /// The attribute read as a number in the given style (e.g. hexadecimal for list ids), or
+        /// null when the element has none.
+        /// </summary>
+        public T? GetAttribute<T>(string attributeName, NumberStyles styles) where T : struct
+        {
+            var value = GetAttribute(attributeName);
+            if (value == null)
+                return null;
+            var type = typeof(T);
+            // A hexadecimal value takes all 32 bits, e.g. "FFFFFFFF" is -1.
+            if (type == typeof(int))
+                return (T)(object)((styles & NumberStyles.AllowHexSpecifier) != 0
+                    ? unchecked((int)uint.Parse(value, styles, CultureInfo.InvariantCulture))
+                    : int.Parse(value, styles, CultureInfo.InvariantCulture));
+            if (type == typeof(long))
+                return (T)(object)long.Parse(value, styles, CultureInfo.InvariantCulture);
+            if (type == typeof(double))
+                return (T)(object)double.Parse(value, styles, CultureInfo.InvariantCulture);
+            return Convert<T>(value);
+        }
+
         public bool TryGetAttribute<T>(string attributeName, out T value) where T : struct
         {
             T? result = GetAttribute<T>(attributeName);

@@ -613,7 +613,7 @@ namespace RalsaLin.Document.OpenXml.Drawing
                     {
                         // Try some rasterization
                         Stream svgRasterizedImage = null;
-                        bool success = SvgDocumentFactory.TryRasterizeSvg(picture.PictureStream, out svgRasterizedImage);
+                        bool success = SvgDocumentFactory.TryRasterizeSvg(picture.PictureStream, ref svgRasterizedImage);
 
                         if (success)
                         {

@@ -48,6 +48,15 @@ namespace RalsaLin.Document.OpenXml.Packaging
         }
 
         /// <summary>
+        /// Creates a new empty part at the specified path with the specified content type; its content
+        /// and relationships are added through the returned part.
+        /// </summary>
+        public Part CreatePart(string path, string contentType)
+        {
+            return CreatePart(path, contentType, relationshipType: null, relationshipId: null, null, true);
+        }
+
+        /// <summary>
         /// Creates a new part at the specified path with the specified content type, and adds a relationship to the document.
         /// </summary>
         /// <param name="path">The relative part path - should begin with a forward slash.</param>
