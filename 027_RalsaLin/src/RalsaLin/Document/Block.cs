@@ -13,7 +13,7 @@ namespace RalsaLin.Document {
         /// Gets the collection that contains the block.
         /// </summary>
         [System.Diagnostics.DebuggerBrowsable(System.Diagnostics.DebuggerBrowsableState.Never)]
-        public new BlockCollection ParentCollection { get { return (BlockCollection)base.ParentCollection; } }
+        public new BlockCollection ParentCollection { get { return (BlockCollection)base.ParentCollection; } internal set { base.ParentCollection = value; } }
 
         /// <summary>
         /// Copies the current <see cref="Block"/> to the current document (see <see cref="Element.DocumentModel"/>).

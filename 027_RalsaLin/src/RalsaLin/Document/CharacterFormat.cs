@@ -58,7 +58,7 @@ namespace RalsaLin.Document
             IFormatProvider<CharacterFormatData> temp = data;
             // Routes new data through the owner logic so that the current provider stays linked to
             // its owner. The data object is not simply stored.
-            Format.SetOwner(this.provider, ref temp);
+            Format.SetOwner<CharacterFormatData, IFormatProvider<CharacterFormatData>>(this.provider, ref temp);
         }
 
         protected override DocumentModel DocumentCore
@@ -73,7 +73,7 @@ namespace RalsaLin.Document
 
         internal void SetOwner(IFormatProvider<CharacterFormatData> parent)
         {
-            SetOwner(parent, ref this.provider);
+            Format.SetOwner<CharacterFormatData, IFormatProvider<CharacterFormatData>>(parent, ref this.provider);
         }
 
         /// <summary>

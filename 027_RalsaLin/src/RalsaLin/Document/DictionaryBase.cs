@@ -113,8 +113,17 @@ namespace RalsaLin.Document
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public bool Remove(TKey key)
 		{
-			return ((IDictionary<TKey, TValue>)dictionary).Remove(key);
+			bool removed = ((IDictionary<TKey, TValue>)dictionary).Remove(key);
+			if (removed)
+				ItemRemoved?.Invoke(key);
+			return removed;
 		}
+
+		/// <summary>
+		/// Raised with the key of each entry taken out of the dictionary (by Remove or Clear), so a
+		/// derived dictionary can drop what it keeps beside the entry.
+		/// </summary>
+		internal event Action<TKey> ItemRemoved;
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public bool TryGetValue(TKey key, out TValue value)
@@ -133,7 +142,11 @@ namespace RalsaLin.Document
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void Clear()
 		{
+			var keys = ItemRemoved == null ? null : new List<TKey>(dictionary.Keys);
 			dictionary.Clear();
+			if (keys != null)
+				foreach (TKey key in keys)
+					ItemRemoved(key);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
@@ -152,7 +165,10 @@ namespace RalsaLin.Document
 		public bool Remove(KeyValuePair<TKey, TValue> item)
 		{
 			// Removes the entry only when both the key and the value match.
-			return dictionary.Remove(item);
+			bool removed = dictionary.Remove(item);
+			if (removed)
+				ItemRemoved?.Invoke(item.Key);
+			return removed;
 		}
 		#endregion
 

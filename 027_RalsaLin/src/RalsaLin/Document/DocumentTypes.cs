@@ -73,8 +73,29 @@ namespace RalsaLin.Document
         Indent,
     }
 
-    public sealed class ResourceLoadingEventArgs : System.EventArgs
+    /// <summary>
+    /// Raised before an HTML document's resource (an image, a style sheet) is read: a handler may
+    /// give its data, point it elsewhere or cancel it.
+    /// </summary>
+    public sealed class ResourceLoadingEventArgs : System.EventArgs, RalsaLin.Html.IResourceLoadingEventArgs
     {
+        internal ResourceLoadingEventArgs(System.Uri uri, string resourceType)
+        {
+            Uri = uri;
+            ResourceType = resourceType;
+        }
+
+        /// <summary>The kind of resource, as the reader names it (e.g. "Image").</summary>
+        public string ResourceType { get; }
+
+        /// <summary>Whether the resource is not to be read.</summary>
+        public bool Cancel { get; set; }
+
+        /// <summary>Where the resource is read from; a handler may change it.</summary>
+        public System.Uri Uri { get; set; }
+
+        /// <summary>The resource's data, when a handler gives it (then it is not read from <see cref="Uri"/>).</summary>
+        public byte[] Data { get; set; }
     }
 
     [System.Flags] public enum PdfBookmarksCreateOptions

@@ -155,7 +155,7 @@ namespace RalsaLin.Document
 						}
 
 						var obj = new ListNumField( field, listNumberDefInstance, listNumberLevel.GetValueOrDefault(), listNumberStart );
-						listNumberFormat = obj.ListFormat;
+						listNumberFormat = ((IListItemTarget)obj).ListFormat;
 						if ( gettingPrefix )
 						{
 							// Only prefix fields become the list format that later paragraphs

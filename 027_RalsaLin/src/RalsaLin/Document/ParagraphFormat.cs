@@ -46,7 +46,7 @@ namespace RalsaLin.Document
             // The data object serves as its own provider, so it can be passed to the
             // owner-replacement overload.
             IFormatProvider<ParagraphFormatData> dataProvider = data;
-            SetOwner(provider, ref dataProvider);
+            Format.SetOwner<ParagraphFormatData, IFormatProvider<ParagraphFormatData>>(provider, ref dataProvider);
         }
         internal void SetOwner(IFormatProvider<ParagraphFormatData> parent, ref ParagraphFormatData paragraphFormatDataField)
         {

@@ -47,7 +47,7 @@ namespace RalsaLin.Document
         FlyweightFactory<CharacterFormatData> IFlyweightProvider<CharacterFormatData>.Factory => Document.FormatCache.CharacterFormatDataCache;
 
         bool IResolver<CharacterFormatData>.TryResolve<T>(Func<CharacterFormatData, T> resolverFunc, out T value) =>
-            CharacterFormatVisitor.TryResolve(this, resolverFunc, out value);
+            CharacterFormatVisitor<T>.TryResolve(this, resolverFunc, out value);
 
         internal override Element CreateCloneInstance(DocumentModel destinationDocument) =>
             new PreservedInline(destinationDocument) { Tag = Tag is ICloneable cloneable ? cloneable.Clone() : Tag };

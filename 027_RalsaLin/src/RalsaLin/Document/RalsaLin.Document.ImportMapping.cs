@@ -439,7 +439,7 @@ public sealed class ImportMapping
                 PreservedPart preservedPart = documentPreservationData.PreservedParts.FirstOrDefault((PreservedPart d) => d.NameHint.ToLowerInvariant().Contains(relationship.Value.Target.ToLowerInvariant()));
                 if (preservedPart != null)
                 {
-                    documentPreservationData2.AddPreservedPart(preservedPart, updateRelationship: true);
+                    documentPreservationData2.AddPreservedPart(preservedPart, true);
                 }
             }
             else

@@ -91,7 +91,7 @@ public sealed class ListFormat : Format
 
     internal void SetOwner(IListFormatProvider parent)
     {
-        Format.SetOwner(parent, ref provider);
+        Format.SetOwner<ListFormatData, IListFormatProvider>(parent, ref provider);
     }
 
     /// <summary>

@@ -119,7 +119,7 @@ namespace RalsaLin.Document
         [SuppressMessage("Microsoft.Design", "CA1004:GenericMethodsShouldProvideTypeParameter")]
         bool IResolver<CharacterFormatData>.TryResolve<T>(Func<CharacterFormatData, T> resolverFunc, out T value)
         {
-            return CharacterFormatVisitor.TryResolve(this, resolverFunc, out value);
+            return CharacterFormatVisitor<T>.TryResolve(this, resolverFunc, out value);
         }
 
         /// <summary>

@@ -1146,7 +1146,7 @@ namespace RalsaLin.Document.Html
 			if (context.Inlines == null)
 				inlineContext = this.AddInlineContext(style, applyStyle: true);
 
-			var group = new RalsaLin.Document.Drawing.Group(this.document, Layout.Inline());
+			var group = new RalsaLin.Document.Drawing.Group(this.document, Layout.Inline(default(Size)));
 			HtmlReaderStyleUtility.ApplyDivStyle(group, style);
 			HtmlReaderStyleUtility.UpdateDivBackgroundImage(group, style, this.ReadPictureFromUrl);
 

@@ -92,12 +92,12 @@ namespace RalsaLin.Document.OpenDocument
 
             // The mimetype part is written before all other parts so that it becomes the first
             // entry in the archive.
-            WritePlainPart(this.MimeType, this.WriteMimeType);
-            WriteXmlPart(this.Manifest, Processing.ManifestContentWriter.WriteManifest);
-            WriteXmlPart(this.SettingsXml, Processing.SettingContentWriter.WriteDocumentSettings);
-            WriteXmlPart(this.MetaXml, Processing.MetaContentWriter.WriteDocumentMeta);
-            WriteXmlPart(this.StylesXml, Processing.DocumentStyleWriter.WriteDocumentStyles);
-            WriteXmlPart(this.ContentXml, Processing.DocumentContentWriter.WriteDocumentContent);
+            WritePlainPart(OdtPackageDirector.MimeType, this.WriteMimeType);
+            WriteXmlPart(OdtPackageDirector.Manifest, Processing.ManifestContentWriter.WriteManifest);
+            WriteXmlPart(OdtPackageDirector.SettingsXml, Processing.SettingContentWriter.WriteDocumentSettings);
+            WriteXmlPart(OdtPackageDirector.MetaXml, Processing.MetaContentWriter.WriteDocumentMeta);
+            WriteXmlPart(OdtPackageDirector.StylesXml, Processing.DocumentStyleWriter.WriteDocumentStyles);
+            WriteXmlPart(OdtPackageDirector.ContentXml, Processing.DocumentContentWriter.WriteDocumentContent);
             WriteMediaParts();
         }
     }

@@ -1150,6 +1150,9 @@ namespace RalsaLin.Document.OpenXml
                         }
                         Document.Comments.Add(comment);
                     }
+                    // As for the notes, the part's unread relationships are kept once every
+                    // comment is read.
+                    strategy.ReadEnd();
                 });
             }, true);
         }

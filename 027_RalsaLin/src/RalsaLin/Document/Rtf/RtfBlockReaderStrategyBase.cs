@@ -11,6 +11,7 @@ namespace RalsaLin.Document.Rtf
     using RalsaLin.Document.Drawing;
     using External.Fixed.Structure;
     using RalsaLin.Document.StyleImplementation;
+    using BorderStyle = RalsaLin.Document.BorderStyle;
     using RalsaLin.Document.Tables;
     using RalsaLin.Document.Utility;
 

@@ -218,7 +218,7 @@ namespace RalsaLin.Document.Rtf
             Writer.StartBlock();
             Writer.WriteControl("s", styleIndex);
 
-            WriteParagraphFormat(new RalsaLin.Document.ParagraphFormat(RtfUtilities.GetFormatData<ParagraphFormatData>(style)), 0);
+            WriteParagraphFormat(new RalsaLin.Document.ParagraphFormat(RtfUtilities.GetFormatData<ParagraphFormatData>(style)), 0, null);
             WriteCharacterFormat(new RalsaLin.Document.CharacterFormat(RtfUtilities.GetFormatData<CharacterFormatData>(style)));
 
             if (style.BaseStyle != null)
@@ -300,7 +300,7 @@ namespace RalsaLin.Document.Rtf
             WriteTableFormat(new RalsaLin.Document.Tables.TableFormat(RtfUtilities.GetFormatData<TableFormatData>(style)), true);
             WriteTableRowFormat(new RalsaLin.Document.Tables.TableRowFormat(RtfUtilities.GetFormatData<TableRowFormatData>(style)));
             WriteTableStyleCellFormat(new RalsaLin.Document.Tables.TableCellFormat(RtfUtilities.GetFormatData<TableCellFormatData>(style)));
-            WriteParagraphFormat(new RalsaLin.Document.ParagraphFormat(RtfUtilities.GetFormatData<ParagraphFormatData>(style)), 0);
+            WriteParagraphFormat(new RalsaLin.Document.ParagraphFormat(RtfUtilities.GetFormatData<ParagraphFormatData>(style)), 0, null);
             WriteCharacterFormat(new RalsaLin.Document.CharacterFormat(RtfUtilities.GetFormatData<CharacterFormatData>(style)));
 
             if (style.BaseStyle != null)
@@ -337,7 +337,7 @@ namespace RalsaLin.Document.Rtf
             WriteTableFormat(new RalsaLin.Document.Tables.TableFormat(RtfUtilities.GetFormatData<TableFormatData>(styleFormat)), false);
             WriteTableRowFormat(new RalsaLin.Document.Tables.TableRowFormat(RtfUtilities.GetFormatData<TableRowFormatData>(styleFormat)));
             WriteTableStyleCellFormat(new RalsaLin.Document.Tables.TableCellFormat(RtfUtilities.GetFormatData<TableCellFormatData>(styleFormat)));
-            WriteParagraphFormat(new RalsaLin.Document.ParagraphFormat(RtfUtilities.GetFormatData<ParagraphFormatData>(styleFormat)), 0);
+            WriteParagraphFormat(new RalsaLin.Document.ParagraphFormat(RtfUtilities.GetFormatData<ParagraphFormatData>(styleFormat)), 0, null);
             WriteCharacterFormat(new RalsaLin.Document.CharacterFormat(RtfUtilities.GetFormatData<CharacterFormatData>(styleFormat)));
 
             Writer.WriteControl(RtfConvert.FromTableStyleFormatType(styleFormat.FormatType));

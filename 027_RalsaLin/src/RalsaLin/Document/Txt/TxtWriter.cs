@@ -53,7 +53,7 @@ internal class TxtWriter : IElementVisitor
 	/// Text boxes outside the written root are not written inline; their ranges are collected here
 	/// for the caller. The result is empty, not null, when none were found.
 	/// </summary>
-	public IEnumerable<ContentRange> TextBoxParts => textBoxes ?? new ContentRange[0];
+	public IEnumerable<ContentRange> TextBoxParts => (IEnumerable<ContentRange>)textBoxes ?? new ContentRange[0];
 
 
 	public TxtWriter(ContentRange contentRange, string paragraphBreak, TextWriter writer, TxtWriterMode mode)

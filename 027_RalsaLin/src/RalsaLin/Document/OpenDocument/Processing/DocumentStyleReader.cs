@@ -310,7 +310,7 @@ namespace RalsaLin.Document.OpenDocument.Processing
                     case "fo:background-color":
                         // A color value that cannot be converted sets the page color to
                         // Color.Empty rather than leaving the previous value.
-                        pageSetup.PageColor = pair.Value.ToColor() ?? System.Drawing.Color.Empty;
+                        pageSetup.PageColor = pair.Value.ToColor() ?? RalsaLin.Document.Color.Empty;
                         break;
 
                     case "fo:border":

@@ -33,7 +33,7 @@ namespace RalsaLin.Document.OpenDocument.Processing
 			yield return new KeyValuePair<string, Action<OdtXmlTextWriter, OdtWriterContext>> ("table-cell", TableStyleWriter.WriteTableCellProperties);
 			yield return new KeyValuePair<string, Action<OdtXmlTextWriter, OdtWriterContext>> ("paragraph", (writer, context) =>
 			{
-				BlockStyleWriter.WriteParagraphProperties (writer, context, context.Document);
+				BlockStyleWriter.WriteParagraphProperties (writer, context, context.Document, null, false);
 				InlineStyleWriter.WriteTextProperties (writer, context);
 			});
 		}
@@ -327,7 +327,7 @@ namespace RalsaLin.Document.OpenDocument.Processing
 		static void WriteAutomaticStyles (OdtXmlTextWriter writer, OdtWriterContext context, IList<Section> sections) {
 			// The "_" prefix keeps header and footer automatic style names apart from the content
 			// names, which have no prefix.
-			var elements = sections.SelectMany (x => x.HeadersFooters.SelectMany (y => y.GetChildElementsInternal (true)));
+			var elements = sections.SelectMany (x => x.HeadersFooters.SelectMany (y => y.GetChildElements (true)));
 			WriteAutomaticStyles (writer, context, elements, false, "_");
 		}
 
