@@ -29,6 +29,16 @@ namespace RalsaLin.Caching
         int lockCount;
         private static readonly Dictionary<TKey, TValue> empty = new Dictionary<TKey, TValue>();
 
+        public ConcurrentCache(int maxLockCount)
+            : this(maxLockCount, 0, int.MaxValue, 0, null, null)
+        {
+        }
+
+        public ConcurrentCache(int maxLockCount, int minCount, int maxCount, int capacity)
+            : this(maxLockCount, minCount, maxCount, capacity, null, null)
+        {
+        }
+
         public ConcurrentCache(int maxLockCount, int minCount, int maxCount, int capacity, IEnumerable<KeyValuePair<TKey, TValue>> collection, IEqualityComparer<TKey> comparer)
         {
             this.maxLockCount = maxLockCount;

@@ -13,6 +13,8 @@ namespace RalsaLin.Collections
   {
     private readonly IDictionary<TKey, TValue> dictionary;
 
+    public static readonly ReadOnlyDictionary<TKey, TValue> Empty = new ReadOnlyDictionary<TKey, TValue>(new Dictionary<TKey, TValue>());
+
     [MethodImpl(MethodImplOptions.NoInlining)]
     public ReadOnlyDictionary(IDictionary<TKey, TValue> dictionary)
     {

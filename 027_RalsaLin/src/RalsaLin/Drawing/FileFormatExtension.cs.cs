@@ -10,7 +10,7 @@ namespace RalsaLin.Drawing
             // Matching is case-insensitive, and any unlisted extension returns false with Unknown.
             encodingFormat = RalsaLin.Drawing.Imaging.BitmapEncodingFormat.Unknown;
             // A null path or a path with no extension returns false.
-            var extension = Path.GetExtension(path);
+            var extension = System.IO.Path.GetExtension(path);
             if (string.IsNullOrEmpty(extension))
             {
                 return false;

@@ -20,7 +20,7 @@ namespace RalsaLin.Drawing
         /// the URI is parsed.
         /// </summary>
         private static readonly Uri PackApplicationBaseUri = CreatePackApplicationBaseUri();
-        private static readonly char[] InvalidFileNameChars = Path.GetInvalidFileNameChars();
+        private static readonly char[] InvalidFileNameChars = System.IO.Path.GetInvalidFileNameChars();
 
         internal static void RegisterUriSchemePackIfUnknown()
         {
@@ -244,14 +244,14 @@ namespace RalsaLin.Drawing
             return null;
         }
 
-        internal static string GetExtension(this Uri uri) => Path.GetExtension(uri.GetComponents(UriComponents.Path, UriFormat.Unescaped));
+        internal static string GetExtension(this Uri uri) => System.IO.Path.GetExtension(uri.GetComponents(UriComponents.Path, UriFormat.Unescaped));
 
         internal static Uri GetDirectory(this Uri uri) => new Uri(uri, ".");
 
         /// <summary>
         /// Throws for an empty path, since the last character is read without a length check.
         /// </summary>
-        internal static bool IsFolderLocalPath(string localPath) => localPath[localPath.Length - 1] is char last && (last == Path.DirectorySeparatorChar || last == Path.AltDirectorySeparatorChar);
+        internal static bool IsFolderLocalPath(string localPath) => localPath[localPath.Length - 1] is char last && (last == System.IO.Path.DirectorySeparatorChar || last == System.IO.Path.AltDirectorySeparatorChar);
 
         internal static string ConvertFamilyNameAndLocationToFriendlyName(string familyName, string location)
         {

@@ -27,6 +27,10 @@ namespace RalsaLin.Drawing
             Y += offsetY;
         }
 
+        public static bool AreClose(double value1, double value2, double epsilon) => Math.Abs(value1 - value2) <= epsilon;
+
+        public bool IsCloseTo(Point other, double epsilon) => AreClose(X, other.X, epsilon) && AreClose(Y, other.Y, epsilon);
+
         public override int GetHashCode() => X.GetHashCode() ^ Y.GetHashCode();
 
         public bool Equals(Point other) => X == other.X && Y == other.Y;

@@ -39,6 +39,8 @@ namespace RalsaLin.Mime
             }
         }
 
+        public static byte[] ToAscii(string value) => RalsaLin.Util.ToAscii(value);
+
         public static string GenerateBoundary()
         {
             return GenerateBoundary(15);

@@ -1,3 +1,5 @@
+using System;
+
 namespace RalsaLin.Drawing.Imaging;
 
 /// <summary>

@@ -227,7 +227,7 @@ namespace RalsaLin.Drawing.Text
 			{
 				get
 				{
-					return Path.GetExtension(PackUri.PartComponent);
+					return System.IO.Path.GetExtension(PackUri.PartComponent);
 				}
 			}
 

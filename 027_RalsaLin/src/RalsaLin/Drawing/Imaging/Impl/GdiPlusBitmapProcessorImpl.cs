@@ -984,7 +984,7 @@ namespace RalsaLin.Drawing.Imaging.Impl
             }
             protected override void GetSize(int frameIndex, out int width, out int height)
             {
-                Size size = InvokeForFrame(frameIndex, decoder => decoder.NativeBitmap.Size);
+                System.Drawing.Size size = InvokeForFrame(frameIndex, decoder => decoder.NativeBitmap.Size);
                 width = size.Width;
                 height = size.Height;
             }

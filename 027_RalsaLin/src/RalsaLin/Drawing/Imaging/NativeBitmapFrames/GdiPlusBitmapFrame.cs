@@ -101,7 +101,7 @@ namespace RalsaLin.Drawing.Imaging.NativeBitmapFrames
                 else
                 {
                     // GDI+ has given us a Bitmap with stride potentially unequal to width.
-                    int stride = BitmapPixelFormatExtensions.GetStride(Image.GetPixelFormatSize(this.BitmapPixelFormatAdjusted.PixelFormat), bitmapFrame.Width);
+                    int stride = BitmapPixelFormatExtensions.GetStride(System.Drawing.Image.GetPixelFormatSize(this.BitmapPixelFormatAdjusted.PixelFormat), bitmapFrame.Width);
 
                     // Otherwise each row is copied separately: the source advances by the packed
                     // stride and the destination by the bitmap stride.
@@ -179,7 +179,7 @@ namespace RalsaLin.Drawing.Imaging.NativeBitmapFrames
                 {
                     // Without a palette an even gray ramp is built. Example: 4 bpp gives 16
                     // colours, step 255/15 = 17, so levels 0, 17, …, 255.
-                    var colorCount = 1 << Image.GetPixelFormatSize(bitmap.PixelFormat);
+                    var colorCount = 1 << System.Drawing.Image.GetPixelFormatSize(bitmap.PixelFormat);
                     var step = 255 / (colorCount - 1);
                     colors = Enumerable.Range(0, colorCount).Select(i => (byte)(i * step)).Select(i => System.Drawing.Color.FromArgb(i, i, i)).ToArray();
                     flags |= (int)PaletteFlags.GrayScale;

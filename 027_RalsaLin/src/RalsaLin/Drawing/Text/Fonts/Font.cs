@@ -28,7 +28,7 @@ namespace RalsaLin.Drawing.Text.Fonts
     /// </summary>
     public void Save(string path)
     {
-      using (FileStream fileStream = System.IO.File.Create(Path.ChangeExtension(path, Font.GetFileExtension(this.Format) ?? Path.GetExtension(path))))
+      using (FileStream fileStream = System.IO.File.Create(System.IO.Path.ChangeExtension(path, Font.GetFileExtension(this.Format) ?? System.IO.Path.GetExtension(path))))
         this.Save((Stream) fileStream);
     }
 

@@ -6,10 +6,14 @@ namespace RalsaLin.Drawing.Text.Fonts
 {
     internal interface IGlyphMetricsProvider
     {
+        int this[int glyphIndex] { get; }
     }
 
     internal interface ICharacterToGlyphProvider
     {
+        bool TryGet(int codePoint, out int glyphIndex);
+
+        IDictionary<int, ushort> Map { get; }
     }
 
     internal interface IFontDescriptor

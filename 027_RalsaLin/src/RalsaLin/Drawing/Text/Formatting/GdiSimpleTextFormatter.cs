@@ -3,6 +3,8 @@ using System.Windows.Forms;
 using RalsaLin.Drawing.Text.Common;
 
 namespace RalsaLin.Drawing.Text.Formatting {
+    using Size = System.Drawing.Size;
+
     /// <summary>
     /// Measures text with TextRenderer (GDI) in device pixels, then converts the result to points.
     /// </summary>
@@ -36,7 +38,7 @@ namespace RalsaLin.Drawing.Text.Formatting {
             devicePixelToPointScaleFactor = 72d / dpi;
         }
 
-        protected override Size Measure(string value, Font font, double width, out int charactersFitted) {
+        protected override RalsaLin.Drawing.Size Measure(string value, Font font, double width, out int charactersFitted) {
             Size size;
             if (width == 0) {
                 charactersFitted = value.Length;
@@ -92,7 +94,7 @@ namespace RalsaLin.Drawing.Text.Formatting {
                     }
                 }
             }
-            return new Size(size.Width * devicePixelToPointScaleFactor, size.Height * devicePixelToPointScaleFactor);
+            return new RalsaLin.Drawing.Size(size.Width * devicePixelToPointScaleFactor, size.Height * devicePixelToPointScaleFactor);
         }
 
         /// <summary>

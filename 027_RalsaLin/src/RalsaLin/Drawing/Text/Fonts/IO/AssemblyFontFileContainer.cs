@@ -280,7 +280,7 @@ namespace RalsaLin.Drawing.Text.Fonts.IO
                 for (int i = 0; i < files.Length; i++)
                 {
                     string file = files[i];
-                    yield return attrRelativeContentFilePath + Path.GetFileName(file);
+                    yield return attrRelativeContentFilePath + System.IO.Path.GetFileName(file);
                 }
             }
         }
