@@ -21,7 +21,7 @@ namespace RalsaLin.Compression
    }
    else
    {
-    return new DeflateStream(new BytesPrependedReadOnlyStream(buffer, bytesRead, stream), CompressionMode.Decompress, leaveOpen);
+    return new DeflateStream(new BytesPrependedReadOnlyStream(buffer, bytesRead, stream, leaveOpen), CompressionMode.Decompress, leaveOpen);
    }
   }
 

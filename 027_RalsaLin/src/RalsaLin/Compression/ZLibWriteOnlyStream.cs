@@ -12,9 +12,9 @@ namespace RalsaLin.Compression
   /// The header is written before compressed data starts; the deflate stream always leaves the
   /// destination open so the trailer can follow.
   /// </summary>
-  public ZLibWriteOnlyStream(ZLibHeader header, Stream stream, bool leaveOpen = false) : this(WriteZLibHeaderAndCreateDeflate(header, stream))
+  public ZLibWriteOnlyStream(ZLibHeader header, Stream stream, bool leaveUnderlyingStreamOpen = false) : this(WriteZLibHeaderAndCreateDeflate(header, stream))
   {
-   this.leaveOpen = leaveOpen;
+   this.leaveOpen = leaveUnderlyingStreamOpen;
   }
 
   private ZLibWriteOnlyStream(DeflateStream deflateStream) : base(new Adler32CalculatorStream(deflateStream), false) { }

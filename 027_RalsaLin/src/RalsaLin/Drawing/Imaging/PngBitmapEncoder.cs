@@ -354,7 +354,7 @@ namespace RalsaLin.Drawing.Imaging
                         pixelFormat.BitDepth,
                         width,
                         new ZLibWriteOnlyStream(new ZLibHeader(8, 7, false, 2, 0u), dataStream, leaveUnderlyingStreamOpen: true),
-                        keepMemory: false);
+                        leaveOpen: false);
 
                     pngFilterStream.Write(pixels.Array!, pixels.Offset, pixels.Count);
                 }
