@@ -191,6 +191,17 @@ namespace RalsaLin.Html {
             attributes = null;
         }
 
+        /// <summary>
+        /// Text read in pieces joins the text node before it, so adjacent text stays one node.
+        /// </summary>
+        internal void AddTextNode(HtmlText textNode) {
+            var nodes = Nodes;
+            if (nodes.Count > 0 && nodes[nodes.Count - 1] is HtmlText last)
+                last.Append(textNode.Text);
+            else
+                nodes.Add(textNode);
+        }
+
         public HtmlElementStyle GetStyle() {
             // Style is resolved once and cached; later attribute or tree changes do not refresh
             // it. Detached elements use the default context.

@@ -641,7 +641,7 @@ namespace RalsaLin.Html
         /// <summary>
         /// Tag names are compared case-sensitively, so callers must pass lowercase names.
         /// </summary>
-        public static bool IsVoidElement(string tagName) {
+        public static bool IsVoidElement(this string tagName) {
             switch (tagName) {
                 case "area":
                 case "base":
@@ -665,7 +665,7 @@ namespace RalsaLin.Html
         /// <summary>
         /// Contents of these elements are treated as raw text, not parsed as markup.
         /// </summary>
-        public static bool IsRawTextElement(string tagName) {
+        public static bool IsRawTextElement(this string tagName) {
             switch (tagName) {
                 case "script":
                 case "style":
@@ -754,7 +754,7 @@ namespace RalsaLin.Html
         /// <summary>
         /// null and "" both count as whitespace.
         /// </summary>
-        public static bool IsWhitespaceText(string text) {
+        public static bool IsWhitespaceText(this string text) {
             if (text != null) {
                 foreach (char c in text) {
                     if (!IsWhitespaceChar(c)) {
@@ -823,7 +823,7 @@ namespace RalsaLin.Html
         /// <summary>
         /// null and "" are returned unchanged.
         /// </summary>
-        public static string HtmlEncode(string text) {
+        public static string HtmlEncode(this string text) {
             if (string.IsNullOrEmpty(text)) {
                 return text;
             }

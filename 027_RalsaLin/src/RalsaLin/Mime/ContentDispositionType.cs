@@ -10,3 +10,26 @@ namespace RalsaLin.Mime
         Unknown
     }
 }
+
+namespace RalsaLin.Mime
+{
+    // Written from its caller (ContentEntity.UpdateContentDisposition).
+    internal static class ContentDispositionTypeExtensions
+    {
+        /// <summary>
+        /// The header's disposition name; Unknown gives null, which removes the header.
+        /// </summary>
+        public static string ToText(this ContentDispositionType value)
+        {
+            switch (value)
+            {
+                case ContentDispositionType.Attachment:
+                    return "attachment";
+                case ContentDispositionType.Inline:
+                    return "inline";
+                default:
+                    return null;
+            }
+        }
+    }
+}

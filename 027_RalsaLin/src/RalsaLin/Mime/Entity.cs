@@ -40,7 +40,17 @@ namespace RalsaLin.Mime
             }
         }
 
-        public MediaType ContentType => ContentTypeStructure?.MediaType;
+        /// <summary>
+        /// An entity without a Content-Type header is text/plain (RFC 2045, 5.2).
+        /// </summary>
+        public MediaType ContentType => ContentTypeStructure?.MediaType ?? MediaTypes.TextPlain;
+
+        /// <summary>
+        /// The multipart entity that holds this one, or null for the root.
+        /// </summary>
+        public MultipartEntity Parent { get; internal set; }
+
+        internal bool IsSignedOrIsInsideSignedEntity => IsSigned || (Parent != null && Parent.IsSignedOrIsInsideSignedEntity);
 
         public abstract bool IsMultipart { get; }
 

@@ -156,7 +156,7 @@ namespace RalsaLin.Html.Internal
             }
         }
 
-        public static void SkipWhitespace(CharReader reader, bool throwIfEnd)
+        public static void SkipWhitespace(this CharReader reader, bool throwIfEnd)
         {
             while (IsWhitespace((char)reader.Current))
             {
@@ -211,7 +211,7 @@ namespace RalsaLin.Html.Internal
         /// Returns false only when no name is found. The value is null when there is no '=', and
         /// HTML-decoded when there is one.
         /// </summary>
-        public static bool ReadAttribute(CharReader reader, StringBuilder text,
+        public static bool ReadAttribute(this CharReader reader, StringBuilder text,
             out string name, out string value)
         {
             ReadAttributeName(reader, text);

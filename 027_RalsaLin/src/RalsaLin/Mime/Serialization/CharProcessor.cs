@@ -66,7 +66,7 @@ namespace RalsaLin.Mime.Serialization
             }
         }
 
-        public static void SkipWhitespace(Reader input, bool throwAtEnd)
+        public static void SkipWhitespace(this Reader input, bool throwAtEnd)
         {
             while (IsLwsp(input.Current))
                 if (!input.ReadNext())
@@ -170,7 +170,7 @@ namespace RalsaLin.Mime.Serialization
         /// when throwIfEmpty, and the end of the data fails when throwAtEnd. Returns whether
         /// anything was read.
         /// </summary>
-        public static bool ReadToken(Reader input, StringBuilder output, TokenType type, bool throwIfEmpty, bool throwAtEnd)
+        public static bool ReadToken(this Reader input, StringBuilder output, TokenType type, bool throwIfEmpty, bool throwAtEnd)
         {
             int count = 0;
             while (input.Current >= 0 && Belongs(type, input.Current))

@@ -144,7 +144,7 @@ namespace RalsaLin.Mime.Serialization
 
                 default:
 
-                    return new Binary();
+                    return new TransferEncodings.Binary();
             }
         }
     }

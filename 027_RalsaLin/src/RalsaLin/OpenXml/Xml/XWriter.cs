@@ -68,6 +68,19 @@ namespace RalsaLin.OpenXml.Xml
 			this.valAttrName = defaultNamespacePrefix + ":val";
 		}
 
+		public static XWriter Create(Stream stream)
+		{
+			return new XWriter(stream);
+		}
+
+		/// <summary>
+		/// Same as Dispose: ends the document and closes the writer.
+		/// </summary>
+		public void Close()
+		{
+			this.Dispose();
+		}
+
 		public void Flush()
 		{
 			this.writer.Flush();
@@ -83,6 +96,17 @@ namespace RalsaLin.OpenXml.Xml
 		public void WriteStartElement(string name, string ns)
 		{
 			this.writer.WriteStartElement(name, ns);
+		}
+		/// <summary>
+		/// A non-null content is written as the element's text at once, so no attribute can follow it.
+		/// </summary>
+		public void WriteStartElement(string prefix, string name, string ns, string content)
+		{
+			this.writer.WriteStartElement(prefix, name, ns);
+			if (content != null)
+			{
+				this.writer.WriteString(content);
+			}
 		}
 		public void WriteEndElement()
 		{

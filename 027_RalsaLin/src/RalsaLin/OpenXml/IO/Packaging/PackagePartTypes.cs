@@ -83,14 +83,14 @@ namespace RalsaLin.OpenXml.IO.Packaging
 		/// <summary>
 		/// Defines a new package part type.
 		/// </summary>
-		/// <param name="contentType">Content type of item.</param>
-		/// <param name="rootNamespace">Applicable namespace in package part.</param>
-		/// <param name="sourceRelationship">External resource URI, to pass to <see cref="PackagePart.CreateRelationship(Uri, TargetMode, string, string)"/> for each part of this type.</param>
-		/// <param name="rootElement">Localname of root element in part.</param>
-		protected static PackagePartType Define(string name, string contentType, string rootNamespace, string sourceRelationship, string rootElement, string commonRootNamespacePrefix, string commonPath, PackagePartTypeAttributes attributes)
+		/// <param name="id">Content type of item.</param>
+		/// <param name="ns">Applicable namespace in package part.</param>
+		/// <param name="rt">External resource URI, to pass to <see cref="PackagePart.CreateRelationship(Uri, TargetMode, string, string)"/> for each part of this type.</param>
+		/// <param name="element">Localname of root element in part.</param>
+		protected static PackagePartType Define(string name, string id, string ns, string rt, string element, string alias, string path, PackagePartTypeAttributes attributes)
 		{
 			// Each field's name argument must equal the field name; VerifyMembers checks this.
-			var c = new PackagePartType(name, contentType, rootNamespace, sourceRelationship, rootElement, commonRootNamespacePrefix, commonPath, attributes);
+			var c = new PackagePartType(name, id, ns, rt, element, alias, path, attributes);
 			return c;
 		}
 

@@ -87,7 +87,7 @@ using Validation = MS.Internal.Packaging.Validation;
         public string ResolveInternalTarget(string sourcePartPath)
         {
             //handle all of the relative paths
-            return(kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3070)+PackagePathHelper.ResolvePartPath(sourcePartPath, Target));
+            return(kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3070)+RalsaLin.IO.Packaging.PackagePathHelper.ResolvePartPath(sourcePartPath, Target));
         }
 
 

@@ -10,6 +10,7 @@ using System.Linq;
 using System.Resources;
 using System.Runtime.CompilerServices;
 using System.Xml;
+using System.Xml.Linq;
 
 using Validation = MS.Internal.Packaging.Validation;
 
