@@ -6,6 +6,18 @@ namespace RalsaLin.Vba
     // Written from its callers (the VBA records and the PROJECT stream writer).
     internal static class VbaTextExtensions
     {
+        // Reads the next two bytes and moves back, so the record that starts with them can be
+        // chosen before it is read.
+        public static ushort PeekUInt16(this BinaryReader reader)
+        {
+            ushort value = reader.ReadUInt16();
+            reader.BaseStream.Seek(-2, SeekOrigin.Current);
+            return value;
+        }
+
+        // A GUID as its 16 bytes in the order of Guid(byte[]).
+        public static System.Guid ReadGuid(this BinaryReader reader) => new System.Guid(reader.ReadBytes(16));
+
         // A size prefix has been read already; null encoding means the project's code page,
         // taken here as the platform default.
         public static string ReadString(this BinaryReader reader, uint size, Encoding encoding = null) =>

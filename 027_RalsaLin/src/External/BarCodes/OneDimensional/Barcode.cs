@@ -53,7 +53,8 @@ namespace External.BarCodes.OneDimensional
         private bool[] Modules => modules ??= CreateWriter().encode(Contents);
 
         /// <summary>The text encoded: Codabar takes its start and stop characters (A) when asked to add them.</summary>
-        private string Contents => type == Type.Codabar && AddStartStopCharacters ? "A" + data + "A" : data;
+        /// <remarks>UPC-A is written as EAN-13 with a leading 0, which keeps its bars and check digit.</remarks>
+        private string Contents => type == Type.Codabar && AddStartStopCharacters ? "A" + data + "A" : type == Type.UPCA ? "0" + data : data;
 
         private OneDimensionalCodeWriter CreateWriter()
         {
@@ -65,7 +66,7 @@ namespace External.BarCodes.OneDimensional
                 case Type.JAN8: return new EAN8Writer();
                 case Type.EAN13:
                 case Type.JAN13: return new EAN13Writer();
-                case Type.UPCA: return new UPCAWriter();
+                case Type.UPCA: return new EAN13Writer();
                 case Type.UPCE: return new UPCEWriter();
                 case Type.Codabar: return new CodaBarWriter();
                 case Type.ITF14: return new ITFWriter();

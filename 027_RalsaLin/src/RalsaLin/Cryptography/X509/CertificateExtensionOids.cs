@@ -14,7 +14,7 @@ namespace RalsaLin.Cryptography.X509
 		public const string CrlDistributionPoints = "2.5.29.31";
 		public const string AdobeTimestamp = "1.2.840.113583.1.1.9.1";
 
-		public static readonly OidRepository All = new()
+		public static readonly OidRepository All = new OidRepository()
 		{
 			{ AuthorityInfoAccess, nameof(AuthorityInfoAccess) },
 			{ CertificateAuthorityIssuers, nameof(CertificateAuthorityIssuers) },

@@ -10,5 +10,7 @@ namespace System.Runtime.CompilerServices {
         public RefSafetyRulesAttribute(int version) {
             Version = version;
         }
+
+        public int Version { get; }
     }
 }

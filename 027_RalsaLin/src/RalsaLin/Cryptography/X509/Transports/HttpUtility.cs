@@ -24,6 +24,13 @@ namespace RalsaLin.Cryptography.X509.Transports {
         }
 
         /// <summary>
+        /// A request with no body, no credentials and no check of the response's content type.
+        /// </summary>
+        public static byte[] GetResponse(string requestUriString, string method) {
+            return GetResponse(requestUriString, method, null, null, null, null, null, null, null, null);
+        }
+
+        /// <summary>
         /// Returns the response body, throwing ProtocolViolationException on a non-200 status or a
         /// content-type mismatch. A null requestBytes sends no body, and a null expected content
         /// type skips the content-type check.
