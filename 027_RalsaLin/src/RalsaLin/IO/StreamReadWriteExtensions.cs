@@ -106,9 +106,9 @@ namespace RalsaLin.IO
 
 		/// <summary>
 		/// Compares bytes with the chars of value in order; a mismatch returns false with the
-		/// stream just past that byte. When nullTerminated, a zero byte must follow.
+		/// stream just past that byte. When isNullTerminated, a zero byte must follow.
 		/// </summary>
-		public static bool ReadByteString(this Stream stream, string value, bool nullTerminated)
+		public static bool ReadByteString(this Stream stream, string value, bool isNullTerminated = false)
 		{
 			var charCount = 0;
 			int readByte;
@@ -120,7 +120,7 @@ namespace RalsaLin.IO
 				}
 				charCount++;
 			}
-			return !nullTerminated || stream.ReadByte() == 0;
+			return !isNullTerminated || stream.ReadByte() == 0;
 		}
 
 		#endregion

@@ -13,6 +13,8 @@ using RalsaLin.Drawing.Imaging.Impl;
 
 using BitmapEncoder = System.Windows.Media.Imaging.BitmapEncoder;
 using BitmapDecoder = RalsaLin.Drawing.Imaging.BitmapDecoder;
+using BitmapFrame = System.Windows.Media.Imaging.BitmapFrame;
+using PngBitmapEncoder = System.Windows.Media.Imaging.PngBitmapEncoder;
 
 namespace RalsaLin.Pagination
 {

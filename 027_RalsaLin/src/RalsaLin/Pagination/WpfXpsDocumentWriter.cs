@@ -12,6 +12,7 @@ using System.Windows.Xps.Serialization;
 using System.Xml;
 using System.Xml.Linq;
 using XName = System.Xml.Linq.XName;
+using XAttribute = System.Xml.Linq.XAttribute;
 namespace RalsaLin.Pagination
 {
     internal sealed partial class WpfXpsDocumentWriter : WpfWriter
@@ -410,6 +411,17 @@ namespace RalsaLin.Pagination
         {
             private readonly XmlWriter originalWriter;
             private readonly StringWriter output;
+
+            /// <summary>
+            /// Gathers what is written in a string, to be handed to <paramref name="originalWriter"/>
+            /// by <see cref="Commit"/>.
+            /// </summary>
+            public StringXmlWriter(XmlWriter originalWriter)
+                : base(CreateBaseWriter(originalWriter as XmlTextWriter, out StringWriter output))
+            {
+                this.originalWriter = originalWriter;
+                this.output = output;
+            }
 
             /// <summary>
             /// Copies formatting from the real writer when it is an XmlTextWriter, so the committed

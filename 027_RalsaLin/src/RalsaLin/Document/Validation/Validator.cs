@@ -99,5 +99,7 @@ namespace RalsaLin.Document.Validation
     internal static class ValidatorExtensions
     {
         public static T Validate<T>(this T value, Validator<T> validator) where T : struct, IComparable<T> => validator.Validate(value);
+
+        public static bool Check<T>(this T value, Validator<T> validator) where T : struct, IComparable<T> => validator.Check(value);
     }
 }

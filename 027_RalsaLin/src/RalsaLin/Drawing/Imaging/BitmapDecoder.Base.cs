@@ -31,6 +31,9 @@ internal abstract class BitmapDecoder : IDisposable
     /// <summary>When true, a pixel format is asked of the native codec where a mapping exists.</summary>
     internal bool PreferNativePixelFormatConversion { get; set; } = true;
 
+    /// <summary>When false, the native decoders hand out no metadata of the frames.</summary>
+    internal bool ReadMetadata { get; set; } = true;
+
     public FrameCollection Frames => frames ??= new FrameCollection(this);
 
     protected abstract int FrameCount { get; }

@@ -2004,7 +2004,7 @@ namespace RalsaLin.Drawing.Imaging
             /// yields null, which Compose skips.
             /// </summary>
             public override BitmapPixelFormatConverter GetCounterpart()
-                => Compose(converters.Reverse().Select(x => x.GetCounterpart()).ToArray());
+                => Compose(Enumerable.Reverse(converters).Select(x => x.GetCounterpart()).ToArray());
 
             public override void Convert(byte[] p, int offset, int width, int height)
             {

@@ -34,7 +34,7 @@ namespace RalsaLin.Drawing.Imaging
 			}
 		}
 
-		internal BitmapProcessor(BitmapProcessorImpl[] bitmapProcessorImpls)
+		internal BitmapProcessor(params BitmapProcessorImpl[] bitmapProcessorImpls)
 		{
 			this.bitmapProcessorImpls = bitmapProcessorImpls;
 		}
@@ -183,7 +183,7 @@ namespace RalsaLin.Drawing.Imaging
 					// The colour profile is kept only for RGB-based formats, since the output is
 					// always Bgra32.
 					BitmapFrame bitmapFrame = BitmapFrame.Create(actualWidth, actualHeight, BitmapPixelFormat.Bgra32,
-						bufferWrapper.Value, format: null, frame.PixelFormat.GetUnderlyingColorSpaceType() == ColorSpaceType.Rgb ? frame.ColorProfile : null, frame.DpiX, frame.DpiY);
+						bufferWrapper.Value, palette: null, frame.PixelFormat.GetUnderlyingColorSpaceType() == ColorSpaceType.Rgb ? frame.ColorProfile : null, frame.DpiX, frame.DpiY);
 					tuple.Processor.Encode(stream, BitmapEncodingFormat.Png, bitmapFrame, (encoder, af) => encoder.WriteFrame(af));
 				}
 				finally

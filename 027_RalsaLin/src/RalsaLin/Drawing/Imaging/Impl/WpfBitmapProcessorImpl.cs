@@ -17,6 +17,11 @@ using System.Windows.Media.Imaging;
 
 namespace RalsaLin.Drawing.Imaging.Impl
 {
+    using DrawingContext = System.Windows.Media.DrawingContext;
+    using JpegBitmapDecoder = System.Windows.Media.Imaging.JpegBitmapDecoder;
+    using PngBitmapDecoder = System.Windows.Media.Imaging.PngBitmapDecoder;
+    using PngBitmapEncoder = System.Windows.Media.Imaging.PngBitmapEncoder;
+
     internal sealed class WpfBitmapProcessorImpl : BitmapProcessorImpl
     {
         private readonly bool verifyCanShutdownDispatcher;
@@ -919,7 +924,7 @@ namespace RalsaLin.Drawing.Imaging.Impl
                     {
                         // Any failure to build the context, such as an invalid profile, yields
                         // null and the frame is written without a colour profile.
-                        colorContext = new ColorContext(new Uri(FontUriHelper.CreatePackUri(PackUri, profileRef)));
+                        colorContext = new ColorContext(new Uri(FontUriHelper.CreatePackUri(PackUri, profileRef, null)));
                     }
                     catch
                     {

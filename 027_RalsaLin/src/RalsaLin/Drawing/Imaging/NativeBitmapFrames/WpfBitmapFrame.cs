@@ -81,7 +81,7 @@ namespace RalsaLin.Drawing.Imaging.NativeBitmapFrames
                 if (conv.ResultBitmapPixelFormat != default(BitmapPixelFormat)) { this.pixelFormat = conv.ResultBitmapPixelFormat; }
                 // After reverting, the array is trimmed or grown to exactly the reverted stride
                 // times height, keeping the converted bytes.
-                nativePixels.Resize(this.PixelFormat.GetStride(this.Width) * this.Height, copyContents: true);
+                nativePixels.Resize(this.PixelFormat.GetStride(this.Width) * this.Height, keepContents: true);
             }
             return nativePixels;
         }

@@ -7,7 +7,7 @@ namespace RalsaLin.Drawing.Imaging.Pdf
     internal interface IPdfImage
     {
         void SetPixelSize(int width, int height);
-        void SetColorSpace(ColorSpaceType colorSpaceType, Color[] palette, byte[] colorProfile, bool isColorProfileZlibCompressed);
+        void SetColorSpace(ColorSpaceType colorSpaceType, Color[] palette, byte[] colorProfile, bool isZlibCompressed);
         void SetBitsPerComponent(int value);
         void SetIntent(ColorRenderingIntent value);
         void SetMaskColor(int[] value);
@@ -18,7 +18,7 @@ namespace RalsaLin.Drawing.Imaging.Pdf
         void SetSize(double width, double height);
         void SetMetadata(byte[] value);
         System.IO.Stream OpenWriteFlateDecode(int predictor, int columns, int colors, int bitsPerComponent);
-        System.IO.Stream OpenWriteDCTDecode(bool? colorTransform);
+        System.IO.Stream OpenWriteDCTDecode(bool? colorTransform = null);
         System.IO.Stream OpenWriteJPXDecode();
         void Reset();
     }
