@@ -46,15 +46,15 @@ namespace RalsaLin.Drawing
             return canonical ? @this.GetCanonicalizedId() : @this._id;
         }
 
-        public static bool EqualsCore(IFontFamily @this, IFontFamily other)
+        public static bool EqualsCore(this IFontFamily @this, IFontFamily other)
         {
             if (ReferenceEquals(@this, other))
                 return true;
             return other != null && @this._id.Equals(other._id);
         }
 
-        public static int GetHashCodeCore(IFontFamily @this) => @this._id.GetHashCode();
+        public static int GetHashCodeCore(this IFontFamily @this) => @this._id.GetHashCode();
 
-        public static string ToStringCore(IFontFamily @this) => @this._id.ToString();
+        public static string ToStringCore(this IFontFamily @this) => @this._id.ToString();
     }
 }

@@ -34,6 +34,22 @@ namespace RalsaLin.Drawing
             FontDescriptor = fontDescriptor ?? this.cachedTypeface.fontFile.GlyphTypeface.FontDescriptor;
         }
 
+        /// <summary>
+        /// The typeface comes from the cache, by family, bold and italic; where no font serves the
+        /// family, the cache's fallback resolver picks one.
+        /// </summary>
+        public Win32Font(string familyName, Win32FontStyle style, double emSize, double emPosition, bool unicode, TypefaceCache typefaceCache)
+            : this(GetCachedTypeface(familyName, style, typefaceCache), familyName, style, emSize, emPosition, unicode, null)
+        { }
+
+        private static CachedTypeface GetCachedTypeface(string familyName, Win32FontStyle style, TypefaceCache typefaceCache)
+        {
+            var key = typefaceCache.FallbackResolver.ResolveFont(familyName, (style & Win32FontStyle.Italic) != 0, (style & Win32FontStyle.Bold) != 0, ' ');
+            if (!typefaceCache.TryGetOrAdd(key, ' ', out var cachedTypeface))
+                throw new ArgumentException("No font serves the family '" + familyName + "'.", nameof(familyName));
+            return cachedTypeface;
+        }
+
         public Win32Font(string familyName, Win32FontStyle style, double emSize, bool unicode, TypefaceCache typefaceCache)
             : this(familyName, style, emSize, 0, unicode, typefaceCache)
         { }

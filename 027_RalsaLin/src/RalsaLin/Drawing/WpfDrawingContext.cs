@@ -24,7 +24,7 @@ namespace RalsaLin.Drawing
             this.state = new State();
             // The 4/3 scale maps points (1/72 inch) onto WPF device-independent units (1/96 inch),
             // so 72 points come out as 96 units.
-            System.Windows.Media.Transform transform = Matrix.CreateScaling(1.3333333333333333, 1.3333333333333333);
+            System.Windows.Media.Transform transform = (System.Windows.Media.Transform)Matrix.CreateScaling(1.3333333333333333, 1.3333333333333333);
             targetSurface.PushTransform(transform);
             // This push is counted in the root state, so Close pops it together with any pushes
             // left unbalanced.
@@ -313,7 +313,7 @@ namespace RalsaLin.Drawing
 
         public override void PrependTransform(Matrix value)
         {
-            targetSurface.PushTransform(value);
+            targetSurface.PushTransform((System.Windows.Media.Transform)value);
             state.OnTargetSurfacePush();
         }
 

@@ -48,7 +48,7 @@ namespace RalsaLin.Drawing
 
             System.Windows.Media.Brush b;
             if (!brushCache.TryGetValue(value, out b))
-                brushCache.Add(value, b = value);
+                brushCache.Add(value, b = (System.Windows.Media.Brush)value);
 
             return b;
         }

@@ -23,7 +23,7 @@ namespace RalsaLin.DrawingML
 			// two near-equal stops can be equal but still hash differently.
 			if (RuntimeHelper.EqualsApprox(Position, other.Position))
 			{
-				return Color.StructuralEquals(other.Color);
+				return RuntimeHelper.StructuralEquals(Color, other.Color);
 			}
 			return false;
 		}

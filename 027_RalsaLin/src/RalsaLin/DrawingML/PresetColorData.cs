@@ -9,7 +9,7 @@ namespace RalsaLin.DrawingML
 	{
 		#region Construction
 
-		public PresetColorData(ColorDataName value, IList<ColorTransformData> transforms)
+		public PresetColorData(ColorDataName value, IList<ColorTransformData> transforms = null)
 			: base(transforms)
 		{
 			Value = value;

@@ -17,6 +17,11 @@ namespace RalsaLin.DrawingML
 		{
 			Value = value;
 		}
+
+		public RgbHexColorData(int value, params ColorTransformData[] transforms)
+			: this(value, (IList<ColorTransformData>)transforms)
+		{
+		}
 		#endregion
 
 		#region Properties

@@ -9,7 +9,7 @@ namespace RalsaLin.DrawingML
 	{
 		#region Construction
 
-		public SchemeColorData(ColorDataName value, IList<ColorTransformData> transforms)
+		public SchemeColorData(ColorDataName value, IList<ColorTransformData> transforms = null)
 			: base(transforms)
 		{
 			Value = value;

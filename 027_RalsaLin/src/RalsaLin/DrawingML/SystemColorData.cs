@@ -13,7 +13,7 @@ namespace RalsaLin.DrawingML
 		/// LastColor is only carried along by Clone and printed by ToString; resolving and equality
 		/// ignore it.
 		/// </summary>
-		public SystemColorData(ColorDataName value, int? lastColor, IList<ColorTransformData> transforms)
+		public SystemColorData(ColorDataName value, int? lastColor = null, IList<ColorTransformData> transforms = null)
 			: base(transforms)
 		{
 			Value = value;

@@ -185,7 +185,7 @@ namespace RalsaLin.Drawing.Text
 				return FontFamilyIdentifier.CreateFriendly(StandardFonts.Uri, this.id.FamilyName);
 			}
 
-			string[] fontDirectoryUris = this.Collection.FontDirectoryUris;
+			Uri[] fontDirectoryUris = this.Collection.FontDirectoryUris;
 			// Index 1 passes a null base URI, so the friendly identifier carries only the family
 			// name. Any other index reads that entry of FontDirectoryUris, so it must be within
 			// the array's bounds.

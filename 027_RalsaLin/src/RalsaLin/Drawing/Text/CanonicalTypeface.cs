@@ -119,7 +119,7 @@ namespace RalsaLin.Drawing.Text
         /// Builds a new read-only dictionary, with languages sorted, on every access.
         /// </summary>
         public LanguageSpecificStringDictionary AdjustedFaceNamesForTypeface
-            => new LanguageSpecificStringDictionary(LocalizedStringsHelper.SortLanguages(this.AdjustedFaceNames), readOnly: true);
+            => new LanguageSpecificStringDictionary(LocalizedStringsHelper.SortLanguages(this.AdjustedFaceNames), isReadOnly: true);
 
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
         protected string AdjustedFaceNameForFamilyTypeface

@@ -297,6 +297,30 @@ namespace RalsaLin.Drawing.Text
                 return BinarySearch(this.items, typefaceAxes, out int index) ? index : -1;
         }
 
+        /// <summary>
+        /// Binary search of items ordered by axes; on a miss the index is where the axes would go.
+        /// </summary>
+        private static bool BinarySearch(IList<CanonicalTypeface> items, TypefaceAxes typefaceAxes, out int index)
+        {
+            int low = 0, high = items.Count - 1;
+            while (low <= high)
+            {
+                int middle = low + ((high - low) >> 1);
+                int comparison = items[middle].Axes.CompareTo(typefaceAxes);
+                if (comparison == 0)
+                {
+                    index = middle;
+                    return true;
+                }
+                if (comparison < 0)
+                    low = middle + 1;
+                else
+                    high = middle - 1;
+            }
+            index = low;
+            return false;
+        }
+
         private void VerifyChangeable() => this.fontFamily.VerifyChangeable();
 
         /// <summary>

@@ -178,6 +178,18 @@ namespace RalsaLin.Drawing.Text
 
         public FontFamilyMap Clone() => new FontFamilyMap { Unicode = Unicode, Target = Target, Scale = Scale, Language = Language };
 
+        /// <summary>
+        /// The canonical family the map sends its characters to, its target read beside the
+        /// composite family that holds the map; the null font family where none is found.
+        /// </summary>
+        internal CanonicalFontFamily GetCanonical()
+        {
+            if (string.IsNullOrEmpty(Target))
+                return CanonicalFonts.NullFontFamily;
+            var id = FontFamilyIdentifier.CreateFriendly(Parent?.FontFamily?.Id.BaseUri, Target);
+            return CanonicalFonts.GetCanonicalFontFamily(CanonicalFonts.GetCanonicalFontFamilyIdentifier(id)) ?? CanonicalFonts.NullFontFamily;
+        }
+
         /// <summary>Whether the character is in one of the map's ranges.</summary>
         internal bool InRange(int ch)
         {

@@ -1,0 +1,12 @@
+// Written from its callers in this library (CanonicalFonts); no copy of it stands in the sources.
+namespace RalsaLin.Drawing.Text
+{
+    /// <summary>
+    /// The formats of glyph fonts as CanonicalFonts tells them apart.
+    /// </summary>
+    internal static class GlyphFontFormat
+    {
+        /// <summary>A file whose format no reader recognised.</summary>
+        public const FontFormat Unrecognized = FontFormat.Unknown;
+    }
+}
