@@ -56,7 +56,7 @@ namespace RalsaLin.DrawingML {
 		/// Index in this array equals the ColorDataName value; custom names get null except
 		/// Transparent, which is black with alpha 0.
 		/// </summary>
-		private static readonly ColorData[] namedColors = colorDescriptions.Select( ( d, i ) => {
+		private static readonly ColorData[] namedColors = colorDescriptions.Select<ColorDescriptionAttribute, ColorData>( ( d, i ) => {
 			var colorName = (ColorDataName)i;
 			switch( d.ColorType ) {
 				case ColorDataType.Preset:
@@ -83,7 +83,7 @@ namespace RalsaLin.DrawingML {
 		private static readonly ColorData[] defaultThemeColors =
 				colorDescriptions
 						.Where( d => d.ColorType == ColorDataType.Scheme )
-						.Select( ( d, i ) => {
+						.Select<ColorDescriptionAttribute, ColorData>( ( d, i ) => {
 							int colorIndex = ColorContext.StyleColorIndex + i;
 							var colorName = (ColorDataName)colorIndex;
 							switch( colorName ) {

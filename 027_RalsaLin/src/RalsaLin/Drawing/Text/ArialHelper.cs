@@ -48,6 +48,12 @@ namespace RalsaLin.Drawing.Text
 			return result;
 		}
 
+		/// <summary>
+		/// The en-US entry, else the one of highest LCID; entries without a culture are skipped.
+		/// </summary>
+		public static KeyValuePair<CultureInfo, string> GetEnglishOrHighestEntry(this IEnumerable<KeyValuePair<CultureInfo, string>> strings)
+			=> GetEnglishOrHighestEntry(strings, false, true);
+
 		public static KeyValuePair<CultureInfo, string> GetEnglishOrHighestEntry(this IEnumerable<KeyValuePair<CultureInfo, string>> strings, bool breakOnInvalidCulture, bool englishFirst)
 		{
 			KeyValuePair<CultureInfo, string> result = default(KeyValuePair<CultureInfo, string>);

@@ -65,7 +65,7 @@ namespace RalsaLin.Drawing.Text.Fonts.IO {
             CanonicalGlyphTypeface maxGlyphCountTypeface = null;
             foreach (var fontFamily in fontFamilyCollection) {
                 if (!fontFamily.IsComposite) {
-                    foreach (var typeface in fontFamily.Typefaces) {
+                    foreach (CanonicalGlyphTypeface typeface in fontFamily.Typefaces) {
                         var glyphCount = typeface.GlyphCount;
                         if (glyphCount > maxGlyphCount) {
                             maxGlyphCount = glyphCount;

@@ -845,7 +845,7 @@ namespace RalsaLin.Drawing.Text.Fonts.TrueTypeOpen
             if (File != null)
             {
                 var fontSubset = new TrueTypeOpenFont();
-                using (var fileStream_This = File.BaseFile.Open())
+                using (var fileStream_This = File.File.Open())
                 {
                     // The subset loca offsets are computed once and shared by head, loca, glyf,
                     // maxp, hhea and hmtx, whichever comes first in the tag order. A ushort array
@@ -1201,7 +1201,7 @@ namespace RalsaLin.Drawing.Text.Fonts.TrueTypeOpen
                 Save, SaveSubsetPdf, name.Value, flag, xMin, yMin, xMax, yMax, post != null ? post.italicAngle : (style == FontStyles.Normal ? 0 : -12),
                 ascent, descent, CapsHeight, stemV, fontFamily,
                 stretch != FontStretches.Normal ? stretch : (FontStretch?)null, weight != FontWeights.Normal ? weight : (FontWeight?)null,
-                leading, xHeight, avgWidth, hhea != null ? (int)hhea.advanceWidthMax : (int?)null, null);
+                leading, xHeight, null, avgWidth, hhea != null ? (int)hhea.advanceWidthMax : (int?)null, null);
         }
 
         /// <summary>

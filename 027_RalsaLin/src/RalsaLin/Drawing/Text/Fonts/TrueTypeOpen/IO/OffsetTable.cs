@@ -17,6 +17,14 @@ namespace RalsaLin.Drawing.Text.Fonts.TrueTypeOpen.IO
 			this.rangeShift = rangeShift;
 		}
 
+		/// <summary>
+		/// The table of a font being written: the search fields follow from the number of tables.
+		/// </summary>
+		internal OffsetTable(uint sfntVersion, ushort numTables)
+			: this(sfntVersion, numTables, CalculateSearchRange(numTables, out ushort searchRange, out ushort entrySelector), entrySelector, (ushort)(numTables * 16 - searchRange))
+		{
+		}
+
 		internal static OffsetTable Read(uint sfntVersion, ushort numTables, TrueTypeOpenReader reader) =>
  new OffsetTable(sfntVersion, numTables, reader.ReadUInt16(), reader.ReadUInt16(), reader.ReadUInt16());
 

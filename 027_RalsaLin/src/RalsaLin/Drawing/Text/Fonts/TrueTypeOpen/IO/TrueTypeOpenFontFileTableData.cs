@@ -11,7 +11,7 @@ namespace RalsaLin.Drawing.Text.Fonts.TrueTypeOpen.IO
 
 		internal TrueTypeOpenFontFileTableData(TrueTypeOpenFontFile file, uint tableTag, uint readerOffset)
 		{
-			this.file = file.BaseFile;
+			this.file = file.File;
 			TableRecord tableRecord = file.TableRecords[file.TableRecords.BinarySearch(tableTag, out int index) ? index : -1];
 			offset = tableRecord.offset + readerOffset;
 			length = tableRecord.length - readerOffset;

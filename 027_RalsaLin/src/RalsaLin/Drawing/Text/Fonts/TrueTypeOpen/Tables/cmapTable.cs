@@ -178,7 +178,7 @@ namespace RalsaLin.Drawing.Text.Fonts.TrueTypeOpen.Tables
                                             if(stream.Write(sourceStream, stream.Length) < stream.Length)
                                                 throw new FormatException();
                                         }
-                                        stream.Position = 0L;
+                                        stream.Position = 0;
                                         subtableData.Read(reader);
                                     }
                                 } 
