@@ -6,11 +6,17 @@ namespace RalsaLin.Drawing.Text.Formatting
 {
     internal interface ITextEmbeddedObject
     {
+        LineBreakCondition BreakBefore { get; }
+        LineBreakCondition BreakAfter { get; }
+        bool HasFixedSize { get; }
+        Size Format(double remainingParagraphWidth, out double baseline);
+        Rect ComputeBoundingBox(bool rightToLeft);
     }
 
     internal interface ITextLine
     {
         TextLine Line { get; }
+        TextParagraph Paragraph { get; }
         GlyphRun GetGlyphRun(int index);
         TextLineEmbeddedObject GetEmbeddedObject(int index);
     }
@@ -104,13 +110,5 @@ namespace RalsaLin.Drawing.Text.Formatting
         public double Baseline;
         public double TextHeight;
         public double TextBaseline;
-    }
-
-    internal sealed class BidiData
-    {
-    }
-
-    internal sealed class BidirectionalAlgorithm
-    {
     }
 }

@@ -64,7 +64,7 @@ namespace RalsaLin.Drawing.Text.Formatting {
 
             bool loop = true;
             while (loop) {
-                TextRun textRun = GetShapeableTextRun(paragraph, firstCharIndex, dropTrailingSpaces: true);
+                TextRun textRun = GetShapeableTextRun(paragraph, firstCharIndex, excludeTypographyFeatures: true);
                 int charactersFitted;
                 switch (textRun.RunType) {
                     case TextRunType.EndOfParagraph:

@@ -91,7 +91,7 @@ namespace RalsaLin.Drawing.Text.Formatting
 			this.clusterMap.AddUnsafe(offsetToFirstGlyph + cluster);
 		}
 
-		public void AddCharacters(string text, int offsetToFirstChar, int length, int cluster)
+		public void AddCharacters(string text, int offsetToFirstChar, int length, int cluster = 0)
 		{
 			this.characters.EnsureCapacity(length);
 			this.clusterMap.EnsureCapacity(length);
@@ -118,7 +118,7 @@ namespace RalsaLin.Drawing.Text.Formatting
 		/// Caller must have reserved room with EnsureGlyphCapacity; all four glyph lists grow
 		/// together so they stay index-aligned.
 		/// </summary>
-		public void AddGlyphUnsafe(int index, int advance, GlyphOffset offset, GlyphFlags flags)
+		public void AddGlyphUnsafe(int index, int advance, GlyphOffset offset = default, GlyphFlags flags = default)
 		{
 			this.indices.AddUnsafe(index);
 			this.advances.AddUnsafe(advance);

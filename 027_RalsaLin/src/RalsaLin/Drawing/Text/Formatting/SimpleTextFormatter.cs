@@ -91,7 +91,7 @@ namespace RalsaLin.Drawing.Text.Formatting
 		public virtual void Dispose()
 		{ }
 
-		private protected static TextRun GetShapeableTextRun(TextParagraph paragraph, int charIndex, bool excludeTypographyFeatures)
+		private protected static TextRun GetShapeableTextRun(TextParagraph paragraph, int charIndex, bool excludeTypographyFeatures = false)
 		{
 			TextRun run = paragraph.GetTextRun(charIndex);
 

@@ -62,7 +62,7 @@ namespace RalsaLin.Drawing.Text.Formatting
 		/// Returns false when the run was merged into the previous glyph element and true when a
 		/// new element was added.
 		/// </summary>
-		public bool Append(Point baselineOrigin, GlyphRun value, bool isBaselineOriginInitial)
+		public bool Append(Point baselineOrigin, GlyphRun value, bool isBaselineOriginInitial = false)
 		{
 			var addedChars = value.Characters.Count;
 			var lastElementIndex = elements.Count - 1;

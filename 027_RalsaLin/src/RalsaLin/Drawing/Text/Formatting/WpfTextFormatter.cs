@@ -142,12 +142,12 @@ namespace RalsaLin.Drawing.Text.Formatting
                 string deviceFontName = glyphRun.DeviceFontName;
 
                 this.GlyphRunBuffer.SetProperties(
-                    (glyphTypeface.FontUri as WpfPackFontUri)?.CanonicalGlyphTypeface ?? GetGlyphTypeface(new GlyphTypefaceIdentifier(glyphTypeface.FontUri, (StyleSimulations)glyphTypeface.StyleSimulations)),
+                    (glyphTypeface.FontUri as WpfPackFontUri)?.CanonicalGlyphTypeface ?? GetGlyphTypeface(new GlyphTypefaceIdentifier(glyphTypeface.FontUri, (RalsaLin.Drawing.StyleSimulations)glyphTypeface.StyleSimulations)),
                     deviceFontName == null ? null : CanonicalFonts.GetCanonicalSystemStandardDeviceFont(deviceFontName),
                     deviceFontName,
                     glyphRun.FontRenderingEmSize,
                     GetLanguage(glyphRun.Language),
-                    drawing.ForegroundBrush,
+                    (RalsaLin.Drawing.Color)drawing.ForegroundBrush,
                     glyphRun.BidiLevel % 2 == 0 ? FlowDirection.LeftToRight : FlowDirection.RightToLeft
                 );
 

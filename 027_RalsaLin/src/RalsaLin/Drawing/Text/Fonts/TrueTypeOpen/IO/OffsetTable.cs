@@ -20,8 +20,8 @@ namespace RalsaLin.Drawing.Text.Fonts.TrueTypeOpen.IO
 		/// <summary>
 		/// The table of a font being written: the search fields follow from the number of tables.
 		/// </summary>
-		internal OffsetTable(uint sfntVersion, ushort numTables)
-			: this(sfntVersion, numTables, CalculateSearchRange(numTables, out ushort searchRange, out ushort entrySelector), entrySelector, (ushort)(numTables * 16 - searchRange))
+		internal OffsetTable(FontFileTag sfntVersion, ushort numTables)
+			: this((uint)sfntVersion, numTables, CalculateSearchRange(numTables, out ushort searchRange, out ushort entrySelector), entrySelector, (ushort)(numTables * 16 - searchRange))
 		{
 		}
 
