@@ -29,13 +29,9 @@ namespace RalsaLin.Caching
         int lockCount;
         private static readonly Dictionary<TKey, TValue> empty = new Dictionary<TKey, TValue>();
 
+        // A cache that keeps every entry (no upper count), with the default key comparer.
         public ConcurrentCache(int maxLockCount)
             : this(maxLockCount, 0, int.MaxValue, 0, null, null)
-        {
-        }
-
-        public ConcurrentCache(int maxLockCount, int minCount, int maxCount, int capacity)
-            : this(maxLockCount, minCount, maxCount, capacity, null, null)
         {
         }
 
@@ -55,6 +51,12 @@ namespace RalsaLin.Caching
                 }
             }
             this.lockedMutableDictionary = new Dictionary<TKey, TValue>(capacity, comparer);
+        }
+
+        // With the default key comparer and no first entries.
+        public ConcurrentCache(int maxLockCount, int minCount, int maxCount, int capacity)
+            : this(maxLockCount, minCount, maxCount, capacity, null, null)
+        {
         }
 
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]

@@ -10,7 +10,9 @@ namespace RalsaLin.IO
     /// </summary>
     internal abstract class NonSeekableTransformStream : TransformStream
     {
-        protected NonSeekableTransformStream(Stream baseStream, bool leaveOpen) : base(baseStream, leaveOpen) { }
+        protected NonSeekableTransformStream(System.IO.Stream baseStream, bool leaveOpen) : base(baseStream, leaveOpen)
+        {
+        }
 
         public override bool CanSeek => false;
 
@@ -32,7 +34,9 @@ namespace RalsaLin.IO
     /// </summary>
     internal abstract class ReadOnlyTransformStream : NonSeekableTransformStream
     {
-        protected ReadOnlyTransformStream(Stream baseStream, bool leaveOpen) : base(baseStream, leaveOpen) { }
+        protected ReadOnlyTransformStream(System.IO.Stream baseStream, bool leaveOpen) : base(baseStream, leaveOpen)
+        {
+        }
 
         public override bool CanWrite => false;
 

@@ -4,16 +4,20 @@ using System.Collections.Generic;
 
 namespace RalsaLin.Drawing.Text.Fonts
 {
+    /// <summary>A metric of each glyph (advance, bearing...), in font units, read by glyph index.</summary>
     internal interface IGlyphMetricsProvider
     {
         int this[int glyphIndex] { get; }
     }
 
-    internal interface ICharacterToGlyphProvider
+    /// <summary>A font's map from Unicode code points to glyph indexes (the cmap subtable data implements it).</summary>
+    internal interface ICharacterToGlyphProvider : IEnumerable<KeyValuePair<int, int>>
     {
-        bool TryGet(int codePoint, out int glyphIndex);
+        int Count { get; }
 
         IDictionary<int, ushort> Map { get; }
+
+        bool TryGet(int codePoint, out int glyphIndex);
     }
 
     internal interface IFontDescriptor
