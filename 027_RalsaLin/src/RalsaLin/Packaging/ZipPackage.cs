@@ -25,6 +25,19 @@ namespace RalsaLin.Packaging
 		{
 			this.zipArchive = zipArchive;
 		}
+
+		/// <summary>
+		/// A package signed on dispose with each of the given signatures: the archive then keeps
+		/// a copy of what is written, which the signer digests.
+		/// </summary>
+		public ZipPackage(IZipArchive zipArchive, bool isReadOnly, string displayName, ICollection<XmlSignatureProperties> xmlSignaturePropertiesCollection)
+			: this(xmlSignaturePropertiesCollection != null && xmlSignaturePropertiesCollection.Count > 0 ? new MemoryKeepingZipArchive(zipArchive) : zipArchive, isReadOnly, displayName)
+		{
+			if (xmlSignaturePropertiesCollection != null)
+			{
+				this.xmlSignaturePropertiesCollection = xmlSignaturePropertiesCollection;
+			}
+		}
 	
 		/// <summary>
 		/// Lazily yields parts. The content types entry must exist, otherwise GetEntry returns null

@@ -9,6 +9,27 @@ namespace RalsaLin.Drawing.Imaging
     internal static class PrimitiveBitmapResampler
     {
         /// <summary>
+        /// Each target pixel takes the source pixel its centre falls in.
+        /// </summary>
+        public static void ResampleNearestNeighbor8(int bytesPerPixel, byte[] source, int sourceOffset, int sourceWidth, int sourceHeight,
+            byte[] target, int targetOffset, int targetWidth, int targetHeight)
+        {
+            if (sourceWidth <= 0 || sourceHeight <= 0 || targetWidth <= 0 || targetHeight <= 0)
+                return;
+            int sourceStride = sourceWidth * bytesPerPixel;
+            int targetStride = targetWidth * bytesPerPixel;
+            for (int y = 0; y < targetHeight; y++)
+            {
+                int sy = Math.Min((int)((y + 0.5) * sourceHeight / targetHeight), sourceHeight - 1);
+                for (int x = 0; x < targetWidth; x++)
+                {
+                    int sx = Math.Min((int)((x + 0.5) * sourceWidth / targetWidth), sourceWidth - 1);
+                    System.Buffer.BlockCopy(source, sourceOffset + sy * sourceStride + sx * bytesPerPixel, target, targetOffset + y * targetStride + x * bytesPerPixel, bytesPerPixel);
+                }
+            }
+        }
+
+        /// <summary>
         /// Bilinear resampling of every channel: each target pixel takes the four source pixels
         /// around the point its centre maps to, weighted by distance.
         /// </summary>

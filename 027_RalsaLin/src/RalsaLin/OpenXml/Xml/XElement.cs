@@ -23,6 +23,12 @@ namespace RalsaLin.OpenXml.Xml
             Parent = parent;
         }
 
+        /// <summary>The element the reader stands on, read whole (the reader moves past it).</summary>
+        public XElement(XReader reader)
+            : this(Linq.XElement.Parse(reader.ReadOuterXml(), Linq.LoadOptions.PreserveWhitespace), null)
+        {
+        }
+
         /// <summary>Reads the XML of a stream and hands its root element to the action.</summary>
         public static void Root(Stream stream, Action<XElement> action)
         {
