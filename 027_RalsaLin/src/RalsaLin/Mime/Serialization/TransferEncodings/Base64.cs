@@ -18,16 +18,17 @@ namespace RalsaLin.Mime.Serialization.TransferEncodings {
         }
 
         /// <summary>
-        /// Characters outside the alphabet (line breaks, spaces) are skipped; '=' ends the data.
+        /// Characters outside the alphabet (line breaks, spaces, the '=' padding) are skipped; the
+        /// input is read to its end, and bits short of a byte at the end are dropped.
         /// </summary>
         public override void Decode(Reader input, Stream output) {
+            if(input.Current < 0) {
+                return;
+            }
             int bits = 0;
             int bitCount = 0;
             do {
                 int value = DecodeChar(input.Current);
-                if(input.Current == '=') {
-                    break;
-                }
                 if(value < 0) {
                     continue;
                 }
