@@ -25,9 +25,10 @@ namespace RalsaLin.CompoundFile
         public Ole2Storage Root { get; private set; }
 
         /// <summary>
-        /// Reads every storage and stream of the compound file in <paramref name="stream"/>.
+        /// Reads every storage and stream of the compound file in <paramref name="stream"/>, from
+        /// its position; the stream is disposed afterwards only when the file owns it.
         /// </summary>
-        public void Load(Stream stream, bool leaveOpen)
+        public void Load(Stream stream, bool ownsStream)
         {
             byte[] data;
             using (var memoryStream = new MemoryStream())
@@ -35,7 +36,7 @@ namespace RalsaLin.CompoundFile
                 stream.CopyTo(memoryStream);
                 data = memoryStream.ToArray();
             }
-            if (!leaveOpen)
+            if (ownsStream)
                 stream.Dispose();
 
             if (data.Length < HeaderSize || BitConverter.ToUInt64(data, 0) != 0xE11AB1A1E011CFD0)
