@@ -13,6 +13,7 @@ namespace RalsaLin.Collections
   {
     private readonly IDictionary<TKey, TValue> dictionary;
 
+    /// <summary>A shared empty view.</summary>
     public static readonly ReadOnlyDictionary<TKey, TValue> Empty = new ReadOnlyDictionary<TKey, TValue>(new Dictionary<TKey, TValue>());
 
     [MethodImpl(MethodImplOptions.NoInlining)]

@@ -175,7 +175,7 @@ namespace RalsaLin.Drawing
 
         public static implicit operator Rect(WindowsPrecursors.Rect value) => value.IsEmpty ? Empty : new Rect(value.X, value.Y, value.Width, value.Height);
 
-        public static implicit operator Rect(GdiPlus.RectangleF value) => value.IsEmpty ? Empty : new Rect(value.X, value.Y, value.Width, value.Height);
+        public static implicit operator Rect(GdiPlus.RectangleF value) => new Rect(value.X, value.Y, Math.Max(0, value.Width), Math.Max(0, value.Height));
 
         public static implicit operator GdiPlus.RectangleF(Rect value) => value.IsEmpty ? GdiPlus.RectangleF.Empty : new GdiPlus.RectangleF((float)value.X, (float)value.Y, (float)value.Width, (float)value.Height);
     }

@@ -48,14 +48,28 @@ namespace RalsaLin.IO
     }
 
     /// <summary>
-    /// Passes everything to its base stream, and leaves it open and usable when disposed, so a
-    /// cached stream can be handed out again.
+    /// A view of a stream that the readers may dispose: disposing it leaves the base stream open and
+    /// this view usable, so its owner can hand it out again (and disposes the base stream itself).
     /// </summary>
     internal sealed class NonDisposableStream : TransformStream
     {
-        public NonDisposableStream(Stream baseStream) : base(baseStream, true) { }
+        public NonDisposableStream(System.IO.Stream baseStream)
+            : base(baseStream, true)
+        {
+        }
 
-        protected override void Dispose(bool disposing) { }
+        protected override void Dispose(bool disposing)
+        {
+        }
+    }
+
+    /// <summary>A stream that passes everything to its base stream unchanged.</summary>
+    internal sealed class IdentityTransformStream : TransformStream
+    {
+        public IdentityTransformStream(System.IO.Stream baseStream, bool leaveOpen)
+            : base(baseStream, leaveOpen)
+        {
+        }
     }
 
     /// <summary>

@@ -26,17 +26,15 @@ namespace RalsaLin.Packaging
 			this.zipArchive = zipArchive;
 		}
 
-		/// <summary>
-		/// A package signed on dispose with each of the given signatures: the archive then keeps
-		/// a copy of what is written, which the signer digests.
-		/// </summary>
+		/// <summary>A package that is signed with the given signatures when it is written.</summary>
 		public ZipPackage(IZipArchive zipArchive, bool isReadOnly, string displayName, ICollection<XmlSignatureProperties> xmlSignaturePropertiesCollection)
-			: this(xmlSignaturePropertiesCollection != null && xmlSignaturePropertiesCollection.Count > 0 ? new MemoryKeepingZipArchive(zipArchive) : zipArchive, isReadOnly, displayName)
+			: this(zipArchive, isReadOnly, displayName)
 		{
 			if (xmlSignaturePropertiesCollection != null)
-			{
 				this.xmlSignaturePropertiesCollection = xmlSignaturePropertiesCollection;
-			}
+			// The signer digests what was written, so the archive keeps a copy of it.
+			if (this.xmlSignaturePropertiesCollection.Count > 0)
+				this.zipArchive = new MemoryKeepingZipArchive(zipArchive);
 		}
 	
 		/// <summary>
