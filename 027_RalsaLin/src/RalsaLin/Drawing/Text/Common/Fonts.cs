@@ -1,8 +1,13 @@
-// Written from its callers in this library (Typeface); no copy of it stands in the sources.
+// Written from its callers in this library (Typeface, the document's FontSettings); no copy of it
+// stands in the sources.
+using System;
+using System.Collections.Generic;
+
 namespace RalsaLin.Drawing.Text.Common
 {
     /// <summary>
-    /// The font families every typeface shares.
+    /// The font families every typeface shares, and the typefaces of the system's fonts or of the
+    /// fonts at a location.
     /// </summary>
     internal static class Fonts
     {
@@ -13,5 +18,23 @@ namespace RalsaLin.Drawing.Text.Common
         /// </summary>
         public static FontFamily DefaultFallbackFontFamily
             => defaultFallbackFontFamily ??= FontFamily.FromCanonical(CanonicalFonts.DefaultFallbackFontFamily);
+
+        /// <summary>The typefaces of the fonts installed on the system.</summary>
+        public static ICollection<Typeface> SystemTypefaces
+            => GetTypefaces(CanonicalFonts.GetFontFamilies(null, null, true, CreateFontFamily));
+
+        /// <summary>The typefaces of the fonts at the location (a folder or a font file).</summary>
+        public static ICollection<Typeface> GetTypefaces(Uri baseUri)
+            => GetTypefaces(CanonicalFonts.GetFontFamilies(baseUri, null, false, CreateFontFamily));
+
+        private static FontFamily CreateFontFamily(FontFamilyIdentifier id, CanonicalFontFamily canonical) => new FontFamily(id, canonical);
+
+        private static ICollection<Typeface> GetTypefaces(FontFamily[] fontFamilies)
+        {
+            var typefaces = new List<Typeface>();
+            foreach (FontFamily fontFamily in fontFamilies)
+                typefaces.AddRange(fontFamily.GetTypefaces());
+            return typefaces;
+        }
     }
 }
