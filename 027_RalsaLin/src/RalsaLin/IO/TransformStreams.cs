@@ -13,8 +13,6 @@ namespace RalsaLin.IO
         protected NonSeekableTransformStream(System.IO.Stream baseStream, bool leaveOpen) : base(baseStream, leaveOpen)
         {
         }
-<<<<<<< HEAD
-=======
 
         public override bool CanSeek => false;
 
@@ -29,7 +27,6 @@ namespace RalsaLin.IO
         public override long Seek(long offset, SeekOrigin origin) => throw CreateNotSupportedException();
 
         public override void SetLength(long value) => throw CreateNotSupportedException();
->>>>>>> r027d
     }
 
     /// <summary>
@@ -40,8 +37,6 @@ namespace RalsaLin.IO
         protected ReadOnlyTransformStream(System.IO.Stream baseStream, bool leaveOpen) : base(baseStream, leaveOpen)
         {
         }
-<<<<<<< HEAD
-=======
 
         public override bool CanWrite => false;
 
@@ -50,7 +45,6 @@ namespace RalsaLin.IO
         public override void WriteByte(byte value) => throw CreateNotSupportedException();
 
         public override void Flush() { }
->>>>>>> r027d
     }
 
     /// <summary>
@@ -67,18 +61,6 @@ namespace RalsaLin.IO
         protected override void Dispose(bool disposing)
         {
         }
-<<<<<<< HEAD
-    }
-
-    /// <summary>A stream that passes everything to its base stream unchanged.</summary>
-    internal sealed class IdentityTransformStream : TransformStream
-    {
-        public IdentityTransformStream(System.IO.Stream baseStream, bool leaveOpen)
-            : base(baseStream, leaveOpen)
-        {
-        }
-=======
->>>>>>> r027d
     }
 
     /// <summary>A stream that passes everything to its base stream unchanged.</summary>

@@ -32,12 +32,9 @@ namespace RalsaLin.Packaging
 		{
 			if (xmlSignaturePropertiesCollection != null)
 				this.xmlSignaturePropertiesCollection = xmlSignaturePropertiesCollection;
-<<<<<<< HEAD
-=======
 			// The signer digests what was written, so the archive keeps a copy of it.
 			if (this.xmlSignaturePropertiesCollection.Count > 0)
 				this.zipArchive = new MemoryKeepingZipArchive(zipArchive);
->>>>>>> r027d
 		}
 	
 		/// <summary>
