@@ -62,12 +62,12 @@ namespace RalsaLin.Pdf.Content
 					language: Drawing.Text.Language.EnglishUnitedStates,
 					color: new PdfColor().ToDrawingColor(1),
 					typographyFeatures: TypographyFeatures.Default,
-					numberSubstitution: null,
-					defaultFamilyName: null,
+					underline: null,
+					strikethrough: null,
 					flowDirection: FlowDirection.LeftToRight,
 					textAlignment: Drawing.TextAlignment.Left,
-					lineHeight: 0,
-					underlineThickness: 0);
+					indent: 0,
+					lineHeight: 0);
 
 
 
