@@ -51,6 +51,23 @@ namespace RalsaLin.Drawing
             }
         }
 
+        /// <summary>
+        /// Whether the figures are filled and whether their segments are stroked: true or false
+        /// when all agree, null when they differ (false for an empty path).
+        /// </summary>
+        public void IsFilledOrStroked(out bool? isFilled, out bool? isStroked)
+        {
+            bool anyFilled = false, anyNotFilled = false, anyStroked = false, anyNotStroked = false;
+            foreach (var figure in figures)
+            {
+                if (figure.IsFilled) anyFilled = true; else anyNotFilled = true;
+                foreach (var segment in figure.Segments)
+                    if (segment.IsStroked) anyStroked = true; else anyNotStroked = true;
+            }
+            isFilled = anyFilled && anyNotFilled ? (bool?)null : anyFilled;
+            isStroked = anyStroked && anyNotStroked ? (bool?)null : anyStroked;
+        }
+
         /// <summary>The bounds widened by half the pen width on every side.</summary>
         public Rect GetRenderBounds(Pen pen) => Rect.Inflate(Bounds, pen.IsEmpty ? 0 : pen.Width / 2);
 
@@ -139,6 +156,52 @@ namespace RalsaLin.Drawing
             /// (degrees); current becomes the end point. Points are mapped by the matrix.
             /// </summary>
             public abstract Context ArcTo(ref Point current, Size radius, double startAngle, double sweepAngle, Matrix matrix, bool isStroked = true, bool isSmoothJoin = false);
+
+            /// <summary>The end of the last segment, where a context tracks it; null where it does not.</summary>
+            internal virtual Point? CurrentPoint => null;
+
+            /// <summary>
+            /// An elliptic arc from the current point to the end point, given as in SVG: the radii,
+            /// the sweep direction (clockwise in this y-down space), whether the larger of the two
+            /// possible arcs is taken, and the rotation of the ellipse's x axis in degrees. Radii
+            /// too small to reach the end point are scaled up; a zero radius gives a line.
+            /// </summary>
+            public Context ArcTo(Size radius, Point endPoint, bool isSweepDirectionClockwise, bool isLargeArc, double rotationAngle, bool isStroked = true, bool isSmoothJoin = false)
+            {
+                Point start = CurrentPoint ?? throw new InvalidOperationException("The context has no current point to start the arc from.");
+                double rx = Math.Abs(radius.Width), ry = Math.Abs(radius.Height);
+                if (start.X == endPoint.X && start.Y == endPoint.Y)
+                    return this;
+                if (rx == 0 || ry == 0)
+                    return LineTo(endPoint, isStroked, isSmoothJoin);
+                double phi = rotationAngle * Math.PI / 180, cos = Math.Cos(phi), sin = Math.Sin(phi);
+                // Endpoint to center parameterization (SVG 1.1, F.6.5).
+                double dx = (start.X - endPoint.X) / 2, dy = (start.Y - endPoint.Y) / 2;
+                double x1 = cos * dx + sin * dy, y1 = -sin * dx + cos * dy;
+                double lambda = x1 * x1 / (rx * rx) + y1 * y1 / (ry * ry);
+                if (lambda > 1)
+                {
+                    rx *= Math.Sqrt(lambda);
+                    ry *= Math.Sqrt(lambda);
+                }
+                double numerator = rx * rx * ry * ry - rx * rx * y1 * y1 - ry * ry * x1 * x1;
+                double denominator = rx * rx * y1 * y1 + ry * ry * x1 * x1;
+                double coefficient = Math.Sqrt(Math.Max(0, numerator / denominator)) * (isLargeArc != isSweepDirectionClockwise ? 1 : -1);
+                double cx1 = coefficient * rx * y1 / ry, cy1 = -coefficient * ry * x1 / rx;
+                double cx = cos * cx1 - sin * cy1 + (start.X + endPoint.X) / 2;
+                double cy = sin * cx1 + cos * cy1 + (start.Y + endPoint.Y) / 2;
+                double theta1 = Math.Atan2((y1 - cy1) / ry, (x1 - cx1) / rx);
+                double theta2 = Math.Atan2((-y1 - cy1) / ry, (-x1 - cx1) / rx);
+                double sweep = theta2 - theta1;
+                if (isSweepDirectionClockwise && sweep < 0)
+                    sweep += 2 * Math.PI;
+                else if (!isSweepDirectionClockwise && sweep > 0)
+                    sweep -= 2 * Math.PI;
+                // The arc is built on the ellipse centred at the origin, then rotated and moved.
+                var local = new Point(rx * Math.Cos(theta1), ry * Math.Sin(theta1));
+                return ArcTo(ref local, new Size(rx, ry), theta1 * 180 / Math.PI, sweep * 180 / Math.PI,
+                    new Matrix(cos, sin, -sin, cos, cx, cy), isStroked, isSmoothJoin);
+            }
 
             /// <summary>Ends the building; a context that builds a path returns it.</summary>
             public virtual Path Close() => null;
@@ -302,6 +365,8 @@ namespace RalsaLin.Drawing
         {
             protected Point currentPoint;
 
+            internal override Point? CurrentPoint => currentPoint;
+
             public override Context QuadraticBezierTo(Point controlPoint, Point endPoint, bool isStroked = true, bool isSmoothJoin = false)
             {
                 var start = currentPoint;
@@ -330,6 +395,59 @@ namespace RalsaLin.Drawing
                     angle = a1;
                 }
                 current = new Point(center.X + rx * Math.Cos(start + sweep), center.Y + ry * Math.Sin(start + sweep));
+                return this;
+            }
+        }
+
+        /// <summary>
+        /// Collects the bounds of the figures drawn on it; curves are flattened to lines that
+        /// stay within the tolerance of them.
+        /// </summary>
+        internal sealed class BoundsContext : BezierFlattenContext
+        {
+            private readonly double tolerance;
+            private Rect bounds = Rect.Empty;
+
+            public BoundsContext(double tolerance)
+            {
+                this.tolerance = tolerance > 0 ? tolerance : 0.25;
+            }
+
+            public Rect Bounds => bounds;
+
+            public override Context SetFillRule(FillRule value) => this;
+
+            public override Context BeginFigure(Point startPoint, bool isFilled = true, bool isClosed = false)
+            {
+                currentPoint = startPoint;
+                bounds.Union(startPoint);
+                return this;
+            }
+
+            public override Context CloseFigure() => this;
+
+            public override Context LineTo(Point endPoint, bool isStroked = true, bool isSmoothJoin = false)
+            {
+                currentPoint = endPoint;
+                bounds.Union(endPoint);
+                return this;
+            }
+
+            public override Context BezierTo(Point controlPoint1, Point controlPoint2, Point endPoint, bool isStroked = true, bool isSmoothJoin = false)
+            {
+                Point p0 = currentPoint;
+                // Enough steps that the chords stay within the tolerance of the curve.
+                double ddx = Math.Max(Math.Abs(p0.X - 2 * controlPoint1.X + controlPoint2.X), Math.Abs(controlPoint1.X - 2 * controlPoint2.X + endPoint.X));
+                double ddy = Math.Max(Math.Abs(p0.Y - 2 * controlPoint1.Y + controlPoint2.Y), Math.Abs(controlPoint1.Y - 2 * controlPoint2.Y + endPoint.Y));
+                int steps = Math.Max(1, Math.Min(1000, (int)Math.Ceiling(Math.Sqrt(0.75 * Math.Sqrt(ddx * ddx + ddy * ddy) / tolerance))));
+                for (int i = 1; i <= steps; i++)
+                {
+                    double t = (double)i / steps, u = 1 - t;
+                    double a = u * u * u, b = 3 * u * u * t, c = 3 * u * t * t, d = t * t * t;
+                    bounds.Union(new Point(a * p0.X + b * controlPoint1.X + c * controlPoint2.X + d * endPoint.X,
+                        a * p0.Y + b * controlPoint1.Y + c * controlPoint2.Y + d * endPoint.Y));
+                }
+                currentPoint = endPoint;
                 return this;
             }
         }
