@@ -6,10 +6,7 @@ namespace External.Linq { }
 namespace External.Office.WordprocessingMLMapping { }
 namespace External.Packaging { }
 namespace External.Pdf.Annotations { }
-namespace External.Pdf.Content { }
-namespace External.Pdf.Content.Objects { }
 namespace External.Pdf.Fields { }
-namespace External.Pdf.IO { }
 namespace External.Pdf.Internal { }
 namespace External.Pdf.Security { }
 namespace External.Rendering.DocumentObjectModel.Environments { }
