@@ -50,22 +50,20 @@ namespace RalsaLin.Document
 				// The font base URI is set before reading so glyph lookup finds configured fonts.
 				System.Threading.Interlocked.Exchange(ref FontConverter.baseUri, FontSettings.FontsBaseUri);
 				using GlyphTypefaceReader glyphProvider = new GlyphTypefaceReader();
-				fixedDocument = External.Fixed.Pdf.PdfDocumentReader.Read(External.Pdf.IO.PdfReader.Open(stream, Password, External.Pdf.IO.PdfDocumentOpenMode.ReadOnly), glyphProvider);
+				// The PDF is opened read-only by the library's own reader, as for high fidelity.
+				using (global::RalsaLin.Pdf.PdfDocument pdf = global::RalsaLin.Pdf.PdfDocument.Load(stream, new global::RalsaLin.Pdf.PdfLoadOptions { Password = Password ?? string.Empty }))
+					fixedDocument = External.Fixed.Pdf.PdfDocumentReader.Read(pdf, glyphProvider);
 				fixedDocument.Sections = External.Fixed.StructureRecognition.StructureBuilder.Build(fixedDocument.Pages);
 			}
-			catch (External.Pdf.IO.PdfReaderException ex)
+			catch (global::RalsaLin.Pdf.Security.InvalidPdfPasswordException)
 			{
-				// Password errors are told apart by message text and rethrown without the inner
-				// exception; all other failures keep it.
-				if (ex.Message == External.Pdf.StringLiterals.PasswordRequired)
+				// Password errors are rethrown without the inner exception; all other failures
+				// keep it. With no password given the document needs one, otherwise it was wrong.
+				if (string.IsNullOrEmpty(Password))
 				{
 					throw new InvalidOperationException("PDF document is encrypted. Please specify a password to open it.");
 				}
-				if (ex.Message == External.Pdf.StringLiterals.InvalidPassword)
-				{
-					throw new InvalidOperationException("The password specified to open encrypted PDF document is invalid.");
-				}
-				throw new InvalidOperationException("Error occurred while loading PDF file. See inner exception for details about the error.", ex);
+				throw new InvalidOperationException("The password specified to open encrypted PDF document is invalid.");
 			}
 			catch (Exception innerException)
 			{

@@ -139,17 +139,10 @@ namespace RalsaLin.Document.OpenXml
 						break;
 					case "framePr":
 						string framePrXml = item.Xml;
-						// framePr is re-parsed from its own XML so its attributes can be read with
-						// their "w:" prefixes.
-						using (var xpr = new XReader(framePrXml, false))
+						if (!TryReadTextFrameProperties(item, out textFrameFormat))
 						{
-							xpr.ReadToFirstElement();
-							XElement xel = new XElement(xpr);
-							if (!TryReadTextFrameProperties(xel, out textFrameFormat))
-							{
-								// frame is inline
-								paragraphFormatData.Tag = framePrXml;
-							}
+							// frame is inline
+							paragraphFormatData.Tag = framePrXml;
 						}
 
 						break;
@@ -1558,9 +1551,10 @@ namespace RalsaLin.Document.OpenXml
 		{
 			data = new TextFrameFormatData();
 
+			// The attributes come by local name; all of framePr's are in the w: namespace.
 			foreach (var item in element.Attributes)
 			{
-				switch (item.Key)
+				switch ("w:" + item.Key)
 				{
 					case "w:anchorLock":
 						data.AnchorLock = ValueConvert.Parse<bool>(item.Value);

@@ -3,12 +3,14 @@ using System.Linq;
 using RalsaLin.Document.Drawing;
 using RalsaLin.Pdf;
 using RalsaLin.Pdf.Content;
-using ImageSaveOptions = RalsaLin.Pdf.ImageSaveOptions;
-using ImageSaveFormat = RalsaLin.Pdf.ImageSaveFormat;
 using Shape = RalsaLin.Document.Drawing.Shape;
 
 namespace RalsaLin.Document.Pdf
 {
+	// Inside the namespace, so these win over RalsaLin.Document's own types of the same names.
+	using ImageSaveOptions = RalsaLin.Pdf.ImageSaveOptions;
+	using ImageSaveFormat = RalsaLin.Pdf.ImageSaveFormat;
+
 	#pragma warning disable 1591
 
 	internal class PdfPageDrawingReader
