@@ -35,6 +35,12 @@ namespace RalsaLin.Caching
         {
         }
 
+        // A cache with the default key comparer and no initial entries.
+        public ConcurrentCache(int maxLockCount, int minCount, int maxCount, int capacity)
+            : this(maxLockCount, minCount, maxCount, capacity, null, null)
+        {
+        }
+
         public ConcurrentCache(int maxLockCount, int minCount, int maxCount, int capacity, IEnumerable<KeyValuePair<TKey, TValue>> collection, IEqualityComparer<TKey> comparer)
         {
             this.maxLockCount = maxLockCount;
