@@ -69,7 +69,7 @@ namespace External
 		{
 			// Uses the default comparers so null items hash without throwing, matching the null
 			// handling in Equals.
-			return RuntimeHelpers.GetHashCode(new[]
+			return RuntimeHelper.GetHashCode(new[]
 			{
 				EqualityComparer<T1>.Default.GetHashCode(this.Item1),
 				EqualityComparer<T2>.Default.GetHashCode(this.Item2)

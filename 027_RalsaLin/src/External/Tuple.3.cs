@@ -79,7 +79,7 @@ namespace External
 		public override int GetHashCode()
 		{
 			// Item order affects the result because each position gets a different weight.
-			return RuntimeHelpers.GetHashCode(new[]
+			return RuntimeHelper.GetHashCode(new[]
 			{
 				EqualityComparer<T1>.Default.GetHashCode(this.Item1),
 				EqualityComparer<T2>.Default.GetHashCode(this.Item2),

@@ -70,6 +70,33 @@ namespace RalsaLin
 			return true;
 		}
 
+		/// <summary>
+		/// Combines field hash codes, each weighted by a power of 37 by its position (from 026's
+		/// RuntimeHelpers, for the tuples of External).
+		/// </summary>
+		public static int GetHashCode(IEnumerable<int> fieldHashCodes)
+		{
+			// Weights each field hash by a power of 37 by position, so field order matters: hashes
+			// 3 and 5 give 3*1 + 5*37 = 188, while 5 and 3 give 116.
+			int hashCode = 0;
+
+			int exponent = 0;
+			foreach (var h in fieldHashCodes)
+			{
+				unchecked
+				{
+					hashCode += h * (int)Math.Pow(37, exponent++);
+				}
+			}
+
+			return hashCode;
+		}
+
+		public static int GetHashCode(params int[] fieldHashCodes)
+		{
+			return GetHashCode((IEnumerable<int>)fieldHashCodes);
+		}
+
 		#endregion Low-level equality methods
 
 		#region Approximate equality and comparison methods

@@ -1,0 +1,11 @@
+using System.Runtime.CompilerServices;
+
+namespace External
+{
+	/// <summary>
+	/// Holds no members.
+	/// </summary>
+	internal static class StringMessages
+	{
+	}
+}
