@@ -59,12 +59,6 @@ namespace RalsaLin.Caching
             this.lockedMutableDictionary = new Dictionary<TKey, TValue>(capacity, comparer);
         }
 
-        // With the default key comparer and no first entries.
-        public ConcurrentCache(int maxLockCount, int minCount, int maxCount, int capacity)
-            : this(maxLockCount, minCount, maxCount, capacity, null, null)
-        {
-        }
-
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
         private Dictionary<TKey, TValue> PromotedImmutable
         {
