@@ -22,5 +22,9 @@ namespace External.Pdf
         public PdfFormTable FormTable { get; } = new PdfFormTable();
 
         public PdfExtGStateTable ExtGStateTable { get; } = new PdfExtGStateTable();
+
+        public Advanced.PdfImageTable ImageTable => imageTable ?? (imageTable = new Advanced.PdfImageTable(this));
+
+        private Advanced.PdfImageTable imageTable;
     }
 }

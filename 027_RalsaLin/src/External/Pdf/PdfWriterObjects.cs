@@ -285,8 +285,8 @@ namespace External.Pdf
 
         public string AddForm(PdfDictionary form) => Add("/XObject", "Fm", form, form);
 
-        /// <summary>An image XObject; the item is null until the writer puts the image in the file.</summary>
-        public string AddImage(object image) => Add("/XObject", "Im", PdfNull.Value, image);
+        /// <summary>An image XObject of the document's image table (null where the picture could not be read).</summary>
+        public string AddImage(RalsaLin.Drawing.Imaging.Bitmap bitmap, PdfImage image) => Add("/XObject", "Im", (PdfItem)image ?? PdfNull.Value, bitmap);
     }
 
     internal sealed class PdfDocumentOptions

@@ -118,5 +118,65 @@ namespace External.Fixed.Pdf
 
 			return o;
 		}
+
+		readonly IDictionary<global::RalsaLin.Pdf.Objects.PdfBasicObject, object> loadedObjects = new Dictionary<global::RalsaLin.Pdf.Objects.PdfBasicObject, object>();
+
+		/// <summary>
+		/// An object of a PDF read by the library's own reader (RalsaLin.Pdf), converted in the
+		/// same way: names lose their slash, a stream dictionary keeps its decoded data under the
+		/// empty key, an object met again through another reference is converted once.
+		/// </summary>
+		public object Convert(global::RalsaLin.Pdf.Objects.PdfBasicObject pdfObject)
+		{
+			if (pdfObject is global::RalsaLin.Pdf.Objects.PdfIndirectObject indirect)
+			{
+				if (this.loadedObjects.TryGetValue(indirect, out object known))
+					return known;
+				return this.Convert(indirect.Value);
+			}
+
+			switch (pdfObject)
+			{
+				case global::RalsaLin.Pdf.Objects.PdfBoolean boolean:
+					return boolean.Value;
+				case global::RalsaLin.Pdf.Objects.PdfInteger integer:
+					return integer.Value;
+				case global::RalsaLin.Pdf.Objects.PdfNumber number:
+					return number.Value;
+				case global::RalsaLin.Pdf.Objects.PdfName name:
+					return name.ToString();
+				case global::RalsaLin.Pdf.Objects.PdfString text:
+					return text.ToString();
+				case global::RalsaLin.Pdf.Objects.PdfArray pdfArray:
+					if (this.loadedObjects.TryGetValue(pdfArray, out object knownArray))
+						return knownArray;
+					Array array = new Array();
+					this.loadedObjects.Add(pdfArray, array);
+					foreach (global::RalsaLin.Pdf.Objects.PdfBasicObject item in pdfArray)
+						array.Add(this.Convert(item));
+					return array;
+				case global::RalsaLin.Pdf.Objects.PdfStream stream:
+					return this.Convert(stream.Dictionary);
+				case global::RalsaLin.Pdf.Objects.PdfDictionary pdfDictionary:
+					if (this.loadedObjects.TryGetValue(pdfDictionary, out object knownDictionary))
+						return knownDictionary;
+					Dictionary dictionary = new Dictionary();
+					this.loadedObjects.Add(pdfDictionary, dictionary);
+					if (pdfDictionary.Stream != null)
+					{
+						using (var data = pdfDictionary.Stream.Open(global::RalsaLin.Pdf.Objects.PdfStreamDataMode.Read))
+						using (var bytes = new System.IO.MemoryStream())
+						{
+							data.CopyTo(bytes);
+							dictionary.Add(string.Empty, bytes.ToArray());
+						}
+					}
+					foreach (global::RalsaLin.Pdf.Objects.PdfDictionaryEntry entry in pdfDictionary)
+						dictionary.Add(entry.Key.ToString(), this.Convert(entry.Value));
+					return dictionary;
+				default:
+					return null;
+			}
+		}
 	}
 }

@@ -23,6 +23,17 @@ namespace External.Fixed.Pdf
 			return document;
 		}
 
+		/// <summary>A PDF read by the library's own reader (RalsaLin.Pdf): its catalog and information, from its trailer.</summary>
+		public static FixedDocument Read(global::RalsaLin.Pdf.PdfDocument pdfDocument, GlyphTypefaceReader glyphReader)
+		{
+			PdfConvert convert = new PdfConvert();
+
+			FixedDocument document = ReadCatalog((Dictionary)convert.Convert(pdfDocument.Dictionary["Root"]), glyphReader);
+			document.Properties = ReadInformation((Dictionary)convert.Convert(pdfDocument.Dictionary["Info"]));
+
+			return document;
+		}
+
 		private static FixedDocument ReadCatalog(Dictionary catalog, GlyphTypefaceReader glyphReader)
 		{
 			PdfFixedContext context = new PdfFixedContext(glyphReader);

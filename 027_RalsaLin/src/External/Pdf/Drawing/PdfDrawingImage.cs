@@ -68,7 +68,7 @@ namespace External.Pdf.Drawing
             return Resources.AddFont(realizedFont);
         }
 
-        public string GetImageName(Bitmap bitmap) => Resources.AddImage(bitmap);
+        public string GetImageName(Bitmap bitmap) => Resources.AddImage(bitmap, Owner.ImageTable.GetImage(bitmap));
 
         public string GetFormName(PdfDrawingImage image) => Resources.AddForm(Owner.FormTable.GetForm(image));
 

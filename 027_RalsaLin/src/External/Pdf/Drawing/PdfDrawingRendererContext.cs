@@ -9,18 +9,18 @@ namespace External.Pdf.Drawing
     /// <summary>
     /// What every page's drawing context of one PDF save shares: the bookmark options and the
     /// bookmarks collected, the bitmap cache, the signature to place, and the page and line being
-    /// drawn (the document writer sets the page number).
+    /// drawn (the renderer sets the page number, as for every drawing renderer context).
     /// </summary>
-    internal sealed class PdfDrawingRendererContext
+    internal sealed class PdfDrawingRendererContext : DrawingRendererContext
     {
         private readonly List<KeyValuePair<int, string>> bookmarks = new List<KeyValuePair<int, string>>();
         private readonly List<int> bookmarkPages = new List<int>();
 
         public PdfDrawingRendererContext(bool createBookmarksUsingHeadings, bool createBookmarksUsingBookmarks, BitmapCache bitmapCache, object signatureSource, object signatureDetached)
+            : base(bitmapCache, false, false, false)
         {
             CreateBookmarksUsingHeadings = createBookmarksUsingHeadings;
             CreateBookmarksUsingBookmarks = createBookmarksUsingBookmarks;
-            BitmapCache = bitmapCache;
             SignatureSource = signatureSource;
             SignatureDetached = signatureDetached;
         }
@@ -29,18 +29,15 @@ namespace External.Pdf.Drawing
 
         public bool CreateBookmarksUsingBookmarks { get; }
 
-        public BitmapCache BitmapCache { get; }
-
         /// <summary>The drawing (a signature line in the document) that stands for the signature; null when none.</summary>
         public object SignatureSource { get; }
 
         /// <summary>The signature drawing converted apart from the document, drawn on the signature line; null when none.</summary>
         public object SignatureDetached { get; }
 
-        /// <summary>The number of the page being drawn (from 1).</summary>
-        public int PageNumber { get; internal set; }
-
-        public int LineNumber { get; set; }
+        /// <summary>The renderer hands the page surface that the document writer made (a page or a form).</summary>
+        public override DrawingContext CreateDrawingContext(object targetSurface)
+            => targetSurface is IPdfDrawingContextTargetSurface surface ? new PdfDrawingContext(surface, this) : null;
 
         /// <summary>The bookmarks added so far, each with its level and title, in document order.</summary>
         public IList<KeyValuePair<int, string>> Bookmarks => bookmarks;
