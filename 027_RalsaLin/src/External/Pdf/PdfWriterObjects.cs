@@ -295,15 +295,19 @@ namespace External.Pdf
         public SolidColorSpace ColorSpace { get; set; } = RalsaLin.Drawing.ColorSpace.Rgb;
     }
 
-    /// <summary>The fonts of the document, one per font and style.</summary>
+    /// <summary>
+    /// The fonts of the document, one per font program and encoding (single-byte or Unicode):
+    /// the sizes of a font, and the Unicode copy that each drawn text may make of it, share one.
+    /// </summary>
     internal sealed class PdfFontTable
     {
-        private readonly Dictionary<Win32Font, PdfFont> fonts = new Dictionary<Win32Font, PdfFont>();
+        private readonly Dictionary<KeyValuePair<RalsaLin.Drawing.Legacy.FontDescriptor, bool>, PdfFont> fonts = new Dictionary<KeyValuePair<RalsaLin.Drawing.Legacy.FontDescriptor, bool>, PdfFont>();
 
         public PdfFont GetFont(Win32Font font)
         {
-            if (!fonts.TryGetValue(font, out var result))
-                fonts.Add(font, result = new PdfFont(font));
+            var key = new KeyValuePair<RalsaLin.Drawing.Legacy.FontDescriptor, bool>(font.FontDescriptor, font.Unicode);
+            if (!fonts.TryGetValue(key, out var result))
+                fonts.Add(key, result = new PdfFont(font));
             return result;
         }
 

@@ -125,7 +125,9 @@ namespace External.Pdf
                 field["/FT"] = new PdfName("/Sig");
                 field["/T"] = new PdfString("Signature1");
                 field["/F"] = new PdfInteger(4);
-                field["/Rect"] = new PdfRectangle(rendererContext.SignatureRectangle.Value).ToArray();
+                // The drawing context hands the rectangle from the top of the page down.
+                Rect rectangle = rendererContext.SignatureRectangle.Value;
+                field["/Rect"] = new PdfRectangle(new Rect(rectangle.X, page.Size.Height - rectangle.Bottom, rectangle.Width, rectangle.Height)).ToArray();
                 field["/P"] = page.Page;
                 var appearance = new PdfDictionary();
                 appearance["/N"] = signatureAppearance.PdfForm;
@@ -265,7 +267,18 @@ namespace External.Pdf
                 value["/Reason"] = new PdfString(signature.Reason);
             if (signature.ContactInfo != null)
                 value["/ContactInfo"] = new PdfString(signature.ContactInfo);
-            int length = signature.SignatureHandler is SignerHandler signer ? signer.EstimatedSignatureLength : 8192;
+            SignerHandler signer = signature.SignatureHandler as SignerHandler;
+            if (signer?.ApplicationName != null)
+            {
+                var application = new PdfDictionary();
+                application["/Name"] = new PdfName("/" + signer.ApplicationName.Replace(" ", string.Empty));
+                if (signer.ApplicationVersion != null)
+                    application["/REx"] = new PdfString(signer.ApplicationVersion);
+                var build = new PdfDictionary();
+                build["/App"] = application;
+                value["/Prop_Build"] = build;
+            }
+            int length = signer != null ? signer.EstimatedSignatureLength : 8192;
             value["/ByteRange"] = new ByteRangePlaceholder();
             value["/Contents"] = new ContentsPlaceholder(length);
             return value;
@@ -322,11 +335,18 @@ namespace External.Pdf
         {
             private readonly IPdfDigitalSigner signer;
 
-            public SignerHandler(IPdfDigitalSigner signer)
+            public SignerHandler(IPdfDigitalSigner signer, string applicationName, string applicationVersion)
                 : base(null)
             {
                 this.signer = signer;
+                ApplicationName = applicationName;
+                ApplicationVersion = applicationVersion;
             }
+
+            /// <summary>The software that signs, named in the signature's build properties.</summary>
+            public string ApplicationName { get; }
+
+            public string ApplicationVersion { get; }
 
             public int EstimatedSignatureLength => signer.EstimatedSignatureLength;
 
@@ -752,7 +772,7 @@ namespace External.Pdf
                 Location = location,
                 Reason = reason,
                 ContactInfo = contactInfo,
-                SignatureHandler = new PdfDocumentWriter.SignerHandler(signer),
+                SignatureHandler = new PdfDocumentWriter.SignerHandler(signer, applicationName, applicationVersion),
             };
         }
     }

@@ -10,7 +10,8 @@ namespace RalsaLin.Drawing.Imaging
     /// </summary>
     internal sealed class Bitmap : Image
     {
-        private System.Windows.Media.ImageSource wpf;
+        // Held untyped so that the class loads where WPF is not there (the PDF writer under Mono).
+        private object wpf;
 
         public Bitmap(byte[] rawData, double pointWidth, double pointHeight, string title, string description, bool interpolate)
         {
@@ -48,7 +49,7 @@ namespace RalsaLin.Drawing.Imaging
                 image.Freeze();
                 wpf = image;
             }
-            return wpf;
+            return (System.Windows.Media.ImageSource)wpf;
         }
     }
 }

@@ -159,10 +159,19 @@ namespace RalsaLin.Pdf.Objects
             set => this[PdfName.Create(key)] = value;
         }
 
-        /// <summary>The entry that the info describes (by its key).</summary>
+        /// <summary>
+        /// The value of the entry that the info describes (by its key): an indirect object is read
+        /// through, a missing entry or null is null, as its callers' casts take it.
+        /// </summary>
         public PdfBasicObject this[in PdfDictionaryEntryInfo entryInfo]
         {
-            get => this[entryInfo.Key];
+            get
+            {
+                PdfBasicObject value = this[entryInfo.Key];
+                if (value.IsIndirect)
+                    value = ((PdfIndirectObject)value).Value;
+                return value == null || value.IsNull ? null : value;
+            }
             set => this[entryInfo.Key] = value;
         }
 
