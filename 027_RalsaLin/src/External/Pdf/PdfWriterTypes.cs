@@ -158,9 +158,11 @@ namespace External.Pdf
             }
             info["/CreationDate"] = new PdfString(PdfDate(DateTime.Now));
 
+            byte[] id = Guid.NewGuid().ToByteArray();
+            Encryption encryption = Encryption.Create(settings, id);
             if (signatureValue == null)
             {
-                new Serializer(stream, document.Version).Write(catalog, info);
+                new Serializer(stream, document.Version, id, encryption).Write(catalog, info);
                 return;
             }
 
@@ -168,7 +170,7 @@ namespace External.Pdf
             // hexadecimal value, which is put in the space kept for it.
             using (var file = new MemoryStream())
             {
-                Serializer serializer = new Serializer(file, document.Version);
+                Serializer serializer = new Serializer(file, document.Version, id, encryption);
                 serializer.Write(catalog, info);
                 byte[] bytes = file.ToArray();
                 SignFile(bytes, serializer.ContentsPosition, serializer.ByteRangePosition, signature.SignatureHandler);
@@ -357,6 +359,86 @@ namespace External.Pdf
             }
 
             public override string GetSupportedSubFilter() => signer.SubFilter;
+        }
+
+        /// <summary>
+        /// The standard password security of the written file, as the library's PDF model
+        /// (RalsaLin.Pdf) computes it: 128-bit RC4 (PDF 1.4), the open and permissions passwords
+        /// and the permission bits of the save options. Null when no password is set.
+        /// </summary>
+        private sealed class Encryption
+        {
+            private readonly RalsaLin.Pdf.Security.PdfSecurityHandler handler;
+
+            private Encryption(RalsaLin.Pdf.Security.PdfPasswordEncryption encryption, RalsaLin.Pdf.Security.PdfSecurityHandler handler)
+            {
+                this.handler = handler;
+                var text = new StringBuilder("<<");
+                foreach (RalsaLin.Pdf.Objects.PdfDictionaryEntry entry in encryption.Dictionary)
+                    text.Append(" /").Append(entry.Key.ToString()).Append(' ').Append(Value(entry.Value));
+                Text = text.Append(" >>").ToString();
+            }
+
+            /// <summary>Stands for the encryption dictionary among the objects of the file.</summary>
+            public PdfDictionary Dictionary { get; } = new PdfDictionary();
+
+            /// <summary>The encryption dictionary as written (its strings are not encrypted).</summary>
+            public string Text { get; }
+
+            public static Encryption Create(IPdfDocumentWriterSettings settings, byte[] id)
+            {
+                if (string.IsNullOrEmpty(settings.UserPassword) && string.IsNullOrEmpty(settings.OwnerPassword))
+                    return null;
+                var encryption = new RalsaLin.Pdf.Security.PdfPasswordEncryption
+                {
+                    EncryptionLevel = RalsaLin.Pdf.Security.PdfEncryptionLevel.RC4_128,
+                    DocumentOpenPassword = settings.UserPassword ?? string.Empty,
+                    PermissionsPassword = string.IsNullOrEmpty(settings.OwnerPassword) ? null : settings.OwnerPassword,
+                    Permissions = (RalsaLin.Pdf.Security.PdfUserAccessPermissions)(int)settings.Permissions,
+                };
+                RalsaLin.Pdf.Security.PdfSecurityHandler handler = encryption.CreateSecurityHandler(
+                    RalsaLin.Pdf.Objects.PdfString.Create(RalsaLin.Pdf.Objects.PdfStringForm.Hexadecimal, id), RalsaLin.Pdf.PdfVersion.PDF_1_4);
+                return new Encryption(encryption, handler);
+            }
+
+            public byte[] EncryptString(int objectNumber, byte[] bytes)
+                => Copy(handler.EncryptString(new RalsaLin.Pdf.Objects.PdfIndirectObjectIdentifier(objectNumber, 0), bytes, 0, bytes.Length, out int index, out int count), index, count);
+
+            public byte[] EncryptStream(int objectNumber, byte[] bytes)
+                => Copy(handler.EncryptStream(new RalsaLin.Pdf.Objects.PdfIndirectObjectIdentifier(objectNumber, 0), null, bytes, 0, bytes.Length, out int index, out int count), index, count);
+
+            private static byte[] Copy(byte[] bytes, int index, int count)
+            {
+                if (index == 0 && count == bytes.Length)
+                    return bytes;
+                var result = new byte[count];
+                Buffer.BlockCopy(bytes, index, result, 0, count);
+                return result;
+            }
+
+            private static string Value(RalsaLin.Pdf.Objects.PdfBasicObject value)
+            {
+                switch (value)
+                {
+                    case RalsaLin.Pdf.Objects.PdfName name:
+                        return "/" + name.ToString();
+                    case RalsaLin.Pdf.Objects.PdfInteger integer:
+                        return integer.Value.ToString(CultureInfo.InvariantCulture);
+                    case RalsaLin.Pdf.Objects.PdfNumber number:
+                        return number.Value.ToString(CultureInfo.InvariantCulture);
+                    case RalsaLin.Pdf.Objects.PdfBoolean boolean:
+                        return boolean.Value ? "true" : "false";
+                    case RalsaLin.Pdf.Objects.PdfString text:
+                        return "<" + Serializer.Hex(new List<byte>(text).ToArray()) + ">";
+                    case RalsaLin.Pdf.Objects.PdfDictionary dictionary:
+                        var nested = new StringBuilder("<<");
+                        foreach (RalsaLin.Pdf.Objects.PdfDictionaryEntry entry in dictionary)
+                            nested.Append(" /").Append(entry.Key.ToString()).Append(' ').Append(Value(entry.Value));
+                        return nested.Append(" >>").ToString();
+                    default:
+                        return "null";
+                }
+            }
         }
 
         /// <summary>A page of the written document as the PDF drawing context draws on it.</summary>
@@ -607,12 +689,17 @@ namespace External.Pdf
             private readonly int version;
             private readonly Dictionary<PdfDictionary, int> numbers = new Dictionary<PdfDictionary, int>();
             private readonly List<PdfDictionary> objects = new List<PdfDictionary>();
+            private readonly byte[] id;
+            private readonly Encryption encryption;
             private long position;
+            private int objectNumber;
 
-            public Serializer(Stream stream, int version)
+            public Serializer(Stream stream, int version, byte[] id, Encryption encryption)
             {
                 this.stream = stream;
                 this.version = version;
+                this.id = id;
+                this.encryption = encryption;
             }
 
             /// <summary>Where the hexadecimal /Contents of a signature starts (its '&lt;').</summary>
@@ -626,12 +713,17 @@ namespace External.Pdf
                 Write(string.Format(CultureInfo.InvariantCulture, "%PDF-{0}.{1}\n%\u00E2\u00E3\u00CF\u00D3\n", version / 10, version % 10));
                 int root = Number(catalog);
                 int infoNumber = Number(info);
+                int encryptNumber = encryption != null ? Number(encryption.Dictionary) : 0;
                 var offsets = new List<long>();
                 for (int i = 0; i < objects.Count; i++)
                 {
                     offsets.Add(position);
-                    Write((i + 1).ToString(CultureInfo.InvariantCulture) + " 0 obj\n");
-                    WriteDictionary(objects[i]);
+                    objectNumber = i + 1;
+                    Write(objectNumber.ToString(CultureInfo.InvariantCulture) + " 0 obj\n");
+                    if (encryption != null && objects[i] == encryption.Dictionary)
+                        Write(encryption.Text);
+                    else
+                        WriteDictionary(objects[i]);
                     Write("\nendobj\n");
                 }
                 long crossReference = position;
@@ -639,10 +731,12 @@ namespace External.Pdf
                 table.Append("xref\n0 ").Append(objects.Count + 1).Append("\n0000000000 65535 f \n");
                 foreach (long offset in offsets)
                     table.Append(offset.ToString("D10", CultureInfo.InvariantCulture)).Append(" 00000 n \n");
-                string id = Guid.NewGuid().ToString("N").ToUpperInvariant();
+                string identifier = Hex(id);
                 table.Append("trailer\n<< /Size ").Append(objects.Count + 1)
-                    .Append(" /Root ").Append(root).Append(" 0 R /Info ").Append(infoNumber)
-                    .Append(" 0 R /ID [<").Append(id).Append("> <").Append(id).Append(">] >>\nstartxref\n")
+                    .Append(" /Root ").Append(root).Append(" 0 R /Info ").Append(infoNumber).Append(" 0 R");
+                if (encryption != null)
+                    table.Append(" /Encrypt ").Append(encryptNumber).Append(" 0 R");
+                table.Append(" /ID [<").Append(identifier).Append("> <").Append(identifier).Append(">] >>\nstartxref\n")
                     .Append(crossReference.ToString(CultureInfo.InvariantCulture)).Append("\n%%EOF\n");
                 Write(table.ToString());
             }
@@ -660,6 +754,8 @@ namespace External.Pdf
             private void WriteDictionary(PdfDictionary dictionary)
             {
                 byte[] data = dictionary.Stream?.UnfilteredValue;
+                if (data != null && encryption != null)
+                    data = encryption.EncryptStream(objectNumber, data);
                 if (data != null)
                     dictionary["/Length"] = new PdfInteger(data.Length);
                 Write("<<");
@@ -700,6 +796,9 @@ namespace External.Pdf
                     case PdfName name:
                         Write(Name(name.Value));
                         break;
+                    case PdfString text when encryption != null:
+                        Write("<" + Hex(encryption.EncryptString(objectNumber, StringBytes(text))) + ">");
+                        break;
                     case PdfString text:
                         Write(PdfEncoders.ToStringLiteral(text.Value, text.Encoding));
                         break;
@@ -721,6 +820,34 @@ namespace External.Pdf
                         Write(item.ToString());
                         break;
                 }
+            }
+
+            /// <summary>The bytes of a string as PdfEncoders writes them: UTF-16BE with its mark where one byte does not hold a character.</summary>
+            private static byte[] StringBytes(PdfString text)
+            {
+                string value = text.Value ?? string.Empty;
+                bool fitsOneByte = text.Encoding != PdfStringEncoding.Unicode;
+                foreach (char c in value)
+                    if (c > 0xFF)
+                        fitsOneByte = false;
+                if (text.Encoding == PdfStringEncoding.WinAnsiEncoding)
+                    return PdfEncoders.WinAnsiEncoding.GetBytes(value);
+                if (fitsOneByte)
+                    return PdfEncoders.RawEncoding.GetBytes(value);
+                byte[] unicode = PdfEncoders.RawUnicodeEncoding.GetBytes(value);
+                var bytes = new byte[unicode.Length + 2];
+                bytes[0] = 0xFE;
+                bytes[1] = 0xFF;
+                Buffer.BlockCopy(unicode, 0, bytes, 2, unicode.Length);
+                return bytes;
+            }
+
+            internal static string Hex(byte[] bytes)
+            {
+                var hex = new StringBuilder(bytes.Length * 2);
+                foreach (byte b in bytes)
+                    hex.Append(b.ToString("X2", CultureInfo.InvariantCulture));
+                return hex.ToString();
             }
 
             private static string Number(double value)
