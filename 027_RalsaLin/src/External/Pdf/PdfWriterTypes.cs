@@ -116,22 +116,30 @@ namespace External.Pdf
 
             PdfDigitalSignatureSettings signature = settings.DigitalSignature;
             PdfDictionary signatureValue = null;
-            if (signatureAppearance != null && rendererContext.SignaturePageNumber >= 1 && rendererContext.SignaturePageNumber <= pages.Count)
+            // A signature with no signature line drawn is invisible, on the page its settings name.
+            bool drawn = signatureAppearance != null && rendererContext.SignaturePageNumber >= 1 && rendererContext.SignaturePageNumber <= pages.Count;
+            int signaturePage = drawn ? rendererContext.SignaturePageNumber : signature?.SignatureHandler != null ? Math.Max(1, Math.Min(pages.Count, signature.PageNumber)) : 0;
+            if (signaturePage >= 1 && signaturePage <= pages.Count)
             {
-                PageSurface page = pages[rendererContext.SignaturePageNumber - 1];
+                PageSurface page = pages[signaturePage - 1];
                 var field = new PdfDictionary();
                 field["/Type"] = new PdfName("/Annot");
                 field["/Subtype"] = new PdfName("/Widget");
                 field["/FT"] = new PdfName("/Sig");
                 field["/T"] = new PdfString("Signature1");
                 field["/F"] = new PdfInteger(4);
-                // The drawing context hands the rectangle from the top of the page down.
-                Rect rectangle = rendererContext.SignatureRectangle.Value;
-                field["/Rect"] = new PdfRectangle(new Rect(rectangle.X, page.Size.Height - rectangle.Bottom, rectangle.Width, rectangle.Height)).ToArray();
                 field["/P"] = page.Page;
-                var appearance = new PdfDictionary();
-                appearance["/N"] = signatureAppearance.PdfForm;
-                field["/AP"] = appearance;
+                if (drawn)
+                {
+                    // The drawing context hands the rectangle from the top of the page down.
+                    Rect rectangle = rendererContext.SignatureRectangle.Value;
+                    field["/Rect"] = new PdfRectangle(new Rect(rectangle.X, page.Size.Height - rectangle.Bottom, rectangle.Width, rectangle.Height)).ToArray();
+                    var appearance = new PdfDictionary();
+                    appearance["/N"] = signatureAppearance.PdfForm;
+                    field["/AP"] = appearance;
+                }
+                else
+                    field["/Rect"] = new PdfRectangle(new Rect(0, 0, 0, 0)).ToArray();
                 if (signature?.SignatureHandler != null)
                     field["/V"] = signatureValue = CreateSignatureValue(signature);
                 page.AddAnnotation(field);
