@@ -5,10 +5,10 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 17, the document library (part 027). Its document model does not compile yet, so the
-    /// tests stop at the licence check that every document passes through: the check of
-    /// ComponentInfo, built on the library's LicenseValidator, refuses without a key and refuses a
-    /// key whose signature is not the maker's.
+    /// Issue 17, the document library (part 027). No key is set, so the tests stop at the licence check
+    /// that every document passes through: the check of ComponentInfo, built on the library's
+    /// LicenseValidator, refuses a document built without a key and refuses a key whose signature is not
+    /// the maker's.
     /// </summary>
     public class Issue17RalsaLinTests
     {
@@ -32,9 +32,11 @@ namespace Torlavo.Tests.CS
         }
 
         [Fact]
-        public void WithoutAKeyTheLicenceCheckRefuses()
+        public void WithoutAKeyADocumentIsRefusedAtTheLicenceCheck()
         {
-            Assert.False(Validate(NewValidator()));
+            Exception refusal = Assert.ThrowsAny<Exception>(() => new RalsaLin.Document.DocumentModel());
+            Assert.Equal("LicenseException", refusal.GetType().Name);
+            Assert.Contains("License not set", refusal.Message);
         }
 
         [Fact]
