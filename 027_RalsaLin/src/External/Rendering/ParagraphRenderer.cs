@@ -16,6 +16,7 @@ namespace External.Rendering
   using External.Rendering.DocumentObjectModel.Shapes;
   using External.Rendering.DocumentObjectModel.Tables;
   using External.Rendering.Shapes;
+  using FormattedText = External.Rendering.DocumentObjectModel.FormattedText;
 
   /// <summary>
   /// Represents the renderer for a paragraph.
@@ -2373,7 +2374,7 @@ namespace External.Rendering
         case TabAlignment.Center:
           // Relative to the page, the center is the area's middle. Otherwise it is the middle
           // between the left indent and the area's right edge.
-          var center = tab.RelativeTo == AnchorRelativeHorizontal.Page
+          var center = tab.RelativeTo == TabPositioningBase.Margin
             ? this.formattingArea.X + this.formattingArea.Width / 2
             : this.formattingArea.X + this.LeftIndent + (this.formattingArea.Width - this.LeftIndent) / 2;
           if (oldWordsWidth > center + this.Tolerance)

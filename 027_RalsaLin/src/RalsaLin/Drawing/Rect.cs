@@ -78,6 +78,8 @@ namespace RalsaLin.Drawing
 
         public bool Contains(Point point) => !IsEmpty && point.X >= X && point.X <= Right && point.Y >= Y && point.Y <= Bottom;
 
+        public bool Contains(Rect rect) => !IsEmpty && !rect.IsEmpty && rect.Left >= Left && rect.Right <= Right && rect.Top >= Top && rect.Bottom <= Bottom;
+
         public bool IntersectsWith(Rect rect) => !IsEmpty && !rect.IsEmpty && rect.Left <= Right && rect.Right >= Left && rect.Top <= Bottom && rect.Bottom >= Top;
 
         public void Union(Rect rect)
@@ -144,6 +146,23 @@ namespace RalsaLin.Drawing
             return rect;
         }
 
+        /// <summary>Grows each side by the thickness of that side (a negative thickness shrinks it).</summary>
+        public void Inflate(Thickness thickness)
+        {
+            if (IsEmpty)
+                return;
+            X -= thickness.Left;
+            Y -= thickness.Top;
+            Width = Math.Max(0, Width + thickness.Left + thickness.Right);
+            Height = Math.Max(0, Height + thickness.Top + thickness.Bottom);
+        }
+
+        public static Rect Inflate(Rect rect, Thickness thickness)
+        {
+            rect.Inflate(thickness);
+            return rect;
+        }
+
         public static Rect Offset(Rect rect, double offsetX, double offsetY)
         {
             rect.Offset(offsetX, offsetY);
@@ -174,6 +193,8 @@ namespace RalsaLin.Drawing
         public static implicit operator WindowsPrecursors.Rect(Rect value) => value.IsEmpty ? WindowsPrecursors.Rect.Empty : new WindowsPrecursors.Rect(value.X, value.Y, value.Width, value.Height);
 
         public static implicit operator Rect(WindowsPrecursors.Rect value) => value.IsEmpty ? Empty : new Rect(value.X, value.Y, value.Width, value.Height);
+
+        public static implicit operator Rect(GdiPlus.RectangleF value) => new Rect(value.X, value.Y, Math.Max(0, value.Width), Math.Max(0, value.Height));
 
         public static implicit operator GdiPlus.RectangleF(Rect value) => value.IsEmpty ? GdiPlus.RectangleF.Empty : new GdiPlus.RectangleF((float)value.X, (float)value.Y, (float)value.Width, (float)value.Height);
     }

@@ -25,6 +25,17 @@ namespace RalsaLin.Packaging
 		{
 			this.zipArchive = zipArchive;
 		}
+
+		/// <summary>A package that is signed with the given signatures when it is written.</summary>
+		public ZipPackage(IZipArchive zipArchive, bool isReadOnly, string displayName, ICollection<XmlSignatureProperties> xmlSignaturePropertiesCollection)
+			: this(zipArchive, isReadOnly, displayName)
+		{
+			if (xmlSignaturePropertiesCollection != null)
+				this.xmlSignaturePropertiesCollection = xmlSignaturePropertiesCollection;
+			// The signer digests what was written, so the archive keeps a copy of it.
+			if (this.xmlSignaturePropertiesCollection.Count > 0)
+				this.zipArchive = new MemoryKeepingZipArchive(zipArchive);
+		}
 	
 		/// <summary>
 		/// Lazily yields parts. The content types entry must exist, otherwise GetEntry returns null

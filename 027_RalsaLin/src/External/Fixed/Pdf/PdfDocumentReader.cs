@@ -8,7 +8,6 @@ using External.Fixed.Pdf.Content;
 using External.Pdf;
 using External.Pdf.Content.Objects;
 using External.Pdf.IO;
-using RalsaLin.Pdf;
 
 namespace External.Fixed.Pdf
 {
@@ -20,6 +19,17 @@ namespace External.Fixed.Pdf
 
 			FixedDocument document = ReadCatalog((Dictionary)convert.Convert(pdfDocument.Catalog), glyphReader);
 			document.Properties = ReadInformation((Dictionary)convert.Convert(pdfDocument.Info));
+
+			return document;
+		}
+
+		/// <summary>A PDF read by the library's own reader (RalsaLin.Pdf): its catalog and information, from its trailer.</summary>
+		public static FixedDocument Read(global::RalsaLin.Pdf.PdfDocument pdfDocument, GlyphTypefaceReader glyphReader)
+		{
+			PdfConvert convert = new PdfConvert();
+
+			FixedDocument document = ReadCatalog((Dictionary)convert.Convert(pdfDocument.Dictionary["Root"]), glyphReader);
+			document.Properties = ReadInformation((Dictionary)convert.Convert(pdfDocument.Dictionary["Info"]));
 
 			return document;
 		}

@@ -681,7 +681,7 @@ namespace RalsaLin.Document.OpenXml
             ParagraphFormatData paragraphFormatData = OpenXmlUtilities.GetFormatData<ParagraphFormatData>(paragraph);
             CharacterFormatData characterFormatData = OpenXmlUtilities.GetFormatData<CharacterFormatData>(paragraph);
             ParagraphFormat paragraphFormat = paragraph.ParagraphFormat;
-            TextFrameFormat textFrameFormat = (paragraph.Parent as TextBox)?.TextFrameFormat;
+            TextFrameFormatData textFrameFormat = (paragraph.Parent as TextBox)?.TextFrameFormat;
             OpenXmlWriterHelper.WriteParagraphFormat(
                 writer,
                 paragraphFormatData,
@@ -892,7 +892,7 @@ namespace RalsaLin.Document.OpenXml
             // Outer revisions are opened from the end of the list backward, so the last entry
             // becomes the outermost element. WriteEndInlineRevision closes all of them plus the
             // main one.
-            foreach (var outerRevision in Enumerable.Reverse<Revision>(revision.PreservedOuterRevisions))
+            foreach (var outerRevision in System.Linq.Enumerable.Reverse<Revision>(revision.PreservedOuterRevisions))
             {
                 WriteStartInlineRevisionElement(writer, outerRevision);
             }

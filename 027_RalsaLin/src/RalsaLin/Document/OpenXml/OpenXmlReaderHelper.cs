@@ -139,17 +139,10 @@ namespace RalsaLin.Document.OpenXml
 						break;
 					case "framePr":
 						string framePrXml = item.Xml;
-						// framePr is re-parsed from its own XML so its attributes can be read with
-						// their "w:" prefixes.
-						using (var xpr = new XReader(framePrXml, false))
+						if (!TryReadTextFrameProperties(item, out textFrameFormat))
 						{
-							xpr.ReadToFirstElement();
-							XElement xel = new XElement(xpr);
-							if (!TryReadTextFrameProperties(xel, out textFrameFormat))
-							{
-								// frame is inline
-								paragraphFormatData.Tag = framePrXml;
-							}
+							// frame is inline
+							paragraphFormatData.Tag = framePrXml;
 						}
 
 						break;
@@ -1360,9 +1353,10 @@ namespace RalsaLin.Document.OpenXml
                 borderStyle,
                 OpenXmlConvert.ToColor(borderElement["color"]),
                 width: borderStyle == BorderStyle.None ? width : CoerceBorderWidth(width),
-                padding: borderElement.AttributeAsInt("space", 0),
+                borderElement.AttributeAsInt("space", 0),
                 shadow: borderElement.AttributeAsBoolean("shadow", false),
-                originalStyle: toNone ? null : val);
+                openXmlStyle: toNone ? null : val,
+                borderLineWidth: null);
         }
 
         private static double CoerceBorderWidth(double width)
@@ -1557,9 +1551,10 @@ namespace RalsaLin.Document.OpenXml
 		{
 			data = new TextFrameFormatData();
 
+			// The attributes come by local name; all of framePr's are in the w: namespace.
 			foreach (var item in element.Attributes)
 			{
-				switch (item.Key)
+				switch ("w:" + item.Key)
 				{
 					case "w:anchorLock":
 						data.AnchorLock = ValueConvert.Parse<bool>(item.Value);
@@ -1724,7 +1719,7 @@ namespace RalsaLin.Document.OpenXml
 				LengthUnitConverter.Convert(textFrameFormat.Height, LengthUnit.Twip, LengthUnit.Point)))
 			{ WrappingStyle = OpenXmlConvert.ToFrameTextWrappingStyle(textFrameFormat.TextWrap), AnchorLock = textFrameFormat.AnchorLock.GetValueOrDefault() }, textFrameFormat, paragraph);
 
-			textBox.TextBoxFormat.InternalMargin = new Padding(2, 0);
+			textBox.TextBoxFormat.InternalMargin = new Padding(2d, 0d);
 			// The height fits the text unless an exact non-zero height is given.
 			textBox.TextBoxFormat.FitTextHeight = textFrameFormat.Height == 0 || textFrameFormat.HorizontalSpacingRule != TableRowHeightRule.Exact;
 			textBox.Fill.SetEmpty();

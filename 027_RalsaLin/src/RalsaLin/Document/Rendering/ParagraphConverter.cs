@@ -16,10 +16,16 @@ using RalsaLin.Document.Tracking;
 using RalsaLin.Document.Utilities.Flyweight;
 using External.Rendering.DocumentObjectModel;
 using External.Rendering.DocumentObjectModel.Shapes;
+using External.Rendering;
+using External.Rendering.DocumentObjectModel.Fields;
+using External.Rendering.DocumentObjectModel.Shapes.GeometryProviders;
+using External.Rendering.Rtl;
+using External.Rendering.Svg;
 
 using Break = External.Rendering.DocumentObjectModel.Break;
 using Character = External.Rendering.DocumentObjectModel.Character;
 using Font = External.Rendering.DocumentObjectModel.Font;
+using FormattedText = External.Rendering.DocumentObjectModel.FormattedText;
 using Image = External.Rendering.DocumentObjectModel.Shapes.Image;
 using ImageFormat = RalsaLin.Drawing.Imaging.ImageFormat;
 using Paragraph = RalsaLin.Document.Paragraph;

@@ -81,8 +81,8 @@ namespace RalsaLin.Document.StyleImplementation
             if (tableFormat.Style != null &&
                 GetConditionalFormatProvider(tableFormat.Style).TryResolve(
                     tableFormat.StyleOptions, 
-                    conditionalFormattingState: null, 
-                    func: this.resolverFunc, 
+                    null, 
+                    this.resolverFunc, 
                     value: out resolvedValue))
             {
                 this.resolvedValue = resolvedValue;

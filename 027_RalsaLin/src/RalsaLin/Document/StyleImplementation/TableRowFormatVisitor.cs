@@ -77,8 +77,8 @@ namespace RalsaLin.Document.StyleImplementation
             if (tableFormat.Style != null &&
                 GetConditionalFormatProvider(tableFormat.Style).TryResolve(
                     tableFormat.StyleOptions,
-                    conditionalFormattingState: this.currentRow,
-                    func: this.resolverFunc,
+                    this.currentRow,
+                    this.resolverFunc,
                     value: out resolvedValue))
             {
                 this.resolvedValue = resolvedValue;

@@ -23,6 +23,12 @@ namespace RalsaLin.OpenXml.Xml
             Parent = parent;
         }
 
+        /// <summary>The element the reader stands on, read whole (the reader moves past it).</summary>
+        public XElement(XReader reader)
+            : this(Linq.XElement.Parse(reader.ReadOuterXml(), Linq.LoadOptions.PreserveWhitespace), null)
+        {
+        }
+
         /// <summary>Reads the XML of a stream and hands its root element to the action.</summary>
         public static void Root(Stream stream, Action<XElement> action)
         {
@@ -81,6 +87,28 @@ namespace RalsaLin.OpenXml.Xml
         {
             var value = GetAttribute(attributeName);
             return value == null ? (T?)null : Convert<T>(value);
+        }
+
+        /// <summary>
+        /// The attribute read as a number in the given style (e.g. hexadecimal for list ids), or
+        /// null when the element has none.
+        /// </summary>
+        public T? GetAttribute<T>(string attributeName, NumberStyles styles) where T : struct
+        {
+            var value = GetAttribute(attributeName);
+            if (value == null)
+                return null;
+            var type = typeof(T);
+            // A hexadecimal value takes all 32 bits, e.g. "FFFFFFFF" is -1.
+            if (type == typeof(int))
+                return (T)(object)((styles & NumberStyles.AllowHexSpecifier) != 0
+                    ? unchecked((int)uint.Parse(value, styles, CultureInfo.InvariantCulture))
+                    : int.Parse(value, styles, CultureInfo.InvariantCulture));
+            if (type == typeof(long))
+                return (T)(object)long.Parse(value, styles, CultureInfo.InvariantCulture);
+            if (type == typeof(double))
+                return (T)(object)double.Parse(value, styles, CultureInfo.InvariantCulture);
+            return Convert<T>(value);
         }
 
         public bool TryGetAttribute<T>(string attributeName, out T value) where T : struct
