@@ -368,5 +368,35 @@ namespace Torlavo.Tests.Part016
             finally { V_Constante_public_generale.m_Chargement_En_Cours = false; }
             Assert.Equal("(No mur-rectangle recommandé [Nord], Mur Fenêtreurouvert [Bon], Ch oui [Oui], CFT oui [Non], ECS oui [Oui])", champ.Text);
         }
+
+        [Fact]
+        public void The_hotel_air_tightness_and_in_house_module_parts_are_saved_and_loaded_with_the_dossier()
+        {
+            string rep = Dossier_temporaire();
+            Mdl_000_Virtualiser_Dossier_Client.VDossier_Client = new C__Dossier_Client
+            {
+                Hotel_RL_General = new C_Z_Hotel_RL_General { resultat = "Classé" },
+                Infiltro_General = new C_Z_INFILT_A_General { Q4Pacombine = "0,8" },
+                Infiltro_List_Essai = new List<C_Z_INFILT_AD_ESSAI> { new C_Z_INFILT_AD_ESSAI { NomEssai = "Dépression" } },
+                DevInterneClient_General = new C_Z_DevInterneClient_General { NomModule1 = "Radon" },
+                DevInterneClient_Liste_Champs = new List<C_Z_DevInterneClient> { new C_Z_DevInterneClient { NomCodeModule = "RAD" } },
+            };
+            Mdl_Hotel_Chargement_Sauvegarde.Sauvegarder_Hotel_RL_General(rep, "Base_DB_General.accdb");
+            Mdl_Infiltro_Chargement_Sauvegarde.Sauvegarder_Infiltrometrie_General(rep, "Base_DB_General.accdb");
+            Mdl_Infiltro_Chargement_Sauvegarde.Sauvegarder_Infiltro_List_Essai(rep, "Base_DB_General.accdb");
+            Mdl_DevInterneClient_Charger_Sauvegarder.Sauvegarder_DevInterneClient_General(rep, "Base_DB_General.accdb");
+            Mdl_DevInterneClient_Charger_Sauvegarder.Sauvegarder_DevInterneClient_Champs(rep, "Base_DB_General.accdb");
+
+            Mdl_000_Virtualiser_Dossier_Client.VDossier_Administratif = new C__Dossier { Admin = new C_Donnees_Dossier { Rep_Absolu_dossier_client = rep } };
+            Mdl_000_Virtualiser_Dossier_Client.Charger_VDossier_Client(true);
+            var client = Mdl_000_Virtualiser_Dossier_Client.VDossier_Client;
+            Assert.Equal("Classé", client.Hotel_RL_General.resultat);
+            Assert.Equal("0,8", client.Infiltro_General.Q4Pacombine);
+            Assert.Equal("Dépression", Assert.Single(client.Infiltro_List_Essai).NomEssai);
+            Assert.Equal("Radon", client.DevInterneClient_General.NomModule1);
+            Assert.Equal("RAD", Assert.Single(client.DevInterneClient_Liste_Champs).NomCodeModule);
+            // A part of the same diagnostic never saved stays unset.
+            Assert.Null(client.Hotel_VV_General);
+        }
     }
 }

@@ -18,27 +18,30 @@ namespace Torlavo.Virtualisation
 	public class Mdl_DevInterneClient_Charger_Sauvegarder
 	{
 		/// <summary>
-		/// With this body, the load always reports true, whatever path or database name is given.
+		/// Reads the part from the dossier's base; false when the base does not exist.
 		/// </summary>
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool Charger_DevInterneClient_General(string chemin_base_donnees, string base_de_donnees)
 		{
-			return true;
+			return C_Base_Dossier.Charger(C_Base_Dossier.Dossier_client_courant(), chemin_base_donnees, base_de_donnees, "DevInterneClient_General");
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static void Sauvegarder_DevInterneClient_General(string chemin_base_donnees, string base_de_donnees)
 		{
+			C_Base_Dossier.Sauvegarder(C_Base_Dossier.Dossier_client_courant(), chemin_base_donnees, base_de_donnees, "DevInterneClient_General");
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static void Charger_DevInterneClient_Champs(string chemin_base_donnees, string base_de_donnee)
 		{
+			C_Base_Dossier.Charger(C_Base_Dossier.Dossier_client_courant(), chemin_base_donnees, base_de_donnee, "DevInterneClient_Liste_Champs");
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static void Sauvegarder_DevInterneClient_Champs(string chemin_base_donnees, string base_de_donnees)
 		{
+			C_Base_Dossier.Sauvegarder(C_Base_Dossier.Dossier_client_courant(), chemin_base_donnees, base_de_donnees, "DevInterneClient_Liste_Champs");
 		}
 
 		/// <summary>

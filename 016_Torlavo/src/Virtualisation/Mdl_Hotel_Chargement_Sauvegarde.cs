@@ -452,12 +452,13 @@ namespace Torlavo.Virtualisation
         }
 
         /// <summary>
-        /// RL-category loads, including room list and rooms. Each always returns true.
+        /// RL-category loads, including room list and rooms. The general one reads its part from the
+        /// dossier's base; the others always return true.
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool Charger_Hotel_RL_General(string chemin_base_donnees, string base_de_donnee)
         {
-            return true;
+            return C_Base_Dossier.Charger(C_Base_Dossier.Dossier_client_courant(), chemin_base_donnees, base_de_donnee, "Hotel_RL_General");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -509,12 +510,13 @@ namespace Torlavo.Virtualisation
         }
 
         /// <summary>
-        /// RL-category saves. Calling one twice with the same arguments has the same lack of effect
-        /// as calling it once.
+        /// RL-category saves. The general one writes its part to the dossier's base; the others write
+        /// nothing.
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static void Sauvegarder_Hotel_RL_General(string chemin_base_donnees, string base_de_donnee)
         {
+            C_Base_Dossier.Sauvegarder(C_Base_Dossier.Dossier_client_courant(), chemin_base_donnees, base_de_donnee, "Hotel_RL_General");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]

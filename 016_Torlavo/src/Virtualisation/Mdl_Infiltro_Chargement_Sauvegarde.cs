@@ -9,16 +9,17 @@ namespace Torlavo.Virtualisation
     {
 
         /// <summary>
-        /// Takes no action as written, so the form data stays as it was before the call.
+        /// Reads the general part from the dossier's base (C_Base_Dossier).
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static void Charger_Infiltrometrie_General(string chemin_base_de_donnee, string base_de_donnee)
         {
+            C_Base_Dossier.Charger(C_Base_Dossier.Dossier_client_courant(), chemin_base_de_donnee, base_de_donnee, "Infiltro_General");
         }
 
         /// <summary>
-        /// Each list loader below takes the database path and name, and none of them reads or
-        /// changes anything.
+        /// Each list loader below takes the database path and name; the trials' one (Essai) reads its
+        /// list from the dossier's base, the others read or change nothing.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static void Charger_Infiltro_List_Appareils(string chemin_base_donnees, string base_de_donnee)
@@ -38,6 +39,7 @@ namespace Torlavo.Virtualisation
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static void Charger_Infiltro_List_Essai(string chemin_base_donnees, string base_de_donnee)
         {
+            C_Base_Dossier.Charger(C_Base_Dossier.Dossier_client_courant(), chemin_base_donnees, base_de_donnee, "Infiltro_List_Essai");
         }
 
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
@@ -90,16 +92,17 @@ namespace Torlavo.Virtualisation
         }
 
         /// <summary>
-        /// Takes no action as written, so nothing is written to the database.
+        /// Writes the general part to the dossier's base (C_Base_Dossier).
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static void Sauvegarder_Infiltrometrie_General(string chemin_base_de_donnee, string base_de_donnee)
         {
+            C_Base_Dossier.Sauvegarder(C_Base_Dossier.Dossier_client_courant(), chemin_base_de_donnee, base_de_donnee, "Infiltro_General");
         }
 
 
         /// <summary>
-        /// Each list saver below mirrors a loader above, and none of them writes anything.
+        /// Each list saver below mirrors a loader above; only the trials' one (Essai) writes its list.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static void Sauvegarder_Infiltro_List_Appareils(string chemin_base_de_donnee, string base_de_donnee)
@@ -119,6 +122,7 @@ namespace Torlavo.Virtualisation
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static void Sauvegarder_Infiltro_List_Essai(string chemin_base_de_donnee, string base_de_donnee)
         {
+            C_Base_Dossier.Sauvegarder(C_Base_Dossier.Dossier_client_courant(), chemin_base_de_donnee, base_de_donnee, "Infiltro_List_Essai");
         }
 
 
