@@ -7,7 +7,7 @@ using System.IO;
 
 namespace External.Office.WordprocessingMLMapping
 {
-    internal static class Converter
+    public static class Converter
     {
         private static readonly byte[] CompoundFileSignature = { 0xD0, 0xCF, 0x11, 0xE0, 0xA1, 0xB1, 0x1A, 0xE1 };
 
