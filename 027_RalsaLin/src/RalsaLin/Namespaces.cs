@@ -1,11 +1,9 @@
 // Namespaces that files of this library name in a using directive but from which nothing is
 // used; they are declared empty here so those usings compile (none of them holds a type).
-namespace External.Jpeg2000 { }
-namespace External.Jpeg2000.Util { }
 namespace External.Linq { }
-namespace External.Office.WordprocessingMLMapping { }
 namespace External.Packaging { }
 namespace External.Pdf.Annotations { }
+namespace External.Pdf.Encryption { }
 namespace External.Pdf.Fields { }
 namespace External.Pdf.Internal { }
 namespace External.Pdf.Security { }
@@ -38,14 +36,11 @@ namespace RalsaLin.Document.Paragraphs { }
 namespace RalsaLin.Document.Revisions { }
 namespace RalsaLin.Document.Shapes.Charts { }
 namespace RalsaLin.Document.Utility { }
-namespace RalsaLin.Document.Validation { }
 namespace RalsaLin.Documents { }
 namespace RalsaLin.Drawing.Maths { }
 namespace RalsaLin.Drawing.Text.FontManagement { }
 namespace RalsaLin.Drawing.Text.Fonts.GlyphTypeface.TableCollections { }
 namespace RalsaLin.Drawing.Text.Fonts.OpenTypeFile { }
-namespace RalsaLin.Drawing.Text.Unicode { }
-namespace RalsaLin.Drawing.Text.Unicode.Utils { }
 namespace RalsaLin.ExRich { }
 namespace RalsaLin.Globalization { }
 namespace RalsaLin.IO.Compression { }
