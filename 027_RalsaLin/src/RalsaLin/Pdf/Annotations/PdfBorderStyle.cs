@@ -16,6 +16,7 @@ namespace RalsaLin.Pdf.Annotations
         [PdfEnumName("I")]
         Inset,
         [PdfEnumName("U")]
-        Underlined
+        Underlined,
+        Engraved
     }
 }

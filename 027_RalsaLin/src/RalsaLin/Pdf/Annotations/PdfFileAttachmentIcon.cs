@@ -15,6 +15,7 @@ namespace RalsaLin.Pdf.Annotations
         Paperclip,
         [PdfEnumName("PushPin")]
         Attachment,
-        Tag
+        Tag,
+        None
     }
 }

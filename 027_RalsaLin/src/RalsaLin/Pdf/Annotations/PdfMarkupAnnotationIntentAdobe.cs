@@ -7,6 +7,6 @@ namespace RalsaLin.Pdf.Annotations
         /// casing, so casting between the two enums selects which spelling is written.
         /// </summary>
         [PdfEnumName("FreeTextTypewriter")]
-        TextComment = PdfMarkupAnnotationIntent.TextComment
+        TextComment = (int)PdfMarkupAnnotationIntent.TextComment
     }
 }

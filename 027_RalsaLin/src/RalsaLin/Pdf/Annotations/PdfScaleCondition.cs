@@ -12,6 +12,7 @@ namespace RalsaLin.Pdf.Annotations
         [PdfEnumName("S")]
         ContentTooSmall,
         [PdfEnumName("N")]
-        Never
+        Never,
+        IfBigger
     }
 }

@@ -11,6 +11,7 @@ namespace RalsaLin.Pdf.Annotations
         TextAboveIcon,
         TextRightOfIcon,
         TextLeftOfIcon,
-        TextOverIcon
+        TextOverIcon,
+        Center
     }
 }
