@@ -103,95 +103,162 @@ namespace Torlavo.lib.Carrez
             SuspendLayout();
 
             Btn_Saisie_Stop.Name = "Btn_Saisie_Stop";
+            Btn_Saisie_Stop.Location = new System.Drawing.Point(10, 326);
+            Btn_Saisie_Stop.Size = new System.Drawing.Size(120, 28);
+            Btn_Saisie_Stop.Text = "Stop";
             Btn_Saisie_Stop.Click += Btn_Saisie_Stop_Click;
 
             Btn_Saisie_CalculerEnvoyer.Name = "Btn_Saisie_CalculerEnvoyer";
+            Btn_Saisie_CalculerEnvoyer.Location = new System.Drawing.Point(140, 326);
+            Btn_Saisie_CalculerEnvoyer.Size = new System.Drawing.Size(122, 28);
+            Btn_Saisie_CalculerEnvoyer.Text = "Calculer / Envoyer";
             Btn_Saisie_CalculerEnvoyer.Click += Btn_Saisie_CalculerEnvoyer_Click;
 
             Chk_Saisie_Cm.Name = "Chk_Saisie_Cm";
+            Chk_Saisie_Cm.Location = new System.Drawing.Point(200, 28);
+            Chk_Saisie_Cm.Size = new System.Drawing.Size(60, 20);
             Chk_Saisie_Cm.CheckedChanged += Chk_Saisie_Cm_CheckedChanged;
 
             Lbl_Saisie_Aide.Name = "Lbl_Saisie_Aide";
+            Lbl_Saisie_Aide.Location = new System.Drawing.Point(10, 80);
+            Lbl_Saisie_Aide.Size = new System.Drawing.Size(250, 13);
 
             _Btn_CalParferm.Name = "_Btn_CalParferm";
+            _Btn_CalParferm.Location = new System.Drawing.Point(74, 100);
+            _Btn_CalParferm.Size = new System.Drawing.Size(60, 40);
+            _Btn_CalParferm.Text = ")";
             _Btn_CalParferm.Click += cmdBtn_Click;
 
             _Btn_CalParouv.Name = "_Btn_CalParouv";
+            _Btn_CalParouv.Location = new System.Drawing.Point(10, 100);
+            _Btn_CalParouv.Size = new System.Drawing.Size(60, 40);
+            _Btn_CalParouv.Text = "(";
             _Btn_CalParouv.Click += cmdBtn_Click;
 
             _Btn_CalDiv.Name = "_Btn_CalDiv";
+            _Btn_CalDiv.Location = new System.Drawing.Point(138, 100);
+            _Btn_CalDiv.Size = new System.Drawing.Size(60, 40);
+            _Btn_CalDiv.Text = "/";
             _Btn_CalDiv.Click += cmdBtn_Click;
 
             _Btn_CalMult.Name = "_Btn_CalMult";
+            _Btn_CalMult.Location = new System.Drawing.Point(202, 100);
+            _Btn_CalMult.Size = new System.Drawing.Size(60, 40);
+            _Btn_CalMult.Text = "*";
             _Btn_CalMult.Click += cmdBtn_Click;
 
             _Btn_CalPlus.Name = "_Btn_CalPlus";
+            _Btn_CalPlus.Location = new System.Drawing.Point(202, 188);
+            _Btn_CalPlus.Size = new System.Drawing.Size(60, 40);
+            _Btn_CalPlus.Text = "+";
             _Btn_CalPlus.Click += cmdBtn_Click;
 
             _Btn_CalMoins.Name = "_Btn_CalMoins";
+            _Btn_CalMoins.Location = new System.Drawing.Point(202, 144);
+            _Btn_CalMoins.Size = new System.Drawing.Size(60, 40);
+            _Btn_CalMoins.Text = "-";
             _Btn_CalMoins.Click += cmdBtn_Click;
 
             _Btn_CalEff.Name = "_Btn_CalEff";
+            _Btn_CalEff.Location = new System.Drawing.Point(202, 232);
+            _Btn_CalEff.Size = new System.Drawing.Size(60, 40);
+            _Btn_CalEff.Text = "Eff";
             _Btn_CalEff.Click += cmdBtn_Click;
             _Btn_CalEff.Click += _Btn_CalEff_Click;
 
             _Btn_CalVirgule.Name = "_Btn_CalVirgule";
+            _Btn_CalVirgule.Location = new System.Drawing.Point(74, 276);
+            _Btn_CalVirgule.Size = new System.Drawing.Size(60, 40);
+            _Btn_CalVirgule.Text = ",";
             _Btn_CalVirgule.Click += cmdBtn_Click;
 
             _Btn_Cal0.Name = "_Btn_Cal0";
+            _Btn_Cal0.Location = new System.Drawing.Point(10, 276);
+            _Btn_Cal0.Size = new System.Drawing.Size(60, 40);
             _Btn_Cal0.Text = "0";
             _Btn_Cal0.Click += cmdBtn_Click;
 
             _Btn_Cal3.Name = "_Btn_Cal3";
+            _Btn_Cal3.Location = new System.Drawing.Point(138, 232);
+            _Btn_Cal3.Size = new System.Drawing.Size(60, 40);
             _Btn_Cal3.Text = "3";
             _Btn_Cal3.Click += cmdBtn_Click;
 
             _Btn_Cal6.Name = "_Btn_Cal6";
+            _Btn_Cal6.Location = new System.Drawing.Point(138, 188);
+            _Btn_Cal6.Size = new System.Drawing.Size(60, 40);
             _Btn_Cal6.Text = "6";
             _Btn_Cal6.Click += cmdBtn_Click;
 
             _Btn_Cal9.Name = "_Btn_Cal9";
+            _Btn_Cal9.Location = new System.Drawing.Point(138, 144);
+            _Btn_Cal9.Size = new System.Drawing.Size(60, 40);
             _Btn_Cal9.Text = "9";
             _Btn_Cal9.Click += cmdBtn_Click;
 
             _Btn_Cal2.Name = "_Btn_Cal2";
+            _Btn_Cal2.Location = new System.Drawing.Point(74, 232);
+            _Btn_Cal2.Size = new System.Drawing.Size(60, 40);
             _Btn_Cal2.Text = "2";
             _Btn_Cal2.Click += cmdBtn_Click;
 
             _Btn_Cal5.Name = "_Btn_Cal5";
+            _Btn_Cal5.Location = new System.Drawing.Point(74, 188);
+            _Btn_Cal5.Size = new System.Drawing.Size(60, 40);
             _Btn_Cal5.Text = "5";
             _Btn_Cal5.Click += cmdBtn_Click;
 
             _Btn_Cal1.Name = "_Btn_Cal1";
+            _Btn_Cal1.Location = new System.Drawing.Point(10, 232);
+            _Btn_Cal1.Size = new System.Drawing.Size(60, 40);
             _Btn_Cal1.Text = "1";
             _Btn_Cal1.Click += cmdBtn_Click;
 
             _Btn_Cal4.Name = "_Btn_Cal4";
+            _Btn_Cal4.Location = new System.Drawing.Point(10, 188);
+            _Btn_Cal4.Size = new System.Drawing.Size(60, 40);
             _Btn_Cal4.Text = "4";
             _Btn_Cal4.Click += cmdBtn_Click;
 
             _Btn_Cal8.Name = "_Btn_Cal8";
+            _Btn_Cal8.Location = new System.Drawing.Point(74, 144);
+            _Btn_Cal8.Size = new System.Drawing.Size(60, 40);
             _Btn_Cal8.Text = "8";
             _Btn_Cal8.Click += cmdBtn_Click;
 
             _Btn_Cal7.Name = "_Btn_Cal7";
+            _Btn_Cal7.Location = new System.Drawing.Point(10, 144);
+            _Btn_Cal7.Size = new System.Drawing.Size(60, 40);
             _Btn_Cal7.Text = "7";
             _Btn_Cal7.Click += cmdBtn_Click;
 
             _Btn_CalSupp.Name = "_Btn_CalSupp";
+            _Btn_CalSupp.Location = new System.Drawing.Point(138, 276);
+            _Btn_CalSupp.Size = new System.Drawing.Size(60, 40);
+            _Btn_CalSupp.Text = "C";
             _Btn_CalSupp.Click += cmdBtn_Click;
 
             Txt_Longueur.Name = "Txt_Longueur";
+            Txt_Longueur.Location = new System.Drawing.Point(10, 28);
+            Txt_Longueur.Size = new System.Drawing.Size(150, 20);
             Txt_Longueur.KeyDown += Valider;
             Txt_Longueur.KeyUp += Txt_Longueur_KeyUp;
 
             Lbl_Saisie_Longueur.Name = "Lbl_Saisie_Longueur";
+            Lbl_Saisie_Longueur.Location = new System.Drawing.Point(10, 10);
+            Lbl_Saisie_Longueur.Size = new System.Drawing.Size(250, 13);
 
             Txt_inches.Name = "Txt_inches";
+            Txt_inches.Location = new System.Drawing.Point(10, 54);
+            Txt_inches.Size = new System.Drawing.Size(150, 20);
 
             Label_inches.Name = "Label_inches";
+            Label_inches.Location = new System.Drawing.Point(165, 57);
+            Label_inches.Size = new System.Drawing.Size(60, 13);
 
             Label_ft.Name = "Label_ft";
+            Label_ft.Location = new System.Drawing.Point(165, 31);
+            Label_ft.Size = new System.Drawing.Size(30, 13);
 
             Controls.Add(Btn_Saisie_Stop);
             Controls.Add(Btn_Saisie_CalculerEnvoyer);
@@ -222,6 +289,7 @@ namespace Torlavo.lib.Carrez
             Controls.Add(Label_inches);
             Controls.Add(Label_ft);
 
+            ClientSize = new System.Drawing.Size(272, 364);
             Name = "FrameCarrez_Saisie";
             Load += OnLoadFramePrint;
             FormClosing += Frame_FormClosing;
