@@ -419,10 +419,10 @@ namespace Torlavo.lib.Carrez
 
                         break;
                     }
-                // Delete performs a click on the 3 button, not on the correction button.
+                // Delete performs a click on the erase button.
                 case System.Windows.Forms.Keys.Delete:
                     {
-                        _Btn_Cal3.PerformClick();
+                        _Btn_CalEff.PerformClick();
 
                         break;
                     }
