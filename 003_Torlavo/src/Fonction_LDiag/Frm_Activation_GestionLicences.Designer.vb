@@ -26,8 +26,8 @@ Partial Class Frm_Activation_GestionLicences
         Me.Btn_Actualiser = New VIBlend.WinForms.Controls.vButton With {.Name = "Btn_Actualiser", .Text = "Actualiser", .Location = New Point(204, 272), .Size = New Size(90, 28)}
         Me.Btn_Espace_mon_compte = New VIBlend.WinForms.Controls.vButton With {.Name = "Btn_Espace_mon_compte", .Text = "Mon compte", .Location = New Point(300, 272), .Size = New Size(100, 28)}
         Me.BtnNettoyerActivationsPrecedentes = New VIBlend.WinForms.Controls.vButton With {.Name = "BtnNettoyerActivationsPrecedentes", .Text = "Nettoyer", .Location = New Point(406, 272), .Size = New Size(90, 28)}
-        Me.Controls.AddRange(New Control() {Me.DTGV_Gestion_Licences, Me.Btn_Gestion_FlecheHaut_Bas, Me.Btn_Ajouter_Licence, Me.Btn_Valider, Me.Btn_Actualiser, Me.Btn_Espace_mon_compte, Me.BtnNettoyerActivationsPrecedentes})
         Me.ClientSize = New Size(720, 310)
+        Me.Controls.AddRange(New Control() {Me.DTGV_Gestion_Licences, Me.Btn_Gestion_FlecheHaut_Bas, Me.Btn_Ajouter_Licence, Me.Btn_Valider, Me.Btn_Actualiser, Me.Btn_Espace_mon_compte, Me.BtnNettoyerActivationsPrecedentes})
         Me.Name = "Frm_GestionLicences"
         Me.Text = "Gestion des licences"
     End Sub

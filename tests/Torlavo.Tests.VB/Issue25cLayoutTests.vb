@@ -1,0 +1,39 @@
+Imports Torlavo.Fonction_LDiag
+Imports Torlavo.Param
+
+''' <summary>
+''' Issue 25: the licences' window shows each of its controls in the window, apart from the
+''' others, where it can be clicked (over a fresh settings folder).
+''' </summary>
+Public Class Issue25cLayoutTests
+    Implements IDisposable
+
+    Private ReadOnly dossier As String = Path.Combine(Path.GetTempPath(), "issue25c_" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Mdl_Parametres.Repertoire_Parametres = Path.Combine(dossier, "Parametres")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Directory.Exists(dossier) Then Directory.Delete(dossier, True)
+    End Sub
+
+    Private Shared Sub Chacun_a_sa_place(ByVal fenetre As Form)
+        Dim controles As List(Of Control) = fenetre.Controls.Cast(Of Control)().ToList()
+        For Each c As Control In controles
+            Assert.True(fenetre.ClientRectangle.Contains(c.Bounds), c.Name)
+            Assert.DoesNotContain(controles, Function(autre) autre IsNot c AndAlso autre.Bounds.IntersectsWith(c.Bounds))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub La_fenetre_des_licences_montre_ses_boutons_hors_de_la_grille()
+        Using principale As New Form
+            principale.Show()
+            Lancer_GestionLicences(principale)
+            Dim licences As Frm_Activation_GestionLicences = Application.OpenForms.OfType(Of Frm_Activation_GestionLicences)().Single()
+            Chacun_a_sa_place(licences)
+            licences.Close()
+        End Using
+    End Sub
+End Class
