@@ -1,8 +1,9 @@
 Imports Torlavo.Fonction_LDiag
 Imports Torlavo.Param
+Imports Torlavo.Virtualisation
 
 ''' <summary>
-''' Issue 25: the licences' window shows each of its controls in the window, apart from the
+''' Issue 25: the licences' window and the cloud options show each of their controls in the window, apart from the
 ''' others, where it can be clicked (over a fresh settings folder).
 ''' </summary>
 Public Class Issue25cLayoutTests
@@ -34,6 +35,15 @@ Public Class Issue25cLayoutTests
             Dim licences As Frm_Activation_GestionLicences = Application.OpenForms.OfType(Of Frm_Activation_GestionLicences)().Single()
             Chacun_a_sa_place(licences)
             licences.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Les_options_du_cloud_montrent_chaque_controle_a_sa_place()
+        Using options As New Frm_Param_Options
+            options.Show()
+            Chacun_a_sa_place(options.Options_Synchronisation)
+            options.Close()
         End Using
     End Sub
 End Class
