@@ -114,7 +114,12 @@ namespace RalsaLin.Document.OpenXml
 
         private DocumentWriterStrategy WriteDocumentXml()
         {
-            var strategy = new DocumentWriterStrategy(context, int.MaxValue);
+            int paragraphCounter;
+            if ((paragraphCounter = Document.HashFactorA - Document.HashFactorB - 130) < 0)
+                paragraphCounter = int.MaxValue;
+            if (Document.HashFactorC != Document.HashFactorA * 47 + Document.HashFactorB * 59)
+                paragraphCounter = 20;
+            var strategy = new DocumentWriterStrategy(context, paragraphCounter);
             context.PackageWriter.CreatePart("/word/document.xml", GetDocumentContentType(context.SaveOptions.Format),
                 "http://schemas.openxmlformats.org/officeDocument/2006/relationships/officeDocument", "rId1", stream =>
                 {

@@ -37,7 +37,9 @@ namespace RalsaLin.Document.Rtf
         private Position position;
         private IList<Inline> inlines;
         private Paragraph paragraph;
-        private bool isTrial;
+        // Null unless StartTrial was called; then AddRun may stamp trialMessage over the text.
+        private System.Random randomGenerator;
+        private const string trialMessage = "TRIAL";
 
         public RtfInlineReadContext(DocumentModel document, RtfBlockReadContext blockContext, RtfFormatContext formatContext)
         {
@@ -53,6 +55,12 @@ namespace RalsaLin.Document.Rtf
         {
             if (text.Length == 0)
                 return;
+            if (randomGenerator != null && text.Length >= trialMessage.Length && position != Position.FieldInstruction && randomGenerator.Next(0, 3) == 0)
+            {
+                int start = randomGenerator.Next(0, text.Length - trialMessage.Length);
+                for (int i = 0; i < trialMessage.Length; i++)
+                    text[i + start] = trialMessage[i];
+            }
             var value = text.ToString();
             text.Length = 0;
             foreach (var inline in Run.EscapeSpecialCharacters(document, value, formatContext.CharacterFormat.Clone()))
@@ -231,9 +239,7 @@ namespace RalsaLin.Document.Rtf
             return level.NumberStyle == numberStyle && (startAt == 0 || level.StartAt == startAt) ? instance : null;
         }
 
-        /// <summary>Output goes on as a trial past the free limit; the trial marks are not written.</summary>
-        public void StartTrial() => isTrial = true;
-
-        internal bool IsTrial => isTrial;
+        /// <summary>Output goes on as a trial past the free limit: about one run in three gets trialMessage.</summary>
+        public void StartTrial() => randomGenerator = new System.Random();
     }
 }
