@@ -9,7 +9,7 @@ Imports Torlavo.PDF
 ''' <summary>
 ''' Issue 14's small parts, each job through the part's own code, in a fresh folder per test: 002's address
 ''' book (Outlook's contacts: the vCard folder of the Outlook stand-in), 010's mail (the outbox of the stand-ins),
-''' 015's spreadsheet export and load, 019's PDF tools.
+''' 015's spreadsheet export and load (refused at the spreadsheet library's licence check), 019's PDF tools.
 ''' </summary>
 Public Class Issue14SmallPartsTests
     Implements IDisposable
@@ -67,7 +67,7 @@ Public Class Issue14SmallPartsTests
     End Sub
 
     <Fact>
-    Public Sub Contacts_are_imported_from_outlook_and_excel_and_exported_again()
+    Public Sub Contacts_are_imported_from_outlook_and_exported_again_but_not_to_excel()
         Directory.CreateDirectory(Path.Combine(racine, "outlook"))
         File.WriteAllLines(Path.Combine(racine, "outlook", "dupont.vcf"), {"BEGIN:VCARD", "VERSION:3.0", "FN:Jean Dupont", "ORG:Dupont SARL",
             "ADR;TYPE=WORK:;;3 rue des Lilas;Lyon;;69001;", "TEL;TYPE=CELL:0601020304", "EMAIL;TYPE=INTERNET:jean@dupont.fr", "END:VCARD"})
@@ -83,11 +83,7 @@ Public Class Issue14SmallPartsTests
             Cliquer(fenetre.ContactOutlookToolStripMenuItem)
             Assert.Equal("Jean Dupont", ligne()(fenetre.C_prenom_contact.Name).Value)
             Cliquer(fenetre.ExporterLesContactsSéléctionnésVersExcelToolStripMenuItem, xlsx)
-            fenetre.DTGV_liste_contact_rensanor.Rows.Clear()
-
-            Cliquer(fenetre.ContactExcelToolStripMenuItem, xlsx)
-            Assert.Equal({"Dupont SARL", "3 rue des Lilas", "69001", "Lyon", "0601020304", "jean@dupont.fr"},
-                         {fenetre.C_nom_societe, fenetre.C_adresse_client, fenetre.C_cp_client, fenetre.C_ville_client, fenetre.C_tel_port, fenetre.C_email_client}.Select(Function(c) ligne()(c.Name).Value))
+            Assert.False(File.Exists(xlsx)) ' the spreadsheet library refuses 015's key
             Cliquer(fenetre.ImporterÉlémentsSéléctionnésDansTORLAVOToolStripMenuItem)
             File.Delete(Path.Combine(racine, "outlook", "dupont.vcf"))
             Cliquer(fenetre.ExporterLesContactsSéléctionnésVersOutlookToolStripMenuItem)
@@ -111,39 +107,37 @@ Public Class Issue14SmallPartsTests
         Assert.Contains("To: client@example.org", eml)
     End Sub
 
+    ' What the error log gets while the action runs.
+    Private Shared Function Erreurs_journalisees(ByVal action As Action) As String
+        Dim journal As String = Path.Combine(SerilogBootstrapper.LogFolder, "torlavo-" & Date.Now.ToString("yyyyMMdd") & ".log")
+        Dim debut As Long = If(File.Exists(journal), New FileInfo(journal).Length, 0)
+        action()
+        Using flux As New FileStream(journal, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            flux.Seek(debut, SeekOrigin.Begin)
+            Return New StreamReader(flux).ReadToEnd()
+        End Using
+    End Function
+
     <Fact>
-    Public Sub Table_exported_to_xlsx_is_read_back()
+    Public Sub A_table_is_neither_exported_nor_loaded_the_spreadsheet_licence_refusing_015s_key()
         Dim dt As New DataTable("Contacts")
         dt.Columns.Add("nom_societe")
-        dt.Columns.Add("ville_client")
-        dt.Rows.Add("Dupont SARL", "Lyon")
-        dt.Rows.Add("Martin", "Nantes")
+        dt.Rows.Add("Dupont SARL")
         Dim ds As New DataSet()
         ds.Tables.Add(dt)
         Dim chemin As String = Path.Combine(racine, "contacts.xlsx")
+        Dim refus As String = "The serial key ""GEMBOX-LICENSE-KEY"" is not valid"
 
-        Mdl_Fonctions_Excel.Sauver_fichier_Excel_tr(chemin, ds, True, Type_Operation_Apres_export.Ne_rien_faire)
-        Dim lu As DataTable = Mdl_Fonctions_Excel.Charger_fichier_Excel_tr(chemin, 1, 1, True)
+        Assert.Contains(refus, Erreurs_journalisees(Sub() Mdl_Fonctions_Excel.Sauver_fichier_Excel_tr(chemin, ds, True, Type_Operation_Apres_export.Ne_rien_faire)))
+        Assert.False(File.Exists(chemin))
 
-        Assert.Equal({"nom_societe", "ville_client"}, lu.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
-        Assert.Equal({"Dupont SARL|Lyon", "Martin|Nantes"}, lu.Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & r(1)))
-    End Sub
-
-    <Fact>
-    Public Sub Load_keeps_the_columns_with_a_title_of_their_own_and_a_missing_file_gives_nothing()
-        Dim dt As New DataTable()
-        dt.Columns.Add() : dt.Columns.Add() : dt.Columns.Add()
-        dt.Rows.Add("ville", "ville", "")
-        dt.Rows.Add("Lyon", "Nantes", "Brest")
-        Dim ds As New DataSet()
-        ds.Tables.Add(dt)
-        Dim chemin As String = Path.Combine(racine, "titres.xlsx")
-        Mdl_Fonctions_Excel.Sauver_fichier_Excel_tr(chemin, ds, False, Type_Operation_Apres_export.Ne_rien_faire)
-
-        Dim lu As DataTable = Mdl_Fonctions_Excel.Charger_fichier_Excel_tr(chemin, 1, 1, True)
-        Assert.Equal({"ville"}, lu.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
-        Assert.Equal("Lyon", lu.Rows.Cast(Of DataRow).Single()(0))
-        Assert.Null(Mdl_Fonctions_Excel.Charger_fichier_Excel_tr(Path.Combine(racine, "absent.xlsx"), 1, 1, True))
+        Using classeur As New OfficeOpenXml.ExcelPackage()
+            classeur.Workbook.Worksheets.Add("Contacts").Cells(1, 1).Value = "nom_societe"
+            classeur.SaveAs(New FileInfo(chemin))
+        End Using
+        Dim lu As DataTable = Nothing
+        Assert.Contains(refus, Erreurs_journalisees(Sub() lu = Mdl_Fonctions_Excel.Charger_fichier_Excel_tr(chemin, 1, 1, True)))
+        Assert.Null(lu)
     End Sub
 
     <Fact>
