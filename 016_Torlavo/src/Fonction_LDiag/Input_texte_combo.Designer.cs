@@ -104,6 +104,17 @@ namespace Torlavo.Fonction_LDiag
             Btn_Annuler = new Button();
             Timer1 = new Timer(components);
             SuspendLayout();
+            Label1.Location = new System.Drawing.Point(12, 11);
+            Label1.Size = new System.Drawing.Size(546, 58);
+            ComboBox1.Location = new System.Drawing.Point(12, 75);
+            ComboBox1.Size = new System.Drawing.Size(546, 21);
+            Btn_Annuler.Location = new System.Drawing.Point(12, 124);
+            Btn_Annuler.Size = new System.Drawing.Size(170, 34);
+            Btn_Annuler.Text = "Annuler";
+            Btn_Valider.Location = new System.Drawing.Point(285, 124);
+            Btn_Valider.Size = new System.Drawing.Size(273, 34);
+            Btn_Valider.Text = "Valider";
+            ClientSize = new System.Drawing.Size(570, 170);
             Controls.Add(Label1);
             Controls.Add(ComboBox1);
             Controls.Add(Btn_Valider);

@@ -46,6 +46,17 @@ namespace Torlavo.Fonction_MiveZo
             Btn_Annuler.Name = "Btn_Annuler";
             MonthCalendar1.Name = "MonthCalendar1";
             Btn_supp.Name = "Btn_supp";
+            MonthCalendar1.Location = new System.Drawing.Point(12, 12);
+            Btn_supp.Location = new System.Drawing.Point(12, 190);
+            Btn_supp.Size = new System.Drawing.Size(75, 30);
+            Btn_supp.Text = "Supprimer";
+            Btn_Annuler.Location = new System.Drawing.Point(93, 190);
+            Btn_Annuler.Size = new System.Drawing.Size(75, 30);
+            Btn_Annuler.Text = "Annuler";
+            Btn_Valider.Location = new System.Drawing.Point(174, 190);
+            Btn_Valider.Size = new System.Drawing.Size(75, 30);
+            Btn_Valider.Text = "Valider";
+            ClientSize = new System.Drawing.Size(261, 232);
             Controls.Add(MonthCalendar1);
             Controls.Add(Btn_Valider);
             Controls.Add(Btn_Annuler);
