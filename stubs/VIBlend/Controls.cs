@@ -142,14 +142,9 @@ namespace VIBlend.WinForms.Controls
 
     public class vTabPage : TabPage
     {
-        public vTabPage()
-        {
-            SurfaceArea = new Panel { Dock = DockStyle.Fill };
-            Controls.Add(SurfaceArea);
-        }
-
-        /// <summary>The panel that holds the page's controls.</summary>
-        public Panel SurfaceArea { get; }
+        /// <summary>The panel that holds the page's controls: the page itself, so that a control shows and takes
+        /// clicks whether it is added to the page or to its SurfaceArea.</summary>
+        public Panel SurfaceArea => this;
 
         /// <summary>True makes this page the selected one of its tab control.</summary>
         public bool Active
