@@ -116,20 +116,43 @@ namespace Torlavo.mDPE
             this.SuspendLayout();
 
             this.Dtgv_CalculHSP.Columns.AddRange(new DataGridViewColumn[] { this.DtgvLocal, this.DtgvSurface, this.DtgvHSP, this.DtgvSupp });
+            this.Dtgv_CalculHSP.Location = new System.Drawing.Point(12, 12);
             this.Dtgv_CalculHSP.Name = "Dtgv_CalculHSP";
+            this.Dtgv_CalculHSP.Size = new System.Drawing.Size(460, 200);
             this.DtgvLocal.Name = "DtgvLocal";
             this.DtgvSurface.Name = "DtgvSurface";
             this.DtgvHSP.Name = "DtgvHSP";
             this.DtgvSupp.Name = "DtgvSupp";
+            this.Btn_selectionner.Location = new System.Drawing.Point(354, 284);
             this.Btn_selectionner.Name = "Btn_selectionner";
+            this.Btn_selectionner.Size = new System.Drawing.Size(100, 24);
+            this.Btn_selectionner.Text = "Sélectionner";
+            this.Label1.Location = new System.Drawing.Point(54, 254);
             this.Label1.Name = "Label1";
+            this.Label1.Size = new System.Drawing.Size(100, 20);
+            this.Label2.Location = new System.Drawing.Point(154, 254);
             this.Label2.Name = "Label2";
+            this.Label2.Size = new System.Drawing.Size(100, 20);
+            this.Lbl_total_pondere_HSP.Location = new System.Drawing.Point(254, 254);
             this.Lbl_total_pondere_HSP.Name = "Lbl_total_pondere_HSP";
+            this.Lbl_total_pondere_HSP.Size = new System.Drawing.Size(100, 20);
+            this.Txt_Surface.Location = new System.Drawing.Point(154, 220);
             this.Txt_Surface.Name = "Txt_Surface";
+            this.Txt_Surface.Size = new System.Drawing.Size(100, 20);
+            this.Txt_HSP.Location = new System.Drawing.Point(254, 220);
             this.Txt_HSP.Name = "Txt_HSP";
+            this.Txt_HSP.Size = new System.Drawing.Size(100, 20);
+            this.Btn_Ajouter.Location = new System.Drawing.Point(354, 218);
             this.Btn_Ajouter.Name = "Btn_Ajouter";
+            this.Btn_Ajouter.Size = new System.Drawing.Size(100, 24);
+            this.Btn_Ajouter.Text = "Ajouter";
+            this.Btn_import_Carrez.Location = new System.Drawing.Point(54, 284);
             this.Btn_import_Carrez.Name = "Btn_import_Carrez";
+            this.Btn_import_Carrez.Size = new System.Drawing.Size(200, 24);
+            this.Btn_import_Carrez.Text = "Import Carrez";
+            this.Txt_Local.Location = new System.Drawing.Point(54, 220);
             this.Txt_Local.Name = "Txt_Local";
+            this.Txt_Local.Size = new System.Drawing.Size(100, 20);
 
             this.Controls.Add(this.Dtgv_CalculHSP);
             this.Controls.Add(this.Btn_selectionner);
@@ -141,6 +164,7 @@ namespace Torlavo.mDPE
             this.Controls.Add(this.Btn_Ajouter);
             this.Controls.Add(this.Btn_import_Carrez);
             this.Controls.Add(this.Txt_Local);
+            this.ClientSize = new System.Drawing.Size(484, 320);
             this.Name = "Frame00CalculHSP";
 
             ((ISupportInitialize)this.Dtgv_CalculHSP).EndInit();

@@ -51,7 +51,7 @@ namespace Torlavo.mDPE
             _btn_lier_photo = new VIBlend.WinForms.Controls.vButton { Name = "btn_lier_photo", Text = "Lier une photo", Location = new System.Drawing.Point(380, 268), Size = new System.Drawing.Size(120, 25) };
             _PictureBox1 = new System.Windows.Forms.PictureBox { Name = "PictureBox1", Location = new System.Drawing.Point(520, 140), Size = new System.Drawing.Size(200, 150) };
             _TextBox1 = new System.Windows.Forms.TextBox { Name = "TextBox1", ReadOnly = true, Location = new System.Drawing.Point(10, 460), Size = new System.Drawing.Size(40, 20) };
-            _TextBox2 = new System.Windows.Forms.TextBox { Name = "TextBox2", Visible = false };
+            _TextBox2 = new System.Windows.Forms.TextBox { Name = "TextBox2", Location = new System.Drawing.Point(10, 300), Size = new System.Drawing.Size(360, 20) };
             _Btn_importation_Lineaire_murs = new VIBlend.WinForms.Controls.vButton { Name = "Btn_importation_Lineaire_murs", Text = "Linéaires des murs", Location = new System.Drawing.Point(60, 458), Size = new System.Drawing.Size(140, 25) };
             _Btnvalider = new VIBlend.WinForms.Controls.vButton { Name = "Btnvalider", Text = "Valider", Location = new System.Drawing.Point(350, 445), Size = new System.Drawing.Size(100, 30) };
             SuspendLayout();
