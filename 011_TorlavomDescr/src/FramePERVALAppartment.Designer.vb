@@ -17,183 +17,188 @@ Partial Class FramePERVALAppartment
     'Ne la modifiez pas à l'aide de l'éditeur de code.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        ' The plainest designer code: each control that the form declares, created and named.
-        Me.GroupBox6 = New System.Windows.Forms.GroupBox() With {.Name = "GroupBox6"}
-        Me.Chk_PERVAL_A_Mutation_viager_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_viager_non"}
-        Me.Chk_PERVAL_A_Mutation_location_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_location_non"}
-        Me.Chk_PERVAL_A_Mutation_ResidenceSecond_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_ResidenceSecond_non"}
-        Me.Chk_PERVAL_A_Mutation_ResidencePrinc_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_ResidencePrinc_non"}
-        Me.Label38 = New System.Windows.Forms.Label() With {.Name = "Label38"}
-        Me.Chk_PERVAL_A_Mutation_PremiereVente_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_PremiereVente_non"}
-        Me.Label37 = New System.Windows.Forms.Label() With {.Name = "Label37"}
-        Me.Label36 = New System.Windows.Forms.Label() With {.Name = "Label36"}
-        Me.Label35 = New System.Windows.Forms.Label() With {.Name = "Label35"}
-        Me.Chk_PERVAL_A_Mutation_viager_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_viager_oui"}
-        Me.Label34 = New System.Windows.Forms.Label() With {.Name = "Label34"}
-        Me.Chk_PERVAL_A_Mutation_location_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_location_oui"}
-        Me.Chk_PERVAL_A_Mutation_ResidenceSecond_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_ResidenceSecond_oui"}
-        Me.Chk_PERVAL_A_Mutation_ResidencePrinc_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_ResidencePrinc_oui"}
-        Me.Chk_PERVAL_A_Mutation_PremiereVente_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_PremiereVente_oui"}
-        Me.GroupBox5 = New System.Windows.Forms.GroupBox() With {.Name = "GroupBox5"}
-        Me.Chk_PERVAL_A_Construction_vetuste = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Construction_vetuste"}
-        Me.Chk_PERVAL_A_Construction_moyen = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Construction_moyen"}
-        Me.Label30 = New System.Windows.Forms.Label() With {.Name = "Label30"}
-        Me.Label29 = New System.Windows.Forms.Label() With {.Name = "Label29"}
-        Me.Chk_PERVAL_A_achevement_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_achevement_non"}
-        Me.Txt_PERVAL_A_label_autre = New System.Windows.Forms.TextBox() With {.Name = "Txt_PERVAL_A_label_autre"}
-        Me.Chk_PERVAL_A_VenteEtatFuture_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_VenteEtatFuture_non"}
-        Me.Label28 = New System.Windows.Forms.Label() With {.Name = "Label28"}
-        Me.Chk_PERVAL_A_Construction_bon = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Construction_bon"}
-        Me.Chk_PERVAL_A_Vitrage_simple = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Vitrage_simple"}
-        Me.Chk_PERVAL_A_achevement_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_achevement_oui"}
-        Me.Chk_PERVAL_A_Vitrage_double = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Vitrage_double"}
-        Me.Chk_PERVAL_A_VenteEtatFuture_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_VenteEtatFuture_oui"}
-        Me.Chk_PERVAL_A_annee_avant_1850 = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_annee_avant_1850"}
-        Me.Chk_PERVAL_A_Materiaux_beton = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Materiaux_beton"}
-        Me.Chk_PERVAL_A_Vitrage_survitrage = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Vitrage_survitrage"}
-        Me.Chk_PERVAL_A_annee_1914 = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_annee_1914"}
-        Me.Txt_PERVAL_A_annee_construction = New System.Windows.Forms.ComboBox() With {.Name = "Txt_PERVAL_A_annee_construction"}
-        Me.Chk_PERVAL_A_annee_1850 = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_annee_1850"}
-        Me.Chk_PERVAL_A_Materiaux_bois = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Materiaux_bois"}
-        Me.Chk_PERVAL_A_Materiaux_pierre = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Materiaux_pierre"}
-        Me.Chk_PERVAL_A_annee_2011 = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_annee_2011"}
-        Me.Chk_PERVAL_A_annee_1981 = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_annee_1981"}
-        Me.Chk_PERVAL_A_Vitrage_triple = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Vitrage_triple"}
-        Me.Chk_PERVAL_A_label_BBCneuf = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_label_BBCneuf"}
-        Me.Chk_PERVAL_A_Materiaux_terre = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Materiaux_terre"}
-        Me.Chk_PERVAL_A_annee_1948 = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_annee_1948"}
-        Me.Chk_PERVAL_A_Vitrage_autre = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Vitrage_autre"}
-        Me.Chk_PERVAL_A_label_autre = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_label_autre"}
-        Me.Chk_PERVAL_A_annee_1970 = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_annee_1970"}
-        Me.Chk_PERVAL_A_Materiaux_pierretaille = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Materiaux_pierretaille"}
-        Me.Chk_PERVAL_A_annee_1992 = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_annee_1992"}
-        Me.Chk_PERVAL_A_Materiaux_brique = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Materiaux_brique"}
-        Me.Chk_PERVAL_A_annee_2001 = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_annee_2001"}
-        Me.Chk_PERVAL_A_Materiaux_metal = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Materiaux_metal"}
-        Me.Label33 = New System.Windows.Forms.Label() With {.Name = "Label33"}
-        Me.Chk_PERVAL_A_Materiaux_autre = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Materiaux_autre"}
-        Me.Label31 = New System.Windows.Forms.Label() With {.Name = "Label31"}
-        Me.Label32 = New System.Windows.Forms.Label() With {.Name = "Label32"}
-        Me.GroupBox3 = New System.Windows.Forms.GroupBox() With {.Name = "GroupBox3"}
-        Me.Chk_PERVAL_A_Perfo_GES = New System.Windows.Forms.ComboBox() With {.Name = "Chk_PERVAL_A_Perfo_GES"}
-        Me.Chk_PERVAL_A_Perfo_DPE = New System.Windows.Forms.ComboBox() With {.Name = "Chk_PERVAL_A_Perfo_DPE"}
-        Me.Label26 = New System.Windows.Forms.Label() With {.Name = "Label26"}
-        Me.Label27 = New System.Windows.Forms.Label() With {.Name = "Label27"}
-        Me.Txt_PERVAL_A_EnergieR_Autre = New System.Windows.Forms.TextBox() With {.Name = "Txt_PERVAL_A_EnergieR_Autre"}
-        Me.Txt_PERVAL_A_EnergieP_autre = New System.Windows.Forms.TextBox() With {.Name = "Txt_PERVAL_A_EnergieP_autre"}
-        Me.Chk_PERVAL_A_Usage_hab = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Usage_hab"}
-        Me.Label25 = New System.Windows.Forms.Label() With {.Name = "Label25"}
-        Me.Label24 = New System.Windows.Forms.Label() With {.Name = "Label24"}
-        Me.Label23 = New System.Windows.Forms.Label() With {.Name = "Label23"}
-        Me.Label21 = New System.Windows.Forms.Label() With {.Name = "Label21"}
-        Me.Label7 = New System.Windows.Forms.Label() With {.Name = "Label7"}
-        Me.Chk_PERVAL_A_Usage_pro = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Usage_pro"}
-        Me.Chk_PERVAL_A_Usage_mixte = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Usage_mixte"}
-        Me.Chk_PERVAL_A_Occupation_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Occupation_non"}
-        Me.Chk_PERVAL_A_Occupation_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Occupation_oui"}
-        Me.Label22 = New System.Windows.Forms.Label() With {.Name = "Label22"}
-        Me.Chk_PERVAL_A_EnergieR_PAC = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieR_PAC"}
-        Me.Chk_PERVAL_A_EnergieP_elec = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieP_elec"}
-        Me.Chk_PERVAL_A_EnergieR_panneau = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieR_panneau"}
-        Me.Chk_PERVAL_A_EnergieR_ChauffeEau = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieR_ChauffeEau"}
-        Me.Chk_PERVAL_A_EnergieP_fioul = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieP_fioul"}
-        Me.Chk_PERVAL_A_EnergieR_Hydro = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieR_Hydro"}
-        Me.Chk_PERVAL_A_EnergieP_gaz = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieP_gaz"}
-        Me.Chk_PERVAL_A_EnergieR_Autre = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieR_Autre"}
-        Me.Chk_PERVAL_A_EnergieP_charbon = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieP_charbon"}
-        Me.Chk_PERVAL_A_EnergieR_Biomasse = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieR_Biomasse"}
-        Me.Chk_PERVAL_A_EnergieP_autre = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieP_autre"}
-        Me.Chk_PERVAL_A_EnergieR_Eolien = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieR_Eolien"}
-        Me.Chk_PERVAL_A_EnergieP_bois = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieP_bois"}
-        Me.Chk_PERVAL_A_EnergieP_reseau = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieP_reseau"}
-        Me.GroupBox2 = New System.Windows.Forms.GroupBox() With {.Name = "GroupBox2"}
-        Me.Txt_PERVAL_A_Observation = New System.Windows.Forms.TextBox() With {.Name = "Txt_PERVAL_A_Observation"}
-        Me.GroupBox1 = New System.Windows.Forms.GroupBox() With {.Name = "GroupBox1"}
-        Me.Chk_PERVAL_A_Type_Appartement = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_Appartement"}
-        Me.Chk_PERVAL_A_Type_Loft = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_Loft"}
-        Me.Txt_PERVAL_A_Nbre_ChambreService = New System.Windows.Forms.ComboBox() With {.Name = "Txt_PERVAL_A_Nbre_ChambreService"}
-        Me.Chk_PERVAL_A_composition_piscine = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_composition_piscine"}
-        Me.Chk_PERVAL_A_Type_Studio = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_Studio"}
-        Me.Chk_PERVAL_A_composition_loggia = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_composition_loggia"}
-        Me.Chk_PERVAL_A_composition_jardin = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_composition_jardin"}
-        Me.Txt_PERVAL_A_Nbre_SDB = New System.Windows.Forms.ComboBox() With {.Name = "Txt_PERVAL_A_Nbre_SDB"}
-        Me.Txt_PERVAL_A_Orientation = New System.Windows.Forms.ComboBox() With {.Name = "Txt_PERVAL_A_Orientation"}
-        Me.Txt_PERVAL_A_Nbre_Parking = New System.Windows.Forms.ComboBox() With {.Name = "Txt_PERVAL_A_Nbre_Parking"}
-        Me.Chk_PERVAL_A_composition_balcon = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_composition_balcon"}
-        Me.Txt_PERVAL_A_Nbre_Cave = New System.Windows.Forms.ComboBox() With {.Name = "Txt_PERVAL_A_Nbre_Cave"}
-        Me.Chk_PERVAL_A_Type_ChambreService = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_ChambreService"}
-        Me.Chk_PERVAL_A_composition_terrasse = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_composition_terrasse"}
-        Me.Label17 = New System.Windows.Forms.Label() With {.Name = "Label17"}
-        Me.Chk_PERVAL_A_composition_grnier = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_composition_grnier"}
-        Me.Chk_PERVAL_A_Type_Studette = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_Studette"}
-        Me.Txt_PERVAL_A_Nbre_WC = New System.Windows.Forms.ComboBox() With {.Name = "Txt_PERVAL_A_Nbre_WC"}
-        Me.Chk_PERVAL_A_composition_cellier = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_composition_cellier"}
-        Me.Label16 = New System.Windows.Forms.Label() With {.Name = "Label16"}
-        Me.Chk_PERVAL_A_composition_Ascenseur = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_composition_Ascenseur"}
-        Me.Chk_PERVAL_A_Type_LogeGardien = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_LogeGardien"}
-        Me.Label15 = New System.Windows.Forms.Label() With {.Name = "Label15"}
-        Me.Chk_PERVAL_A_Type_Duplex = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_Duplex"}
-        Me.Txt_PERVAL_A_Nbre_piece = New System.Windows.Forms.ComboBox() With {.Name = "Txt_PERVAL_A_Nbre_piece"}
-        Me.Chk_PERVAL_A_Type_GrenierAmenage = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_GrenierAmenage"}
-        Me.Label11 = New System.Windows.Forms.Label() With {.Name = "Label11"}
-        Me.Txt_PERVAL_A_Surf_carrez = New System.Windows.Forms.TextBox() With {.Name = "Txt_PERVAL_A_Surf_carrez"}
-        Me.Label14 = New System.Windows.Forms.Label() With {.Name = "Label14"}
-        Me.Chk_PERVAL_A_Type_Triplex = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_Triplex"}
-        Me.Chk_PERVAL_A_Type_AtelierArtiste = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_AtelierArtiste"}
-        Me.Label13 = New System.Windows.Forms.Label() With {.Name = "Label13"}
-        Me.Label1 = New System.Windows.Forms.Label() With {.Name = "Label1"}
-        Me.Label12 = New System.Windows.Forms.Label() With {.Name = "Label12"}
-        Me.Label20 = New System.Windows.Forms.Label() With {.Name = "Label20"}
-        Me.Label10 = New System.Windows.Forms.Label() With {.Name = "Label10"}
-        Me.Label4 = New System.Windows.Forms.Label() With {.Name = "Label4"}
-        Me.Label6 = New System.Windows.Forms.Label() With {.Name = "Label6"}
-        Me.Label5 = New System.Windows.Forms.Label() With {.Name = "Label5"}
-        Me.Label3 = New System.Windows.Forms.Label() With {.Name = "Label3"}
-        Me.Label2 = New System.Windows.Forms.Label() With {.Name = "Label2"}
-        Me.Label69 = New System.Windows.Forms.Label() With {.Name = "Label69"}
-        Me.Txt_Perval_A_Adresse_Ville = New System.Windows.Forms.TextBox() With {.Name = "Txt_Perval_A_Adresse_Ville"}
-        Me.Txt_Perval_A_Adresse_CP = New System.Windows.Forms.TextBox() With {.Name = "Txt_Perval_A_Adresse_CP"}
-        Me.Txt_Perval_A_Adresse_complementAdresse = New System.Windows.Forms.TextBox() With {.Name = "Txt_Perval_A_Adresse_complementAdresse"}
-        Me.Txt_Perval_A_Adresse_adresse = New System.Windows.Forms.TextBox() With {.Name = "Txt_Perval_A_Adresse_adresse"}
-        Me.Txt_Perval_A_Adresse_complement = New System.Windows.Forms.TextBox() With {.Name = "Txt_Perval_A_Adresse_complement"}
-        Me.Txt_Perval_A_Adresse_numero = New System.Windows.Forms.TextBox() With {.Name = "Txt_Perval_A_Adresse_numero"}
-        Me.Btn_PERVAL_A_Valider = New vButton() With {.Name = "Btn_PERVAL_A_Valider"}
-        Me.Btn_PERVAL_A_Recuperer = New vButton() With {.Name = "Btn_PERVAL_A_Recuperer"}
-        Me.Txt_PERVAL_A_Surf_Etage = New System.Windows.Forms.ComboBox() With {.Name = "Txt_PERVAL_A_Surf_Etage"}
-        Me.Label8 = New System.Windows.Forms.Label() With {.Name = "Label8"}
-        Me.Chk_PERVAL_A_ChauffageCo_Non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_ChauffageCo_Non"}
-        Me.Chk_PERVAL_A_ChauffageCo_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_ChauffageCo_oui"}
-        Me.Label9 = New System.Windows.Forms.Label() With {.Name = "Label9"}
-        Me.Btn_PERVAL_A_Imprimer = New vButton() With {.Name = "Btn_PERVAL_A_Imprimer"}
-        Me.Label39 = New System.Windows.Forms.Label() With {.Name = "Label39"}
-        Me.Chk_PERVAL_A_Label_Non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Label_Non"}
-        Me.Chk_PERVAL_A_Label_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Label_oui"}
+        ' The plainest designer code: each control that the form declares, created, named and placed (a group box holds the
+        ' controls declared after it, in a grid).
+        Me.GroupBox6 = New System.Windows.Forms.GroupBox() With {.Name = "GroupBox6", .Location = New System.Drawing.Point(8, 530), .Size = New System.Drawing.Size(996, 96)}
+        Me.Chk_PERVAL_A_Mutation_viager_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_viager_non", .Location = New System.Drawing.Point(148, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Mutation_location_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_location_non", .Location = New System.Drawing.Point(8, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Mutation_ResidenceSecond_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_ResidenceSecond_non", .Location = New System.Drawing.Point(848, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Mutation_ResidencePrinc_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_ResidencePrinc_non", .Location = New System.Drawing.Point(568, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label38 = New System.Windows.Forms.Label() With {.Name = "Label38", .Location = New System.Drawing.Point(8, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Mutation_PremiereVente_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_PremiereVente_non", .Location = New System.Drawing.Point(288, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label37 = New System.Windows.Forms.Label() With {.Name = "Label37", .Location = New System.Drawing.Point(848, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label36 = New System.Windows.Forms.Label() With {.Name = "Label36", .Location = New System.Drawing.Point(708, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label35 = New System.Windows.Forms.Label() With {.Name = "Label35", .Location = New System.Drawing.Point(568, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Mutation_viager_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_viager_oui", .Location = New System.Drawing.Point(288, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label34 = New System.Windows.Forms.Label() With {.Name = "Label34", .Location = New System.Drawing.Point(428, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Mutation_location_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_location_oui", .Location = New System.Drawing.Point(148, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Mutation_ResidenceSecond_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_ResidenceSecond_oui", .Location = New System.Drawing.Point(8, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Mutation_ResidencePrinc_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_ResidencePrinc_oui", .Location = New System.Drawing.Point(708, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Mutation_PremiereVente_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_PremiereVente_oui", .Location = New System.Drawing.Point(428, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.GroupBox5 = New System.Windows.Forms.GroupBox() With {.Name = "GroupBox5", .Location = New System.Drawing.Point(8, 206), .Size = New System.Drawing.Size(996, 168)}
+        Me.Chk_PERVAL_A_Construction_vetuste = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Construction_vetuste", .Location = New System.Drawing.Point(848, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Construction_moyen = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Construction_moyen", .Location = New System.Drawing.Point(708, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label30 = New System.Windows.Forms.Label() With {.Name = "Label30", .Location = New System.Drawing.Point(708, 114), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label29 = New System.Windows.Forms.Label() With {.Name = "Label29", .Location = New System.Drawing.Point(568, 114), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_achevement_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_achevement_non", .Location = New System.Drawing.Point(8, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Txt_PERVAL_A_label_autre = New System.Windows.Forms.TextBox() With {.Name = "Txt_PERVAL_A_label_autre", .Location = New System.Drawing.Point(428, 138), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_VenteEtatFuture_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_VenteEtatFuture_non", .Location = New System.Drawing.Point(428, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label28 = New System.Windows.Forms.Label() With {.Name = "Label28", .Location = New System.Drawing.Point(428, 114), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Construction_bon = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Construction_bon", .Location = New System.Drawing.Point(568, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Vitrage_simple = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Vitrage_simple", .Location = New System.Drawing.Point(8, 114), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_achevement_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_achevement_oui", .Location = New System.Drawing.Point(148, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Vitrage_double = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Vitrage_double", .Location = New System.Drawing.Point(848, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_VenteEtatFuture_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_VenteEtatFuture_oui", .Location = New System.Drawing.Point(568, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_annee_avant_1850 = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_annee_avant_1850", .Location = New System.Drawing.Point(428, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Materiaux_beton = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Materiaux_beton", .Location = New System.Drawing.Point(428, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Vitrage_survitrage = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Vitrage_survitrage", .Location = New System.Drawing.Point(148, 114), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_annee_1914 = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_annee_1914", .Location = New System.Drawing.Point(428, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Txt_PERVAL_A_annee_construction = New System.Windows.Forms.ComboBox() With {.Name = "Txt_PERVAL_A_annee_construction", .Location = New System.Drawing.Point(288, 138), .Size = New System.Drawing.Size(130, 21)}
+        Me.Chk_PERVAL_A_annee_1850 = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_annee_1850", .Location = New System.Drawing.Point(288, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Materiaux_bois = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Materiaux_bois", .Location = New System.Drawing.Point(568, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Materiaux_pierre = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Materiaux_pierre", .Location = New System.Drawing.Point(8, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_annee_2011 = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_annee_2011", .Location = New System.Drawing.Point(288, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_annee_1981 = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_annee_1981", .Location = New System.Drawing.Point(848, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Vitrage_triple = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Vitrage_triple", .Location = New System.Drawing.Point(288, 114), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_label_BBCneuf = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_label_BBCneuf", .Location = New System.Drawing.Point(148, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Materiaux_terre = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Materiaux_terre", .Location = New System.Drawing.Point(288, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_annee_1948 = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_annee_1948", .Location = New System.Drawing.Point(568, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Vitrage_autre = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Vitrage_autre", .Location = New System.Drawing.Point(708, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_label_autre = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_label_autre", .Location = New System.Drawing.Point(8, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_annee_1970 = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_annee_1970", .Location = New System.Drawing.Point(708, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Materiaux_pierretaille = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Materiaux_pierretaille", .Location = New System.Drawing.Point(148, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_annee_1992 = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_annee_1992", .Location = New System.Drawing.Point(8, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Materiaux_brique = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Materiaux_brique", .Location = New System.Drawing.Point(708, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_annee_2001 = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_annee_2001", .Location = New System.Drawing.Point(148, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Materiaux_metal = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Materiaux_metal", .Location = New System.Drawing.Point(848, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label33 = New System.Windows.Forms.Label() With {.Name = "Label33", .Location = New System.Drawing.Point(148, 138), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Materiaux_autre = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Materiaux_autre", .Location = New System.Drawing.Point(288, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label31 = New System.Windows.Forms.Label() With {.Name = "Label31", .Location = New System.Drawing.Point(848, 114), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label32 = New System.Windows.Forms.Label() With {.Name = "Label32", .Location = New System.Drawing.Point(8, 138), .Size = New System.Drawing.Size(130, 20)}
+        Me.GroupBox3 = New System.Windows.Forms.GroupBox() With {.Name = "GroupBox3", .Location = New System.Drawing.Point(8, 380), .Size = New System.Drawing.Size(996, 144)}
+        Me.Chk_PERVAL_A_Perfo_GES = New System.Windows.Forms.ComboBox() With {.Name = "Chk_PERVAL_A_Perfo_GES", .Location = New System.Drawing.Point(428, 66), .Size = New System.Drawing.Size(130, 21)}
+        Me.Chk_PERVAL_A_Perfo_DPE = New System.Windows.Forms.ComboBox() With {.Name = "Chk_PERVAL_A_Perfo_DPE", .Location = New System.Drawing.Point(288, 66), .Size = New System.Drawing.Size(130, 21)}
+        Me.Label26 = New System.Windows.Forms.Label() With {.Name = "Label26", .Location = New System.Drawing.Point(708, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label27 = New System.Windows.Forms.Label() With {.Name = "Label27", .Location = New System.Drawing.Point(848, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Txt_PERVAL_A_EnergieR_Autre = New System.Windows.Forms.TextBox() With {.Name = "Txt_PERVAL_A_EnergieR_Autre", .Location = New System.Drawing.Point(288, 114), .Size = New System.Drawing.Size(130, 20)}
+        Me.Txt_PERVAL_A_EnergieP_autre = New System.Windows.Forms.TextBox() With {.Name = "Txt_PERVAL_A_EnergieP_autre", .Location = New System.Drawing.Point(148, 114), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Usage_hab = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Usage_hab", .Location = New System.Drawing.Point(568, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label25 = New System.Windows.Forms.Label() With {.Name = "Label25", .Location = New System.Drawing.Point(568, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label24 = New System.Windows.Forms.Label() With {.Name = "Label24", .Location = New System.Drawing.Point(428, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label23 = New System.Windows.Forms.Label() With {.Name = "Label23", .Location = New System.Drawing.Point(288, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label21 = New System.Windows.Forms.Label() With {.Name = "Label21", .Location = New System.Drawing.Point(8, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label7 = New System.Windows.Forms.Label() With {.Name = "Label7", .Location = New System.Drawing.Point(8, 114), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Usage_pro = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Usage_pro", .Location = New System.Drawing.Point(848, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Usage_mixte = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Usage_mixte", .Location = New System.Drawing.Point(708, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Occupation_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Occupation_non", .Location = New System.Drawing.Point(8, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Occupation_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Occupation_oui", .Location = New System.Drawing.Point(148, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label22 = New System.Windows.Forms.Label() With {.Name = "Label22", .Location = New System.Drawing.Point(148, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_EnergieR_PAC = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieR_PAC", .Location = New System.Drawing.Point(708, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_EnergieP_elec = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieP_elec", .Location = New System.Drawing.Point(428, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_EnergieR_panneau = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieR_panneau", .Location = New System.Drawing.Point(848, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_EnergieR_ChauffeEau = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieR_ChauffeEau", .Location = New System.Drawing.Point(288, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_EnergieP_fioul = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieP_fioul", .Location = New System.Drawing.Point(568, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_EnergieR_Hydro = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieR_Hydro", .Location = New System.Drawing.Point(568, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_EnergieP_gaz = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieP_gaz", .Location = New System.Drawing.Point(708, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_EnergieR_Autre = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieR_Autre", .Location = New System.Drawing.Point(8, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_EnergieP_charbon = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieP_charbon", .Location = New System.Drawing.Point(288, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_EnergieR_Biomasse = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieR_Biomasse", .Location = New System.Drawing.Point(148, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_EnergieP_autre = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieP_autre", .Location = New System.Drawing.Point(8, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_EnergieR_Eolien = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieR_Eolien", .Location = New System.Drawing.Point(428, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_EnergieP_bois = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieP_bois", .Location = New System.Drawing.Point(148, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_EnergieP_reseau = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_EnergieP_reseau", .Location = New System.Drawing.Point(848, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.GroupBox2 = New System.Windows.Forms.GroupBox() With {.Name = "GroupBox2", .Location = New System.Drawing.Point(8, 632), .Size = New System.Drawing.Size(996, 84)}
+        Me.Txt_PERVAL_A_Observation = New System.Windows.Forms.TextBox() With {.Name = "Txt_PERVAL_A_Observation", .Multiline = True, .Location = New System.Drawing.Point(8, 18), .Size = New System.Drawing.Size(980, 56)}
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox() With {.Name = "GroupBox1", .Location = New System.Drawing.Point(8, 8), .Size = New System.Drawing.Size(996, 192)}
+        Me.Chk_PERVAL_A_Type_Appartement = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_Appartement", .Location = New System.Drawing.Point(148, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Type_Loft = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_Loft", .Location = New System.Drawing.Point(848, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Txt_PERVAL_A_Nbre_ChambreService = New System.Windows.Forms.ComboBox() With {.Name = "Txt_PERVAL_A_Nbre_ChambreService", .Location = New System.Drawing.Point(848, 138), .Size = New System.Drawing.Size(130, 21)}
+        Me.Chk_PERVAL_A_composition_piscine = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_composition_piscine", .Location = New System.Drawing.Point(848, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Type_Studio = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_Studio", .Location = New System.Drawing.Point(288, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_composition_loggia = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_composition_loggia", .Location = New System.Drawing.Point(708, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_composition_jardin = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_composition_jardin", .Location = New System.Drawing.Point(568, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Txt_PERVAL_A_Nbre_SDB = New System.Windows.Forms.ComboBox() With {.Name = "Txt_PERVAL_A_Nbre_SDB", .Location = New System.Drawing.Point(288, 162), .Size = New System.Drawing.Size(130, 21)}
+        Me.Txt_PERVAL_A_Orientation = New System.Windows.Forms.ComboBox() With {.Name = "Txt_PERVAL_A_Orientation", .Location = New System.Drawing.Point(568, 162), .Size = New System.Drawing.Size(130, 21)}
+        Me.Txt_PERVAL_A_Nbre_Parking = New System.Windows.Forms.ComboBox() With {.Name = "Txt_PERVAL_A_Nbre_Parking", .Location = New System.Drawing.Point(8, 162), .Size = New System.Drawing.Size(130, 21)}
+        Me.Chk_PERVAL_A_composition_balcon = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_composition_balcon", .Location = New System.Drawing.Point(148, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Txt_PERVAL_A_Nbre_Cave = New System.Windows.Forms.ComboBox() With {.Name = "Txt_PERVAL_A_Nbre_Cave", .Location = New System.Drawing.Point(708, 138), .Size = New System.Drawing.Size(130, 21)}
+        Me.Chk_PERVAL_A_Type_ChambreService = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_ChambreService", .Location = New System.Drawing.Point(428, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_composition_terrasse = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_composition_terrasse", .Location = New System.Drawing.Point(8, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label17 = New System.Windows.Forms.Label() With {.Name = "Label17", .Location = New System.Drawing.Point(708, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_composition_grnier = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_composition_grnier", .Location = New System.Drawing.Point(428, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Type_Studette = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_Studette", .Location = New System.Drawing.Point(148, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Txt_PERVAL_A_Nbre_WC = New System.Windows.Forms.ComboBox() With {.Name = "Txt_PERVAL_A_Nbre_WC", .Location = New System.Drawing.Point(428, 162), .Size = New System.Drawing.Size(130, 21)}
+        Me.Chk_PERVAL_A_composition_cellier = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_composition_cellier", .Location = New System.Drawing.Point(288, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label16 = New System.Windows.Forms.Label() With {.Name = "Label16", .Location = New System.Drawing.Point(568, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_composition_Ascenseur = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_composition_Ascenseur", .Location = New System.Drawing.Point(8, 18), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Type_LogeGardien = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_LogeGardien", .Location = New System.Drawing.Point(8, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label15 = New System.Windows.Forms.Label() With {.Name = "Label15", .Location = New System.Drawing.Point(428, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Type_Duplex = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_Duplex", .Location = New System.Drawing.Point(568, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Txt_PERVAL_A_Nbre_piece = New System.Windows.Forms.ComboBox() With {.Name = "Txt_PERVAL_A_Nbre_piece", .Location = New System.Drawing.Point(148, 162), .Size = New System.Drawing.Size(130, 21)}
+        Me.Chk_PERVAL_A_Type_GrenierAmenage = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_GrenierAmenage", .Location = New System.Drawing.Point(708, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label11 = New System.Windows.Forms.Label() With {.Name = "Label11", .Location = New System.Drawing.Point(848, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Txt_PERVAL_A_Surf_carrez = New System.Windows.Forms.TextBox() With {.Name = "Txt_PERVAL_A_Surf_carrez", .Location = New System.Drawing.Point(708, 162), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label14 = New System.Windows.Forms.Label() With {.Name = "Label14", .Location = New System.Drawing.Point(288, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Type_Triplex = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_Triplex", .Location = New System.Drawing.Point(428, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Type_AtelierArtiste = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Type_AtelierArtiste", .Location = New System.Drawing.Point(288, 42), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label13 = New System.Windows.Forms.Label() With {.Name = "Label13", .Location = New System.Drawing.Point(148, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label1 = New System.Windows.Forms.Label() With {.Name = "Label1", .Location = New System.Drawing.Point(568, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label12 = New System.Windows.Forms.Label() With {.Name = "Label12", .Location = New System.Drawing.Point(8, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label20 = New System.Windows.Forms.Label() With {.Name = "Label20", .Location = New System.Drawing.Point(8, 114), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label10 = New System.Windows.Forms.Label() With {.Name = "Label10", .Location = New System.Drawing.Point(708, 66), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label4 = New System.Windows.Forms.Label() With {.Name = "Label4", .Location = New System.Drawing.Point(288, 114), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label6 = New System.Windows.Forms.Label() With {.Name = "Label6", .Location = New System.Drawing.Point(568, 114), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label5 = New System.Windows.Forms.Label() With {.Name = "Label5", .Location = New System.Drawing.Point(428, 114), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label3 = New System.Windows.Forms.Label() With {.Name = "Label3", .Location = New System.Drawing.Point(148, 114), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label2 = New System.Windows.Forms.Label() With {.Name = "Label2", .Location = New System.Drawing.Point(848, 90), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label69 = New System.Windows.Forms.Label() With {.Name = "Label69", .Location = New System.Drawing.Point(708, 114), .Size = New System.Drawing.Size(130, 20)}
+        Me.Txt_Perval_A_Adresse_Ville = New System.Windows.Forms.TextBox() With {.Name = "Txt_Perval_A_Adresse_Ville", .Location = New System.Drawing.Point(568, 138), .Size = New System.Drawing.Size(130, 20)}
+        Me.Txt_Perval_A_Adresse_CP = New System.Windows.Forms.TextBox() With {.Name = "Txt_Perval_A_Adresse_CP", .Location = New System.Drawing.Point(288, 138), .Size = New System.Drawing.Size(130, 20)}
+        Me.Txt_Perval_A_Adresse_complementAdresse = New System.Windows.Forms.TextBox() With {.Name = "Txt_Perval_A_Adresse_complementAdresse", .Location = New System.Drawing.Point(148, 138), .Size = New System.Drawing.Size(130, 20)}
+        Me.Txt_Perval_A_Adresse_adresse = New System.Windows.Forms.TextBox() With {.Name = "Txt_Perval_A_Adresse_adresse", .Location = New System.Drawing.Point(848, 114), .Size = New System.Drawing.Size(130, 20)}
+        Me.Txt_Perval_A_Adresse_complement = New System.Windows.Forms.TextBox() With {.Name = "Txt_Perval_A_Adresse_complement", .Location = New System.Drawing.Point(8, 138), .Size = New System.Drawing.Size(130, 20)}
+        Me.Txt_Perval_A_Adresse_numero = New System.Windows.Forms.TextBox() With {.Name = "Txt_Perval_A_Adresse_numero", .Location = New System.Drawing.Point(428, 138), .Size = New System.Drawing.Size(130, 20)}
+        Me.Btn_PERVAL_A_Valider = New vButton() With {.Name = "Btn_PERVAL_A_Valider", .Text = "Valider", .Location = New System.Drawing.Point(296, 722), .Size = New System.Drawing.Size(130, 24)}
+        Me.Btn_PERVAL_A_Recuperer = New vButton() With {.Name = "Btn_PERVAL_A_Recuperer", .Text = "Récupérer", .Location = New System.Drawing.Point(156, 722), .Size = New System.Drawing.Size(130, 24)}
+        Me.Txt_PERVAL_A_Surf_Etage = New System.Windows.Forms.ComboBox() With {.Name = "Txt_PERVAL_A_Surf_Etage", .Location = New System.Drawing.Point(436, 750), .Size = New System.Drawing.Size(130, 21)}
+        Me.Label8 = New System.Windows.Forms.Label() With {.Name = "Label8", .Location = New System.Drawing.Point(156, 750), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_ChauffageCo_Non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_ChauffageCo_Non", .Location = New System.Drawing.Point(436, 722), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_ChauffageCo_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_ChauffageCo_oui", .Location = New System.Drawing.Point(576, 722), .Size = New System.Drawing.Size(130, 20)}
+        Me.Label9 = New System.Windows.Forms.Label() With {.Name = "Label9", .Location = New System.Drawing.Point(296, 750), .Size = New System.Drawing.Size(130, 20)}
+        Me.Btn_PERVAL_A_Imprimer = New vButton() With {.Name = "Btn_PERVAL_A_Imprimer", .Text = "Imprimer", .Location = New System.Drawing.Point(16, 722), .Size = New System.Drawing.Size(130, 24)}
+        Me.Label39 = New System.Windows.Forms.Label() With {.Name = "Label39", .Location = New System.Drawing.Point(16, 750), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Label_Non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Label_Non", .Location = New System.Drawing.Point(716, 722), .Size = New System.Drawing.Size(130, 20)}
+        Me.Chk_PERVAL_A_Label_oui = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Label_oui", .Location = New System.Drawing.Point(856, 722), .Size = New System.Drawing.Size(130, 20)}
         Me.SuspendLayout()
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.GroupBox6, Me.Chk_PERVAL_A_Mutation_viager_non, Me.Chk_PERVAL_A_Mutation_location_non, Me.Chk_PERVAL_A_Mutation_ResidenceSecond_non, Me.Chk_PERVAL_A_Mutation_ResidencePrinc_non, Me.Label38})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Mutation_PremiereVente_non, Me.Label37, Me.Label36, Me.Label35, Me.Chk_PERVAL_A_Mutation_viager_oui, Me.Label34})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Mutation_location_oui, Me.Chk_PERVAL_A_Mutation_ResidenceSecond_oui, Me.Chk_PERVAL_A_Mutation_ResidencePrinc_oui, Me.Chk_PERVAL_A_Mutation_PremiereVente_oui, Me.GroupBox5, Me.Chk_PERVAL_A_Construction_vetuste})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Construction_moyen, Me.Label30, Me.Label29, Me.Chk_PERVAL_A_achevement_non, Me.Txt_PERVAL_A_label_autre, Me.Chk_PERVAL_A_VenteEtatFuture_non})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label28, Me.Chk_PERVAL_A_Construction_bon, Me.Chk_PERVAL_A_Vitrage_simple, Me.Chk_PERVAL_A_achevement_oui, Me.Chk_PERVAL_A_Vitrage_double, Me.Chk_PERVAL_A_VenteEtatFuture_oui})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_annee_avant_1850, Me.Chk_PERVAL_A_Materiaux_beton, Me.Chk_PERVAL_A_Vitrage_survitrage, Me.Chk_PERVAL_A_annee_1914, Me.Txt_PERVAL_A_annee_construction, Me.Chk_PERVAL_A_annee_1850})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Materiaux_bois, Me.Chk_PERVAL_A_Materiaux_pierre, Me.Chk_PERVAL_A_annee_2011, Me.Chk_PERVAL_A_annee_1981, Me.Chk_PERVAL_A_Vitrage_triple, Me.Chk_PERVAL_A_label_BBCneuf})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Materiaux_terre, Me.Chk_PERVAL_A_annee_1948, Me.Chk_PERVAL_A_Vitrage_autre, Me.Chk_PERVAL_A_label_autre, Me.Chk_PERVAL_A_annee_1970, Me.Chk_PERVAL_A_Materiaux_pierretaille})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_annee_1992, Me.Chk_PERVAL_A_Materiaux_brique, Me.Chk_PERVAL_A_annee_2001, Me.Chk_PERVAL_A_Materiaux_metal, Me.Label33, Me.Chk_PERVAL_A_Materiaux_autre})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label31, Me.Label32, Me.GroupBox3, Me.Chk_PERVAL_A_Perfo_GES, Me.Chk_PERVAL_A_Perfo_DPE, Me.Label26})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label27, Me.Txt_PERVAL_A_EnergieR_Autre, Me.Txt_PERVAL_A_EnergieP_autre, Me.Chk_PERVAL_A_Usage_hab, Me.Label25, Me.Label24})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label23, Me.Label21, Me.Label7, Me.Chk_PERVAL_A_Usage_pro, Me.Chk_PERVAL_A_Usage_mixte, Me.Chk_PERVAL_A_Occupation_non})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Occupation_oui, Me.Label22, Me.Chk_PERVAL_A_EnergieR_PAC, Me.Chk_PERVAL_A_EnergieP_elec, Me.Chk_PERVAL_A_EnergieR_panneau, Me.Chk_PERVAL_A_EnergieR_ChauffeEau})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_EnergieP_fioul, Me.Chk_PERVAL_A_EnergieR_Hydro, Me.Chk_PERVAL_A_EnergieP_gaz, Me.Chk_PERVAL_A_EnergieR_Autre, Me.Chk_PERVAL_A_EnergieP_charbon, Me.Chk_PERVAL_A_EnergieR_Biomasse})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_EnergieP_autre, Me.Chk_PERVAL_A_EnergieR_Eolien, Me.Chk_PERVAL_A_EnergieP_bois, Me.Chk_PERVAL_A_EnergieP_reseau, Me.GroupBox2, Me.Txt_PERVAL_A_Observation})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.GroupBox1, Me.Chk_PERVAL_A_Type_Appartement, Me.Chk_PERVAL_A_Type_Loft, Me.Txt_PERVAL_A_Nbre_ChambreService, Me.Chk_PERVAL_A_composition_piscine, Me.Chk_PERVAL_A_Type_Studio})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_composition_loggia, Me.Chk_PERVAL_A_composition_jardin, Me.Txt_PERVAL_A_Nbre_SDB, Me.Txt_PERVAL_A_Orientation, Me.Txt_PERVAL_A_Nbre_Parking, Me.Chk_PERVAL_A_composition_balcon})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Txt_PERVAL_A_Nbre_Cave, Me.Chk_PERVAL_A_Type_ChambreService, Me.Chk_PERVAL_A_composition_terrasse, Me.Label17, Me.Chk_PERVAL_A_composition_grnier, Me.Chk_PERVAL_A_Type_Studette})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Txt_PERVAL_A_Nbre_WC, Me.Chk_PERVAL_A_composition_cellier, Me.Label16, Me.Chk_PERVAL_A_composition_Ascenseur, Me.Chk_PERVAL_A_Type_LogeGardien, Me.Label15})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Type_Duplex, Me.Txt_PERVAL_A_Nbre_piece, Me.Chk_PERVAL_A_Type_GrenierAmenage, Me.Label11, Me.Txt_PERVAL_A_Surf_carrez, Me.Label14})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Type_Triplex, Me.Chk_PERVAL_A_Type_AtelierArtiste, Me.Label13, Me.Label1, Me.Label12, Me.Label20})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label10, Me.Label4, Me.Label6, Me.Label5, Me.Label3, Me.Label2})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label69, Me.Txt_Perval_A_Adresse_Ville, Me.Txt_Perval_A_Adresse_CP, Me.Txt_Perval_A_Adresse_complementAdresse, Me.Txt_Perval_A_Adresse_adresse, Me.Txt_Perval_A_Adresse_complement})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Txt_Perval_A_Adresse_numero, Me.Btn_PERVAL_A_Valider, Me.Btn_PERVAL_A_Recuperer, Me.Txt_PERVAL_A_Surf_Etage, Me.Label8, Me.Chk_PERVAL_A_ChauffageCo_Non})
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_ChauffageCo_oui, Me.Label9, Me.Btn_PERVAL_A_Imprimer, Me.Label39, Me.Chk_PERVAL_A_Label_Non, Me.Chk_PERVAL_A_Label_oui})
+        Me.GroupBox1.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Type_Appartement, Me.Chk_PERVAL_A_Type_Loft, Me.Txt_PERVAL_A_Nbre_ChambreService, Me.Chk_PERVAL_A_composition_piscine, Me.Chk_PERVAL_A_Type_Studio, Me.Chk_PERVAL_A_composition_loggia})
+        Me.GroupBox1.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_composition_jardin, Me.Txt_PERVAL_A_Nbre_SDB, Me.Txt_PERVAL_A_Orientation, Me.Txt_PERVAL_A_Nbre_Parking, Me.Chk_PERVAL_A_composition_balcon, Me.Txt_PERVAL_A_Nbre_Cave})
+        Me.GroupBox1.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Type_ChambreService, Me.Chk_PERVAL_A_composition_terrasse, Me.Label17, Me.Chk_PERVAL_A_composition_grnier, Me.Chk_PERVAL_A_Type_Studette, Me.Txt_PERVAL_A_Nbre_WC})
+        Me.GroupBox1.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_composition_cellier, Me.Label16, Me.Chk_PERVAL_A_composition_Ascenseur, Me.Chk_PERVAL_A_Type_LogeGardien, Me.Label15, Me.Chk_PERVAL_A_Type_Duplex})
+        Me.GroupBox1.Controls.AddRange(New System.Windows.Forms.Control() {Me.Txt_PERVAL_A_Nbre_piece, Me.Chk_PERVAL_A_Type_GrenierAmenage, Me.Label11, Me.Txt_PERVAL_A_Surf_carrez, Me.Label14, Me.Chk_PERVAL_A_Type_Triplex})
+        Me.GroupBox1.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Type_AtelierArtiste, Me.Label13, Me.Label1, Me.Label12, Me.Label20, Me.Label10})
+        Me.GroupBox1.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label4, Me.Label6, Me.Label5, Me.Label3, Me.Label2, Me.Label69})
+        Me.GroupBox1.Controls.AddRange(New System.Windows.Forms.Control() {Me.Txt_Perval_A_Adresse_Ville, Me.Txt_Perval_A_Adresse_CP, Me.Txt_Perval_A_Adresse_complementAdresse, Me.Txt_Perval_A_Adresse_adresse, Me.Txt_Perval_A_Adresse_complement, Me.Txt_Perval_A_Adresse_numero})
+        Me.GroupBox5.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Construction_vetuste, Me.Chk_PERVAL_A_Construction_moyen, Me.Label30, Me.Label29, Me.Chk_PERVAL_A_achevement_non, Me.Txt_PERVAL_A_label_autre})
+        Me.GroupBox5.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_VenteEtatFuture_non, Me.Label28, Me.Chk_PERVAL_A_Construction_bon, Me.Chk_PERVAL_A_Vitrage_simple, Me.Chk_PERVAL_A_achevement_oui, Me.Chk_PERVAL_A_Vitrage_double})
+        Me.GroupBox5.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_VenteEtatFuture_oui, Me.Chk_PERVAL_A_annee_avant_1850, Me.Chk_PERVAL_A_Materiaux_beton, Me.Chk_PERVAL_A_Vitrage_survitrage, Me.Chk_PERVAL_A_annee_1914, Me.Txt_PERVAL_A_annee_construction})
+        Me.GroupBox5.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_annee_1850, Me.Chk_PERVAL_A_Materiaux_bois, Me.Chk_PERVAL_A_Materiaux_pierre, Me.Chk_PERVAL_A_annee_2011, Me.Chk_PERVAL_A_annee_1981, Me.Chk_PERVAL_A_Vitrage_triple})
+        Me.GroupBox5.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_label_BBCneuf, Me.Chk_PERVAL_A_Materiaux_terre, Me.Chk_PERVAL_A_annee_1948, Me.Chk_PERVAL_A_Vitrage_autre, Me.Chk_PERVAL_A_label_autre, Me.Chk_PERVAL_A_annee_1970})
+        Me.GroupBox5.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Materiaux_pierretaille, Me.Chk_PERVAL_A_annee_1992, Me.Chk_PERVAL_A_Materiaux_brique, Me.Chk_PERVAL_A_annee_2001, Me.Chk_PERVAL_A_Materiaux_metal, Me.Label33})
+        Me.GroupBox5.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Materiaux_autre, Me.Label31, Me.Label32})
+        Me.GroupBox3.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Perfo_GES, Me.Chk_PERVAL_A_Perfo_DPE, Me.Label26, Me.Label27, Me.Txt_PERVAL_A_EnergieR_Autre, Me.Txt_PERVAL_A_EnergieP_autre})
+        Me.GroupBox3.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Usage_hab, Me.Label25, Me.Label24, Me.Label23, Me.Label21, Me.Label7})
+        Me.GroupBox3.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Usage_pro, Me.Chk_PERVAL_A_Usage_mixte, Me.Chk_PERVAL_A_Occupation_non, Me.Chk_PERVAL_A_Occupation_oui, Me.Label22, Me.Chk_PERVAL_A_EnergieR_PAC})
+        Me.GroupBox3.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_EnergieP_elec, Me.Chk_PERVAL_A_EnergieR_panneau, Me.Chk_PERVAL_A_EnergieR_ChauffeEau, Me.Chk_PERVAL_A_EnergieP_fioul, Me.Chk_PERVAL_A_EnergieR_Hydro, Me.Chk_PERVAL_A_EnergieP_gaz})
+        Me.GroupBox3.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_EnergieR_Autre, Me.Chk_PERVAL_A_EnergieP_charbon, Me.Chk_PERVAL_A_EnergieR_Biomasse, Me.Chk_PERVAL_A_EnergieP_autre, Me.Chk_PERVAL_A_EnergieR_Eolien, Me.Chk_PERVAL_A_EnergieP_bois})
+        Me.GroupBox3.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_EnergieP_reseau})
+        Me.GroupBox6.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Mutation_viager_non, Me.Chk_PERVAL_A_Mutation_location_non, Me.Chk_PERVAL_A_Mutation_ResidenceSecond_non, Me.Chk_PERVAL_A_Mutation_ResidencePrinc_non, Me.Label38, Me.Chk_PERVAL_A_Mutation_PremiereVente_non})
+        Me.GroupBox6.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label37, Me.Label36, Me.Label35, Me.Chk_PERVAL_A_Mutation_viager_oui, Me.Label34, Me.Chk_PERVAL_A_Mutation_location_oui})
+        Me.GroupBox6.Controls.AddRange(New System.Windows.Forms.Control() {Me.Chk_PERVAL_A_Mutation_ResidenceSecond_oui, Me.Chk_PERVAL_A_Mutation_ResidencePrinc_oui, Me.Chk_PERVAL_A_Mutation_PremiereVente_oui})
+        Me.GroupBox2.Controls.AddRange(New System.Windows.Forms.Control() {Me.Txt_PERVAL_A_Observation})
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.GroupBox1, Me.GroupBox5, Me.GroupBox3, Me.GroupBox6, Me.GroupBox2, Me.Btn_PERVAL_A_Valider})
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Btn_PERVAL_A_Recuperer, Me.Txt_PERVAL_A_Surf_Etage, Me.Label8, Me.Chk_PERVAL_A_ChauffageCo_Non, Me.Chk_PERVAL_A_ChauffageCo_oui, Me.Label9})
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Btn_PERVAL_A_Imprimer, Me.Label39, Me.Chk_PERVAL_A_Label_Non, Me.Chk_PERVAL_A_Label_oui})
+        Me.ClientSize = New System.Drawing.Size(1012, 782)
         Me.Name = "FramePERVALAppartment"
         Me.ResumeLayout(False)
     End Sub
