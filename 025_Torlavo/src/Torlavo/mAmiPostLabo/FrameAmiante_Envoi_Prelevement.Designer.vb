@@ -91,7 +91,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Cmb_API_Laboratoire.BackColor = System.Drawing.Color.White
         Me.Cmb_API_Laboratoire.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Cmb_API_Laboratoire.FormattingEnabled = True
-        Me.Cmb_API_Laboratoire.Location = New System.Drawing.Point(110, 27)
+        Me.Cmb_API_Laboratoire.Location = New System.Drawing.Point(122, 72)
         Me.Cmb_API_Laboratoire.Name = "Cmb_API_Laboratoire"
         Me.Cmb_API_Laboratoire.Size = New System.Drawing.Size(161, 24)
         Me.Cmb_API_Laboratoire.TabIndex = 215
@@ -101,7 +101,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Label3.AutoSize = True
         Me.Label3.Font = New System.Drawing.Font("Tahoma", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label3.ForeColor = System.Drawing.Color.Black
-        Me.Label3.Location = New System.Drawing.Point(12, 28)
+        Me.Label3.Location = New System.Drawing.Point(12, 73)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(92, 16)
         Me.Label3.TabIndex = 214
@@ -127,12 +127,13 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Btn_Gestionlabo.ImageAlign = VIBlend.WinForms.Controls.vButton.vButtonImageAlignment.MiddleLeft
         Me.Btn_Gestionlabo.ImageAlignToText = True
         Me.Btn_Gestionlabo.ImageSize = New System.Drawing.Size(32, 32)
-        Me.Btn_Gestionlabo.Location = New System.Drawing.Point(277, 22)
+        Me.Btn_Gestionlabo.Location = New System.Drawing.Point(289, 66)
         Me.Btn_Gestionlabo.Name = "Btn_Gestionlabo"
         Me.Btn_Gestionlabo.ShowFocusBorders = False
-        Me.Btn_Gestionlabo.Size = New System.Drawing.Size(36, 36)
+        Me.Btn_Gestionlabo.Size = New System.Drawing.Size(100, 36)
         Me.Btn_Gestionlabo.SplitWidth = 32
         Me.Btn_Gestionlabo.TabIndex = 216
+        Me.Btn_Gestionlabo.Text = "Gestion labo"
         Me.Btn_Gestionlabo.TextLocation = New System.Drawing.Point(45, 0)
         '
         'Lbl_delais_constates
@@ -142,7 +143,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Lbl_delais_constates.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Lbl_delais_constates.Font = New System.Drawing.Font("Tahoma", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Lbl_delais_constates.ForeColor = System.Drawing.Color.Black
-        Me.Lbl_delais_constates.Location = New System.Drawing.Point(541, 114)
+        Me.Lbl_delais_constates.Location = New System.Drawing.Point(541, 61)
         Me.Lbl_delais_constates.Name = "Lbl_delais_constates"
         Me.Lbl_delais_constates.Size = New System.Drawing.Size(48, 18)
         Me.Lbl_delais_constates.TabIndex = 220
@@ -154,7 +155,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Label2.AutoSize = True
         Me.Label2.Font = New System.Drawing.Font("Tahoma", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label2.ForeColor = System.Drawing.Color.Black
-        Me.Label2.Location = New System.Drawing.Point(23, 114)
+        Me.Label2.Location = New System.Drawing.Point(23, 61)
         Me.Label2.Name = "Label2"
         Me.Label2.Size = New System.Drawing.Size(481, 16)
         Me.Label2.TabIndex = 218
@@ -169,7 +170,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Chk_Commande_express.FlatStyle = System.Windows.Forms.FlatStyle.Standard
         Me.Chk_Commande_express.Font = New System.Drawing.Font("Tahoma", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Chk_Commande_express.ForeColor = System.Drawing.Color.Black
-        Me.Chk_Commande_express.Location = New System.Drawing.Point(7, 63)
+        Me.Chk_Commande_express.Location = New System.Drawing.Point(7, 10)
         Me.Chk_Commande_express.Name = "Chk_Commande_express"
         Me.Chk_Commande_express.Size = New System.Drawing.Size(375, 20)
         Me.Chk_Commande_express.TabIndex = 228
@@ -184,9 +185,9 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Label4.Cursor = System.Windows.Forms.Cursors.No
         Me.Label4.Font = New System.Drawing.Font("Tahoma", 11.0!, System.Drawing.FontStyle.Bold Or System.Drawing.FontStyle.Underline, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label4.ForeColor = System.Drawing.Color.Black
-        Me.Label4.Location = New System.Drawing.Point(22, 192)
+        Me.Label4.Location = New System.Drawing.Point(22, 92)
         Me.Label4.Name = "Label4"
-        Me.Label4.Size = New System.Drawing.Size(716, 30)
+        Me.Label4.Size = New System.Drawing.Size(200, 30)
         Me.Label4.TabIndex = 229
         Me.Label4.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
@@ -195,7 +196,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.TxtFonctionA.BackColor = System.Drawing.Color.White
         Me.TxtFonctionA.Font = New System.Drawing.Font("Verdana", 11.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.TxtFonctionA.ForeColor = System.Drawing.Color.Black
-        Me.TxtFonctionA.Location = New System.Drawing.Point(110, 295)
+        Me.TxtFonctionA.Location = New System.Drawing.Point(110, 195)
         Me.TxtFonctionA.Name = "TxtFonctionA"
         Me.TxtFonctionA.Size = New System.Drawing.Size(329, 23)
         Me.TxtFonctionA.TabIndex = 249
@@ -205,7 +206,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Label10.AutoSize = True
         Me.Label10.Font = New System.Drawing.Font("Tahoma", 11.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label10.ForeColor = System.Drawing.Color.White
-        Me.Label10.Location = New System.Drawing.Point(21, 297)
+        Me.Label10.Location = New System.Drawing.Point(21, 197)
         Me.Label10.Name = "Label10"
         Me.Label10.Size = New System.Drawing.Size(73, 16)
         Me.Label10.TabIndex = 244
@@ -216,7 +217,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.TxtEmailA.BackColor = System.Drawing.Color.White
         Me.TxtEmailA.Font = New System.Drawing.Font("Verdana", 11.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.TxtEmailA.ForeColor = System.Drawing.Color.Black
-        Me.TxtEmailA.Location = New System.Drawing.Point(110, 234)
+        Me.TxtEmailA.Location = New System.Drawing.Point(110, 134)
         Me.TxtEmailA.Name = "TxtEmailA"
         Me.TxtEmailA.Size = New System.Drawing.Size(329, 23)
         Me.TxtEmailA.TabIndex = 248
@@ -226,7 +227,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.TxtTelA.BackColor = System.Drawing.Color.White
         Me.TxtTelA.Font = New System.Drawing.Font("Verdana", 11.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.TxtTelA.ForeColor = System.Drawing.Color.Black
-        Me.TxtTelA.Location = New System.Drawing.Point(110, 263)
+        Me.TxtTelA.Location = New System.Drawing.Point(110, 163)
         Me.TxtTelA.Name = "TxtTelA"
         Me.TxtTelA.Size = New System.Drawing.Size(329, 23)
         Me.TxtTelA.TabIndex = 247
@@ -235,7 +236,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         '
         Me.CmbCiviliteA.Font = New System.Drawing.Font("Verdana", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.CmbCiviliteA.FormattingEnabled = True
-        Me.CmbCiviliteA.Location = New System.Drawing.Point(228, 204)
+        Me.CmbCiviliteA.Location = New System.Drawing.Point(228, 104)
         Me.CmbCiviliteA.Name = "CmbCiviliteA"
         Me.CmbCiviliteA.Size = New System.Drawing.Size(61, 24)
         Me.CmbCiviliteA.TabIndex = 254
@@ -245,7 +246,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Label13.AutoSize = True
         Me.Label13.Font = New System.Drawing.Font("Tahoma", 11.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label13.ForeColor = System.Drawing.Color.White
-        Me.Label13.Location = New System.Drawing.Point(21, 266)
+        Me.Label13.Location = New System.Drawing.Point(21, 166)
         Me.Label13.Name = "Label13"
         Me.Label13.Size = New System.Drawing.Size(78, 16)
         Me.Label13.TabIndex = 256
@@ -256,7 +257,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.VLabel7.AutoSize = True
         Me.VLabel7.Font = New System.Drawing.Font("Tahoma", 11.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.VLabel7.ForeColor = System.Drawing.Color.White
-        Me.VLabel7.Location = New System.Drawing.Point(21, 236)
+        Me.VLabel7.Location = New System.Drawing.Point(21, 136)
         Me.VLabel7.Name = "VLabel7"
         Me.VLabel7.Size = New System.Drawing.Size(51, 16)
         Me.VLabel7.TabIndex = 238
@@ -267,7 +268,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.TxtNomA.BackColor = System.Drawing.Color.White
         Me.TxtNomA.Font = New System.Drawing.Font("Verdana", 11.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.TxtNomA.ForeColor = System.Drawing.Color.Black
-        Me.TxtNomA.Location = New System.Drawing.Point(292, 205)
+        Me.TxtNomA.Location = New System.Drawing.Point(292, 105)
         Me.TxtNomA.Name = "TxtNomA"
         Me.TxtNomA.Size = New System.Drawing.Size(147, 22)
         Me.TxtNomA.TabIndex = 237
@@ -277,7 +278,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.TxtNomPrenomA.BackColor = System.Drawing.Color.White
         Me.TxtNomPrenomA.Font = New System.Drawing.Font("Verdana", 11.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.TxtNomPrenomA.ForeColor = System.Drawing.Color.Black
-        Me.TxtNomPrenomA.Location = New System.Drawing.Point(196, 90)
+        Me.TxtNomPrenomA.Location = New System.Drawing.Point(196, 37)
         Me.TxtNomPrenomA.Name = "TxtNomPrenomA"
         Me.TxtNomPrenomA.Size = New System.Drawing.Size(243, 25)
         Me.TxtNomPrenomA.TabIndex = 236
@@ -301,12 +302,13 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Btn_Transmettre.ImageAlign = VIBlend.WinForms.Controls.vButton.vButtonImageAlignment.MiddleLeft
         Me.Btn_Transmettre.ImageAlignToText = True
         Me.Btn_Transmettre.ImageSize = New System.Drawing.Size(32, 32)
-        Me.Btn_Transmettre.Location = New System.Drawing.Point(24, 334)
+        Me.Btn_Transmettre.Location = New System.Drawing.Point(530, 486)
         Me.Btn_Transmettre.Name = "Btn_Transmettre"
         Me.Btn_Transmettre.ShowFocusBorders = False
-        Me.Btn_Transmettre.Size = New System.Drawing.Size(714, 51)
+        Me.Btn_Transmettre.Size = New System.Drawing.Size(230, 40)
         Me.Btn_Transmettre.SplitWidth = 32
         Me.Btn_Transmettre.TabIndex = 257
+        Me.Btn_Transmettre.Text = "Transmettre"
         Me.Btn_Transmettre.TextLocation = New System.Drawing.Point(120, 0)
         '
         'Btn_Annuler
@@ -328,18 +330,21 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Btn_Annuler.ImageAlign = VIBlend.WinForms.Controls.vButton.vButtonImageAlignment.MiddleLeft
         Me.Btn_Annuler.ImageAlignToText = True
         Me.Btn_Annuler.ImageSize = New System.Drawing.Size(32, 32)
-        Me.Btn_Annuler.Location = New System.Drawing.Point(24, 401)
+        Me.Btn_Annuler.Location = New System.Drawing.Point(530, 530)
         Me.Btn_Annuler.Name = "Btn_Annuler"
         Me.Btn_Annuler.ShowFocusBorders = False
-        Me.Btn_Annuler.Size = New System.Drawing.Size(714, 51)
+        Me.Btn_Annuler.Size = New System.Drawing.Size(230, 40)
         Me.Btn_Annuler.SplitWidth = 32
         Me.Btn_Annuler.TabIndex = 258
+        Me.Btn_Annuler.Text = "Annuler"
         Me.Btn_Annuler.TextLocation = New System.Drawing.Point(120, 0)
         '
         'Panel_utilisateur
         '
         Me.Panel_utilisateur.BackColor = System.Drawing.Color.FromArgb(CType(CType(93, Byte), Integer), CType(CType(120, Byte), Integer), CType(CType(145, Byte), Integer))
         Me.Panel_utilisateur.Controls.Add(Me.PnlMsg_Wait)
+        Me.Panel_utilisateur.Controls.Add(Me.Label3)
+        Me.Panel_utilisateur.Controls.Add(Me.Cmb_API_Laboratoire)
         Me.Panel_utilisateur.Controls.Add(Me.Btn_Gestionlabo)
         Me.Panel_utilisateur.Controls.Add(Me.Btn_Transmettre)
         Me.Panel_utilisateur.Controls.Add(Me.VTabControl1)
@@ -355,7 +360,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.PnlMsg_Wait.BackColor = System.Drawing.Color.Transparent
         Me.PnlMsg_Wait.BackgroundImage = CType(resources.GetObject("PnlMsg_Wait.BackgroundImage"), System.Drawing.Image)
         Me.PnlMsg_Wait.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Zoom
-        Me.PnlMsg_Wait.Location = New System.Drawing.Point(231, 13)
+        Me.PnlMsg_Wait.Location = New System.Drawing.Point(597, 0)
         Me.PnlMsg_Wait.Name = "PnlMsg_Wait"
         Me.PnlMsg_Wait.Size = New System.Drawing.Size(60, 61)
         Me.PnlMsg_Wait.TabIndex = 217
@@ -368,10 +373,10 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.VTabControl1.ColorTable = VIBlend.Utilities.vTabControlColorTable.Recortex
         Me.VTabControl1.ElementOrientation = VIBlend.Utilities.vTabBarElementOrientation.HorizontalTopToBottom
         Me.VTabControl1.FullTextAlignment = System.Drawing.StringAlignment.Near
-        Me.VTabControl1.Location = New System.Drawing.Point(3, 83)
+        Me.VTabControl1.Location = New System.Drawing.Point(3, 190)
         Me.VTabControl1.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.VTabControl1.Name = "VTabControl1"
-        Me.VTabControl1.Size = New System.Drawing.Size(752, 456)
+        Me.VTabControl1.Size = New System.Drawing.Size(752, 292)
         Me.VTabControl1.TabIndex = 261
         Me.VTabControl1.TabPages.Add(Me.VTabPage_Info)
         Me.VTabControl1.TabPages.Add(Me.VTabPage_Prelevements)
@@ -393,9 +398,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.VTabPage_Info.SurfaceArea.Controls.Add(Me.Lbl_delais_constates)
         Me.VTabPage_Info.SurfaceArea.Controls.Add(Me.Label10)
         Me.VTabPage_Info.SurfaceArea.Controls.Add(Me.TxtEmailA)
-        Me.VTabPage_Info.SurfaceArea.Controls.Add(Me.Label3)
         Me.VTabPage_Info.SurfaceArea.Controls.Add(Me.TxtTelA)
-        Me.VTabPage_Info.SurfaceArea.Controls.Add(Me.Cmb_API_Laboratoire)
         Me.VTabPage_Info.SurfaceArea.Controls.Add(Me.Label13)
         Me.VTabPage_Info.SurfaceArea.Controls.Add(Me.VLabel7)
         Me.VTabPage_Info.SurfaceArea.Controls.Add(Me.TxtNomA)
@@ -417,25 +420,25 @@ Partial Class FrameAmiante_Envoi_Prelevement
         '
         'BLL_NomInstit
         '
-        Me.BLL_NomInstit.Location = New System.Drawing.Point(450, 205)
+        Me.BLL_NomInstit.Location = New System.Drawing.Point(450, 105)
         Me.BLL_NomInstit.Name = "BLL_NomInstit"
         Me.BLL_NomInstit.Size = New System.Drawing.Size(240, 20)
         '
         'BLL_code_TIC
         '
-        Me.BLL_code_TIC.Location = New System.Drawing.Point(450, 234)
+        Me.BLL_code_TIC.Location = New System.Drawing.Point(450, 134)
         Me.BLL_code_TIC.Name = "BLL_code_TIC"
         Me.BLL_code_TIC.Size = New System.Drawing.Size(240, 20)
         '
         'BLL_NominstitFS
         '
-        Me.BLL_NominstitFS.Location = New System.Drawing.Point(450, 263)
+        Me.BLL_NominstitFS.Location = New System.Drawing.Point(450, 163)
         Me.BLL_NominstitFS.Name = "BLL_NominstitFS"
         Me.BLL_NominstitFS.Size = New System.Drawing.Size(240, 20)
         '
         'BLL_Email
         '
-        Me.BLL_Email.Location = New System.Drawing.Point(450, 295)
+        Me.BLL_Email.Location = New System.Drawing.Point(450, 195)
         Me.BLL_Email.Name = "BLL_Email"
         Me.BLL_Email.Size = New System.Drawing.Size(240, 20)
         '
@@ -512,7 +515,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Txt_Commentaire_commande.BackColor = System.Drawing.Color.White
         Me.Txt_Commentaire_commande.Font = New System.Drawing.Font("Verdana", 11.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Txt_Commentaire_commande.ForeColor = System.Drawing.Color.Black
-        Me.Txt_Commentaire_commande.Location = New System.Drawing.Point(107, 496)
+        Me.Txt_Commentaire_commande.Location = New System.Drawing.Point(188, 496)
         Me.Txt_Commentaire_commande.Name = "Txt_Commentaire_commande"
         Me.Txt_Commentaire_commande.Size = New System.Drawing.Size(329, 23)
         Me.Txt_Commentaire_commande.TabIndex = 275
@@ -568,12 +571,13 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Btn_Société.ImageAlign = VIBlend.WinForms.Controls.vButton.vButtonImageAlignment.MiddleLeft
         Me.Btn_Société.ImageAlignToText = True
         Me.Btn_Société.ImageSize = New System.Drawing.Size(32, 32)
-        Me.Btn_Société.Location = New System.Drawing.Point(24, -1)
+        Me.Btn_Société.Location = New System.Drawing.Point(663, 0)
         Me.Btn_Société.Name = "Btn_Société"
         Me.Btn_Société.ShowFocusBorders = False
-        Me.Btn_Société.Size = New System.Drawing.Size(721, 76)
+        Me.Btn_Société.Size = New System.Drawing.Size(100, 54)
         Me.Btn_Société.SplitWidth = 32
         Me.Btn_Société.TabIndex = 254
+        Me.Btn_Société.Text = "Société"
         Me.Btn_Société.TextLocation = New System.Drawing.Point(130, 0)
         '
         'Chk_Commande_mode_test
@@ -606,12 +610,13 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Btn_Gestionlabo_Actualiser.ImageAlign = VIBlend.WinForms.Controls.vButton.vButtonImageAlignment.MiddleLeft
         Me.Btn_Gestionlabo_Actualiser.ImageAlignToText = True
         Me.Btn_Gestionlabo_Actualiser.ImageSize = New System.Drawing.Size(32, 32)
-        Me.Btn_Gestionlabo_Actualiser.Location = New System.Drawing.Point(319, 16)
+        Me.Btn_Gestionlabo_Actualiser.Location = New System.Drawing.Point(406, 70)
         Me.Btn_Gestionlabo_Actualiser.Name = "Btn_Gestionlabo_Actualiser"
         Me.Btn_Gestionlabo_Actualiser.ShowFocusBorders = False
-        Me.Btn_Gestionlabo_Actualiser.Size = New System.Drawing.Size(47, 45)
+        Me.Btn_Gestionlabo_Actualiser.Size = New System.Drawing.Size(90, 45)
         Me.Btn_Gestionlabo_Actualiser.SplitWidth = 32
         Me.Btn_Gestionlabo_Actualiser.TabIndex = 261
+        Me.Btn_Gestionlabo_Actualiser.Text = "Actualiser"
         Me.Btn_Gestionlabo_Actualiser.TextLocation = New System.Drawing.Point(45, 0)
         '
         'Label1
@@ -619,7 +624,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Label1.AutoSize = True
         Me.Label1.Font = New System.Drawing.Font("Tahoma", 10.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label1.ForeColor = System.Drawing.Color.Black
-        Me.Label1.Location = New System.Drawing.Point(45, 20)
+        Me.Label1.Location = New System.Drawing.Point(20, 6)
         Me.Label1.Name = "Label1"
         Me.Label1.Size = New System.Drawing.Size(267, 46)
         Me.Label1.TabIndex = 220
@@ -632,7 +637,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Label8.AutoSize = True
         Me.Label8.Font = New System.Drawing.Font("Tahoma", 11.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label8.ForeColor = System.Drawing.Color.White
-        Me.Label8.Location = New System.Drawing.Point(582, 92)
+        Me.Label8.Location = New System.Drawing.Point(510, 102)
         Me.Label8.Name = "Label8"
         Me.Label8.Size = New System.Drawing.Size(51, 16)
         Me.Label8.TabIndex = 269
@@ -643,7 +648,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Label7.AutoSize = True
         Me.Label7.Font = New System.Drawing.Font("Tahoma", 11.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label7.ForeColor = System.Drawing.Color.White
-        Me.Label7.Location = New System.Drawing.Point(582, 121)
+        Me.Label7.Location = New System.Drawing.Point(510, 128)
         Me.Label7.Name = "Label7"
         Me.Label7.Size = New System.Drawing.Size(73, 16)
         Me.Label7.TabIndex = 270
@@ -654,9 +659,9 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.txt_login_GestionAmiante.BackColor = System.Drawing.Color.White
         Me.txt_login_GestionAmiante.Font = New System.Drawing.Font("Verdana", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txt_login_GestionAmiante.ForeColor = System.Drawing.Color.DimGray
-        Me.txt_login_GestionAmiante.Location = New System.Drawing.Point(685, 92)
+        Me.txt_login_GestionAmiante.Location = New System.Drawing.Point(625, 102)
         Me.txt_login_GestionAmiante.Name = "txt_login_GestionAmiante"
-        Me.txt_login_GestionAmiante.Size = New System.Drawing.Size(166, 19)
+        Me.txt_login_GestionAmiante.Size = New System.Drawing.Size(150, 19)
         Me.txt_login_GestionAmiante.TabIndex = 271
         '
         'txt_mdp_GestionAmiante
@@ -664,9 +669,9 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.txt_mdp_GestionAmiante.BackColor = System.Drawing.Color.White
         Me.txt_mdp_GestionAmiante.Font = New System.Drawing.Font("Verdana", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txt_mdp_GestionAmiante.ForeColor = System.Drawing.Color.DimGray
-        Me.txt_mdp_GestionAmiante.Location = New System.Drawing.Point(685, 121)
+        Me.txt_mdp_GestionAmiante.Location = New System.Drawing.Point(625, 128)
         Me.txt_mdp_GestionAmiante.Name = "txt_mdp_GestionAmiante"
-        Me.txt_mdp_GestionAmiante.Size = New System.Drawing.Size(166, 19)
+        Me.txt_mdp_GestionAmiante.Size = New System.Drawing.Size(150, 19)
         Me.txt_mdp_GestionAmiante.TabIndex = 272
         '
         'Label9
@@ -674,7 +679,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Label9.AutoSize = True
         Me.Label9.Font = New System.Drawing.Font("Tahoma", 11.0!, System.Drawing.FontStyle.Bold Or System.Drawing.FontStyle.Underline, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label9.ForeColor = System.Drawing.Color.White
-        Me.Label9.Location = New System.Drawing.Point(582, 66)
+        Me.Label9.Location = New System.Drawing.Point(510, 76)
         Me.Label9.Name = "Label9"
         Me.Label9.Size = New System.Drawing.Size(107, 16)
         Me.Label9.TabIndex = 273
@@ -685,7 +690,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Label11.AutoSize = True
         Me.Label11.Font = New System.Drawing.Font("Tahoma", 11.0!, System.Drawing.FontStyle.Underline, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label11.ForeColor = System.Drawing.Color.White
-        Me.Label11.Location = New System.Drawing.Point(20, 145)
+        Me.Label11.Location = New System.Drawing.Point(20, 125)
         Me.Label11.Name = "Label11"
         Me.Label11.Size = New System.Drawing.Size(331, 16)
         Me.Label11.TabIndex = 274
@@ -697,7 +702,7 @@ Partial Class FrameAmiante_Envoi_Prelevement
         Me.Lbl_Notice_Solriria.Cursor = System.Windows.Forms.Cursors.Hand
         Me.Lbl_Notice_Solriria.Font = New System.Drawing.Font("Tahoma", 11.0!, System.Drawing.FontStyle.Underline, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Lbl_Notice_Solriria.ForeColor = System.Drawing.Color.PowderBlue
-        Me.Lbl_Notice_Solriria.Location = New System.Drawing.Point(358, 145)
+        Me.Lbl_Notice_Solriria.Location = New System.Drawing.Point(20, 148)
         Me.Lbl_Notice_Solriria.Name = "Lbl_Notice_Solriria"
         Me.Lbl_Notice_Solriria.Size = New System.Drawing.Size(354, 16)
         Me.Lbl_Notice_Solriria.TabIndex = 275
