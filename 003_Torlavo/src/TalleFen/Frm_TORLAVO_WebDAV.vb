@@ -91,7 +91,8 @@ Partial Class Frm_TORLAVO_WebDAV
         ' The timer stops first so that no tick starts a new check while the form closes.
         Timer_1_seconde_Download.Stop()
 
-        Me.Close()
+        ' The window closes on its own thread, before Application.Exit runs on another.
+        Me.Invoke(New MethodInvoker(AddressOf Me.Close))
 
         Dim ThreadFermerApplication As System.Threading.Thread
         ' The application shuts down on a separate named thread, not on the thread that closed the
