@@ -72,6 +72,10 @@ Public Class frame_telechargement
         ' On recherche si une instance de quavelia.exe est déjà lancée
         '
         processes = Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName)
+        ' Under Mono the other copies are listed as mono-sgen: those whose command line runs this program count too.
+        processes = processes.Concat(Process.GetProcessesByName("mono-sgen").Where(
+            Function(p) File.ReadAllText("/proc/" & p.Id & "/cmdline").Split(ChrW(0)).Any(
+                Function(a) Path.GetFileNameWithoutExtension(a) = Process.GetCurrentProcess.ProcessName))).ToArray()
 
         '
         ' Si une instance existe alors envoi de $Command() dans le pipe
