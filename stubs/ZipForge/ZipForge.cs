@@ -1,6 +1,7 @@
 // Stand-in for the ZipForge archiver (ComponentAce.Compression.ZipForge), which is not served: the members
 // that 028's Archive calls, over DotNetZip. OpenArchive reads the whole archive into memory (decrypting with
 // Password), the calls change that list, and CloseArchive writes it back (encrypted when Password is set).
+// Its errors (an unreadable archive, a name not in it) are ArchiverExceptions, as the library's are.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -12,7 +13,7 @@ using Ionic.Zip;
 
 namespace ComponentAce.Compression.Archiver
 {
-    public enum ErrorCode { BadArchive }
+    public enum ErrorCode { BadArchive, FileNotFound }
 
     public class ArchiverException : Exception
     {
@@ -135,7 +136,7 @@ namespace ComponentAce.Compression.ZipForge
         public void ExtractToStream(string fileName, Stream stream)
         {
             Entry entry = Matching(fileName).FirstOrDefault();
-            if (entry == null) throw new FileNotFoundException("Absent de l'archive : " + fileName, fileName);
+            if (entry == null) throw new ArchiverException("Absent de l'archive : " + fileName, ErrorCode.FileNotFound, new object[] { fileName }, null);
             stream.Write(entry.Data, 0, entry.Data.Length);
         }
 
