@@ -83,7 +83,9 @@ namespace RalsaLin.PDF.TextEngine
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal bool RtfRead(int input, string InFile, string StrBuf, int BufLen){
 			var rtf = new RtfPdfConverter.RtfDocument();
-			string data = input != 0 ? File.ReadAllText(InFile, Encoding.GetEncoding(1252)) : StrBuf.Substring(0, Math.Min(BufLen, StrBuf.Length));
+			string data;
+			try { data = input != 0 ? File.ReadAllText(InFile, Encoding.GetEncoding(1252)) : StrBuf.Substring(0, Math.Min(BufLen, StrBuf.Length)); }
+			catch (Exception e) when (e is IOException || e is UnauthorizedAccessException) { return false; }   // a file that can't be read
 			rtf.buf = data.ToCharArray(); rtf.BufLen = rtf.buf.Length;
 			rtf.font = new RtfPdfConverter.StrRtfFont[0];
 			rtf.group = new RtfPdfConverter.StrRtfGroup[16];
