@@ -8,7 +8,7 @@ namespace Torlavo.Virtualisation;
 
 
 [StandardModule]
-public sealed class Mdl_Traduction_Missions_Photos
+public sealed partial class Mdl_Traduction_Missions_Photos
 {
 	
 	///<summary>
