@@ -189,6 +189,203 @@ namespace RalsaLin.Document
             }
         }
 
+        /// <summary>
+        /// An inline layout has no floating settings, so the getter returns the caller's default
+        /// instead of failing the cast. For example, an inline picture reports WrappingStyle as
+        /// InLineWithText and WrapTextType as BothSides.
+        /// </summary>
+        private static T GetFloatingProperty<T>(Layout layout, Func<FloatingLayout, T> getter, T @default)
+        {
+            var floatingLayout = layout as FloatingLayout;
+            return floatingLayout == null ? @default : getter(floatingLayout);
+        }
+
+        /// <summary>
+        /// This always returns a FloatingLayout. An existing floating layout is changed in place
+        /// and returned. An inline layout is replaced by a new floating one with default positions,
+        /// Square wrapping, false, and BothSides, and only the requested setting is then applied.
+        /// Setting any one floating property on an inline picture therefore makes it floating.
+        /// </summary>
+        private static Layout SetFloatingProperty(Layout layout, Action<FloatingLayout> setter)
+        {
+            var floatingLayout = layout as FloatingLayout ?? new FloatingLayout(
+                new HorizontalPosition(),
+                new VerticalPosition(),
+                layout.Size);
+            setter(floatingLayout);
+            return floatingLayout;
+        }
+
+        [Obsolete("Use 'RalsaLin.Document.Picture.Layout' property instead. " + "If value is 'RalsaLin.Document.TextWrappingStyle.InLineWithText', set it to instance of 'RalsaLin.Document.InlineLayout', " + "otherwise cast or set it to instance of 'RalsaLin.Document.FloatingLayout' and set 'RalsaLin.Document.FloatingLayout.WrappingStyle' property instead.")]
+        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
+        [EditorBrowsable(EditorBrowsableState.Never)]
+        public TextWrappingStyle WrappingStyle
+        {
+            [SuppressMessage("Microsoft.Design", "CA1024:UsePropertiesWhereAppropriate")]
+            [DebuggerStepThrough]
+            get
+            {
+                // An inline layout reports InLineWithText here, even though FloatingLayout itself
+                // is never created for that case by this getter.
+                return GetFloatingProperty(this.Layout, l => l.WrappingStyle, TextWrappingStyle.InLineWithText);
+            }
+
+            [DebuggerStepThrough]
+            set
+            {
+                // The result is assigned back to Layout because an inline picture gets a different
+                // layout instance from the helper.
+                this.Layout = SetFloatingProperty(this.Layout, l => l.WrappingStyle = value);
+            }
+        }
+
+        [Obsolete("Use 'RalsaLin.Document.Picture.Layout.Size.Width' property instead. " + "To change a width, use new instance of 'RalsaLin.Document.Size' struct.")]
+        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
+        [EditorBrowsable(EditorBrowsableState.Never)]
+        public double Width
+        {
+            [DebuggerStepThrough]
+            get
+            {
+                return this.Layout.Size.Width;
+            }
+
+            [DebuggerStepThrough]
+            set
+            {
+                // The layout keeps its wrapping and positions; only its size is replaced, with the
+                // height kept.
+                this.Layout.Size = new Size(value, this.Layout.Size.Height);
+            }
+        }
+
+        [Obsolete("Use 'RalsaLin.Document.Picture.Layout.Size.Height' property instead. " + "To change a height, use new instance of 'RalsaLin.Document.Size' struct.")]
+        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
+        [EditorBrowsable(EditorBrowsableState.Never)]
+        public double Height
+        {
+            [DebuggerStepThrough]
+            get
+            {
+                return this.Layout.Size.Height;
+            }
+
+            [DebuggerStepThrough]
+            set
+            {
+                // This mirrors the Width setter. Width is read from the current layout before it
+                // is replaced, so only the height changes.
+                this.Layout.Size = new Size(this.Layout.Size.Width, value);
+            }
+        }
+
+        [Obsolete("Use 'RalsaLin.Document.Picture.Layout' property instead. " + "Cast or set it to instance of 'RalsaLin.Document.FloatingLayout' and use 'RalsaLin.Document.FloatingLayout.HorizontalPosition' property instead.")]
+        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
+        [EditorBrowsable(EditorBrowsableState.Never)]
+        public HorizontalPosition HorizontalPosition
+        {
+            [SuppressMessage("Microsoft.Design", "CA1024:UsePropertiesWhereAppropriate")]
+            [DebuggerStepThrough]
+            get
+            {
+                // A new default HorizontalPosition is built on each read for an inline picture; it
+                // is not stored in the layout.
+                return GetFloatingProperty(this.Layout, l => l.HorizontalPosition, new HorizontalPosition());
+            }
+
+            [DebuggerStepThrough]
+            set
+            {
+                this.Layout = SetFloatingProperty(this.Layout, l => l.HorizontalPosition = value);
+            }
+        }
+
+        [Obsolete("Use 'RalsaLin.Document.Picture.Layout' property instead. " + "Cast or set it to instance of 'RalsaLin.Document.FloatingLayout' and use 'RalsaLin.Document.FloatingLayout.HorizontalPosition' property instead. " + "To change horizontal position base, use new instance of 'RalsaLin.Document.HorizontalPosition' struct.")]
+        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
+        [EditorBrowsable(EditorBrowsableState.Never)]
+        public HorizontalPositionAnchor HorizontalRelativeTo
+        {
+            [SuppressMessage("Microsoft.Design", "CA1024:UsePropertiesWhereAppropriate")]
+            [DebuggerStepThrough]
+            get
+            {
+                return GetFloatingProperty(this.Layout, l => l.HorizontalPosition.RelativeTo, new HorizontalPositionAnchor());
+            }
+
+            [DebuggerStepThrough]
+            set
+            {
+                // The position is rebuilt with its existing Offset and Align and only the anchor
+                // is swapped. On an inline picture the offset and align come from the default
+                // HorizontalPosition the helper creates.
+                this.Layout = SetFloatingProperty(this.Layout, l => l.HorizontalPosition = l.HorizontalPosition.SetRelativeTo(value));
+            }
+        }
+
+        [Obsolete("Use 'RalsaLin.Document.Picture.Layout' property instead. " + "Cast or set it to instance of 'RalsaLin.Document.FloatingLayout' and use 'RalsaLin.Document.FloatingLayout.VerticalPosition' property instead.")]
+        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
+        [EditorBrowsable(EditorBrowsableState.Never)]
+        public VerticalPosition VerticalPosition
+        {
+            [SuppressMessage("Microsoft.Design", "CA1024:UsePropertiesWhereAppropriate")]
+            [DebuggerStepThrough]
+            get
+            {
+                // A new default VerticalPosition is built on each read for an inline picture; it
+                // is not stored in the layout.
+                return GetFloatingProperty(this.Layout, l => l.VerticalPosition, new VerticalPosition());
+            }
+
+            [DebuggerStepThrough]
+            set
+            {
+                this.Layout = SetFloatingProperty(this.Layout, l => l.VerticalPosition = value);
+            }
+        }
+
+        [Obsolete("Use 'RalsaLin.Document.Picture.Layout' property instead. " + "Cast or set it to instance of 'RalsaLin.Document.FloatingLayout' and use 'RalsaLin.Document.FloatingLayout.VerticalPosition' property instead. " + "To change vertical position base, use new instance of 'RalsaLin.Document.VerticalPosition' struct.")]
+        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
+        [EditorBrowsable(EditorBrowsableState.Never)]
+        public VerticalPositionAnchor VerticalRelativeTo
+        {
+            [SuppressMessage("Microsoft.Design", "CA1024:UsePropertiesWhereAppropriate")]
+            [DebuggerStepThrough]
+            get
+            {
+                return GetFloatingProperty(this.Layout, l => l.VerticalPosition.RelativeTo, new VerticalPositionAnchor());
+            }
+
+            [DebuggerStepThrough]
+            set
+            {
+                // The position is rebuilt with its existing Offset and Align and only the anchor
+                // is swapped. On an inline picture the offset and align come from the default
+                // VerticalPosition the helper creates.
+                this.Layout = SetFloatingProperty(this.Layout, l => l.VerticalPosition = l.VerticalPosition.SetRelativeTo(value));
+            }
+        }
+
+        [Obsolete("Use 'RalsaLin.Document.Picture.Layout' property instead. Cast or set it to instance of 'RalsaLin.Document.FloatingLayout' and use 'RalsaLin.Document.FloatingLayout.WrapText' property instead.")]
+        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
+        [EditorBrowsable(EditorBrowsableState.Never)]
+        public WrapTextType WrapTextType
+        {
+            [SuppressMessage("Microsoft.Design", "CA1024:UsePropertiesWhereAppropriate")]
+            [DebuggerStepThrough]
+            get
+            {
+                // Any assignment through the setter below turns an inline picture into a floating
+                // one.
+                return GetFloatingProperty(this.Layout, l => l.WrapText, WrapTextType.Both);
+            }
+
+            [DebuggerStepThrough]
+            set
+            {
+                this.Layout = SetFloatingProperty(this.Layout, l => l.WrapText = value);
+            }
+        }
+
         [DebuggerStepThrough]
         protected override void VerifyShapeType(ShapeType value)
         {

@@ -141,6 +141,18 @@ namespace RalsaLin.Document
 		}
 
 		/// <summary>
+		/// Creates the <see cref="PictureData"/> instance from picture path or picture stream.
+		/// </summary>
+		/// <param name="picturePath">Path of the picture.</param>
+		/// <param name="pictureStream">Stream of the picture.</param>
+		/// <returns>Created instance of <see cref="PictureData"/>.</returns>
+		public static PictureData CreateFromPathOrStream(string picturePath, Stream pictureStream)
+		{
+			// With no path, the stream is treated as JPEG no matter what it holds.
+			return string.IsNullOrEmpty(picturePath) ? PictureData.Create(pictureStream, PictureFormat.Jpeg) : PictureData.Create(pictureStream, picturePath, false, null, false, false, null).Item1;
+		}
+
+		/// <summary>
 		/// The full path of an external picture: a file URI becomes its local path, a relative path
 		/// is taken from <paramref name="basePath"/>, anything else is returned as it is.
 		/// </summary>
