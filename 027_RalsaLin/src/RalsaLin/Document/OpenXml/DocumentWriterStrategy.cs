@@ -239,7 +239,26 @@ PostponedActions.Push(() => {
 PackageWriter.CreatePart("/word/" + relativePath, isHeader ? "application/vnd.openxmlformats-officedocument.wordprocessingml.header+xml" : "application/vnd.openxmlformats-officedocument.wordprocessingml.footer+xml", stream => {
 using(XWriter writer = WriteContext.CreateWriter(stream)) {
 writer.WriteStartElement(isHeader ? "w:hdr" : "w:ftr");
-OpenXmlWriterHelper.WriteXmlDeclaration(writer, OpenXmlWriter.ContentNamespaces);
+OpenXmlWriterHelper.WriteXmlDeclaration(writer,
+"xmlns:wpc=\"http://schemas.microsoft.com/office/word/2010/wordprocessingCanvas\"\r\n" +
+"xmlns:mc=\"http://schemas.openxmlformats.org/markup-compatibility/2006\"\r\n" +
+"xmlns:o=\"urn:schemas-microsoft-com:office:office\"\r\n" +
+"xmlns:r=\"http://schemas.openxmlformats.org/officeDocument/2006/relationships\"\r\n" +
+"xmlns:m=\"http://schemas.openxmlformats.org/officeDocument/2006/math\"\r\n" +
+"xmlns:v=\"urn:schemas-microsoft-com:vml\"\r\n" +
+"xmlns:wp14=\"http://schemas.microsoft.com/office/word/2010/wordprocessingDrawing\"\r\n" +
+"xmlns:wp=\"http://schemas.openxmlformats.org/drawingml/2006/wordprocessingDrawing\"\r\n" +
+"xmlns:w10=\"urn:schemas-microsoft-com:office:word\"\r\n" +
+"xmlns:w=\"http://schemas.openxmlformats.org/wordprocessingml/2006/main\"\r\n" +
+"xmlns:w14=\"http://schemas.microsoft.com/office/word/2010/wordml\"\r\n" +
+"xmlns:w15=\"http://schemas.microsoft.com/office/word/2012/wordml\"\r\n" +
+"xmlns:wpg=\"http://schemas.microsoft.com/office/word/2010/wordprocessingGroup\"\r\n" +
+"xmlns:wpi=\"http://schemas.microsoft.com/office/word/2010/wordprocessingInk\"\r\n" +
+"xmlns:wne=\"http://schemas.microsoft.com/office/word/2006/wordml\"\r\n" +
+"xmlns:wps=\"http://schemas.microsoft.com/office/word/2010/wordprocessingShape\"\r\n" +
+"mc:Ignorable=\"w14 wp14 w15\"\r\n" +
+"xmlns:a=\"http://schemas.openxmlformats.org/drawingml/2006/main\"\r\n" +
+"xmlns:pic=\"http://schemas.openxmlformats.org/drawingml/2006/picture\"");
 BlockWriterStrategy blockWriterStrategy = new BlockWriterStrategy(writeContext);
 blockWriterStrategy.Write(writer, headerFooter.Blocks, relativePath);
 writer.WriteEndElement();
