@@ -115,7 +115,7 @@ public partial class Frm_DownloadEnCours : Form
 /// Same fields and members as Frm_DownloadEnCours, plus a text field for the file count in a
 /// multi-file run.
 /// </summary>
-
+[DesignerGenerated]
 public class Frm_DownloadEnCoursMultiple : Form
 {
 	private System.ComponentModel.IContainer components;
@@ -261,7 +261,7 @@ public class Frm_DownloadEnCoursMultiple : Form
 /// <summary>
 /// Upload window; unlike the download forms its progress method also takes an instantaneous speed.
 /// </summary>
-
+[DesignerGenerated]
 internal class Frm_UploadEnCours : Form
 {
 	private System.ComponentModel.IContainer components;

@@ -11,6 +11,7 @@ namespace External.Rendering.DocumentObjectModel
         /// <summary>
         /// The only constructor takes no parent, unlike most document objects here.
         /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
         public FormattedText()
         {
             this.elements = new ParagraphElements(this);
@@ -21,13 +22,17 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public Font Font
         {
+            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return this.font; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
             set { this.font = value; }
         }
 
         public ParagraphElements Elements
         {
+            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return this.elements; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
             set { this.elements = value; }
         }
 

@@ -19,13 +19,16 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public bool IsFrozen
         {
+            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return this.isFrozen; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
             private set { this.isFrozen = value; }
         }
 
         /// <summary>
         /// Provides no further changes.
         /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
         public void Freeze()
         {
             this.isFrozen = true;
@@ -34,6 +37,7 @@ namespace External.Rendering.DocumentObjectModel
         /// <summary>
         /// Protected, so it is reachable only from Freezable and its derived classes.
         /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
         protected void ExceptionIfFrozen()
         {
             if (this.isFrozen)
@@ -44,6 +48,7 @@ namespace External.Rendering.DocumentObjectModel
         /// A protected constructor on an abstract class means instances exist only as derived
         /// types.
         /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
         protected Freezable()
         {
         }

@@ -24,6 +24,7 @@ namespace External.Rendering.DocumentObjectModel
         {
             this.parentSlot = new DocumentObjectSlot(parent, this);
         }
+        [MethodImpl(MethodImplOptions.NoInlining)]
         public HeaderFooter()
         {
         }
@@ -31,6 +32,7 @@ namespace External.Rendering.DocumentObjectModel
         /// <summary>
         /// An internal overload taking the owning object; the public constructor takes none.
         /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
         internal HeaderFooter(DocumentObject parent)
         {
         }
@@ -40,6 +42,7 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public bool IsHeader
         {
+            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return this.Parent?.IsHeader == true; }
         }
 
@@ -48,6 +51,7 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public bool IsFooter
         {
+            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return this.Parent?.IsFooter == true; }
         }
 
@@ -56,6 +60,7 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public bool IsFirstPage
         {
+            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return ReferenceEquals(this.Parent?.FirstPage, this); }
         }
 
@@ -64,6 +69,7 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public bool IsEvenPage
         {
+            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return ReferenceEquals(this.Parent?.EvenPage, this); }
         }
 
@@ -74,6 +80,7 @@ namespace External.Rendering.DocumentObjectModel
         {
             // By its doc comment, the primary entry covers every page not taken by a first-page or
             // even-page entry.
+            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return ReferenceEquals(this.Parent?.Primary, this); }
         }
 
@@ -82,7 +89,9 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public DocumentElements Elements
         {
+            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return this.elements; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
             set { this.elements = value; }
         }
 

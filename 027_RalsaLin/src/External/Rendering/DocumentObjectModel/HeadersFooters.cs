@@ -34,9 +34,11 @@ namespace External.Rendering.DocumentObjectModel
         /// The three slots are internal fields as well as properties. Code in this assembly can
         /// read or assign them directly without going through the accessors.
         /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
         public HeadersFooters()
         {
         }
+        [MethodImpl(MethodImplOptions.NoInlining)]
         public HeadersFooters(DocumentObject parent)
         {
             if (parent != null)
@@ -49,6 +51,7 @@ namespace External.Rendering.DocumentObjectModel
         public bool IsHeader
         {
             // IsHeader and IsFooter are asked of the container as a whole, not of one slot.
+            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return this.parentSlot?.Container is Section section && ReferenceEquals(section.Headers, this); }
         }
 
@@ -57,6 +60,7 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public bool IsFooter
         {
+            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return this.parentSlot?.Container is Section section && ReferenceEquals(section.Footers, this); }
         }
 
@@ -67,7 +71,9 @@ namespace External.Rendering.DocumentObjectModel
         {
             // Neither constructor assigns a slot, so a slot that has not been set holds null and
             // readers must allow for that.
+            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return this.evenPage; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
             set { this.evenPage = value; value?.SetParent(this); }
         }
 
@@ -76,7 +82,9 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public HeaderFooter FirstPage
         {
+            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return this.firstPage; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
             set { this.firstPage = value; value?.SetParent(this); }
         }
 
@@ -85,7 +93,9 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public HeaderFooter Primary
         {
+            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return this.primary; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
             set { this.primary = value; value?.SetParent(this); }
         }
     }

@@ -15,6 +15,7 @@ namespace External.Rendering.DocumentObjectModel
     /// </summary>
     internal sealed class Hyperlink : ParagraphElement, IParagraphElementsContainer
     {
+        [MethodImpl(MethodImplOptions.NoInlining)]
         public Hyperlink()
         {
             this.elements = new ParagraphElements(this);
@@ -23,6 +24,7 @@ namespace External.Rendering.DocumentObjectModel
         /// <summary>
         /// An internal overload taking the owning object; the public constructor takes none.
         /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
         internal Hyperlink(DocumentObject parent)
             : this()
         {
@@ -44,7 +46,9 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public string Name
         {
+            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return this.name; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
             set { this.name = value; }
         }
 
@@ -54,13 +58,17 @@ namespace External.Rendering.DocumentObjectModel
         public HyperlinkType Type
         {
             // Until set, this holds default(HyperlinkType), the enum value zero.
+            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return this.type; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
             set { this.type = value; }
         }
 
         public ParagraphElements Elements
         {
+            [MethodImpl(MethodImplOptions.NoInlining)]
             get { return this.elements; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
             set { this.elements = value; }
         }
 

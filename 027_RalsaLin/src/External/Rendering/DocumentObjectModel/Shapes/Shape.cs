@@ -17,8 +17,13 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     /// </summary>
     public XPen Outline
     {
-      get { return this.outline; }
-      set { this.outline = value; }
+      [MethodImpl(MethodImplOptions.NoInlining)]
+get
+      {
+        return this.outline;
+      }
+      [MethodImpl(MethodImplOptions.NoInlining)]
+set { this.outline = value; }
     }
     private XPen outline;
 
@@ -27,8 +32,13 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     /// </summary>
     public XBrush Fill
     {
-      get { return this.fill; }
-      set { this.fill = value; }
+      [MethodImpl(MethodImplOptions.NoInlining)]
+get
+      {
+        return this.fill;
+      }
+      [MethodImpl(MethodImplOptions.NoInlining)]
+set { this.fill = value; }
     }
     private XBrush fill;
 
@@ -39,7 +49,8 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     [DebuggerBrowsable(DebuggerBrowsableState.Never)]
     private Func<GeometryProvider> geometryProviderCreator;
 
-    public GeometryProvider CreateGeometryProvider()
+    [MethodImpl(MethodImplOptions.NoInlining)]
+public GeometryProvider CreateGeometryProvider()
     {
       // Without a factory the shape is drawn as a plain rectangle.
       return this.geometryProviderCreator != null ? this.geometryProviderCreator() : new GeometryProvider();
@@ -49,7 +60,8 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     /// This replaces the factory used by CreateGeometryProvider. It does not rebuild providers that
     /// were already created.
     /// </summary>
-    public void SetGeometryProvider(Func<GeometryProvider> gpc)
+    [MethodImpl(MethodImplOptions.NoInlining)]
+public void SetGeometryProvider(Func<GeometryProvider> gpc)
     {
       this.geometryProviderCreator = gpc;
     }

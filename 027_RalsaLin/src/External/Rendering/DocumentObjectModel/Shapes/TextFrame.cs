@@ -14,8 +14,13 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     public DocumentElements Elements
     {
       // The blocks placed inside the frame. The frame acts as their IBlockParent.
-      get { return this.elements; }
-      set { this.elements = value; }
+      [MethodImpl(MethodImplOptions.NoInlining)]
+get { return this.elements; }
+      [MethodImpl(MethodImplOptions.NoInlining)]
+set
+      {
+        this.elements = value;
+      }
     }
     DocumentElements elements;
 
@@ -25,8 +30,13 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     public TextFrameFormat Format
     {
       // Alignment, direction, margins, wrapping and rotation options for the frame's content.
-      get { return this.format; }
-      set { this.format = value; }
+      [MethodImpl(MethodImplOptions.NoInlining)]
+get
+      {
+        return this.format;
+      }
+      [MethodImpl(MethodImplOptions.NoInlining)]
+set { this.format = value; }
     }
     TextFrameFormat format;
 

@@ -14,7 +14,9 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     {
       // This positions the content within the frame's height when the text is shorter than the
       // frame.
+      [MethodImpl(MethodImplOptions.NoInlining)]
       get { return this.verticalAlignment; }
+      [MethodImpl(MethodImplOptions.NoInlining)]
       set { this.verticalAlignment = value; }
     }
     VerticalAlignment verticalAlignment;
@@ -26,7 +28,9 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     {
       // This sets the flow direction of the text inside the frame, for example to run it
       // vertically.
+      [MethodImpl(MethodImplOptions.NoInlining)]
       get { return this.textDirection; }
+      [MethodImpl(MethodImplOptions.NoInlining)]
       set { this.textDirection = value; }
     }
     TextDirection textDirection;
@@ -38,7 +42,9 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     {
       // This space is taken from the shape's bounds before the content is laid out. For a 100-wide
       // frame with 5 on each side, the text gets 90.
+      [MethodImpl(MethodImplOptions.NoInlining)]
       get { return this.internalMargin; }
+      [MethodImpl(MethodImplOptions.NoInlining)]
       set { this.internalMargin = value; }
     }
     Padding internalMargin;
@@ -49,7 +55,9 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     public bool WrapTextInShape
     {
       // When this is false, lines do not break at the shape's width.
+      [MethodImpl(MethodImplOptions.NoInlining)]
       get { return this.wrapTextInShape; }
+      [MethodImpl(MethodImplOptions.NoInlining)]
       set { this.wrapTextInShape = value; }
     }
     bool wrapTextInShape;
@@ -60,7 +68,9 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     public bool ResizeShapeToFitText
     {
       // When this is true, the shape's size follows the laid-out text instead of a fixed size.
+      [MethodImpl(MethodImplOptions.NoInlining)]
       get { return this.resizeShapeToFitText; }
+      [MethodImpl(MethodImplOptions.NoInlining)]
       set { this.resizeShapeToFitText = value; }
     }
     bool resizeShapeToFitText;
@@ -72,7 +82,9 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     {
       // Despite the summary's wording, true means the text does not follow the shape's Transform
       // rotation.
+      [MethodImpl(MethodImplOptions.NoInlining)]
       get { return this.doNotRotateText; }
+      [MethodImpl(MethodImplOptions.NoInlining)]
       set { this.doNotRotateText = value; }
     }
     bool doNotRotateText;

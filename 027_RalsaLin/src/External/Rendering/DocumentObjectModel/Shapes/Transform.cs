@@ -13,7 +13,9 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     public double Rotation
     {
       // This is the shape's rotation angle. It is applied together with the flips below.
+      [MethodImpl(MethodImplOptions.NoInlining)]
       get { return this.rotation; }
+      [MethodImpl(MethodImplOptions.NoInlining)]
       set { this.rotation = value; }
     }
     double rotation;
@@ -24,7 +26,9 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     public bool FlipHorizontal
     {
       // This mirrors the shape across its vertical axis.
+      [MethodImpl(MethodImplOptions.NoInlining)]
       get { return this.flipHorizontal; }
+      [MethodImpl(MethodImplOptions.NoInlining)]
       set { this.flipHorizontal = value; }
     }
     bool flipHorizontal;
@@ -36,7 +40,9 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     {
       // This mirrors the shape across its horizontal axis. Setting both flips gives the same
       // result as a 180 degree rotation.
+      [MethodImpl(MethodImplOptions.NoInlining)]
       get { return this.flipVertical; }
+      [MethodImpl(MethodImplOptions.NoInlining)]
       set { this.flipVertical = value; }
     }
     bool flipVertical;
@@ -49,6 +55,7 @@ namespace External.Rendering.DocumentObjectModel.Shapes
     /// </summary>
     internal DrawingObject parent;
 
+    [MethodImpl(MethodImplOptions.NoInlining)]
 public override string ToString() { return string.Format(System.Globalization.CultureInfo.InvariantCulture, "Rotation={0}, FlipHorizontal={1}, FlipVertical={2}", rotation, flipHorizontal, flipVertical); }
   }
 }
