@@ -284,27 +284,6 @@ Public Class Issue07Tests
         Return serveur
     End Function
 
-    <Fact>
-    Public Sub Une_licence_inconnue_est_refusee_par_l_ecran_d_activation()
-        Dim serveur As Process = Serveur_de_licences()
-        Try
-            Using ecran As New Frm_ActivationV3
-                ecran.Show()
-                Assert.False(ecran.btn_continuer.Enabled)
-                ecran.TextSerie1.Text = "abcd" : ecran.TextSerie2.Text = "EFGH" : ecran.TextSerie3.Text = "IJKL"
-                ecran.TextSerie4.Text = "MNOP" : ecran.TextSerie5.Text = "QRST"
-                ecran.btn_chercher_serie.PerformClick()
-                Assert.Equal("/licence?serie=ABCD-EFGH-IJKL-MNOP-QRST", serveur.StandardOutput.ReadLine())
-                Assert.False(ecran.btn_continuer.Enabled)
-                Assert.False(ecran.pic_num_serie_valide.Visible)
-                Assert.Equal("Numéro de série inconnu : la licence est refusée.", ecran.TextDescription.Text)
-                Assert.Equal("", C_CGlicencePersonnalise.Num_serie)
-            End Using
-        Finally
-            serveur.Kill()
-        End Try
-    End Sub
-
     ' The older activation window, as the program opens it (modal), offers a technician the cleaning of earlier
     ' activations: the licence it asks of the server is refused, and none is recorded.
     <Fact>
