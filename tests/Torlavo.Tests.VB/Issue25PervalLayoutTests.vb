@@ -3,12 +3,14 @@ Namespace Issue25
     Public Class Issue25PervalLayoutTests
 
         ''' <summary>
-        ''' Each control of the apartment's description frame lies inside the window, apart from the others, so that
-        ''' it shows and takes the clicks.
+        ''' Each control of the apartment's and the premises' description frames lies inside the window, apart from the
+        ''' others, so that it shows and takes the clicks; each check box shows a caption (issue 32).
         ''' </summary>
-        <Fact>
-        Public Sub The_apartment_frame_s_controls_lie_apart_inside_it()
-            Using f As New Global.Torlavo.mDescr.FramePERVALAppartment()
+        <Theory>
+        <InlineData("A", 145)>
+        <InlineData("L", 97)>
+        Public Sub The_apartment_and_premises_frames_controls_lie_apart_inside_them(genre As String, nombre As Integer)
+            Using f As Form = If(genre = "A", New Global.Torlavo.mDescr.FramePERVALAppartment(), CType(New Global.Torlavo.mDescr.FramePERVALLocalA(), Form))
                 f.Show()
                 Dim cadres As New List(Of System.Drawing.Rectangle)
                 Dim parcourir As Action(Of Control, System.Drawing.Rectangle) =
@@ -17,11 +19,12 @@ Namespace Issue25
                             Dim r As System.Drawing.Rectangle = c.Bounds
                             r.Offset(zone.Location)
                             Assert.True(zone.Contains(r), c.Name)
+                            If TypeOf c Is CheckBox Then Assert.NotEqual("", c.Text)
                             If TypeOf c Is GroupBox Then parcourir(c, r) Else cadres.Add(r)
                         Next
                     End Sub
                 parcourir(f, f.ClientRectangle)
-                Assert.Equal(145, cadres.Count)
+                Assert.Equal(nombre, cadres.Count)
                 Assert.All(cadres, Sub(r) Assert.Equal(1, cadres.Where(Function(s) s.IntersectsWith(r)).Count()))
             End Using
         End Sub

@@ -57,6 +57,29 @@ Namespace Part011
             End Try
         End Sub
 
+        ''' <summary>
+        ''' The premises frame saves the usage and year boxes ticked on "Valider" in the dossier's table PVLlocal, and
+        ''' shows them ticked again when reopened (issue 32).
+        ''' </summary>
+        <Fact>
+        Public Sub The_premises_frame_saves_and_shows_again_its_usages_and_year()
+            Dans_un_dossier(
+                Sub()
+                    Using f As New FramePERVALLocalA()
+                        f.Show()
+                        f.Chk_Perval_L_Usage_Bureau.Checked = True
+                        f.Chk_Perval_L_Usage_Commerce.Checked = True
+                        f.Chk_PERVAL_L_annee_1948.Checked = True
+                        f.Btn_PERVAL_L_Valider.PerformClick()
+                    End Using
+                    Using f As New FramePERVALLocalA()
+                        f.Show()
+                        Assert.True(f.Chk_Perval_L_Usage_Bureau.Checked AndAlso f.Chk_Perval_L_Usage_Commerce.Checked AndAlso f.Chk_PERVAL_L_annee_1948.Checked)
+                        Assert.False(f.Chk_Perval_L_Usage_Hotel.Checked)
+                    End Using
+                End Sub)
+        End Sub
+
         ''' <summary>The land frame shows the dossier's description, saves what is changed and prints what is saved.</summary>
         <Fact>
         Public Sub The_land_frame_shows_and_saves_the_dossier_description()
