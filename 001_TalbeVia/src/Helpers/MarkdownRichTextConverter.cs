@@ -491,13 +491,14 @@ public static class MarkdownRichTextConverter
     }
 
     /// <summary>
-    /// Opens the link with the shell's default handler. Start failures are swallowed, and the event
-    /// is always marked handled.
+    /// Opens http and https links with the shell's default handler and ignores other schemes. Start
+    /// failures are swallowed, and the event is always marked handled.
     /// </summary>
     private static void OnHyperlinkRequestNavigate(object sender, RequestNavigateEventArgs e)
     {
         try
         {
+            if (e.Uri.Scheme == Uri.UriSchemeHttp || e.Uri.Scheme == Uri.UriSchemeHttps)
             Process.Start(new ProcessStartInfo
             {
                 FileName = e.Uri.AbsoluteUri,
