@@ -610,7 +610,15 @@ namespace TalbeVia.ViewModels
             IsVisibleHistory = !IsVisibleHistory;
             if (IsVisibleHistory)
             {            
-                await EnsureAuthenticatedAsync();
+                try
+                {
+                    await EnsureAuthenticatedAsync();
+                }
+                catch (Exception ex)
+                {
+                    _logger.LogError(ex, "Failed to authenticate before loading history");
+                    return;
+                }
                 await LoadHistoryAsync();
             }
         }
