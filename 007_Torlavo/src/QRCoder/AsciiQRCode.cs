@@ -47,10 +47,11 @@ namespace QRCoder
                 {
                     var currLineIndex = y * repeatPerModule + yi;
                     var builder = new StringBuilder();
-                    // Modules are written once across; repeatPerModule only repeats rows.
+                    // Each module is written repeatPerModule times across, matching the repeated rows.
                     for (int x = 0; x < QrCodeData.ModuleMatrix.Count; x++)
                     {
-                        builder.Append(QrCodeData.ModuleMatrix[x][y] ? darkColorString : whiteSpaceString);
+                        for (int xi = 0; xi < repeatPerModule; xi++)
+                            builder.Append(QrCodeData.ModuleMatrix[x][y] ? darkColorString : whiteSpaceString);
                     }
                     lines[currLineIndex] = builder.ToString();
                 }
