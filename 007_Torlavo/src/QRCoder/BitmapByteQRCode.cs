@@ -63,36 +63,39 @@ namespace QRCoder
             // One module of border on each side: 21 modules at 4 pixels give 21*4 + 2*4 = 92.
             int height = QrCodeData.ModuleMatrix.Count * pixelsPerModule + 2 * pixelsPerModule;
             int width = height;
-            // The same 4 bytes are reused as the pattern written around every colour.
-            byte[] pattern = IntTo4Byte(pixelsPerModule);
+            // The light colour is reused as the pattern written for the border.
+            byte[] pattern = lightColorRgb;
             binaryBitmap.AddRange(IntTo4Byte(height));
             binaryBitmap.AddRange(IntTo4Byte(width));
-            // Each outer step emits 2*ppm patterns, then per module ppm groups of pattern, colour,
-            // pattern, then 2*ppm patterns; with 21 modules, ppm 1 and 3-byte colours that is 8 +
-            // 21*11 + 8 = 247 bytes.
+            // Each row emits ppm border pixels, then ppm pixels per module, then ppm border pixels,
+            // each pixel a 3-byte colour; every module row is repeated ppm times, and ppm border
+            // rows come before and after.
+            for (int i = 0; i < pixelsPerModule * width; i++)
+                binaryBitmap.AddRange(pattern);
             for (int x = QrCodeData.ModuleMatrix.Count - 1; x >= 0; x--)
             {
-                for (int rep = 0; rep < pixelsPerModule; rep++)
+                for (int row = 0; row < pixelsPerModule; row++)
                 {
-                    binaryBitmap.AddRange(pattern);
-                    binaryBitmap.AddRange(pattern);
-                }
-                for (int y = QrCodeData.ModuleMatrix.Count - 1; y >= 0; y--)
-                {
-                    byte[] col = (QrCodeData.ModuleMatrix[y][x] ? darkColorRgb : lightColorRgb);
                     for (int rep = 0; rep < pixelsPerModule; rep++)
                     {
                         binaryBitmap.AddRange(pattern);
-                        binaryBitmap.AddRange(col);
+                    }
+                    for (int y = QrCodeData.ModuleMatrix.Count - 1; y >= 0; y--)
+                    {
+                        byte[] col = (QrCodeData.ModuleMatrix[y][x] ? darkColorRgb : lightColorRgb);
+                        for (int rep = 0; rep < pixelsPerModule; rep++)
+                        {
+                            binaryBitmap.AddRange(col);
+                        }
+                    }
+                    for (int rep = 0; rep < pixelsPerModule; rep++)
+                    {
                         binaryBitmap.AddRange(pattern);
                     }
                 }
-                for (int rep = 0; rep < pixelsPerModule; rep++)
-                {
-                    binaryBitmap.AddRange(pattern);
-                    binaryBitmap.AddRange(pattern);
-                }
             }
+            for (int i = 0; i < pixelsPerModule * width; i++)
+                binaryBitmap.AddRange(pattern);
             return binaryBitmap.ToArray();
         }
 
