@@ -81,7 +81,8 @@ namespace QRCoder
       bool drawQuietZones = true,
       SvgQRCode.SizingMode sizingMode = SvgQRCode.SizingMode.WidthHeightAttribute)
     {
-      int count = this.qrCodeData.ModuleMatrix.Count;
+      int offset = drawQuietZones ? 0 : 4;
+      int count = this.qrCodeData.ModuleMatrix.Count - offset * 2;
       // This is the module size in SVG units: 250 / 25 = 10.0. A non-square viewBox gives
       // rectangular modules. With an empty matrix the loops below draw nothing, so the infinite
       // quotients are never written.
@@ -108,12 +109,12 @@ namespace QRCoder
       // rects paint over it.
       stringBuilder.AppendLine("\t<rect width=\"100%\" height=\"100%\" fill=\"" + lightColorHex + "\" cx=\"0\" cy=\"0\" />");
 
-        for (int index1 = this.qrCodeData.ModuleMatrix.Count - 1; index1 >= 0; --index1)
+        for (int index1 = offset + count - 1; index1 >= offset; --index1)
         {
-            for (int index2 = this.qrCodeData.ModuleMatrix.Count - 1; index2 >= 0; --index2)
+            for (int index2 = offset + count - 1; index2 >= offset; --index2)
             {
-                double x = (double)index1 * num1;
-                double y = (double)index2 * num2;
+                double x = (double)(index1 - offset) * num1;
+                double y = (double)(index2 - offset) * num2;
                 // The matrix is indexed [row][column]. index1 is the column and gives x, and
                 // index2 is the row and gives y.
                 if (this.qrCodeData.ModuleMatrix[index2][index1])
