@@ -84,9 +84,8 @@ namespace QRCoder
       geometryDrawing.Freeze();
       DrawingGroup drawingGroup = new DrawingGroup();
       drawingGroup.Children.Add((Drawing) geometryDrawing);
-      // This matrix flips y (scale −1) and then shifts down by count × 20. For example, 25 modules
-      // gives an offset of 500.
-      drawingGroup.Transform = new MatrixTransform(1.0, 0.0, 0.0, -1.0, 0.0, (double) count * 20.0);
+      // This matrix is the identity, so rows keep their top-down order inside the view box.
+      drawingGroup.Transform = new MatrixTransform(1.0, 0.0, 0.0, 1.0, 0.0, 0.0);
       drawingGroup.Freeze();
       // With quiet zones enabled, a geometry painted with the light brush is placed beneath the
       // module drawing.
@@ -94,7 +93,7 @@ namespace QRCoder
         return new DrawingImage((Drawing) new DrawingGroup()
         {
           Children = {
-            new GeometryDrawing(lightBrush, null, new StreamGeometry()),
+            new GeometryDrawing(lightBrush, null, new RectangleGeometry(new System.Windows.Rect(0.0, 0.0, viewBox.Width, viewBox.Height))),
             (Drawing) drawingGroup
           }
         });
