@@ -396,8 +396,8 @@ namespace Torlavo.lib.Impression
             }
             int num;
             num = Convert.ToInt32(DataBase.sql_query1.Rows[0]["Mdl_idMin"]);
-            DataBase.sql_adapter1 = DataBase.DBB_Torlavo_obdc_TorlavoWww_odbc(ref DataBase.DBS_TorlavoWww, "select count(mdl_versionmax) as mdl_versionmaxCount from www_modeles where Mdl_Nom =" + DataBase.ServerDB_SendVarChar("", DTGV_Modeles_Local.CurrentRow.Cells[2].Value.ToString()), "Modèles web", "Recherche du numero max de cette version de modele", this.Name, false);
-            if (DecoupeOdbc.DetectErreur_SQL(ref DataBase.DBS_TorlavoWww, "DBB_Torlavo_obdc_TorlavoWww", "Query = select count(mdl_versionmax) as mdl_versionmaxCount from www_modeles where Mdl_Nom =" + DataBase.ServerDB_SendVarChar("", DTGV_Modeles_Local.CurrentRow.Cells[2].Value.ToString()) + " ---> imposible de sélectionner modèle sur notre site Internet,adresse url = " + Decoupe.URL_site_torlavo_Server + Decoupe.URL_site_torlavo_Server_Exec_Requete))
+            DataBase.sql_adapter1 = DataBase.DBB_Torlavo_obdc_TorlavoWww_odbc(ref DataBase.DBS_TorlavoWww, "select count(mdl_versionmax) as mdl_versionmaxCount from www_modeles where Mdl_Nom =" + DataBase.ServerDB_SendVarChar("", DTGV_Modeles_Web.CurrentRow.Cells[2].Value.ToString()), "Modèles web", "Recherche du numero max de cette version de modele", this.Name, false);
+            if (DecoupeOdbc.DetectErreur_SQL(ref DataBase.DBS_TorlavoWww, "DBB_Torlavo_obdc_TorlavoWww", "Query = select count(mdl_versionmax) as mdl_versionmaxCount from www_modeles where Mdl_Nom =" + DataBase.ServerDB_SendVarChar("", DTGV_Modeles_Web.CurrentRow.Cells[2].Value.ToString()) + " ---> imposible de sélectionner modèle sur notre site Internet,adresse url = " + Decoupe.URL_site_torlavo_Server + Decoupe.URL_site_torlavo_Server_Exec_Requete))
             {
                 return;
             }
