@@ -20,6 +20,17 @@ namespace Torlavo.lib.Impression
         [DebuggerNonUserCode]
         protected override void Dispose(bool disposing)
         {
+            try
+            {
+                if (disposing && components != null)
+                {
+                    components.Dispose();
+                }
+            }
+            finally
+            {
+                base.Dispose(disposing);
+            }
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
