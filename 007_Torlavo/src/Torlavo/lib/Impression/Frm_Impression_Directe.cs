@@ -38,6 +38,7 @@ namespace Torlavo.lib.Impression
 
         public bool Mode_programme_independant;
         public List<C_Modeles> mode_impression_directe_xml;
+        private bool _generation_lancee = false;
 
         private void SetPremierPlan()
         {
@@ -51,6 +52,11 @@ namespace Torlavo.lib.Impression
 
         private void Frm_Impression_Activated(object sender, EventArgs e)
         {
+            if (_generation_lancee)
+            {
+                return;
+            }
+            _generation_lancee = true;
             // In independent mode the active document's subject and variables are written to the
             // log before generation.
             if (Mode_programme_independant == true)
@@ -72,7 +78,7 @@ namespace Torlavo.lib.Impression
                 Lib_Principal.writeLine(Lib_Principal.f_getHeureActuelle() + _Text.Text + Environment.NewLine);
             }
 
-            // Generation runs inside Activated, so it repeats each time the form regains focus.
+            // Generation runs inside Activated, only on the first activation of the form.
             this.Frm_Impression_Message();
             this.lanement_generation(this.mode_impression_directe_xml);
             // AfficherMsg always returns true and ignores assignment, so this block always runs
@@ -226,7 +232,7 @@ namespace Torlavo.lib.Impression
             // built quote.
             ServicesListes.Instance.DevisService.CreationDuDevis(Lib_Principal.Variables_Globales.G_Id_dgdc_devis, Lib_Principal.Variables_Globales.G_Id_dgdm_devis, Lib_Principal.Variables_Globales.G_Indice_Doc);
 
-            foreach (C_Modeles modele_selectionner in _listes_modeles)
+            foreach (C_Modeles modele_selectionner in _listes_modeles ?? new List<C_Modeles>())
             {
                 // A quantity of zero or below selects the "_MAJ" suffix instead of a "_QTE_" one,
                 // so such models map to a single key whatever their quantity.
