@@ -117,7 +117,7 @@ namespace Torlavo.mDPEImp
         /// </summary>
         public class CSTB_id_Installations
         {
-            public static string _1_Installation_Simple = "Avec_Appoint_Bois";
+            public static string _1_Installation_Simple = "Installation Simple";
             public static string _2_Installation_Simple_et_Solaire = "Installation Simple_et_Solaire";
             public static string _3_Installation_Avec_Appoint_Bois = "Installation Avec Appoint Bois";
             public static string _4_Installation_Poel_Appoint_SDB = "Installation Poel Appoint SDB";
