@@ -291,7 +291,7 @@ namespace ZalmeRix
 				if (n_avant > 1)
 				{
 					// n_avant = 2 n'a pas d'incidence à ce niveau
-					v_etat_avancement_first_items[0] = v_avant[1].Trim().TrimEnd(']').Trim().ToUpper();
+					v_etat_avancement_first_items[0] = v_avant[1].Substring(v_avant[1].IndexOf(']') + 1).Trim().ToUpper();
 				}
 
 				// le pourcentage peut etre déjà affiché
@@ -340,7 +340,11 @@ namespace ZalmeRix
                             // "[354]TEXTE230%".
                             dernier_etat_avancement = lbl_etat_avancement_transmission.Text.ToUpper().Trim().Replace(" ", "");
                             Fenetre_Frm_Gestion_Clients.W_Pourcentage.Text = dernier_etat_avancement;
-                            VCircularProgressBar1.Value = Convert.ToInt32(m);
+                            int valeur;
+                            if (Int32.TryParse(m, out valeur))
+                            {
+                                VCircularProgressBar1.Value = valeur;
+                            }
                             lbl_avancement.Text = etat_avancement.ToUpper().Trim().Replace(" ", "");
                         }
 
