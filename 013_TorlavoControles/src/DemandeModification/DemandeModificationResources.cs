@@ -16,7 +16,11 @@ namespace Torlavo.Controles.DemandeModification
                 .GetExecutingAssembly()
                 .GetManifestResourceStream("Torlavo.Controles.DemandeModification.Resources." + fileName))
             {
-                return stream != null ? new System.Drawing.Bitmap(stream) : null;
+                if (stream == null) return null;
+                using (System.Drawing.Bitmap source = new System.Drawing.Bitmap(stream))
+                {
+                    return new System.Drawing.Bitmap(source);
+                }
             }
         }
 
