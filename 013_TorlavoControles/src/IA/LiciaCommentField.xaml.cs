@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Linq;
 using System.Text.RegularExpressions;
 using System.Windows;
@@ -219,6 +220,9 @@ namespace Torlavo.Controles.IA
                 all.ApplyPropertyValue(TextElement.ForegroundProperty, _defaultForeground);
                 all.ApplyPropertyValue(Inline.TextDecorationsProperty, null);
 
+                // Word ranges are collected during the scan and formatted afterwards, so the scan
+                // never walks a document that is being split.
+                var fautes = new List<TextRange>();
                 var pointer = doc.ContentStart;
                 while (pointer != null && pointer.CompareTo(doc.ContentEnd) < 0)
                 {
@@ -239,11 +243,7 @@ namespace Torlavo.Controles.IA
                                     var start = pointer.GetPositionAtOffset(match.Index, LogicalDirection.Forward);
                                     var end = pointer.GetPositionAtOffset(match.Index + match.Length, LogicalDirection.Forward);
                                     if (start != null && end != null)
-                                    {
-                                        var wordRange = new TextRange(start, end);
-                                        wordRange.ApplyPropertyValue(TextElement.ForegroundProperty, Brushes.Red);
-                                        wordRange.ApplyPropertyValue(Inline.TextDecorationsProperty, TextDecorations.Underline);
-                                    }
+                                        fautes.Add(new TextRange(start, end));
                                 }
                             }
                             // Jumps past the whole run in one step; the fallback keeps the loop
@@ -260,6 +260,12 @@ namespace Torlavo.Controles.IA
                     {
                         pointer = pointer.GetNextContextPosition(LogicalDirection.Forward);
                     }
+                }
+                // Last word first, so splitting a run never moves the ranges still to format.
+                for (int i = fautes.Count - 1; i >= 0; i--)
+                {
+                    fautes[i].ApplyPropertyValue(TextElement.ForegroundProperty, Brushes.Red);
+                    fautes[i].ApplyPropertyValue(Inline.TextDecorationsProperty, TextDecorations.Underline);
                 }
             }
             catch { }
