@@ -125,8 +125,7 @@ namespace Torlavo.Logiciel_Dessin
             // Efface le containeur
             if (m_BufferGraphics_regle != null)
             {
-                // This clears the previous buffer, which is then replaced below; the new bitmap is
-                // not cleared to _couleurRegle before the ticks are drawn.
+                // This clears the previous buffer, which is then replaced below.
                 m_BufferGraphics_regle.Clear(_couleurRegle);
             }
 
@@ -137,6 +136,7 @@ namespace Torlavo.Logiciel_Dessin
             // the newest bitmap.
             m_BufferGraphics_regle = Graphics.FromImage(m_BufferBitmap_regle);
             m_BufferGraphics_regle.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.AntiAlias;
+            m_BufferGraphics_regle.Clear(_couleurRegle);
             if (_Horizontal == true)
             {
                 // The cast to bool has no effect; _Gauche_ou_Haut is already a bool.
@@ -194,9 +194,8 @@ namespace Torlavo.Logiciel_Dessin
 
                     // Affichage des traits longs tous les mètres
                     double pas = _C_Sketch_Properties.Conversion_x(1000);
-                    // The metre loop starts at pas_gros, not pas, so no metre tick is drawn before
-                    // the first 5 m mark, and the 5 m positions are drawn again here.
-                    for (double i = pas_gros; i <= LargeurRegle; i += pas)
+                    // The metre loop starts at pas, so the 5 m positions are drawn again here.
+                    for (double i = pas; i <= LargeurRegle; i += pas)
                     {
                         m_BufferGraphics_regle.DrawLine(MonTraceur, (float)i, LargeurRegle - hauteurGras, (float)i, hauteurGras);
                     }
@@ -256,8 +255,8 @@ namespace Torlavo.Logiciel_Dessin
         public PictureBox Afficher(Color _couleur_Fond_regle, Color _Couleur_Graduation_Regles, Color _Couleur_curseur_Regles)
         {
             _couleurRegle = _couleur_Fond_regle;
-            // The graduation colour argument is not stored; the text brush stays the one created
-            // in the constructor.
+            // The graduation colour argument replaces the text brush used for the ticks.
+            _Encre_regle = new SolidBrush(_Couleur_Graduation_Regles);
             _curseur = _Couleur_curseur_Regles;
             Dessiner_regles();
             // The handler is attached on every call, so calling Afficher n times runs the Paint
