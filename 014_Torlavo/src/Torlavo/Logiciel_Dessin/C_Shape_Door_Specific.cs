@@ -475,8 +475,8 @@ namespace Torlavo.Logiciel_Dessin
                 else
                 {
 
-                    var _Calc_pt_Curr_U = new Point();
-                    var _Calc_pt_Next_U = new Point();
+                    var _Calc_pt_Curr_U = new Point(_pt_Curr[0].X, _pt_Curr[0].Y - _White_zone_mover_size_in_pixel);
+                    var _Calc_pt_Next_U = new Point(_pt_Next[0].X, _pt_Next[0].Y - _White_zone_mover_size_in_pixel);
 
                     _Local_WhiteZone_Parts.Clear();
 
