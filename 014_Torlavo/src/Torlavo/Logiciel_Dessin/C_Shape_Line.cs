@@ -119,12 +119,12 @@ namespace Torlavo.Logiciel_Dessin
         }
 
         /// <summary>
-        /// Needs at least three points; with two or fewer this always reports a miss. On a hit, pt
+        /// Needs at least two points; with fewer this always reports a miss. On a hit, pt
         /// is appended to the caller's list.
         /// </summary>
         public override bool Test_Cursor_In_Shape(Point pt, int marge_autorisee, ref List<Point> _list_point_correspondants)
         {
-            if (Points.Count <= 2)
+            if (Points.Count < 2)
             {
                 return false;
             }
