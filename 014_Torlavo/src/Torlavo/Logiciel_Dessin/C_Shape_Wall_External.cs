@@ -143,9 +143,8 @@ namespace Torlavo.Logiciel_Dessin
             //Générer le min et le max pour le rectangle de delimination
             for (int i = 0; i < listtemp.Count - 1; i++)
             {
-                // Segments shorter than 20 on either axis do not widen the box, so straight
-                // horizontal or vertical walls rely on the 25 margin.
-                if ((Math.Abs(listtemp[i + 1].X - listtemp[i].X) > 20) &&
+                // Segments shorter than 20 on both axes do not widen the box.
+                if ((Math.Abs(listtemp[i + 1].X - listtemp[i].X) > 20) ||
                     (Math.Abs(listtemp[i + 1].Y - listtemp[i].Y) > 20))
                 {
                     min.X = total_du_programme.reference_Fonctions.Min(listtemp[i].X, min.X);
