@@ -91,9 +91,8 @@ namespace Torlavo.Logiciel_Dessin
                 return;
             }
 
-            // Clears the points and rebuilds nothing, so the wall has no points until new ones are
-            // added.
-            this.Points.Clear();
+            // Keeps the points and recomputes the bounds from them.
+            this.Calculate_MinMax_Coordinates();
 
         }
 
