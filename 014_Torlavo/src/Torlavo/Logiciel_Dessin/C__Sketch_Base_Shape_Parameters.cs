@@ -82,7 +82,7 @@ namespace Torlavo.Logiciel_Dessin
         {
             get
             {
-                return 0;
+                return _HatchingPattern_Value;
             }
 
             set
