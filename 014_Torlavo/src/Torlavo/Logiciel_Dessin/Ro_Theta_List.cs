@@ -19,7 +19,11 @@ namespace Torlavo.Logiciel_Dessin
         /// </summary>
         private ReadOnlyCollection<HoughLine_Extended> _rdnly_list;
 
-        public Ro_Theta_List() {}
+        public Ro_Theta_List()
+        {
+            _m_list = new List<HoughLine_Extended>();
+            _rdnly_list = new ReadOnlyCollection<HoughLine_Extended>(_m_list);
+        }
         /// <summary>
         /// Ajoute un HoughLine dans la liste
         /// </summary>
