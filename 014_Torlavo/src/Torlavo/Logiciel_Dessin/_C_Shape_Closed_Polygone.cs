@@ -266,9 +266,8 @@ namespace Torlavo.Logiciel_Dessin
                 Point[] pts = l_pts_pixel.ToArray();
 
                  GraphicsPath myPath = new GraphicsPath();
-                // AddCurve adds an open cardinal spline, so the outline is curved between vertices
-                // and not closed.
-                myPath.AddCurve(pts);
+                // AddPolygon adds a closed outline with straight edges between vertices.
+                myPath.AddPolygon(pts);
                 
                 
                 
@@ -308,8 +307,8 @@ namespace Torlavo.Logiciel_Dessin
 
                 g.FillPath(Brushes.White, gp);        // fill text
 
-                // Scales the pen's geometric width 60 times in each direction.
-                pen.ScaleTransform(60, 60);
+                // Keeps the pen's geometric width unscaled.
+                pen.ScaleTransform(1, 1);
                 // Flooring is checked first, so a name that also carries the contour or interior
                 // marker is drawn as flooring.
                 if (this.Is_Shape_Created_for_Flooring())
@@ -397,14 +396,14 @@ namespace Torlavo.Logiciel_Dessin
         }
 
         /// <summary>
-        /// MinP1 and MaxP1 are read relative to _adresse_position. Comparisons are strict, and the
-        /// margin and point count are not used.
+        /// MinP1 and MaxP1 already include _adresse_position; Y is mirrored about it. Comparisons
+        /// are strict, and the margin and point count are not used.
         /// </summary>
         public override bool Test_Cursor_In_Shape(Point pt, int marge_autorisee, ref List<Point> _list_point_correspondants)
         {
-            if ((pt.X > this._adresse_position.x + MinP1.X ) && 
-                (pt.Y > this._adresse_position.y + MinP1.Y) && 
-                (pt.X < this._adresse_position.x+ (this._adresse_position.x - MaxP1.X) ) && 
+            if ((pt.X > MinP1.X ) && 
+                (pt.Y > this._adresse_position.y + (this._adresse_position.y - MinP1.Y)) && 
+                (pt.X < MaxP1.X ) && 
                 (pt.Y < this._adresse_position.y + (this._adresse_position.y - MaxP1.Y)))
             {
                 _list_point_correspondants.Add(pt);
@@ -568,9 +567,8 @@ namespace Torlavo.Logiciel_Dessin
                 pointtemp.X = pointtemp.X * (int)(total_du_programme.TORLAVO_MAIN_FORM.PARAMETRES_DU_PLAN.Echelle_Du_Plan_Des_Murs);
                 pointtemp.Y = pointtemp.Y * (int)(total_du_programme.TORLAVO_MAIN_FORM.PARAMETRES_DU_PLAN.Echelle_Du_Plan_Des_Murs);
 
-                // If MinP1.X is 0, the X range restarts from ±999999999 on every pass where it
-                // stays 0.
-                if (MinP1.X == 0)
+                // On the first pass the X range restarts from ±999999999.
+                if (i == 0)
                 {
                     MinP1.X = 999999999;
                     MaxP1.X = -999999999;
@@ -592,19 +590,18 @@ namespace Torlavo.Logiciel_Dessin
             MinP1.X = MinP1.X - (int)(total_du_programme.TORLAVO_MAIN_FORM.PARAMETRES_DU_PLAN.Echelle_Du_Plan_Des_Murs);
             MinP1.Y = MinP1.Y + (int)(total_du_programme.TORLAVO_MAIN_FORM.PARAMETRES_DU_PLAN.Echelle_Du_Plan_Des_Murs);
 
-            // Multiplied by the truncated scale again, then offset by _adresse_position. Example:
-            // scale 2 and a padded X of 10 with origin 100 give 120.
+            // Offset by _adresse_position. Example: a padded X of 10 with origin 100 gives 110.
             this.MaxP1 = Point.Round(total_du_programme.reference_Fonctions.AdditionDePoint(
                 new PointF((int)_adresse_position.x, (int)_adresse_position.y),
                 total_du_programme.reference_Fonctions.MultPointByNum(
                     total_du_programme.reference_Fonctions.MultPointByNum(this.MaxP1, 1f),
-                    ((int)(total_du_programme.TORLAVO_MAIN_FORM.PARAMETRES_DU_PLAN.Echelle_Du_Plan_Des_Murs)))));
+                    1)));
 
             this.MinP1 = Point.Round(total_du_programme.reference_Fonctions.AdditionDePoint(
                 new PointF((int)_adresse_position.x, (int)_adresse_position.y),
                 total_du_programme.reference_Fonctions.MultPointByNum(
                     total_du_programme.reference_Fonctions.MultPointByNum(this.MinP1, 1f),
-                    ((int)(total_du_programme.TORLAVO_MAIN_FORM.PARAMETRES_DU_PLAN.Echelle_Du_Plan_Des_Murs)))));
+                    1)));
         }
 
         /// <summary>
