@@ -140,7 +140,7 @@ namespace Torlavo.Triangulation
                         // extra triangle. An empty result here also throws and ends in null.
                         List<Point> list_pts_complementaire = Calculer_PositionPoint_Encombre(Point2, pt2, distance12, distance13, distance23);
                         Point point_complementaire = new Point();
-                        point_complementaire = list_pts_complementaire[1];
+                        point_complementaire = list_pts_complementaire[0];
 
                         list_pts.Add(new Point(pt1.X, pt1.Y));
                         list_pts.Add(new Point(Point1.X, Point1.Y));
