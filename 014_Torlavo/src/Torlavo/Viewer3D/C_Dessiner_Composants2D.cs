@@ -50,6 +50,7 @@ namespace Torlavo.Viewer3D
             _Z1 = Z1;
             _X2 = X2;
             _Z2 = Z2;
+            Epaissseur = _epaisseur;
 
         }
 
@@ -150,7 +151,7 @@ namespace Torlavo.Viewer3D
         }
 
         /// <summary>
-        /// Neither constructor assigns this, so it reads 0 until a caller sets it.
+        /// Only the coordinate constructor assigns this; otherwise it reads 0 until a caller sets it.
         /// </summary>
         public double Epaissseur { get; set; }
 
