@@ -89,22 +89,21 @@ namespace Torlavo.Virtualisation
                 }
 
 
-                // Only a blank id is set to "0"; otherwise id stays null from the new object.
+                // A blank id is set to "0"; otherwise the stored id is read.
                 if (DataReader[DataReader.GetOrdinal("id")].ToString() == "")
                 {
                     myC_Donnees_type_paiements.id = "0";
 
+                }
+                else
+                {
+                    myC_Donnees_type_paiements.id = DataReader[DataReader.GetOrdinal("id")].ToString();
                 }
 
                 //Si id à 0, on prend le numéro
                 if ( Convert.ToInt32(myC_Donnees_type_paiements.id) == 0)
                 {
                     myC_Donnees_type_paiements.id = Num;
-                }
-                else
-                {
-                    // Num + 1 is string concatenation: Num "4" gives "41", then parsed as 41.
-                    myC_Donnees_type_paiements.id = Convert.ToString (Convert.ToInt32 (Num + 1));
                 }
 
                     //Recherche si doublon
