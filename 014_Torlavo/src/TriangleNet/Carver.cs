@@ -51,7 +51,7 @@ namespace TriangleNet
                 neighotri.orient = 0;
                 for (i = 0; i < 3; i++)
                 {
-                    neighotri.tri = tria.neighbors[neighotri.orient >> 1];
+                    neighotri.tri = tria.neighbors[neighotri.orient];
                     if (!neighotri.tri.infected && !neighotri.tri.deadkey)
                     {
                         // Infection spreads across an edge only when CheckPoly returns false for
