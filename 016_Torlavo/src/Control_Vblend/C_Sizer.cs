@@ -207,7 +207,7 @@ namespace Torlavo.Control_Vblend
             }
 
             // le rapport des diagonales est composé des modifs 
-            Fl_Facteur = ((float)ScreenSize.Width * ScreenSize.Width + ScreenSize.Height * ScreenSize.Height) / (MemoRefSize_width * MemoRefSize_width + MemoRefSize_height * MemoRefSize_height);
+            Fl_Facteur = (float)Math.Sqrt(((float)ScreenSize.Width * ScreenSize.Width + ScreenSize.Height * ScreenSize.Height) / (MemoRefSize_width * MemoRefSize_width + MemoRefSize_height * MemoRefSize_height));
 
             for (int i = 0, loopTo = MemoSizeComposants.Count - 1; i <= loopTo; i++)
             {
@@ -218,7 +218,6 @@ namespace Torlavo.Control_Vblend
                 {
 
                     // on cherche ici à affiner les emplacements par rapport à la position de la Form
-                    _ControlProperties.ctl.Parent = cc;
                     W = (float)(MemoRefSize_width - cc.Width * Fl_Facteur) / 2;
                     H = (float)(MemoRefSize_height - cc.Height * Fl_Facteur) / 2;
                     if (W != 0 | H != 0)
@@ -445,7 +444,7 @@ namespace Torlavo.Control_Vblend
             if (cc.Parent is Panel)
             {
                 foreach (Control c in (cc.Parent as Panel).Controls)
-                    Init(c, _no_anchor);
+                    if (!MemoSizeComposants.Exists(p => p.ctl == c)) Init(c, _no_anchor);
             }
             else if (cc is TabPage | cc is GroupBox | cc is vTabPage | cc is vGroupBox)
             {
