@@ -60,6 +60,5 @@ public sealed class BlocRapport
     /// <summary>Les chemins d'images de la portée.</summary>
     public IEnumerable<string> Images => 
         from balise in Balises
-        orderby balise.Key
         select balise.Value ?? "";
 }
