@@ -83,10 +83,9 @@ public sealed class ImpressionPppt
                 }
             }
 
-            // The model catalogue comes from the form loaded under the name "copropriete", not
-            // from the node just read. The saved syntheses come from the node read from the file,
-            // which may be null.
-            CatalogueModeles modeles = CatalogueModeles.Depuis(FormulairePppt.Charger("copropriete")?.Document);
+            // The model catalogue and the saved syntheses both come from the node read from the
+            // file, which may be null.
+            CatalogueModeles modeles = CatalogueModeles.Depuis(copropriete?.Document);
             SynthesesEnregistrees syntheses = SynthesesEnregistrees.Lire(copropriete?.Document);
 
             List<ImmeublePppt> immeubles = new List<ImmeublePppt>();
@@ -184,9 +183,9 @@ public sealed class ImpressionPppt
 
         // Exclusion defaults to false when the node is missing or null.
         bool exclu = (noeud["exclu"] is JToken je && (je.ToObject<bool?>() ?? false));
-        // The maximum is only read from a JSON floating-point token. An integer literal such as 5
-        // gives null, while 5.0 gives 5.0.
-        decimal? maximale = noeud["maximale"] is JToken jMx && jMx.Type == JTokenType.Float
+        // The maximum is read from a JSON integer or floating-point token. Any other token gives
+        // null.
+        decimal? maximale = noeud["maximale"] is JToken jMx && (jMx.Type == JTokenType.Float || jMx.Type == JTokenType.Integer)
             ? jMx.ToObject<decimal?>()
             : null;
 
