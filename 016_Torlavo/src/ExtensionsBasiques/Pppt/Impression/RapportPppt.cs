@@ -174,7 +174,11 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
                 new SectionPppt("identification", "Identification de l'immeuble", new[] { new ColonnePppt() }, new[]
                 {
                     new LignePppt("immeuble_usage", "Catégorie de bâtiment",
-                        new Dictionary<string, string> { [""] = CatalogueGenerationPppt.Intitule(structure.SectionOuVide("section_de_la_structure").Lignes.First(ligne => ligne.Code == "catego")) }),
+                        new Dictionary<string, string>
+                        {
+                            [""] = structure.SectionOuVide("section_de_la_structure").Lignes.Any(ligne => ligne.Code == "catego")
+                                ? CatalogueGenerationPppt.Intitule(structure.SectionOuVide("section_de_la_structure").Lignes.First(ligne => ligne.Code == "catego"))
+                                : "" }),
                     new LignePppt("immeuble_erp_etablissement", "ERP établissement PPT",
                         new Dictionary<string, string> { [""] = Oui(structure.Valeur("section_de_gestion", "copro")) }),
                     new LignePppt("immeuble_erp_type", "Type d'ERP", dispositifs: null),
