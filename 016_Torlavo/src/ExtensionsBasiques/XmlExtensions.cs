@@ -28,9 +28,9 @@ namespace Torlavo.ExtensionsBasiques
             var oldFileSize = new FileInfo(xmlFileName).Length;
             var newFileSize = new FileInfo(newTempFile).Length;
 
-            // The original file is replaced only when the rebuilt file is larger; otherwise it is
+            // The original file is replaced only when the rebuilt file is smaller; otherwise it is
             // left untouched and false is returned.
-            if (newFileSize > oldFileSize)
+            if (newFileSize < oldFileSize)
             {
                 File.Copy(newTempFile, xmlFileName, true);
                 File.Delete(newTempFile);
@@ -73,7 +73,7 @@ namespace Torlavo.ExtensionsBasiques
 
         public static bool HasXmlContent(this string xmlFileName, string xmlContentToCompare, params string[] skippedElements )
         {
-            XDocument xmlDocument1 = XDocument.Load(xmlFileName);
+            var xmlDocument1 = XDocument.Load(xmlFileName).RemoveElementsFromXDocument(skippedElements);
 
             var xmlDocument2 = XDocument.Parse(xmlContentToCompare).RemoveElementsFromXDocument(skippedElements);
 
