@@ -29,6 +29,12 @@ namespace Torlavo.ExtensionsControles
             // A null or blank filter makes every row visible again.
             filter = (filter ?? "").Trim().ToLower();
 
+            // Suspend binding so the row at the currency manager's position may be hidden
+            CurrencyManager cm = dtgv.DataSource != null
+                ? dtgv.BindingContext?[ dtgv.DataSource, dtgv.DataMember ] as CurrencyManager
+                : null;
+            cm?.SuspendBinding( );
+
             foreach( DataGridViewRow row in dtgv.Rows )
             {
                 if( string.IsNullOrEmpty( filter ) )
@@ -51,6 +57,8 @@ namespace Torlavo.ExtensionsControles
 
                 row.Visible = found;
             }
+
+            cm?.ResumeBinding( );
         }
 
         /// <summary>

@@ -37,6 +37,12 @@ namespace Torlavo.ExtensionsControles
             // Convert the search filter once (avoid double conversion in ContainsIgnoreAccents)
             string filtre = filter.RemoveAccent().ToLower();
 
+            // Suspend binding so the row at the currency manager's position may be hidden
+            CurrencyManager cm = dtgv.DataSource != null
+                ? dtgv.BindingContext?[dtgv.DataSource, dtgv.DataMember] as CurrencyManager
+                : null;
+            cm?.SuspendBinding();
+
             // Show all DataGridView rows before applying the filter
             for (int L = 0; L < dtgv.Rows.Count; L++)
                 dtgv.Rows[L].Visible = true;
@@ -61,6 +67,8 @@ namespace Torlavo.ExtensionsControles
                 // An empty filter matches every row, since every string contains "".
                 currentRow.Visible = match;
             }
+
+            cm?.ResumeBinding();
         }
 
         /// <summary>
