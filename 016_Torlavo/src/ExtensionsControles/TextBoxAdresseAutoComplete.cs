@@ -80,7 +80,7 @@ namespace Torlavo.ExtensionsControles
         {
             // Arrow keys only move into the list when the caret is on the last line, so in a
             // multi-line box they still move between lines.
-            if (_listBoxAdresseSuggestions.Visible && IsCaretOnLastLine(_txt_Adresse))
+            if (_listBoxAdresseSuggestions.Visible && IsCaretOnLastLine(_txt_Adresse) && e.KeyCode != Keys.Escape)
             {
                 if (e.KeyCode == Keys.Down || e.KeyCode == Keys.Up || e.KeyCode == Keys.Right)
                 {
@@ -189,19 +189,19 @@ namespace Torlavo.ExtensionsControles
             _listBoxAdresseSuggestions.ValueMember = nameof(BanModel.IdentifiantAdrse);
             _listBoxAdresseSuggestions.SelectedValue = BanApiService.DefaultCommuneVille;
 
-            // The list and label are added to the textbox's parent and positioned using the
-            // parent's own Left/Top offset on top of the textbox's.
+            // The list and label are added to the textbox's parent and positioned from the
+            // textbox's location within that parent.
             _txt_Adresse.Parent.Controls.Add(_listBoxAdresseSuggestions);
             _txt_Adresse.Parent.Controls.Add(_labelBANSource);
 
-            _listBoxAdresseSuggestions.Left = _txt_Adresse.Parent.Left + _txt_Adresse.Left;
-            _listBoxAdresseSuggestions.Top = _txt_Adresse.Parent.Top + _txt_Adresse.Top + _txt_Adresse.Height;
+            _listBoxAdresseSuggestions.Left = _txt_Adresse.Left;
+            _listBoxAdresseSuggestions.Top = _txt_Adresse.Top + _txt_Adresse.Height;
             _listBoxAdresseSuggestions.Width = 300;
             _listBoxAdresseSuggestions.Height = 100;
             _listBoxAdresseSuggestions.Visible = true;
             _listBoxAdresseSuggestions.BringToFront();
 
-            _labelBANSource.Left = _txt_Adresse.Parent.Left + _txt_Adresse.Left;
+            _labelBANSource.Left = _txt_Adresse.Left;
             _labelBANSource.Top = _listBoxAdresseSuggestions.Bottom + 2;
             _labelBANSource.Visible = true;
             _labelBANSource.BringToFront();
@@ -209,7 +209,7 @@ namespace Torlavo.ExtensionsControles
             // The resize has to happen before the width is set, because the height check uses the
             // list's Bottom as just laid out.
             ResizeParentFormIfNeeded();
-            _txt_Adresse.Parent.Width = _listBoxAdresseSuggestions.Right + 5;
+            _txt_Adresse.Parent.Width = Math.Max(_txt_Adresse.Parent.Width, _listBoxAdresseSuggestions.Right + 5);
         }
 
         private void ResizeParentFormIfNeeded()
@@ -281,6 +281,7 @@ namespace Torlavo.ExtensionsControles
             {
                 string selectedText = _listBoxAdresseSuggestions.SelectedItem.ToString();
                 _txt_Adresse.Text = selectedText;
+                _timerAdresseAutocomplete.Stop();
                 // The city list is refilled only when a city ComboBox was given; _funcFillComboBox
                 // is assumed to be set whenever it was.
                 if (_cb_Ville is not null)
