@@ -14,9 +14,13 @@ namespace Torlavo.ExtensionsControles
         public static void InsererLigne(this TextBox textBox, string ligne)
         {
             int caretPosition = textBox.SelectionStart;
-            // Leading spaces and line breaks are trimmed before searching, so the index is off
-            // from the caret by however many characters were trimmed.
-            int positionDernierCaractere = textBox.Text.Substring(caretPosition).TrimStart(' ', '\r', '\n').IndexOf(" ");
+            // Leading spaces and line breaks are trimmed before searching, so the number of
+            // trimmed characters is added back to make the index relative to the caret.
+            string reste = textBox.Text.Substring(caretPosition);
+            string resteNettoye = reste.TrimStart(' ', '\r', '\n');
+            int positionDernierCaractere = resteNettoye.IndexOf(" ");
+            if (positionDernierCaractere >= 0)
+                positionDernierCaractere += reste.Length - resteNettoye.Length;
 
             // When no space follows, IndexOf returns -1, so nothing is removed and the line is
             // simply inserted.
