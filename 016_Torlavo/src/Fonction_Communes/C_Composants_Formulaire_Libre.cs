@@ -259,10 +259,8 @@ namespace Torlavo.Fonction_Communes
       }
       set
       {
-        // Stores a tenth of the value, rounded down: 37 gives 3 and 40 gives 4. Because Math.Floor
-        // rounds toward negative infinity, -5 gives -1. Reading the property back therefore does
-        // not return what was written.
-        this._Composant_TabIndex = (int)Math.Floor(value * 0.1);
+        // Stores the value as given, so reading the property back returns what was written.
+        this._Composant_TabIndex = value;
       }
     }
 
