@@ -265,7 +265,7 @@ namespace Torlavo.Fonction_Communes
             {
                 foreach (C_Modeles m_cmodList in _liste)
                 {
-                    switch (m_cmodList.Code.ToUpper() ?? "")
+                    switch ((m_cmodList.Code ?? "").ToUpper())
                     {
                         case "00":
                             m_cmodList.Nom = "00) " + m_cmodList.Nom;
