@@ -125,8 +125,7 @@ namespace Torlavo.Fonction_Communes
         }
 
         /// <summary>
-        /// On cancel the result is "." plus the initials, since the empty name still gets them, yet
-        /// no copy is made.
+        /// On cancel the result is an empty string and no copy is made.
         /// </summary>
         public string Sauvegarde_OpenDialog_FonctionOpenDialog_Windows()
         {
@@ -138,17 +137,19 @@ namespace Torlavo.Fonction_Communes
             {
                 _NewOutputFileName = _OutputFileName;
             }
-            else
+            else if (!string.IsNullOrWhiteSpace(_OutputFileName))
             {
-                // As when opening, the folder is dropped from the new name.
-                _NewOutputFileName = System.IO.Path.GetFileNameWithoutExtension(_OutputFileName)
+                // The new name stays in the chosen folder.
+                _NewOutputFileName = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(_OutputFileName),
+                    System.IO.Path.GetFileNameWithoutExtension(_OutputFileName)
                     + "." + initiales
-                    + System.IO.Path.GetExtension(_OutputFileName);
+                    + System.IO.Path.GetExtension(_OutputFileName));
             }
-            if (!string.IsNullOrWhiteSpace(_OutputFileName) && _NewOutputFileName != _OutputFileName)
+            if (!string.IsNullOrWhiteSpace(_OutputFileName) && _NewOutputFileName != _OutputFileName
+                && System.IO.File.Exists(_OutputFileName))
             {
-                // Runs right after the dialog returns, when the chosen file may not yet exist;
-                // then the copy throws.
+                // Runs right after the dialog returns; the copy is made only when the chosen file
+                // already exists.
                 System.IO.File.Copy(_OutputFileName, _NewOutputFileName, true);
             }
             
