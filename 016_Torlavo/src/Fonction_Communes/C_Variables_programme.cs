@@ -1192,10 +1192,12 @@ namespace Torlavo.Fonction_Communes
             // Builds the photo folder by appending a fixed relative tail to
             // Dossier_Client_Sous_Repertoire, so that value must already end with a backslash;
             // without it the tail is glued onto the last folder name. The Replace then collapses
-            // any doubled separator, for example "C:\client\" + "annexes\..." stays single, and
+            // any doubled separator, except a leading network-share "\\" which is kept, for
+            // example "C:\client\" + "annexes\..." stays single, and
             // "C:\client\\annexes" becomes "C:\client\annexes". A null sub-folder is treated as
             // empty by string concatenation, giving a relative path.
-            return (Dossier_Client_Sous_Repertoire + @"annexes\photo\torlavo-DPE\").Replace(@"\\", @"\");
+            string chemin = Dossier_Client_Sous_Repertoire + @"annexes\photo\torlavo-DPE\";
+            return chemin.StartsWith(@"\\") ? @"\" + chemin.Substring(1).Replace(@"\\", @"\") : chemin.Replace(@"\\", @"\");
         }
         
 
