@@ -4,7 +4,7 @@ namespace Torlavo.Fonction_Communes
 {
     /// <summary>
     /// Holds the version and publication details of the running software. Every property is a plain
-    /// field store except ModeServeurWeb, and nothing here checks or parses the values.
+    /// field store, and nothing here checks or parses the values.
     /// </summary>
     public class C_Variables_version
     {
@@ -87,7 +87,7 @@ namespace Torlavo.Fonction_Communes
         {
             set
             {
-                _ModeServeurWeb = true;
+                _ModeServeurWeb = value;
             }
             get
             {
