@@ -84,7 +84,7 @@ namespace Torlavo.Fonction_Communes
             HttpResponseMessage _httpreponse;
             _httpreponse = await getNews();
             string sNewsContent;
-            if (_httpreponse != null)
+            if (_httpreponse != null && _httpreponse.IsSuccessStatusCode)
             {
                 sNewsContent = await _httpreponse.Content.ReadAsStringAsync();
                 // Strips '\0' characters from both ends of the body before it is parsed and saved.
@@ -97,7 +97,15 @@ namespace Torlavo.Fonction_Communes
                 // and yields an empty list.
                 sNewsContent = LitNewsFichier();
             }
-            var reponseCalls = JsonConvert.DeserializeObject<List<CReponseActualite>>(sNewsContent);
+            List<CReponseActualite> reponseCalls;
+            try
+            {
+                reponseCalls = JsonConvert.DeserializeObject<List<CReponseActualite>>(sNewsContent);
+            }
+            catch (JsonException)
+            {
+                reponseCalls = null;
+            }
             reponseCalls = reponseCalls == null
                 ? new List<CReponseActualite>()
                 : reponseCalls.Where(x => x.application == CRepertoire.LBC_ACTUALISE
@@ -114,11 +122,23 @@ namespace Torlavo.Fonction_Communes
             var sAncienJson = LitNewsFichier();
             if (!string.IsNullOrEmpty(sAncienJson))
             {
-                var reponseAncienCalls = JsonConvert.DeserializeObject<List<CReponseActualite>>(sAncienJson);
+                List<CReponseActualite> reponseAncienCalls;
+                try
+                {
+                    reponseAncienCalls = JsonConvert.DeserializeObject<List<CReponseActualite>>(sAncienJson);
+                }
+                catch (JsonException)
+                {
+                    reponseAncienCalls = null;
+                }
                 if (reponseAncienCalls == null)
                 {
                     // Le json est mal formatté, on en met un nouveau.
                     reponseAncienCalls = JsonConvert.DeserializeObject<List<CReponseActualite>>(sNewJson);
+                    if (reponseAncienCalls == null)
+                    {
+                        return;
+                    }
                     // A corrupt old file is replaced by the new list with every item marked new;
                     // the merge below then runs against this replacement.
                     reponseAncienCalls.ForEach(x => { x.nouvelle = true; });
@@ -146,6 +166,10 @@ namespace Torlavo.Fonction_Communes
             {
                 // PAs encore de fichier news.
                 var reponseCalls = JsonConvert.DeserializeObject<List<CReponseActualite>>(sNewJson);
+                if (reponseCalls == null)
+                {
+                    return;
+                }
                 reponseCalls.ForEach(x => { x.nouvelle = true; });
                 SauveNews(reponseCalls);
             }
