@@ -2,6 +2,8 @@ using System;
 using System.Text;
 using System.Windows.Forms;
 using System.Collections.Specialized;
+using System.IO;
+using System.IO.Compression;
 
 
 namespace Torlavo.Fonction_Communes
@@ -20,7 +22,18 @@ namespace Torlavo.Fonction_Communes
             string resultat;
             try
             {
-                resultat = encoding.GetString(response);
+                if (_Gzip)
+                {
+                    using (GZipStream gz = new GZipStream(new MemoryStream(response), CompressionMode.Decompress))
+                    using (StreamReader sr = new StreamReader(gz, encoding))
+                    {
+                        resultat = sr.ReadToEnd();
+                    }
+                }
+                else
+                {
+                    resultat = encoding.GetString(response);
+                }
             }
             catch (Exception)
             {
@@ -81,7 +94,7 @@ namespace Torlavo.Fonction_Communes
             int pos = 0;
             foreach (string currkey in dic.Keys)
             {
-                querystrings[pos] = String.Format("{0}={1}", currkey, dic[currkey]);
+                querystrings[pos] = String.Format("{0}={1}", System.Web.HttpUtility.UrlEncode(currkey), System.Web.HttpUtility.UrlEncode(dic[currkey]));
                 pos += 1;
             }
 
