@@ -656,17 +656,34 @@ namespace Torlavo.Fonction_LDiag
 				}
 				else
 				{
+					// The count reduces to the snapshot's length, because both Length - Length
+					// terms are zero. It is measured against the text before the line break is
+					// appended. If no handler has set Saisie_En_Cours yet, the current text is
+					// used. The line break is only added once the keys have been sent.
+					string Texte_Envoi = Strings.Right(Txt_Clavier.Text, Conversions.ToInteger(Operators.SubtractObject(Operators.SubtractObject(Txt_Clavier.Text.Length, Txt_Clavier.Text.Length), Operators.SubtractObject(Operators.SubtractObject(Txt_Clavier.Text.Length, Txt_Clavier.Text.Length), (Saisie_En_Cours ?? Txt_Clavier.Text).Length))));
+					SendKeys.Send(Echapper_SendKeys(Texte_Envoi) + Constants.vbCrLf);
 					Txt_Clavier.AppendText(Constants.vbCrLf);
-					// The count reduces to Saisie_En_Cours.Length, because both Length - Length
-					// terms are zero. It is measured against the text after the line break was
-					// appended. If no handler has set Saisie_En_Cours yet, .Length throws and the
-					// catch below swallows it, with the line break already added.
-					SendKeys.Send(Strings.Right(Txt_Clavier.Text, Conversions.ToInteger(Operators.SubtractObject(Operators.SubtractObject(Txt_Clavier.Text.Length, Txt_Clavier.Text.Length), Operators.SubtractObject(Operators.SubtractObject(Txt_Clavier.Text.Length, Txt_Clavier.Text.Length), Saisie_En_Cours.Length)))));
 				}
 			}
 			catch (Exception ex)
 			{
 			}
+		}
+
+		/// <summary>
+		/// Wraps the characters that SendKeys reads as codes in braces so they are sent as typed.
+		/// </summary>
+		private static string Echapper_SendKeys(string Texte)
+		{
+			var Resultat = new System.Text.StringBuilder();
+			foreach (char c in Texte)
+			{
+				if ("+^%~(){}[]".IndexOf(c) >= 0)
+					Resultat.Append('{').Append(c).Append('}');
+				else
+					Resultat.Append(c);
+			}
+			return Resultat.ToString();
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
@@ -838,7 +855,7 @@ namespace Torlavo.Fonction_LDiag
 			// capital is armed, and Maj_Min(min = false) is asked to paint it LightBlue. A second
 			// press disarms it.
 			Attente_Majuscule = Btn_Maj.BackColor != Color.LightBlue;
-			Maj_Min((Control)sender, !Attente_Majuscule);
+			Maj_Min(this, !Attente_Majuscule);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
@@ -942,7 +959,11 @@ namespace Torlavo.Fonction_LDiag
 				// Removes the character just before the caret. & evaluates both tests, and a caret
 				// past 0 already implies non-empty text.
 				if (Txt_Clavier.Text.Length > 0 & Txt_Clavier.SelectionStart > 0)
-					Txt_Clavier.Text = Txt_Clavier.Text.Remove(Txt_Clavier.SelectionStart - 1, 1);
+				{
+					int Position = Txt_Clavier.SelectionStart - 1;
+					Txt_Clavier.Text = Txt_Clavier.Text.Remove(Position, 1);
+					Txt_Clavier.SelectionStart = Position;
+				}
 				Saisie_En_Cours = Txt_Clavier.Text;
 				Txt_Clavier.Focus();
 			}
@@ -964,7 +985,9 @@ namespace Torlavo.Fonction_LDiag
 					// at the end.
 					if (Txt_Clavier.SelectionStart < Txt_Clavier.Text.Length)
 					{
-						Txt_Clavier.Text = Txt_Clavier.Text.Remove(Txt_Clavier.SelectionStart, 1);
+						int Position = Txt_Clavier.SelectionStart;
+						Txt_Clavier.Text = Txt_Clavier.Text.Remove(Position, 1);
+						Txt_Clavier.SelectionStart = Position;
 					}
 				}
 
