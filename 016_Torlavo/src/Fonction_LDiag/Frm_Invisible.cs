@@ -39,7 +39,7 @@ namespace Torlavo.Fonction_LDiag
         /// <summary>
         /// Callers reach Label1 after construction, for example to set its Tag before calling Show.
         /// </summary>
-        internal virtual System.Windows.Forms.Label Label1 { get; set; }
+        internal virtual System.Windows.Forms.Label Label1 { get; set; } = new System.Windows.Forms.Label();
 
         private bool _Option_fermer_logiciel;
 
