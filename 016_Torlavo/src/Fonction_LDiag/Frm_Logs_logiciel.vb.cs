@@ -321,9 +321,8 @@ namespace Torlavo.Fonction_LDiag
             // Déclarer une liste de caractères pour remplacer les sauts de ligne, retour chariot, etc.
             var _Liste_remplacement = new List<string> { "\r", "\n", "\t", "\"", "'", " " };
 
-            // Any exception, such as a missing folder or a last line with fewer than six '|'
-            // fields, is swallowed here. Rows are added to the grid only after every file has been
-            // read, so one such file leaves the grid empty.
+            // A file whose last line has fewer than six '|' fields is skipped. Any other exception,
+            // such as a missing folder, is swallowed here.
             try
             {
                 // Parcourir chaque fichier du dossier Logs
@@ -339,7 +338,7 @@ namespace Torlavo.Fonction_LDiag
                     using (StreamReader sr = new StreamReader(file))
                     {
                         // If a file is empty this stays "", and Split('|') then yields a single
-                        // element, so reading index 1 throws.
+                        // element, so the file is skipped below.
                         string _LAST_LINE = "";
 
                         // Lire toutes les lignes et obtenir la dernière ligne du fichier
@@ -352,6 +351,8 @@ namespace Torlavo.Fonction_LDiag
                         // Extraire les informations de la dernière ligne pour l'afficher dans le DTGV
                         // Exemple de ligne :2024-05-09 07:26:26.063 | OM | 59c001ba-bde5-4a98-afb5-ede2ac01557a | Facture # |      | c11f15b5-d083-423d-aa2a-67540eb312bd
 
+
+                        if (_LAST_LINE.Split('|').Length < 6) continue;
 
                         // Prendre la date à laquelle l'action a été effectuée (Tout ce qui est avant le premier "|")
                         string _LastDate = _LAST_LINE.Split('|')[0];
