@@ -1,6 +1,7 @@
 using System;
 using System.ComponentModel;
 using System.Drawing;
+using System.Text.RegularExpressions;
 using System.Threading.Tasks;
 using System.Windows.Forms;
 
@@ -133,9 +134,8 @@ namespace Torlavo.Fonction_LDiag
                     LIC_TXT_Settings_Save("UpdateLater", "1");
 
                     // Each replacement runs on its own task and is marshalled back to the UI
-                    // thread with Invoke, so their order is not fixed. "PATH_MAJ" also matches the
-                    // start of "PATH_MAJ_tr", so if the first replacement runs first it also
-                    // consumes the _tr placeholder.
+                    // thread with Invoke, so their order is not fixed. The first replacement skips
+                    // "PATH_MAJ" when it is followed by "_tr", so the _tr placeholder is kept.
                     Actualisation_des_mises_a_jour(PATH_MAJ);
                     Actualisation_des_mises_a_jour_tr(PATH_MAJ_tr);
                     Actualisation_des_mises_a_jour_tr_tr(TXT_MAJ);
@@ -156,7 +156,7 @@ namespace Torlavo.Fonction_LDiag
 
                 this.Invoke(new MethodInvoker(() =>
                 {
-                    Txt_Liste_des_mises_a_jour.Text = Txt_Liste_des_mises_a_jour.Text.Replace("PATH_MAJ", _url);
+                    Txt_Liste_des_mises_a_jour.Text = Regex.Replace(Txt_Liste_des_mises_a_jour.Text, "PATH_MAJ(?!_tr)", m => _url);
                 }));
             });
         }
