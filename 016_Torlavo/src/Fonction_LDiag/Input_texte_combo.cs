@@ -109,6 +109,8 @@ namespace Torlavo.Fonction_LDiag
         {
             var bouton = Btn_Valider;
             Timer1_Tick(ref bouton);
+            Timer1.Enabled = false;
+            Valider_Click();
         }
 
         private void Timer1_Tick(ref Button _sender)
