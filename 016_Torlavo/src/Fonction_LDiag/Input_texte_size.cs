@@ -946,15 +946,15 @@ namespace Torlavo.Fonction_LDiag
             if ((_message_par_dafaut ?? "") != "tout_effacer")
             {
                 TextBox1.Text = _message_par_dafaut;
-                // This stores the character count of the default text, not its numeric value. It
+                // This stores the numeric value of the default text. It
                 // is later formatted with "0.00" when cancelling or closing empty.
-                TextBox1_original = Strings.Len(_message_par_dafaut);
+                TextBox1_original = (int)Conversion.Val(_message_par_dafaut);
             }
 
             // With the sentinel left in place, TextBox2_original stays at zero, so cancelling
             // falls back to TextBox1_original.
             if ((_valeur_en_cas_d_annulation ?? "") != "idem_message_defaut")
-                TextBox2_original = Strings.Len(_valeur_en_cas_d_annulation);
+                TextBox2_original = (int)Conversion.Val(_valeur_en_cas_d_annulation);
 
             // selectionne le texte pour permettre par exemple de le modifier directement
             // avant de lancer la boite de dialogue.
@@ -1102,7 +1102,7 @@ namespace Torlavo.Fonction_LDiag
                             if (ChkConserver_ratio.Checked & !string.IsNullOrEmpty(TextBox2.Text))
                             {
                                 // si on conserve le ratio apparente, on recalcule la valeur de cf à partir du nouveau pourcentage.
-                                if (Conversions.ToInteger(TextBox2.Text) >= 25 & Conversions.ToInteger(TextBox2.Text) <= 300)
+                                if (Information.IsNumeric(TextBox2.Text) && Conversions.ToInteger(TextBox2.Text) >= 25 & Conversions.ToInteger(TextBox2.Text) <= 300)
                                 {
                                     // The percentage in TextBox2 is divided by 100 and raised to
                                     // the emitter exponent. For example, 100 gives 1.0 whatever
@@ -1251,24 +1251,26 @@ namespace Torlavo.Fonction_LDiag
                             else
                             {
                                 // conversion directe pour les emetteurs en 2021 uniquement
-                                e_ChkConserver_ratio = Conversions.ToInteger(TextBox1.Text);
+                                e_ChkConserver_ratio = (int)Conversion.Val(TextBox1.Text);
                             }
 
                             // New starting coefficient = percentage × coefficient / 100. For
                             // example, "80" with a coefficient of 1.25 gives 80 × 1.25 / 100 =
                             // 1.0.
                             if (e_ChkConserver_ratio == 0)
-                                My.Settings.DPE_Cf_Depart = Conversions.ToString(Conversions.ToInteger(TextBox1.Text) * Conversions.ToDouble(My.Settings.DPE_Cf_Depart) / 100d);
+                                My.Settings.DPE_Cf_Depart = Conversions.ToString((int)Conversion.Val(TextBox1.Text) * Conversions.ToDouble(My.Settings.DPE_Cf_Depart) / 100d);
                             else
-                                My.Settings.DPE_Cf_Depart = Conversions.ToString(Conversions.ToInteger(TextBox1.Text) * Conversions.ToDouble(My.Settings.DPE_Cf_apparente) / 100d);
+                                My.Settings.DPE_Cf_Depart = Conversions.ToString((int)Conversion.Val(TextBox1.Text) * Conversions.ToDouble(My.Settings.DPE_Cf_apparente) / 100d);
                         }
                         else
                         {
                             // For every version other than DPE_22.1, including DPE_4.3.1, the
                             // starting coefficient is the percentage times the apparent
                             // coefficient divided by 100.
-                            My.Settings.DPE_Cf_Depart = Conversions.ToString(Conversions.ToInteger(TextBox1.Text) * Conversions.ToDouble(My.Settings.DPE_Cf_apparente) / 100d);
+                            My.Settings.DPE_Cf_Depart = Conversions.ToString((int)Conversion.Val(TextBox1.Text) * Conversions.ToDouble(My.Settings.DPE_Cf_apparente) / 100d);
                         }
+                        Close();
+                        My.MyProject.Forms.ZFram_Chauffage_pourcent.Enabled = true;
                         break;
                     }
 
@@ -1522,7 +1524,7 @@ namespace Torlavo.Fonction_LDiag
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void Frm_Message_box_Load(object sender, EventArgs e)
         {
-            // This replaces the lengths stored by the constructor with the parsed integer
+            // This replaces the values stored by the constructor with the parsed integer
             // contents. Conversions.ToInteger throws if either box is empty or not an integer.
             TextBox1_original = Conversions.ToInteger(TextBox1.Text);
             TextBox2_original = Conversions.ToInteger(TextBox2.Text);
