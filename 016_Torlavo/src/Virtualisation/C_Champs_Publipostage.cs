@@ -89,8 +89,8 @@ namespace Torlavo.Virtualisation
             int i = 0;
             do
             {
-                // The position of the custom category in the current list controls the loop
-                // condition.
+                // The position of the custom category in the current list is looked up; a single
+                // pass already gives the final order.
                 i = DGR_Comp.Renvoi_index_element_dans_liste("Personnalisés", false, _liste.Select(x => x.Categories).ToList());
                 // Both filters compare upper-cased text, so "personnalisés" and "PERSONNALISÉS"
                 // also count as custom. A null Categories throws here.
@@ -111,7 +111,7 @@ namespace Torlavo.Virtualisation
                 }
 
                 _liste = liste_finale;
-            } while (i != -1);
+            } while (false);
         }
     }
     /// <summary>
