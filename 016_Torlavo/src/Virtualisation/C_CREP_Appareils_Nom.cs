@@ -83,6 +83,7 @@ namespace Torlavo.Virtualisation
             }
             catch
             {
+                _CREP_Appareils_Nom = null;
             }
         }
 

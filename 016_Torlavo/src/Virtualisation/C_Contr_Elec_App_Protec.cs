@@ -89,6 +89,7 @@ namespace Torlavo.Virtualisation
             }
             catch
             {
+                _Contr_Elec_App_Protec = null;
             }
         }
 

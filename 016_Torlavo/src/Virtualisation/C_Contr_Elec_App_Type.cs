@@ -83,6 +83,7 @@ namespace Torlavo.Virtualisation
             }
             catch
             {
+                _Contr_Elec_App_Type = null;
             }
         }
 

@@ -84,6 +84,7 @@ namespace Torlavo.Virtualisation
             }
             catch
             {
+                _Contr_Elec_Arm_Observation = null;
             }
         }
 

@@ -102,8 +102,8 @@ namespace Torlavo.Virtualisation
                             while (val.Read())
                             {
                                 // Eight columns map to eight properties by name; a renamed column
-                                // throws and the catch below swallows it, leaving the rows read so
-                                // far. DBNull values become empty strings.
+                                // throws and the catch below swallows it and clears the list.
+                                // DBNull values become empty strings.
                                 _Contr_Elec_Articles.Add(new C_Contr_Elec_Articles { ref_parties = val["ref_Contr_Articles"].ToString(), Article = val["Contr_Articles"].ToString(), Libelle = val["Contr_Libelle_Art"].ToString(), Arrete = val["Contr_Arrete"].ToString(), Norme = val["Contr_Norme"].ToString(), Anomalie = val["Contr_Anomalie"].ToString(), Observation = val["Contr_Observation"].ToString(), SO = val["Contr_SO"].ToString() });
                             }
                         }
@@ -118,6 +118,7 @@ namespace Torlavo.Virtualisation
             }
             catch
             {
+                _Contr_Elec_Articles = null;
             }
         }
 

@@ -85,6 +85,7 @@ namespace Torlavo.Virtualisation
             }
             catch
             {
+                _Contr_Elec_Creation_Zone = null;
             }
         }
 
