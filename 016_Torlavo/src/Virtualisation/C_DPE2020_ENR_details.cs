@@ -70,7 +70,7 @@ namespace Torlavo.Virtualisation
 		public string Txt_PhotoVoltaique_Orientation_SelectedIndex { get; set; }
 		public string tv_coef_orientation_pv_id()
 		{
-			return _Txt_PhotoVoltaique_Orientation_SelectedIndex;
+			return Txt_PhotoVoltaique_Orientation_SelectedIndex;
 		}
 		public string Txt_PhotoVoltaique_Nb_cellules { get; set; }
 
