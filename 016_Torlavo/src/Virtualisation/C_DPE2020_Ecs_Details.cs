@@ -1013,9 +1013,9 @@ namespace Torlavo.Virtualisation
                             {
                                 node["generateur_reprise_du_chauffage_index_generateur"].InnerXml = System.Xml.XmlConvert.EncodeName(___V_Composant.generateur_reprise_du_chauffage_index_generateur);
                             }
-                            if (node["Resultat_calcul_id"] != null)
+                            if (node["Resultat_Calcul_id"] != null)
                             {
-                                node["Resultat_calcul_id"].InnerXml = System.Xml.XmlConvert.EncodeName(___V_Composant.Resultat_Calcul);
+                                node["Resultat_Calcul_id"].InnerXml = System.Xml.XmlConvert.EncodeName(___V_Composant.Resultat_Calcul);
                             }
 
                             if (node["Valeur_Calculee_Ponderation_ECS"] != null)
