@@ -184,6 +184,8 @@ namespace Torlavo.Virtualisation
             _enum_derogation_ventilation_details = _class.enum_derogation_ventilation_details;
 
             _enum_etat_ventilation_id = _class.enum_etat_ventilation_id;
+
+            _data_fiche_technique = _class.data_fiche_technique;
         }
 
 
