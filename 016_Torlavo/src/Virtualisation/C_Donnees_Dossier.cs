@@ -41,6 +41,7 @@ namespace Torlavo.Virtualisation
 
                 //--- on sauvegarde temporairement le fichier à mettre à jour en .txt_bkp
                 try { File.Copy(UnNomDeFichier_ChampsIdent, UnNomDeFichier_ChampsIdent_Sauvegarde, true); } catch { }
+                bool Conserver_Sauvegarde = false;
 
                 //si le fichier existe, on met à jour les données venant du xml pour compléter celles manquantes  //BDD/MAJ
                 if (this.ChargerDossierNo_FROM_XML_Terrain(this.Rep_Absolu_dossier_client))
@@ -60,8 +61,8 @@ namespace Torlavo.Virtualisation
 
                     //On met à jour le fichier d'origine avec les nouvelles écritures.
                     StreamWriter streamWriter = null;
-                    // Write errors are swallowed; the finally block reloads from the file whatever
-                    // its state, so a failed write leaves the old or partial content in use.
+                    // Write errors are logged and the file is restored from the backup before the
+                    // finally block reloads it.
                     try
                     {
                         // Writes UTF-16 (Encoding.Unicode) and overwrites the file (append =
@@ -70,17 +71,23 @@ namespace Torlavo.Virtualisation
                         streamWriter.Write(Champs_classe_finale);
                         streamWriter.Close();
                     }
-                    catch { }
+                    catch (Exception ex)
+                    {
+                        Log.Error(ex, "Torlavo.Virtualisation");
+                        try { streamWriter?.Dispose(); } catch { }
+                        try { File.Copy(UnNomDeFichier_ChampsIdent_Sauvegarde, UnNomDeFichier_ChampsIdent, true); }
+                        catch { Conserver_Sauvegarde = true; }
+                    }
                     finally
                     {
                         this.ChargerDossierNo_FROM_XML(this.No_dossier);
                     }
                 }
-                else
+                else if (!File.Exists(UnNomDeFichier_ChampsIdent))
                 {
                     //si le fichier existe pas, on le SAVE
                     C_BDD_toXML oBDD_toXML = new C_BDD_toXML();
-                    // Creates the identity file from the current data when it could not be read.
+                    // Creates the identity file from the current data when it does not exist.
                     oBDD_toXML.Saveto_txt_Ident_dossier(this.Rep_Absolu_dossier_client);
                     //Il faut recharger le dossier pour avoir les ID pour les SAVE.
                     C_Donnees_Dossier_Var Dossier = new C_Donnees_Dossier_Var();
@@ -89,10 +96,14 @@ namespace Torlavo.Virtualisation
                     Dossier.ChargerDossierNo_FROM_XML(this.No_dossier);
                 }
 
-                // The backup is removed on every path, so it only lasts for the duration of this
-                // call; a failure before this point can leave it behind.
-                try { File.Delete(UnNomDeFichier_ChampsIdent_Sauvegarde); }
-                catch { }
+                // The backup is removed unless a failed write could not be undone, so it usually
+                // only lasts for the duration of this call; a failure before this point can leave
+                // it behind.
+                if (!Conserver_Sauvegarde)
+                {
+                    try { File.Delete(UnNomDeFichier_ChampsIdent_Sauvegarde); }
+                    catch { }
+                }
             }
         }
 
