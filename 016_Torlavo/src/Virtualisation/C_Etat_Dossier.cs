@@ -77,6 +77,12 @@ namespace Torlavo.Virtualisation
                         break;
                     }
 
+                case "RDV_Pris":
+                    {
+                        Transformer_champ_To_FR = C_Etat_Dossier.RDV_Pris;
+                        break;
+                    }
+
                 case "Diag_en_cours":
                     {
                         Transformer_champ_To_FR = C_Etat_Dossier.Diag_en_cours;
@@ -165,9 +171,8 @@ namespace Torlavo.Virtualisation
         }
 
         /// <summary>
-        /// Same mapping as Transformer_champ_To_FR, also returning the same *_FR labels, but the
-        /// key list is not identical. There is no case for Devis_Confirme, so that key returns null
-        /// here while the other method returns a label.
+        /// Same mapping as Transformer_champ_To_FR, also returning the same *_FR labels, with the
+        /// same key list, including Devis_Confirme.
         /// </summary>
         public static string Transformer_champ_To_Traduction(string _Champs)
         {
@@ -191,6 +196,18 @@ namespace Torlavo.Virtualisation
                 case "Devis":
                     {
                         Transformer_champ_To_Traduction = C_Etat_Dossier.Devis;
+                        break;
+                    }
+
+                case "Devis_Confirme":
+                    {
+                        Transformer_champ_To_Traduction = C_Etat_Dossier.Devis_confirme;
+                        break;
+                    }
+
+                case "RDV_Pris":
+                    {
+                        Transformer_champ_To_Traduction = C_Etat_Dossier.RDV_Pris;
                         break;
                     }
 
@@ -271,7 +288,7 @@ namespace Torlavo.Virtualisation
                         Transformer_champ_To_Traduction = C_Etat_Dossier.Diag_annule;
                         break;
                     }
-                // An unknown key, or Devis_Confirme, yields null.
+                // An unknown key yields null.
                 default:
                     {
                         break;
