@@ -58,6 +58,7 @@ namespace Torlavo.Virtualisation
         public C_General_Photo(C_General_Photo __Photo, bool Renouvelle_clef) 
         {
             if (Renouvelle_clef == false) { this.ClefComposant = __Photo.ClefComposant; }
+            this.id_classement_champs = __Photo.id_classement_champs;
             this.Photo = __Photo.Photo;
             this.Localistion = __Photo.Localistion;
             this.Prestation = __Photo.Prestation;
