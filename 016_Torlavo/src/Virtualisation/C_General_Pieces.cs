@@ -41,7 +41,7 @@ namespace Torlavo.Virtualisation
         /// </summary>
         public static void Creer_Liste_General_Pieces()
         {
-            if (General_Pieces == null)
+            if (_General_Pieces == null)
             {
                 C_General_Pieces __C_General_Pieces = new C_General_Pieces("00001", "dataGridView_General_Pieces");
                 General_Pieces.Add(__C_General_Pieces);
