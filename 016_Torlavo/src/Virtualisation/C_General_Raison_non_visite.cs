@@ -41,7 +41,7 @@ namespace Torlavo.Virtualisation
         /// </summary>
         public static void Creer_Liste_General_Raison_non_visite()
         {
-            if (General_Raison_non_visite == null)
+            if (General_Raison_non_visite.Count == 0)
             {
                 C_General_Raison_non_visite __C_General_Raison_non_visite = new C_General_Raison_non_visite("00001", "dataGridView_General_Raison_non_visite");
                 General_Raison_non_visite.Add(__C_General_Raison_non_visite);
