@@ -41,7 +41,7 @@ namespace Torlavo.Virtualisation
         /// </summary>
         public static void Creer_Liste_General_Type_Autres()
         {
-            if (General_Type_Autres == null)
+            if (_General_Type_Autres == null)
             {
                 C_General_Type_Autres __C_General_Type_Autres = new C_General_Type_Autres("00001", "dataGridView_General_Type_Autres");
                 General_Type_Autres.Add(__C_General_Type_Autres);
