@@ -154,13 +154,13 @@ namespace Torlavo.Virtualisation
                 // source at this point, except Longueur, modelestaticobstruction,
                 // modeleobstructiontotalelineaire and Partie_mesuree. Longueur and the two model
                 // flags are copied only further down, and Partie_mesuree is never copied, so those
-                // four parts of the key come from the values Init left. For example "A12" + "MUR"
+                // four parts of the key are read from the source directly. For example "A12" + "MUR"
                 // + "_3" + "_DPE_RepriseURTemoin" gives "A12MUR_3_DPE_RepriseURTemoin".
                 this.ClefComposantURTemoin = this.id_classement_champs
                     + this.CelfComposant
                     + (this.Num_mesure != "" ? "_" + this.Num_mesure : "")
-                    + ((this.modelestaticobstruction == true || this.modeleobstructiontotalelineaire == true) ? "_" + this.Longueur : "")
-                    + (this.Partie_mesuree == "" ? "" : "_" + this.Partie_mesuree)
+                    + ((_c.modelestaticobstruction == true || _c.modeleobstructiontotalelineaire == true) ? "_" + _c.Longueur : "")
+                    + (_c.Partie_mesuree == "" ? "" : "_" + _c.Partie_mesuree)
                     + "_DPE_RepriseURTemoin"
                 ;
             }

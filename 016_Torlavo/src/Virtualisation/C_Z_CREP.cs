@@ -23,8 +23,7 @@ namespace Torlavo.Virtualisation
         public string Raison_non_mesure_elmt_obstruction { get; set; }
 
         /// <summary>
-        /// The values of a measurement not yet taken: every text empty (the copy constructor builds the
-        /// reference-unit key from Longueur and Partie_mesuree as Init leaves them), no model, no bracket.
+        /// The values of a measurement not yet taken: every text empty, no model, no bracket.
         /// </summary>
         private void Init()
         {
