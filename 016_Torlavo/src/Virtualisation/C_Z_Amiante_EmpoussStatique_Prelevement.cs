@@ -519,15 +519,10 @@ namespace Torlavo.Virtualisation
                     liste_id = Torlavo.Virtualisation.C_Z_Amiante_AirDomicileBati_ESATES_RecapitulatifProlevement.Trier_Prelevement(liste_id);
 
                 // This gives the zone's items NumPV values of "1", "2", "3" and so on, in the
-                // order of liste_id, writing each one back onto the matching item in _liste. The
-                // lookup key is the zone_order text joined to NumPV with no separator, and
-                // FindIndex returns the first match. For example, zone 1 with NumPV "12" and zone
-                // 11 with NumPV "2" both give "112". The lookup also relies on each item still
-                // having its old NumPV when its turn comes, because items renamed earlier in the
-                // same pass already have their new value.
+                // order of liste_id, writing each one directly onto the item, which is the same
+                // object as the one held in _liste.
                 for (int vi1 = 0; vi1 < liste_id.Count; ++vi1)
-                    _liste[_liste.FindIndex(a => (a.zone_order.ToString() + a.NumPV) == (liste_id[vi1].zone_order.ToString() + liste_id[vi1].NumPV))]
-                        .NumPV = (vi1 + 1).ToString();
+                    liste_id[vi1].NumPV = (vi1 + 1).ToString();
             }
         }
 
