@@ -38,6 +38,7 @@ namespace Torlavo.Virtualisation
         //CONSTRUCTEUR DE SAUVEGARDE
         public C_Z_Amiante_doc_remis(C_Z_Amiante_doc_remis element)
         {
+            _id_classement_champs = element._id_classement_champs;
             _ClefComposant = element._ClefComposant;
             _Doc_Remis = element._Doc_Remis;
             _Doc_Demandes = element._Doc_Demandes;
