@@ -102,11 +102,12 @@ namespace Torlavo.Virtualisation
 
         /// <summary>
         /// Compares only the habitable and Carrez surfaces, e.g. habitable 9.8 and Carrez 10.2 give
-        /// 10.2. The floor surface is never read here.
+        /// 10.2. The floor surface is used only when neither of them is positive.
         /// </summary>
         public double Max_Habitable_Carrez_fall_back_Sol()
         {
-            return Math.Max(Surface_Habitable, Surface_Carrez);
+            double max = Math.Max(Surface_Habitable, Surface_Carrez);
+            return max > 0 ? max : Surface_Au_Sol;
         }
 
 
