@@ -134,6 +134,7 @@ namespace Torlavo.Virtualisation
 			this.Details  = _C_Calcul_DPE_Details.Details;
 			this.ERenouvelable = _C_Calcul_DPE_Details.ERenouvelable;
 			this.Pch_requise = _C_Calcul_DPE_Details.Pch_requise;
+			this.Description = _C_Calcul_DPE_Details.Description;
 			this.Clef_groupe_composant = _C_Calcul_DPE_Details.Clef_groupe_composant;
 			this.Quantite_Unite_origine = _C_Calcul_DPE_Details.Quantite_Unite_origine;
 			this.Unite_origine = _C_Calcul_DPE_Details.Unite_origine;
