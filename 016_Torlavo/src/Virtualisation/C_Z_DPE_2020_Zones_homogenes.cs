@@ -187,9 +187,9 @@ namespace Torlavo.Virtualisation
             {
                 _Surface_Becs = _Surface_Becs * _nb_logements;
             }
-            // Unlike Calcul_Becs_Logement, there is no guard here, so a Valeur_Calcul_Neuf_Becs of
-            // 0 gives infinity or NaN, which is then passed on to the hot-water calculation.
-            double _cef_autre = this.Valeur_Calcul_IC3CL_Cecs / this.Valeur_Calcul_Neuf_Becs * _Surface_Becs_Autre;
+            // As in Calcul_Becs_Logement, a Valeur_Calcul_Neuf_Becs of 0 gives a consumption of 0
+            // rather than infinity or NaN before the hot-water calculation.
+            double _cef_autre = this.Valeur_Calcul_Neuf_Becs > 0 ? this.Valeur_Calcul_IC3CL_Cecs / this.Valeur_Calcul_Neuf_Becs * _Surface_Becs_Autre : 0;
             double _Becs = Convert_Model_Energie_IC3CL.IC3CL_BECS_CEP(_type_Batiment, nj, _cef_autre, Tefs, 55, _Surface_Becs);
             return _Becs;
         }
