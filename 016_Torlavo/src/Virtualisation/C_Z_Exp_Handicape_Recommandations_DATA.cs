@@ -306,8 +306,8 @@ namespace Torlavo.Virtualisation
         }
 
         /// <summary>
-        /// Data_9 and Data_10 mark auxiliaries. Since they are checked last, in Cout_reco1 they
-        /// affect the label only when every earlier group is empty.
+        /// Data_9 and Data_10 mark auxiliaries. In Cout_reco1 they affect the label only when
+        /// lighting is the first group found or every earlier group is empty.
         /// </summary>
         public string Data_9
         {
@@ -925,10 +925,8 @@ namespace Torlavo.Virtualisation
             else if ((this.Data_3 != null && this.Data_3.Length > 0) || (this.Data_4 != null && this.Data_4.Length > 0) || (this.Data_5 != null && this.Data_5.Length > 0))
             {
                 text += "' ECS";
-                // This test repeats the outer branch condition, so it always holds when reached.
-                // Any match on Data_3 to Data_5 therefore returns "');' ECS + Eclairage", whether
-                // or not Data_6 to Data_8 are set.
-                if ((this.Data_3 != null && this.Data_3.Length > 0) || (this.Data_4 != null && this.Data_4.Length > 0) || (this.Data_5 != null && this.Data_5.Length > 0))
+                // Lighting is appended only when one of Data_6 to Data_8 is set.
+                if ((this.Data_6 != null && this.Data_6.Length > 0) || (this.Data_7 != null && this.Data_7.Length > 0) || (this.Data_8 != null && this.Data_8.Length > 0))
                 {
                     text += " + Eclairage";
                 }
@@ -936,9 +934,8 @@ namespace Torlavo.Virtualisation
             else if ((this.Data_6 != null && this.Data_6.Length > 0) || (this.Data_7 != null && this.Data_7.Length > 0) || (this.Data_8 != null && this.Data_8.Length > 0))
             {
                 text += "' Eclairage";
-                // This test also repeats the outer condition, so a match on Data_6 to Data_8
-                // always returns "');' Eclairage + Auxiliaires", regardless of Data_9 and Data_10.
-                if ((this.Data_6 != null && this.Data_6.Length > 0) || (this.Data_7 != null && this.Data_7.Length > 0) || (this.Data_8 != null && this.Data_8.Length > 0))
+                // Auxiliaries are appended only when Data_9 or Data_10 is set.
+                if ((this.Data_9 != null && this.Data_9.Length > 0) || (this.Data_10 != null && this.Data_10.Length > 0))
                 {
                     text += " + Auxiliaires";
                 }
@@ -954,7 +951,7 @@ namespace Torlavo.Virtualisation
         public string Cout_reco2()
         {
             // The same "');" prefix and the same empty-input result apply here as in Cout_reco1.
-            // Each later use is tested against its own slots, unlike the first variant.
+            // Each later use is tested against its own slots, unlike the heating branch of the first variant.
             string text = "');";
             // The heating test is the same six slots as in Cout_reco1. Data_11 to Data_13 count
             // only toward heating and are never checked for any other use.
