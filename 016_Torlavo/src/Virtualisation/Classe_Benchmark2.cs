@@ -69,10 +69,13 @@ namespace Torlavo.Virtualisation
             {
                 T_Ctrl_Elec_criteres.Add(new C_Ctrl_Elec_criteres());
                 T_Ctrl_Elec_criteres[T_Ctrl_Elec_criteres.Count - 1].ref_parties = Serveur_Database.String_Bdd(I_Comp, "ref_parties");
+            }
 
+            for (int I_Comp = 0; I_Comp < T_Ctrl_Elec_criteres.Count; I_Comp++)
+            {
                 // Quotes are doubled for the SQL literal. A null ref_parties becomes an empty
                 // string.
-                string S_ref_parties = (T_Ctrl_Elec_criteres[T_Ctrl_Elec_criteres.Count - 1].ref_parties ?? "").Replace("'", "''");
+                string S_ref_parties = (T_Ctrl_Elec_criteres[I_Comp].ref_parties ?? "").Replace("'", "''");
 
                 Code_MySql.Sql = "SELECT * FROM Ctrl_Elec_Crit WHERE `ref_parties` = '" + S_ref_parties + "'";
                 if (label_Licience_Ok_0_0_1.M_BDD_MULTICRITERE.TableBDD(false).Rows.Count == 0)
@@ -82,9 +85,9 @@ namespace Torlavo.Virtualisation
 
                     Code_MySql.Sql = "UPDATE `Ctrl_Elec_Crit` SET `NomParties` = '" + "Ni" + "'";
 
-                    // When ref_parties is empty, no WHERE clause is appended, so the UPDATE sets
-                    // NomParties on every row.
-                    Code_MySql.Sql += (string.IsNullOrEmpty(T_Ctrl_Elec_criteres[T_Ctrl_Elec_criteres.Count - 1].ref_parties) == true) ? "" : " WHERE `ref_parties` = '" + S_ref_parties + "';";
+                    // The WHERE clause limits the UPDATE to the inserted row, even when
+                    // ref_parties is empty.
+                    Code_MySql.Sql += " WHERE `ref_parties` = '" + S_ref_parties + "';";
 
                     // Unlike the sales-staff loader, the result of this Query is not retried.
                     label_Licience_Ok_0_0_1.M_BDD_MULTICRITERE.Query(false, false);
@@ -186,8 +189,11 @@ namespace Torlavo.Virtualisation
             {
                 T_Ctrl_Gaz_criteres.Add(new C_Ctrl_Gaz_criteres());
                 T_Ctrl_Gaz_criteres[T_Ctrl_Gaz_criteres.Count - 1].ref_parties = Serveur_Database.String_Bdd(I_Comp, "ref_parties");
+            }
 
-                string S_ref_parties = (T_Ctrl_Gaz_criteres[T_Ctrl_Gaz_criteres.Count - 1].ref_parties ?? "").Replace("'", "''");
+            for (int I_Comp = 0; I_Comp < T_Ctrl_Gaz_criteres.Count; I_Comp++)
+            {
+                string S_ref_parties = (T_Ctrl_Gaz_criteres[I_Comp].ref_parties ?? "").Replace("'", "''");
 
                 Code_MySql.Sql = "SELECT * FROM Ctrl_Gaz_Crit WHERE `ref_parties` = '" + S_ref_parties + "'";
                 if (label_Licience_Ok_0_0_1.M_BDD_MULTICRITERE.TableBDD(false).Rows.Count == 0)
@@ -197,9 +203,9 @@ namespace Torlavo.Virtualisation
 
                     Code_MySql.Sql = "UPDATE `Ctrl_Gaz_Crit` SET `NomParties` = '" + "" + "'";
 
-                    // An empty key leaves out the WHERE clause, so every row's NomParties is
-                    // cleared.
-                    Code_MySql.Sql += (string.IsNullOrEmpty(T_Ctrl_Gaz_criteres[T_Ctrl_Gaz_criteres.Count - 1].ref_parties) == true) ? "" : " WHERE `ref_parties` = '" + S_ref_parties + "';";
+                    // The WHERE clause limits the UPDATE to the inserted row, even when
+                    // ref_parties is empty.
+                    Code_MySql.Sql += " WHERE `ref_parties` = '" + S_ref_parties + "';";
 
                     label_Licience_Ok_0_0_1.M_BDD_MULTICRITERE.Query(false, false);
 
@@ -326,8 +332,11 @@ namespace Torlavo.Virtualisation
             {
                 T_Description_criteres.Add(new C_Description_criteres());
                 T_Description_criteres[T_Description_criteres.Count - 1].Index = Serveur_Database.String_Bdd(I_Comp, "Index");
+            }
 
-                string S_Index = (T_Description_criteres[T_Description_criteres.Count - 1].Index ?? "").Replace("'", "''");
+            for (int I_Comp = 0; I_Comp < T_Description_criteres.Count; I_Comp++)
+            {
+                string S_Index = (T_Description_criteres[I_Comp].Index ?? "").Replace("'", "''");
 
                 Code_MySql.Sql = "SELECT * FROM Generique WHERE `Index` = '" + S_Index + "'";
                 if (label_Licience_Ok_0_0_1.M_BDD_MULTICRITERE.TableBDD(false).Rows.Count == 0)
@@ -336,9 +345,9 @@ namespace Torlavo.Virtualisation
                     label_Licience_Ok_0_0_1.M_BDD_MULTICRITERE.Query(false, false);
                     Code_MySql.Sql = "UPDATE `Generique` SET `Type_Composant` = '" + "Mental" + "'"
                     + ", `Description_Composant` = '" + "" + "'";
-                    // When the Index is empty, no WHERE clause is added, so every row's type and
-                    // description are overwritten.
-                    Code_MySql.Sql += (string.IsNullOrEmpty(T_Description_criteres[T_Description_criteres.Count - 1].Index) == true) ? "" : " WHERE `Index` = '" + S_Index + "';";
+                    // The WHERE clause limits the UPDATE to the inserted row, even when the Index
+                    // is empty.
+                    Code_MySql.Sql += " WHERE `Index` = '" + S_Index + "';";
                     label_Licience_Ok_0_0_1.M_BDD_MULTICRITERE.Query(false, false);
                 }
 
@@ -516,11 +525,14 @@ namespace Torlavo.Virtualisation
                 T_Diag_assainissement.Add(new C_Diag_assainissement());
                 // The ref is numeric, so it is concatenated without quote escaping.
                 T_Diag_assainissement[T_Diag_assainissement.Count - 1].@ref = Serveur_Database.Long_Bdd(I_Comp, "ref");
+            }
 
-                Code_MySql.Sql = "SELECT * FROM Qualification_Mu_matrice WHERE `ref` = '" + T_Diag_assainissement[T_Diag_assainissement.Count - 1].@ref + "'";
+            for (int I_Comp = 0; I_Comp < T_Diag_assainissement.Count; I_Comp++)
+            {
+                Code_MySql.Sql = "SELECT * FROM Qualification_Mu_matrice WHERE `ref` = '" + T_Diag_assainissement[I_Comp].@ref + "'";
                 if (label_Licience_Ok_0_0_1.M_BDD_MULTICRITERE.TableBDD(false).Rows.Count == 0)
                 {
-                    Code_MySql.Sql = "INSERT INTO `Qualification_Mu_matrice`(`ref`) VALUES('" + T_Diag_assainissement[T_Diag_assainissement.Count - 1].@ref + "')";
+                    Code_MySql.Sql = "INSERT INTO `Qualification_Mu_matrice`(`ref`) VALUES('" + T_Diag_assainissement[I_Comp].@ref + "')";
                     label_Licience_Ok_0_0_1.M_BDD_MULTICRITERE.Query(false, false);
                     // This UPDATE always carries a WHERE clause, since a long ref is never empty.
                     Code_MySql.Sql = "UPDATE `Qualification_Mu_matrice` SET `tableaux` = '" + "" + "'"
@@ -529,7 +541,7 @@ namespace Torlavo.Virtualisation
                     + ", `Realisation` = '" + "" + "'"
                     + ", `Etat_conservation` = '" + "" + "'"
                     + ", `Fonctionnement` = '" + "" + "'"
-                    + ", `Amelioration` = '" + "" + "'" + " WHERE `ref` = '" + T_Diag_assainissement[T_Diag_assainissement.Count - 1].@ref + "';";
+                    + ", `Amelioration` = '" + "" + "'" + " WHERE `ref` = '" + T_Diag_assainissement[I_Comp].@ref + "';";
                     label_Licience_Ok_0_0_1.M_BDD_MULTICRITERE.Query(false, false);
 
                 }
@@ -640,8 +652,11 @@ namespace Torlavo.Virtualisation
             {
                 T_EDL_adjectifs.Add(new C_EDL_adjectifs());
                 T_EDL_adjectifs[T_EDL_adjectifs.Count - 1].ref_parties = Serveur_Database.String_Bdd(I_Comp, "ref_parties");
+            }
 
-                string S_ref_parties = (T_EDL_adjectifs[T_EDL_adjectifs.Count - 1].ref_parties ?? "").Replace("'", "''");
+            for (int I_Comp = 0; I_Comp < T_EDL_adjectifs.Count; I_Comp++)
+            {
+                string S_ref_parties = (T_EDL_adjectifs[I_Comp].ref_parties ?? "").Replace("'", "''");
 
                 Code_MySql.Sql = "SELECT * FROM EDL_adjectifs WHERE `ref_parties` = '" + S_ref_parties + "'";
                 if (label_Licience_Ok_0_0_1.M_BDD_MULTICRITERE.TableBDD(false).Rows.Count == 0)
@@ -650,9 +665,9 @@ namespace Torlavo.Virtualisation
                     label_Licience_Ok_0_0_1.M_BDD_MULTICRITERE.Query(false, false);
                     Code_MySql.Sql = "UPDATE `EDL_adjectifs` SET `NomParties` = '" + "" + "'";
 
-                    // An empty key omits the WHERE clause, so the UPDATE clears NomParties on
-                    // every row.
-                    Code_MySql.Sql += (string.IsNullOrEmpty(T_EDL_adjectifs[T_EDL_adjectifs.Count - 1].ref_parties) == true) ? "" : " WHERE `ref_parties` = '" + S_ref_parties + "';";
+                    // The WHERE clause limits the UPDATE to the inserted row, even when
+                    // ref_parties is empty.
+                    Code_MySql.Sql += " WHERE `ref_parties` = '" + S_ref_parties + "';";
 
                     label_Licience_Ok_0_0_1.M_BDD_MULTICRITERE.Query(false, false);
 
