@@ -20,7 +20,7 @@ namespace Torlavo.Virtualisation
 
     {
         /// <summary>
-        /// Ranking key held as text, so every ordering below compares strings, not numbers.
+        /// Ranking key held as text. The final ordering below compares numeric keys as numbers.
         /// </summary>
         string _id_classement_champs;
         string _ClefComposant;
@@ -71,9 +71,9 @@ namespace Torlavo.Virtualisation
                     }
                 }
             }
-            // The comparison is on strings, so after renumbering twelve records the order is "1",
-            // "10", "11", "12", "2", ... "9". An empty list gives back an empty list.
-            _liste = _liste.OrderBy(x => x.id_classement_champs).ToList();
+            // Numeric keys are compared as numbers, so "2" comes before "10". Non-numeric keys come
+            // after them, in text order. An empty list gives back an empty list.
+            _liste = _liste.OrderBy(x => { int n; return int.TryParse(x.id_classement_champs, out n) ? n : int.MaxValue; }).ThenBy(x => x.id_classement_champs).ToList();
             // A new list is assigned through ref. Callers holding the old list reference keep the
             // old order.
             _list_temp = null;
@@ -192,9 +192,9 @@ namespace Torlavo.Virtualisation
                     }
                 }
             }
-            // String ordering: "10" comes before "2". A null key raises no error here and sorts
-            // first.
-            _liste = _liste.OrderBy(x => x.id_classement_champs).ToList();
+            // Numeric keys are compared as numbers, so "2" comes before "10". Non-numeric keys come
+            // after them, in text order.
+            _liste = _liste.OrderBy(x => { int n; return int.TryParse(x.id_classement_champs, out n) ? n : int.MaxValue; }).ThenBy(x => x.id_classement_champs).ToList();
             _list_temp = null;
         }
 
@@ -348,9 +348,9 @@ namespace Torlavo.Virtualisation
                     }
                 }
             }
-            // Compared as text, so eleven records renumbered come out as "1", "10", "11", "2", ...
-            // "9".
-            _liste = _liste.OrderBy(x => x.id_classement_champs).ToList();
+            // Numeric keys are compared as numbers, so eleven records renumbered come out as "1",
+            // "2", ... "11".
+            _liste = _liste.OrderBy(x => { int n; return int.TryParse(x.id_classement_champs, out n) ? n : int.MaxValue; }).ThenBy(x => x.id_classement_champs).ToList();
             _list_temp = null;
         }
 
@@ -702,9 +702,9 @@ namespace Torlavo.Virtualisation
                     }
                 }
             }
-            // Text ordering: after renumbering, "10" sorts before "2". A new list is returned
-            // through ref.
-            _liste = _liste.OrderBy(x => x.id_classement_champs).ToList();
+            // Numeric keys are compared as numbers, so after renumbering "2" sorts before "10". A
+            // new list is returned through ref.
+            _liste = _liste.OrderBy(x => { int n; return int.TryParse(x.id_classement_champs, out n) ? n : int.MaxValue; }).ThenBy(x => x.id_classement_champs).ToList();
             _list_temp = null;
         }
 
@@ -848,9 +848,9 @@ namespace Torlavo.Virtualisation
                     }
                 }
             }
-            // String ordering applies, so "10" comes before "9". The caller's variable receives a
-            // new list.
-            _liste = _liste.OrderBy(x => x.id_classement_champs).ToList();
+            // Numeric keys are compared as numbers, so "9" comes before "10". The caller's variable
+            // receives a new list.
+            _liste = _liste.OrderBy(x => { int n; return int.TryParse(x.id_classement_champs, out n) ? n : int.MaxValue; }).ThenBy(x => x.id_classement_champs).ToList();
             _list_temp = null;
         }
 
