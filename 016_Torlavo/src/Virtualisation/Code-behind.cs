@@ -39,6 +39,7 @@ namespace Torlavo.Virtualisation
         private string _Index;
         private string _Remarques;
         private string _Index_classement;
+        private string _Index_classement_tri;
         private string _SO_point;
         private string _M_compensatoires;
         string _Libelle_Anomalie_Manuel;
@@ -68,10 +69,10 @@ namespace Torlavo.Virtualisation
         }
         public static void Trier_Index_classement(ref List<Torlavo.Virtualisation.C_Z_Elec_Reperage> _liste)
         {
-            // Parses the stored Index_classement text exactly as it is held, after the setter has
-            // passed it through EncodeTo64, with the same null, format, overflow and stability
+            // Parses the Index_classement text as it was assigned, before the setter passed it
+            // through EncodeTo64, with the same null, format, overflow and stability
             // rules as the sort above.
-            _liste.Sort((a, b) => Convert.ToInt32(a.Index_classement).CompareTo(Convert.ToInt32(b.Index_classement)));
+            _liste.Sort((a, b) => Convert.ToInt32(a._Index_classement_tri).CompareTo(Convert.ToInt32(b._Index_classement_tri)));
 
         }
 
@@ -150,7 +151,7 @@ namespace Torlavo.Virtualisation
         public string Index_classement
         {
             get { return _Index_classement; }
-            set { _Index_classement = Torlavo.Virtualisation.GV_Commun.EncodeTo64(value); }
+            set { _Index_classement = Torlavo.Virtualisation.GV_Commun.EncodeTo64(value); _Index_classement_tri = value; }
         }
         public string SO_point
         {
@@ -240,19 +241,20 @@ namespace Torlavo.Virtualisation
         private string _Calibre;
         private string _Differentiel;
         private string _Intensite;
+        private string _id_classement_tri;
 
         public string id_classement_champs
         {
             get { return _id_classement_champs; }
-            // The sort below parses this encoded value rather than the text that was assigned.
-            set { _id_classement_champs = Torlavo.Virtualisation.GV_Commun.EncodeTo64(value); }
+            // The sort below parses the text that was assigned rather than this encoded value.
+            set { _id_classement_champs = Torlavo.Virtualisation.GV_Commun.EncodeTo64(value); _id_classement_tri = value; }
 
         }
         public static void Trier_id_classement_champs(ref List<Torlavo.Virtualisation.C_Z_Elec_Disjoncteur> _liste)
         {
-            // Parses the stored, encoded key with Convert.ToInt32. Null sorts as 0, and any text
+            // Parses the key as assigned, before encoding, with Convert.ToInt32. Null sorts as 0, and any text
             // that does not parse as an integer throws.
-            _liste.Sort((a, b) => Convert.ToInt32(a.id_classement_champs).CompareTo(Convert.ToInt32(b.id_classement_champs)));
+            _liste.Sort((a, b) => Convert.ToInt32(a._id_classement_tri).CompareTo(Convert.ToInt32(b._id_classement_tri)));
 
         }
 
@@ -305,18 +307,19 @@ namespace Torlavo.Virtualisation
         private string _Calibre;
         private string _Sensibilite;
         private string _Nombre;
+        private string _id_classement_tri;
 
         public string id_classement_champs
         {
             get { return _id_classement_champs; }
-            set { _id_classement_champs = Torlavo.Virtualisation.GV_Commun.EncodeTo64(value); }
+            set { _id_classement_champs = Torlavo.Virtualisation.GV_Commun.EncodeTo64(value); _id_classement_tri = value; }
 
         }
         public static void Trier_id_classement_champs(ref List<Torlavo.Virtualisation.C_Z_Elec_Differentiel> _liste)
         {
-            // Sorts on the stored key as held. The parse rules are the same as for the breaker
+            // Sorts on the key as assigned, before encoding. The parse rules are the same as for the breaker
             // list: null sorts as 0, and unparsable text throws.
-            _liste.Sort((a, b) => Convert.ToInt32(a.id_classement_champs).CompareTo(Convert.ToInt32(b.id_classement_champs)));
+            _liste.Sort((a, b) => Convert.ToInt32(a._id_classement_tri).CompareTo(Convert.ToInt32(b._id_classement_tri)));
 
         }
 
@@ -367,18 +370,19 @@ namespace Torlavo.Virtualisation
         private string _Section;
         private string _SectionAlim;
         private string _TypeProtection;
+        private string _id_classement_tri;
 
         public string id_classement_champs
         {
             get { return _id_classement_champs; }
-            set { _id_classement_champs = Torlavo.Virtualisation.GV_Commun.EncodeTo64(value); }
+            set { _id_classement_champs = Torlavo.Virtualisation.GV_Commun.EncodeTo64(value); _id_classement_tri = value; }
 
         }
         public static void Trier_id_classement_champs(ref List<Torlavo.Virtualisation.C_Z_Elec_TRP> _liste)
         {
-            // Sorts on the stored key as held. Null sorts as 0, unparsable text throws, and items
+            // Sorts on the key as assigned, before encoding. Null sorts as 0, unparsable text throws, and items
             // with equal keys may change order.
-            _liste.Sort((a, b) => Convert.ToInt32(a.id_classement_champs).CompareTo(Convert.ToInt32(b.id_classement_champs)));
+            _liste.Sort((a, b) => Convert.ToInt32(a._id_classement_tri).CompareTo(Convert.ToInt32(b._id_classement_tri)));
 
         }
 
