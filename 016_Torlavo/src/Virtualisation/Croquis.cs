@@ -112,18 +112,13 @@ namespace Torlavo.Virtualisation
             if (System.IO.File.Exists(NomFichier) == true)
             {
                 XML_Ralbenex P_XML_Ralbenex = new XML_Ralbenex(NomFichier);
-                // This waits, without any delay or timeout, until the XML document reports as
-                // readable.
-                if (P_XML_Ralbenex.TestLectureDOM == false)
-                {
-                    do
-                    {
-                    } while (P_XML_Ralbenex.TestLectureDOM == false);
-                }
+                // The XML document is read only when it reports as readable; otherwise no tuples
+                // are taken from it and the fallback below applies.
+                bool XmlLisible = P_XML_Ralbenex.TestLectureDOM;
 
                 // Tuples arrive flattened. Node_at gives the element name for each index, and an
                 // entry builds up field by field.
-                List<object> T = P_XML_Ralbenex.ReadTuplesXmlCS("img", "Nom");
+                List<object> T = XmlLisible ? P_XML_Ralbenex.ReadTuplesXmlCS("img", "Nom") : new List<object>();
                 C_Croquis_images P_Elem_Tableau = new C_Croquis_images();
                 for (int icpt2 = 0; icpt2 < T.Count; icpt2++)
                 {
@@ -162,8 +157,8 @@ namespace Torlavo.Virtualisation
 
             }
 
-            // This fallback runs only when the XML yielded no entries, either because the file is
-            // missing or it holds no File element.
+            // This fallback runs only when the XML yielded no entries, because the file is
+            // missing, unreadable or holds no File element.
             if (T_Croquis_Images.Count == 0)
             {
                 foreach (C_Croquis_images_Type item in Enum.GetValues(typeof(C_Croquis_images_Type)))
@@ -198,9 +193,9 @@ namespace Torlavo.Virtualisation
                             label_Licience_Ok_0_0_1.M_BDD.Type_base = en_type_base.BDD_Torlavo_Reader;
 
                             Code_MySql.Sql = "SELECT `Img` FROM `Croquis_Immobilier` WHERE `Evenement` = '" + item.ToString() + "' LIMIT 1";
-                            while (!label_Licience_Ok_0_0_1.M_BDD.Query(false, false)) ;
+                            bool RequeteOk = label_Licience_Ok_0_0_1.M_BDD.Query(false, false);
 
-                            if (label_Licience_Ok_0_0_1.M_BDD.TableBDD(false).Rows.Count != 0)
+                            if (RequeteOk && label_Licience_Ok_0_0_1.M_BDD.TableBDD(false).Rows.Count != 0)
                             {
                                 label_Licience_Ok_0_0_1.M_BDD.GetAllDataToBMP(null, false, "Img", @"" + T_Croquis_Images[T_Croquis_Images.Count - 1].PicName);
                             }
@@ -299,7 +294,7 @@ namespace Torlavo.Virtualisation
                     , Liste_Croquis_images.Croquis_Images[icpt1].PicName);
 
 
-                if (string.IsNullOrEmpty(Liste_Croquis_images.Croquis_Images[icpt1].PicName))
+                if (!string.IsNullOrEmpty(Liste_Croquis_images.Croquis_Images[icpt1].PicName))
                 {
                     if (!System.IO.File.Exists(Liste_Croquis_images.Croquis_Images[icpt1].PicName))
                     {
@@ -337,14 +332,14 @@ namespace Torlavo.Virtualisation
 
                     Code_MySql.Sql = "SELECT `EvenementR` FROM `Croquis_Immobilier` WHERE `EvenementR` = '" + S_Nom + "'";
 
-                    while (!label_Licience_Ok_0_0_1.M_BDD.Query(false, false)) ;
+                    if (!label_Licience_Ok_0_0_1.M_BDD.Query(false, false)) continue;
                     if (label_Licience_Ok_0_0_1.M_BDD.TableBDD(false).Rows.Count == 0)
                     {
                         Code_MySql.Sql = "INSERT INTO `Croquis_Immobilier` (`Evenement`,`EvenementR`) VALUES('" + S_Evenement + "' ,'" + S_Nom + "' )";
 
 
 
-                        while (!label_Licience_Ok_0_0_1.M_BDD.Query(false, false)) ;
+                        if (!label_Licience_Ok_0_0_1.M_BDD.Query(false, false)) continue;
                     }
 
                     // Backslashes are doubled for MySQL string literals, so C:\L\a.png is stored
@@ -353,7 +348,7 @@ namespace Torlavo.Virtualisation
                         ", `EvenementR` = '" + S_Nom + "'" +
                         "  WHERE `EvenementR` = '" + S_Nom + "'";
 
-                    while (!label_Licience_Ok_0_0_1.M_BDD.Query(false, false)) ;
+                    label_Licience_Ok_0_0_1.M_BDD.Query(false, false);
 
                 }
             }
