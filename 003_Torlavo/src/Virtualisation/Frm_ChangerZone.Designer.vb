@@ -7,10 +7,12 @@ Partial Class Frm_ChangerZone
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
-        Catch
-
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
         End Try
-
     End Sub
 
     'Requise par le Concepteur Windows Form

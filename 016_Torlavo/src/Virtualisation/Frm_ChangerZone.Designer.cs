@@ -21,6 +21,17 @@ namespace Torlavo.Virtualisation
         [DebuggerNonUserCode()]
         protected override void Dispose(bool disposing)
         {
+            try
+            {
+                if (disposing && this.components != null)
+                {
+                    this.components.Dispose();
+                }
+            }
+            finally
+            {
+                base.Dispose(disposing);
+            }
         }
 
         //Requis par le Concepteur Windows Form
