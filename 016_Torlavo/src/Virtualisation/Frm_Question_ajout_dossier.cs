@@ -23,6 +23,17 @@ namespace Torlavo.Virtualisation
 		[DebuggerNonUserCode()]
 		protected override void Dispose(bool disposing)
 		{
+			try
+			{
+				if (disposing && components is object)
+				{
+					components.Dispose();
+				}
+			}
+			finally
+			{
+				base.Dispose(disposing);
+			}
 		}
 
 		//Requis par le Concepteur Windows Form
