@@ -7,8 +7,11 @@ Partial Class Frm_RegenerationDPE_SelDiag
     <System.Diagnostics.DebuggerNonUserCode()>
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
-        Catch
-
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
         End Try
     End Sub
 

@@ -19,6 +19,17 @@ namespace Torlavo.Virtualisation
 		[DebuggerNonUserCode()]
 		protected override void Dispose(bool disposing)
 		{
+			try
+			{
+				if (disposing && components != null)
+				{
+					components.Dispose();
+				}
+			}
+			finally
+			{
+				base.Dispose(disposing);
+			}
 		}
 
 		//Requis par le Concepteur Windows Form
