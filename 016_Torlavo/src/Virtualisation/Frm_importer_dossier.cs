@@ -310,6 +310,10 @@ namespace Torlavo.Virtualisation
 				}
 				else
 				{
+					if (index + 1 < termes.Count)
+					{
+						text = text + "OR ";
+					}
 					index++;
 				}
 			}
