@@ -49,12 +49,22 @@ namespace Torlavo.Virtualisation
         private DataGridViewTextBoxColumn _DTGV_Contacts_Dossier;
 
         /// <summary>
-        /// Does not dispose the components container, so controls are only released when the form
-        /// is collected.
+        /// Disposes the components container, then releases the base form resources.
         /// </summary>
         [DebuggerNonUserCode]
         protected override void Dispose(bool disposing)
         {
+            try
+            {
+                if (disposing && components != null)
+                {
+                    components.Dispose();
+                }
+            }
+            finally
+            {
+                base.Dispose(disposing);
+            }
         }
 
         [DebuggerStepThrough()]
