@@ -9,7 +9,7 @@ namespace Torlavo.Virtualisation
 {
     /// <summary>
     /// One electrical designation entry, made of a reference and a name, both kept as strings. Both
-    /// read null until set through their properties.
+    /// read null until set through their properties or the two-argument constructor.
     /// </summary>
     public class C_Contr_Elec_App_Designation
     {
@@ -24,7 +24,8 @@ namespace Torlavo.Virtualisation
 
         public C_Contr_Elec_App_Designation(string __ref_parties, string __NomParties)
         {
-
+            this._ref_parties = __ref_parties;
+            this._NomParties = __NomParties;
         }
 
         /// <summary>
