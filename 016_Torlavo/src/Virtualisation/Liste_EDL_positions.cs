@@ -15,6 +15,8 @@ namespace Torlavo.Virtualisation
         }
         public C_EDL_positions(string __ref_parties, string __NomParties)
         {
+            ref_parties = __ref_parties;
+            NomParties = __NomParties;
         }
 
         public string ref_parties { get; set; }

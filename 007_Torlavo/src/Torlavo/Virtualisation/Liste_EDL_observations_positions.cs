@@ -82,21 +82,22 @@ namespace Torlavo.Virtualisation
         public C_EDL_positions() { }
         public C_EDL_positions(string __ref_parties, string __NomParties)
         {
-            
+            _ref_parties = __ref_parties;
+            _NomParties = __NomParties;
         }
         public string ref_parties
         {
             get 
             {
                 
-                return null;   
+                return _ref_parties;   
             }
             set { _ref_parties = value; }
 
         }
         public string NomParties
         {
-            get { return null; }
+            get { return _NomParties; }
             set { _NomParties = value; }
 
         }
