@@ -14,8 +14,9 @@ namespace Torlavo.Virtualisation
         {
             get
             {
-                // Unlike the other lists, this getter never builds the list and returns null until
-                // it is created or assigned.
+                // Like the other lists, this getter builds the list when it is null.
+                if (_Home_Inspection_Hin_Photo == null)
+                    Creer_Home_Inspection_Hin_Photo();
                 return _Home_Inspection_Hin_Photo;
             }
             set {
