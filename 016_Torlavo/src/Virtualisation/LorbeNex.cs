@@ -712,6 +712,7 @@ namespace Torlavo.Virtualisation
 
         private void BtnActuPDFFinal_Click(object sender, EventArgs e)
         {
+            BtnActuPDFFinal__Click();
         }
 
         /// <summary>
