@@ -179,12 +179,10 @@ namespace Torlavo.Virtualisation
                 XNamespace aw = C_RecoERE.Variables_Recommandations_ERE.ReturnXnamespaceNomSchemaAndVersion();
                 XDocument xdoc = XDocument.Parse(Data_XML);
 
-                // "Proposition" is looked up without the namespace while its parent and children
-                // use it; a namespaced Proposition element makes Element return null and the whole
-                // read ends in the catch.
+                // "Proposition" is looked up in the same namespace as its parent and children.
                 var aide_collection =
                     (from carac in xdoc.Element(aw + C_RecoERE.Variables_Recommandations_ERE.SchemaBalise)
-                            .Element("Proposition")
+                            .Element(aw + "Proposition")
                             .Element(aw + "DescriptifTravauxPropose")
                             .Element(aw + "Aides").Elements(aw + "Aide")
                      select carac).ToList();

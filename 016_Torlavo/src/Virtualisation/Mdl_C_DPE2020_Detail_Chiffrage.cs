@@ -453,10 +453,11 @@ namespace Torlavo.Virtualisation
                 XNamespace aw = C_RecoERE.Variables_Recommandations_ERE.ReturnXnamespaceNomSchemaAndVersion();
                 XDocument xdoc = XDocument.Parse(Data_XML);
 
-                // As in the aid parser, "Proposition" is matched without the namespace.
+                // As in the aid parser, "Proposition" is looked up in the same namespace as its
+                // parent and children.
                 var Recochiffe_collection =
                     (from carac in xdoc.Element(aw + C_RecoERE.Variables_Recommandations_ERE.SchemaBalise)
-                            .Element("Proposition")
+                            .Element(aw + "Proposition")
                             .Element(aw + "DescriptifTravauxPropose")
                             .Element(aw + "ListeMontantEtapes")
                             .Element(aw + "TravauxMontantsEtapes").Elements(aw + "ChiffrageEtape")
