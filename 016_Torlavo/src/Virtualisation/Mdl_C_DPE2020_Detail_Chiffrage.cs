@@ -667,13 +667,16 @@ namespace Torlavo.Virtualisation
         {
             //Pourcentage par étapes
             string[] typesEtape = new []{ "EG", "A1", "A2", "A3", "A4", "A5", "A6", "A7", "A8", "A9", "A10", "A11", "A12" };
-            // i counts only the positive entries, and past the thirteenth label the remaining
+            // i follows the position of each entry, and past the thirteenth label the remaining
             // entries are skipped.
             int i = 0;
             foreach (KeyValuePair<string, int> lotTravaux in typeDeTravauxDictionnaire )
 	        {
 		         if(lotTravaux.Value <= 0 )
+                {
+                    i++;
                     continue;
+                }
 
                 if (i > typesEtape.Length -1)
                     continue;
