@@ -233,8 +233,8 @@ namespace Torlavo.Virtualisation
             // Rafraichir la vue
             if (combo_ville.Items.Count > 0)
             {
-                // Restoring the old index assumes the new list is at least as long as the old one.
-                combo_ville.SelectedIndex = int_ancien_index_ville == -1 ? 0 : int_ancien_index_ville;
+                // The old index is restored only when it still fits in the new list.
+                combo_ville.SelectedIndex = int_ancien_index_ville == -1 || int_ancien_index_ville >= combo_ville.Items.Count ? 0 : int_ancien_index_ville;
                 // The list shows at most 30 rows, e.g. 45 items give 30 times ItemHeight.
                 combo_ville.DropDownHeight = combo_ville.Items.Count >= 30 ? 30 * combo_ville.ItemHeight : combo_ville.Items.Count * combo_ville.ItemHeight;
             }
