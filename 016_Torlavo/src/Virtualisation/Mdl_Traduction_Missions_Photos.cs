@@ -431,10 +431,9 @@ public sealed partial class Mdl_Traduction_Missions_Photos
 			C_TypesPhotoPlan.ZZ_US_ERNMT = "ERNMT";
 			C_TypesPhotoPlan.ZZ_US_CertifHabilitabilite = "ZZ_US_CertifHabilitabilite";
 			C_TypesPhotoPlan.ZZ_US_Etat_des_lieux = "Pre-closing report";
-			// The English label for Ascenseur is "Handicapped", while ZZ_US_Handicape is
-			// "Disabled"; the two stay distinct strings, but the lift entry carries the disability
-			// wording.
-			C_TypesPhotoPlan.ZZ_US_Ascenseur = "Handicapped";
+			// The English label for Ascenseur is "Elevator", while ZZ_US_Handicape is
+			// "Disabled"; the two stay distinct strings.
+			C_TypesPhotoPlan.ZZ_US_Ascenseur = "Elevator";
 			C_TypesPhotoPlan.ZZ_US_Radon = "Radon";
 			// "Incendie" is kept in French for both English and Spanish, so all three languages
 			// share this label.
