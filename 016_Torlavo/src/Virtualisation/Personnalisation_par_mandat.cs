@@ -67,10 +67,11 @@ namespace Torlavo.Virtualisation
             label_Licience_Ok_0_0_1.M_BDD_COMMERCIALE.Type_base = en_type_base.BDD_TorlaVo;
 
             Code_MySql.Sql = "SELECT `id` FROM Liste_Commerciaux WHERE 1 GROUP BY `id`";
-            for (int I_Comp = 0; I_Comp < label_Licience_Ok_0_0_1.M_BDD_COMMERCIALE.TableBDD(false).Rows.Count; I_Comp++)
+            var T_Ids = label_Licience_Ok_0_0_1.M_BDD_COMMERCIALE.TableBDD(false);
+            for (int I_Comp = 0; I_Comp < T_Ids.Rows.Count; I_Comp++)
             {
                 T_Donnees_Commerciaux.Add(new C_Donnees_Commerciaux());
-                T_Donnees_Commerciaux[T_Donnees_Commerciaux.Count - 1].id = Serveur_Database.String_Bdd(I_Comp, "id");
+                T_Donnees_Commerciaux[T_Donnees_Commerciaux.Count - 1].id = Convert.ToString(T_Ids.Rows[I_Comp]["id"]);
 
                 // Quotes are doubled for use inside a SQL literal. A null id is treated as an
                 // empty string.
@@ -82,11 +83,10 @@ namespace Torlavo.Virtualisation
                     Code_MySql.Sql = "INSERT INTO `Liste_Commerciaux`(`id`) VALUES('" + S_id + "')";
                     label_Licience_Ok_0_0_1.M_BDD_COMMERCIALE.Query(false, false);
 
-                    // When the id is empty, no WHERE clause is appended, so this UPDATE applies to
-                    // every row of the table.
+                    // The WHERE clause limits this UPDATE to the newly inserted row.
                     Code_MySql.Sql = "UPDATE `Liste_Commerciaux` SET `commerciaux` = '" + "1" + "'";
-                    Code_MySql.Sql += (string.IsNullOrEmpty(T_Donnees_Commerciaux[T_Donnees_Commerciaux.Count - 1].id) == true) ? "" : " WHERE `id` = '" + S_id + "';";
-                    while (!label_Licience_Ok_0_0_1.M_BDD_COMMERCIALE.Query(false, false)) ;
+                    Code_MySql.Sql += " WHERE `id` = '" + S_id + "';";
+                    label_Licience_Ok_0_0_1.M_BDD_COMMERCIALE.Query(false, false);
 
                 }
 
