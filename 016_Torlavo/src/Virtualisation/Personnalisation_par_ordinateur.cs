@@ -98,8 +98,11 @@ namespace Torlavo.Virtualisation
                 }
 
                 Code_MySql.Sql = "SELECT * FROM Rapport_Case_Dpe WHERE `caseid` = '" + S_caseid + "'";
+                label_Licience_Ok_0_0_1.M_BDD.TableBDD(false);
 
                 T_Donnees_Cases_a_cocher[T_Donnees_Cases_a_cocher.Count - 1].variable = Serveur_Database.String_Bdd(0, "variable");
+
+                Code_MySql.Sql = "SELECT `caseid` FROM Rapport_Case_Dpe WHERE 1 GROUP BY `caseid`";
 
             }
 
