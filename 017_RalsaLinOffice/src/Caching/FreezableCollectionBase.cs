@@ -41,10 +41,15 @@ namespace RalsaLin.Office.Caching
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
         private IList<T> Items
         {
-            // Copy-on-write: any read-only backing list (the shared empty one or a frozen
-            // snapshot) is replaced by a mutable copy before a write goes through it.
+            // Writes to a frozen collection are refused; otherwise a read-only backing list (the
+            // shared empty one) is replaced by a mutable copy before a write goes through it.
             get
             {
+                if (IsFrozen)
+                {
+                    throw new InvalidOperationException("The collection is frozen.");
+                }
+
                 if (items.IsReadOnly)
                 {
                     items = new List<T>(items);
@@ -147,6 +152,11 @@ namespace RalsaLin.Office.Caching
         {
             // Resets to the shared empty list rather than clearing in place, so a frozen snapshot
             // shared elsewhere is never altered.
+            if (IsFrozen)
+            {
+                throw new InvalidOperationException("The collection is frozen.");
+            }
+
             items = empty;
         }
 

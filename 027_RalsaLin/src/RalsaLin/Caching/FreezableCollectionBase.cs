@@ -38,8 +38,13 @@ namespace RalsaLin.Caching
   {
    get
    {
-    // Copy on write: a read-only list, whether the shared empty one or a frozen snapshot, is
-    // replaced by a private List before any mutation.
+    // Writes to a frozen collection are refused; otherwise a read-only list (the shared empty
+    // one) is replaced by a private List before any mutation.
+    if (IsFrozen)
+    {
+     throw new InvalidOperationException("The collection is frozen.");
+    }
+
     if (items.IsReadOnly)
     {
      items = new List<T>(items);
@@ -130,6 +135,11 @@ namespace RalsaLin.Caching
   private void ClearItems()
   {
    // Drops the list instead of clearing it, so a list still shared elsewhere is left untouched.
+   if (IsFrozen)
+   {
+    throw new InvalidOperationException("The collection is frozen.");
+   }
+
    items = empty;
   }
 
