@@ -215,10 +215,10 @@ namespace RalsaLin.Office.CalculationEngine.Expressions
                 }
             }
 
-            if (all_constant)
+            if (all_constant && Info.CanBeCached())
             {
-                // Folds to a literal when every optimized argument is a literal. Evaluate runs on
-                // the original Parameters, not the optimized ones.
+                // Folds to a literal when every optimized argument is a literal and the function
+                // can be cached. Evaluate runs on the original Parameters, not the optimized ones.
                 return new LiteralExpression(Evaluate(context));
             }
 

@@ -197,8 +197,8 @@ namespace RalsaLin.CalculationEngine.Expressions
 		[SuppressMessage("Microsoft.Usage", "CA2201:DoNotRaiseReservedExceptionTypes")]
 		public override Expression Optimize([CanBeNull] ExpressionContext context)
 		{
-			// Folds to a literal only when there is at least one parameter and all optimised
-			// parameters are literals.
+			// Folds to a literal only when there is at least one parameter, all optimised
+			// parameters are literals and the function can be cached.
 			var useOriginal = false;
 			Expression[] parameters = null;
 
@@ -217,7 +217,7 @@ namespace RalsaLin.CalculationEngine.Expressions
 				}
 			}
 
-			if (!useOriginal) {
+			if (!useOriginal || !Info.CanBeCached()) {
 				// The rebuilt node drops FunctionPrefix.
 				return new FunctionExpression(Info, parameters);
 			}
