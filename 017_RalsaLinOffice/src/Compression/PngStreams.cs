@@ -46,7 +46,7 @@ namespace RalsaLin.Office.Compression
             {
                 for (int y = 0; y < height; y++)
                 {
-                    stream.Read(p, offset, stride);
+                    stream.Read(p, offset + 1, stride);
                     offset += bytesPerLine;
                 }
             }

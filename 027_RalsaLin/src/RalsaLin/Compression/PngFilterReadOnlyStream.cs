@@ -48,8 +48,8 @@ namespace RalsaLin.Compression
    {
     for (int i = 0; i < height; i++)
     {
-     stream.Read(p, offset, lineBytes);
-     // Advances by the stored row length, so each decoded row stays in its own slot beside its
+     stream.Read(p, offset + 1, lineBytes);
+     // Advances by the stored row length, so each decoded row stays in its own slot after its
      // filter byte.
      offset += actualLineBytes;
     }
