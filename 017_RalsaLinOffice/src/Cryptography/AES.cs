@@ -40,8 +40,13 @@ namespace RalsaLin.Office.Cryptography
             {
                 using (CryptoStream decryptStream = new CryptoStream(memoryStream, cryptoTransform, CryptoStreamMode.Read))
                 {
-                    decryptedData = new byte[data.Length];
-                    decryptStream.Read(decryptedData, 0, decryptedData.Length);
+                    decryptedData = new byte[count];
+                    int total = 0;
+                    int read;
+                    while (total < decryptedData.Length && (read = decryptStream.Read(decryptedData, total, decryptedData.Length - total)) > 0)
+                    {
+                        total += read;
+                    }
                 }
             }
 

@@ -36,13 +36,17 @@ namespace RalsaLin.Cryptography {
                 // Only the count bytes starting at index are read from the input.
                 using ( CryptoStream csEncrypt = new CryptoStream( msDecrypt, icryptoTransform, CryptoStreamMode.Read ) ) {
                     // Place the data in the reader, to be read for decryption
-                    clearContent = new byte[ data.Length ];
-                    // starts the Decrypting process and places it in a byte array
-                    csEncrypt.Read( clearContent, 0, clearContent.Length );
+                    clearContent = new byte[ count ];
+                    // starts the Decrypting process and places it in a byte array; one Read may
+                    // return fewer bytes than asked, so it is repeated until the end
+                    int total = 0;
+                    int read;
+                    while ( total < clearContent.Length && ( read = csEncrypt.Read( clearContent, total, clearContent.Length - total ) ) > 0 ) {
+                        total += read;
+                    }
                 }
             }
-            // The result has the length of the whole input array, not of count. Bytes beyond what
-            // was decrypted stay zero.
+            // The result has the length of count.
             return clearContent;
         }
 
