@@ -548,6 +548,9 @@ namespace RalsaLin.Office.Cryptography
                 // Once the loop ends, no provider succeeded. Errors take precedence over
                 // NotAvailable: if even one provider failed, a CryptographicException is raised,
                 // even when others were merely not available.
+                if (errors == null)
+                    throw CreateCryptographicException("Cryptographic operation not supported.", null);
+
                 var cryptoServiceExceptions = Array.FindAll(errors, result => result.Status == CryptoServiceOperationStatus.Error);
 
                 // The message lists every error text in provider order, each quoted. Only the last
@@ -586,12 +589,13 @@ namespace RalsaLin.Office.Cryptography
                     {
                         copy = new MemoryStream();
                         StreamExtensions.CopyTo(content, copy);
+                        copy.Position = 0;
                         content = copy;
                     }
 
                     // Captured once, before any provider runs. For a seekable caller stream this
                     // keeps the caller's current position as the start rather than assuming 0. For
-                    // the copy it is the position left after copying.
+                    // the copy it is the start of the buffered bytes.
                     var position = content.Position;
 
                     return Return(cryptoService =>

@@ -1211,6 +1211,7 @@ namespace RalsaLin.Cryptography
                     {
                         contentMemoryStream = new MemoryStream();
                         StreamExtensions.CopyTo(content, contentMemoryStream);
+                        contentMemoryStream.Position = 0;
                         content = contentMemoryStream;
                     }
 
