@@ -1064,7 +1064,7 @@ namespace RalsaLin.Office.Cryptography.Impl.BouncyCastle
             var keyIdentifier = certificate.GetExtensionValue(X509Extensions.SubjectKeyIdentifier);
             if (keyIdentifier != null)
             {
-                return keyIdentifier.GetOctets();
+                return Asn1OctetString.GetInstance(Asn1Object.FromByteArray(keyIdentifier.GetOctets())).GetOctets();
             }
             else
             {
@@ -1124,13 +1124,12 @@ namespace RalsaLin.Office.Cryptography.Impl.BouncyCastle
                     case "1.2.840.113549.1.9.16.5.2": // id-spq-ets-unotice
                         var asn1 = (Asn1Sequence)rawSigPolicyQualifier.SigQualifier;
                         // A user notice may hold only explicit text. The notice reference appears
-                        // only when the first element is a sequence, which this code assumes
-                        // whenever the count is above zero.
-                        var userNotice = asn1.Count > 0 ? (Asn1Sequence)asn1[0] : null;
+                        // only when the first element is a sequence.
+                        var userNotice = asn1.Count > 0 ? asn1[0] as Asn1Sequence : null;
                         string organization = userNotice != null ? DisplayText.GetInstance(userNotice[0]).GetString() : null;
                         // IntValueExact throws for notice numbers that do not fit in an int.
                         var noticeNumbers = userNotice != null ? ((Asn1Sequence)userNotice[1]).Cast<DerInteger>().Select(i => i.IntValueExact).ToArray() : null;
-                        string explicitText = asn1.Count > 1 ? DisplayText.GetInstance(asn1[1]).GetString() : null;
+                        string explicitText = asn1.Count > (userNotice != null ? 1 : 0) ? DisplayText.GetInstance(asn1[asn1.Count - 1]).GetString() : null;
                         return RalsaLin.Office.Cryptography.Etsi.SigPolicyQualifierInfo.CreateUserNotice(organization, noticeNumbers, explicitText);
                     case "0.4.0.19122.2.1": // document specification
                         string explicitId = null, implicitId = null;

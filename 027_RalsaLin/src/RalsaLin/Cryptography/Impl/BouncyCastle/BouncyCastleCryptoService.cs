@@ -956,7 +956,7 @@ namespace RalsaLin.Cryptography.Impl.BouncyCastle
             // Without a subject key identifier extension the identifier is the SHA-1 hash of the
             // certificate's public key info, so both sides of a signature must derive it the same
             // way.
-            return extensionValue != null ? extensionValue.GetOctets() : SubjectKeyIdentifier.CreateSha1KeyIdentifier(SubjectPublicKeyInfoFactory.CreateSubjectPublicKeyInfo(certificate.GetPublicKey())).GetKeyIdentifier();
+            return extensionValue != null ? Asn1OctetString.GetInstance(Asn1Object.FromByteArray(extensionValue.GetOctets())).GetOctets() : SubjectKeyIdentifier.CreateSha1KeyIdentifier(SubjectPublicKeyInfoFactory.CreateSubjectPublicKeyInfo(certificate.GetPublicKey())).GetKeyIdentifier();
         }
 
         /// <summary>
@@ -1042,15 +1042,14 @@ namespace RalsaLin.Cryptography.Impl.BouncyCastle
 
                                                         case "1.2.840.113549.1.9.16.5.2":
                                                         {
-                                                            // The first element is always read as the notice
-                                                            // reference sequence of organization and numbers,
-                                                            // and explicit text is read only from the second
-                                                            // element.
-                                                            var rawUserNotice = ((Asn1Sequence)rawSigPolicyQualifier.SigQualifier).Count > 0 ? (Asn1Sequence)((Asn1Sequence)rawSigPolicyQualifier.SigQualifier)[0] : null;
+                                                            // The notice reference sequence of organization and
+                                                            // numbers is present only when the first element is a
+                                                            // sequence; the explicit text is the last element.
+                                                            var rawUserNotice = ((Asn1Sequence)rawSigPolicyQualifier.SigQualifier).Count > 0 ? ((Asn1Sequence)rawSigPolicyQualifier.SigQualifier)[0] as Asn1Sequence : null;
                                                             var organization = rawUserNotice != null ? DisplayText.GetInstance(rawUserNotice[0]).GetString() : null;
                                                             var rawReferenceNumbers = rawUserNotice != null ? ((Asn1Sequence)rawUserNotice[1]).Cast<DerInteger>().Select(i => i.IntValueExact).ToArray() : null;
                                                             var referenceNumbers = rawReferenceNumbers;
-                                                            var explicitText = ((Asn1Sequence)rawSigPolicyQualifier.SigQualifier).Count > 1 ? DisplayText.GetInstance(((Asn1Sequence)rawSigPolicyQualifier.SigQualifier)[1]).GetString() : null;
+                                                            var explicitText = ((Asn1Sequence)rawSigPolicyQualifier.SigQualifier).Count > (rawUserNotice != null ? 1 : 0) ? DisplayText.GetInstance(((Asn1Sequence)rawSigPolicyQualifier.SigQualifier)[((Asn1Sequence)rawSigPolicyQualifier.SigQualifier).Count - 1]).GetString() : null;
 
                                                             return SigPolicyQualifierInfo.CreateUserNotice(organization, referenceNumbers, explicitText);
                                                         }
