@@ -317,7 +317,8 @@ namespace RalsaLin.Office.Cryptography.Impl.DotNet
                                         clonedCspParams = new CspParameters(containerInfo.ProviderType, containerInfo.ProviderName, cspPrivateKey.CspKeyContainerInfo.KeyContainerName)
                                         {
                                             KeyNumber = (int)cspPrivateKey.CspKeyContainerInfo.KeyNumber,
-                                            Flags = CspProviderFlags.UseExistingKey // do not use machine store
+                                            Flags = CspProviderFlags.UseExistingKey // use the same key store as the signer's key
+                                                | (cspPrivateKey.CspKeyContainerInfo.MachineKeyStore ? CspProviderFlags.UseMachineKeyStore : CspProviderFlags.NoFlags)
                                         };
                                     }
 

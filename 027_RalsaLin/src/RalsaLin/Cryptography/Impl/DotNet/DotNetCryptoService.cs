@@ -516,12 +516,14 @@ namespace RalsaLin.Cryptography.Impl.DotNet
                                 var constructorParameters = defaultProvider.CspKeyContainerInfo;
 
                                 // This reopens the same key container by name under the default
-                                // provider's type and name. UseExistingKey makes the open fail
-                                // instead of creating a new key.
+                                // provider's type and name, in the same key store as the signer's
+                                // key. UseExistingKey makes the open fail instead of creating a new
+                                // key.
                                 cspParameters = new CspParameters(constructorParameters.ProviderType, constructorParameters.ProviderName, rsacsp.CspKeyContainerInfo.KeyContainerName)
                                 {
                                     KeyNumber = (int)rsacsp.CspKeyContainerInfo.KeyNumber,
                                     Flags = CspProviderFlags.UseExistingKey
+                                        | (rsacsp.CspKeyContainerInfo.MachineKeyStore ? CspProviderFlags.UseMachineKeyStore : CspProviderFlags.NoFlags)
                                 };
                             }
 
