@@ -60,13 +60,14 @@ namespace RalsaLin.Document.CalculationEngine.Functions
 
 		public static object Mod(IList<Expression> parameters, ExpressionContext context)
 		{
-			// The result takes its magnitude from |numerator| and its sign from the divisor.
-			// MOD(-7, 3): 7 - 3*2 = 1, giving 1. MOD(7, -3): 1, negated to -1.
-			double numerator = Math.Abs(parameters[0].EvaluateAsDouble(context));
+			// The result is numerator minus divisor times the floor of their quotient, so it takes the divisor's sign.
+			// MOD(-7, 3): -7 - 3*(-3) = 2, giving 2. MOD(7, -3): -2.
+			double numerator = parameters[0].EvaluateAsDouble(context);
 			double denominator = parameters[1].EvaluateAsDouble(context);
 			bool isNegative = denominator < 0;
 			// A zero divisor throws before any division takes place.
 			if (denominator == 0) throw new ApplicationException("Divisor cannot be 0.");
+			if (isNegative) numerator = -numerator;
 			denominator = Math.Abs(denominator);
 			numerator = numerator - denominator * (int)Math.Floor(numerator / denominator);
 			return isNegative ? -numerator : numerator;
