@@ -478,7 +478,7 @@ namespace RalsaLin.Office.Document.CalculationEngine
         /// </summary>
         static bool TryGetCellNumericValue(TableCell cell, out double cellValue, out bool cellIsBlank)
         {          
-            string cellContent = cell.Content.ToString().Trim();
+            string cellContent = (cell == null) ? string.Empty : cell.Content.ToString().Trim();
             // The percent sign and number format follow the current culture, so the same cell text
             // can parse differently on another machine.
             string percentString = NumberFormatInfo.CurrentInfo.PercentSymbol;

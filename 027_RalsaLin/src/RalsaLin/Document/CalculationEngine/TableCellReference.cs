@@ -145,7 +145,7 @@ namespace RalsaLin.Document.CalculationEngine
         /// <returns>A value indicating whether the cell value is a valid numeric vaue.</returns>
         private static bool TryGetCellNumericValue(TableCell cell, out double cellValue, out bool cellIsBlank)
         {
-            string content = cell.Content.ToString().Trim();
+            string content = (cell == null) ? string.Empty : cell.Content.ToString().Trim();
             string percentSymbol = NumberFormatInfo.CurrentInfo.PercentSymbol;
 
             cellValue = 0;
