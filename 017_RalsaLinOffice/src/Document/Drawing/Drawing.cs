@@ -606,6 +606,9 @@ namespace RalsaLin.Office.Document.Drawing
                     case VerticalPositionAnchor.BottomMargin:
                         pageHeight = pageSetup.PageMargins.Bottom;
                         break;
+                    case VerticalPositionAnchor.Margin:
+                        pageHeight = pageSetup.PageHeight - (pageSetup.PageMargins.Top + pageSetup.PageMargins.Bottom);
+                        break;
                     default:
                         return layout.Size.Height;
                 }

@@ -210,7 +210,7 @@ namespace RalsaLin.Document.Drawing
         {
             VerticalPosition vsize = this.layout.RelativeSize.Vertical;
             // A zero or negative factor, or an anchor without a case here, falls back to the fixed
-            // height; there is no case for the area between the margins.
+            // height.
             if (vsize.Value > 0)
             {
                 double relativeHeight;
@@ -227,6 +227,10 @@ namespace RalsaLin.Document.Drawing
 
                     case VerticalPositionAnchor.BottomMargin:
                         relativeHeight = pageSetup.PageMargins.Bottom;
+                        break;
+
+                    case VerticalPositionAnchor.Margin:
+                        relativeHeight = pageSetup.PageHeight - (pageSetup.PageMargins.Top + pageSetup.PageMargins.Bottom);
                         break;
 
                     default:
