@@ -95,8 +95,8 @@ namespace RalsaLin.Office.Document.Drawing
             if (source != null)
             {
                 // The transform and relative size are cloned so that the two layouts never share
-                // mutable state, while the padding is assigned as a value. LockAspectRatio is not
-                // copied here.
+                // mutable state, while the padding and the aspect-ratio lock are assigned as values.
+                this.LockAspectRatio = source.LockAspectRatio;
                 this.transform = source.transform?.Clone();
                 this.EffectPadding = source.EffectPadding;
                 this.RelativeSize = source.RelativeSize?.Clone();

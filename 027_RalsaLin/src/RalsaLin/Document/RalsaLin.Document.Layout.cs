@@ -78,13 +78,14 @@ public abstract class Layout
     }
 
     /// <summary>
-    /// Transform and relative size are cloned, but EffectPadding is assigned as is. Size and
-    /// LockAspectRatio are not copied here; the size comes from CreateInstance.
+    /// Transform and relative size are cloned, but EffectPadding and LockAspectRatio are
+    /// assigned as they are. Size is not copied here; the size comes from CreateInstance.
     /// </summary>
     protected virtual void CloneMembers(Layout source)
     {
         if (source != null)
         {
+            LockAspectRatio = source.LockAspectRatio;
             transform = source.transform?.Clone();
             EffectPadding = source.EffectPadding;
             RelativeSize = source.RelativeSize?.Clone();
