@@ -176,7 +176,7 @@ namespace RalsaLin.Office.Document
             if (source.formData != null)
             {
                 // Form data is cloned so edits on the copy never reach the source field.
-                this.formData = source.formData.Clone();
+                this.FormData = source.formData.Clone();
             }
         }
 

@@ -135,7 +135,7 @@ namespace RalsaLin.Document
 			// copy so edits to one field's form data do not reach the other.
 			Info = source.Info;
 			if (source.formData != null)
-				formData = source.formData.Clone();
+				FormData = source.formData.Clone();
 		}
 
 		internal string PreservedCustomData { get; set; }
