@@ -236,7 +236,7 @@ internal class HtmlInlineWriter
 
         // picture border
         if (picture.HasOutline && picture.Outline.Fill is SolidColorBrush brush)
-            stylesBuilder.Append($"border:{picture.Outline.Width}pt solid #{HtmlStyleUtility.ColorToRgbString(brush.Color)};");
+            stylesBuilder.Append(string.Format(CultureInfo.InvariantCulture, "border:{0}pt solid #{1};", picture.Outline.Width, HtmlStyleUtility.ColorToRgbString(brush.Color)));
 
         if (stylesBuilder.Length > 0)
             writer.WriteAttribute("style", stylesBuilder.ToString());

@@ -227,7 +227,7 @@ namespace RalsaLin.Document.Html
 				{
 					if (picture.Outline.Fill is Document.Drawing.SolidColorBrush outline)
 					{
-						style.Append(String.Format("border:{0}pt solid #{1};", picture.Outline.Width, HtmlStyleUtility.ColorToRgbString(outline.Color)));
+						style.Append(String.Format(CultureInfo.InvariantCulture, "border:{0}pt solid #{1};", picture.Outline.Width, HtmlStyleUtility.ColorToRgbString(outline.Color)));
 					}
 				}
 
