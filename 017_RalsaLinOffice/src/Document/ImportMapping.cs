@@ -136,9 +136,11 @@ namespace RalsaLin.Office.Document
             }
 
             // An indexer assignment, so an existing mapping is replaced rather than rejected;
-            // storing null leaves a key whose lookup returns null, and GetOrAddDestinationStyle
-            // then returns that null instead of adding a copy.
-            this.styles[sourceStyle] = destinationStyle;
+            // a null destination removes the key, so GetOrAddDestinationStyle resolves it again.
+            if (destinationStyle == null)
+                this.styles.Remove(sourceStyle);
+            else
+                this.styles[sourceStyle] = destinationStyle;
         }
 
         /// <summary>

@@ -61,8 +61,8 @@ public sealed class ImportMapping
     }
 
     /// <summary>
-    /// A null destination style is stored as a mapping, and GetOrAddDestinationStyle then returns
-    /// that null without creating a style.
+    /// A null destination style removes the mapping, so GetOrAddDestinationStyle resolves the
+    /// source style again.
     /// </summary>
     public void SetDestinationStyle(Style sourceStyle, Style destinationStyle)
     {
@@ -79,7 +79,14 @@ public sealed class ImportMapping
                 throw new ArgumentException("Source and destination style are not of the same type.");
             }
         }
-        styles[sourceStyle] = destinationStyle;
+        if (destinationStyle == null)
+        {
+            styles.Remove(sourceStyle);
+        }
+        else
+        {
+            styles[sourceStyle] = destinationStyle;
+        }
     }
 
     /// <summary>
