@@ -42,6 +42,7 @@ namespace RalsaLin.Office.Document.OpenDocument.Models
 
 			DrawAutoGrowHeight ??= other.DrawAutoGrowHeight;
 			DrawAutoGrowWidth ??= other.DrawAutoGrowWidth;
+			DrawFillColor ??= other.DrawFillColor;
 			DrawOpacity ??= other.DrawOpacity;
 			DrawStroke ??= other.DrawStroke;
 			DrawTextareaHorizontalAlign ??= other.DrawTextareaHorizontalAlign;

@@ -47,6 +47,7 @@ namespace RalsaLin.Document.OpenDocument.Models
 
 			DrawAutoGrowHeight ??= other.DrawAutoGrowHeight;
 			DrawAutoGrowWidth ??= other.DrawAutoGrowWidth;
+			DrawFillColor ??= other.DrawFillColor;
 			DrawOpacity ??= other.DrawOpacity;
 			DrawStroke ??= other.DrawStroke;
 			DrawTextareaHorizontalAlign ??= other.DrawTextareaHorizontalAlign;
