@@ -815,7 +815,7 @@ namespace RalsaLin.Office.Document.OpenDocument
                 "?f4 / 3",
                 "?f2 + ?f5",
                 "?f1 - ?f0",
-                "?f8 / 4",
+                "?f8 / 3",
                 "min(?f8, ?f4)",
                 "50000 * ?f8 / ?f10",
                 "$0",
