@@ -105,8 +105,8 @@ namespace RalsaLin.Office.Document.OpenDocument
 
         /// <summary>
         /// Returns the text between "name(" and the next ")"; for "rotate(45)" with name "rotate"
-        /// the parameter is "45". Nested parentheses are not matched, and a missing ")" makes the
-        /// length negative and Substring throws.
+        /// the parameter is "45". Nested parentheses are not matched, and a missing ")" returns
+        /// false.
         /// </summary>
         public static bool TryGetFunctionParameter(this string functionText, string functionName, out string parameter)
         {
@@ -126,6 +126,11 @@ namespace RalsaLin.Office.Document.OpenDocument
 
             var parameterStartIndex = startIndex + startText.Length;
             var endIndex = functionText.IndexOf(startIndex: parameterStartIndex, value: ")");
+            if (endIndex == -1)
+            {
+                return false;
+            }
+
             var parameterText = functionText.Substring(startIndex: parameterStartIndex, length: endIndex - parameterStartIndex);
 
             parameter = parameterText;

@@ -119,9 +119,10 @@ namespace RalsaLin.Document.OpenDocument
 			if (startIndex == -1)
 				return false;
 			startIndex += start.Length;
-			// With no closing parenthesis IndexOf returns -1 and Substring throws
-			// ArgumentOutOfRangeException.
+			// With no closing parenthesis there is no parameter.
 			var endIndex = functionText.IndexOf(")", startIndex);
+			if (endIndex == -1)
+				return false;
 			parameter = functionText.Substring(startIndex, endIndex - startIndex);
 			return true;
 		}
