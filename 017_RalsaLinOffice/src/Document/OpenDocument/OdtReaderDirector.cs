@@ -39,11 +39,12 @@ namespace RalsaLin.Office.Document.OpenDocument
 
             using (OdtXmlTextReader reader = new OdtXmlTextReader(partStream))
             {
-                // If the root element is never found, this loop depends on the reader's behaviour
-                // at end of stream to stop.
+                // If the root element is never found, the part is skipped when the reader
+                // reaches the end of the stream.
                 do
                 {
-                    reader.Read();
+                    if (!reader.Read())
+                        return;
                 }
                 while (reader.Name != mainNode);
 

@@ -25,11 +25,12 @@ namespace RalsaLin.Document.OpenDocument
 				return;
 			using (var reader = new OdtXmlTextReader(stream))
 			{
-				// Advances to the root element; reaching the end of the stream without it loops
-				// forever, because Read keeps returning false.
+				// Advances to the root element; reaching the end of the stream without it skips the
+				// part.
 				do
 				{
-					reader.Read();
+					if (!reader.Read())
+						return;
 				} while (reader.Name != mainNode);
 
 				readAction(reader);
