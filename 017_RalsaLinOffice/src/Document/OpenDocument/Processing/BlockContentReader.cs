@@ -40,6 +40,10 @@ namespace RalsaLin.Office.Document.OpenDocument.Processing
 
                 currentLength = totalLength;
                 totalLength += ((Run)paragraph.Inlines[index]).Text.Length;
+                if (totalLength < properties.Length)
+                {
+                    index++;
+                }
             };
 
             var dropCapParagraph = new Paragraph(context.Document);
@@ -75,7 +79,7 @@ namespace RalsaLin.Office.Document.OpenDocument.Processing
             {
                 // Otherwise the boundary run is split at offset; with the example above offset is
                 // 1, giving "c" for the drop cap and "de" left behind.
-                var run = paragraph.Inlines[0] as Run;
+                var run = paragraph.Inlines.Count > 0 ? paragraph.Inlines[0] as Run : null;
                 if (run != null)
                 {
                     var offset = properties.Length - currentLength;
@@ -221,7 +225,7 @@ namespace RalsaLin.Office.Document.OpenDocument.Processing
                 paragraph.ParagraphFormat.OutlineLevel = outlineLevel.Value;
             }
 
-            if (context.OutlineStyle != null && outlineLevel != OutlineLevel.BodyText)
+            if (context.OutlineStyle != null && paragraph.ParagraphFormat.OutlineLevel != OutlineLevel.BodyText)
             {
                 // Outline levels are one-based here while list levels are zero-based; level 1 maps
                 // to list level 0.

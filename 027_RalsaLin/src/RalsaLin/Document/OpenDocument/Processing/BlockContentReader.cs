@@ -72,7 +72,7 @@ namespace RalsaLin.Document.OpenDocument.Processing
             }
             else
             {
-                var run = paragraph.Inlines[0] as Run;
+                var run = paragraph.Inlines.Count > 0 ? paragraph.Inlines[0] as Run : null;
                 if (run != null)
                 {
                     // Characters taken from the boundary run. With the example above, 3 - 2 = 1,
@@ -214,9 +214,9 @@ namespace RalsaLin.Document.OpenDocument.Processing
                 paragraph.ParagraphFormat.OutlineLevel = outlineLevel.Value;
             }
 
-            // When outlineLevel was never read it is null, not BodyText, so the style's level is
-            // used here. A body-text level from the style would make the index -1.
-            if (context.OutlineStyle != null && outlineLevel != OutlineLevel.BodyText)
+            // The level in effect is tested, so a body-text level from the style, with no
+            // outline-level attribute, gets no outline list either.
+            if (context.OutlineStyle != null && paragraph.ParagraphFormat.OutlineLevel != OutlineLevel.BodyText)
             {
                 // Outline levels count from 1 and list levels from 0, so level 1 maps to list
                 // level 0.
