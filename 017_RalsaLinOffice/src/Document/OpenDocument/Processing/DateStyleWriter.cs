@@ -55,9 +55,9 @@ namespace RalsaLin.Office.Document.OpenDocument.Processing
 
 					case 'A':
 					case 'a':
-						// Checks the five characters from the 'A' or 'a'; a format ending within
-						// four characters of it makes Substring throw.
-						if ((format.Substring(index - 1, "AM/PM".Length).ToUpperInvariant()) == "AM/PM")
+						// Checks the five characters from the 'A' or 'a' when the format has that
+						// many left.
+						if (index - 1 + "AM/PM".Length <= format.Length && (format.Substring(index - 1, "AM/PM".Length).ToUpperInvariant()) == "AM/PM")
 						{
 							WriteElement(writer, "number:am-pm");
 
@@ -166,6 +166,10 @@ namespace RalsaLin.Office.Document.OpenDocument.Processing
 					}
 
 					return;
+
+				default:
+					WriteText(writer, format);
+					return;
 			}
 		}
 
@@ -201,7 +205,7 @@ namespace RalsaLin.Office.Document.OpenDocument.Processing
 		{
 			// Literal text quoted with apostrophes in the pattern is written without them, e.g.
 			// "'at'" becomes "at".
-			if (text != null && text.Length > 0 && text[0] == '\'' && text[text.Length - 1] == '\'')
+			if (text != null && text.Length > 1 && text[0] == '\'' && text[text.Length - 1] == '\'')
 			{
 				text = text.Substring(1, text.Length - 2);
 			}

@@ -146,6 +146,10 @@ namespace RalsaLin.Document.OpenDocument.Processing
                 case 'y':
                     WriteElement(writer, "number:year", format.FromYear(), calendar);
                     break;
+
+                default:
+                    WriteText(writer, format);
+                    break;
             }
         }
 
@@ -185,7 +189,7 @@ namespace RalsaLin.Document.OpenDocument.Processing
         {
             // A literal wrapped in single quotes is written without the quotes, so "'at'" becomes
             // "at".
-            if ((text != null) && (text.Length > 0) && (text[0] == '\'')
+            if ((text != null) && (text.Length > 1) && (text[0] == '\'')
                 && (text[text.Length - 1] == '\''))
                 text = text.Substring(1, text.Length - 2);
             writer.StartElement("number:text")
