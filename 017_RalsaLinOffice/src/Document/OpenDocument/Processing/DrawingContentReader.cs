@@ -388,7 +388,7 @@ internal static class DrawingContentReader
         // placeholder.
         if (shape == null)
         {
-            shape = new Picture(context.Document, PictureData.missingImage);
+            shape = new Picture(context.Document, PictureData.missingImage) { Layout = layout };
         }
         // Not ODF 1.3 element:
         // draw:param

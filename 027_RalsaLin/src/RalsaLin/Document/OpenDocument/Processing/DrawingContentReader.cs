@@ -339,8 +339,8 @@ namespace RalsaLin.Document.OpenDocument.Processing
             if (result == null)
             {
                 // An empty or unresolvable frame still produces a placeholder picture, so the
-                // caller always gets a shape; this placeholder takes no layout from the frame.
-                result = new Picture(context.Document, PictureData.missingImage);
+                // caller always gets a shape; the placeholder keeps the frame's layout.
+                result = new Picture(context.Document, PictureData.missingImage) { Layout = layout };
             }
 
             FormatReaderUtility.FillShape(result, graphic);
