@@ -689,7 +689,7 @@ namespace RalsaLin.Office.Document.OpenDocument.Processing
 			// other stays 0.
 			var x1 = 0d;
 			var y1 = 0d;
-			// The end point is taken from the layout size alone.
+			// The end point is the layout size, offset by the same position as the start point.
 			var x2 = layout.Size.Width;
 			var y2 = layout.Size.Height;
 
@@ -698,11 +698,13 @@ namespace RalsaLin.Office.Document.OpenDocument.Processing
 				if(floatingLayout.HorizontalPosition.PositionType == ImagePositionType.AbsolutePosition)
 				{
 					x1 = floatingLayout.HorizontalPosition.Value;
+					x2 += x1;
 				}
 
 				if(floatingLayout.VerticalPosition.PositionType == ImagePositionType.AbsolutePosition)
 				{
 					y1 = floatingLayout.VerticalPosition.Value;
+					y2 += y1;
 				}
 			}
 

@@ -511,7 +511,8 @@ namespace RalsaLin.Document.OpenDocument.Processing {
         /// <summary>
         /// A line is written as a draw:connector rather than a custom shape. Its start point is the
         /// floating offset only when that offset is a plain distance; for any other position type,
-        /// or for an inline layout, it stays at 0. The end point is the layout size.
+        /// or for an inline layout, it stays at 0. The end point is the layout size, offset by the
+        /// same distance.
         /// </summary>
         private static void WriteConnectorLine(OdtXmlTextWriter writer, OdtWriterContext context, Shape shape) {
             var layout = shape.Layout;
@@ -524,9 +525,11 @@ namespace RalsaLin.Document.OpenDocument.Processing {
                 // are left at 0 here.
                 if(floatingLayout.HorizontalPosition.PositionType == HorizontalPositionType.Absolute) {
                     x1 = floatingLayout.HorizontalPosition.Value;
+                    x2 += x1;
                 }
                 if(floatingLayout.VerticalPosition.PositionType == VerticalPositionType.Absolute) {
                     y1 = floatingLayout.VerticalPosition.Value;
+                    y2 += y1;
                 }
             }
             writer.StartElement("draw:connector");
