@@ -172,9 +172,9 @@ namespace RalsaLin.Office.Document.OpenDocument.Processing
                     case FieldType.Ref:
                         List<FieldSwitch> switches = field.GetFieldSwitches();
                         string textRefName = switches.GetFieldArgument();
-                        // A Ref always writes "text". A PageRef writes "direction" when it has \p
-                        // and "page" otherwise, the inverse of the reader.
-                        string textReferenceFormat = fieldType == FieldType.Ref ? "text" : switches.HasFieldSwitchCharacter("p") ? "direction" : "page";
+                        // A Ref writes "direction" when it has \p and "text" otherwise. A PageRef
+                        // always writes "page", the inverse of the reader.
+                        string textReferenceFormat = fieldType == FieldType.Ref ? (switches.HasFieldSwitchCharacter("p") ? "direction" : "text") : "page";
                         WriteField(writer, context, field, () => writer.StartElement("text:bookmark-ref").WithAttribute("text:ref-name", textRefName).WithAttribute("text:reference-format", textReferenceFormat));
                         break;
 

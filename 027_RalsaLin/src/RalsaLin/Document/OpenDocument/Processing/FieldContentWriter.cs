@@ -171,11 +171,11 @@ namespace RalsaLin.Document.OpenDocument.Processing
                     case FieldType.Ref:
                         var fieldSwitches = field.GetFieldSwitches();
                         var textRefName = fieldSwitches.GetFieldArgument();
-                        // Ref always writes "text"; PageRef writes "direction" only with \p, which
-                        // the reader turns into Ref, not PageRef.
+                        // Ref writes "direction" with \p and "text" otherwise; PageRef always
+                        // writes "page", the inverse of the reader.
                         var textReferenceFormat = fieldType == FieldType.Ref ?
-                            "text" :
-                            fieldSwitches.HasFieldSwitchCharacter("p") ? "direction" : "page";
+                            (fieldSwitches.HasFieldSwitchCharacter("p") ? "direction" : "text") :
+                            "page";
 
                         WriteField(writer, context, field, () =>
                             writer.StartElement("text:bookmark-ref")
