@@ -76,7 +76,7 @@ namespace RalsaLin.Office.Document.OpenDocument.Processing
             writer.StartElement("office:annotation")
                 .WithAttribute("office:name", index);
             writer.WriteSimpleElement("dc:creator", comment.Author);
-            writer.WriteSimpleElement("dc:date", comment.Date.ToString());
+            writer.WriteSimpleElement("dc:date", string.Format(System.Globalization.CultureInfo.InvariantCulture, "{0:s}", comment.Date));
             writer.WriteSimpleElement("meta:creator-initials", comment.Initials);
             BlockContentWriter.WriteBlocks(writer, context, comment.Blocks);
             writer.EndElement();

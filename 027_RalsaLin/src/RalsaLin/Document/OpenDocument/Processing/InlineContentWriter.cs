@@ -74,7 +74,7 @@ namespace RalsaLin.Document.OpenDocument.Processing
             context.CommentIndexes[comment] = commentIndex;
             writer.StartElement("office:annotation").WithAttribute("office:name", commentIndex);
             writer.WriteSimpleElement("dc:creator", comment.Author);
-            writer.WriteSimpleElement("dc:date", comment.Date.ToString());
+            writer.WriteSimpleElement("dc:date", string.Format(System.Globalization.CultureInfo.InvariantCulture, "{0:s}", comment.Date));
             writer.WriteSimpleElement("meta:creator-initials", comment.Initials);
             BlockContentWriter.WriteBlocks(writer, context, comment.Blocks);
             writer.EndElement();
