@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 
 namespace RalsaLin.Office.Document.OpenDocument.Processing
 {
@@ -92,10 +93,20 @@ namespace RalsaLin.Office.Document.OpenDocument.Processing
                 _ => "string"
             };
 
+            // Typed values are written in the culture-independent form their declared type requires.
+            string valueText = value switch
+            {
+                bool b => b ? "true" : "false",
+                DateTime dt => dt.ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture),
+                double dbl => dbl.ToString("R", CultureInfo.InvariantCulture),
+                float flt => flt.ToString("R", CultureInfo.InvariantCulture),
+                _ => value.ToString()
+            };
+
             writer.StartElement("meta:user-defined")
                 .WithAttribute("meta:name", name)
                 .WithAttribute("meta:value-type", valueType)
-                .WithInnerText(value.ToString())
+                .WithInnerText(valueText)
                 .EndElement();
         }
 

@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 
 namespace RalsaLin.Document.OpenDocument.Processing
 {
@@ -65,7 +66,7 @@ namespace RalsaLin.Document.OpenDocument.Processing
             {
                 value = (valueType == "boolean") ? (object)bool.Parse(text) :
                         (valueType == "date") ? DateTime.Parse(text) :
-                        (valueType == "float") ? double.Parse(text) :
+                        (valueType == "float") ? double.Parse(text, CultureInfo.InvariantCulture) :
                         (valueType == "time") ? DateTime.Parse(text) : (object)text;
             }
 

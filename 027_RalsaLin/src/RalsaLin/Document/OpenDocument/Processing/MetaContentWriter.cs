@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 
 namespace RalsaLin.Document.OpenDocument.Processing
 {
@@ -103,11 +104,19 @@ namespace RalsaLin.Document.OpenDocument.Processing
                 (value is double || value is float) ? "float" :
                 "string";
 
+            // Typed values are written in the culture-independent form their declared type requires.
+            var valueText =
+                value is bool b ? (b ? "true" : "false") :
+                value is DateTime dt ? dt.ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture) :
+                value is double dbl ? dbl.ToString("R", CultureInfo.InvariantCulture) :
+                value is float flt ? flt.ToString("R", CultureInfo.InvariantCulture) :
+                value.ToString();
+
             writer
                 .StartElement(XmlnsPrefix.Meta + ":user-defined")
                 .WithAttribute(XmlnsPrefix.Meta + ":name", name)
                 .WithAttribute(XmlnsPrefix.Meta + ":value-type", valueType)
-                .WithInnerText(value.ToString())
+                .WithInnerText(valueText)
                 .EndElement();
         }
 
