@@ -55,18 +55,19 @@ namespace RalsaLin.Office.Document.OpenDocument.Processing
         /// Returns null when there is no style name or the name is unknown. The caller then skips
         /// the column, so later columns move down one index.
         /// </summary>
-        static TableColumn? ReadTableColumn(OdtXmlTextReader reader, OdtReaderContext context)
+        static TableColumn? ReadTableColumn(OdtXmlTextReader reader, OdtReaderContext context, out int repeatCount)
         {
             TableColumn? tableColumn = null;
+            repeatCount = 1;
 
             foreach (var keyValue in reader.GetAttributes())
             {
                 switch (keyValue.Key)
                 {
                     case "table:number-columns-repeated":
-                        // The repeat count is read but not applied, so a repeated column produces
-                        // only one TableColumn.
-                        _ = keyValue.Value;
+                        // The repeat count is passed back to the caller, which adds the column
+                        // that many times.
+                        repeatCount = int.Parse(keyValue.Value, NumberFormatInfo.InvariantInfo);
                         break;
                     case "table:style-name":
                         if (context.TableColumnStyles.TryGetValue(keyValue.Value, out var tableColumnStyle))
@@ -89,9 +90,10 @@ namespace RalsaLin.Office.Document.OpenDocument.Processing
                 switch (child)
                 {
                     case "table:table-column":
-                        TableColumn? tableColumn = ReadTableColumn(reader, context);
+                        TableColumn? tableColumn = ReadTableColumn(reader, context, out int repeatCount);
                         if (tableColumn != null)
-                            yield return tableColumn;
+                            for (int i = 0; i < repeatCount; i++)
+                                yield return tableColumn;
 
                         break;
                 }

@@ -57,18 +57,20 @@ namespace RalsaLin.Document.OpenDocument.Processing
         /// Returns null when there is no style-name or it matches no column style, and callers add
         /// that null to table.Columns.
         /// </summary>
-        private static TableColumn ReadTableColumn(OdtXmlTextReader reader, OdtReaderContext context)
+        private static TableColumn ReadTableColumn(OdtXmlTextReader reader, OdtReaderContext context, out int repeatCount)
         {
             TableColumn tableColumn = null;
+            repeatCount = 1;
             var attributes = reader.GetAttributes();
 
             foreach (var xAttribute in attributes)
             {
                 switch (xAttribute.Key)
                 {
-                    // number-columns-repeated is read but ignored, so a repeated column yields a
-                    // single TableColumn and the column list can be shorter than the cell grid.
+                    // The repeat count is passed back to the caller, which adds the column that
+                    // many times.
                     case XmlnsPrefix.Table + ":number-columns-repeated":
+                        repeatCount = int.Parse(xAttribute.Value);
                         break;
                     case XmlnsPrefix.Table + ":style-name":
                         if (context.TableColumnStyles.TryGetValue(xAttribute.Value, out var temp))
@@ -104,9 +106,12 @@ namespace RalsaLin.Document.OpenDocument.Processing
                     continue;
                 }
 
-                var tableColumn = ReadTableColumn(reader, context);
+                var tableColumn = ReadTableColumn(reader, context, out var repeatCount);
 
-                yield return tableColumn;
+                for (var i = 0; i < repeatCount; i++)
+                {
+                    yield return tableColumn;
+                }
             }
         }
 
