@@ -187,7 +187,8 @@ namespace RalsaLin.Office.Document.OpenDocument.Processing
             int[,] indexes = GetCellIndexes(table);
             int headerCount = GetHeaderCount(table);
 
-            WriteTableHeaderRows(writer, context, table.Rows.Take(headerCount), indexes);
+            if (headerCount > 0)
+                WriteTableHeaderRows(writer, context, table.Rows.Take(headerCount), indexes);
 
             foreach (var row in table.Rows.Skip(headerCount))
                 WriteTableRow(writer, context, row, indexes, row.Index);

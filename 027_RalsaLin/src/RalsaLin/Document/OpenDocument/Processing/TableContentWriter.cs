@@ -167,7 +167,6 @@ namespace RalsaLin.Document.OpenDocument.Processing
 
         private static void WriteTableHeaderRows(OdtXmlTextWriter writer, OdtWriterContext context, IEnumerable<TableRow> rows, int[,] indexes)
         {
-            // The header-rows element is written even when headerCount is 0, leaving it empty.
             writer.StartElement(XmlnsPrefix.Table + ":table-header-rows");
 
             foreach (var row in rows)
@@ -227,7 +226,10 @@ namespace RalsaLin.Document.OpenDocument.Processing
 
             var headerCount = GetHeaderCount(table);
 
-            WriteTableHeaderRows(writer, context, table.Rows.Take(headerCount), indexes);
+            if (headerCount > 0)
+            {
+                WriteTableHeaderRows(writer, context, table.Rows.Take(headerCount), indexes);
+            }
 
             foreach (var row in table.Rows.Skip(headerCount))
             {
