@@ -107,6 +107,7 @@ namespace RalsaLin.Office.Document.OpenDocument.Styles
                 if (style1 == null && context.DefaultParagraphStyle != null)
                 {
                     ParagraphFormatData.Style.Default = true;
+                    if (CharacterFormatData.IsFrozen) CharacterFormatData = CharacterFormatData.Clone();
                     this.CharacterFormatData.Merge(context.DefaultParagraphStyle.CharacterFormatData);
                     this.ParagraphFormatData.Merge(context.DefaultParagraphStyle.ParagraphFormatData);
                 }

@@ -85,6 +85,7 @@ namespace RalsaLin.Document.OpenDocument.Styles
                 if (parentStyle == null && context.DefaultParagraphStyle != null)
                 {
                     this.ParagraphFormatData.Style.Default = true;
+                    if (this.CharacterFormatData.IsFrozen) this.CharacterFormatData = this.CharacterFormatData.Clone();
                     this.CharacterFormatData.Merge(context.DefaultParagraphStyle.CharacterFormatData);
                     this.ParagraphFormatData.Merge(context.DefaultParagraphStyle.ParagraphFormatData);
                 }
