@@ -222,7 +222,7 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing {
 					, new Color(224, 255, 255)
 				}, {
 					  "ltGoldenrodYellow"
-					, new Color(250, 250, 120)
+					, new Color(250, 250, 210)
 				}, {
 					  "ltGray"
 					, new Color(211, 211, 211)

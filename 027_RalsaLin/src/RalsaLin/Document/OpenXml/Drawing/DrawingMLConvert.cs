@@ -124,7 +124,7 @@ namespace RalsaLin.Document.OpenXml.Drawing
 			{ "ltBlue", new Color(173, 216, 230) },
 			{ "ltCoral", new Color(240, 128, 128) },
 			{ "ltCyan", new Color(224, 255, 255) },
-			{ "ltGoldenrodYellow", new Color(250, 250, 120) },
+			{ "ltGoldenrodYellow", new Color(250, 250, 210) },
 			{ "ltGray", new Color(211, 211, 211) },
 			{ "ltGreen", new Color(144, 238, 144) },
 			{ "ltPink", new Color(255, 182, 193) },
