@@ -85,7 +85,7 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
 			// The hyperlink comes from docPr through the shared state. When one was read, the
 			// drawing becomes a display inline of that hyperlink, and the hyperlink is returned in
 			// place of the drawing.
-			if (state.hyperlink != null)
+			if (state.hyperlink != null && drawingElement != null)
 			{
 				var hyperlink = state.hyperlink;
 				hyperlink.DisplayInlines.Add(drawingElement);
@@ -1194,14 +1194,17 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
 					// Members are placed by their xfrm offset and extent in points, measured from
 					// the group's top left corner. A member with no xfrm leaves the transform
 					// layout null.
-					drawingElement.Layout = new FloatingLayout(
-						// Offset X/Y
-						new HorizontalPosition(state.transformLayout.Left,
-							LengthUnit.Point, HorizontalPositionAnchor.TopLeftCorner),
-						new VerticalPosition(state.transformLayout.Top,
-							LengthUnit.Point, VerticalPositionAnchor.TopLeftCorner),
-						new Size(state.transformLayout.Width, state.transformLayout.Height, LengthUnit.Point));
-					drawingElement.Layout.Transform = state.transform;
+					if (state.transformLayout != null)
+					{
+						drawingElement.Layout = new FloatingLayout(
+							// Offset X/Y
+							new HorizontalPosition(state.transformLayout.Left,
+								LengthUnit.Point, HorizontalPositionAnchor.TopLeftCorner),
+							new VerticalPosition(state.transformLayout.Top,
+								LengthUnit.Point, VerticalPositionAnchor.TopLeftCorner),
+							new Size(state.transformLayout.Width, state.transformLayout.Height, LengthUnit.Point));
+						drawingElement.Layout.Transform = state.transform;
+					}
 
 					if (context.PreserveUnsupportedFeatures)
 						drawingElement.Tag = state.preservationData;

@@ -72,8 +72,8 @@ namespace RalsaLin.Document.OpenXml.Drawing
 
 			// A drawing with a click hyperlink is returned wrapped inside the Hyperlink, with the
 			// drawing as its display inline. If the anchor was invalid, drawingElement is null
-			// here and that null is added to the hyperlink.
-			if (state.hyperlink != null)
+			// and nothing is returned.
+			if (state.hyperlink != null && drawingElement != null)
 			{
 				var hyperlink = state.hyperlink;
 				hyperlink.DisplayInlines.Add(drawingElement);
@@ -1280,14 +1280,17 @@ namespace RalsaLin.Document.OpenXml.Drawing
 				if (drawingElement != null)
 				{
 					// A child of a group is positioned from its own xfrm in points, relative to
-					// the group's top-left corner. If the child had no xfrm, transformLayout is
-					// still null at this point.
-					drawingElement.Layout = new FloatingLayout(
-						new HorizontalPosition(state.transformLayout.Left, LengthUnit.Point, HorizontalPositionAnchor.TopLeftCorner),
-						new VerticalPosition(state.transformLayout.Top, LengthUnit.Point, VerticalPositionAnchor.TopLeftCorner),
-						new Size(state.transformLayout.Width, state.transformLayout.Height, LengthUnit.Point)
-					);
-					drawingElement.Layout.Transform = state.transform;
+					// the group's top-left corner. A child with no xfrm, a chart for one, keeps
+					// its own layout.
+					if (state.transformLayout != null)
+					{
+						drawingElement.Layout = new FloatingLayout(
+							new HorizontalPosition(state.transformLayout.Left, LengthUnit.Point, HorizontalPositionAnchor.TopLeftCorner),
+							new VerticalPosition(state.transformLayout.Top, LengthUnit.Point, VerticalPositionAnchor.TopLeftCorner),
+							new Size(state.transformLayout.Width, state.transformLayout.Height, LengthUnit.Point)
+						);
+						drawingElement.Layout.Transform = state.transform;
+					}
 
 					if (context.PreserveUnsupportedFeatures)
 					{
