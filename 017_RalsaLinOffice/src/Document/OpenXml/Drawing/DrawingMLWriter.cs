@@ -806,11 +806,15 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
             WriteFill(writer, pen.Fill);
             // http://www.datypic.com/sc/ooxml/g-a_EG_LineDashProperties.html
             // http://www.datypic.com/sc/ooxml/e-a_prstDash-1.html
+            if (penTag != null)
+            {
+                penTag.WriteRaw(writer, "prstDash", "custDash", "round", "bevel", "miter");
+            }
             WriteLineEndProperties(writer, headEnd, "a:headEnd");
             WriteLineEndProperties(writer, tailEnd, "a:tailEnd");
             if (penTag != null)
             {
-                penTag.WriteRaw(writer, "prstDash", "custDash", "round", "bevel", "miter", "extLst");
+                penTag.WriteRaw(writer, "extLst");
             }
             writer.WriteEndElement(); // a:ln
         }

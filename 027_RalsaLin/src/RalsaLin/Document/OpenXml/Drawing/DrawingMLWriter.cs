@@ -918,16 +918,21 @@ namespace RalsaLin.Document.OpenXml.Drawing
                 }
             }
 
-            // Children follow schema order: fill, then head and tail ends, then the preserved
-            // dash, join and extLst elements.
+            // Children follow schema order: fill, the preserved dash and join elements, then
+            // head and tail ends, then the preserved extLst.
             WriteFill(writer, pen.Fill);
+
+            if (preservedOpenXmlFragment != null)
+            {
+                preservedOpenXmlFragment.WriteRaw(writer, "prstDash", "custDash", "round", "bevel", "miter");
+            }
 
             WriteLineEndProperties(writer, headEnd, "a:headEnd");
             WriteLineEndProperties(writer, tailEnd, "a:tailEnd");
 
             if (preservedOpenXmlFragment != null)
             {
-                preservedOpenXmlFragment.WriteRaw(writer, "prstDash", "custDash", "round", "bevel", "miter", "extLst");
+                preservedOpenXmlFragment.WriteRaw(writer, "extLst");
             }
 
             writer.WriteEndElement();
