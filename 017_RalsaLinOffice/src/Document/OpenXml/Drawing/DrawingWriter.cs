@@ -71,13 +71,13 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
             }
 
             // Nothing preserved, or a DrawingML preservation key: the element is written according
-            // to the static MarkupLanguage field.
+            // to the given markup language.
             if (preservedFragment == null
                 || preservedFragment.Key == DrawingMLConvert.PreservationKey)
             {
                 // 退避された情報が存在しない、
                 // またはDrawingML情報を退避したものならDrawingMLに書き込む
-                switch (MarkupLanguage)
+                switch (ml)
                 {
                     // With None, nothing is written for the element.
                     case Drawing.MarkupLanguage.None:

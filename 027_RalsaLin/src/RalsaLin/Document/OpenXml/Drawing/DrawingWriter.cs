@@ -40,11 +40,11 @@ namespace RalsaLin.Document.OpenXml.Drawing {
 				}
 			}
 
-			// Fragments with no preserved markup, or with DrawingML's own key, follow the global
-			// setting. Other preserved fragments follow the ml argument, and in that case only
-			// DrawingML mode writes them without VML.
+			// Fragments with no preserved markup, or with DrawingML's own key, follow the ml
+			// argument. Other preserved fragments follow it too, and in that case only DrawingML
+			// mode writes them without VML.
 			if (preserved == null || preserved.Key == DrawingMLConvert.PreservationKey) {
-				switch (MarkupLanguage) {
+				switch (ml) {
 					case MarkupLanguage.DrawingML_VML:
 						if (drawingElement.ElementType == ElementType.Picture ||
 							drawingElement.ElementType == ElementType.Group) {
