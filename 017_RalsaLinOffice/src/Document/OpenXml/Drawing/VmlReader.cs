@@ -196,8 +196,8 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
                 // becomes "10,20".
                 if (isPartOfGroup)
                 {
-                    from = Regex.Replace(from, "[a-zA-Z]", "");
-                    to = Regex.Replace(to, "[a-zA-Z]", "");
+                    from = from == null ? null : Regex.Replace(from, "[a-zA-Z]", "");
+                    to = to == null ? null : Regex.Replace(to, "[a-zA-Z]", "");
                 }
 
                 Point p1 = VmlConvert.ReadPoint(from, new Point(0, 0));
