@@ -67,7 +67,14 @@ namespace RalsaLin.Office.Document.OpenXml.Packaging
                         // "/word/media/image1.png".
                         if (!relationship.IsTargetModeExternal && !Path.IsPathRooted(target))
                         {
-                            target = sourceFolder + "/" + target;
+                            string folder = sourceFolder;
+                            while (target.StartsWith("../", StringComparison.Ordinal) && folder.Length > 0)
+                            {
+                                folder = folder.Remove(folder.LastIndexOf('/'));
+                                target = target.Substring(3);
+                            }
+
+                            target = folder + "/" + target;
                         }
 
                         allRelationships[relationship.RelationshipType] = target;

@@ -72,10 +72,17 @@ namespace RalsaLin.Document.OpenXml.Packaging
                     {
                         string name = relationship.Target;
                         // External targets are URIs and stay as they are; relative internal
-                        // targets are joined to the folder without resolving "..".
+                        // targets are joined to the folder, each leading "../" going up one folder.
                         if (!relationship.IsTargetModeExternal && !System.IO.Path.IsPathRooted(name))
                         {
-                            name = containsDir + "/" + name;
+                            var folder = containsDir;
+                            while (name.StartsWith("../", StringComparison.Ordinal) && folder.Length > 0)
+                            {
+                                folder = folder.Remove(folder.LastIndexOf('/'));
+                                name = name.Substring(3);
+                            }
+
+                            name = folder + "/" + name;
                         }
 
                         allRelationships[relationship.RelationshipType] = name;
