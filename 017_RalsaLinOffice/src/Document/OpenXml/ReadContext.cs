@@ -308,7 +308,10 @@ namespace RalsaLin.Office.Document.OpenXml
             {
                 generatedExcelFile = SpreadsheetUtility.GenerateFileFromChartCachedData(chartCachedData, excelChart);
             }
-            SupportedParts.Add(chartPath, true);
+            if (!SupportedParts.ContainsKey(chartPath))
+            {
+                SupportedParts.Add(chartPath, true);
+            }
             SpreadsheetUtility.AttachChart(excelChart, generatedExcelFile != null ? generatedExcelFile : originalExcelFile);
             var chart = new Chart(this.Document, excelChart);
 

@@ -182,7 +182,9 @@ namespace RalsaLin.Document.OpenXml {
 			if(generateFileFromChart) {//generate the Excel file from the chart cached data, unless it was already generated while reading the chart
 				if(generatedExcelFile == null) generatedExcelFile = SpreadsheetUtility.GenerateFileFromChartCachedData(chartCachedData, excelChart);
 			}
-			SupportedParts.Add(relativeDocumentRelationship, true);
+			if(!SupportedParts.ContainsKey(relativeDocumentRelationship)) {
+				SupportedParts.Add(relativeDocumentRelationship, true);
+			}
 			SpreadsheetUtility.AttachChart(excelChart, generatedExcelFile ?? originalExcelFile);
 			var chart = new Chart(this.Document, excelChart);
 			if(PreserveUnsupportedFeatures) chart.ChartTag = preservedPart;
