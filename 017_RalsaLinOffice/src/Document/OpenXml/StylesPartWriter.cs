@@ -89,7 +89,7 @@ mc:Ignorable=""w14""");
 			OpenXmlWriterHelper.WriteParagraphFormat(
 				writer,
 				pPrDefault,
-				LineSpacingRule.AtLeast,
+				LineSpacingRule.Multiple,
 				null,
 				null,
 				writeContext,

@@ -72,9 +72,9 @@ namespace RalsaLin.Document.OpenXml
         private void WriteDefaultParagraphProperties(XWriter writer, ParagraphFormatData pPrDefault)
         {
             writer.WriteStartElement("w:pPrDefault");
-            // Default paragraph properties are written with AtLeast as the line spacing rule and
+            // Default paragraph properties are written with Multiple as the line spacing rule and
             // with no list, frame or style context.
-            OpenXmlWriterHelper.WriteParagraphFormat(writer, pPrDefault, LineSpacingRule.AtLeast, null, null, writeContext, null, null, false, null, null, null);
+            OpenXmlWriterHelper.WriteParagraphFormat(writer, pPrDefault, LineSpacingRule.Multiple, null, null, writeContext, null, null, false, null, null, null);
             writer.WriteEndElement();
         }
 
