@@ -81,11 +81,11 @@ namespace RalsaLin.Office.Document.OpenXml
                 if (mergeState.GridSpan > 1)
                 {
                     // A continuation spanning several grid columns widens the origin by its whole
-                    // span; it also adds the one already counted above, so gridSpan 2 grows
-                    // ColumnSpan by 3.
+                    // span; the one already counted above is part of it, so gridSpan 2 grows
+                    // ColumnSpan by 2.
                     if (mergeState.HMerge == Merge.Continue && hMergeStart != null)
                     {
-                        hMergeStart.ColumnSpan += mergeState.GridSpan;
+                        hMergeStart.ColumnSpan += mergeState.GridSpan - 1;
 
                         if (cellFormat != null)
                         {

@@ -117,7 +117,7 @@ namespace RalsaLin.Office.Document.WordML
 					{
 						// Example: a start with ColumnSpan 2 and a continuing cell with grid span
 						// 3 ends at 5.
-						hMergeStart.ColumnSpan += mergeState.GridSpan;
+						hMergeStart.ColumnSpan += mergeState.GridSpan - 1;
 						if (cellFormat != null)
 						{
 							AdjustMergeCellBorders(hMergeStart.CellFormat.Borders, cellFormat.Borders,

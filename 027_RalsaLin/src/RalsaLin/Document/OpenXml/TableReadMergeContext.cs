@@ -84,10 +84,10 @@ internal sealed class TableReadMergeContext
             if (mergeState.GridSpan > 1)
             {
                 // For example, an origin of span 2 followed by a continuing cell with grid span 3
-                // ends with span 2 + 1 + 3.
+                // ends with span 2 + 1 + 2 = 5.
                 if (mergeState.HMerge == Merge.Continue && hMergeStart is not null)
                 {
-                    hMergeStart.ColumnSpan += mergeState.GridSpan;
+                    hMergeStart.ColumnSpan += mergeState.GridSpan - 1;
 
                     if (cellFormat is not null)
                         AdjustMergeCellBorders(hMergeStart.CellFormat.Borders, cellFormat.Borders, SingleBorderType.Right, SingleBorderType.Top, SingleBorderType.Bottom);

@@ -121,13 +121,13 @@ namespace RalsaLin.Document.WordML
                         break;
                 }
 
-                // Example: a horizontal continuation with gridSpan 3 adds 1 above and 3 here, so
-                // the start cell's span grows by 4.
+                // Example: a horizontal continuation with gridSpan 3 adds 1 above and 2 here, so
+                // the start cell's span grows by 3.
                 if (mergeState.GridSpan > 1)
                 {
                     if (mergeState.HMerge == Merge.Continue && hMergeStart != null)
                     {
-                        hMergeStart.ColumnSpan += mergeState.GridSpan;
+                        hMergeStart.ColumnSpan += mergeState.GridSpan - 1;
                         if (cellFormat != null)
                         {
                             AdjustMergeCellBorders(
