@@ -101,7 +101,10 @@ namespace RalsaLin.Office.Document.OpenXml
             while (columnIndex <= lastColumn)
             {
                 TableCell firstCell;
-                TryGetVMergeStartState(columnIndex, out mergeState, out firstCell);
+                if (!TryGetVMergeStartState(columnIndex, out mergeState, out firstCell))
+                {
+                    firstCell = defaultTableCell;
+                }
                 hasCells = true;
                 tableCellWriter(firstCell, mergeState);
                 columnIndex += mergeState.GridSpan;

@@ -94,9 +94,10 @@ internal sealed class TableWriteMergeContext
         // Fills continue cells for open merges to the right of the row's last real cell.
         while (columnIndex <= maxColumnIndex)
         {
-            // The return value is ignored; a column with no open merge writes a null cell with
-            // span 1.
-            TryGetVMergeStartState(columnIndex, out var mergeState, out var tableCell);
+            // A column with no open merge gets the default cell with span 1, so the grid stays
+            // in step.
+            if (!TryGetVMergeStartState(columnIndex, out var mergeState, out var tableCell))
+                tableCell = defaultTableCell;
             hasWrittenCell = true;
             tableCellWriter(tableCell, mergeState);
 
