@@ -213,17 +213,18 @@ namespace RalsaLin.Office.Document
             {
                 return SpecialIndentationInternal;
             }
-            // The order matters. The new special value is stored first, and then the stored left
-            // is shifted by it, so the public LeftIndentation keeps its value when a positive
-            // special is set. The left indentation is not reduced for a previous positive special
-            // or for a negative value.
+            // The order matters. The previous positive special is read first, the new special value
+            // is stored, and then the stored left is shifted by the difference, so the public
+            // LeftIndentation keeps its value when the special changes. A negative special counts
+            // as zero.
             set
             {
+                double shift = Math.Max(value, 0) - Math.Max(SpecialIndentationInternal, 0);
                 SpecialIndentationInternal = value;
 
-                if (value > 0)
+                if (shift != 0)
                 {
-                    LeftIndentationInternal += value;
+                    LeftIndentationInternal += shift;
                 }
             }
         }

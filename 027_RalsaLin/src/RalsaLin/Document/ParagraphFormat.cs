@@ -108,13 +108,13 @@ namespace RalsaLin.Document
             get { return SpecialIndentationInternal; }
             set
             {
-                // Setting the special indentation first lets the setter below add it onto the
-                // stored left value. A positive value is also added to the internal left
-                // indentation so the public LeftIndentation stays unchanged; negative values leave
-                // it alone.
+                // The previous positive special is read first, then the new value is stored and
+                // the internal left indentation is shifted by the difference, so the public
+                // LeftIndentation stays unchanged; a negative value counts as zero.
+                double shift = Math.Max(value, 0) - Math.Max(SpecialIndentationInternal, 0);
                 SpecialIndentationInternal = value;
-                if (value > 0)
-                    LeftIndentationInternal += value;
+                if (shift != 0)
+                    LeftIndentationInternal += shift;
             }
         }
 
