@@ -250,13 +250,13 @@ namespace RalsaLin.Office.Document.Pdf
         {
             var points = new List<PdfPoint>();
 
-            // The caller's transform is applied before the path's own transform, following
+            // The path's own transform is applied before the caller's transform, following
             // ChainTransform order.
-            points.Add(ChainTransform(subpath.StartPoint, transform, pdfPathContent.Transform));
+            points.Add(ChainTransform(subpath.StartPoint, pdfPathContent.Transform, transform));
 
             foreach (var lineSegment in subpath.Segments)
             {
-                points.Add(ChainTransform(lineSegment.EndPoint, transform, pdfPathContent.Transform));
+                points.Add(ChainTransform(lineSegment.EndPoint, pdfPathContent.Transform, transform));
             }
 
             return points;
@@ -265,8 +265,8 @@ namespace RalsaLin.Office.Document.Pdf
         public static void ReadGroup(PdfContentGroup group, PdfMatrix transform, Action<PdfContentElementCollection, PdfMatrix> childrenAction)
         {
             var newTransform = group.Transform;
-            // The combined matrix is computed into newTransform, but the children receive the
-            // incoming transform.
+            // Prepend writes the combined matrix into transform, group transform first, and the
+            // children receive it.
             transform.Prepend(ref newTransform);
 
             childrenAction(group.Elements, transform);

@@ -213,7 +213,7 @@ namespace RalsaLin.Document.Pdf
         }
 
         /// <summary>
-        /// Each point goes through the caller transform first and then the path's own transform,
+        /// Each point goes through the path's own transform first and then the caller transform,
         /// following ChainTransform order.
         /// </summary>
         public static IList<PdfPoint> GetPathPoints(PdfPathContent pdfPathContent, PdfSubpath subpath, PdfMatrix transform)
@@ -221,11 +221,11 @@ namespace RalsaLin.Document.Pdf
             var points = new List<PdfPoint>();
 
             //the first point is always a start point of the subpath (by PDF definition)
-            points.Add(ChainTransform(subpath.StartPoint, transform, pdfPathContent.Transform));
+            points.Add(ChainTransform(subpath.StartPoint, pdfPathContent.Transform, transform));
 
             foreach (var segment in subpath.Segments)
             {
-                var endPoint = ChainTransform(segment.EndPoint, transform, pdfPathContent.Transform);
+                var endPoint = ChainTransform(segment.EndPoint, pdfPathContent.Transform, transform);
                 points.Add(endPoint);
             }
 
