@@ -428,14 +428,14 @@ namespace RalsaLin.Office.Document.Rendering
 		}
 
 		/// <summary>
-		/// The separator is inserted only once, before the first endnote. The element count is
-		/// recorded before the note content is appended.
+		/// The separator is inserted only once, before the first endnote. The count recorded is
+		/// that of the elements the note content appends after the separator, the section's last
+		/// elements, as the paragraph renderer reads it.
 		/// </summary>
 		private void AddEndnotes(exModel.Section section)
 		{
 			bool hasSeparator = true;
-
-			section.EndnoteElementsCount = noteContext.Endnotes.Count;
+			int elementsBeforeNotes = section.Elements.Count;
 
 			foreach (var item in noteContext.Endnotes)
 			{
@@ -443,12 +443,14 @@ namespace RalsaLin.Office.Document.Rendering
 				{
 					External.Rendering.RendererUtilities.InsertNoteSeparator(section.Elements, true);
 					hasSeparator = false;
+					elementsBeforeNotes = section.Elements.Count;
 				}
 
 				noteContext.CurrentNoteMark = item.Value;
 				ConvertBlocks(item.Key.Blocks, section.Elements);
 			}
 
+			section.EndnoteElementsCount = section.Elements.Count - elementsBeforeNotes;
 			noteContext.Endnotes.Clear();
 		}
 

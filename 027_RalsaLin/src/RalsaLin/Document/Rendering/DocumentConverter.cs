@@ -397,19 +397,22 @@ namespace RalsaLin.Document.Rendering
 		private void AddEndnotes(External.Rendering.DocumentObjectModel.Section section)
 		{
 			bool isInsertedSeparatorForFirstNote = true;
-			// The count is taken before the notes are written. The separator goes in only once,
-			// before the first endnote, and only if there is at least one.
-			section.EndnoteElementsCount = noteContext.Endnotes.Count;
+			// The count is that of the elements the notes append after the separator, the
+			// section's last elements, as the paragraph renderer reads it. The separator goes in
+			// only once, before the first endnote, and only if there is at least one.
+			int elementsBeforeNotes = section.Elements.Count;
 			foreach (var item in noteContext.Endnotes)
 			{
 				if (isInsertedSeparatorForFirstNote)
 				{
 					section.Elements.InsertNoteSeparator(true);
 					isInsertedSeparatorForFirstNote = false;
+					elementsBeforeNotes = section.Elements.Count;
 				}
 				noteContext.CurrentNoteMark = item.Value;
 				ConvertBlocks(item.Key.Blocks, section.Elements);
 			}
+			section.EndnoteElementsCount = section.Elements.Count - elementsBeforeNotes;
 			// The list is cleared so end-of-section endnotes are not written again into the last
 			// section.
 			noteContext.Endnotes.Clear();
