@@ -1066,7 +1066,7 @@ namespace RalsaLin.Office.Document.Rendering
                 double oldLeft = layoutData.Left, oldTop = layoutData.Top;
                 double currentPercentWidth = layoutData.Width > 0 ? absoluteGroupSize.Width / layoutData.Width : 0;
                 double currentPercentHeight = layoutData.Height > 0 ? absoluteGroupSize.Height / layoutData.Height : 0;
-                double newLeft = (individualLayout.HorizontalPosition.Value - oldLeft) * currentPercentWidth - oldTop;
+                double newLeft = (individualLayout.HorizontalPosition.Value - oldLeft) * currentPercentWidth - oldLeft;
                 double newTop = (individualLayout.VerticalPosition.Value - oldTop) * currentPercentHeight - oldTop;
                 double newWidth = individualLayout.Size.Width * currentPercentWidth;
                 double newHeight = individualLayout.Size.Height * currentPercentHeight;

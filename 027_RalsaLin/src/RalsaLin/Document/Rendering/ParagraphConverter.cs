@@ -1097,7 +1097,7 @@ namespace RalsaLin.Document.Rendering
                 double groupTop = groupLayout.Top;
                 double scaleWidth = groupLayout.Width > 0 ? absoluteSize.Width / groupLayout.Width : 0;
                 double scaleHeight = groupLayout.Height > 0 ? absoluteSize.Height / groupLayout.Height : 0;
-                var left = (layout.HorizontalPosition.Value - groupLeft) * scaleWidth - groupTop;
+                var left = (layout.HorizontalPosition.Value - groupLeft) * scaleWidth - groupLeft;
                 var top = (layout.VerticalPosition.Value - groupTop) * scaleHeight - groupTop;
                 var width = layout.Size.Width * scaleWidth;
                 var height = layout.Size.Height * scaleHeight;
