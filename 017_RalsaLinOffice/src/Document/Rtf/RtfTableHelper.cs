@@ -143,9 +143,9 @@ namespace RalsaLin.Office.Document.Rtf
                         }
                         else
                         {
-                            var newTableCell = table.Rows.FirstOrDefault(_ => _.Cells.Count > cellIndex && _.Cells[cellIndex].CellFormat?.PreferredWidth.Unit == TableWidthUnit.Auto)?.Cells[cellIndex];
-                            // The check against the same cell stops endless recursion when this
-                            // cell is the first auto cell in its column.
+                            var newTableCell = table.Rows.FirstOrDefault(_ => _.Cells.Count > cellIndex && _.Cells[cellIndex].CellFormat?.PreferredWidth.Unit != TableWidthUnit.Auto)?.Cells[cellIndex];
+                            // The check against the same cell keeps this cell from reading its
+                            // own width.
                             if (newTableCell != null && newTableCell != tableCell)
                             {
                                 result = GetCalculatedTableCellWidth(newTableCell);

@@ -132,9 +132,9 @@ namespace RalsaLin.Document.Rtf
                         {
                             var foundCell = table.Rows.FirstOrDefault(row => row.Cells.Count > cellIndex &&
                                     row.Cells[cellIndex].CellFormat != null && 
-                                    row.Cells[cellIndex].CellFormat.PreferredWidth.Unit == TableWidthUnit.Auto)
+                                    row.Cells[cellIndex].CellFormat.PreferredWidth.Unit != TableWidthUnit.Auto)
                                         ?.Cells[cellIndex];
-                            // Comparing with tableCell keeps a cell from recursing into itself.
+                            // Comparing with tableCell keeps a cell from reading its own width.
                             if (foundCell != null && foundCell != tableCell)
                             {
                                 calculatedWidth = GetCalculatedTableCellWidth(foundCell);
