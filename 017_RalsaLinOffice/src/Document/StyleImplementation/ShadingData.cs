@@ -53,7 +53,7 @@ namespace RalsaLin.Office.Document.StyleImplementation
 
 		public override bool Equals(object obj) => !(obj is ShadingData) ? false : this.Equals((ShadingData)obj);
 
-		public override int GetHashCode() => this.val.GetHashCode() ^ this.pattern.GetHashCode() ^
+		public override int GetHashCode() => (this.val ?? string.Empty).GetHashCode() ^ this.pattern.GetHashCode() ^
 			this.background.GetHashCode();
 
 		public static bool operator ==(ShadingData first, ShadingData second) => first.Equals(second);

@@ -53,8 +53,8 @@ namespace RalsaLin.Document.StyleImplementation {
 
 		public override int GetHashCode()
 		{
-			// A default struct has a null val, so calling this on default(ShadingData) throws.
-			return val.GetHashCode() ^ pattern.GetHashCode() ^ background.GetHashCode(); 
+			// A default struct has a null val, which hashes as an empty one.
+			return (val ?? string.Empty).GetHashCode() ^ pattern.GetHashCode() ^ background.GetHashCode(); 
 		}
 
 		public static bool operator ==(ShadingData first, ShadingData second) {
