@@ -238,10 +238,10 @@ namespace RalsaLin.Office.Document.StyleImplementation {
             if (!Padding.HasValue) {
                 Padding = other.Padding;
             } else if(other.Padding.HasValue) {
-                // Padding is a nullable struct, so p is a local copy. The merge below acts on p
-                // and is not written back to this instance.
+                // Padding is a nullable struct and Merge returns the merged copy, which is written
+                // back to this instance.
                 var p = Padding.Value;
-                p.Merge(other.Padding.Value);
+                Padding = p.Merge(other.Padding.Value);
             }
             if (Document == null) {
                 Document = other.Document;

@@ -303,10 +303,9 @@ namespace RalsaLin.Document.StyleImplementation
 				this.Padding = other.Padding;
 			else if (other.Padding != null)
 			{
-				// Merges into a local copy of the struct; the stored padding is not reassigned
-				// afterwards.
+				// Merge returns the merged copy of the struct, which is stored back.
 				var p = (Padding)this.Padding;
-				p.Merge(other.Padding.Value);
+				this.Padding = p.Merge(other.Padding.Value);
 			}
 
 			if (this.Document == null)
