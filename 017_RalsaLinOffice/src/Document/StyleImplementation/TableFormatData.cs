@@ -177,10 +177,11 @@ namespace RalsaLin.Office.Document.StyleImplementation {
 
         /// <summary>
         /// Equal when the values match and both refer to the same Style instance and the same
-        /// Document. StyleOptions is not compared here. StructurallyEquals compares it.
+        /// Document. StyleOptions is compared as well.
         /// </summary>
         public override bool Equals(TableFormatData item) {
             return   PartiallyEquals(item)
+                   && (StyleOptions == item.StyleOptions)
                    && (Style == item.Style)
                    && (Document == item.Document)
                    ;

@@ -258,9 +258,9 @@ namespace RalsaLin.Document.StyleImplementation
 
 		public override bool Equals(TableFormatData item)
 		{
-			// Cache equality compares the style by reference and includes the document, but does
-			// not compare StyleOptions.
-			return this.PartiallyEquals(item) && this.Style == item.Style && this.Document == item.Document;
+			// Cache equality compares the style by reference and includes the document and
+			// StyleOptions, as the hash does.
+			return this.PartiallyEquals(item) && this.StyleOptions == item.StyleOptions && this.Style == item.Style && this.Document == item.Document;
 		}
 
 		internal bool StructurallyEquals(TableFormatData item)
