@@ -131,8 +131,7 @@ namespace RalsaLin.Office.Document.StyleImplementation
 
 		public override int GetHashCode()
 		{
-			// BackgroundColor and Border are left out of the hash but are not compared in Equals
-			// either, so equal objects still hash alike.
+			// BackgroundColor and Border are left out of the hash; equal objects still hash alike.
 			return this.X.GetHashCode()
 				^ this.Y.GetHashCode()
 				^ this.Height.GetHashCode()
@@ -159,8 +158,7 @@ namespace RalsaLin.Office.Document.StyleImplementation
 				return false;
 			}
 
-			// DropCap and TextWrap compare without regard to case, while their hash codes are
-			// case-sensitive, so two equal instances can hash differently.
+			// DropCap and TextWrap compare case-sensitively, matching their hash codes.
 			return this.X == ftfmt.X
 				&& this.Y == ftfmt.Y
 				&& this.Height == ftfmt.Height
@@ -173,9 +171,11 @@ namespace RalsaLin.Office.Document.StyleImplementation
 				&& this.VerticalAlignment == ftfmt.VerticalAlignment
 				&& this.VerticalPaddingSpace == ftfmt.VerticalPaddingSpace
 				&& this.DropCapLines == ftfmt.DropCapLines
-				&& string.Equals(this.DropCap, ftfmt.DropCap, StringComparison.OrdinalIgnoreCase)
-				&& string.Equals(this.TextWrap, ftfmt.TextWrap, StringComparison.OrdinalIgnoreCase)
-				&& this.AnchorLock == ftfmt.AnchorLock;
+				&& string.Equals(this.DropCap, ftfmt.DropCap, StringComparison.Ordinal)
+				&& string.Equals(this.TextWrap, ftfmt.TextWrap, StringComparison.Ordinal)
+				&& this.AnchorLock == ftfmt.AnchorLock
+				&& Nullable.Equals(this.BackgroundColor, ftfmt.BackgroundColor)
+				&& Nullable.Equals(this.Border, ftfmt.Border);
 		}
 	}
 }

@@ -131,8 +131,7 @@ namespace RalsaLin.Document.StyleImplementation
         }
 
         /// <summary>
-        /// DropCap and TextWrap match without regard to case. BackgroundColor and Border take no
-        /// part in equality.
+        /// DropCap and TextWrap match case-sensitively, as their hash codes do.
         /// </summary>
         public override bool Equals(object obj)
         {
@@ -151,9 +150,11 @@ namespace RalsaLin.Document.StyleImplementation
                 VerticalAlignment == other.VerticalAlignment &&
                 VerticalPaddingSpace == other.VerticalPaddingSpace &&
                 DropCapLines == other.DropCapLines &&
-                string.Equals(DropCap, other.DropCap, StringComparison.OrdinalIgnoreCase) &&
-                string.Equals(TextWrap, other.TextWrap, StringComparison.OrdinalIgnoreCase) &&
-                AnchorLock == other.AnchorLock;
+                string.Equals(DropCap, other.DropCap, StringComparison.Ordinal) &&
+                string.Equals(TextWrap, other.TextWrap, StringComparison.Ordinal) &&
+                AnchorLock == other.AnchorLock &&
+                Nullable.Equals(BackgroundColor, other.BackgroundColor) &&
+                Nullable.Equals(Border, other.Border);
         }
     }
 }
