@@ -38,14 +38,14 @@ namespace RalsaLin.Office.Document.Tables
         /// <summary>
         /// Gets and sets the preferred width of the table column in points.
         /// </summary>
-        /// <exception cref="System.ArgumentOutOfRangeException">The current width is less than 0.</exception>
+        /// <exception cref="System.ArgumentOutOfRangeException">The value is less than 0.</exception>
         public double PreferredWidth
         {
             get { return this.preferredWidth; }
             set
             {
-                // The check reads the current field, not the incoming value.
-                if (this.preferredWidth < 0)
+                // The check reads the incoming value.
+                if (value < 0)
                 {
                     throw new ArgumentOutOfRangeException("value", value, Messages.ValueNeedsToBeGreaterOrEqual(0));
                 }

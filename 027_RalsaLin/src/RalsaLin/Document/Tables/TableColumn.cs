@@ -34,7 +34,7 @@ namespace RalsaLin.Document.Tables
 			get { return preferredWidth; }
 			set
 			{
-				if (preferredWidth < 0)
+				if (value < 0)
 					throw new System.ArgumentOutOfRangeException("value", value, Messages.ValueNeedsToBeGreaterOrEqual(0));
 
 				preferredWidth = value;
