@@ -550,10 +550,10 @@ namespace RalsaLin.Office.Document.Tables
             if (context.FirstRow && rowIndex > 0)
                 rowIndex--;
 
-            // Unlike the cell overload, this has no guard for zero, so a RowBandSize of 0 throws
-            // DivideByZeroException. As an example, row 5 with a header and a band size of 2 gives
+            // As in the cell overload, a RowBandSize of 0 gives -1, so only EvenBandedRows can
+            // match. As an example, row 5 with a header and a band size of 2 gives
             // (5-1)/2 = 2, which is even, so it counts as odd-banded.
-            int dataRowIndex = rowIndex / rowBandSize;
+            int dataRowIndex = rowBandSize > 0 ? rowIndex / rowBandSize : -1;
 
             switch (formatType)
             {

@@ -450,10 +450,10 @@ namespace RalsaLin.Document.Tables
                 rowIndex--;
             }
 
-            // This has no guard for a zero band size, unlike the cell overload, so a RowBandSize
-            // of 0 throws DivideByZeroException here. Example: RowBandSize 1 with a header gives
-            // row 1 band 0 (odd) and row 2 band 1 (even).
-            var rowBandNumber = rowIndex / rowBandSize;
+            // As in the cell overload, a RowBandSize of 0 gives -1, so only EvenBandedRows can
+            // match. Example: RowBandSize 1 with a header gives row 1 band 0 (odd) and row 2
+            // band 1 (even).
+            var rowBandNumber = rowBandSize > 0 ? rowIndex / rowBandSize : -1;
             switch (formatType) {
                 case TableStyleFormatType.WholeTable:
                     return true;
