@@ -234,11 +234,21 @@ namespace RalsaLin.Office.Document.Tables
         {
             // Each kind gets a fresh data object rather than a shared empty one, so later edits
             // cannot leak into other formats.
+            DocumentModel document = this.DocumentCore;
             this.tableFormatData = new TableFormatData();
             this.tableRowFormatData = new TableRowFormatData();
             this.tableCellFormatData = new TableCellFormatData();
             this.paragraphFormatData = new ParagraphFormatData();
             this.characterFormatData = new CharacterFormatData();
+
+            if ( document != null )
+            {
+                this.tableFormatData.Document = document;
+                this.tableRowFormatData.Document = document;
+                this.tableCellFormatData.Document = document;
+                this.paragraphFormatData.Document = document;
+                this.characterFormatData.Document = document;
+            }
         }
 
 

@@ -269,12 +269,22 @@ namespace RalsaLin.Document.Tables
 
         public override void ClearFormatting()
         {
-            // Resets to fresh unshared objects whether or not a document is attached.
+            // Resets to fresh unshared objects; an attached format keeps its document.
+            DocumentModel document = this.DocumentCore;
             this.tableFormatData = new TableFormatData();
             this.tableRowFormatData = new TableRowFormatData();
             this.tableCellFormatData = new TableCellFormatData();
             this.paragraphFormatData = new ParagraphFormatData();
             this.characterFormatData = new CharacterFormatData();
+
+            if (document != null)
+            {
+                this.tableFormatData.Document = document;
+                this.tableRowFormatData.Document = document;
+                this.tableCellFormatData.Document = document;
+                this.paragraphFormatData.Document = document;
+                this.characterFormatData.Document = document;
+            }
         }
 
         protected override DocumentModel DocumentCore
