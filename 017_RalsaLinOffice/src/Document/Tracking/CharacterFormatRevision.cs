@@ -33,13 +33,14 @@ namespace RalsaLin.Office.Document.Tracking
 			{
 				this.document = value;
 				// The first assignment takes the document's shared empty format. Later assignments
-				// rebind the existing data to the new document.
+				// rebind a copy of the existing data to the new document.
 				if (this.characterFormatData == null)
 				{
 					this.characterFormatData = this.document.FormatCache.EmptyCharacterFormatData;
 				}
 				else
 				{
+					this.characterFormatData = this.characterFormatData.Clone();
 					this.characterFormatData.Document = value;
 				}
 			}

@@ -18,14 +18,17 @@ public class CharacterFormatRevision : Revision, IFormatProvider<CharacterFormat
 	internal DocumentModel DocumentModel
 	{
 		// Setting the document fills in the empty shared format when none is set; otherwise it
-		// moves the existing data to the new document.
+		// moves a copy of the existing data to the new document.
 		set
 		{
 			document = value;
 			if (characterFormatData == null)
 				characterFormatData = this.document.FormatCache.EmptyCharacterFormatData;
 			else
+			{
+				characterFormatData = characterFormatData.Clone();
 				characterFormatData.Document = value;
+			}
 		}
 	}
 
