@@ -233,8 +233,8 @@ namespace RalsaLin.Office.Document.Tracking
 		}
 
 		/// <summary>
-		/// Unlike Accept, this proceeds when the element has no parent, so the removal cases may
-		/// hit a null ParentCollection.
+		/// Unlike Accept, format revisions are settled even when the element has no parent; other
+		/// revisions on such an element are left as they are.
 		/// </summary>
 		public static void Reject(Revision revision)
 		{
@@ -273,6 +273,12 @@ namespace RalsaLin.Office.Document.Tracking
 
 		private static void RejectRevision(Revision revision)
 		{
+			// The removals below go through the parent collection, so an element with no parent
+			// is left as it is, as in Accept.
+			if (revision.RevisedElement.Parent == null)
+			{
+				return;
+			}
 			if (revision.RevisedElement is RalsaLin.Office.Document.Tables.TableCell tableCell)
 			{
 				RejectTableCellRevision(revision, tableCell);
@@ -435,10 +441,11 @@ namespace RalsaLin.Office.Document.Tracking
 			if (revision.RevisedElement is Section section)
 			{
 				// Section settings are copied from the revision's saved values. The revision
-				// itself is never cleared here, unlike the other format rejections.
+				// itself is then cleared, as in the other format rejections.
 				section.PageSetup = revision.PageSetup.Clone();
 				section.FootnoteSettings = revision.FootnoteSettings.Clone(null);
 				section.EndnoteSettings = revision.EndnoteSettings.Clone(null);
+				section.SectionPropertiesRevision = null;
 			}
 		}
 

@@ -201,7 +201,8 @@ namespace RalsaLin.Document.Tracking
         }
 
         /// <summary>
-        /// Unlike Accept, this only requires RevisedElement to be set, not attached to a parent.
+        /// Unlike Accept, format revisions are settled even when the element has no parent; other
+        /// revisions on such an element are left as they are.
         /// </summary>
         public static void Reject(Revision revision)
         {
@@ -227,6 +228,10 @@ namespace RalsaLin.Document.Tracking
 
         static void RejectRevision(Revision revision)
         {
+            // The removals below go through the parent collection, so an element with no parent
+            // is left as it is, as in Accept.
+            if (revision.RevisedElement.Parent == null)
+                return;
             if (revision.RevisedElement is TableCell tableCell)
                 RejectTableCellRevision(revision, tableCell);
             if (revision.RevisedElement is TableRow tableRow)
