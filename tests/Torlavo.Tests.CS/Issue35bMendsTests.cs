@@ -1,0 +1,88 @@
+using System.Collections.Generic;
+using System.Drawing;
+using System.Drawing.Drawing2D;
+using System.Windows.Forms;
+using Torlavo.Logiciel_Dessin;
+using Xunit;
+using Point = System.Drawing.Point;
+
+namespace Torlavo.Tests.Part014
+{
+    // Issue 35: the sketch's shapes, as drawn and picked on the plan.
+    public class Issue35bMendsTests
+    {
+        private static C__Sketch_Base_Shape Forme(C__Sketch_Base_Shape forme, params int[] xy)
+        {
+            for (int i = 0; i + 1 < xy.Length; i += 2)
+            {
+                var pt = new Point(xy[i], xy[i + 1]);
+                forme.Add_Point(ref pt);
+            }
+            return forme;
+        }
+
+        private static bool Touche(C__Sketch_Base_Shape forme, int x, int y)
+        {
+            var points = new List<Point>();
+            return forme.Test_Cursor_In_Shape(new Point(x, y), 5, ref points);
+        }
+
+        // A 1 m square room whose origin stands at (40, 90) on the plan: 53 pixels a metre.
+        private static C_Shape_Imported_Room Piece()
+        {
+            default_values.adresse_location.Pt_sketch_Virtual = new Point(40, 90);
+            var piece = new C_Shape_Imported_Room(new C__Sketch_Base_Shape_Names().F_Piece_importee) { NomPiece = "p " + C_Imported_Room_Type.Forme_interieures_carrez };
+            piece.Liste_de_points_apres_transformation = new List<Point> { new Point(0, 0), new Point(1, 0), new Point(1, 1), new Point(0, 1) };
+            piece.Points.AddRange(piece.Liste_de_points_apres_transformation);
+            return piece;
+        }
+
+        [Fact]
+        public void A_room_is_drawn_as_a_closed_thin_outline_and_is_picked_where_it_is_drawn()
+        {
+            var piece = Piece();
+            var calque = new C_Sketch_Layer("PIECES");
+            calque.Lst_Shapes.Add(piece);
+            Color fond = Color.White;
+            var plan = new C_Sketch_Properties(100, 200, 96, 96, 1.0, ref fond, "m");
+            plan.Layers_List.Add(calque);
+            var controle = new Ctrl_Image { Sketch_Properties = plan };
+            string dossier = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "plan35b_" + System.Guid.NewGuid().ToString("N"));
+            System.IO.Directory.CreateDirectory(dossier);
+            Mdl_Plan_FonctionsPublics.Enregistrer_ImagesFromCalques(dossier, ref controle, true);
+            using (var image = new Bitmap(System.IO.Path.Combine(dossier, calque.Name_Value + ".png")))
+            {
+                // The fourth side, back to the first corner, is drawn; the inside stays clear.
+                Assert.True(image.GetPixel(40, 63).GetBrightness() < 0.5f);
+                Assert.False(image.GetPixel(66, 63).GetBrightness() < 0.5f);
+            }
+
+            piece.Calculate_MinMax_Coordinates();
+            Assert.True(Touche(piece, 66, 63));
+            Assert.False(Touche(piece, 199, 63));
+        }
+
+        [Fact]
+        public void A_two_point_line_and_an_outer_wall_of_straight_sides_are_picked_on_their_sides()
+        {
+            var noms = new C__Sketch_Base_Shape_Names();
+            C__Sketch_Base_Shape ligne = Forme(new C_Shape_Line(noms.F_Ligne), 20, 50, 180, 50);
+            Assert.True(Touche(ligne, 30, 52));
+            Assert.False(Touche(ligne, 30, 70));
+
+            C__Sketch_Base_Shape mur = Forme(new C_Shape_Wall_External(noms.F_MurExt), 20, 20, 180, 20, 180, 80, 20, 80);
+            Assert.True(Touche(mur, 181, 50));
+            Assert.False(Touche(mur, 150, 50));
+        }
+
+        [Fact]
+        public void A_shape_keeps_the_hatching_chosen_in_its_parameters()
+        {
+            var parametres = new C__Sketch_Base_Shape_Names().F_Rectangle;
+            parametres.Hatch_Select = HatchStyle.DiagonalCross;
+            parametres.BrushToSet = new HatchBrush(HatchStyle.Horizontal, Color.Black);
+            var forme = new C_Shape_Line(parametres);
+            Assert.Equal(HatchStyle.DiagonalCross, ((HatchBrush)forme.Brush_Style).HatchStyle);
+        }
+    }
+}
