@@ -1,0 +1,38 @@
+using System;
+using System.Reflection;
+using RalsaLin.Document;
+using Xunit;
+
+namespace Torlavo.Tests.CS
+{
+    /// <summary>
+    /// Issue 35, the document library (part 027, copies of 017's mends). A document cannot be built
+    /// without a key (see Issue17RalsaLinTests), so these cases go through what stands without one.
+    /// </summary>
+    public class Issue35fMendsTests
+    {
+        [Fact]
+        public void ChangingTheFirstLineIndentation_KeepsTheLeftIndentation()
+        {
+            var format = new ParagraphFormat { LeftIndentation = 36 };
+            format.SpecialIndentation = 18;
+            Assert.Equal(36, format.LeftIndentation);
+
+            format.SpecialIndentation = 10;
+            Assert.Equal(36, format.LeftIndentation);
+
+            format.SpecialIndentation = 0;
+            Assert.Equal(36, format.LeftIndentation);
+        }
+
+        [Fact]
+        public void ThePresetColourLightGoldenrodYellow_IsTheStandardOne()
+        {
+            Type convert = Type.GetType("RalsaLin.Document.OpenXml.Drawing.DrawingMLConvert, RalsaLin027", true);
+            var color = (Color)convert.GetMethod("FromPresetColor", BindingFlags.Static | BindingFlags.Public | BindingFlags.NonPublic)
+                .Invoke(null, new object[] { "ltGoldenrodYellow" });
+
+            Assert.Equal(new Color(250, 250, 210), color);
+        }
+    }
+}
