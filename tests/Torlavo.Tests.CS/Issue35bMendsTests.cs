@@ -11,16 +11,6 @@ namespace Torlavo.Tests.Part014
     // Issue 35: the sketch's shapes, as drawn and picked on the plan.
     public class Issue35bMendsTests
     {
-        private static C__Sketch_Base_Shape Forme(C__Sketch_Base_Shape forme, params int[] xy)
-        {
-            for (int i = 0; i + 1 < xy.Length; i += 2)
-            {
-                var pt = new Point(xy[i], xy[i + 1]);
-                forme.Add_Point(ref pt);
-            }
-            return forme;
-        }
-
         private static bool Touche(C__Sketch_Base_Shape forme, int x, int y)
         {
             var points = new List<Point>();
@@ -43,18 +33,11 @@ namespace Torlavo.Tests.Part014
             var piece = Piece();
             var calque = new C_Sketch_Layer("PIECES");
             calque.Lst_Shapes.Add(piece);
-            Color fond = Color.White;
-            var plan = new C_Sketch_Properties(100, 200, 96, 96, 1.0, ref fond, "m");
-            plan.Layers_List.Add(calque);
-            var controle = new Ctrl_Image { Sketch_Properties = plan };
-            string dossier = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "plan35b_" + System.Guid.NewGuid().ToString("N"));
-            System.IO.Directory.CreateDirectory(dossier);
-            Mdl_Plan_FonctionsPublics.Enregistrer_ImagesFromCalques(dossier, ref controle, true);
-            using (var image = new Bitmap(System.IO.Path.Combine(dossier, calque.Name_Value + ".png")))
+            using (var image = Part014DessinCarrezTests.Enregistrer(calque, true))
             {
                 // The fourth side, back to the first corner, is drawn; the inside stays clear.
-                Assert.True(image.GetPixel(40, 63).GetBrightness() < 0.5f);
-                Assert.False(image.GetPixel(66, 63).GetBrightness() < 0.5f);
+                Assert.True(Part014DessinCarrezTests.Noir(image, 40, 63));
+                Assert.False(Part014DessinCarrezTests.Noir(image, 66, 63));
             }
 
             piece.Calculate_MinMax_Coordinates();
@@ -66,11 +49,11 @@ namespace Torlavo.Tests.Part014
         public void A_two_point_line_and_an_outer_wall_of_straight_sides_are_picked_on_their_sides()
         {
             var noms = new C__Sketch_Base_Shape_Names();
-            C__Sketch_Base_Shape ligne = Forme(new C_Shape_Line(noms.F_Ligne), 20, 50, 180, 50);
+            C__Sketch_Base_Shape ligne = Part014DessinCarrezTests.Forme(new C_Shape_Line(noms.F_Ligne), 20, 50, 180, 50);
             Assert.True(Touche(ligne, 30, 52));
             Assert.False(Touche(ligne, 30, 70));
 
-            C__Sketch_Base_Shape mur = Forme(new C_Shape_Wall_External(noms.F_MurExt), 20, 20, 180, 20, 180, 80, 20, 80);
+            C__Sketch_Base_Shape mur = Part014DessinCarrezTests.Forme(new C_Shape_Wall_External(noms.F_MurExt), 20, 20, 180, 20, 180, 80, 20, 80);
             Assert.True(Touche(mur, 181, 50));
             Assert.False(Touche(mur, 150, 50));
         }

@@ -22,7 +22,7 @@ namespace Torlavo.Tests.Part014
             return g;
         }
 
-        private static C__Sketch_Base_Shape Forme(C__Sketch_Base_Shape forme, params int[] xy)
+        internal static C__Sketch_Base_Shape Forme(C__Sketch_Base_Shape forme, params int[] xy)
         {
             for (int i = 0; i + 1 < xy.Length; i += 2)
             {
@@ -33,7 +33,7 @@ namespace Torlavo.Tests.Part014
         }
 
         // Draws the plan's one layer through the plan save and reads the image back.
-        private static Bitmap Enregistrer(C_Sketch_Layer calque, bool carrez)
+        internal static Bitmap Enregistrer(C_Sketch_Layer calque, bool carrez)
         {
             Color fond = Color.White;
             var plan = new C_Sketch_Properties(100, 200, 96, 96, 1.0, ref fond, "m");
@@ -46,7 +46,7 @@ namespace Torlavo.Tests.Part014
                 return new Bitmap(image);
         }
 
-        private static bool Noir(Bitmap b, int x, int y) => b.GetPixel(x, y).GetBrightness() < 0.5f;
+        internal static bool Noir(Bitmap b, int x, int y) => b.GetPixel(x, y).GetBrightness() < 0.5f;
 
         [Fact]
         public void A_plan_is_drawn_from_its_shapes_and_saved_as_an_image()
