@@ -291,8 +291,9 @@ namespace RalsaLin.Office.Document.Txt
 		{
 			if (this.noteContext.HasFootnotes)
 			{
-				// All footnotes are written, then all endnotes, and only then the separators. Each
+				// A separator is written before all footnotes, then another before all endnotes. Each
 				// note's mark is set first so that note marks inside its text print that mark.
+				WriteNoteSeparator();
 				foreach (var note in this.noteContext.Footnotes)
 				{
 					this.noteContext.CurrentNoteMark = note.Value;
@@ -302,21 +303,12 @@ namespace RalsaLin.Office.Document.Txt
 
 			if (this.noteContext.HasEndnotes)
 			{
+				WriteNoteSeparator();
 				foreach (var note in this.noteContext.Endnotes)
 				{
 					this.noteContext.CurrentNoteMark = note.Value;
 					WriteNoteContent(note.Key);
 				}
-			}
-
-			if (this.noteContext.HasFootnotes)
-			{
-				WriteNoteSeparator();
-			}
-
-			if (this.noteContext.HasEndnotes)
-			{
-				WriteNoteSeparator();
 			}
 
 			// Clearing the context lets numbering start fresh if notes turn up later, such as in
@@ -682,10 +674,13 @@ namespace RalsaLin.Office.Document.Txt
 				this.noteContext.EndnoteCounter = this.noteContext.CurrentEndnoteSettings.StartAt;
 			}
 
-			IsWritingEnabled(note);
+			bool isWritingEnabled = IsWritingEnabled(note);
 
 			string noteMark = this.noteContext.GenerateNoteMark(note, resetStyle: true);
-			writer.Write(noteMark);
+			if (isWritingEnabled)
+			{
+				writer.Write(noteMark);
+			}
 
 			StopWriting(note);
 		}

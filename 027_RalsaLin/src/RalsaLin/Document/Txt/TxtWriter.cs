@@ -263,13 +263,14 @@ internal class TxtWriter : IElementVisitor
 	}
 
 	/// <summary>
-	/// Writes footnotes, then endnotes, then one separator block per note kind. Clearing the
+	/// Writes a separator block and the footnotes, then one and the endnotes. Clearing the
 	/// context afterwards keeps notes from being written twice.
 	/// </summary>
 	private void WriteAllNotes()
 	{
 		if (this.noteContext.HasFootnotes)
 		{
+			WriteNoteSeparator();
 			foreach (var footnote in this.noteContext.Footnotes)
 			{
 				this.noteContext.CurrentNoteMark = footnote.Value;
@@ -279,18 +280,13 @@ internal class TxtWriter : IElementVisitor
 
 		if (this.noteContext.HasEndnotes)
 		{
+			WriteNoteSeparator();
 			foreach (var endnote in this.noteContext.Endnotes)
 			{
 				this.noteContext.CurrentNoteMark = endnote.Value;
 				WriteNoteContent(endnote.Key);
 			}
 		}
-
-		if (this.noteContext.HasFootnotes)
-			WriteNoteSeparator();
-
-		if (this.noteContext.HasEndnotes)
-			WriteNoteSeparator();
 
 		this.noteContext = null;
 	}
@@ -630,9 +626,11 @@ internal class TxtWriter : IElementVisitor
 			this.noteContext.EndnoteCounter = this.noteContext.CurrentEndnoteSettings.StartAt;
 		}
 
-		this.IsWritingEnabled(note);
+		bool isWritingEnabled = this.IsWritingEnabled(note);
 
-		writer.Write(this.noteContext.GenerateNoteMark(note, true));
+		string noteMark = this.noteContext.GenerateNoteMark(note, true);
+		if (isWritingEnabled)
+			writer.Write(noteMark);
 
 		this.StopWriting(note);
 	}
