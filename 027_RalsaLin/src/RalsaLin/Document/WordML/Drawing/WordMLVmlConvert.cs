@@ -250,8 +250,8 @@ namespace RalsaLin.Document.WordML.Drawing
                 case "char": return HorizontalPositionAnchor.Character;
                 case "left-margin-area": return HorizontalPositionAnchor.LeftMargin;
                 case "right-margin-area": return HorizontalPositionAnchor.RightMargin;
-                case "inner-margin-area": return HorizontalPositionAnchor.OutsideMargin;
-                case "outer-margin-area": return HorizontalPositionAnchor.InsideMargin;
+                case "inner-margin-area": return HorizontalPositionAnchor.InsideMargin;
+                case "outer-margin-area": return HorizontalPositionAnchor.OutsideMargin;
                 default: return @default;
             }
         }
@@ -274,8 +274,8 @@ namespace RalsaLin.Document.WordML.Drawing
                 // LeftMargin, so the distinction is lost.
                 case HorizontalPositionAnchor.LeftMargin: case HorizontalPositionAnchor.TopLeftCorner: return "left-margin-area";
                 case HorizontalPositionAnchor.RightMargin: return "right-margin-area";
-                case HorizontalPositionAnchor.OutsideMargin: return "inner-margin-area";
-                case HorizontalPositionAnchor.InsideMargin: return "outer-margin-area";
+                case HorizontalPositionAnchor.OutsideMargin: return "outer-margin-area";
+                case HorizontalPositionAnchor.InsideMargin: return "inner-margin-area";
                 case HorizontalPositionAnchor.Column: return "text";
                 default: throw NotSupported(value);
             }
