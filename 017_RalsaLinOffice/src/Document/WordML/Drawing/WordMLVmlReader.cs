@@ -661,7 +661,7 @@ namespace RalsaLin.Office.Document.WordML.Drawing {
 				// Only absolute positioning keeps the parsed offset; aligned positions (e.g.
 				// centered) use offset 0 because the alignment decides the place.
 				layout = new FloatingLayout(new HorizontalPosition(hAnchor, (hType == HorizontalPositionType.Absolute) ? position.X : 0, hType), new VerticalPosition(vAnchor, (vType == VerticalPositionType.Absolute) ? position.Y : 0, vType), size);
-				((FloatingLayout)layout).WrappingStyle = zIndexNeedsAdjustment ? TextWrappingStyle.InFrontOfText : TextWrappingStyle.Square;
+				((FloatingLayout)layout).WrappingStyle = zIndexNeedsAdjustment ? TextWrappingStyle.BehindText : TextWrappingStyle.Square;
 				((FloatingLayout)layout).DistanceFromText = new Padding(distLeft, distTop, distRight, distBottom);
 				((FloatingLayout)layout).RelativeHeight = zIndex.HasValue ? 0x0F000400 + zIndex : (int?)null;
 			}
