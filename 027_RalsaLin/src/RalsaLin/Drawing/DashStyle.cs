@@ -139,7 +139,7 @@ namespace RalsaLin.Drawing
             if (penWidth == 0)
                 return DashStyles.Solid;
             else if (penWidth != 1 && !dashStyle.IsSolid)
-                return new DashStyle((double[])dashStyle.dashes.Clone(), dashStyle.Offset, penWidth);
+                return new DashStyle((double[])dashStyle.dashes?.Clone() ?? Array.Empty<double>(), dashStyle.Offset, penWidth);
             else
                 return dashStyle;
         }
