@@ -133,7 +133,9 @@ namespace RalsaLin.Office.Drawing.Imaging
                     case JpegMarkerCode.APP2:
                         if (stream.ReadByteString("ICC_PROFILE", true))
                         {
-                            CopyApplicationSegmentParameters(ref colorProfileSegment, segment.Length, "ICC_PROFILE".Length);
+                            // Skip the chunk sequence number and chunk count bytes.
+                            stream.Position += 2;
+                            CopyApplicationSegmentParameters(ref colorProfileSegment, segment.Length, "ICC_PROFILE".Length + 2);
                         }
                         break;
                     case JpegMarkerCode.APP14:
@@ -230,7 +232,8 @@ namespace RalsaLin.Office.Drawing.Imaging
         /// Appends one application segment's payload to the accumulating stream, so data split over
         /// several segments of the same kind ends up joined in file order. The count drops the two
         /// length bytes, the application name and its terminating zero. For example, an ICC_PROFILE
-        /// segment with length 100 gives 100 - 2 - 11 - 1 = 86 bytes. The bytes are read from the
+        /// segment with length 100, whose two chunk bytes are counted with the name, gives
+        /// 100 - 2 - 13 - 1 = 84 bytes. The bytes are read from the
         /// decoder's own Stream, not from the parameter.
         /// </summary>
         private void CopyApplicationSegmentParameters(ref MemoryStream stream, int segmentLength, int applicationNameLength)

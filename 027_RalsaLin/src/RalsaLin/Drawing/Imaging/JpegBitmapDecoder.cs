@@ -158,7 +158,9 @@ namespace RalsaLin.Drawing.Imaging
 					case JpegMarkerCode.APP2:
 						if (stream.ReadByteString("ICC_PROFILE", isNullTerminated: true))
 						{
-							CopyApplicationSegmentParameters(ref iccStream, item.Length, "ICC_PROFILE".Length);
+							// Skip the chunk sequence number and chunk count bytes.
+							stream.Position += 2;
+							CopyApplicationSegmentParameters(ref iccStream, item.Length, "ICC_PROFILE".Length + 2);
 						}
 						break;
 					case JpegMarkerCode.APP14:
@@ -259,7 +261,7 @@ namespace RalsaLin.Drawing.Imaging
 		private void CopyApplicationSegmentParameters(ref MemoryStream stream, int segmentLength, int applicationNameLength)
 		{
 			// Remove the 2 length bytes, the name and its null terminator. For example, length 100
-			// with "ICC_PROFILE" (11 chars) leaves 86 bytes.
+			// with "ICC_PROFILE" and its two chunk bytes (13) leaves 84 bytes.
 			int dataLength = segmentLength - 2 - applicationNameLength - 1;
 			if (dataLength <= 0)
 			{
