@@ -290,7 +290,7 @@ namespace RalsaLin.Office.Drawing.Imaging
             var nativeConverter = GetNativePixelFormatConverter(this.pixelFormat);
             if (nativeConverter != null)
             {
-                nativeConverter.Convert(buffer.Array, buffer.Offset, width, height);
+                nativeConverter.Convert(buffer.Array, buffer.Offset, rect.IsEmpty ? this.width : rect.Width, rect.IsEmpty ? this.height : rect.Height);
             }
 
             return true;

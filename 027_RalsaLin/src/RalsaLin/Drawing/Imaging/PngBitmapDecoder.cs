@@ -260,7 +260,7 @@ namespace RalsaLin.Drawing.Imaging
 
             var converter = GetNativePixelFormatConverter(this.pixelFormat);
             if (converter != null)
-                converter.Convert(buffer.Array, buffer.Offset, width, height);
+                converter.Convert(buffer.Array, buffer.Offset, rect.IsEmpty ? this.width : rect.Width, rect.IsEmpty ? this.height : rect.Height);
 
             return true;
         }
