@@ -275,11 +275,11 @@ namespace RalsaLin.Office.Drawing.Text
             var clone = (CanonicalCompositeTypeface)MemberwiseClone();
             clone.FontFamily = null;
 
-            // The metrics dictionary is replaced on this instance, not on the clone, so afterwards
-            // the clone keeps the original dictionary.
+            // The clone gets its own copy of a writable metrics dictionary, so this instance
+            // keeps the original dictionary.
             if (deviceFontCharacterMetrics != null && !deviceFontCharacterMetrics.IsReadOnly)
             {
-                deviceFontCharacterMetrics = deviceFontCharacterMetrics.Clone();
+                clone.deviceFontCharacterMetrics = deviceFontCharacterMetrics.Clone();
             }
             return clone;
         }

@@ -235,7 +235,7 @@ namespace RalsaLin.Drawing.Text
             // the owning-family check throwing.
             destination.FontFamily = null;
             if (this.deviceFontCharacterMetrics != null && !this.deviceFontCharacterMetrics.IsReadOnly)
-                this.deviceFontCharacterMetrics = this.deviceFontCharacterMetrics.Clone();
+                destination.deviceFontCharacterMetrics = this.deviceFontCharacterMetrics.Clone();
             return destination;
         }
 
