@@ -17,7 +17,7 @@ namespace RalsaLin.Office.Drawing.Text.Fonts.TrueTypeOpen.Tables
 			{ 0xA3, 8 },
 			{ 0x00, 0 },
 			{ 0x02, 31 },
-			{ 0xCC, 49 },
+			{ 0xCC, 2 },
 			{ 0xBA, 7 },
 			{ 0xB1, 5 },
 			{ 0xA1, 3 },

@@ -16,7 +16,7 @@ namespace RalsaLin.Drawing.Text.Fonts.TrueTypeOpen.Tables
 			{ 163, 8 },
 			{ 0,   0 },
 			{ 2,   31 },
-			{ 204, 49 },
+			{ 204, 2 },
 			{ 186, 7 },
 			{ 177, 5 },
 			{ 161, 3 },
