@@ -61,13 +61,13 @@ namespace RalsaLin.Office.Drawing.Text.Formatting
                 case TextFormattingMode.WPF:
                     WpfInterop.VerifyWpfUsage(false);
                     // The WPF formatter takes pixels per point, so DIPs at 96 per inch are
-                    // converted to points at 72 per inch. For example, 1.25 becomes 0.9375. NaN
+                    // converted to points at 72 per inch. For example, 1.25 becomes about 1.667. NaN
                     // passes through unchanged.
-                    return new WpfTextFormatter(false, fontPackageProvider, pixelsPerDip * 72d / 96d);
+                    return new WpfTextFormatter(false, fontPackageProvider, pixelsPerDip * 96d / 72d);
 
                 case TextFormattingMode.WPFDisplay:
                     WpfInterop.VerifyWpfUsage(false);
-                    return new WpfTextFormatter(true, fontPackageProvider, pixelsPerDip * 72d / 96d);
+                    return new WpfTextFormatter(true, fontPackageProvider, pixelsPerDip * 96d / 72d);
 
                 case TextFormattingMode.HarfBuzz:
                     throw new NotSupportedException("HarfBuzz text formatting cannot be used on the current platform.");
@@ -86,7 +86,7 @@ namespace RalsaLin.Office.Drawing.Text.Formatting
         {
             // Always prefer WPF if available.
             if (WpfInterop.CanUseWpf)
-                return new WpfTextFormatter(useGDICompatibleFontMetrics, fontPackageProvider, pixelsPerDip * 72d / 96d);
+                return new WpfTextFormatter(useGDICompatibleFontMetrics, fontPackageProvider, pixelsPerDip * 96d / 72d);
 
             // Otherwise, use the default text formatter.
             return new DefaultTextFormatter();

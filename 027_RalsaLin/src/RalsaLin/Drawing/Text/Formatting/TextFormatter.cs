@@ -29,12 +29,12 @@ namespace RalsaLin.Drawing.Text.Formatting
 					return new DefaultTextFormatter();
 				case TextFormattingMode.WPF:
 					WpfInterop.VerifyWpfUsage(false);
-					// Converts the pixels-per-unit value with a 72/96 factor before passing it to
-					// WPF; NaN stays NaN.
-					return new WpfTextFormatter(false, fontPackageProvider: fontPackageProvider, pixelsPerDip: pixelsPerDip * 72 / 96);
+					// Converts the pixels-per-DIP value to pixels per point with a 96/72 factor before
+					// passing it to WPF; NaN stays NaN.
+					return new WpfTextFormatter(false, fontPackageProvider: fontPackageProvider, pixelsPerDip: pixelsPerDip * 96 / 72);
 				case TextFormattingMode.WPFDisplay:
 					WpfInterop.VerifyWpfUsage(false);
-					return new WpfTextFormatter(true, fontPackageProvider: fontPackageProvider, pixelsPerDip: pixelsPerDip * 72 / 96);
+					return new WpfTextFormatter(true, fontPackageProvider: fontPackageProvider, pixelsPerDip: pixelsPerDip * 96 / 72);
 				case TextFormattingMode.HarfBuzz:
 					// HarfBuzz is not available in this build and is always refused.
 					throw new NotSupportedException("HarfBuzz text formatting cannot be used on the current platform.");
@@ -49,7 +49,7 @@ namespace RalsaLin.Drawing.Text.Formatting
 		{
 			if (WpfInterop.CanUseWpf)
 			{
-				return new WpfTextFormatter(useGDICompatibleFontMetrics, fontPackageProvider: fontPackageProvider, pixelsPerDip: pixelsPerDip * 72 / 96);
+				return new WpfTextFormatter(useGDICompatibleFontMetrics, fontPackageProvider: fontPackageProvider, pixelsPerDip: pixelsPerDip * 96 / 72);
 			}
 
 			return new DefaultTextFormatter();
