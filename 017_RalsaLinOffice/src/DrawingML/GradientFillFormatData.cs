@@ -188,9 +188,10 @@ namespace RalsaLin.Office.DrawingML
 
         public bool Equals(GradientFillFormatData other)
         {
-            // GradientType is not compared here but does feed the hash through FillDataType only;
+            // GradientType is compared here but does not feed the hash;
             // stops are compared by structure, not by reference.
             return object.ReferenceEquals(this, other) || other != null
+                && this.gradientType == other.gradientType
                 && this.flip == other.flip
                 && this.rotateWithShape == other.rotateWithShape
                 && RuntimeHelper.StructuralEquals(this.stops, other.stops)

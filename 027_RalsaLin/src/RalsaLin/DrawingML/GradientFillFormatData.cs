@@ -177,7 +177,7 @@ namespace RalsaLin.DrawingML
 		{
 			if (this != other)
 			{
-				if (other != null)
+				if (other != null && gradientType == other.gradientType)
 				{
 					PositionOptions? positionOptions = flip;
 					PositionOptions? positionOptions2 = other.flip;
