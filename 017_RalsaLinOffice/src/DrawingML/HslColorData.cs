@@ -41,8 +41,8 @@ namespace RalsaLin.Office.DrawingML
         protected override ColorData Clone(IList<ColorTransformData> transforms) => new HslColorData(this.Hue, this.Sat, this.Lum, transforms);
 
         /// <summary>
-        /// HSL data is compared through the base logic only against standard, scRGB, sRGB and
-        /// preset colours; any other kind, including another HSL colour, is never equal here.
+        /// HSL data is compared through the base logic only against standard, scRGB, sRGB, HSL and
+        /// preset colours; any other kind is never equal here.
         /// </summary>
         protected override bool EqualsData(ColorData other)
         {
@@ -51,6 +51,7 @@ namespace RalsaLin.Office.DrawingML
                 case ColorDataType.Standard:
                 case ColorDataType.Scrgb:
                 case ColorDataType.Srgb:
+                case ColorDataType.Hsl:
                 case ColorDataType.Preset:
                     return base.EqualsData(other);
 
