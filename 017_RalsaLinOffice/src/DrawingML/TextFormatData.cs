@@ -411,6 +411,8 @@ namespace RalsaLin.Office.DrawingML
                 if(this.noProofing != other.noProofing) return false;
                 if(this.smartTagClean != other.smartTagClean) return false;
                 if(this.smartTagId != other.smartTagId) return false;
+                if(this.rightToLeft != other.rightToLeft) return false;
+                if(!(Object.Equals(this.highlight, other.highlight))) return false;
                 // The follow flags take part in equality. A format that follows the text colour
                 // differs from one with no underline settings at all, even though both hold a null
                 // underline fill.
@@ -458,6 +460,8 @@ namespace RalsaLin.Office.DrawingML
             hashCodes.Add(this.noProofing.GetHashCode());
             hashCodes.Add(this.smartTagClean.GetHashCode());
             hashCodes.Add(this.smartTagId.GetHashCode());
+            hashCodes.Add(this.rightToLeft.GetHashCode());
+            hashCodes.Add(Object.Equals(this.highlight, null) ? 0 : this.highlight.GetHashCode());
             hashCodes.Add(this.underlineFillFollowText.GetHashCode());
             hashCodes.Add(this.underlineStrokeFollowText.GetHashCode());
             hashCodes.Add(this.fill == null ? 0 : this.fill.GetHashCode());

@@ -432,6 +432,8 @@ namespace RalsaLin.DrawingML {
                 && this.noProofing == other.noProofing
                 && this.smartTagClean == other.smartTagClean
                 && this.smartTagId == other.smartTagId
+                && this.rightToLeft == other.rightToLeft
+                && Equals( this.highlight, other.highlight )
                 && this.underlineFillFollowText == other.underlineFillFollowText
                 && this.underlineStrokeFollowText == other.underlineStrokeFollowText
 
@@ -475,6 +477,8 @@ namespace RalsaLin.DrawingML {
                 this.noProofing.GetHashCode(),
                 this.smartTagClean.GetHashCode(),
                 this.smartTagId.GetHashCode(),
+                this.rightToLeft.GetHashCode(),
+                this.highlight?.GetHashCode() ?? 0,
                 this.underlineFillFollowText.GetHashCode(),
                 this.underlineStrokeFollowText.GetHashCode(),
 
