@@ -323,9 +323,9 @@ namespace External.Pdf.Drawing
                     if (ConformanceLevel.IsConformanceLevel2AOr3A() && !isMarkedContentNeeded && IsCodeInUnicodePUA(code))
                         isMarkedContentNeeded = true;
                 }
-                // From here on text holds glyph indices, not characters. Restoring the length
+                // glyphText holds glyph indices, while text keeps the characters. Restoring the length
                 // leaves nothing of the scratch output in the stream.
-                text = content.ToString(outputSegmentStartIndex, content.Length - outputSegmentStartIndex);
+                string glyphText = content.ToString(outputSegmentStartIndex, content.Length - outputSegmentStartIndex);
                 content.Length = outputSegmentStartIndex;
 
                 // BDC here and EMC after Tj bracket the whole text-showing operation.
@@ -346,7 +346,7 @@ namespace External.Pdf.Drawing
                     content.Append(position).Append(" Td ");
 
                 #endregion
-                content.Append(PdfEncoders.FormatStringLiteralIntoString(PdfEncoders.RawUnicodeEncoding.GetBytes(text), false, false, null)).AppendLine(" Tj");
+                content.Append(PdfEncoders.FormatStringLiteralIntoString(PdfEncoders.RawUnicodeEncoding.GetBytes(glyphText), false, false, null)).AppendLine(" Tj");
 
 
                 if (isMarkedContentNeeded)

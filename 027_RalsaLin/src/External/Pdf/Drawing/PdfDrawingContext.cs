@@ -252,7 +252,7 @@ namespace External.Pdf.Drawing
                     // advances by 2 for it.
                     i += (codepoint < 0x10000) ? 1 : 2;
                 }
-                text = content.ToString(startIndex, content.Length - startIndex);
+                string glyphText = content.ToString(startIndex, content.Length - startIndex);
                 content.Length = startIndex;
                 if (isUnicode)
                 {
@@ -269,7 +269,7 @@ namespace External.Pdf.Drawing
                     content.Append("1 0 0").Append(" -1 ").Append(pos).Append(" Tm ");
                 else
                     content.Append(pos).Append(" Td ");
-                content.Append(PdfEncoders.FormatStringLiteralIntoString(PdfEncoders.RawUnicodeEncoding.GetBytes(text), false, false)).AppendLine(" Tj");
+                content.Append(PdfEncoders.FormatStringLiteralIntoString(PdfEncoders.RawUnicodeEncoding.GetBytes(glyphText), false, false)).AppendLine(" Tj");
                 if (isUnicode)
                     content.AppendLine("EMC");
             }
