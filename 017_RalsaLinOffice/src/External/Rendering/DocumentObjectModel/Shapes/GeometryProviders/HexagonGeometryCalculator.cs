@@ -18,8 +18,8 @@ namespace External.Rendering.DocumentObjectModel.Shapes.GeometryProviders
             var leftRightArrowAdjustValues = new Dictionary<string, double>();
             leftRightArrowAdjustValues["adj1"] = 100000;
             // The hexagon's adj sets the head length; without it 25000 is used. The constructor
-            // reads adjustValues directly and needs a non-null dictionary.
-            leftRightArrowAdjustValues["adj2"] = adjustValues.ContainsKey("adj") ? adjustValues["adj"] : 25000;
+            // reads adjustValues directly and also accepts a null dictionary.
+            leftRightArrowAdjustValues["adj2"] = adjustValues != null && adjustValues.ContainsKey("adj") ? adjustValues["adj"] : 25000;
             leftRightArrowGeometryCalculator = new LeftRightArrowGeometryCalculator(leftRightArrowAdjustValues);
         }
 

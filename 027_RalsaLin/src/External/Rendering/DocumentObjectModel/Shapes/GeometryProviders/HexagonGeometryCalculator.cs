@@ -16,8 +16,8 @@ namespace External.Rendering.DocumentObjectModel.Shapes.GeometryProviders
             Dictionary<string, double> leftRightArrowAdjustValues = new Dictionary<string, double>();
             leftRightArrowAdjustValues["adj1"] = 100000;
             // The hexagon's "adj" becomes the head width; 25000 when absent. The constructor
-            // requires a non-null dictionary.
-            leftRightArrowAdjustValues["adj2"] = adjustValues.ContainsKey("adj") ? adjustValues["adj"] : 25000;
+            // also accepts a null dictionary.
+            leftRightArrowAdjustValues["adj2"] = adjustValues != null && adjustValues.ContainsKey("adj") ? adjustValues["adj"] : 25000;
 
             leftRightArrowGeometryCalculator = new LeftRightArrowGeometryCalculator(leftRightArrowAdjustValues);
         }
