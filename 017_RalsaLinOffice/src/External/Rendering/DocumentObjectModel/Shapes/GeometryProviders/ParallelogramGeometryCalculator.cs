@@ -52,7 +52,7 @@ namespace External.Rendering.DocumentObjectModel.Shapes.GeometryProviders
             // When wider than tall the slant is scaled by the aspect so its length follows the
             // height; a zero height makes the aspect infinite and the slant zero.
             var shapeAspect = Math.Max(guides.w / guides.h, 1);
-            return GetAdjustValueOrDefault("adj", 50000) / (100000 * shapeAspect);
+            return GetAdjustValueOrDefault("adj", 25000) / (100000 * shapeAspect);
         }
     }
     

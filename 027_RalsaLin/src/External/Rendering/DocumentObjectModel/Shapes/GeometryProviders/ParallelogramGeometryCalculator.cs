@@ -46,11 +46,11 @@ namespace External.Rendering.DocumentObjectModel.Shapes.GeometryProviders
         private double GetProportionalAdjustValue(PresetGuides guides)
         {
             const double ProportionalGuideLimit = 100000.0;
-            const double DefaultProportionalAdjustValue = 50000.0;
+            const double DefaultProportionalAdjustValue = 25000.0;
             const string ProportionalAdjustValueName = "adj";
             const double GuideWidthHeightRatioRelativeToSquare = 1.0;
-            // For a 400 x 100 box and the default 50000 the offset fraction is 0.125, 50 units,
-            // which equals half the height.
+            // For a 400 x 100 box and the default 25000 the offset fraction is 0.0625, 25 units,
+            // which equals a quarter of the height.
             double limit = Math.Max(guides.w / guides.h, GuideWidthHeightRatioRelativeToSquare);
 
             return GetAdjustValueOrDefault(ProportionalAdjustValueName, DefaultProportionalAdjustValue) / (ProportionalGuideLimit * limit);
