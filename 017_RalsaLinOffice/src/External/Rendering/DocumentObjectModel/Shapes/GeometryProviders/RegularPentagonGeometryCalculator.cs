@@ -49,7 +49,7 @@ namespace External.Rendering.DocumentObjectModel.Shapes.GeometryProviders
             // and 1 - 0.237069 in the height.
             return new Size(
                         textSize.Width / 0.6178859999999999,
-                        textSize.Height / 0.6178161);
+                        textSize.Height / (1 - TextBoundsTopPointHeightRatio));
         }
     }    
 }

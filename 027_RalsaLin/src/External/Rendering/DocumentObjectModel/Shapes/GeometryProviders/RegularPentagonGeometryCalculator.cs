@@ -55,7 +55,7 @@ namespace External.Rendering.DocumentObjectModel.Shapes.GeometryProviders
         {           
             // Divisors are one minus twice the bottom inset and one minus the text top ratio, so
             // size and text bounds invert each other.
-            return new Size(textSize.Width / 0.6178859999999999, textSize.Height / 0.6178161);
+            return new Size(textSize.Width / 0.6178859999999999, textSize.Height / (1 - TextBoundsTopPointHeightRatio));
         }
     }
 }
