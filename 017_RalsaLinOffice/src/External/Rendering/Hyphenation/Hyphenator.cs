@@ -92,8 +92,8 @@ namespace External.Rendering.Hyphenation
                     return string.Empty;
                 });
                 IHyphenationDictionary dictionary = GetDictionary(this.language);
-                // With hyphenateCaps set, a word with no lowercase letter is not hyphenated.
-                if (dictionary != null && (!this.hyphenateCaps || word.Any(char.IsLower)))
+                // Without hyphenateCaps set, a word with no lowercase letter is not hyphenated.
+                if (dictionary != null && (this.hyphenateCaps || word.Any(char.IsLower)))
                 {
                     if (this.wordElements.Count > 0)
                     {
@@ -224,7 +224,7 @@ namespace External.Rendering.Hyphenation
             {
                 text.ParentCollection.AddBefore(text, new Text(softHyphen, false));
             }
-            else if (index == text.Content.Length - 1)
+            else if (index == text.Content.Length)
             {
                 text.ParentCollection.AddAfter(text, new Text(softHyphen, false));
             }

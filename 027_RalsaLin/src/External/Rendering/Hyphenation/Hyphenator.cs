@@ -79,8 +79,8 @@ namespace External.Rendering.Hyphenation
         IHyphenationDictionary dictionary = GetDictionary(language);
         if (dictionary != null)
         {
-          // With hyphenateCaps set, words with no lowercase letter are not hyphenated.
-          if (!hyphenateCaps || content.Any(char.IsLower))
+          // Without hyphenateCaps set, words with no lowercase letter are not hyphenated.
+          if (hyphenateCaps || content.Any(char.IsLower))
           {
             if (wordElements.Count > 0)
             {
@@ -221,7 +221,7 @@ namespace External.Rendering.Hyphenation
         // when the wordSplit matches the first character of the word.
         text.ParentCollection.AddBefore(text, new Text(softHyphen, false));
       }
-      else if (index == text.Content.Length - 1)
+      else if (index == text.Content.Length)
       {
         // Text is like 'test' (end content)
         text.ParentCollection.AddAfter(text, new Text(softHyphen, false));
