@@ -1541,7 +1541,7 @@ namespace External.Rendering
                     // The new LineInfo is built with reMeasureLine false. The saved state is
                     // restored afterwards, so rendering starts from the line's own start values.
                     lineInfo = new LineInfo(lineInfo.startLeaf, lineInfo.endLeaf, this.currentWordsWidth, this.currentLineWidth, this.currentBlankCount,
-                        lineInfo.vertical, tabOffsets, false, lineInfo.lastTab, isFirstBlankFromPreviousEnd);
+                        lineInfo.vertical, tabOffsets, false, lineInfo.lastTab, lineInfo.isFirstBlankFromPreviousEnd);
 
                     this.lastTabPassed = lastTabPassed;
                 }
@@ -1654,7 +1654,7 @@ namespace External.Rendering
                 totalArea -= RightIndent;
 
                 double availableArea = totalArea - currentWordsWidth;
-                return Math.Max(0, availableArea / (directLeafCount - 1) - Tolerance);
+                return directLeafCount > 1 ? Math.Max(0, availableArea / (directLeafCount - 1) - Tolerance) : 0;
             }
         }
 

@@ -1153,7 +1153,7 @@ namespace External.Rendering
             this.tabOffsets,
             false,
             lineInfo.lastTab, 
-            this.isFirstBlankFromPreviousEnd);
+            lineInfo.isFirstBlankFromPreviousEnd);
           // Formatting again moves lastTabPassed along the line; the value from before is put back
           // for rendering.
           this.lastTabPassed = lastTabPassedBackup;
@@ -1248,7 +1248,7 @@ namespace External.Rendering
         maxRectWidth -= this.RightIndent;
         
         var totalSpace = maxRectWidth - this.currentWordsWidth;
-        return Math.Max(0, totalSpace / (count - 1) - this.Tolerance);
+        return count > 1 ? Math.Max(0, totalSpace / (count - 1) - this.Tolerance) : 0;
       }
     }
 
