@@ -126,7 +126,7 @@ namespace External.Rendering.Shapes
                 {
                     // Removal only touches the first container, so a drawing from the other
                     // container is never removed here.
-                    floatingDrawingsContainer.FloatingDrawings.Remove(drawing);
+                    floatingDrawingsContainer?.FloatingDrawings.Remove(drawing);
                 }
             }
         }

@@ -105,7 +105,7 @@ namespace External.Rendering.Shapes
                 // loop runs over the copied list; a drawing taken from the other container is
                 // removed from the first container, not from its own.
                 if (floatingDrawing.RemoveFromContainerAfterRendering)
-                    floatingDrawingsContainer.FloatingDrawings.Remove(floatingDrawing);
+                    floatingDrawingsContainer?.FloatingDrawings.Remove(floatingDrawing);
             }
         }
 
