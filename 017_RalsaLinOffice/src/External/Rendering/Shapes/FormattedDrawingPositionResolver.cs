@@ -230,14 +230,21 @@ namespace External.Rendering.Shapes
         /// </summary>
         private static RelativeVertical EvaluateInsideOutsideValue(RelativeVertical value, int pageNumber)
         {
-            // Both vertical inside and outside collapse to the same margin band: top margin on odd
-            // pages, bottom margin on even pages.
-            if (value == RelativeVertical.InsideMargin || value == RelativeVertical.OutsideMargin)
+            // The vertical inside margin is the top margin on odd pages and the bottom margin on
+            // even pages; the outside margin is the opposite band.
+            if (value == RelativeVertical.InsideMargin)
             {
                 if (pageNumber % 2 != 1)
                     value = RelativeVertical.BottomMargin;
                 else
                     value = RelativeVertical.TopMargin;
+            }
+            else if (value == RelativeVertical.OutsideMargin)
+            {
+                if (pageNumber % 2 != 1)
+                    value = RelativeVertical.TopMargin;
+                else
+                    value = RelativeVertical.BottomMargin;
             }
             return value;
         }

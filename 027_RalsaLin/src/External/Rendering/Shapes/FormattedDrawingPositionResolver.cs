@@ -212,14 +212,21 @@ namespace External.Rendering.Shapes
 
         private static RelativeVertical EvaluateInsideOutsideValue(RelativeVertical value, int pageNumber)
         {
-            // Unlike the horizontal mapping, inside and outside resolve the same way: even pages
-            // use the bottom margin, odd pages the top margin.
-            if (value == RelativeVertical.InsideMargin || value == RelativeVertical.OutsideMargin)
+            // Inside uses the bottom margin on even pages and the top margin on odd pages; outside
+            // uses the opposite band, as in the horizontal mapping.
+            if (value == RelativeVertical.InsideMargin)
             {
                 if ((pageNumber % 2) != 1)
                     return RelativeVertical.BottomMargin;
                 else
                     return RelativeVertical.TopMargin;
+            }
+            else if (value == RelativeVertical.OutsideMargin)
+            {
+                if ((pageNumber % 2) != 1)
+                    return RelativeVertical.TopMargin;
+                else
+                    return RelativeVertical.BottomMargin;
             }
 
             return value;
