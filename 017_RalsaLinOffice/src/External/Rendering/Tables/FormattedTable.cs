@@ -215,8 +215,8 @@ namespace External.Rendering.Tables
             {
                 if (cell.Edges.Bottom.ShouldRender())
                 {
-                    var extentLeft = GetHorizontalEdgeExtent(cell, Side.Bottom, Side.Left);
-                    var extentRight = GetHorizontalEdgeExtent(cell, Side.Bottom, Side.Right);
+                    var extentLeft = GetHorizontalEdgeExtent(cell, Side.Bottom, isRightToLeft ? Side.Right : Side.Left);
+                    var extentRight = GetHorizontalEdgeExtent(cell, Side.Bottom, isRightToLeft ? Side.Left : Side.Right);
                     edgeRenderer.RenderHorizontally(drawingContext, BorderType.Bottom,
                         x - (extentLeft), y + cell.Row.ActualHeight, cell.Column.ActualWidth + (extentLeft) + (extentRight));
                 }

@@ -199,8 +199,8 @@ namespace External.Rendering.Tables
 			{
 				if (cell.Edges.Bottom.ShouldRender())
 				{
-					var left = GetHorizontalEdgeExtent(cell, Side.Bottom, Side.Left);
-					var right = GetHorizontalEdgeExtent(cell, Side.Bottom, Side.Right);
+					var left = GetHorizontalEdgeExtent(cell, Side.Bottom, rightToLeft ? Side.Right : Side.Left);
+					var right = GetHorizontalEdgeExtent(cell, Side.Bottom, rightToLeft ? Side.Left : Side.Right);
 					edgeRenderer.RenderHorizontally(drawingContext, BorderType.Bottom, x - left, y + cell.Row.ActualHeight, cell.Column.ActualWidth + left + right);
 				}
 			}
