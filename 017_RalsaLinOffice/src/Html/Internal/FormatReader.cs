@@ -252,11 +252,12 @@ namespace RalsaLin.Office.Html.Internal
 		private void ReadPseudoSelectorInternalValue()
 		{
 			text.Append('(');
-			while (reader.ReadNext()) {
+			reader.ReadNext();
+			while (reader.Current != -1) {
 				switch (reader.Current) {
 					case '(':
 						ReadPseudoSelectorInternalValue();
-						break;
+						continue;
 					case ')':
 						text.Append(')');
 						reader.ReadNext();
@@ -265,6 +266,7 @@ namespace RalsaLin.Office.Html.Internal
 						text.Append((char)reader.Current);
 						break;
 				}
+				reader.ReadNext();
 			}
 		}
 

@@ -322,7 +322,8 @@ namespace RalsaLin.Html.Internal
         {
             text.Append('(');
 
-            while (reader.ReadNext())
+            reader.ReadNext();
+            while (reader.Current != -1)
             {
                 switch (reader.Current)
                 {
@@ -333,12 +334,13 @@ namespace RalsaLin.Html.Internal
 
                     case '(':
                         ReadPseudoSelectorInternalValue();
-                        break;
+                        continue;
 
                     default:
                         text.Append((char)reader.Current);
                         break;
                 }
+                reader.ReadNext();
             }
         }
 
