@@ -392,12 +392,14 @@ namespace RalsaLin.Office.Mime
             var entity = new ContentEntity(Headers.Where(header => header.IsMimeHeader)
                 .Select(header => header.Clone()).ToList(), content);
 
-            // Text is made QP-encoded ASCII and everything else Base64. The transfer encoding
-            // changes first, so the charset step re-encodes under QP.
+            // Text is made QP-encoded, and ASCII when all its characters are ASCII; everything else
+            // is made Base64. The transfer encoding changes first, so the charset step re-encodes under QP.
             if (ContentType.TopLevelType == MediaTypes.Text.TopLevelType)
             {
                 entity.UpdateTransferEncoding(TransferEncodingType.QuotedPrintable, true);
-                entity.UpdateCharset(Encoding.ASCII, true);
+                var text = entity.DecodeText();
+                if (text == null || text.All(c => c < 128))
+                    entity.UpdateCharset(Encoding.ASCII, true);
             }
             else
                 entity.UpdateTransferEncoding(TransferEncodingType.Base64, true);

@@ -384,8 +384,8 @@ namespace RalsaLin.Mime
         }
 
         /// <summary>
-        /// The copy keeps only MIME headers; text is moved to quoted-printable ASCII and everything
-        /// else to base64. The transfer encoding is changed before the charset so the text is
+        /// The copy keeps only MIME headers; text is moved to quoted-printable, and to ASCII when all
+        /// its characters are ASCII, and everything else to base64. The transfer encoding is changed before the charset so the text is
         /// decoded with the original encoding.
         /// </summary>
         internal override Entity Canonicalize()
@@ -397,7 +397,9 @@ namespace RalsaLin.Mime
             if (ContentType.TopLevelType == "text")
             {
                 clone.UpdateTransferEncoding(TransferEncodingType.QuotedPrintable, true);
-                clone.UpdateCharset(Encoding.ASCII, true);
+                var text = clone.DecodeText();
+                if (text == null || text.All(c => c < 128))
+                    clone.UpdateCharset(Encoding.ASCII, true);
             }
             else
                 clone.UpdateTransferEncoding(TransferEncodingType.Base64, true);
