@@ -202,7 +202,7 @@ namespace RalsaLin.Office.Mime.Serialization  {
 		{
 			// A signature covers the exact original bytes, so an unchanged signed multipart is
 			// written out verbatim.
-			if (entity.IsSigned && entity.WasOriginallySigned)
+			if (entity.IsSigned && entity.WasOriginallySigned && entity.SourceData != null)
 			{
 				output.Write(entity.SourceData, 0, entity.SourceData.Length);
 				return;

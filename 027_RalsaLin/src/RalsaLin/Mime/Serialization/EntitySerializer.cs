@@ -195,8 +195,8 @@ namespace RalsaLin.Mime.Serialization
 		private static void SerializeMultipartEntity(MultipartEntity entity, Stream output, Func<byte[], byte[]> contentTransform)
 		{
 			// Signed content must keep its exact bytes, so an entity that was signed when read is
-			// written from SourceData, never rebuilt.
-			if (entity.IsSigned && entity.WasOriginallySigned) {
+			// written from SourceData when that was kept, not rebuilt.
+			if (entity.IsSigned && entity.WasOriginallySigned && entity.SourceData != null) {
 				output.Write(entity.SourceData, 0, entity.SourceData.Length);
 				return;
 			}
