@@ -444,8 +444,8 @@ internal static class HeaderStructureSerializer
     }
 
     /// <summary>
-    /// Takes the whole remaining input as the value without parsing angle brackets. An empty
-    /// remainder is rejected.
+    /// Takes the whole remaining input as the value, dropping one enclosing pair of angle brackets
+    /// if present. An empty remainder is rejected.
     /// </summary>
     private static void DeserializeContentId(Id structure, Reader input)
     {
@@ -463,7 +463,14 @@ internal static class HeaderStructureSerializer
             throw new FormatException("Content-ID value cannot be null.");
         }
 
-        structure.UpdateValue(builder.ToString());
+        string value = builder.ToString();
+        string trimmed = value.Trim();
+        if (trimmed.Length >= 2 && trimmed[0] == '<' && trimmed[trimmed.Length - 1] == '>')
+        {
+            value = trimmed.Substring(1, trimmed.Length - 2);
+        }
+
+        structure.UpdateValue(value);
     }
 
     /// <summary>
