@@ -13,8 +13,8 @@ namespace RalsaLin.Office.Mime.Serialization  {
 		/// </summary>
 		public void Decode(Reader input, Stream output, int length)
 		{
-			using (new LengthReader(input, true, length))
-				Decode(input, output);
+			using (var lr = new LengthReader(input, true, length))
+				Decode(lr, output);
 		}
 		/// <summary>
 		/// Decodes only up to the given boundary, which is not treated as an entity boundary.
@@ -27,8 +27,8 @@ namespace RalsaLin.Office.Mime.Serialization  {
 
 		public int Encode(Reader input, Stream output, int length)
 		{
-			using (new LengthReader(input, true, length))
-				return Encode(input, output);
+			using (var lr = new LengthReader(input, true, length))
+				return Encode(lr, output);
 		}
 
 		/// <summary>

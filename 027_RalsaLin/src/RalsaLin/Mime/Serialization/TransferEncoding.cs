@@ -14,14 +14,13 @@ namespace RalsaLin.Mime.Serialization
         public abstract void Decode(Reader input, Stream output);
 
         /// <summary>
-        /// The LengthReader is only disposed here, not read from, so the inner reader is passed to
-        /// Decode unbounded.
+        /// Limits decoding to length bytes through a LengthReader.
         /// </summary>
         public void Decode(Reader input, Stream output, int length)
         {
-            using (new LengthReader(input, true, length))
+            using (var reader = new LengthReader(input, true, length))
             {
-                this.Decode(input, output);
+                this.Decode(reader, output);
             }
         }
 
@@ -41,9 +40,9 @@ namespace RalsaLin.Mime.Serialization
 
         public int Encode(Reader input, Stream output, int length)
         {
-            using (new LengthReader(input, true, length))
+            using (var reader = new LengthReader(input, true, length))
             {
-                return this.Encode(input, output);
+                return this.Encode(reader, output);
             }
         }
 
