@@ -211,7 +211,7 @@ namespace RalsaLin.Office.Mime.Serialization  {
 			this.CharsetType = next.CharsetType;
 			this.EscapedCharIndexes.AddRange(next.EscapedCharIndexes);
 			// Adds the gap between the words plus the next word's size.
-			this.CharCount += GetSpaceCharCount(this, next) + next.ByteCount;
+			this.CharCount += GetSpaceCharCount(this, next) + next.CharCount;
 			this.encodedCharCount += next.encodedCharCount;
 			this.encodedByteCount += next.encodedByteCount;
 		}

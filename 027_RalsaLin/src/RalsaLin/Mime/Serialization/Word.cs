@@ -263,9 +263,9 @@ namespace RalsaLin.Mime.Serialization
             this.WordType = next.WordType;
             this.CharsetType = next.CharsetType;
             this.EscapedCharIndexes.AddRange(next.EscapedCharIndexes);
-            // Adds the gap between the two words and next's sized length, so the merged word
+            // Adds the gap between the two words and next's char count, so the merged word
             // covers both.
-            this.CharCount += (Word.GetSpaceCharCount(this, next) + next.ByteCount);
+            this.CharCount += (Word.GetSpaceCharCount(this, next) + next.CharCount);
             this.encodedCharCount += next.encodedCharCount;
             this.encodedByteCount += next.encodedByteCount;
         }
