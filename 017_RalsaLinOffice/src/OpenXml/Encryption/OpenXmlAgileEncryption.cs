@@ -330,7 +330,12 @@ namespace RalsaLin.Office.OpenXml.Encryption
                 using (CryptoStream decStream = new CryptoStream(cipherTextStream, desDecrypt, CryptoStreamMode.Read))
                 {
                     decryptedBytes = new byte[sourceBytes.Length];
-                    decStream.Read(decryptedBytes, 0, decryptedBytes.Length);
+                    int readTotal = 0;
+                    int readCount;
+                    while (readTotal < decryptedBytes.Length && (readCount = decStream.Read(decryptedBytes, readTotal, decryptedBytes.Length - readTotal)) > 0)
+                    {
+                        readTotal += readCount;
+                    }
                 }                  
             }
 

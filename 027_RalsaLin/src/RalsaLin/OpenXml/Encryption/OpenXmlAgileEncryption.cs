@@ -403,7 +403,12 @@ namespace RalsaLin.OpenXml.Encryption
                 {
                     // Encrypted package length is not known, create bigger byte array and then shrink it.
                     pTmp = new byte[sourceBytes.Length];
-                    csDecrypt.Read(pTmp, 0, pTmp.Length);
+                    int readTotal = 0;
+                    int readCount;
+                    while (readTotal < pTmp.Length && (readCount = csDecrypt.Read(pTmp, readTotal, pTmp.Length - readTotal)) > 0)
+                    {
+                        readTotal += readCount;
+                    }
                 }
             }
 
