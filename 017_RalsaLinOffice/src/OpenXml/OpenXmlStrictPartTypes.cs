@@ -17,7 +17,7 @@ namespace RalsaLin.Office.OpenXml
         public static readonly PackagePartType ChartColorStyle = Define("ChartColorStyle", "application/vnd.ms-office.chartcolorstyle+xml", @"http://schemas.microsoft.com/office/drawing/2012/chartStyle", @"http://schemas.microsoft.com/office/2011/relationships/chartColorStyle", "colorStyle", "cs", "/{MAIN_DIRECTORY}/charts/style.xml", PackagePartTypeAttributes.InternalOnly);
         public static readonly PackagePartType Theme = Define("Theme", "application/vnd.openxmlformats-officedocument.theme+xml", StrictOpenXmlUrlPrefix + @"/drawingml/main", StrictOpenXmlUrlPrefix + @"/officeDocument/relationships/theme", "theme", "a", "/{MAIN_DIRECTORY}/theme/theme1.xml", PackagePartTypeAttributes.InternalOnly | PackagePartTypeAttributes.Unique);
 
-        public static readonly PackagePartType VmlDrawing = Define("VmlDrawing", "application/vnd.openxmlformats-officedocument.vmlDrawing", "urn:schemas-microsoft-com:vml", "http://schemas.openxmlformats.org/officeDocument/2006/relationships/vmlDrawing", "xml", "v", "/{MAIN_DIRECTORY}/drawings/vmlDrawing.vml", PackagePartTypeAttributes.InternalOnly);
+        public static readonly PackagePartType VmlDrawing = Define("VmlDrawing", "application/vnd.openxmlformats-officedocument.vmlDrawing", "urn:schemas-microsoft-com:vml", StrictOpenXmlUrlPrefix + @"/officeDocument/relationships/vmlDrawing", "xml", "v", "/{MAIN_DIRECTORY}/drawings/vmlDrawing.vml", PackagePartTypeAttributes.InternalOnly);
         public static readonly PackagePartType VmlDrawingOffice = Define("VmlDrawingOffice", null, "urn:schemas-microsoft-com:office:office", null, null, "o", null, PackagePartTypeAttributes.None);
 
 

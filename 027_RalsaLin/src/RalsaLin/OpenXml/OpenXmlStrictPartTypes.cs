@@ -89,7 +89,7 @@ namespace RalsaLin.OpenXml
                                       "VmlDrawing",
                                       "application/vnd.openxmlformats-officedocument.vmlDrawing",
                                       "urn:schemas-microsoft-com:vml",
-                                      "http://schemas.openxmlformats.org/officeDocument/2006/relationships/vmlDrawing",
+                                      StrictOpenXmlUrlPrefix + "/officeDocument/relationships/vmlDrawing",
                                       "xml",
                                       "v",
                                       "/{MAIN_DIRECTORY}/drawings/vmlDrawing.vml",
