@@ -60,6 +60,7 @@ namespace RalsaLin.Office.Packaging
                 using (XWriter.EndElementWriter endElementWriter = writer.WriteElement(cp.keywords, cp.Namespace))
                 {
                     writer.WriteXmlLang(keywords.Lang);
+                    bool plainKeywordWritten = false;
                     foreach (CoreProperties.Keyword keyword in keywords)
                     {
                         // Keywords with a null value are skipped.
@@ -73,9 +74,13 @@ namespace RalsaLin.Office.Packaging
                                 {
                                     writer.WriteXmlLang(keyword.Lang);
                                     writer.WriteContent(keyword.Value);
+                                    plainKeywordWritten = false;
                                     continue;
                                 }
                             }
+                            if (plainKeywordWritten)
+                                writer.WriteContent(";");
+                            plainKeywordWritten = true;
                             writer.WriteContent(keyword.Value);
                         }
                     }

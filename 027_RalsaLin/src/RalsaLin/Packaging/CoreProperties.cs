@@ -363,6 +363,7 @@ namespace RalsaLin.Packaging
                 using (var keywordsNode = writer.WriteElement("keywords", "http://schemas.openxmlformats.org/package/2006/metadata/core-properties"))
                 {
                     writer.WriteXmlLang(keywords.Lang);
+                    bool plainKeywordWritten = false;
                     foreach (var keyword in keywords)
                     {
                         if (keyword.Value != null)
@@ -377,9 +378,15 @@ namespace RalsaLin.Packaging
                                     writer.WriteXmlLang(keyword.Lang);
                                     writer.WriteContent(keyword.Value);
                                 }
+                                plainKeywordWritten = false;
                             }
                             else
+                            {
+                                if (plainKeywordWritten)
+                                    writer.WriteContent(";");
+                                plainKeywordWritten = true;
                                 writer.WriteContent(keyword.Value);
+                            }
                         }
                     }
                 }
