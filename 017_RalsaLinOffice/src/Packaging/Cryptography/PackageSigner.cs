@@ -277,7 +277,7 @@ namespace RalsaLin.Office.Packaging.Cryptography
                 writer.WriteStartElement("Value", PackageInfo.DigitalSignature.NamespaceUri);
                 // The time is printed with a literal 'Z' and no conversion, so the caller must
                 // supply it already in UTC.
-                writer.WriteString(signatureTime.ToString("yyyy-MM-dd'T'HH:mm:ss'Z'"));
+                writer.WriteString(signatureTime.ToString("yyyy-MM-dd'T'HH:mm:ss'Z'", System.Globalization.CultureInfo.InvariantCulture));
                 writer.WriteEndElement();
                 writer.WriteEndElement();
             }

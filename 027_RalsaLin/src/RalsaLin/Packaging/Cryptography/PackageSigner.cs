@@ -44,7 +44,7 @@ namespace RalsaLin.Packaging.Cryptography
                 writer.WriteString("YYYY-MM-DDThh:mm:ssTZD");
                 writer.WriteEndElement();
                 writer.WriteStartElement("Value", PackageInfo.DigitalSignature.NamespaceUri);
-                writer.WriteString(signatureTime.ToString("yyyy-MM-dd'T'HH:mm:ss'Z'"));
+                writer.WriteString(signatureTime.ToString("yyyy-MM-dd'T'HH:mm:ss'Z'", System.Globalization.CultureInfo.InvariantCulture));
                 writer.WriteEndElement();
                 writer.WriteEndElement();
             }
