@@ -108,6 +108,7 @@ namespace RalsaLin.Office.Pagination
 				// scaleFactor must be positive. For example, 0.25 draws the page four times larger
 				// before it is rasterized.
 				Double scaleUpFactor = 1.0 / scaleFactor;
+				context.PushTransform(new TranslateTransform(-bounds.Left * scaleUpFactor, -bounds.Top * scaleUpFactor));
 				context.PushTransform(new ScaleTransform(scaleUpFactor, scaleUpFactor));
 				context.DrawDrawing(drawingGroup);
 			}

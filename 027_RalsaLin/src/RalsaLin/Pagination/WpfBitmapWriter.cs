@@ -93,6 +93,7 @@ namespace RalsaLin.Pagination
             using (DrawingContext drawingContext = visual.RenderOpen())
             {
                 double scaleDownFactor = 1.0 / scaleFactor;
+                drawingContext.PushTransform(new TranslateTransform(-contentBounds.Left * scaleDownFactor, -contentBounds.Top * scaleDownFactor));
                 drawingContext.PushTransform(new ScaleTransform(scaleDownFactor, scaleDownFactor));
                 drawingContext.DrawDrawing(drawing);
             }
