@@ -404,7 +404,7 @@ namespace RalsaLin.Office.Pdf.Annotations
             var document = Document;
             // Both documents may be null; in that case they compare equal and the mapping step is
             // skipped.
-            if (document != source.Document)
+            if (document != null && document != source.Document)
             {
                 if (source.Source.IsValueOfIndirect)
                     document.cloneContext.Set(source.Source, Source);

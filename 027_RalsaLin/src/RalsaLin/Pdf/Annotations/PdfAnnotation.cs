@@ -310,7 +310,7 @@ namespace RalsaLin.Pdf.Annotations
         internal virtual void CloneMembers(PdfAnnotation source)
         {
             var document = this.Document;
-            if (document != source.Document && source.Source.IsValueOfIndirect)
+            if (document != null && document != source.Document && source.Source.IsValueOfIndirect)
                 document.cloneContext.Set(source.Source, this.Source);
 
             this.Flags = source.Flags;
