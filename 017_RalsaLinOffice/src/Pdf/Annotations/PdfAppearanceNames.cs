@@ -205,7 +205,7 @@ namespace RalsaLin.Office.Pdf.Annotations
             {
                 // Returns null for triggers that have no distinct appearance of their own, such as
                 // the default Unknown entry.
-                return triggerInfos[(int)trigger]?.GetAppearance(document, color, cacheAppearance);
+                return triggerInfos?[(int)trigger]?.GetAppearance(document, color, cacheAppearance);
             }
 
             private sealed class AppearanceTriggerInfo
@@ -225,7 +225,7 @@ namespace RalsaLin.Office.Pdf.Annotations
                     ColorRgb colorRgb = new ColorRgb();
                     // Only colours that reduce to DeviceRGB bytes count. Any other colour is
                     // treated as no colour and the template's own colouring is kept.
-                    bool hasColor = color != null && ColorRgb.TryCreate(color.Value, out colorRgb);
+                    bool hasColor = color != null && GetTemplateAppearance() != null && templateHasColor && ColorRgb.TryCreate(color.Value, out colorRgb);
                     PdfForm appearance;
                     if (cacheAppearance)
                     {

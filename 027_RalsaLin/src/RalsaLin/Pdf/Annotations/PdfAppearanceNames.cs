@@ -205,11 +205,10 @@ namespace RalsaLin.Pdf.Annotations {
             }
 
             /// <summary>
-            /// Throws IndexOutOfRangeException when used on the default Unknown entry, whose
-            /// triggerInfos array is null.
+            /// Returns null for the default Unknown entry, whose triggerInfos array is null.
             /// </summary>
             public PdfForm GetAppearance(PdfDocument document, PdfColor? color, PdfAppearanceTrigger trigger, bool cacheAppearance) {
-                AppearanceTriggerInfo triggerInfo = this.triggerInfos[(int)trigger];
+                AppearanceTriggerInfo triggerInfo = this.triggerInfos?[(int)trigger];
                 return (triggerInfo != null) ? triggerInfo.GetAppearance(document, color, cacheAppearance) : null;
             }
 
@@ -231,7 +230,7 @@ namespace RalsaLin.Pdf.Annotations {
                     ColorRgb colorRgb = new ColorRgb();
                     // Only colours that convert to device RGB count; any other colour is treated
                     // as if none were given and the template colour is kept.
-                    bool hasColor = color != null && ColorRgb.TryCreate((PdfColor)color, out colorRgb);
+                    bool hasColor = color != null && GetTemplateAppearance() != null && templateHasColor && ColorRgb.TryCreate((PdfColor)color, out colorRgb);
                     PdfForm appearance;
                     // With caching on, each document keeps one appearance per key and colour in
                     // its Appearances name tree, so repeated calls share one form.
