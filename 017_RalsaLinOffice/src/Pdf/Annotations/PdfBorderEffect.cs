@@ -12,7 +12,7 @@ namespace RalsaLin.Office.Pdf.Annotations
 		}
 
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)] private static readonly PdfDictionaryEntryInfo SEntryInfo = new PdfDictionaryEntryInfo("S", PdfValueTypes.Name, 395, PdfVersion.PDF_1_0, PdfValueOptions.Optional);
-		[DebuggerBrowsable(DebuggerBrowsableState.Never)] private static readonly PdfDictionaryEntryInfo IEntryInfo = new PdfDictionaryEntryInfo("I", PdfValueTypes.Name, 395, PdfVersion.PDF_1_0, PdfValueOptions.Optional);
+		[DebuggerBrowsable(DebuggerBrowsableState.Never)] private static readonly PdfDictionaryEntryInfo IEntryInfo = new PdfDictionaryEntryInfo("I", PdfValueTypes.Number, 395, PdfVersion.PDF_1_0, PdfValueOptions.Optional);
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)] private static readonly PdfName SName = PdfName.Intern("S");
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)] private static readonly PdfName CName = PdfName.Intern("C");
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)] private readonly PdfDictionary dictionary;

@@ -10,7 +10,7 @@ internal sealed class PdfBorderEffect: PdfObject {
     [DebuggerBrowsable(DebuggerBrowsableState.Never)]
     private static readonly PdfDictionaryEntryInfo
         SEntryInfo = new("S", PdfValueTypes.Name, PdfDictionarySubtype.Annotation, PdfVersion.PDF_1_0),
-        IEntryInfo = new("I", PdfValueTypes.Name, PdfDictionarySubtype.Annotation, PdfVersion.PDF_1_0);
+        IEntryInfo = new("I", PdfValueTypes.Number, PdfDictionarySubtype.Annotation, PdfVersion.PDF_1_0);
 
     [DebuggerBrowsable(DebuggerBrowsableState.Never)]
     private static readonly PdfName SName = PdfName.Intern("S"), CName = PdfName.Intern("C");
