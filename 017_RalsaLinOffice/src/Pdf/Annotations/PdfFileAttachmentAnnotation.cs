@@ -122,8 +122,8 @@ namespace RalsaLin.Office.Pdf.Annotations
             // otherwise only the plain path string is copied.
             if (source.File is { } file)
                 this.File = file.GetOrClone(this.Document);
-            else
-                this.FilePath = source.FilePath;
+            else if (source.FilePath is { Length: > 0 } path)
+                this.FilePath = path;
             // Copies the raw entry so an absent Name stays absent.
             this.dictionary[NameEntryInfo] = source.dictionary[NameEntryInfo];
         }

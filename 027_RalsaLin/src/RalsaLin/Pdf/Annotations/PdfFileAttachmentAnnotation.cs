@@ -133,7 +133,7 @@ internal sealed class PdfFileAttachmentAnnotation : PdfMarkupAnnotation
         var file = source.File;
         if (file is not null)
             File = file.GetOrClone<PdfFileSpecification>(Document!);
-        else
+        else if (!string.IsNullOrEmpty(source.FilePath))
             FilePath = source.FilePath;
         // Copied as the raw entry, so an absent Name stays absent in the clone.
         dictionary[NameEntryInfo] = source.dictionary[NameEntryInfo];
