@@ -56,6 +56,7 @@ namespace RalsaLin.Office.Pdf.Annotations
 			if (ShouldScale(objSize, availableSize, scaleCondition))
 			{
 				IsScaled = true;
+				overflows = false;
 
 				// Example: 200 by 100 content in a 100 by 100 area gives scaleX 0.5 and scaleY 1;
 				// proportional scaling uses 0.5 for both.
@@ -68,6 +69,8 @@ namespace RalsaLin.Office.Pdf.Annotations
 			{
 				// Only unscaled content can overflow, because scaled content fits the area by
 				// construction.
+				IsScaled = false;
+				scaleX = scaleY = 1;
 				overflows = objSize.Width > availableSize.Width || objSize.Height > availableSize.Height;
 			}
 

@@ -64,6 +64,7 @@ internal sealed class PdfFormattedContentObject {
         // ShouldScale rejects zero sizes first, so the divisions below never divide by zero.
         if(ShouldScale(objSize, availableSize, scaleCondition)) {
             IsScaled = true;
+            overflows = false;
             scaleX = availableSize.Width / objSize.Width;
             scaleY = availableSize.Height / objSize.Height;
             if(scaleProportional) {
@@ -74,6 +75,8 @@ internal sealed class PdfFormattedContentObject {
         } else {
             // Overflow is only tracked when not scaling, because scaled content is sized to the
             // available space.
+            IsScaled = false;
+            scaleX = scaleY = 1;
             overflows = objSize.Width > availableSize.Width || objSize.Height > availableSize.Height;
         }
 
