@@ -345,7 +345,7 @@ PdfInvalidContentOperationAction.ReportInvalid);
 						result = true;
 					if (this.SetStrokeAlpha(this.formatData.Fill.Alpha, true))
 						result = true;
-					if (this.SetStrokeWidth(0.02 * this.formatData.Text.Size, true))
+					if (this.SetStrokeWidth(0.02 * size, true))
 						result = true;
 				}
 				else if (SetTextRenderingMode(this.formatData.Text.RenderingMode.Set(

@@ -111,7 +111,7 @@ namespace RalsaLin.Pdf.Annotations
                         changed = true;
                     if (PdfFormatHelper.SetStrokeAlpha(this, formatData.Fill.Alpha, true))
                         changed = true;
-                    if (PdfFormatHelper.SetStrokeWidth(this, 0.02 * formatData.Text.Size, true))
+                    if (PdfFormatHelper.SetStrokeWidth(this, 0.02 * size, true))
                         changed = true;
                 }
                 else
