@@ -43,8 +43,8 @@ namespace RalsaLin.Office.Pdf.Content.Colors
             get
             {
                 var count = ColorantCount;
-                // Cached defaults exist for counts 1, 3 and 4; counts 0 and 2 hit null entries and
-                // return null, counts of 5 or more build a fresh all-unit array.
+                // Cached defaults exist for counts 1 to 4; count 0 hits a null entry and
+                // returns null, counts of 5 or more build a fresh all-unit array.
                 if (count < defaulRanges.Length)
                     return defaulRanges[count];
 
@@ -60,7 +60,7 @@ namespace RalsaLin.Office.Pdf.Content.Colors
         private static readonly DoubleInterval[][] defaulRanges = {
             null,
             new[] {DoubleInterval.Unit},
-            null,
+            new[] { DoubleInterval.Unit, DoubleInterval.Unit },
             new[] { DoubleInterval.Unit, DoubleInterval.Unit, DoubleInterval.Unit },
             new[] { DoubleInterval.Unit, DoubleInterval.Unit, DoubleInterval.Unit, DoubleInterval.Unit } };
 

@@ -39,7 +39,7 @@ namespace RalsaLin.Pdf.Content.Colors
         private protected static readonly PdfArrayItemInfo DictionaryItemInfo = new PdfArrayItemInfo(PdfValueTypes.Dictionary, 152, PdfValueOptions.Required);
 
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-        private static readonly DoubleInterval[][] defaulRanges = { null, new[] { DoubleInterval.Unit }, null, new[] { DoubleInterval.Unit, DoubleInterval.Unit, DoubleInterval.Unit }, new[] { DoubleInterval.Unit, DoubleInterval.Unit, DoubleInterval.Unit, DoubleInterval.Unit } };
+        private static readonly DoubleInterval[][] defaulRanges = { null, new[] { DoubleInterval.Unit }, new[] { DoubleInterval.Unit, DoubleInterval.Unit }, new[] { DoubleInterval.Unit, DoubleInterval.Unit, DoubleInterval.Unit }, new[] { DoubleInterval.Unit, DoubleInterval.Unit, DoubleInterval.Unit, DoubleInterval.Unit } };
 
 
         // ----- public properties -----
