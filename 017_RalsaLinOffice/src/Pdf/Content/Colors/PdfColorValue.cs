@@ -417,9 +417,9 @@ namespace RalsaLin.Office.Pdf.Content.Colors
 
     public override void AddHashCodes(ref HashCode hashCode) {
       for (int i = 0; i < colorantCount; i++) {
-        // Hashes with double.GetHashCode, not the comparer. An initial value that equals an
-        // ordinary value under PdfDoubleComparer may therefore hash differently.
-        hashCode.Add(this.value.GetHashCode());
+        // Hashes through PdfDoubleComparer, so an initial value that equals an ordinary value
+        // under PdfDoubleComparer hashes the same.
+        hashCode.Add(PdfDoubleComparer.Default.GetHashCode(this.value));
       }
     }
   }

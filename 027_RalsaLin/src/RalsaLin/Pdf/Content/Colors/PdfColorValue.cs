@@ -619,9 +619,8 @@ namespace RalsaLin.Pdf.Content.Colors
         {
             for (int i = 0; i < colorantCount; i++)
             {
-                // This hashes value.GetHashCode() instead of going through PdfDoubleComparer, so
-                // it differs from the base class hashing.
-                hashCode.Add(value.GetHashCode());
+                // This hashes through PdfDoubleComparer, like the base class hashing.
+                hashCode.Add(PdfDoubleComparer.Default.GetHashCode(value));
             }
         }
 
