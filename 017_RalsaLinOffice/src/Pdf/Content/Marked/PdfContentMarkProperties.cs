@@ -341,9 +341,9 @@ namespace RalsaLin.Office.Pdf.Content.Marked
 
             if (VerifyOrSetOrClone(source, document, true, out replacement))
             {
-                // The replacement is cast to a dictionary. An array source that reaches this point
-                // would fail the cast.
-                return FromDictionaryOrArray((PdfDictionary)replacement);
+                // The replacement is cast to a collection, so both dictionary and array sources
+                // get a wrapper.
+                return FromDictionaryOrArray((PdfBasicCollection)replacement);
             }
 
             return this;

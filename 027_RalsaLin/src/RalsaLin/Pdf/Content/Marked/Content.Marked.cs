@@ -192,7 +192,7 @@ namespace RalsaLin.Pdf.Content.Marked
 			}
 
 			if (VerifyOrSetOrClone(source, document, true, out PdfBasicContainer fence))
-				return FromDictionaryOrArray((PdfDictionary)fence);
+				return FromDictionaryOrArray((PdfBasicCollection)fence);
 
 			return this;
 		}
