@@ -1111,6 +1111,7 @@ namespace RalsaLin.Office.Pdf.Content
 				var action = GetType3FontOperationAction();
 				if ((action == PdfContentOperationAction.Execute))
 				{
+					state = PdfContentContextState.PageDescriptionLevel;
 					// When colour operators are allowed, d0 is executed as given.
 					if (allowColorOperators)
 					{
@@ -1150,6 +1151,7 @@ namespace RalsaLin.Office.Pdf.Content
 				var action = GetType3FontOperationAction();
 				if ((action == RalsaLin.Office.Pdf.Content.PdfContentOperationAction.Execute))
 				{
+					state = PdfContentContextState.PageDescriptionLevel;
 					// d1 is executed only when colour operators are not allowed, which is the
 					// mirror image of d0.
 					if (!allowColorOperators)
@@ -2122,8 +2124,7 @@ namespace RalsaLin.Office.Pdf.Content
 				switch (state)
 				{
 				// Inside a Type3 glyph header, any other operator first forces out the stored
-				// d0/d1 header operation. That operation is expected to leave the header state;
-				// otherwise this is repeated for each operator.
+				// d0/d1 header operation, which leaves the header state.
 				case RalsaLin.Office.Pdf.Content.PdfContentContextState.Type3FontHeader:
 					if ((invalidOperationAction == PdfInvalidContentOperationAction.IgnoreInvalid))
 					{

@@ -989,6 +989,7 @@ namespace RalsaLin.Pdf.Content
             switch (GetType3FontOperationAction())
             {
                 case PdfContentOperationAction.Execute:
+                    state = PdfContentContextState.PageDescriptionLevel;
                     if (allowColorOperators)
                     {
                         context.d0(wx, wy);
@@ -1024,6 +1025,7 @@ namespace RalsaLin.Pdf.Content
             switch (GetType3FontOperationAction())
             {
                 case PdfContentOperationAction.Execute:
+                    state = PdfContentContextState.PageDescriptionLevel;
                     // This condition is the reverse of d0's. d1 is the header allowed when colour
                     // is banned, so when colour is allowed, only a supplied d0 replaces it.
                     if (!allowColorOperators)
