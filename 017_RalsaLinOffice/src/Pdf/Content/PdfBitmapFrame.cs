@@ -349,7 +349,7 @@ namespace RalsaLin.Office.Pdf.Content
                 image.TryGetDpi(out dpiX, out dpiY);
                 intent = image.Intent;
                 var maskBitsPerComponent = (softMask == null ? (explicitMask == null && colorKeyMask == null ? 0 : 8) : softMask.BitsPerComponent.Value);
-                var colorCount = (colorSpace?.MaxColorantCount ?? 4) + (maskBitsPerComponent > 0 ? 1 : 0);
+                var colorCount = (colorSpace?.MaxColorantCount ?? 4) + (maskBitsPerComponent > 0 || softMaskInData != 0 ? 1 : 0);
                 var bytesPerComponent = (Math.Max(bitsPerComponent, maskBitsPerComponent) + 7) / 8;
                 var maskSize = checked(bytesPerComponent * maskWidth * maskHeight);
                 maskOffset = checked(colorCount * maskSize);

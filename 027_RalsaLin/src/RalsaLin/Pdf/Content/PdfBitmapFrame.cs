@@ -376,7 +376,7 @@ namespace RalsaLin.Pdf.Content
 
                 int maskBitsPerComponent = softMask?.BitsPerComponent ?? ((explicitMask != null || colorKeyMask != null) ? 8 : 0);
 
-                int planeCount = (colorSpace?.MaxColorantCount ?? 4) + (maskBitsPerComponent > 0 ? 1 : 0);
+                int planeCount = (colorSpace?.MaxColorantCount ?? 4) + (maskBitsPerComponent > 0 || softMaskInData != 0 ? 1 : 0);
                 int maxBitsPerComponentByte = (Math.Max(bitsPerComponent, maskBitsPerComponent) + 7) / 8;
 
                 maskOffset = checked(planeCount * maxBitsPerComponentByte * maskPixelCount);
