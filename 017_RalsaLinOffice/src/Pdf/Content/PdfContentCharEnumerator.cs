@@ -130,6 +130,7 @@ namespace RalsaLin.Office.Pdf.Content
         // For an array, this skips leading numbers until the first string; any numbers skipped are
         // held in Current.PositionAdjustment.
         MoveNextCodes();
+        displacementAndPositionAdjustmentSum -= Current.PositionAdjustment;
       }
     }
 
@@ -167,7 +168,7 @@ namespace RalsaLin.Office.Pdf.Content
     public bool CurrentUnicodeStartsWithSpace => calculateUnicode && Current.UnicodeLength > 0 && PdfLogicalOrderTextExtractor.IsSpace(unicodeBuilder[unicodeBuilder.Length - Current.UnicodeLength]);
 
     /// <summary>
-    /// Moves to the next string in the array and sums every number met on the way into
+    /// Moves to the next non-empty string in the array and sums every number met on the way into
     /// PositionAdjustment. If no string remains, codes is left empty.
     /// </summary>
     private void MoveNextCodes()
@@ -182,9 +183,10 @@ namespace RalsaLin.Office.Pdf.Content
         {
           codes = ((PdfString)value).Value;
           codesArrayOffset = codes.Offset;
-          return;
+          // An empty string is passed over, so the numbers around it add up.
+          if (codesArrayOffset < codes.NextOffset) return;
         }
-        Current.PositionAdjustment += ((PdfNumber)value).Value;
+        else Current.PositionAdjustment += ((PdfNumber)value).Value;
       }
     }
 
@@ -348,15 +350,15 @@ namespace RalsaLin.Office.Pdf.Content
     public bool MoveNext()
     {
       if (codesArrayOffset < codes.NextOffset) return MoveNextCode();
-      if (array != null && arrayIndex < array.Count)
+      while (array != null && arrayIndex < array.Count)
       {
         MoveNextCodes();
         // A TJ number moves the next glyph back along the line, so it is subtracted from the
         // advance sum.
         displacementAndPositionAdjustmentSum -= Current.PositionAdjustment;
-        // The array may end with numbers only, and a string may be empty; either way enumeration
-        // stops without producing a glyph.
-        return codesArrayOffset < codes.NextOffset && MoveNextCode();
+        // The array may end with numbers only, and then enumeration stops without producing a
+        // glyph; an empty string is skipped.
+        if (codesArrayOffset < codes.NextOffset) return MoveNextCode();
       }
       return false;
     }
@@ -379,6 +381,7 @@ namespace RalsaLin.Office.Pdf.Content
       {
         arrayIndex = 0;
         MoveNextCodes();
+        displacementAndPositionAdjustmentSum -= Current.PositionAdjustment;
       }
       else
       {

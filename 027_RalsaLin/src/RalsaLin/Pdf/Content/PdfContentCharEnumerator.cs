@@ -126,6 +126,7 @@ namespace RalsaLin.Pdf.Content
 				// For an array, leading numbers before the first string are folded into the first
 				// position adjustment.
 				this.MoveNextCodes();
+				this.displacementAndPositionAdjustmentSum -= this.Current.PositionAdjustment;
 			}
 		}
 
@@ -202,7 +203,9 @@ namespace RalsaLin.Pdf.Content
 				{
 					this.codes = ((PdfString)obj).Value;
 					this.codesArrayOffset = this.codes.Offset;
-					break;
+					// An empty string is passed over, so the numbers around it add up.
+					if (this.codesArrayOffset < this.codes.NextOffset)
+						break;
 				}
 				else
 				{
@@ -393,20 +396,17 @@ namespace RalsaLin.Pdf.Content
 			if (this.codesArrayOffset < this.codes.NextOffset)
 				return this.MoveNextCode();
 
-			if (this.array != null && this.arrayIndex < this.array.Count)
+			while (this.array != null && this.arrayIndex < this.array.Count)
 			{
 				this.MoveNextCodes();
 				// TJ numbers move the position opposite to glyph advance, so they are subtracted
 				// from the running sum.
 				this.displacementAndPositionAdjustmentSum -= this.Current.PositionAdjustment;
-				// An empty string, or an array ending with numbers, yields false here even though
-				// array items may remain.
-				return this.codesArrayOffset < this.codes.NextOffset && this.MoveNextCode();
+				// An array ending with numbers yields false; an empty string is skipped.
+				if (this.codesArrayOffset < this.codes.NextOffset)
+					return this.MoveNextCode();
 			}
-			else
-			{
-				return false;
-			}
+			return false;
 		}
 
 		public void Reset()
@@ -433,6 +433,7 @@ namespace RalsaLin.Pdf.Content
 			{
 				this.arrayIndex = 0;
 				this.MoveNextCodes();
+				this.displacementAndPositionAdjustmentSum -= this.Current.PositionAdjustment;
 			}
 		}
 
