@@ -78,11 +78,10 @@ namespace RalsaLin.Office.Pdf.Content
               else
               {
                 yield return new PdfContentElementGroup(currentStart, text.Previous);
-                currentStart = text;
-                textInterpreter.Reset(ref currentStart.textTransform);
+                currentStart = null;
               }
             }
-            else
+            if (currentStart == null)
             {
               var textData = text.formatData.Text;
               var font = textData.Font;

@@ -98,11 +98,10 @@ namespace RalsaLin.Pdf.Content
                             else
                             {
                                 yield return new PdfContentElementGroup(current, text.Previous);
-                                current = text;
-                                textInterpreter.Reset(ref current.textTransform);
+                                current = null;
                             }
                         }
-                        else
+                        if (current == null)
                         {
                             var formatData = text.formatData.Text;
 
