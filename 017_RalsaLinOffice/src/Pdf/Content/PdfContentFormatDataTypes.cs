@@ -339,7 +339,7 @@ namespace RalsaLin.Office.Pdf.Content {
 		/// </summary>
 		double GetDisplacementFactor(double size) {
 			if(double.IsNaN(size)) return double.NaN;
-			return font.IsVerticalWritingMode ? size * 0.001 : (size * 0.001) * horizontalScaling;
+			return font != null && font.IsVerticalWritingMode ? size * 0.001 : (size * 0.001) * horizontalScaling;
 		}
 		public double DisplacementFactor => GetDisplacementFactor(size);
 		double GetSpaceDisplacement(double size) {

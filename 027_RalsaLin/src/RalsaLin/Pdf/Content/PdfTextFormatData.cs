@@ -170,7 +170,7 @@ internal sealed class PdfTextFormatData : PdfFormatData<PdfTextFormatData>
     /// </summary>
     private double GetDisplacementFactor(double size) => double.IsNaN(size) ?
         double.NaN :
-        (font.IsVerticalWritingMode ?
+        (font != null && font.IsVerticalWritingMode ?
             size * 0.001 :
             size * 0.001 * horizontalScaling);
 
