@@ -226,8 +226,14 @@ namespace RalsaLin.Office.Pdf.Content
             // 0..Count is rejected.
             if (zIndex < 0 || zIndex > this.Elements.Count)
                 throw new ArgumentOutOfRangeException(nameof(zIndex), Messages.ArgumentOutOfRange(0, "PdfContentGroup.Elements.Count (" + this.Elements.Count + ")"));
-            // The index is turned into the element the text should follow.
-            PdfContentElement previousElement = zIndex == this.Elements.Count ? this.Elements.Last : zIndex == 0 ? this.Elements.First : this.Elements[zIndex - 1];
+            // The index is turned into the element the text should follow. Before the first
+            // element there is none, so the text goes into a new group placed in front of it.
+            if (zIndex == 0 && this.Elements.Count > 0)
+            {
+                this.Elements.AddGroup(this.Elements.First).DrawText(formattedText, transform, (PdfContentElement)null);
+                return;
+            }
+            PdfContentElement previousElement = zIndex == this.Elements.Count ? this.Elements.Last : this.Elements[zIndex - 1];
             this.DrawText(formattedText, transform, previousElement);
         }
         internal void DrawText(PdfFormattedText formattedText, PdfMatrix transform, PdfContentElement previousElement)

@@ -556,9 +556,13 @@ namespace RalsaLin.Pdf.Content
 			// Valid positions run from 0 to Count inclusive. Count means after the last element.
 			if (zIndex < 0 || zIndex > Elements.Count)
 				throw new ArgumentOutOfRangeException("zIndex", Messages.ArgumentOutOfRange(0, "PdfContentGroup.Elements.Count (" + Elements.Count.ToString() + ")"));
-			// The position is turned into the element to insert after. Count maps to Last, 0 maps
-			// to First, and anything else maps to the element just before that index.
-			DrawText(formattedText, transform, zIndex == Elements.Count ? Elements.Last : (zIndex == 0 ? Elements.First : Elements[zIndex - 1]));
+			// The position is turned into the element to insert after. Count maps to Last, and
+			// anything else maps to the element just before that index. Before the first element
+			// there is none, so the text goes into a new group placed in front of it.
+			if (zIndex == 0 && Elements.Count > 0)
+				Elements.AddGroup(Elements.First).DrawText(formattedText, transform, (PdfContentElement)null);
+			else
+				DrawText(formattedText, transform, zIndex == Elements.Count ? Elements.Last : Elements[zIndex - 1]);
 		}
 		internal void DrawText(PdfFormattedText formattedText, PdfMatrix transform, PdfContentElement previousElement)
 		{
