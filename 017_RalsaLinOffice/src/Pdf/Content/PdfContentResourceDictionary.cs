@@ -159,7 +159,11 @@ namespace RalsaLin.Office.Pdf.Content
         private protected sealed override bool RemoveElementItem(T item)
         {
             var key = this.GetKeyForItem(item);
-            if (key != null) this.Dictionary.Remove(key);
+            if (key != null)
+            {
+                this.Dictionary.Remove(key);
+                if (ReferenceEquals(item.ResourceKey.Container, this)) item.ResourceKey = default;
+            }
             // Runs even when nothing was removed, so an already empty sub-dictionary is also
             // cleared.
             if (this.ItemCount == 0) this.dictionaryProvider.Dictionary = null;

@@ -155,7 +155,11 @@ namespace RalsaLin.Pdf.Content
         {
             var key = GetKeyForItem(item);
             if (key != null)
+            {
                 Dictionary.Remove(key);
+                if (item.ResourceKey.Container == this)
+                    item.ResourceKey = default;
+            }
             if (ItemCount == 0)
                 dictionaryProvider.Dictionary = null;
             return key != null;
