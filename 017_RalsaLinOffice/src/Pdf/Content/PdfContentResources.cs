@@ -149,7 +149,7 @@ namespace RalsaLin.Office.Pdf.Content
             {
                 // Only dictionary-valued categories are merged, so array entries such as /ProcSet
                 // are left out.
-                if (!(resource.Value is PdfDictionary sourceDictionary)) continue;
+                if (!(resource.Value.Direct is PdfDictionary sourceDictionary)) continue;
                 PdfDictionary target;
                 if (values.TryGetValue(resource.Key, out var value)) target = value.Direct as PdfDictionary;
                 else values.Add(resource.Key, target = PdfDictionary.Create(sourceDictionary.Count));

@@ -175,7 +175,7 @@ namespace RalsaLin.Pdf.Content
             {
                 // Category entries that are not dictionaries, such as the ProcSet array, are
                 // skipped.
-                if (categoryEntry.Value is PdfDictionary sourceCategoryDictionaryBasic)
+                if (categoryEntry.Value.Direct is PdfDictionary sourceCategoryDictionaryBasic)
                 {
                     PdfDictionary categoryDictionary;
                     // An existing category entry that does not resolve to a dictionary leaves
