@@ -25,13 +25,15 @@ namespace RalsaLin.Office.Pdf.Content
         public PdfBasicObject? BlendMode
         {
             get => this.provider.DeviceIndependentBlendMode;
-            set => this.provider.DeviceIndependentBlendMode = value.CloneIfNeeded(this.provider);
+            set => this.provider.DeviceIndependentBlendMode =
+                (value ?? throw new ArgumentNullException(nameof(value))).CloneIfNeeded(this.provider);
         }
 
         public PdfBasicObject? SoftMask
         {
             get => this.provider.DeviceIndependentSoftMask;
-            set => this.provider.DeviceIndependentSoftMask = value.CloneIfNeeded(this.provider);
+            set => this.provider.DeviceIndependentSoftMask =
+                (value ?? throw new ArgumentNullException(nameof(value))).CloneIfNeeded(this.provider);
         }
 
         public bool AlphaSource
