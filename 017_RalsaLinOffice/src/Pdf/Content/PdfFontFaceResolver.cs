@@ -16,7 +16,7 @@ namespace RalsaLin.Office.Pdf.Content
             {
                 return result;
             }
-            if ((familyName == null) || !weight.HasValue || !stretch.HasValue)
+            if ((familyName == null) || !style.HasValue || !weight.HasValue || !stretch.HasValue)
             {
                 // A trailing "-Reg" or "-Regular" is dropped and a space put before each capital
                 // that follows a lowercase letter, "MT" or "FB": "ArialBoldMT-Regular" becomes

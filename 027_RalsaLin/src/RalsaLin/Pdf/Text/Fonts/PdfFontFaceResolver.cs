@@ -23,9 +23,8 @@ namespace RalsaLin.Pdf.Text.Fonts
             if (systemFontFace is not null)
                 return systemFontFace;
 
-            // Name parsing runs only when family, weight or stretch is missing; a missing style
-            // alone does not trigger it and falls back to the default.
-            if (familyName is null || weight is null || stretch is null)
+            // Name parsing runs when family, style, weight or stretch is missing.
+            if (familyName is null || style is null || weight is null || stretch is null)
             {
                 // Strips a trailing "-Reg" or "-Regular", then puts a space before each capital
                 // that follows a lowercase letter, "MT" or "FB"; for example "ArialMTBold" becomes
