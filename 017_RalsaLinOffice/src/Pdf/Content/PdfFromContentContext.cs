@@ -399,6 +399,12 @@ namespace RalsaLin.Office.Pdf.Content
                         // text space, so it only moves the text matrix and adds no text. The sign
                         // is flipped because a positive number moves the next glyph back. For
                         // example, 250 at size 12 gives -250 * 12 * 0.001 = -3.
+                        if (!isTextTransformSet)
+                        {
+                            PdfTextContent lastText = elements.LastText;
+                            lastText.encodedText.AppendDisplacement(ref textTransform, lastText.formatData.Text);
+                        }
+
                         double delta = -((PdfNumber)array[0]).Value * format.Size * 0.001;
 
                         if (format.Font.IsVerticalWritingMode) textTransform.TranslateVertical(delta);

@@ -449,6 +449,12 @@ namespace RalsaLin.Pdf.Content
                     if (array.Count == 1)
                     {
                         var formatData = this.formatData.Text;
+                        // A pending run is first moved past, as AppendText does.
+                        if (!isTextTransformSet)
+                        {
+                            var lastText = elements.LastText;
+                            lastText.encodedText.AppendDisplacement(ref textTransform, lastText.formatData.Text);
+                        }
                         var i = (-((PdfNumber)array[0]).Value * formatData.Size * 0.001);
                         if (formatData.Font.IsVerticalWritingMode)
                         {
@@ -461,7 +467,7 @@ namespace RalsaLin.Pdf.Content
                         }
 
                         // Marks the matrix as explicitly positioned so the next text element keeps
-                        // this shifted position instead of being placed after the previous run.
+                        // this shifted position, which already lies after the previous run.
                         isTextTransformSet = true;
                     }
                     else
