@@ -456,7 +456,8 @@ internal static class PdfImageSaver
                             JpegMarkerSegment marker = markerEnumerator.Current;
                             if (marker.Code == JpegMarkerCode.APP0 || marker.Code == JpegMarkerCode.APP1)
                             {
-                                CopyStreamUntilSegment(imageStream, stream, ref streamOffset, marker.Offset);
+                                CopyStreamUntilSegment(imageStream, stream, ref streamOffset,
+                                    marker.Offset + marker.Length + 2);
                             }
                             else if (marker.Code == JpegMarkerCode.APP2)
                             {
@@ -475,17 +476,23 @@ internal static class PdfImageSaver
                         const string profileID = "ICC_PROFILE\0";
                         int profileOffset = 0;
                         int profileRemainingLength = colorProfile.Length;
+                        int profileSegmentMaxLength = ushort.MaxValue - profileID.Length - 4;
+                        int profileSegmentCount =
+                            (colorProfile.Length + profileSegmentMaxLength - 1) / profileSegmentMaxLength;
+                        int profileSegmentIndex = 0;
                         while (profileRemainingLength > 0)
                         {
                             stream.WriteByte(255);
                             stream.WriteByte(226);
-                            // Each APP2 holds at most 65535 minus the 2-byte length and the
-                            // 12-byte ID, so 65521 profile bytes; a 100000-byte profile takes two
-                            // segments.
+                            // Each APP2 holds at most 65535 minus the 2-byte length, the 12-byte ID
+                            // and the 2 sequence bytes, so 65519 profile bytes; a 100000-byte
+                            // profile takes two segments.
                             int profileSegmentLength =
-                                Math.Min(profileRemainingLength, ushort.MaxValue - profileID.Length - 2);
-                            stream.WriteUInt16BE((ushort) (2 + profileID.Length + profileSegmentLength));
+                                Math.Min(profileRemainingLength, profileSegmentMaxLength);
+                            stream.WriteUInt16BE((ushort) (4 + profileID.Length + profileSegmentLength));
                             stream.WriteByteString(profileID);
+                            stream.WriteByte((byte) ++profileSegmentIndex);
+                            stream.WriteByte((byte) profileSegmentCount);
                             stream.Write(colorProfile, profileOffset, profileSegmentLength);
                             profileOffset += profileSegmentLength;
                             profileRemainingLength -= profileSegmentLength;

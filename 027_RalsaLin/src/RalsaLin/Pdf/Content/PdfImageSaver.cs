@@ -425,7 +425,7 @@ internal static class PdfImageSaver
                         {
                             case JpegMarkerCode.APP0:
                             case JpegMarkerCode.APP1:
-                                CopyStreamUntilSegment(dataStream, stream, ref currentOffset, segment.Offset);
+                                CopyStreamUntilSegment(dataStream, stream, ref currentOffset, segment.Offset + segment.Length + 2);
                                 break;
                             case JpegMarkerCode.APP2:
                                 if (dataStream.ReadByteString("ICC_PROFILE", true))
@@ -439,10 +439,12 @@ internal static class PdfImageSaver
 
                     const string tag = "ICC_PROFILE\0";
                     const int maxChunkLength = 65535;
-                    // A segment length field counts itself, so one chunk holds at most 65535 - 12
-                    // - 2 = 65521 profile bytes. Example: a 150000 byte profile is written as
-                    // 65521, 65521 and 18958 byte chunks.
-                    int maxDataLength = maxChunkLength - tag.Length - 2;
+                    // A segment length field counts itself, and each chunk carries a sequence number
+                    // and the chunk count, so one chunk holds at most 65535 - 12 - 2 - 2 = 65519
+                    // profile bytes. Example: a 150000 byte profile is written as 65519, 65519
+                    // and 18962 byte chunks.
+                    int maxDataLength = maxChunkLength - tag.Length - 4;
+                    int chunkCount = (colorProfile.Length + maxDataLength - 1) / maxDataLength, chunkNumber = 0;
 
                     int index = 0, length = colorProfile.Length;
                     // A zero-length profile writes no APP2 segment.
@@ -452,9 +454,12 @@ internal static class PdfImageSaver
                         stream.WriteByte(0xE2);
 
                         int dataLength = Math.Min(length, maxDataLength);
-                        // Length covers the 2 length bytes, the 12 byte tag and the chunk data.
-                        stream.WriteUInt16BE((ushort)(tag.Length + 2 + dataLength));
+                        // Length covers the 2 length bytes, the 12 byte tag, the 2 sequence bytes and
+                        // the chunk data.
+                        stream.WriteUInt16BE((ushort)(tag.Length + 4 + dataLength));
                         stream.WriteByteString(tag);
+                        stream.WriteByte((byte)++chunkNumber);
+                        stream.WriteByte((byte)chunkCount);
                         stream.Write(colorProfile, index, dataLength);
 
                         index += dataLength;
