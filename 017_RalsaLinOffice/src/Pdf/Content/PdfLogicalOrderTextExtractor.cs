@@ -20,7 +20,9 @@ namespace RalsaLin.Office.Pdf.Content
         private int reversedCharsLevel;
         private readonly Stack<PdfContentMark> markStack = new Stack<PdfContentMark>();
         private string actualText;
+        private PdfContentMark actualTextMark;
         private int tagSuspectOrderingStartIndex = -1;
+        private PdfContentMark tagSuspectOrderingMark;
         private double previousTextEndX;
         /// <summary>
         /// Starts at MaxValue so the first text's own space width sets the threshold used by
@@ -182,6 +184,7 @@ namespace RalsaLin.Office.Pdf.Content
                                         mark.Properties.ReplacementText is string actualText)
                                     {
                                         this.actualText = actualText;
+                                        this.actualTextMark = mark;
                                     }
                                     break;
                                 }
@@ -193,6 +196,7 @@ namespace RalsaLin.Office.Pdf.Content
                                         mark.Properties.TagSuspectOrdering)
                                     {
                                         this.tagSuspectOrderingStartIndex = this.sb.Length;
+                                        this.tagSuspectOrderingMark = mark;
                                     }
                                     break;
                                 }
@@ -215,7 +219,8 @@ namespace RalsaLin.Office.Pdf.Content
                                 case PdfContentMarkTagRole.Span:
                                     {
                                         var properties = mark.Properties;
-                                        if (properties.ReplacementText != null)
+                                        if (properties.ReplacementText != null &&
+                                            ReferenceEquals(mark, this.actualTextMark))
                                         {
                                             // The replacement text goes in at the span's end, in
                                             // place of the skipped glyphs, and follows the current
@@ -227,12 +232,14 @@ namespace RalsaLin.Office.Pdf.Content
                                                 this.sb.Reverse(this.sb.Length - actualTextLength, actualTextLength);
                                             }
                                             this.actualText = null;
+                                            this.actualTextMark = null;
                                         }
                                         break;
                                     }
                                 case PdfContentMarkTagRole.TagSuspect:
                                     {
-                                        if (mark.Properties.TagSuspectOrdering)
+                                        if (mark.Properties.TagSuspectOrdering &&
+                                            ReferenceEquals(mark, this.tagSuspectOrderingMark))
                                         {
                                             // The whole region captured since the start mark is
                                             // reversed as one block.
@@ -240,6 +247,7 @@ namespace RalsaLin.Office.Pdf.Content
                                                 this.tagSuspectOrderingStartIndex,
                                                 this.sb.Length - this.tagSuspectOrderingStartIndex);
                                             this.tagSuspectOrderingStartIndex = -1;
+                                            this.tagSuspectOrderingMark = null;
                                         }
                                         break;
                                     }

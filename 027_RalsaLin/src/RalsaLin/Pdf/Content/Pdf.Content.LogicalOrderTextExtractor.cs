@@ -13,7 +13,9 @@ internal sealed class PdfLogicalOrderTextExtractor
     private readonly System.Collections.Generic.Stack<PdfContentMark> markStack = new();
     private int reversedCharsLevel;
     private string? actualText;
+    private PdfContentMark? actualTextMark;
     private int tagSuspectOrderingStartIndex = -1;
+    private PdfContentMark? tagSuspectOrderingMark;
     private double previousTextEndX;
     private double previousTextSpaceDisplacement = double.MaxValue;
 
@@ -146,12 +148,12 @@ internal sealed class PdfLogicalOrderTextExtractor
                         // replacements are ignored while one is active.
                         if (this.actualText is null
                             && mark.Properties.ReplacementText is string replacementText)
-                        { this.actualText = replacementText; }
+                        { this.actualText = replacementText; this.actualTextMark = mark; }
                         break;
                     case RalsaLin.Pdf.Content.Marked.PdfContentMarkTagRole.TagSuspect:
                         if (this.tagSuspectOrderingStartIndex < 0
                             && mark.Properties.TagSuspectOrdering)
-                        { this.tagSuspectOrderingStartIndex = this.sb.Length; }
+                        { this.tagSuspectOrderingStartIndex = this.sb.Length; this.tagSuspectOrderingMark = mark; }
                         break;
                 }
                 break;
@@ -166,10 +168,9 @@ internal sealed class PdfLogicalOrderTextExtractor
                             this.reversedCharsLevel--;
                             break;
                         case RalsaLin.Pdf.Content.Marked.PdfContentMarkTagRole.Span:
-                            // This check reads the popped start mark. A nested span that has its
-                            // own replacement text also appends the outer actualText and clears
-                            // it, because only the outer value is stored.
-                            if (mark.Properties.ReplacementText is not null)
+                            // Only the span whose replacement text is stored appends it.
+                            if (mark.Properties.ReplacementText is not null
+                                && ReferenceEquals(mark, this.actualTextMark))
                             {
                                 this.sb.Append(this.actualText);
                                 // The replacement text follows the same odd/even reversal rule as
@@ -177,13 +178,16 @@ internal sealed class PdfLogicalOrderTextExtractor
                                 if ((this.reversedCharsLevel & 1) == 1)
                                 { this.sb.Reverse(this.sb.Length - this.actualText!.Length, this.actualText.Length); }
                                 this.actualText = null;
+                                this.actualTextMark = null;
                             }
                             break;
                         case RalsaLin.Pdf.Content.Marked.PdfContentMarkTagRole.TagSuspect:
-                            if (mark.Properties.TagSuspectOrdering)
+                            if (mark.Properties.TagSuspectOrdering
+                                && ReferenceEquals(mark, this.tagSuspectOrderingMark))
                             {
                                 this.sb.Reverse(this.tagSuspectOrderingStartIndex, this.sb.Length - this.tagSuspectOrderingStartIndex);
                                 this.tagSuspectOrderingStartIndex = -1;
+                                this.tagSuspectOrderingMark = null;
                             }
                             break;
                     }
