@@ -616,10 +616,10 @@ namespace RalsaLin.Office.Pdf.Content
 		internal PdfArray ToArray() =>
 			new PdfNumberCollection(PdfArray.Create(6))
 			{
-				m11,
+				M11,
 				m12,
 				m21,
-				m22,
+				M22,
 				offsetX,
 				offsetY,
 			}.GetArray();
@@ -777,6 +777,6 @@ namespace RalsaLin.Office.Pdf.Content
 		/// </summary>
 		/// <returns>A drawing matrix.</returns>
 		internal Drawing.Matrix ToDrawing()
-			=> new Drawing.Matrix(m11, m12, m21, m22, offsetX, offsetY);
+			=> new Drawing.Matrix(M11, m12, m21, M22, offsetX, offsetY);
 	}
 }
