@@ -98,6 +98,7 @@ namespace RalsaLin.Office.Pdf.Content {
 				if (value.IsEmpty)
 					throw new ArgumentException("Value is empty.");
 				this.Set(ref this.encodedText, value);
+				this.displacement = default(PdfTextContent.DisplacementCache);
 			}
 		}
 		
@@ -169,8 +170,8 @@ namespace RalsaLin.Office.Pdf.Content {
 				} else {
 					// The font box is preferred to the descriptor's Ascent and Descent; if neither
 					// exists the height is zero.
-					var ascender = (fontBBox?.Top ?? fontDescriptor.Ascent ?? 0) * unit;
-					var descender = (fontBBox?.Bottom ?? fontDescriptor.Descent ?? 0) * unit;
+					var ascender = (fontBBox?.Top ?? fontDescriptor?.Ascent ?? 0) * unit;
+					var descender = (fontBBox?.Bottom ?? fontDescriptor?.Descent ?? 0) * unit;
 					var displacement = this.Displacement;
 					bounds.point0 = GetOffset(textMatrix, this.textTransform, new PdfPoint(0, descender));
 					bounds.point1 = GetOffset(textMatrix, this.textTransform, new PdfPoint(displacement, descender));

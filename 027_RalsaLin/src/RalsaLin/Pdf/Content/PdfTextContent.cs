@@ -76,6 +76,7 @@ namespace RalsaLin.Pdf.Content
                 }
 
                 this.Set(ref this.encodedText, value);
+                this.displacement = default(DisplacementCache);
             }
         }
 
@@ -147,8 +148,8 @@ namespace RalsaLin.Pdf.Content
                 {
                     // The font bounding box wins over the descriptor's Ascent and Descent; a
                     // missing value counts as 0.
-                    double ascent = (fontBBox?.Top ?? descriptor.Ascent.GetValueOrDefault()) * factor;
-                    double descent = (fontBBox?.Bottom ?? descriptor.Descent.GetValueOrDefault()) * factor;
+                    double ascent = (fontBBox?.Top ?? descriptor?.Ascent ?? 0) * factor;
+                    double descent = (fontBBox?.Bottom ?? descriptor?.Descent ?? 0) * factor;
                     double displacement = this.Displacement;
 
                     quad.point0 = GetOffset(renderingTransform, this.textTransform, new PdfPoint(0, descent));
