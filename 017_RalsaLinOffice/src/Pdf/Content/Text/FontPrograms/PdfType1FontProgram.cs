@@ -10,7 +10,7 @@ using Pdf.Text;
 
 internal sealed class PdfType1FontProgram : PdfFontProgram
 {   [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    private static readonly Regex encodingRegex = RegexHelper.Create(@"^dup\s+(?<code>\d+)\s*/(?<name>\w+)\s+put$",
+    private static readonly Regex encodingRegex = RegexHelper.Create(@"(?<=^|\r)dup\s+(?<code>\d+)\s*/(?<name>[\w.]+)\s+put(?=\r|$)",
         RegexOptions.IgnoreCase | RegexOptions.Multiline | RegexOptions.CultureInvariant);
 
     [DebuggerBrowsable(DebuggerBrowsableState.Never)]
