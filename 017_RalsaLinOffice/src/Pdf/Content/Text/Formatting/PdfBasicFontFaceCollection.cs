@@ -149,6 +149,9 @@ namespace RalsaLin.Office.Pdf.Content.Text.Formatting
     public PdfBasicFontFace Get(PdfFontFace fontFace)
     {
       CanonicalTypeface canonicalTypeface = fontFace.GetCanonical();
+      if (canonicalTypeface.IsComposite && canonicalTypeface.DeviceFontName == null)
+        canonicalTypeface = new PdfFontFace("Helvetica").GetCanonical();
+
       return canonicalTypeface.IsComposite
              ? Get(canonicalTypeface as CanonicalCompositeTypeface, null)
              : Get(null, canonicalTypeface as CanonicalGlyphTypeface);

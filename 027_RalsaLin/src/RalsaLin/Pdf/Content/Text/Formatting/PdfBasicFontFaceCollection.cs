@@ -127,6 +127,10 @@ internal sealed class PdfBasicFontFaceCollection
     public PdfBasicFontFace Get(PdfFontFace fontFace)
     {
         var typeface = fontFace.GetCanonical();
+        if (typeface.IsComposite && typeface.DeviceFontName is null)
+        {
+            typeface = new PdfFontFace("Helvetica").GetCanonical();
+        }
         return typeface.IsComposite
             ? this.Get((CanonicalCompositeTypeface)typeface, default)
             : this.Get(default, (CanonicalGlyphTypeface)typeface);
