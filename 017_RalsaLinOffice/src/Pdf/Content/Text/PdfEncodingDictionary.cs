@@ -122,7 +122,7 @@ namespace RalsaLin.Office.Pdf.Content.Text
                     {
                         var name = item as PdfName;
                         if (name != null)
-                            map.Add(index++, name.Value);
+                            map[index++] = name.Value;
                     }
                 }
             }

@@ -141,9 +141,9 @@ namespace RalsaLin.Pdf.Content.Text
                     PdfName glyphName = item as PdfName;
                     if (glyphName != null)
                     {
-                        // Add throws if the same code is named twice. Incrementing past 255 wraps
+                        // A code named twice keeps the last name. Incrementing past 255 wraps
                         // to 0 because the byte arithmetic is unchecked.
-                        differences.Add(code++, glyphName.Value);
+                        differences[code++] = glyphName.Value;
                         continue;
                     }
                 }
