@@ -26,11 +26,11 @@ namespace RalsaLin.Office.Pdf.Content.Text
             return (field & value) == value;
         }
         /// <summary>
-        /// True only when the field has no bits outside value, so an empty field always passes.
+        /// True when the field does not have all bits of value set.
         /// </summary>
         public static bool IsNot(this PdfFontDescriptorFlags field, PdfFontDescriptorFlags value)
         {
-            return (field & ~value) == 0;
+            return (field & value) != value;
         }
     }
 }

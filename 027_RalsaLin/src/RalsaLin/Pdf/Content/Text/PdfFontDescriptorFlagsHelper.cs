@@ -40,11 +40,11 @@ namespace RalsaLin.Pdf.Content.Text
         }
 
         /// <summary>
-        /// True when field has no bits outside value, so an empty field always passes.
+        /// True when field does not have all bits of value set.
         /// </summary>
         public static bool IsNot(this PdfFontDescriptorFlags field, PdfFontDescriptorFlags value)
         {
-            return (field & ~value) == 0;
+            return (field & value) != value;
         }
     }
 }
