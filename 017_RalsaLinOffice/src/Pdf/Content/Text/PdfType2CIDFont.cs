@@ -62,12 +62,12 @@ namespace RalsaLin.Office.Pdf.Content.Text
         internal PdfCIDToGIDMap CIDToGIDMap => cidToGidMap.IsDefined ? (PdfCIDToGIDMap)cidToGidMap : (PdfCIDToGIDMap)(cidToGidMap = PdfCIDToGIDMap.FromNameOrStream(CIDToGIDMapEntry));
 
         /// <summary>
-        /// Without a map this returns glyph 0, not the CID itself.
+        /// Without a map this returns the CID itself as the glyph index.
         /// </summary>
         internal ushort GetGlyphIndex(int cid)
         {
             var map = CIDToGIDMap;
-            return map != null ? map[cid] : default;
+            return map != null ? map[cid] : (ushort)cid;
         }
 
         /// <summary>

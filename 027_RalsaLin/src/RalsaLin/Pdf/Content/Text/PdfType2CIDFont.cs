@@ -65,12 +65,12 @@ namespace RalsaLin.Pdf.Content.Text
         }
 
         /// <summary>
-        /// When there is no map, every CID maps to glyph 0.
+        /// When there is no map, the CID itself is the glyph index.
         /// </summary>
         internal ushort GetGlyphIndex(int cid)
         {
             var cidToGidMap = this.CIDToGIDMap;
-            return cidToGidMap != null ? cidToGidMap[cid] : (ushort)0;
+            return cidToGidMap != null ? cidToGidMap[cid] : (ushort)cid;
         }
 
         protected override PdfFontProgram GetEmbeddedFontProgram()
