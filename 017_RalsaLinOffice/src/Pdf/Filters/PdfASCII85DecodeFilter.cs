@@ -59,7 +59,12 @@ namespace RalsaLin.Office.Pdf.Filters
 
 
                 while ((count = inputStream.Read(buffer, 0, inputBufferSize)) > 0)
+                {
+                    int read;
+                    while (count < inputBufferSize && (read = inputStream.Read(buffer, count, inputBufferSize - count)) > 0)
+                        count += read;
                     EncodeBuffer(buffer, count, outputStream);
+                }
 
 
 
@@ -148,7 +153,7 @@ namespace RalsaLin.Office.Pdf.Filters
                                 // Padding with 'u' (value 84) rounds up so the truncated bytes
                                 // come out right; e.g. 3 characters decode to 2 bytes.
                                 for (int i = bufferCount; i < inputBufferSize; i++)
-                                    buffer[i] = 255;
+                                    buffer[i] = PdfCharInfo.LatinSmallLetterU;
 
                                 DecodeBuffer(buffer, bufferCount, outputStream);
 

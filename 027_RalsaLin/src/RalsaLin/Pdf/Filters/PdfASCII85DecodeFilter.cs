@@ -19,7 +19,12 @@ namespace RalsaLin.Pdf.Filters
 				var inputBuffer = new byte[inputBufferSize];
 				int numberOfChars;
 				while ((numberOfChars = inputStream.Read(inputBuffer, 0, inputBufferSize)) > 0)
+				{
+					int read;
+					while (numberOfChars < inputBufferSize && (read = inputStream.Read(inputBuffer, numberOfChars, inputBufferSize - numberOfChars)) > 0)
+						numberOfChars += read;
 					EncodeBuffer(inputBuffer, numberOfChars, outputStream);
+				}
 				// writing EOD
 				outputStream.Write(Decoder.EOD, 0, Decoder.EOD.Length);
 			}
