@@ -261,9 +261,9 @@ namespace RalsaLin.Office.Pdf.Filters
         /// <returns>A value indicating whether the filter can open a <see cref="Stream"/>.</returns>
         internal override bool CanOpen(PdfStreamDataMode mode)
         {
-            // The mode is not checked here; only a filter with a predictor reports that it can
-            // open a stream.
-            return PredictorFunction != PdfPredictorFunction.None;
+            // The mode is not checked here; the filter reports that it can open a stream with or
+            // without a predictor.
+            return true;
         }
 
         /// <inheritdoc/>

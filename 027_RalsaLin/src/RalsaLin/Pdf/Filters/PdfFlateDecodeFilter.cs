@@ -192,7 +192,7 @@ namespace RalsaLin.Pdf.Filters
         }
         internal override bool CanOpen(PdfStreamDataMode mode)
         {
-            return this.PredictorFunction != PdfPredictorFunction.None;
+            return true;
         }
 
 
