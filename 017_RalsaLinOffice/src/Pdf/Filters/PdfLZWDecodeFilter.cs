@@ -148,7 +148,7 @@ namespace RalsaLin.Office.Pdf.Filters {
 			}
 		}
 		internal override bool CanOpen(PdfStreamDataMode mode) {
-			return PredictorFunction != PdfPredictorFunction.None;
+			return mode == PdfStreamDataMode.Read || mode == PdfStreamDataMode.Write;
 		}
 
 		/// <summary>

@@ -378,7 +378,7 @@ namespace RalsaLin.Pdf.Filters
 
 		internal sealed override bool CanOpen(PdfStreamDataMode mode)
 		{
-			return PredictorFunction != PdfPredictorFunction.None;
+			return mode == PdfStreamDataMode.Read || mode == PdfStreamDataMode.Write;
 		}
 
 		/// <summary>
