@@ -269,7 +269,7 @@ namespace RalsaLin.Office.Pdf.Forms
                     GetBorderPadding(relative: false),
                     IconFitToBounds,
                     IconFitToBounds ? default(Thickness) : GetLabelPadding(labelAlignment, BorderWidth),
-                    FontSize != 0 ? PdfScaleCondition.FitMaximumArea : default,
+                    FontSize != 0 ? PdfScaleCondition.Never : PdfScaleCondition.Always,
                     true,
                     GetLabelAlignment(labelAlignment),
                     PdfIconFit.CenterAlignment,
