@@ -73,9 +73,9 @@ namespace RalsaLin.Office.Pdf.Forms
 
         private protected override void SetItem(int index, PdfChoiceFieldItem item)
         {
-            // Calls the base insert instead of a base set, followed by the parent's set handling,
+            // Calls the base set, followed by the parent's set handling,
             // which does not shift indexes.
-            base.InsertItem(index, item);
+            base.SetItem(index, item);
             ParentField.UpdateItemIndexesAfterItemSet(index);
         }
 

@@ -70,9 +70,9 @@ namespace RalsaLin.Pdf.Forms {
 		}
 
 		private protected override void SetItem(int index, PdfChoiceFieldItem item) {
-			// Calls the base insert, not the base set. This relies on the base collection's insert
-			// replacing the item at this index when it comes from a set.
-			base.InsertItem(index, item);
+			// Calls the base set, followed by the parent's set handling, which does not shift
+			// indexes.
+			base.SetItem(index, item);
 			this.ParentField.UpdateItemIndexesAfterItemSet(index);
 		}
 
