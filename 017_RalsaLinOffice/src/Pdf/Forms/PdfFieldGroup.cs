@@ -149,7 +149,7 @@ namespace RalsaLin.Office.Pdf.Forms {
             if (parent == null) {
                 isValid = true;
                 return null; }
-            if (parent.AttachedObject is PdfFieldGroup) {
+            if (parent.AttachedObject is PdfFieldGroup && parent != dictionary) {
                 isValid = true;
                 return parent; }
             if (!validate) {

@@ -128,7 +128,7 @@ namespace RalsaLin.Pdf.Forms
                 return null;
             }
 
-            if (parent.AttachedObject is PdfFieldGroup)
+            if (parent.AttachedObject is PdfFieldGroup && !ReferenceEquals(parent, dictionary))
             {
                 isValid = true;
                 return parent;
