@@ -40,7 +40,7 @@ namespace RalsaLin.Office.Pdf.Forms
             PdfArray array,
             string parentFullName)
         {
-            for (int i = 0; i < array.Count; i++)
+            for (int i = 0; i < (array?.Count ?? 0); i++)
             {
                 ReadFieldDictionary(
                     array.GetValue<PdfDictionary>(i, FieldArray_ItemInfo),
