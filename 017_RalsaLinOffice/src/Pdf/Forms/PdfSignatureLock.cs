@@ -170,9 +170,9 @@ namespace RalsaLin.Office.Pdf.Forms
 		{
 			get
 			{
-				// Null for FieldMDP locks; a DocMDP lock with no parameters would fail here,
+				// Null for FieldMDP locks, and for a DocMDP lock with no parameters,
 				// because TransformParams returns null.
-				return TransformMethod == PdfTransformMethod.DocMDP ? TransformParams.Permission : null;
+				return TransformMethod == PdfTransformMethod.DocMDP ? TransformParams?.Permission : null;
 			}
 		}
 

@@ -139,10 +139,10 @@ namespace RalsaLin.Pdf.Forms
         {
             get
             {
-                // Permission exists only for DocMDP; other methods give null, and DocMDP without
-                // TransformParams would throw here.
+                // Permission exists only for DocMDP; other methods give null, and so does DocMDP
+                // without TransformParams.
                 return TransformMethod == PdfSignatureReferenceTransformMethod.DocMDP
-                    ? TransformParams.Permission
+                    ? TransformParams?.Permission
                     : null;
             }
         }
