@@ -209,7 +209,7 @@ namespace RalsaLin.Office.Pdf.Forms
       {
         var opt = PdfArray.Create( allFields.Count );
         var appearanceExportValues = new Dictionary<PdfBasicValue, int>();
-        for ( int i = 0, j = 0; i < allFields.Count; i++ )
+        for ( int i = 0; i < allFields.Count; i++ )
         {
           var field = allFields[i];
           opt.InsertValue( i, OptItemInfo,
@@ -228,10 +228,10 @@ namespace RalsaLin.Office.Pdf.Forms
           }
           else
           {
-            // With shared on states, equal export values map to the same index; j counts distinct
-            // values. For values A, B, A the on states are 0, 1, 0 while Opt holds A, B, A.
+            // With shared on states, equal export values map to the Opt index of their first
+            // occurrence. For values A, B, A the on states are 0, 1, 0 while Opt holds A, B, A.
             if ( !appearanceExportValues.TryGetValue( field.Value, out int exportValueIndex ) )
-              appearanceExportValues.Add( field.Value, exportValueIndex = j++ );
+              appearanceExportValues.Add( field.Value, exportValueIndex = i );
 
             field.Key.Appearance.OnState = new PdfAppearanceState( PdfName.Create( exportValueIndex.ToString() ) );
           }

@@ -200,7 +200,7 @@ namespace RalsaLin.Pdf.Forms
 		{
             /*
              * optIndex: index in the list of  PdfToggleButtonField
-             * complexIndex: index in the list of complex exports
+             * complexIndex: optIndex of the first field with the same export value
              * 
              * */
 
@@ -231,7 +231,6 @@ namespace RalsaLin.Pdf.Forms
 			if (exportIsComplex || CheckedIndependently)
 			{
 				PdfArray opt = PdfArray.Create(items.Count);
-				int i = 0;
                 Dictionary<PdfBasicValue, int> complexNames = new Dictionary<PdfBasicValue, int>();
 				for (int optIndex = 0; optIndex < items.Count; optIndex++)
 				{
@@ -244,10 +243,10 @@ namespace RalsaLin.Pdf.Forms
 						item.Key.Appearance.OnState = new PdfAppearanceState(PdfName.Create(optIndex.ToString()));
 					else if (exportIsComplex)
 					{
-						// Widgets with equal values share one index so they toggle together. For
-						// example, values A, B, A map to states 0, 1, 0.
+						// Widgets with equal values share the Opt index of the first one so they
+						// toggle together. For example, values A, B, A map to states 0, 1, 0.
 						if (!complexNames.TryGetValue(item.Value, out int complexIndex))
-							complexNames.Add(item.Value, complexIndex = i++);
+							complexNames.Add(item.Value, complexIndex = optIndex);
 						item.Key.Appearance.OnState = new PdfAppearanceState(PdfName.Create(complexIndex.ToString()));
 					}
 					else
