@@ -236,7 +236,7 @@ namespace RalsaLin.Office.Pdf.Forms
               // Fewer characters than cells make the text span only the used cells, so alignment
               // places whole cells.
               if ( combCount < comb )
-                maxWidth = comb * dxUnscaled;
+                maxWidth = combCount * dxUnscaled;
               else
                 maxWidth = width / textTransformConstant;
             }
