@@ -56,9 +56,9 @@ namespace RalsaLin.Office.Pdf.IO
 			var documentFileObjects = new PdfFileObjectCollection(FileSection, document.Dictionary, FileSection.State == PdfFileSectionState.Writing);
 			this.documents.Add(document);
 			Attach(document, documentFileObjects);
-			// Only a section being written copies trailer entries into the document dictionary; a
-			// reading section keeps the dictionary as read.
-			if (FileSection.State == PdfFileSectionState.Writing)
+			// Only a section that is not being written copies trailer entries into the document
+			// dictionary; a writing section keeps the dictionary as given.
+			if (FileSection.State != PdfFileSectionState.Writing)
 			{
 				InitializeDocumentDictionary(document.Dictionary, documentFileObjects);
 			}
