@@ -293,10 +293,10 @@ namespace RalsaLin.Office.Pdf.IO
                 var outputStream = new MemoryStream();
                 var writer = new PdfObjectStreamWriter(outputStream, settings);
                 var firstEntry = this.entries[0];
-                // Offsets are counted from First, which is where the first object begins, so the
-                // first entry is forced to zero. For example, if the writer's position for it was
-                // 5, the stored offset becomes 0 and First grows by 5.
-                if (firstEntry.Position != 0) this.entries[0] = new ObjectStreamEntry(firstEntry.ObjectNumber, 0);
+                // Offsets are counted from First, which is where the first object begins, so every
+                // entry is shifted so that the first is zero. For example, if the writer's position
+                // for it was 5, the stored offset becomes 0 and First grows by 5.
+                if (firstEntry.Position != 0) for (var j = 0; j < this.entries.Length; j++) this.entries[j] = new ObjectStreamEntry(this.entries[j].ObjectNumber, this.entries[j].Position - firstEntry.Position);
                 for (var i = 0; i < this.entries.Length; i++)
                 {
                     WriteEntry(this.entries[i], writer);

@@ -274,12 +274,15 @@ namespace RalsaLin.Pdf.IO
                 var writer = new PdfObjectStreamWriter(tmp, settings);
 
                 var firstEntry = this.entries[0];
-                // The first recorded offset is rebased to zero, but firstEntry keeps the old value
-                // and adds it to First. For example, a header of 12 bytes and a first offset of 3
-                // give First equal to 15, and the stored offset becomes 0.
+                // Every recorded offset is rebased so that the first is zero, and firstEntry keeps
+                // the old value and adds it to First. For example, a header of 12 bytes and a first
+                // offset of 3 give First equal to 15, and the stored offsets drop by 3.
                 if (firstEntry.Position != 0)
                 {
-                    this.entries[0] = new ObjectStreamEntry(firstEntry.ObjectNumber, 0);
+                    for (var j = 0; j < this.entries.Length; ++j)
+                    {
+                        this.entries[j] = new ObjectStreamEntry(this.entries[j].ObjectNumber, this.entries[j].Position - firstEntry.Position);
+                    }
                 }
 
                 for (var i = 0; i < this.entries.Length; ++i)
