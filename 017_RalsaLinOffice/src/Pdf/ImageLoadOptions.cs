@@ -28,20 +28,20 @@ namespace RalsaLin.Office.Pdf
 		internal bool Allow16BitPerColorComponent { get; set; } = true;
 
 		/// <summary>
-		/// 16-bit components need PDF 1.5 or later. A null Version sorts before any value, so these
-		/// checks fail when Version is null.
+		/// 16-bit components need PDF 1.5 or later. A null Version means no version limit, so these
+		/// version checks pass when Version is null.
 		/// </summary>
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)]
-		internal bool Is16BitsPerComponentSupported => this.Allow16BitPerColorComponent && this.Version.CompareTo(PdfVersion.PDF_1_5) >= 0;
+		internal bool Is16BitsPerComponentSupported => this.Allow16BitPerColorComponent && (this.Version == null || this.Version.CompareTo(PdfVersion.PDF_1_5) >= 0);
 
 		/// <summary>
 		/// Explicit masks need PDF 1.3 and soft masks need PDF 1.4. Both require AllowTransparency.
 		/// </summary>
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)]
-		internal bool IsExplicitMaskSupported => this.AllowTransparency && this.Version.CompareTo(PdfVersion.PDF_1_3) >= 0;
+		internal bool IsExplicitMaskSupported => this.AllowTransparency && (this.Version == null || this.Version.CompareTo(PdfVersion.PDF_1_3) >= 0);
 
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)]
-		internal bool IsSoftMaskSupported => this.AllowTransparency && this.Version.CompareTo(PdfVersion.PDF_1_4) >= 0;
+		internal bool IsSoftMaskSupported => this.AllowTransparency && (this.Version == null || this.Version.CompareTo(PdfVersion.PDF_1_4) >= 0);
 
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)]
 		Int32 IPdfImageLoadOptions.Version => (Int32?) this.Version ?? Int32.MaxValue;

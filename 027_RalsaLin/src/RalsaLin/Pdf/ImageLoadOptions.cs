@@ -41,7 +41,7 @@ namespace RalsaLin.Pdf
         {
             // 16-bit components need both the allow flag and PDF 1.5 or later.
             [DebuggerStepThrough]
-            get { return Allow16BitPerColorComponent && PdfVersionHelper.CompareTo(Version, PdfVersion.PDF_1_5) >= 0; }
+            get { return Allow16BitPerColorComponent && (Version == null || PdfVersionHelper.CompareTo(Version, PdfVersion.PDF_1_5) >= 0); }
         }
 
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
@@ -49,7 +49,7 @@ namespace RalsaLin.Pdf
         {
             // Explicit masks need transparency allowed and PDF 1.3 or later.
             [DebuggerStepThrough]
-            get { return AllowTransparency && PdfVersionHelper.CompareTo(Version, PdfVersion.PDF_1_3) >= 0; }
+            get { return AllowTransparency && (Version == null || PdfVersionHelper.CompareTo(Version, PdfVersion.PDF_1_3) >= 0); }
         }
 
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
@@ -58,7 +58,7 @@ namespace RalsaLin.Pdf
             // Soft masks need transparency allowed and PDF 1.4, so the default version just
             // qualifies.
             [DebuggerStepThrough]
-            get { return AllowTransparency && PdfVersionHelper.CompareTo(Version, PdfVersion.PDF_1_4) >= 0; }
+            get { return AllowTransparency && (Version == null || PdfVersionHelper.CompareTo(Version, PdfVersion.PDF_1_4) >= 0); }
         }
 
         /// <summary>
