@@ -145,7 +145,7 @@ namespace RalsaLin.Office.Pdf.Objects
         internal bool HasCollectionId => collectionId >= 0;
 
         /// <summary>
-        /// Setting true only turns an unset or blocked id into the block value; setting false
+        /// Setting true only turns an unset or blocked id into the unset value; setting false
         /// blocks reuse unless a positive id is stored. The getter then needs no block and a
         /// collection id of 0.
         /// </summary>
@@ -158,7 +158,7 @@ namespace RalsaLin.Office.Pdf.Objects
                 if (value)
                 {
                     if (collectionId < 0)
-                        collectionId = int.MinValue;
+                        collectionId = -1;
                 }
                 else if (collectionId <= 0)
                     collectionId = int.MinValue;

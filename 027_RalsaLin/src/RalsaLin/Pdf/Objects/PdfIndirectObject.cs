@@ -235,13 +235,14 @@ namespace RalsaLin.Pdf.Objects
 
             set
             {
-                // Marking reusable only overrides an unassigned (-1) id, and marking not reusable
-                // also overrides collection 0; a positive assigned id is never touched.
+                // Marking reusable turns an unassigned or blocked id back into unassigned (-1), and
+                // marking not reusable also overrides collection 0; a positive assigned id is never
+                // touched.
                 if (value)
                 {
                     if (this.collectionId < 0)
                     {
-                        this.collectionId = int.MinValue;
+                        this.collectionId = -1;
                     }
                 }
                 else
