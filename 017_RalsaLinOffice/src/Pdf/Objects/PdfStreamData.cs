@@ -45,9 +45,9 @@ namespace RalsaLin.Office.Pdf.Objects {
 			public override int Read(byte[] buffer, int offset, int count) {
 				var readCount = BaseStream.Read(buffer, offset, count);
 				decodedStream.Write(buffer, offset, readCount);
-				// A short or empty read marks the end; only data read to the end is kept as the
+				// An empty read marks the end; only data read to the end is kept as the
 				// decoded source.
-				if(readCount < count || readCount == 0)
+				if(readCount == 0 && count > 0)
 					readToEnd = true;
 				return readCount;
 			}

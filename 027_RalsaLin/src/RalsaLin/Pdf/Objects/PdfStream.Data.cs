@@ -306,7 +306,7 @@ namespace RalsaLin.Pdf.Objects
 			{
 				int result = this.BaseStream.Read(buffer, offset, count);
 				this.decodedStream.Write(buffer, offset, result);
-				if (result < count || result == 0)
+				if (result == 0 && count > 0)
 				{
 					this.readToEnd = true;
 				}
