@@ -267,6 +267,7 @@ namespace RalsaLin.Office.Pdf
         private void RemoveCore(TKey key)
         {
             PdfArray entries = GetOrCreateRootEntries();
+            int oldCount = CountCore;
             if (BinarySearchEntries(entries, key, out int index))
             {
                 entries.RemoveAt(index);
@@ -274,7 +275,7 @@ namespace RalsaLin.Office.Pdf
             }
             // The count is read before the change, so an unknown count is walked first and then
             // decremented.
-            CountCore--;
+            CountCore = oldCount - 1;
             version++;
 
             // If this was the final value, we remove the PdfDictionary object.
