@@ -128,10 +128,9 @@ namespace RalsaLin.Office.Pdf.Portfolios
                         if (this.detachedRootFolder == null)
                         {
                             retValue = PdfPortfolioFolder.CreateRoot();
-                            // The parent chain is checked or set before the new root folder is
-                            // remembered; this runs through Document, so the portfolio must
-                            // already belong to a document here.
-                            this.Document.Dictionary.VerifyOrSetTopmostIndirectDescendantsParent(this.dictionary.ParentStream.IndirectParent);
+                            // The new folder's indirect object is bound to the portfolio's document
+                            // before it is remembered; nothing is bound while the portfolio has none.
+                            this.dictionary.VerifyOrSetTopmostIndirectDescendantsParent(retValue.Dictionary.IndirectParent);
                             this.detachedRootFolder = retValue;
                         }
                         return this.detachedRootFolder;

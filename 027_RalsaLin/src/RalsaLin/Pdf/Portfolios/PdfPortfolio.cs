@@ -109,9 +109,9 @@ namespace RalsaLin.Pdf.Portfolios
                     if (this.detachedRootFolder is null)
                     {
                         folder = PdfPortfolioFolder.CreateRoot();
-                        // Throws if the portfolio has no owning document, because Document is
-                        // dereferenced without a null check.
-                        this.Document.Dictionary.VerifyOrSetTopmostIndirectDescendantsParent(this.dictionary.ParentStream.IndirectParent);
+                        // The new folder's indirect object is bound to the portfolio's document;
+                        // nothing is bound while the portfolio has none.
+                        this.dictionary.VerifyOrSetTopmostIndirectDescendantsParent(folder.Dictionary.IndirectParent);
                         this.detachedRootFolder = folder;
                     }
                     return this.detachedRootFolder;
