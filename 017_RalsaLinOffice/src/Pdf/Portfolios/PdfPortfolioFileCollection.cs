@@ -142,12 +142,13 @@ namespace RalsaLin.Office.Pdf.Portfolios {
             }
 
             var entry = new KeyValuePair<PdfString, PdfFileSpecification>(PdfEmbeddedFileSpecificationTree.CreateKey(item.Name, parentFolder.Id), item);
+            var entriesCache = EntriesCache;
             embeddedFiles.Add(entry);
 
             // Appending to the cache and then copying the tree's new version keeps the cache valid
-            // without a full rescan. The cache must be read before the version is copied, so the
+            // without a full rescan. The cache must be read before the tree changes, so the
             // getter does not rebuild and append twice.
-            EntriesCache.Add(entry);
+            entriesCache.Add(entry);
             embeddedFilesVersion = embeddedFiles.Version;
         }
 
@@ -265,7 +266,7 @@ namespace RalsaLin.Office.Pdf.Portfolios {
             #region IEnumerator - Object interface implementations
 
             [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-            object System.Collections.IEnumerator.Current { get { return ((System.Collections.IEnumerator)this.cacheEnumerator).Current; } }
+            object System.Collections.IEnumerator.Current { get { return this.cacheEnumerator.Current.Value; } }
 
             /// <summary>
             /// Reset is passed through to the list enumerator. The enumerator is a struct, so

@@ -189,9 +189,11 @@ namespace RalsaLin.Pdf.Portfolios
                 throw new ArgumentException(Messages.Format("The PdfFileSpecification '{0}' is already in the PDF portfolio.", item.Name), nameof(item));
 
             var p = new KeyValuePair<PdfString, PdfFileSpecification>(PdfEmbeddedFileSpecificationTree.CreateKey(item.Name, parentFolder.Id), item);
-
+            // The cache is read before the tree changes, so its getter does not rebuild it with
+            // the new entry before it is appended.
+            var eC = EntriesCache;
             eft.Add(p);
-            EntriesCache.Add(p);
+            eC.Add(p);
             // The cache was updated by hand above, so the version is recorded to stop the next
             // read from rebuilding it.
             embeddedFilesVersion = eft.Version;
