@@ -390,12 +390,13 @@ namespace RalsaLin.Office.Pdf.Portfolios {
         internal void RemoveFilesAndResetInitialFileNameIfNeeded(bool includeCurrent = true) {
             // Obtain all folder ids in the folder structure of root folder
             var folderIds = new List<int>();
-            // This uses the same walk as GetFolderFromId. Because this folder is enqueued first,
-            // its ID is always folderIds[0], which the includeCurrent option removes.
+            // This uses the same walk as GetFolderFromId, but skips this folder's own Next siblings.
+            // Because this folder is enqueued first, its ID is always folderIds[0], which the
+            // includeCurrent option removes.
             var pending = new Queue<PdfPortfolioFolder>();
             pending.Enqueue(this);
             while (pending.Count > 0) {
-                for (PdfPortfolioFolder node = pending.Dequeue(); node != null; node = node.Next) {
+                for (PdfPortfolioFolder node = pending.Dequeue(); node != null; node = ReferenceEquals(node, this) ? null : node.Next) {
                     folderIds.Add(node.Id);
                     PdfPortfolioFolder child = node.Child;
                     if (child != null) { pending.Enqueue(child); }

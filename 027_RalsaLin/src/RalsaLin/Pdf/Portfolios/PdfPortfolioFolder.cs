@@ -277,14 +277,14 @@ namespace RalsaLin.Pdf.Portfolios
 
         internal void RemoveFilesAndResetInitialFileNameIfNeeded(bool deletionMode = true)
         {
-            // Collects the numbers of this folder, its following siblings and all folders below
-            // them, in the same order as GetFolderFromId.
+            // Collects the numbers of this folder and all folders below it, in the same order as
+            // GetFolderFromId, but without this folder's following siblings.
             var folderIds = new List<int>();
             var folders = new Queue<PdfPortfolioFolder>();
             folders.Enqueue(this);
             while (folders.Count > 0)
             {
-                for (var folder = folders.Dequeue(); folder != null; folder = folder.Next)
+                for (var folder = folders.Dequeue(); folder != null; folder = ReferenceEquals(folder, this) ? null : folder.Next)
                 {
                     folderIds.Add(folder.Id);
                     var child = folder.Child;
