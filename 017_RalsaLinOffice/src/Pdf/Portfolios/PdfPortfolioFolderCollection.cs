@@ -350,6 +350,8 @@ namespace RalsaLin.Office.Pdf.Portfolios
                 child = next;
             }
 
+            parentFolder.Child = null;
+
             // The count is set directly because nodes were unlinked without going through
             // RemoveFirst or RemoveAfter.
             CountCore = 0;

@@ -311,7 +311,8 @@ namespace RalsaLin.Pdf.Portfolios {
         current.ParentEntry = null;
         current = next;
       }
-      // parentFolder.Child is not reset here; the count is set to zero directly.
+      this.parentFolder.Child = null;
+      // The count is set to zero directly.
       CountCore = 0;
       this.version++;
     }
