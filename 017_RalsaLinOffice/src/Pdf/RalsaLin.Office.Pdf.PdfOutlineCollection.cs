@@ -620,10 +620,12 @@ internal sealed class PdfOutlineCollection : PdfCollection<PdfOutline>
 		{
 			// A negative Count marks a closed item, so the delta is applied to its magnitude.
 			// Example: -2 with delta +1 becomes -3.
-			VisibleCount = VisibleCount + deltaCount * ((VisibleCount >= 0) ? 1 : (-1));
-			if (VisibleCount > 0)
+			int visibleCount = VisibleCount;
+			VisibleCount = visibleCount + deltaCount * ((visibleCount >= 0) ? 1 : (-1));
+			if (visibleCount >= 0)
 			{
-				// Only an open item (positive count) passes the change up to its ancestors.
+				// Only an open item (non-negative count before the change) passes the change up to
+				// its ancestors.
 				Parent?.ParentCollection?.UpdateVisibleCount(deltaCount);
 			}
 		}

@@ -595,10 +595,11 @@ namespace RalsaLin.Pdf
             if( this.IsDescendant )
             {
                 // Keep the sign of the visible count so that a collapsed item stays collapsed
-                this.VisibleCount += deltaCount * (this.VisibleCount >= 0 ? 1 : -1);
+                var visibleCount = this.VisibleCount;
+                this.VisibleCount = visibleCount + deltaCount * (visibleCount >= 0 ? 1 : -1);
 
                 // Do not update the parent if this item is collapsed
-                if( this.VisibleCount > 0 )
+                if( visibleCount >= 0 )
                     this.Parent?.ParentCollection?.UpdateVisibleCount( deltaCount );
             }
             else
