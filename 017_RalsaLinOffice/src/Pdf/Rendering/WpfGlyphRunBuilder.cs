@@ -179,8 +179,9 @@ glyphOffsets,
 				Boolean combined = false;
 				var codePoint = UnicodeUtility.GetCodePoint(text, i, out count, out combined);
 
-				// A code point counts as unsupported when it is not combined, is absent from the
-				// map, or maps to glyph 0, the missing-glyph index.
+				// A code point counts as unsupported when it is not valid (the last out value of
+				// GetCodePoint is false only for a lone surrogate), is absent from the map, or
+				// maps to glyph 0, the missing-glyph index.
 				if (!combined || !characterToGlyphMap.TryGetValue(codePoint, out var index) || index == 0)
 					result++;
 
@@ -315,6 +316,7 @@ glyphOffsets,
 			var horizontalScaling = textData.HorizontalScaling;
 			var adjustment = GetPositionAdjustments(contentChars).ToArray();
 			var index = 0;
+			var textIndex = 0;
 
 			foreach (var advanceWidth in GetGlyphAdvanceWidths(font, glyphTypeface, glyphIndices, contentChars, displacementDefined)) {
 				// The last character has no following adjustment, so zero is used there.
@@ -323,7 +325,7 @@ glyphOffsets,
 				// adjustment taken from the next character because a TJ number shifts the glyph
 				// after it. Example: w0 0.5, next adjustment 0.1, size 10, Tc 1, no word spacing,
 				// Th 1 gives (0.4·10 + 1)·1 = 5.
-				var v = ((advanceWidth - nextAdjustment) * fontSize + characterSpacing + (text[index] == ' ' ? wordSpacing : 0)) * horizontalScaling;
+				var v = ((advanceWidth - nextAdjustment) * fontSize + characterSpacing + (text[textIndex] == ' ' ? wordSpacing : 0)) * horizontalScaling;
 
 				// Negative widths are clamped to zero, so a large positive adjustment can close a
 				// gap but never move glyphs backwards.
@@ -333,6 +335,7 @@ glyphOffsets,
 				yield return scale * v;
 
 				// インデックス計算
+				textIndex += contentChars[index].UnicodeLength;
 				index++;
 			}
 		}

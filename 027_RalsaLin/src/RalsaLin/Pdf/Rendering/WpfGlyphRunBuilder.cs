@@ -334,6 +334,7 @@ namespace RalsaLin.Pdf.Rendering
             double[] positionAdjustArray = GetPositionAdjustments(contentChars).ToArray();
 
             int i = 0;
+            int textIndex = 0;
 
             foreach (double ga in GetGlyphAdvanceWidths(font, glyphTypeface, glyphIndices, contentChars, displacementDefined))
             {
@@ -345,7 +346,7 @@ namespace RalsaLin.Pdf.Rendering
                 // Advance = ((glyph width - adjustment) * font size + char spacing + word spacing
                 // for a space) * horizontal scaling. With width 0.5, size 12, char spacing 1 and
                 // no word spacing, that is 7, and at 100% horizontal scaling it stays 7.
-                double aw = (ga - posAdjust) * scaledFontSize + cs + (text[i] == ' ' ? ws : 0);
+                double aw = (ga - posAdjust) * scaledFontSize + cs + (text[textIndex] == ' ' ? ws : 0);
                 aw *= hs;
                 // http://partners.adobe.com/public/developer/en/pdf/PDFReference16.pdf Sec 5.3.3
                 if (aw < 0)
@@ -353,6 +354,7 @@ namespace RalsaLin.Pdf.Rendering
                 // The scale is 1 for normal string rendering and below 1 to shrink the run as a
                 // whole.
                 yield return scale * aw;
+                textIndex += contentChars[i].UnicodeLength;
                 i++;
             }
         }
