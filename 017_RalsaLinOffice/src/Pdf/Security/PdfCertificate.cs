@@ -28,10 +28,13 @@ namespace RalsaLin.Office.Pdf.Security
                 return new PdfCertificate(Convert.FromBase64String(pem.Substring(
                     pemPrefix.Length, pem.Length - (pemPrefix.Length + pemSuffix.Length))));
 
-            // Any other string is passed to X509Certificate2 as ASCII bytes, and only the DER form
+            // The name of an existing file is read by X509Certificate2 from that file; any other
+            // string is passed to it as ASCII bytes. Only the DER form
             // of the certificate is kept; the temporary object is disposed, so no key or handle
             // outlives this call.
-            using (var certificate = new X509Certificate2(Encoding.ASCII.GetBytes(pem)))
+            using (var certificate = System.IO.File.Exists(pem)
+                ? new X509Certificate2(pem)
+                : new X509Certificate2(Encoding.ASCII.GetBytes(pem)))
                 return new PdfCertificate(certificate.Export(X509ContentType.Cert));
         }
 
