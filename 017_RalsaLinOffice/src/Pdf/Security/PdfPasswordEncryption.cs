@@ -286,8 +286,11 @@ namespace RalsaLin.Office.Pdf.Security
         {
             Filter = PdfEncryption.StandardName;
 
-            // RC4 40-bit always produces revision 2, whatever the options and PDF version.
-            if (encryptionLevel == PdfEncryptionLevel.RC4_40)
+            // RC4 40-bit produces revision 2 when everything is encrypted and every permission that
+            // revision 2 cannot express is granted, whatever the PDF version.
+            if (encryptionLevel == PdfEncryptionLevel.RC4_40 &&
+                options == PdfEncryptionOptions.EncryptAll &&
+                (Permissions & revision3Permissions) == revision3Permissions)
             {
                 BuildRevision2(documentId, md5, rc4);
             }

@@ -467,7 +467,11 @@ namespace RalsaLin.Pdf.Security
             SHA256 sha256, SHA384 sha384, SHA512 sha512, RandomNumberGenerator rng)
         {
             this.Filter = StandardName;
-            if (this.encryptionLevel == PdfEncryptionLevel.RC4_40)
+            // RC4 40-bit produces revision 2 only when everything is encrypted and every
+            // permission that revision 2 cannot express is granted.
+            if (this.encryptionLevel == PdfEncryptionLevel.RC4_40 &&
+                this.options == PdfEncryptionOptions.EncryptAll &&
+                (this.Permissions & revision3Permissions) == revision3Permissions)
             {
                 this.BuildRevision2(documentId, md5, rc4);
                 return;
