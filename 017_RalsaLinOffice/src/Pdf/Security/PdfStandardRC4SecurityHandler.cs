@@ -49,11 +49,8 @@ namespace RalsaLin.Office.Pdf.Security
 		protected internal override byte[] DecryptStream(PdfIndirectObjectIdentifier id, PdfCryptFilter cryptFilter,
 			byte[] bytes, int index, int count, out int outIndex, out int outCount)
 		{
-			// Streams under a crypt filter use the file key unchanged, and the others use the
-			// per-object key.
-			rc4.Key = cryptFilter == null
-				? ComputeObjectEncryptionKey(id)
-				: fileEncryptionKey;
+			// Streams use the per-object key, whether or not a crypt filter is attached.
+			rc4.Key = ComputeObjectEncryptionKey(id);
 
 			rc4.Transform(bytes, index, count);
 
@@ -65,9 +62,7 @@ namespace RalsaLin.Office.Pdf.Security
 		protected internal override byte[] EncryptStream(PdfIndirectObjectIdentifier id, PdfCryptFilter cryptFilter,
 			byte[] bytes, int index, int count, out int outIndex, out int outCount)
 		{
-			rc4.Key = cryptFilter == null
-				? ComputeObjectEncryptionKey(id)
-				: fileEncryptionKey;
+			rc4.Key = ComputeObjectEncryptionKey(id);
 
 			EnsureBufferSize(count);
 			rc4.Transform(bytes, index, buffer, 0, count);

@@ -6,8 +6,8 @@ using RalsaLin.Pdf.Objects;
 namespace RalsaLin.Pdf.Security
 {
     /// <summary>
-    /// RC4 uses the per-object key for strings, and for streams that have no crypt filter. Streams
-    /// with a crypt filter use the file key directly.
+    /// RC4 uses the per-object key for strings and streams, whether or not a stream has a crypt
+    /// filter.
     /// </summary>
     internal sealed class PdfStandardRC4SecurityHandler : PdfStandardSecurityHandler
     {
@@ -46,7 +46,7 @@ namespace RalsaLin.Pdf.Security
         protected internal override byte[] DecryptStream(
             PdfIndirectObjectIdentifier id, Filters.PdfCryptFilter cryptFilter, byte[] bytes, int index, int count, out int outIndex, out int outCount)
         {
-            rc4.Key = cryptFilter == null ? ComputeObjectEncryptionKey(id) : fileEncryptionKey;
+            rc4.Key = ComputeObjectEncryptionKey(id);
             rc4.Transform(bytes, index, count);
             outIndex = index;
             outCount = count;
@@ -56,7 +56,7 @@ namespace RalsaLin.Pdf.Security
         protected internal override byte[] EncryptStream(
             PdfIndirectObjectIdentifier id, Filters.PdfCryptFilter cryptFilter, byte[] bytes, int index, int count, out int outIndex, out int outCount)
         {
-            rc4.Key = cryptFilter == null ? ComputeObjectEncryptionKey(id) : fileEncryptionKey;
+            rc4.Key = ComputeObjectEncryptionKey(id);
             EnsureBufferSize(count);
             rc4.Transform(bytes, index, buffer, 0, count);
             outIndex = 0;
