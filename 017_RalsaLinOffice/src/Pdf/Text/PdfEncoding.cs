@@ -77,11 +77,11 @@ namespace RalsaLin.Office.Pdf.Text
                 throw new ArgumentNullException(nameof(bytes));
             }
 
-            // An empty array is always rejected here, even for an empty string, since no index is
-            // within range.
-            if (byteIndex < 0 || byteIndex >= bytes.Length)
+            // An index equal to the length is accepted, so an empty string can be written to an
+            // empty array.
+            if (byteIndex < 0 || byteIndex > bytes.Length)
             {
-                throw new ArgumentOutOfRangeException(nameof(byteIndex), byteIndex, Messages.ArgumentOutOfRange(0, bytes.Length - 1));
+                throw new ArgumentOutOfRangeException(nameof(byteIndex), byteIndex, Messages.ArgumentOutOfRange(0, bytes.Length));
             }
 
             // Capacity is checked up front only for single-byte encodings, where byte count equals

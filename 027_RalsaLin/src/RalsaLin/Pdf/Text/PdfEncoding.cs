@@ -133,7 +133,7 @@ namespace RalsaLin.Pdf.Text
         /// <exception cref="System.ArgumentOutOfRangeException">
         /// <para>byteIndex is less than zero.</para>
         /// <para>- or -</para>
-        /// byteIndex is greater than or equal to the length of bytes.
+        /// byteIndex is greater than the length of bytes.
         /// </exception>
         /// <exception cref="System.ArgumentException">The length of s is greater than zero but bytes does not have enough capacity from <paramref name="byteIndex"/> to the end of the array to accommodate the resulting bytes.</exception>
         public virtual int GetBytes(string s, byte[] bytes, int byteIndex)
@@ -148,9 +148,9 @@ namespace RalsaLin.Pdf.Text
                 throw new ArgumentNullException(nameof(bytes));
             }
 
-            if (byteIndex < 0 || byteIndex >= bytes.Length)
+            if (byteIndex < 0 || byteIndex > bytes.Length)
             {
-                throw new ArgumentOutOfRangeException(nameof(byteIndex), byteIndex, Messages.ArgumentOutOfRange(0, bytes.Length - 1));
+                throw new ArgumentOutOfRangeException(nameof(byteIndex), byteIndex, Messages.ArgumentOutOfRange(0, bytes.Length));
             }
 
             if (IsSingleByte && byteIndex + s.Length > bytes.Length)
