@@ -98,9 +98,9 @@ namespace RalsaLin.Office.Vba.Records
 
 			writer.Write(reserved3Validator.Value);
 
-			// Also counts the 16-byte GUID. For a 10-character libid it is 4 + 10 + 4 + 2 + 16 =
-			// 36. Cookie is outside the counted size.
-			Int32 sizeExtended = 4 + this.LibidExtended.Length + 4 + 2 + 16; // Reserved4 + Reserved5 + OriginalTypeLib = 4 + 2 + 16
+			// Also counts the 16-byte GUID and the 4-byte Cookie. For a 10-character libid it is
+			// 4 + 10 + 4 + 2 + 16 + 4 = 40.
+			Int32 sizeExtended = 4 + this.LibidExtended.Length + 4 + 2 + 16 + 4; // Reserved4 + Reserved5 + OriginalTypeLib + Cookie = 4 + 2 + 16 + 4
 			writer.Write(sizeExtended);
 
 			writer.WriteString(this.LibidExtended, handleEmptyString: true);

@@ -70,8 +70,8 @@ namespace RalsaLin.Vba.Records
             writer.Write(reserved2Validator.Value);
             NameRecordExtended?.Write(writer);
             writer.Write(reserved3Validator.Value);
-            // Adds the 16-byte GUID as well. For a 30-character libid: 4 + 30 + 4 + 2 + 16 = 56.
-            int sizeExtended = 4 /* size of libid extended */ + LibidExtended.Length + 4 /* reserved 4 */ + 2 /* reserved 5 */ + 16 /* guid */;
+            // Adds the 16-byte GUID and the 4-byte Cookie as well. For a 30-character libid: 4 + 30 + 4 + 2 + 16 + 4 = 60.
+            int sizeExtended = 4 /* size of libid extended */ + LibidExtended.Length + 4 /* reserved 4 */ + 2 /* reserved 5 */ + 16 /* guid */ + 4 /* cookie */;
             writer.Write(sizeExtended);
             writer.WriteString(LibidExtended, forceWrite: true);
             writer.Write(reserved4Validator.Value);
