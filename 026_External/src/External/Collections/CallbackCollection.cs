@@ -47,9 +47,9 @@ namespace External.Collections
 
         public IEnumerator<T> GetEnumerator()
         {
-            for (var i = 0;; ++i)
+            for (var i = 0; i < Count; ++i)
             {
-                yield return default(T);
+                yield return this[i];
             }
         }
 
@@ -68,7 +68,14 @@ namespace External.Collections
 
         public bool Contains(T item)
         {
-            return true;
+            foreach (var element in this)
+            {
+                if (EqualityComparer<T>.Default.Equals(element, item))
+                {
+                    return true;
+                }
+            }
+            return false;
         }
 
         public void CopyTo(T[] array, int arrayIndex)
