@@ -91,10 +91,9 @@ namespace External.Collections
             {
                 TValue value = selector(item);
                 int compare = comparer.Compare(value, minMax_);
-                if (compare == (min ? -1 : 1))
+                if (min ? compare < 0 : compare > 0)
                 {
-                    if (moreThanOne)
-                        throw new MoreThanOneElementException();
+                    moreThanOne = false;
                     minMax_ = value;
                     minMaxItem_ = item;
                 }
@@ -124,10 +123,9 @@ namespace External.Collections
             {
                 TValue value = selector(item);
                 int cp = value.CompareTo(max_);
-                if (cp == 1)
+                if (cp > 0)
                 {
-                    if (moreThanOne)
-                        throw new MoreThanOneElementException();
+                    moreThanOne = false;
                     max_ = value;
                     maxItem_ = item;
                 }
@@ -152,7 +150,7 @@ namespace External.Collections
             if (comparer.Compare(@default, default(TValue)) == 0)
                 TryGetMinMax(false, sequence, selector, @default, comparer, out max, out T _);
             else
-                TryGetMinMax(false, sequence, selector, default(TValue), comparer, out max, out T _);
+                TryGetMinMax(false, sequence, selector, @default, comparer, out max, out T _);
             return max;
         }
 
@@ -163,7 +161,7 @@ namespace External.Collections
             if (@default.CompareTo(default(TValue)) == 0)
                 TryGetMax(sequence, selector, @default, out max, out T _);
             else
-                TryGetMax(sequence, selector, default(TValue), out max, out T _);
+                TryGetMax(sequence, selector, @default, out max, out T _);
             return max;
         }
 
@@ -174,7 +172,7 @@ namespace External.Collections
             if (comparer.Compare(@default, default(TValue)) == 0)
                 TryGetMinMax(true, sequence, selector, @default, comparer, out min, out T _);
             else
-                TryGetMinMax(true, sequence, selector, default(TValue), comparer, out min, out T _);
+                TryGetMinMax(true, sequence, selector, @default, comparer, out min, out T _);
             return min;
         }
 
@@ -185,7 +183,7 @@ namespace External.Collections
             if (@default.CompareTo(default(TValue)) == 0)
                 TryGetMinMax(true, sequence, selector, @default, Comparer<TValue>.Default, out min, out T _);
             else
-                TryGetMinMax(true, sequence, selector, default(TValue), Comparer<TValue>.Default, out min, out T _);
+                TryGetMinMax(true, sequence, selector, @default, Comparer<TValue>.Default, out min, out T _);
             return min;
         }
 
@@ -197,14 +195,15 @@ namespace External.Collections
             var maxKey_ = default(TKey);
 
             bool moreThanOne = false;
+            bool found = false;
             foreach (var item in sequence)
             {
                 var value = item.Value;
-                int cp = value.CompareTo(max_);
-                if (cp == 1)
+                int cp = found ? value.CompareTo(max_) : 1;
+                if (cp > 0)
                 {
-                    if (moreThanOne)
-                        throw new MoreThanOneElementException();
+                    found = true;
+                    moreThanOne = false;
                     max_ = value;
                     maxKey_ = item.Key;
                 }
