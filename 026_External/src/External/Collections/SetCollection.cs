@@ -84,9 +84,13 @@ namespace External.Collections
         // Assigning an equal value is a no-op, which keeps the dictionary entry untouched.
         if (!EqualityComparer<T>.Default.Equals(value, oldItem))
         {
+          int existing;
+          if (dictionary.TryGetValue(value, out existing) && existing != index)
+            throw new ArgumentException("An item with the same key has already been added.", "value");
+
           list[index] = value;
           // The old item's entry is removed before the new one is added. A value already present
-          // at another index would make Add throw.
+          // at another index is rejected before anything changes.
           dictionary.Remove(oldItem);
           dictionary.Add(value, index);
         }
@@ -138,6 +142,9 @@ namespace External.Collections
     [MethodImpl(MethodImplOptions.NoInlining)]
     public void Insert(int index, T item)
     {
+      if (dictionary.ContainsKey(item))
+        return;
+
       list.Insert(index, item);
       // Every item from the insertion point onward moves up by one, so its stored index is
       // rewritten. This costs O(n) for inserts near the front.

@@ -1,3 +1,4 @@
+using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.Diagnostics;
@@ -60,7 +61,9 @@ internal sealed class SetCollection<T> : IList<T>
         set
         {
             // Removing the old item first lets a value equal to it be written back to the same
-            // slot; a value present at another index makes Add throw.
+            // slot; a value present at another index is rejected before anything changes.
+            if (dictionary.TryGetValue(value, out int existing) && existing != index)
+                throw new ArgumentException("An item with the same key has already been added.", nameof(value));
             _ = dictionary.Remove(list[index]);
             dictionary.Add(value, index);
             list[index] = value;
