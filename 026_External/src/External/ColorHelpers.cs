@@ -113,7 +113,6 @@ namespace External
 				return;
 
 			double h, l, s;
-			bool lessThanLuminance;
 
 			// First convert RGB to Hls
 			//
@@ -128,16 +127,9 @@ namespace External
 			}
 			else
 			{
-				// for luminance greater than space, we must use a different equation
-				// we don't want to blow out the color
-				// as part of that, we need to keep track of whether or not our tomfoolery
-				// will take us above or below the zero color point
-				lessThanLuminance = l < 1.0;
-				// Lightness here is on a 0..240 scale, so l < 1.0 holds only for near-black
-				// colours; every other colour takes the second formula.
-				l = lessThanLuminance
-					? (l * (1.0 + tint))
-					: (l * (1.0 - tint) + (2.0 * tint - 1.0));
+				// Lightness here is on a 0..240 scale; a positive tint moves it that fraction of the
+				// way toward 240 for every colour, dark ones included, and never past 240.
+				l = l * (1.0 - tint) + (240.0 * tint);
 			}
 
 			// Now convert the result of the Tint and Luminance calculation
@@ -148,7 +140,7 @@ namespace External
 
 		/// <summary>
 		/// Produces hue, lightness and saturation on a 0..240 scale. For example, r=255, g=0, b=0
-		/// gives h=0, l=120, s=120.
+		/// gives h=0, l=120, s=240.
 		/// </summary>
 		static void RgbToHls(int r, int g, int b, out double h, out double l, out double s)
 		{
@@ -158,7 +150,9 @@ namespace External
 			// calculate lightness
 			l = ((maxRGB + minRGB) * (240.0 / 2.0)) / 255;
 
-			s = ((maxRGB - minRGB) * (240.0 / 2.0)) / 255;
+			s = maxRGB == minRGB ? 0.0 : l <= 120.0
+				? ((maxRGB - minRGB) * 240.0) / (maxRGB + minRGB)
+				: ((maxRGB - minRGB) * 240.0) / (2 * 255 - maxRGB - minRGB);
 
 			// For greys, hue is fixed at 160, since any hue gives the same colour.
 			if (maxRGB == minRGB) // there is no color => h is undefined
@@ -188,7 +182,9 @@ namespace External
 			// calculate lightness
 			l = ((maxRGB + minRGB) * (240.0 / 2.0));
 
-			s = ((maxRGB - minRGB) * (240.0 / 2.0));
+			s = maxRGB == minRGB ? 0.0 : l <= 120.0
+				? ((maxRGB - minRGB) * 240.0) / (maxRGB + minRGB)
+				: ((maxRGB - minRGB) * 240.0) / (2.0 - maxRGB - minRGB);
 
 			if (maxRGB == minRGB) // there is no color => h is undefined
 				h = 160.0;
