@@ -8,7 +8,7 @@ namespace External.Encryption
         {
             RijndaelManaged rijndaelManaged = new RijndaelManaged();
             rijndaelManaged.Padding = PaddingMode.None;
-            rijndaelManaged.KeySize = this.keySize;
+            rijndaelManaged.KeySize = key.Length * 8;
             rijndaelManaged.Mode = CipherMode.ECB;
             ICryptoTransform cryptoTransform = rijndaelManaged.CreateDecryptor(key, new byte[16]);
             return cryptoTransform.TransformFinalBlock(data, index, count);
