@@ -107,16 +107,16 @@ namespace External.Encryption
 				hashAlgorithm = new SHA512Managed();
 			}
 			byte[] passwordBytes = Encoding.Unicode.GetBytes(password);
-			byte[] key = this.GenerateAgileEncryptionKey(hashAlgorithm, bytes, passwordBytes, OpenXmlAgileEncryption.encryptedVerifierHashInputBlockKey, this.blockSize);
+			byte[] key = this.GenerateAgileEncryptionKey(hashAlgorithm, bytes, passwordBytes, OpenXmlAgileEncryption.encryptedVerifierHashInputBlockKey, this.keyBits / 8);
 			byte[] ivBytes = hashAlgorithm.ComputeHash(bytes).Take(this.blockSize);
 			int num;
 			byte[] value = this.DecryptWithSymmetricKeyAlgorithm(key, ivBytes, data, out num);
-			key = this.GenerateAgileEncryptionKey(hashAlgorithm, bytes, passwordBytes, OpenXmlAgileEncryption.encryptedVerifierHashValueBlockKey, this.blockSize);
+			key = this.GenerateAgileEncryptionKey(hashAlgorithm, bytes, passwordBytes, OpenXmlAgileEncryption.encryptedVerifierHashValueBlockKey, this.keyBits / 8);
 			ivBytes = hashAlgorithm.ComputeHash(bytes).Take(this.blockSize);
 			byte[] value2 = this.DecryptWithSymmetricKeyAlgorithm(key, ivBytes, data2, out num);
-			if (hashAlgorithm.ComputeHash(value).SequenceEqual(value2.Take(this.keyBits / 8)))
+			if (hashAlgorithm.ComputeHash(value).SequenceEqual(value2.Take(hashAlgorithm.HashSize / 8)))
 			{
-				key = this.GenerateAgileEncryptionKey(hashAlgorithm, bytes, passwordBytes, OpenXmlAgileEncryption.encryptedKeyValueBlockKey, this.blockSize);
+				key = this.GenerateAgileEncryptionKey(hashAlgorithm, bytes, passwordBytes, OpenXmlAgileEncryption.encryptedKeyValueBlockKey, this.keyBits / 8);
 				ivBytes = hashAlgorithm.ComputeHash(bytes).Take(this.blockSize);
 				return this.DecryptWithSymmetricKeyAlgorithm(key, ivBytes, data3, out num);
 			}
@@ -143,7 +143,6 @@ namespace External.Encryption
 			{
 				salt = OpenXmlAgileEncryption.HashAppend(hashAlg, BitConverter.GetBytes(i), salt);
 			}
-			salt = hashAlg.ComputeHash(salt);
 			if (blockKey != null)
 			{
 				salt = OpenXmlAgileEncryption.HashAppend(hashAlg, salt, blockKey);
