@@ -73,7 +73,7 @@ namespace External.Encryption
 			XmlDocument xmlDocument = new XmlDocument();
 			xmlDocument.XmlResolver = null;
 			xmlDocument.PreserveWhitespace = true;
-			MemoryStream stream = new MemoryStream(eInfo, 8, eInfo.Length - 8);
+			MemoryStream stream = new MemoryStream(eInfo);
 			xmlDocument.Load(stream);
 			XmlAttribute xmlAttribute = xmlDocument["encryption"]["keyData"].Attributes["blockSize"];
 			this.blockSize = OpenXmlAgileEncryption.ConvertToInt(xmlAttribute);

@@ -69,7 +69,7 @@ namespace External.Encryption
 					}
 					memoryStream.Position = 0L;
 					this.encryptionInfo = memoryStream.ToArray();
-					xmlDocument.Load(new MemoryStream(this.encryptionInfo, 8, this.encryptionInfo.Length - 8));
+					xmlDocument.Load(new MemoryStream(this.encryptionInfo));
 					string xpath = "//p:encryption";
 					XmlNamespaceManager xmlNamespaceManager = new XmlNamespaceManager(xmlDocument.NameTable);
 					xmlNamespaceManager.AddNamespace("p", xmlDocument.DocumentElement.NamespaceURI);
@@ -122,7 +122,7 @@ namespace External.Encryption
 				this.algHashId = (OpenXmlEncryption.AlgHashId)binaryReader.ReadUInt32();
 				this.keySize = binaryReader.ReadInt32();
 				this.providerType = (OpenXmlEncryption.ProviderType)binaryReader.ReadUInt32();
-				binaryReader.BaseStream.Position += 8L;
+				binaryReader.BaseStream.Position = 12L + this.sizeExtra;
 				this.saltSize = binaryReader.ReadInt32();
 				this.salt = binaryReader.ReadBytes(0x10);
 				this.encryptedVerifier = binaryReader.ReadBytes(0x10);
@@ -135,7 +135,8 @@ namespace External.Encryption
 				}
 				this.encryptedPackage = new byte[packageSize];
 				binaryReader.Read(this.encryptedPackage, 0, this.encryptedPackage.Length);
-				return new MemoryStream(this.DecryptToArray(stream, password));
+				byte[] decrypted = this.DecryptToArray(stream, password);
+				return decrypted != null ? new MemoryStream(decrypted) : null;
 			}
 			binaryReader = null;
 			return result;
@@ -200,7 +201,7 @@ namespace External.Encryption
 			binaryWriter.Write(1);
 			binaryWriter.Write(0);
 			binaryWriter.Write(0);
-			binaryWriter.Write("Microsoft Enhanced RSA and AES Cryptographic Provider");
+			binaryWriter.Write(Encoding.Unicode.GetBytes("Microsoft Enhanced RSA and AES Cryptographic Provider\0"));
 			return memoryStream.ToArray();
 		}
 		private byte[] GenerateEncryptionVerifier()
@@ -230,8 +231,8 @@ namespace External.Encryption
 		{
 			MemoryStream memoryStream = new MemoryStream();
 			BinaryWriter binaryWriter = new BinaryWriter(memoryStream);
-			binaryWriter.Write(3);
-			binaryWriter.Write(2);
+			binaryWriter.Write((ushort)3);
+			binaryWriter.Write((ushort)2);
 			this.encryptionFlags = (EncryptionFlags.FlagCryptoAPI | EncryptionFlags.ExternalCryptographicProvider);
 			binaryWriter.Write((int)this.encryptionFlags);
 			binaryWriter.Write(encryptionHeader);
@@ -272,6 +273,7 @@ namespace External.Encryption
 			openXmlStandardEncryptor = new OpenXmlStandardEncryptor();
 			openXmlStandardEncryptor.key = array;
 			array = openXmlStandardEncryptor.Encrypt(memoryStream);
+			this.encryptedVerifierHash = array;
 			input = new MemoryStream(array);
 			this.verifierHashSize = input.ToArray().Length;
 			MemoryStream memoryStream2 = new MemoryStream();
