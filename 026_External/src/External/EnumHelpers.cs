@@ -39,7 +39,10 @@ namespace External
 			c.selector = selector;
 			// Only public static fields, which are the enum members, that carry TAttribute are
 			// included.
-			return typeof(TEnum).GetFields(BindingFlags.Public | BindingFlags.Static).Where(IsAttributeDefined<TEnum, TAttribute, TValue>).ToDictionary<FieldInfo, TEnum, TValue>(GetFieldValue<TEnum, TAttribute, TValue>, c.SelectValue, skipDuplicates ? new EnumComparer<TEnum>() : null);
+			IEnumerable<FieldInfo> fields = typeof(TEnum).GetFields(BindingFlags.Public | BindingFlags.Static).Where(IsAttributeDefined<TEnum, TAttribute, TValue>);
+			if (skipDuplicates)
+				fields = fields.GroupBy<FieldInfo, TEnum>(GetFieldValue<TEnum, TAttribute, TValue>, new EnumComparer<TEnum>()).Select(g => g.First());
+			return fields.ToDictionary<FieldInfo, TEnum, TValue>(GetFieldValue<TEnum, TAttribute, TValue>, c.SelectValue, skipDuplicates ? new EnumComparer<TEnum>() : null);
 		}
 
 		/// <summary>
