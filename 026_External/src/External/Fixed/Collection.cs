@@ -169,8 +169,8 @@ namespace External.Fixed
         /// </summary>
         protected sealed override void ClearItems()
         {
-            foreach (T item in this.Items)
-                this.DetachItem(0);
+            for (int index = 0; index < this.Count; index++)
+                this.DetachItem(index);
             // The list is emptied only after every detach call; if one throws, no item is removed.
             base.ClearItems();
         }
