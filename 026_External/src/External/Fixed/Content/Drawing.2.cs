@@ -249,15 +249,14 @@ namespace External.Fixed.Content
 
         public Matrix TranslateHorizontal(double horizontalDisplacement)
         {
-            // The horizontal offset is added to e, and f is set to 0 rather than kept from this
-            // matrix.
+            // The horizontal offset is added to e, and f is kept from this matrix.
             return new Matrix(
                 a: this.a,
                 b: this.b,
                 c: this.c,
                 d: this.d,
                 e: this.e + horizontalDisplacement,
-                f: 0);
+                f: this.f);
         }
 
         public Matrix Append(Matrix other)
