@@ -374,9 +374,10 @@ namespace External.Fixed.Content
 
                 Point[] points = { rect.Location, new Point(rect.X + rect.Width, rect.Y + rect.Height) };
                 transform.Transform(points);
-                // Unlike the other branches, width and height keep their untransformed values, so
-                // only the position follows the transform.
-                return new Rectangle(Math.Min(points[0].X, points[1].X), Math.Min(points[0].Y, points[1].Y), rect.Width, rect.Height);
+                // As in the other branches, both position and size follow the transform.
+                Point min = new Point(Math.Min(points[0].X, points[1].X), Math.Min(points[0].Y, points[1].Y));
+                Point max = new Point(Math.Max(points[0].X, points[1].X), Math.Max(points[0].Y, points[1].Y));
+                return new Rectangle(min, new Size(max.X - min.X, max.Y - min.Y));
             }
             else
             {
