@@ -101,8 +101,7 @@ namespace External.Fixed.Content
         }
         /// <summary>
         /// When TextBytes is null, widths come from the font's character width map and are scaled
-        /// here; otherwise they are raw glyph advances plus adjustments, and the scale argument is
-        /// not applied.
+        /// here; otherwise they are raw glyph advances plus adjustments, scaled the same way.
         /// </summary>
         private IEnumerable<double> CalculateAdvanceWidths(double scale)
         {
@@ -137,7 +136,7 @@ namespace External.Fixed.Content
                     // The adjustment cursor advances at most once per character, so two
                     // adjustments keyed at or before the same index are applied to consecutive
                     // characters.
-                    yield return advanceWidth2 + (double)this.GetAdjustment(ref item, num);
+                    yield return (advanceWidth2 + (double)this.GetAdjustment(ref item, num)) * scale;
                     num++;
                 }
             }
