@@ -66,9 +66,9 @@ namespace External.Fixed.StructureRecognition
             [MethodImpl(MethodImplOptions.NoInlining)]
             set
             {
-                // Only Near, Far and Center are accepted as vertical positions.
-                BoundaryCheck.ArgumentOutOfRange(value == Align.Near ||
-                    value == Align.Far || value == Align.Center, "value");
+                // Only Start, End and Center are accepted as vertical positions.
+                BoundaryCheck.ArgumentOutOfRange(value == Align.Start ||
+                    value == Align.End || value == Align.Center, "value");
 
                 this.verticalAlignment = value;
             }
