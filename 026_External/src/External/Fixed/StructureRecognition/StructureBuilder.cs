@@ -246,10 +246,10 @@ namespace External.Fixed.StructureRecognition
 						line = new LineVisual();
 					}
 
-					// The shifted top is passed through ToMillimeter a second time. Keep this in
+					// The raw top is converted to millimetres here and shifted once below. Keep this in
 					// step with the comparison above, because both sides must use the same units
 					// for the band test to hold.
-					middleTop = UnitConverter.ToMillimeter(top);
+					middleTop = UnitConverter.ToMillimeter(text.Top);
 					middleHeight = UnitConverter.ToMillimeter(text.Height);
 
 					// ベースラインにCapの位置を合わせる。
@@ -357,16 +357,16 @@ namespace External.Fixed.StructureRecognition
 			if (hr != null)
 			{
 				// Half the width and half the height, in millimetres. The rule becomes a line
-				// through the rectangle's vertical centre, inset by half its width at each end.
+				// through the rectangle's vertical centre, spanning its full width.
 				double mx = UnitConverter.ToMillimeter(hr.Width) / 2;
 				double my = UnitConverter.ToMillimeter(hr.Height) / 2;
 				double mt = UnitConverter.ToMillimeter(hr.Top) + my;
 
 				BorderLineVisual line = new BorderLineVisual
 				{
-					X1 = UnitConverter.ToMillimeter(hr.Left) + mx,
+					X1 = UnitConverter.ToMillimeter(hr.Left),
 					Y1 = mt,
-					X2 = UnitConverter.ToMillimeter(hr.Left + hr.Width) - mx,
+					X2 = UnitConverter.ToMillimeter(hr.Left + hr.Width),
 					Y2 = mt,
 					Width = null,
 					Height = UnitConverter.ToMillimeter(hr.Height),
@@ -397,9 +397,9 @@ namespace External.Fixed.StructureRecognition
 						if (mt - UnitConverter.ToMillimeter(17d) <= separator.Y1 && separator.Y1 < mt + UnitConverter.ToMillimeter(17d))
 						{
 							// When a vertical rule starts within the tolerance of the rule's left
-							// end and centre line, the whole sequence ends here. The horizontal
-							// rule itself and the later vertical pass are then never yielded.
-							yield break;
+							// end and centre line, that vertical rule is skipped and the remaining
+							// ones are still processed.
+							continue;
 						}
 					}
 					yield return separator;
