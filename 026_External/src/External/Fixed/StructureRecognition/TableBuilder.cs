@@ -455,13 +455,14 @@ namespace External.Fixed.StructureRecognition
         }
 
         /// <summary>
-        /// A minVal or maxVal of -1 means that side is unbounded. border defaults to maxVal and is
-        /// replaced only when a separator wins. The return value is the winner's count, or 0.
+        /// A minVal or maxVal of -1 means that side is unbounded. border defaults to maxVal, or to
+        /// minVal when maxVal is -1, and is replaced only when a separator wins. The return value
+        /// is the winner's count, or 0.
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static int RetrieveColumnBorder(TableVisual table, double minVal, double maxVal, IEnumerable<BorderLineVisual> separators, out double border)
         {
-            border = maxVal;
+            border = maxVal == -1 ? minVal : maxVal;
             // Measures the largest number of cells that fall between the bounds and share one row
             // extent. Cells with zero area are ignored.
             int maxEffectedRowCount = (from e in table.Rows
@@ -479,8 +480,8 @@ namespace External.Fixed.StructureRecognition
                              where !e.IsHorizontal
                              where e.Top <= table.Bottom && table.Top <= e.Bottom
                              let outerMin = minVal == -1 ? -1 : minVal.CompareTo(e.Left)
-                             let outerMax = maxVal.CompareTo(e.Left)
-                             where outerMin >= 0 && outerMax <= 0
+                             let outerMax = maxVal == -1 ? 1 : maxVal.CompareTo(e.Left)
+                             where outerMin <= 0 && outerMax >= 0
                              group e.Left by e.Left into g
                              select new { Border = g.Key, Count = g.Count() }).OrderByDescending(e => e.Count).FirstOrDefault();
 
@@ -772,7 +773,7 @@ namespace External.Fixed.StructureRecognition
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static int RetrieveRowBorder(TableVisual table, double minVal, double maxVal, IEnumerable<BorderLineVisual> separators, out double border)
         {
-            border = maxVal;
+            border = maxVal == -1 ? minVal : maxVal;
             int maxEffectedColumnCount = (from e in table.Columns
                                           from entry in e.Cells
                                           let outerMin = minVal == -1 ? -1 : minVal.CompareTo(entry.Bounds.Bottom)
@@ -786,8 +787,8 @@ namespace External.Fixed.StructureRecognition
                              where e.IsHorizontal
                              where e.Left <= table.Right && table.Left <= e.Right
                              let outerMin = minVal == -1 ? -1 : minVal.CompareTo(e.Top)
-                             let outerMax = maxVal.CompareTo(e.Top)
-                             where outerMin >= 0 && outerMax <= 0
+                             let outerMax = maxVal == -1 ? 1 : maxVal.CompareTo(e.Top)
+                             where outerMin <= 0 && outerMax >= 0
                              group e.Top by e.Top into g
                              select new { Border = g.Key, Count = g.Count() }).OrderByDescending(e => e.Count).FirstOrDefault();
             if (separator != null && separator.Count >= maxEffectedColumnCount)
@@ -922,7 +923,8 @@ namespace External.Fixed.StructureRecognition
                 for (int column = 0; column < table.Columns.Count; ++column)
                 {
                     // Don't create a cell if there's already a cell spaning on this location
-                    var alreadyExisting = (from e in table.Rows[row].Children
+                    var alreadyExisting = (from r in table.Rows
+                                           from e in r.Children
                                            where e.Column <= column && column <= e.ColumnEnd
                                                  && e.Row <= row && row <= e.RowEnd
                                            select e).Any();
@@ -941,8 +943,8 @@ namespace External.Fixed.StructureRecognition
 
                     if (!cells.Any())
                     {
-                        // One cell per distinct column range among the blocks. blocks[0] seeds
-                        // every such cell, and the remaining blocks are attached to it.
+                        // One cell is made, from the first distinct column range that gives one.
+                        // blocks[0] seeds it, and the remaining blocks are attached to it.
                         foreach (var bounds in from entry in blocks
                                                group entry by new { entry.Index.ColumnBeginIndex, entry.Index.ColumnEndIndex } into g
                                                select g.First().Bounds)
@@ -959,6 +961,8 @@ namespace External.Fixed.StructureRecognition
 
                                 for (int i = 1; i < blocks.Count; ++i)
                                     cell.Blocks.Add(blocks[i]);
+
+                                break;
                             }
                         }
                     }
