@@ -44,22 +44,21 @@ using External.Xml;
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void ReadRelationships(XElement Relationships)
         {
-            // Each child element is read twice per loop, once for the duplicate check and once for
-            // the item actually added.
+            // Each child element is read once per loop; the same item is used for the duplicate
+            // check and for the add.
             foreach (var Relationship in Relationships.Elements(kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3379)))
             {
-                // Converts a single character of the Id at a fixed index to its digit value by
-                // subtracting the code of '0'.
-                int num=(int)ReadRelationship(Relationship).Id[GdmPqBJnQGIsOtkOhi.eEUvdJM43]-48;
+                // Reads the relationship described by the child element.
+                var item=ReadRelationship(Relationship);
 
                 // A matching entry already in the collection makes the whole load fail with an
                 // XmlException instead of skipping the duplicate.
-                if (this.FindAll(kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3391)+num.ToString(CultureInfo.InvariantCulture)).Any())
+                if (this.Contains(item.Id))
                 {
                     throw new XmlException(kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3256));
                 }
                 // Add goes through the keyed collection, so a repeated Id also throws there.
-                this.Add(ReadRelationship(Relationship));
+                this.Add(item);
             }
         }
 
@@ -91,10 +90,12 @@ using External.Xml;
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void WriteRelationships(XWriter writer)
         {
+            writer.WriteStartElement(kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3070), kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3377), kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3407), null);
             foreach (var relationship in this)
             {
                 WriteRelationship(writer, relationship);
             }
+            writer.WriteEndElement();
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -292,9 +293,12 @@ using External.Xml;
             [MethodImpl(MethodImplOptions.NoInlining)]
             get
             {
-                // Looks up by type through Find(string), not by key, so the argument is compared
-                // against each relationship's Type and yields null when nothing matches.
-                return(Find(rid));
+                // Looks up by Id through a predicate, so the argument is compared against each
+                // relationship's Id and yields null when nothing matches.
+                return(Find(
+                        delegate(Relationship item) {
+                            return(item.Id==rid);
+                        }));
             }
         }
 
