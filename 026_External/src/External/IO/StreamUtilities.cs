@@ -9,15 +9,14 @@ using Microsoft.Win32.SafeHandles;
     internal static partial class StreamUtilities
     {
         /// <summary>
-        /// Casts the request to FileWebRequest, so a URI whose scheme does not create one throws
-        /// InvalidCastException here.
+        /// Opens the URI through a web request created for its scheme.
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static Stream Open(Uri uri)
         {
 
             // Use the Web APIs to get the content
-            FileWebRequest request =  (FileWebRequest)WebRequest.Create(uri);
+            WebRequest request =  WebRequest.Create(uri);
             request.ConnectionGroupName = kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3236);
 
             // The response is wrapped so that disposing the returned stream disposes the web
