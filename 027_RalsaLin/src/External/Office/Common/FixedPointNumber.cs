@@ -34,7 +34,7 @@ namespace External.Office.Common
             {
                 num3 += 360.0;
             }
-            while (num3 > 360.0)
+            while (num3 > 360.0 && !double.IsInfinity(num3))
             {
                 num3 -= 360.0;
             }
