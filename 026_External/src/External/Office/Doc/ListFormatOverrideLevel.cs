@@ -15,7 +15,7 @@ namespace External.Office.Doc
       // * Initialize StructureBase
 
       // byte[0]    : An unsigned integer that specifies the 0-based list-level identifier of the list level that this entry overrides.
-      SetInteger(0, 4, false);
+      SetInteger(0, 1, false);
 
       // byte[1]    : A Boolean that, if different than 0, indicates that the list level identified by the ilvl field starts at a value specified by the iStartAt field rather than at the value specified in the StartAt member of the ListLevel entry for that list.
       //              1 lsfStartAtVal                   A nonzero value that specifies that the ilvl entry SHOULD start at iStartAt. MUST be nonzero if the following flag(0 lsfNoRestart) is 0xFF.
@@ -26,8 +26,6 @@ namespace External.Office.Doc
       //             0xFF lsfRestartLevel := LSF != 0  A nonzero value that specifies that the ilvl field SHOULD be 0. The reader interprets this as a start level, 
       //                                               even if the iStartAt field is 0 or other than the StartAt value for the respective list level ilvl in the referenced list. 
       SetInteger(2, 1, false);
-
-      SetInteger(2, 2, false);
 
       // byte[3]    : A 1-byte bit field of type BFLFO, that specifies whether the handling and interpretation of fFormatting is different for the corresponding ListLevel entry.
       SetInteger(3);
