@@ -68,7 +68,7 @@ namespace External.Office.WordprocessingMLMapping
                 if (index >= 0)
                 {
                     _writer.WriteStartElement("w", "num", OpenXmlNamespaces.WordprocessingML);
-                    _writer.WriteAttributeString("w", "numId", OpenXmlNamespaces.WordprocessingML, doc.LFOT.IndexOf(lfo).ToString());
+                    _writer.WriteAttributeString("w", "numId", OpenXmlNamespaces.WordprocessingML, (doc.LFOT.IndexOf(lfo) + 1).ToString());
                     _writer.WriteStartElement("w", "abstractNumId", OpenXmlNamespaces.WordprocessingML);
                     _writer.WriteAttributeString("w", "val", OpenXmlNamespaces.WordprocessingML, rglst[index].lsid.ToString());
                     _writer.WriteEndElement();
@@ -121,7 +121,6 @@ namespace External.Office.WordprocessingMLMapping
                 string lvlText = "";
                 foreach (char c in lvl.xst)
                 {
-                    if (c > 8)
                     lvlText += c;
                 }
                 if (lvlText.Length > 0)
@@ -151,12 +150,10 @@ namespace External.Office.WordprocessingMLMapping
             foreach (char c in numberText)
             {
                 level = (int)c;
-                break;
-            }
-
-            if (level >= 0)
-            {
-                numberText = numberText.Replace((char)level, (char)(level + 49));
+                if (level >= 0 && level < 9)
+                {
+                    numberText = numberText.Replace(c.ToString(), "%" + (char)(level + 49));
+                }
             }
             return numberText;
         }
