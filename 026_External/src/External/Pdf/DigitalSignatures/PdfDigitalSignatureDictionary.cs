@@ -42,7 +42,10 @@ namespace External.Pdf.DigitalSignatures
         {
             this.Elements.SetName(PdfDigitalSignatureDictionary.Keys.Type, PdfDigitalSignatureConstants.Type);
             this.Elements.SetName(PdfDigitalSignatureDictionary.Keys.Filter, PdfDigitalSignatureConstants.AdobeFilter);
-            this.Elements.SetName(PdfDigitalSignatureDictionary.Keys.SubFilter, this.signatureHandler.GetSupportedSubFilter());
+            if (this.signatureHandler != null)
+            {
+                this.Elements.SetName(PdfDigitalSignatureDictionary.Keys.SubFilter, this.signatureHandler.GetSupportedSubFilter());
+            }
 
             // Setting zero size buffers for ByteRange and Content fields - for future replacing.
             PdfLiteral byteRangeArray = new PdfLiteral("[" + new string(' ', PdfDigitalSignatureConstants.ByteRangeSize) + "]");
