@@ -127,7 +127,8 @@ namespace External.Pdf.DigitalSignatures
             // Afterwards the stream is left positioned just after the written signature, not at
             // its end.
             this.memoryStream.Position = this.signatureValueStartPosition;
-            this.memoryStream.Write(signature, 0, size);
+            byte[] hexSignature = System.Text.Encoding.ASCII.GetBytes(Utils.ConvertByteArrayToHexString(signature));
+            this.memoryStream.Write(hexSignature, 0, hexSignature.Length);
         }
 
         /// <summary>
