@@ -283,8 +283,29 @@ namespace External.Rendering.DocumentObjectModel
         /// </summary>
         public override int GetHashCode()
         {
-            // Hashing is left to the base class rather than computed from the compared fields.
-            return base.GetHashCode();
+            // Hashing uses a subset of the compared fields, so equal formats hash alike.
+            unchecked
+            {
+                int hash = 17;
+                hash = hash * 31 + this.Alignment.GetHashCode();
+                hash = hash * 31 + this.LineSpacingRule.GetHashCode();
+                hash = hash * 31 + this.OutlineLevel.GetHashCode();
+                hash = hash * 31 + this.JustifyBreakedLine.GetHashCode();
+                hash = hash * 31 + this.JustifyLastLine.GetHashCode();
+                hash = hash * 31 + this.WrapText.GetHashCode();
+                hash = hash * 31 + this.ShrinkToFit.GetHashCode();
+                hash = hash * 31 + this.PageBreakBefore.GetHashCode();
+                hash = hash * 31 + this.MirrorIndents.GetHashCode();
+                hash = hash * 31 + this.TextFrameContainer.GetHashCode();
+                hash = hash * 31 + this.SpaceAfterAuto.GetHashCode();
+                hash = hash * 31 + this.SpaceBeforeAuto.GetHashCode();
+                hash = hash * 31 + this.WidowControl.GetHashCode();
+                hash = hash * 31 + (this.Borders != null).GetHashCode();
+                hash = hash * 31 + (this.Font != null).GetHashCode();
+                hash = hash * 31 + (this.Shading != null).GetHashCode();
+                hash = hash * 31 + (this.TabStops != null).GetHashCode();
+                return hash;
+            }
         }
         #endregion
     }
