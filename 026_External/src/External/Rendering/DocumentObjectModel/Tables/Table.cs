@@ -178,6 +178,8 @@ namespace External.Rendering.DocumentObjectModel.Tables
             // cached edge widths and paddings are out of date. Turning caching off for those rows
             // discards the cached values.
             this.rows.Insert(index, row);
+            if (index > 0)
+                this.rows[index - 1].CacheCalculations = false;
             foreach (Row laterRow in this.Rows.Skip(index + 1))
             {
                 laterRow.CacheCalculations = false;
@@ -295,6 +297,8 @@ namespace External.Rendering.DocumentObjectModel.Tables
             Row.Delete(this.rows[index]);
             this.rows.RemoveAt(index);
             this.cells.RemoveAt(index);
+            if (index > 0)
+                this.rows[index - 1].CacheCalculations = false;
             // Rows after the removed one now have different neighbours, so their cached values are
             // discarded. Their indices are not decreased here.
             foreach (Row laterRow in this.Rows.Skip(index))

@@ -159,6 +159,11 @@ namespace External.Rendering.DocumentObjectModel.Tables
             Row row = Row.Create(this, index);
             row.CacheCalculations = this.cacheCalculations;
             this.rows.Insert(index, row);
+            if (index > 0)
+            {
+                this.rows[index - 1].CacheCalculations = false;
+                this.rows[index - 1].CacheCalculations = this.cacheCalculations;
+            }
             for (int i = index + 1; i < this.rows.Count; i++)
             {
                 this.rows[i].CacheCalculations = false;
@@ -198,6 +203,11 @@ namespace External.Rendering.DocumentObjectModel.Tables
             Row.Delete(this.rows[index]);
             this.rows.RemoveAt(index);
             this.cells.RemoveAt(index);
+            if (index > 0)
+            {
+                this.rows[index - 1].CacheCalculations = false;
+                this.rows[index - 1].CacheCalculations = this.cacheCalculations;
+            }
         }
 
         /// <summary>
