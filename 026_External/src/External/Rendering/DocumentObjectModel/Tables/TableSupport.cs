@@ -601,7 +601,7 @@ namespace External.Rendering.DocumentObjectModel.Tables
     /// </summary>
     public override bool IsEmpty
     {
-      get { return true; }
+      get { return this.elements == null || this.elements.Count == 0; }
     }
 
     /// <summary>
