@@ -38,9 +38,9 @@ namespace External.Rendering.DocumentObjectModel
 		/// <inheritdoc/>
 		public bool Equals(Width other)
 		{
-			// Auto stores NaN, and NaN never compares equal with ==, so this comparison never
-			// treats Auto as equal to itself.
-			return this.Value == other.Value && this.Unit == other.Unit;
+			// Auto stores NaN, and NaN never compares equal with ==, so double.Equals is used,
+			// which treats NaN as equal to itself.
+			return this.Value.Equals(other.Value) && this.Unit == other.Unit;
 		}
 
 		/// <inheritdoc/>
@@ -52,16 +52,16 @@ namespace External.Rendering.DocumentObjectModel
 		/// <inheritdoc/>
 		public override int GetHashCode()
 		{
-			// NaN values hash alike, so two Auto widths share a hash code even though Equals
-			// reports them unequal.
+			// NaN values hash alike, so two Auto widths share a hash code, consistent with
+			// Equals.
 			return this.Value.GetHashCode() + 17 * this.Unit.GetHashCode();
 		}
 
 		/// <inheritdoc/>
 		public override string ToString()
 		{
-			// Because the Equals comparison is false for NaN, Auto never matches this check and
-			// instead falls through to the numeric form below.
+			// Because Equals treats NaN as equal to itself, Auto matches this check rather than
+			// falling through to the numeric form below.
 			if (this.Equals(Width.Auto))
 				return "Auto";
 
