@@ -46,8 +46,11 @@ namespace External.Rendering.Extensions
 
     bool ReadWhitespaceHasOutlines()
     {
-      // The indexer throws KeyNotFoundException if the font maps no glyph to the space character.
-      var geometry = this.glyphTypeface.GetGlyphOutline(this.glyphTypeface.CharacterToGlyphMap[' '], 1, 1);
+      // A font that maps no glyph to the space character has no whitespace outlines.
+      ushort spaceGlyph;
+      if (!this.glyphTypeface.CharacterToGlyphMap.TryGetValue(' ', out spaceGlyph))
+        return false;
+      var geometry = this.glyphTypeface.GetGlyphOutline(spaceGlyph, 1, 1);
       return geometry != null && !geometry.IsEmpty();
     }
 
