@@ -20,7 +20,7 @@ namespace External.Rendering.Extensions
     /// Accepts either a UNC-style name such as \\server\queue or a drive-letter path. Names that
     /// match neither are rejected before the print system is contacted.
     /// </summary>
-    static readonly Regex printerNameReqex = new Regex(@"^\\\\([A-Za-z0-9\-_]+)(\\([A-Za-z0-9\-_ ]+))?|[A-Za-z]{1}[:][\\]([A-Za-z0-9\-_\\ ]+)+$", RegexOptions.Compiled | RegexOptions.CultureInvariant);
+    static readonly Regex printerNameReqex = new Regex(@"^\\\\([A-Za-z0-9\-_]+)(\\([A-Za-z0-9\-_ ]+))?|[A-Za-z]{1}[:][\\]([A-Za-z0-9\-_\\ ]+)$", RegexOptions.Compiled | RegexOptions.CultureInvariant);
 
     // The keys are the paper size values of the printer's DEVMODE.
     static readonly IDictionary<int, PageMediaSizeName> paperTypes = new Dictionary<int, PageMediaSizeName>
