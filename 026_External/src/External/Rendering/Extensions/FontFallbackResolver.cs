@@ -27,7 +27,8 @@ namespace External.Rendering.Extensions
 		{
 			// The current typeface is kept while it has a glyph for testChar; only a miss starts a
 			// fallback search.
-			if (currentTypeface == null || currentTypeface.Value.Value.Typeface.FontFamily == null
+			if (currentTypeface == null || currentTypeface.Value.Value.Typeface == null
+				|| currentTypeface.Value.Value.Typeface.FontFamily == null
 				|| currentTypeface.Value.Value.Typeface.FontFamily.Source == null
 				|| !currentTypeface.Value.Value.Typeface.CharacterToGlyphMap.ContainsKey(testChar))
 			{
@@ -54,7 +55,7 @@ namespace External.Rendering.Extensions
 
 				currentTypeface = fallbackTypeface;
 
-                return key;
+                return fallbackTypeface.Key;
 			}
 
 			return key;
