@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using System.Text;
 using System.Text.RegularExpressions;
 using System.Windows;
@@ -203,12 +204,13 @@ namespace External.Rendering.Extensions
 
 		public Typeface CreateTypeface(FontFamily fontFamily)
 		{
-			FontStyle? fontStyle = GetFontStyle();
-			FontWeight? fontWeight = GetFontWeight();
-			FontStretch? fontStretch = GetFontStretch();
+			FontStyle? fontStyle = GetSingleFontStyle(fontFamily.GetTypefaces()) ?? style.FontStyle;
+			FontWeight? fontWeight = GetSingleFontWeight(fontFamily.GetTypefaces()) ?? style.FontWeight;
+			FontStretch? fontStretch = GetSingleFontStretch(fontFamily.GetTypefaces());
 
-			// A style, weight or stretch is checked only when every typeface in the family shares
-			// it; otherwise that check is skipped and the first remaining match is taken.
+			// A style, weight or stretch that every typeface in the family shares is checked; otherwise
+			// the requested style and weight are checked and stretch is skipped. With no match, the
+			// first typeface is taken.
 			foreach (Typeface typeface in fontFamily.GetTypefaces())
 			{
 				if ((fontStyle == null || typeface.Style == fontStyle) && (fontWeight == null || typeface.Weight == fontWeight) && (fontStretch == null || typeface.Stretch == fontStretch))
@@ -217,7 +219,7 @@ namespace External.Rendering.Extensions
 				}
 			}
 
-			return null;
+			return fontFamily.GetTypefaces().FirstOrDefault();
 		}
 
 		private FontStyle? GetFontStyle()
