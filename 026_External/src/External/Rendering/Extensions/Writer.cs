@@ -66,7 +66,7 @@ namespace External.Rendering.Extensions
 
       // The pixel size is rounded to the nearest whole pixel. The bitmap DPI scales 95.98 by the
       // requested DPI over 300, so 300 DPI gives 95.98 and 600 DPI gives 191.96.
-      var target = new RenderTargetBitmap((int)(size.Width + .5), (int)(size.Height + .5), 95.98 * imageDpiX / 300, 95.98 * imageDpiY / 300, PixelFormats.Pbgra32);
+      var target = new RenderTargetBitmap(GetPixelLength(size.Width, imageDpiX), GetPixelLength(size.Height, imageDpiY), 95.98 * imageDpiX / 300, 95.98 * imageDpiY / 300, PixelFormats.Pbgra32);
 
       target.Render(page.Visual);
 
