@@ -53,10 +53,11 @@ namespace External
 
 			// Lazy group matches the shortest text between prefix and suffix; both are regex
 			// patterns, not literal text.
-			string pattern = prefix + "(.*?)" + suffix;
+			string pattern = "(?<=" + prefix + ")(.*?)(?=" + suffix + ")";
 
-			// Each match is rebuilt by FormatMatch, and the replacement argument is not used.
-			return Regex.Replace(input, pattern, Util.FormatMatch, options);
+			// The text between each prefix and suffix is replaced with the replacement argument, taken
+			// literally; both markers are kept.
+			return Regex.Replace(input, pattern, m => replacement, options);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
