@@ -312,18 +312,28 @@ namespace RalsaLin.Office.Document
                 }
 
                 var range = contentFunc(new CharacterFormat(parent.Children[startIndex] as Inline));
-                // For example start at index 2 with 5 characters of new text gives 7, plus 1 when
-                // the bookmark is kept.
-                bookmarkEndIndex = startIndex + range.Sum(o => o.TextLength) + (removeBookmark ? 0 : 1);
                 var startCollection = (InlineCollection)parent.Children;
                 // Everything after the start marker in the paragraph is removed, not only up to
                 // the end marker.
                 startCollection.RemoveRange(startIndex, startCollection.Count - startIndex);
                 startCollection.AddRange(range);
+                // The end marker goes back right after the new content.
+                bookmarkEndIndex = startCollection.Count;
                 return true;
             }
             if (parent is Section)
             {
+                if (contentFunc == null)
+                {
+                    int contentStart = parent.Children.IndexOf(this.start) + 1;
+                    int contentEnd = parent.Children.IndexOf(this.end);
+                    if (contentEnd > contentStart)
+                        parent.Children.RemoveRange(contentStart, contentEnd - contentStart);
+                    if (removeBookmark)
+                        this.end.RemoveFromParent();
+                    bookmarkEndIndex = 0;
+                    return false;
+                }
                 if (removeBookmark)
                     this.end.RemoveFromParent();
 
@@ -334,7 +344,7 @@ namespace RalsaLin.Office.Document
                 object section = startCollection.Last();
                 startCollection.RemoveLast();
                 startCollection.AddRange(range);
-                bookmarkEndIndex = startCollection.IndexOf(section);
+                bookmarkEndIndex = parent.Children.Count;
                 startCollection.Add(section);
                 return true;
             }
