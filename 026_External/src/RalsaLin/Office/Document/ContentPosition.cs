@@ -125,13 +125,12 @@ namespace RalsaLin.Office.Document
         }
 
         /// <summary>
-        /// For a child position only an offset of exactly 1 counts as the end; for a text position
-        /// any non-zero offset does, so a text position in the middle of a run is treated as an
-        /// end.
+        /// For a child position only an offset equal to the number of children counts as the end;
+        /// for a text position only an offset equal to the text length does.
         /// </summary>
         internal bool IsEnd
         {
-            get { return this.isChildPosition ? (this.charOffset == 1) : (this.charOffset != 0); }
+            get { return this.isChildPosition ? (this.charOffset == this.parent.Children.Count) : (this.charOffset == this.parent.Text.Length); }
         }
 
         internal int CharOffset
