@@ -292,9 +292,11 @@ namespace RalsaLin.Office.Document.Fixed
 		/// </summary>
 		private void ConvertTable(Table table, TableVisual visualTable)
 		{
+			List<TableRow> rows = visualTable.Rows.Select(v => table.Rows.Add(new TableRow())).ToList();
+			int rowIndex = 0;
 			foreach (var visualRow in visualTable.Rows)
 			{
-				this.ConvertTableRow(table.Rows.Add(new TableRow()), visualRow);
+				this.ConvertTableRow(rows[rowIndex++], visualRow);
 			}
 		}
 
