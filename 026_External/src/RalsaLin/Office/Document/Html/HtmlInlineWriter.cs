@@ -313,7 +313,7 @@ namespace RalsaLin.Office.Document.Html
 			{
 				StringBuilder fieldBuilder = new StringBuilder();
 				Inline inline = (Inline)field.NextSibling;
-				while (!(inline is Field) || ((Field)inline).FieldCharType != FieldCharType.End)
+				while (inline != null && (!(inline is Field) || ((Field)inline).FieldCharType != FieldCharType.End))
 				{
 					if (inline is Run)
 					{
