@@ -12,13 +12,13 @@ namespace RalsaLin.Office.Document.Html
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool IsSupportedFormat(PictureFormat format)
 		{
-			return format - PictureFormat.Bmp <= 1 || format - PictureFormat.Png <= 1 || format - PictureFormat.Wmf <= 1;
+			return (uint)(format - PictureFormat.Bmp) <= 1 || (uint)(format - PictureFormat.Png) <= 1 || (uint)(format - PictureFormat.Wmf) <= 1;
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool IsFullySupportedFormat(PictureFormat format)
 		{
-			return format - PictureFormat.Bmp <= 1 || format - PictureFormat.Png <= 1;
+			return (uint)(format - PictureFormat.Bmp) <= 1 || (uint)(format - PictureFormat.Png) <= 1;
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
@@ -39,7 +39,7 @@ namespace RalsaLin.Office.Document.Html
 			{
 				System.Drawing.Image image = DocxPicturesReader.Read(picture.ImageData, picture.Format);
 				MemoryStream memoryStream = new MemoryStream();
-				image.Save(memoryStream, HtmlPicturesExporter.GetImageFormat(picture.Format));
+				image.Save(memoryStream, ImageFormat.Png);
 				buffer = memoryStream.ToArray();
 				memoryStream.Close();
 			}
