@@ -123,7 +123,10 @@ namespace RalsaLin.Office.Document.Html
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void EndElement(string nodeName, HtmlNodeType nodeType)
 		{
-			this.positions.Pop();
+			if (this.positions.Count > 1 && nodeName.ToLowerInvariant() == "a")
+			{
+				this.positions.Pop();
+			}
 			int endElementContextIndex = this.GetEndElementContextIndex(nodeName);
 			if (endElementContextIndex >= 0 && endElementContextIndex < this.styleContexts.Count)
 			{
@@ -323,8 +326,8 @@ namespace RalsaLin.Office.Document.Html
 				return;
 			}
 			this.CreateParagraphIfNeeded();
-			this.position.Text.Append(text);
 			Run run = new Run(HtmlReader.TrimText(text, this.position));
+			this.position.Text.Append(text);
 			this.AddInline(run);
 		}
 
@@ -361,12 +364,12 @@ namespace RalsaLin.Office.Document.Html
 		{
 			Hyperlink newHyperlink = new Hyperlink();
 			this.CreateStyleContext();
-			this.position.Hyperlink = newHyperlink;
 			if (!this.reader.IsEmptyElement)
 			{
 				this.CreatePosition();
 				this.position.IsHyperlink = true;
 			}
+			this.position.Hyperlink = newHyperlink;
 			string uriString = string.Empty;
 			string text;
 			if (this.reader.TryGetAttribute("href", out text))
@@ -478,7 +481,7 @@ namespace RalsaLin.Office.Document.Html
 			}
 			string value5;
 			int value6;
-			if (this.reader.TryGetAttribute("style", out value5) && CssReader.ReadBackground(value5) != null && int.TryParse(text, out value6))
+			if (this.reader.TryGetAttribute("style", out value5) && CssReader.ReadBackground(value5) != null && this.reader.TryGetAttribute("border", out text) && int.TryParse(text, out value6))
 			{
 				this.position.CurrentTable.Borders = new TableCellBorders(value6);
 			}
@@ -496,6 +499,7 @@ namespace RalsaLin.Office.Document.Html
 			if (this.position.CurrentTable == null)
 			{
 				this.position.CurrentTable = new Table(this.document);
+				this.position.CurrentTable.Rows.Add(this.document);
 			}
 			if (!this.position.CurrentTable.Rows[this.position.CurrentTable.Rows.Count - 1].Cells[0].HasBlocks)
 			{
@@ -513,9 +517,10 @@ namespace RalsaLin.Office.Document.Html
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void ReadTableHeader()
 		{
-			if (!this.position.CurrentTable.HeaderRows.Contains(this.position.CurrentTable.Rows[0]))
+			this.ReadTableCell();
+			if (!this.position.CurrentTable.HeaderRows.Contains(this.position.CurrentTable.Rows[this.position.CurrentTable.Rows.Count - 1]))
 			{
-				this.position.CurrentTable.HeaderRows.Add(this.position.CurrentTable.Rows[0]);
+				this.position.CurrentTable.HeaderRows.Add(this.position.CurrentTable.Rows[this.position.CurrentTable.Rows.Count - 1]);
 			}
 		}
 
@@ -537,7 +542,10 @@ namespace RalsaLin.Office.Document.Html
 			{
 				this.position.CurrentTable.Rows[this.position.CurrentTable.Rows.Count - 1].Cells.Add();
 			}
-			this.position.CurrentTable.Rows[this.position.CurrentTable.Rows.Count - 1].Cells.Add();
+			else
+			{
+				this.position.CurrentTable.Rows[this.position.CurrentTable.Rows.Count - 1].Cells.Add();
+			}
 			this.position.CurrentTable.Rows[this.position.CurrentTable.Rows.Count - 1].Cells[this.position.CurrentTable.Rows[this.position.CurrentTable.Rows.Count - 1].Cells.Count - 1].Borders = new TableCellBorders((Border)this.position.CurrentTable.Borders);
 			this.position.CurrentTable.Shading = new Shading(HtmlReader.HasShading(this.position.StyleContext) ? Colors.Transparent : Colors.White, Colors.Transparent, ShadingPatternType.Solid);
 			this.ReadParagraph(true);
@@ -595,7 +603,7 @@ namespace RalsaLin.Office.Document.Html
 					this.UpdateListParagraph(this.position.CurrentParagraph);
 				}
 			}
-			if (this.position.CurrentTable != null)
+			if (this.position.CurrentTable != null && !this.position.CurrentTable.Rows[this.position.CurrentTable.Rows.Count - 1].Cells[this.position.CurrentTable.Rows[this.position.CurrentTable.Rows.Count - 1].Cells.Count - 1].Blocks.Contains<Block>(this.position.CurrentParagraph))
 			{
 				this.position.CurrentTable.Rows[this.position.CurrentTable.Rows.Count - 1].Cells[this.position.CurrentTable.Rows[this.position.CurrentTable.Rows.Count - 1].Cells.Count - 1].Blocks.Add(this.position.CurrentParagraph);
 				return;
@@ -607,8 +615,9 @@ namespace RalsaLin.Office.Document.Html
 		{
 			if (this.position.IsHyperlink)
 			{
-				this.position.Hyperlink = new Hyperlink();
+				this.position.Hyperlink = this.position.Hyperlink ?? new Hyperlink();
 				this.position.IsHyperlink = false;
+				this.position.CurrentParagraph.Inlines.Add(this.position.Hyperlink);
 				string text;
 				if (this.reader.TryGetAttribute("href", out text))
 				{
@@ -698,6 +707,14 @@ namespace RalsaLin.Office.Document.Html
 					}
 				}
 			}
+			using (IEnumerator<Block> enumerator3 = list.GetEnumerator())
+			{
+				while (enumerator3.MoveNext())
+				{
+					Block item = enumerator3.Current;
+					documentModel.Sections[0].Document.Blocks.Add(item);
+				}
+			}
 			if (list.Count == 0 || documentModel == null)
 			{
 				documentModel = new DocumentModel();
@@ -710,7 +727,7 @@ namespace RalsaLin.Office.Document.Html
 				int num = section.Document.Blocks.IndexOf((from b in section.Document.Blocks
 				where !(b is Paragraph) || ((Paragraph)b).Inlines.Count > 0 || ((Paragraph)b).GetText().Length != 0 || ((Paragraph)b).NumberingProperties != null
 				select b).FirstOrDefault<Block>());
-				if (options.StripFormatting)
+				if (options.StripFormatting && num >= 0)
 				{
 					for (int i = num; i < section.Document.Blocks.Count; i++)
 					{
@@ -745,14 +762,6 @@ namespace RalsaLin.Office.Document.Html
 				{
 					Paragraph paragraph3 = (Paragraph)block3;
 					paragraph3.Format.PageBreakBefore = null;
-				}
-			}
-			using (IEnumerator<Block> enumerator3 = list.GetEnumerator())
-			{
-				while (enumerator3.MoveNext())
-				{
-					Block item = enumerator3.Current;
-					documentModel.Sections[0].Document.Blocks.Add(item);
 				}
 			}
 			foreach (Block block4 in documentModel.Sections[0].Document.Blocks)
