@@ -266,8 +266,9 @@ namespace RalsaLin.Office.Document
             if (sourceListFormatData != null && sourceListFormatData.HasData)
             {
                 // The list id is rewritten to the destination list's id before copying, so the
-                // copy refers to the destination list. The source data object keeps this new id
-                // afterwards.
+                // copy refers to the destination list. The source data object gets its own id
+                // back afterwards.
+                var originalListId = sourceListFormatData.ListId;
                 if (sourceListFormatData.ListId != null)
                 {
                     var sourceNum =
@@ -279,6 +280,8 @@ namespace RalsaLin.Office.Document
                 }
                 var destinationListFormatData =
                     (ListFormatData)sourceListFormatData.Copy(setDocument ? this.destinationDocument : null);
+                sourceListFormatData.ListId =
+                    originalListId;
                 destinationListFormatProvider.SetOwnListFormatData(destinationListFormatData);
 
                 // Import level data
@@ -310,11 +313,14 @@ namespace RalsaLin.Office.Document
                 var destinationBulletPicture =
                     this.GetOrCreateBulletPicture(sourceBulletPicture);
                 // Like the list id, the source data is changed in place so that the copy made next
-                // carries the destination id, or null.
+                // carries the destination id, or null. The source id is restored afterwards.
+                var originalBulletImageId = sourceListLevelFormatData.BulletImageId;
                 sourceListLevelFormatData.BulletImageId =
                     destinationBulletPicture != null ? destinationBulletPicture.Id : null;
                 var destinationListLevelFormatData =
                     (ListLevelFormatData)sourceListLevelFormatData.Copy(setDocument ? this.destinationDocument : null);
+                sourceListLevelFormatData.BulletImageId =
+                    originalBulletImageId;
                 destinationListLevelFormatProvider.SetOwnListLevelFormatData(destinationListLevelFormatData);
             }
         }
