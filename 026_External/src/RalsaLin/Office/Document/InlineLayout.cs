@@ -17,7 +17,7 @@ namespace RalsaLin.Office.Document
             get
             {
                 return
-                    true;
+                    false;
             }
         }
 
