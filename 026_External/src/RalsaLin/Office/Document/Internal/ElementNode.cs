@@ -766,9 +766,9 @@ namespace RalsaLin.Office.Document.Internal
                         tableRows[rowIndex] = new string((char)0, columnCount - 1).Intersperse(rowCells);
                     }
 
-                    // Rows are joined with paragraph separators, one fewer than rows, so a table
-                    // with no rows throws on the -1 count.
-                    var tableText = new string(Characters.ParagraphSeparator, tableRows.Length - 1).Intersperse(tableRows);
+                    // Rows are joined with paragraph separators, one fewer than rows; a table
+                    // with no rows takes none.
+                    var tableText = new string(Characters.ParagraphSeparator, Math.Max(0, tableRows.Length - 1)).Intersperse(tableRows);
                     return tableText;
                 }
                 default:
