@@ -83,8 +83,14 @@ namespace RalsaLin.Office.Document.Internal
             foreach (var elementNode in elementNodes)
             {
                 // Import ignores destinationDocument and clones in place. Unsupported types give
-                // null, which is still handed to the collection's Insert.
-                insert = Import(elementNode, this.document);
+                // null, which is skipped.
+                var imported = Import(elementNode, this.document);
+                if (EqualityComparer<ElementNode>.Default.Equals(imported, default(ElementNode)))
+                {
+                    continue;
+                }
+
+                insert = imported;
                 this.collection.Insert(index++, insert);
             }
 
