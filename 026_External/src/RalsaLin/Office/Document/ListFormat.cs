@@ -101,26 +101,26 @@ namespace RalsaLin.Office.Document
 
         public override bool Equals(object obj)
         {
-            // Always true, so any two objects compare equal, including null.
-            return true;
+            // Every ListFormat carries the same state, so any two instances compare equal; null and other types do not.
+            return obj is ListFormat;
         }
 
         public override int GetHashCode()
         {
-            // Always 0, which stays consistent with Equals returning true for everything.
+            // Always 0, which stays consistent with Equals returning true for every ListFormat.
             return default(int);
         }
 
         public static bool operator == (ListFormat first, ListFormat second)
         {
-            // Always true regardless of operands, null included.
-            return true;
+            // Null-safe; two nulls are equal, otherwise defers to Equals.
+            return Equals(first, second);
         }
 
         public static bool operator != (ListFormat first, ListFormat second)
         {
-            // Also always true, so == and != both hold for the same pair.
-            return true;
+            // The negation of ==, so exactly one of them holds for any pair.
+            return !(first == second);
         }
         #endregion
     }
