@@ -129,18 +129,22 @@ namespace RalsaLin.Office.Document.MailMerging
 	        public ElementCollectionSegment NextClone(Element[] array)
 	        {
 	            Invariant.Assert(Count <= array.Length);
-	            // newEndOffset equals endOffset minus Count plus array.Length; with bounds 2..5
-	            // and an array of 4 it is 6.
-	            int newEndOffset = endOffset - (Count - array.Length);
+	            // newEndOffset equals endOffset plus array.Length; with bounds 2..5
+	            // and an array of 4 it is 9.
+	            int newEndOffset = endOffset + array.Length;
+	            Element parent = Count > 0 ? items[startOffset].Parent : null;
 	
-	            for (int i = startOffset; i < newEndOffset; i++)
+	            for (int i = 0; i < array.Length; i++)
 	            {
-	                // Each pass removes the item just before newEndOffset, one removal per index
-	                // from startOffset up to newEndOffset.
-	                items.RemoveAt(newEndOffset-1);
+	                // Each clone is inserted in order directly after the end of this segment.
+	                items.Insert(endOffset + i, array[i]);
+	                if (parent != null)
+	                {
+	                    array[i].Parent = parent;
+	                }
 	            }
 	
-	            return new ElementCollectionSegment(items, startOffset, newEndOffset);
+	            return new ElementCollectionSegment(items, endOffset, newEndOffset);
 	        }
 	
 	        // Clear these items from the containing collection
@@ -157,9 +161,8 @@ namespace RalsaLin.Office.Document.MailMerging
 	        // Check if this segment contains the specified element.
 	        private bool Contains(Element item)
 	        {
-	            // The index is looked up in item's own parent collection, so it only means
-	            // something when that collection is the one this segment covers.
-	            int childIndex = item.Parent.ChildCollection.IndexOf(item);
+	            // The index is looked up in the collection this segment covers.
+	            int childIndex = items.IndexOf(item);
 	            return (startOffset <= childIndex && childIndex < endOffset);
 	        }
 	        
