@@ -43,7 +43,7 @@ namespace RalsaLin.Office.Document.MailMerging
                                 string rangeNameParam,
                                 IEnumerable<Inline> inlinesParam)
         {
-
+            isValueFound = isValueFoundParam;
         }
 
         /// <summary>
@@ -86,7 +86,7 @@ namespace RalsaLin.Office.Document.MailMerging
         /// <summary>
         /// Gets a value indicating whether the document field has been found in the data source.
         /// </summary>
-        public bool IsValueFound => true;
+        public bool IsValueFound => isValueFound;
 
         /// <summary>
         /// Gets the current data source record number.
