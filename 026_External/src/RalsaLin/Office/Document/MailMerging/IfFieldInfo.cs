@@ -13,7 +13,7 @@ namespace RalsaLin.Office.Document.MailMerging
         /// operator makes the engine backtrack, so "&lt;=" and "&gt;=" still match whole. The
         /// second argument is optional.
         /// </summary>
-        private static readonly Regex fieldInstructionRegex = new Regex("IF\\s+(\"(?<expression1>.*?)\"|(?<expression1>\\S+?))\\s+(?<fieldOperator>=|<>|<|>|<=|>=)\\s+(\"(?<expression2>.*?)\"|(?<expression2>\\S+?))\\s+(\"(?<fieldArgument1>.*?)\"|(?<fieldArgument1>\\S+?))(\\s+(\"(?<fieldArgument2>.*?)\"|(?<fieldArgument2>\\S+?)))?", RegexOptions.Compiled | RegexOptions.CultureInvariant);
+        private static readonly Regex fieldInstructionRegex = new Regex("IF\\s+(\"(?<expression1>.*?)\"|(?<expression1>\\S+?))\\s+(?<fieldOperator>=|<>|<|>|<=|>=)\\s+(\"(?<expression2>.*?)\"|(?<expression2>\\S+?))\\s+(\"(?<fieldArgument1>.*?)\"|(?<fieldArgument1>\\S+))(\\s+(\"(?<fieldArgument2>.*?)\"|(?<fieldArgument2>\\S+)))?", RegexOptions.Compiled | RegexOptions.CultureInvariant);
 
         public string Expression1
         {
