@@ -50,6 +50,7 @@ namespace RalsaLin.Office.Document.MailMerging
 		{
 			this.document = document ?? throw new ArgumentNullException(nameof(document));
 			args = new FieldMergingEventArgs();
+			rangeStartPrefix = string.Empty;
 			fieldMappings = new FieldMappingDictionary(document ?? throw new ArgumentNullException(nameof(document)));
 		}
 
@@ -226,13 +227,13 @@ namespace RalsaLin.Office.Document.MailMerging
 
 			var rangeContext = new MergeRangeContext(rangeName);
 			var contentContext = new ContentElementMergeContext();
-			MergeRecord(dataSource, segment, rangeContext, ref contentContext);
+			var recordMerged = MergeRecord(dataSource, segment, rangeContext, ref contentContext);
 			// A record index above zero means the source has already been advanced by an enclosing
 			// range, so this segment counts as merged even if no field in it reported a value.
-			var anyRecordMerged = dataSource.RecordIndex > 0 || rangeContext.AnyRecordMerged;
+			var anyRecordMerged = recordMerged || dataSource.RecordIndex > 0 || rangeContext.AnyRecordMerged;
 			// Records are repeated only when the segment has no nested range; nested ranges
 			// advance the source themselves.
-			if (dataSource.RecordIndex > 0 && !contentContext.ContainsAnyRangeMergeField) {
+			if (dataSource.RecordIndex == 0 && !contentContext.ContainsAnyRangeMergeField) {
 				while (dataSource.MoveNext()) {
 					MergeRecord(dataSource, segment, rangeContext, ref contentContext);
 					anyRecordMerged = true;
@@ -270,8 +271,8 @@ namespace RalsaLin.Office.Document.MailMerging
 		/// </summary>
 		private bool MergeRecord(IMailMergeDataSource dataSource, ElementCollectionSegment segment, MergeRangeContext rangeContext, ref ContentElementMergeContext contentContext)
 		{
-			for (var i = segment.Offset; i < segment.Offset + segment.Count; i++) {
-				switch (segment[i]) {
+			foreach (var mergeField in GetMergeFields(segment).ToArray()) {
+				switch (mergeField) {
 					case Field.Field field:
 						switch (field.Type) {
 							case FieldType.MergeField:
