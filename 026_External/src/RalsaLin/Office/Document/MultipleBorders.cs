@@ -345,7 +345,8 @@ namespace RalsaLin.Office.Document
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public override bool Equals(object obj)
 		{
-			return true;
+			var other = obj as MultipleBorders;
+			return !ReferenceEquals(other, null) && this.supportedBorderTypes.SequenceEqual(other.supportedBorderTypes) && this.supportedBorderTypes.All(borderType => this[borderType].Equals(other[borderType]));
 		}
 
 		/// <summary>
@@ -367,7 +368,7 @@ namespace RalsaLin.Office.Document
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool operator ==(MultipleBorders first, MultipleBorders second)
 		{
-			return true;
+			return ReferenceEquals(first, second) || (!ReferenceEquals(first, null) && first.Equals(second));
 		}
 
 		/// <summary>
@@ -379,7 +380,7 @@ namespace RalsaLin.Office.Document
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool operator !=(MultipleBorders first, MultipleBorders second)
 		{
-			return true;
+			return !(first == second);
 		}
 
 		/// <summary>
