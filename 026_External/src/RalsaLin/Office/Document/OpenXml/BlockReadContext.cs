@@ -39,7 +39,7 @@ namespace RalsaLin.Office.Document.OpenXml
 			get {
 				// Checks only enclosing collections, not the one currently being read.
 				foreach (var item in blockStack)
-					if (IsTextBoxContent(item))
+					if (item != null && IsTextBoxContent(item))
 						return true;
 
 				return false;
