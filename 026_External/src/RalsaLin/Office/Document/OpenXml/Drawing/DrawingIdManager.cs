@@ -122,9 +122,12 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
                         return match.Value;
                     }
 
-                    // Add throws on a duplicate id, so two preserved drawings that carry the same
-                    // id make Create fail.
-                    this.usedDrawingIds.Add(id, preservedInline);
+                    // The first drawing that carries an id owns it; a later drawing with the same
+                    // id is given a new id when its content is written.
+                    if (!this.usedDrawingIds.ContainsKey(id))
+                    {
+                        this.usedDrawingIds.Add(id, preservedInline);
+                    }
 
                     if (id > this.lastUsedDrawingId)
                     {
