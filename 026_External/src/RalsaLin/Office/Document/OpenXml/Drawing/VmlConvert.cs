@@ -134,9 +134,9 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
         {
             var pt = Math.Round(point, 2);
 
-            // Rounded to two decimals and formatted with the current culture; 12.345 becomes
-            // "12.35pt" where the decimal separator is a dot.
-            return pt + "pt";
+            // Rounded to two decimals and formatted with the invariant culture; 12.345 becomes
+            // "12.35pt".
+            return pt.ToString(System.Globalization.CultureInfo.InvariantCulture) + "pt";
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -182,11 +182,18 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
 
             if (unit != null)
             {
-                // Converts the number from its own unit into defaultUnit; the unit is required,
-                // never assumed.
+                // Converts the number from its own unit into defaultUnit; a number without a unit
+                // is read in defaultUnit below.
                 var pt = length.Substring(0, lengthTrimEnd.Length - 2);
 
-                return double.Parse(pt) * unit.Value.GetFactor(defaultUnit);
+                return double.Parse(pt, System.Globalization.CultureInfo.InvariantCulture) * unit.Value.GetFactor(defaultUnit);
+            }
+
+            double number;
+
+            if (double.TryParse(lengthTrimEnd, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, out number))
+            {
+                return number;
             }
 
             throw VmlConvert.NotSupported(length);
@@ -212,9 +219,9 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
         [System.Diagnostics.Contracts.Pure]
         private static LengthUnit? ToLengthUnit(string value)
         {
-            // Strings shorter than two characters make Substring throw rather than return null.
+            // Strings shorter than two characters have no unit and return null.
             var unitStartIndex = value.Length - 2;
-            var unit = value.Substring(unitStartIndex);
+            var unit = unitStartIndex >= 0 ? value.Substring(unitStartIndex) : null;
 
             switch (unit)
             {
@@ -813,9 +820,9 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
         {
             var percent = value * 100;
 
-            // Writes a plain percent number with three decimals and no '%' sign; 0.5 gives
-            // "50.000", which ToPercent would read back as the fraction 50.
-            return percent.ToString("F3");
+            // Writes a percent number with three decimals and a '%' sign; 0.5 gives
+            // "50.000%", which ToPercent reads back as 0.5.
+            return percent.ToString("F3") + "%";
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -840,7 +847,7 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
         [System.Diagnostics.Contracts.Pure]
         public static string FromOpacity(byte a)
         {
-            // Full opacity 255 becomes 1.0, written as "100.000".
+            // Full opacity 255 becomes 1.0, written as "100.000%".
             var percent = a / (double)0xff;
 
             return VmlConvert.FromPercent(percent);
