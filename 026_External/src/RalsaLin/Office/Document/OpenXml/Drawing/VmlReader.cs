@@ -184,9 +184,9 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
             var shapeResult = new Shape(
                 shapetype,
                 layout,
-                fillColor,
-                strokeColor,
-                strokeWeight,
+                state.fillColor,
+                state.strokeColor,
+                state.strokeWeight,
                 null, // gradient fill
                 anchor,
                 rotation,
@@ -239,6 +239,7 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
             var h = size.Height;
 
             Dimension dimension = null;
+            bool hasY = false, hasWidth = false, hasHeight = false;
 
             Dictionary<string, string> newStyle = null;
             // Passing null makes GetStyleProperties use its own builder.
@@ -260,6 +261,9 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
                                 // A length here must carry a unit; a bare number throws.
                                 x = VmlConvert.ToPoint(value, x);
                                 dimension = new Dimension(Unit.Pt, x: x);
+                                if (hasY) dimension = dimension.WithY(Unit.Pt, y);
+                                if (hasWidth) dimension = dimension.WithWidth(Unit.Pt, w);
+                                if (hasHeight) dimension = dimension.WithHeight(Unit.Pt, h);
                                 continue;
                             }
 
@@ -267,6 +271,7 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
                             {
                                 y = VmlConvert.ToPoint(value, y);
                                 dimension = (dimension ?? new Dimension()).WithY(Unit.Pt, y);
+                                hasY = true;
                                 continue;
                             }
 
@@ -276,6 +281,7 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
                                 // says.
                                 w = isShapeClosed ? VmlConvert.ToPoint(value, w) : Zero;
                                 dimension = (dimension ?? new Dimension()).WithWidth(Unit.Pt, w);
+                                hasWidth = true;
                                 continue;
                             }
 
@@ -283,6 +289,7 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
                             {
                                 h = isShapeClosed ? VmlConvert.ToPoint(value, h) : Zero;
                                 dimension = (dimension ?? new Dimension()).WithHeight(Unit.Pt, h);
+                                hasHeight = true;
                                 continue;
                             }
 
@@ -569,25 +576,13 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
 
             if (textboxStyleLength > 0)
             {
-                var textboxStyle = new char[textboxStyleLength];
-                var index = 0;
+                // Keeps every style property whose name is not among the kept layout properties.
+                var keptNames = new HashSet<string>(VmlConvert.GetStyleProperties(preservedFormatStyles, default(StringBuilder))
+                    .Select(p => p.Key.Trim()));
 
-                // Walks the style once, skipping characters that match the kept properties in
-                // order and copying the rest; a copied character past the buffer end is dropped.
-                for (var i = 0; i < style.Length; ++i)
-                {
-                    if (index < preservedFormatStyles.Length
-                        && preservedFormatStyles[index] == style[i])
-                    {
-                        ++index;
-                    }
-                    else if (i - index < textboxStyle.Length)
-                    {
-                        textboxStyle[i - index] = style[i];
-                    }
-                }
-
-                formatStyles = new string(textboxStyle);
+                formatStyles = string.Concat(VmlConvert.GetStyleProperties(style, default(StringBuilder))
+                    .Where(p => !keptNames.Contains(p.Key.Trim()))
+                    .Select(p => p.Key.Trim() + ":" + p.Value.Trim() + ";"));
             }
 
             return formatStyles;
