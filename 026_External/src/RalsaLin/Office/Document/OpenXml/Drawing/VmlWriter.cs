@@ -30,7 +30,7 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
                 PreservedOpenXmlFragment preservationData
               )
             {
-                this.preservationData = preservationData;
+                this.preservationData = preservationData ?? DefaultPreservationData;
             }
         }
 
@@ -56,7 +56,7 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
                 var shape = (Shape)drawingElement;
                 // A shape and a group each take their preserved markup from their own context, and
                 // children of a group reuse the group's state.
-                VmlWriter.State state = new State(shape.Context.preservationData);
+                VmlWriter.State state = new State(shape.Context != null ? shape.Context.preservationData : null);
                 // The shapetype comes before the shape or group because the shapes below refer to
                 // its id by a "#" reference.
                 WriteShapetype(writer, state);
@@ -65,7 +65,7 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
             else if (drawingElement is Group)
             {
                 var group = (Group)drawingElement;
-                VmlWriter.State state = new State(group.Context.preservationData);
+                VmlWriter.State state = new State(group.Context != null ? group.Context.preservationData : null);
                 WriteShapetype(writer, state);
 
                 if (writer.WriteStartElement(Namespaces.Vml, "group"))
@@ -161,12 +161,12 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
                     writer.WriteAttributeString("type", isShapeClosed ? "#_x0000_t202" : "#_x0000_t32"); // shapetype with id "_x0000_t202" or a standard
                 }
 
-                // A style is generated only when the preserved attributes report no style
-                // attribute; shapes without preserved markup get none.
-                if (hasPreservedShape &&
+                // A style is generated when there is no preserved markup or the preserved
+                // attributes report no style attribute.
+                if (!hasPreservedShape ||
                     !PreservedOpenXml.HasOpenXmlAttribute(shape.Context.preservationData.Attributes, "style"))
                 {
-                    string preservedStyle = GetOpenXmlString(shape.Context.preservationData.Attributes, null, "style");
+                    string preservedStyle = hasPreservedShape ? GetOpenXmlString(shape.Context.preservationData.Attributes, null, "style") : null;
                     // The text box format is passed only when a text box is written, so its style
                     // part is left out otherwise.
                     string styleAttribute = WriteStyleAttribute(shape.Layout, hasTextbox ? shape.TextBox.Format : null, shape.Hidden, isShapeClosed, preservedStyle);
@@ -220,7 +220,7 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
                     layout.Size.Width,
                     layout.Size.Height,
                     (int)layout.Rotation,
-                    WriteTextBoxStyleAttribute(textBoxFormat, preservedStyle),
+                    textBoxFormat != null ? WriteTextBoxStyleAttribute(textBoxFormat, preservedStyle) : null,
                     layout.Visibility == Visibility.Hidden ? "hidden" : "visible",
                     layout.Order + (isShapeClosed ? 0 : 1)); // line should always layout on top
             }
@@ -348,7 +348,7 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
             {
                 // Brightness is shifted by 0.5 before comparing and writing, so a value of 0.5 is
                 // written as a blacklevel of 0.
-                if (ImageAdjustmentThreshold > (picture.Brightness - 0.5f))
+                if (Math.Abs(picture.Brightness - 0.5f) > ImageAdjustmentThreshold)
                 {
                     // The namespace is passed only when the writer's wordprocessing namespace
                     // differs from Office2010Word.
@@ -491,14 +491,18 @@ namespace RalsaLin.Office.Document.OpenXml.Drawing
                     break;
             }
 
-            // Rewrites a preserved style to the current format: fit-to-text is forced to "t", and
+            // Rewrites a preserved style to the current format: fit-to-text is forced to "t" unless
+            // the format resizes to fit, and
             // existing layout-flow, anchor and horizontal alignment entries are replaced, or
             // removed where the format has no value.
             Func<string, string> wrapFindReplace = (s) =>
             {
                 if (s != null)
                 {
-                    s = s.Replace("mso-fit-shape-to-text:f", "mso-fit-shape-to-text:t");
+                    if (textBoxFormat.AutoSize != TextBoxFormat.AutoSizeType.ResizeToFit)
+                    {
+                        s = s.Replace("mso-fit-shape-to-text:f", "mso-fit-shape-to-text:t");
+                    }
                     if (s.IndexOf("layout-flow:") > -1)
                     {
                         // Upwards and Downwards both map to the same vertical-ideographic flow, so
