@@ -354,6 +354,7 @@ namespace RalsaLin.Office.Document.OpenXml
                 if (level.Key >= 0 && level.Key < listLevels.Length)
                 {
                     listLevels[level.Key] = level.Value;
+                    this.numberingDefinitions.AddListLevelStyles(listStyle.ListLevelFormats[level.Key], pStyle, pPrStyle, rPrStyle);
                 }
             }
             listStyle.ListLevels = listLevels;
