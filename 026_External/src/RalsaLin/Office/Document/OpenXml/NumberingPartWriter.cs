@@ -54,7 +54,7 @@ namespace RalsaLin.Office.Document.OpenXml
             // The numbering relationship comes from a different relationship set depending on
             // whether notes are configured.
             writeContext.Part.SetRelationship(
-                writeContext.Document.NotesConfiguration != null ? RelationshipPart.StyleAndNumbering.Numbering : RelationshipPart.FootnotesAndEndnotes.Numbering, 
+                writeContext.Document.NotesConfiguration != null ? RelationshipPart.FootnotesAndEndnotes.Numbering : RelationshipPart.StyleAndNumbering.Numbering, 
                 writeContext.Package.GetOfficeUri(writeContext.Document.Source.GetPartUri(writeContext.Part))
             );
         }
@@ -378,7 +378,7 @@ namespace RalsaLin.Office.Document.OpenXml
                         PictureSource.Procedural
                     );
 
-                    return RelationshipPart.SaveFreePicture(writeContext.Package, writeContext.Document.Source.GetPartUri(writeContext.Part), fromBlipPicture);
+                    return RelationshipPart.SaveFreePicture(writeContext.Package, writeContext.Document.Source.GetPartUri(writeContext.Part), picture);
                 }
             }
             else
