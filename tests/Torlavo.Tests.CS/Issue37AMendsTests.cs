@@ -47,10 +47,10 @@ namespace Torlavo.Tests.CS
 
         private static object Pdf(string type, string method, params object[] args) => Call(TypeOf("RalsaLin.Pdf.Objects." + type), method, args);
 
-        private static object Name(string name) => Pdf("PdfName", "Create", name);
+        internal static object Name(string name) => Pdf("PdfName", "Create", name);
 
         /// <summary>A dictionary of the document library holding the given names and values.</summary>
-        private static object Dictionary(params object[] entries)
+        internal static object Dictionary(params object[] entries)
         {
             object dictionary = Pdf("PdfDictionary", "Create", 0, 0);
             MethodInfo add = dictionary.GetType().GetMethod("Add", new[] { TypeOf("RalsaLin.Pdf.Objects.PdfName"), TypeOf("RalsaLin.Pdf.Objects.PdfBasicObject") });

@@ -37,19 +37,6 @@ namespace Torlavo.Tests.CS
             }
         }
 
-        private static object Name(string value) =>
-            TypeOf("RalsaLin.Pdf.Objects.PdfName").GetMethod("Create", new[] { typeof(string) }).Invoke(null, new object[] { value });
-
-        /// <summary>A new dictionary holding the given entries.</summary>
-        private static object Dictionary(params object[] entries)
-        {
-            object dictionary = TypeOf("RalsaLin.Pdf.Objects.PdfDictionary").GetMethod("Create", Any).Invoke(null, new object[] { 0, 0 });
-            PropertyInfo item = dictionary.GetType().GetProperty("Item", new[] { TypeOf("RalsaLin.Pdf.Objects.PdfName") });
-            for (int i = 0; i < entries.Length; i += 2)
-                item.SetValue(dictionary, entries[i + 1], new[] { Name((string)entries[i]) });
-            return dictionary;
-        }
-
         private static object Attached(object dictionary, string type) =>
             dictionary.GetType().GetMethod("GetOrCreateAttachedObject", Any).MakeGenericMethod(TypeOf(type)).Invoke(dictionary, null);
 
@@ -77,7 +64,7 @@ namespace Torlavo.Tests.CS
         [Fact]
         public void AFieldGroupWhoseParentEntryNamesItselfHasNoParent()
         {
-            object group = Dictionary("T", TypeOf("RalsaLin.Pdf.Objects.PdfString").GetMethod("Create", new[] { typeof(string) }).Invoke(null, new object[] { "Diagnostics" }));
+            object group = Issue37AMendsTests.Dictionary("T", TypeOf("RalsaLin.Pdf.Objects.PdfString").GetMethod("Create", new[] { typeof(string) }).Invoke(null, new object[] { "Diagnostics" }));
             object indirect = TypeOf("RalsaLin.Pdf.Objects.PdfIndirectObject").GetMethod("Create", new[] { TypeOf("RalsaLin.Pdf.Objects.PdfBasicObject") }).Invoke(null, new[] { group });
             group.GetType().GetProperty("Item", new[] { typeof(string) }).SetValue(group, indirect, new object[] { "Parent" });
             object fieldGroup = Attached(group, "RalsaLin.Pdf.Forms.PdfFieldGroup");
@@ -88,7 +75,7 @@ namespace Torlavo.Tests.CS
         [Fact]
         public void ACertificationLockWithoutParametersGivesNoAuthorPermission()
         {
-            object docMdp = Attached(Dictionary("Type", Name("SigRef"), "TransformMethod", Name("DocMDP")), "RalsaLin.Pdf.Forms.PdfSignatureLock");
+            object docMdp = Attached(Issue37AMendsTests.Dictionary("Type", Issue37AMendsTests.Name("SigRef"), "TransformMethod", Issue37AMendsTests.Name("DocMDP")), "RalsaLin.Pdf.Forms.PdfSignatureLock");
 
             Assert.Null(Get(docMdp, "AuthorPermission"));
         }

@@ -18,18 +18,6 @@ namespace Torlavo.Tests.CS
 
         private static Type TypeOf(string name) => RalsaLin.GetType(name, true);
 
-        private static object Invoke(MethodInfo method, object target, params object[] args)
-        {
-            try
-            {
-                return method.Invoke(target, args);
-            }
-            catch (TargetInvocationException e)
-            {
-                throw e.InnerException;
-            }
-        }
-
         private static object Get(object target, string property) => target.GetType().GetProperty(property, AnyInstance).GetValue(target);
 
         private static void Set(object target, string property, object value) => target.GetType().GetProperty(property, AnyInstance).SetValue(target, value);
@@ -46,10 +34,10 @@ namespace Torlavo.Tests.CS
 
             Type stringForm = TypeOf("RalsaLin.Pdf.Objects.PdfStringForm");
             MethodInfo createString = TypeOf("RalsaLin.Pdf.Objects.PdfString").GetMethod("Create", AnyStatic, null, new[] { stringForm, typeof(byte[]) }, null);
-            object documentId = Invoke(createString, null, Enum.Parse(stringForm, "Hexadecimal"), new byte[16]);
+            object documentId = Issue37EMendsTests.Invoke(createString, null, Enum.Parse(stringForm, "Hexadecimal"), new byte[16]);
             Type version = TypeOf("RalsaLin.Pdf.PdfVersion");
             object pdf14 = Enum.Parse(version, "PDF_1_4");
-            Invoke(encryptionType.GetMethod("CreateSecurityHandler", AnyInstance), encryption, documentId, pdf14);
+            Issue37EMendsTests.Invoke(encryptionType.GetMethod("CreateSecurityHandler", AnyInstance), encryption, documentId, pdf14);
 
             // Revision 2 cannot state the withheld permissions, so a reader would grant them.
             Assert.Equal(3.0, (double)Get(encryption, "R"));
@@ -60,9 +48,9 @@ namespace Torlavo.Tests.CS
         {
             Type dashStyle = TypeOf("RalsaLin.Drawing.DashStyle");
             object solid = TypeOf("RalsaLin.Drawing.DashStyles").GetField("Solid", AnyStatic).GetValue(null);
-            object offsetOnly = Invoke(dashStyle.GetMethod("SetOffset", AnyInstance), solid, 1.5);
+            object offsetOnly = Issue37EMendsTests.Invoke(dashStyle.GetMethod("SetOffset", AnyInstance), solid, 1.5);
 
-            object scaled = Invoke(dashStyle.GetMethod("op_Multiply", AnyStatic, null, new[] { dashStyle, typeof(double) }, null), null, offsetOnly, 2.0);
+            object scaled = Issue37EMendsTests.Invoke(dashStyle.GetMethod("op_Multiply", AnyStatic, null, new[] { dashStyle, typeof(double) }, null), null, offsetOnly, 2.0);
 
             Assert.Equal(3.0, (double)Get(scaled, "Offset"));
             Assert.Equal(0, (int)Get(scaled, "DashesCount"));
@@ -74,8 +62,8 @@ namespace Torlavo.Tests.CS
             Type collectionType = TypeOf("RalsaLin.OpenXml.IO.Packaging.RelationshipCollection");
             object relationships = Activator.CreateInstance(collectionType, true);
             MethodInfo getOrAdd = collectionType.GetMethod("GetOrAdd", AnyInstance);
-            Invoke(getOrAdd, relationships, "http://schemas.openxmlformats.org/officeDocument/2006/relationships/image", "media/image1.png", false);
-            var id = (string)Invoke(getOrAdd, relationships, "http://schemas.openxmlformats.org/officeDocument/2006/relationships/hyperlink", "https://www.ademe.fr", true);
+            Issue37EMendsTests.Invoke(getOrAdd, relationships, "http://schemas.openxmlformats.org/officeDocument/2006/relationships/image", "media/image1.png", false);
+            var id = (string)Issue37EMendsTests.Invoke(getOrAdd, relationships, "http://schemas.openxmlformats.org/officeDocument/2006/relationships/hyperlink", "https://www.ademe.fr", true);
 
             PropertyInfo indexer = collectionType.GetProperty("Item", AnyInstance | BindingFlags.DeclaredOnly);
             object found = indexer.GetValue(relationships, new object[] { id });
@@ -90,7 +78,7 @@ namespace Torlavo.Tests.CS
             object pdfDoc = TypeOf("RalsaLin.Pdf.Text.PdfEncoding").GetProperty("PDFDoc", AnyStatic).GetValue(null);
             MethodInfo getBytes = TypeOf("RalsaLin.Pdf.Text.PdfEncodingExtensions").GetMethod("GetBytes", AnyStatic, null, new[] { TypeOf("RalsaLin.Pdf.Text.IPdfEncoding"), typeof(string) }, null);
 
-            var bytes = (byte[])Invoke(getBytes, null, pdfDoc, string.Empty);
+            var bytes = (byte[])Issue37EMendsTests.Invoke(getBytes, null, pdfDoc, string.Empty);
 
             Assert.Empty(bytes);
         }

@@ -31,7 +31,7 @@ namespace Torlavo.Tests.CS
             }
         }
 
-        private static object Invoke(MethodInfo method, object target, params object[] args)
+        internal static object Invoke(MethodInfo method, object target, params object[] args)
         {
             try
             {
