@@ -116,13 +116,14 @@ namespace RalsaLin.Office.Document.OpenXml
         }
 
         /// <summary>
-        /// Spelled "exactly" here, whereas the table row height rule in ToTableRowHeightRule uses
-        /// "exact". The two spellings must not be swapped.
+        /// Both "exact" and "exactly" are read here, and "exactly" is written, whereas the table row
+        /// height rule in ToTableRowHeightRule uses "exact". The two spellings must not be swapped.
         /// </summary>
         public static LineSpacingRule ToLineSpacingRule(string value)
         {
             switch (value)
             {
+                case "exact":
                 case "exactly":
                     return LineSpacingRule.Exact;
                 case "atLeast":
@@ -1908,7 +1909,7 @@ namespace RalsaLin.Office.Document.OpenXml
         /// fails. The set must be declared above both maps for static initialization order.
         /// </summary>
         static readonly IDictionary<string, CustomPropertyMetadata> toCustomPropertyMetadataMap = customPropertyMetadataSet.ToDictionary(item => item.Name);
-        static readonly IDictionary<Type, CustomPropertyMetadata> fromCustomPropertyMetadataMap = customPropertyMetadataSet.ToDictionary(item => item.ClrType);
+        static readonly IDictionary<Type, CustomPropertyMetadata> fromCustomPropertyMetadataMap = customPropertyMetadataSet.GroupBy(item => item.ClrType).ToDictionary(group => group.Key, group => group.First());
 
         /// <summary>
         /// Unknown XML type names return null rather than throwing. A parse failure in the chosen
