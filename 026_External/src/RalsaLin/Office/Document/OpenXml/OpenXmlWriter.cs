@@ -123,15 +123,15 @@ namespace RalsaLin.Office.Document.OpenXml
                 writer.WriteElementString("dc:creator", this.Document.DocumentProperties.CoreProperties.Creator.Value);
             if (!this.Document.DocumentProperties.CoreProperties.Revision.IsDefaultValue)
                 writer.WriteElementString("cp:revision", this.Document.DocumentProperties.CoreProperties.Revision.Value.ToString(CultureInfo.InvariantCulture));
-            // The W3CDTF format is marked "Z", but the value is formatted as it stands and not
-            // converted to UTC. A local time therefore gets mislabelled as UTC.
+            // The W3CDTF format is marked "Z", so the value is converted to UTC before it is
+            // formatted.
             if (!this.Document.DocumentProperties.CoreProperties.Created.IsDefaultValue)
             {
                 var attributesBuilder = ImmutableArray.CreateBuilder<KeyValuePair<string, string>>(1);
                 attributesBuilder.Add(new KeyValuePair<string, string>("xsi:type", "dcterms:W3CDTF"));
                 var attributes = attributesBuilder.ToImmutable();
                 using (writer.StartElement("dcterms:created", attributes))
-                    writer.WriteString(this.Document.DocumentProperties.CoreProperties.Created.Value.ToString("yyyy-MM-dd'T'HH:mm:ss'Z'", CultureInfo.InvariantCulture));
+                    writer.WriteString(this.Document.DocumentProperties.CoreProperties.Created.Value.ToUniversalTime().ToString("yyyy-MM-dd'T'HH:mm:ss'Z'", CultureInfo.InvariantCulture));
             }
             if (!this.Document.DocumentProperties.CoreProperties.Modified.IsDefaultValue)
             {
@@ -139,7 +139,7 @@ namespace RalsaLin.Office.Document.OpenXml
                 attributesBuilder.Add(new KeyValuePair<string, string>("xsi:type", "dcterms:W3CDTF"));
                 var attributes = attributesBuilder.ToImmutable();
                 using (writer.StartElement("dcterms:modified", attributes))
-                    writer.WriteString(this.Document.DocumentProperties.CoreProperties.Modified.Value.ToString("yyyy-MM-dd'T'HH:mm:ss'Z'", CultureInfo.InvariantCulture));
+                    writer.WriteString(this.Document.DocumentProperties.CoreProperties.Modified.Value.ToUniversalTime().ToString("yyyy-MM-dd'T'HH:mm:ss'Z'", CultureInfo.InvariantCulture));
             }
             if (!string.IsNullOrEmpty(this.Document.DocumentProperties.CoreProperties.ContentStatus))
                 writer.WriteElementString("cp:contentStatus", this.Document.DocumentProperties.CoreProperties.ContentStatus);
@@ -238,10 +238,10 @@ namespace RalsaLin.Office.Document.OpenXml
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void WriteCustomDocPropChildren(XWriter writer)
         {
-            // Each property name is used directly as an element name, so a name that is not a
-            // valid XML name makes the write throw.
+            // Each property name is used as an element name, encoded so that a name that is not a
+            // valid XML name still yields a valid element.
             foreach (var customProp in this.Document.DocumentProperties.CustomProperties)
-                writer.WriteElementString(customProp.Name, customProp.Value);
+                writer.WriteElementString(System.Xml.XmlConvert.EncodeLocalName(customProp.Name), customProp.Value);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
