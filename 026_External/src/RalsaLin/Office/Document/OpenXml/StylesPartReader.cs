@@ -192,7 +192,10 @@ namespace RalsaLin.Office.Document.OpenXml
                             if (pPr != null)
                             {
                                 t.ParagraphFormat.CopyFrom(ParagraphFormatReader.ReadDefault(pPr, readContext));
-                                t.CharacterFormat.CopyFrom(CharacterFormatReader.ReadDefault(rPr, readContext));
+                                if (rPr != null)
+                                {
+                                    t.CharacterFormat.CopyFrom(CharacterFormatReader.ReadDefault(rPr, readContext));
+                                }
                             }
                         }
 
