@@ -38,6 +38,10 @@ namespace RalsaLin.Office.Document.OpenXml
             });
             xWriter.WriteStartDocument(standalone: true);
             writer.WriteStyleDefinitions(xWriter);
+            xWriter.WriteEndDocument();
+            xWriter.Flush();
+            xWriter.Dispose();
+            stream.Dispose();
         }
 
         private StylesPartWriter(WriteContext writeContext, StyleDefinitionsOut styleDefinitions)
@@ -168,7 +172,7 @@ namespace RalsaLin.Office.Document.OpenXml
                     }
 
                     // trPr is opened when any of the paragraph, character or cell formats has
-                    // content, but only the row format is written inside it.
+                    // content, but only the row format and preserved row content are written inside it.
                     var writeTrPr = tStyle.TableRowFormat.HasContent(writeContext) || tStyle.TableCellFormat.HasContent(writeContext, true) ||
                         tStyle.ParagraphFormat.HasContent(writeContext) || tStyle.CharacterFormat.HasContent(writeContext) ||
                         tStyle.PreservedContent.TableRowProperties != null;
@@ -176,6 +180,7 @@ namespace RalsaLin.Office.Document.OpenXml
                     {
                         writer.WriteStartElement(PackageReader.W + "trPr");
                         tStyle.TableRowFormat.WriteAsWriteContainer(writer, writeContext, TableSection.Default);
+                        writer.WritePreservedContent(tStyle.PreservedContent.TableRowProperties);
                         writer.WriteEndElement();
                     }
 
