@@ -105,9 +105,9 @@ internal sealed class TableReadMergeContext
 
     /// <summary>
     /// Advances by the grid span, not by one, so a cell with grid span 3 moves the index from 0 to
-    /// 3.
+    /// 3. A grid span of 0 counts as 1, as the cell itself keeps a column span of 1.
     /// </summary>
-    public void NextCell(MergeState mergeState) => columnIndex += mergeState.GridSpan;
+    public void NextCell(MergeState mergeState) => columnIndex += Math.Max(1, mergeState.GridSpan);
 
     /// <summary>
     /// Vertical starts are kept across rows; only the horizontal run and the column position reset.

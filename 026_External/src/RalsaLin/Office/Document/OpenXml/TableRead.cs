@@ -113,8 +113,9 @@ namespace RalsaLin.Office.Document.OpenXml
         [MethodImpl(MethodImplOptions.NoInlining)]
         public void NextCell(MergeState mergeState)
         {
-            // The column advances by grid span; a span of 0 does not move it.
-            this.columnIndex += mergeState.GridSpan;
+            // The column advances by grid span; a span of 0 counts as 1.
+            int span = mergeState.GridSpan;
+            this.columnIndex += span == 0 ? 1 : span;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
