@@ -126,9 +126,8 @@ namespace RalsaLin.Office.Document.OpenXml
                 }
                 else
                 {
-                    vMergeStart.Column = columnIndex;
-                    vMergeStart.Row = vMergeStart.Row + 1;
-                    this.vMergeStarts[columnIndex] = new TableCellSpan(cell);
+                    vMergeStart = new TableCellSpan(cell) { Row = vMergeStart.Row + 1, Column = columnIndex };
+                    this.vMergeStarts[columnIndex] = vMergeStart;
                 }
             }
             else
