@@ -306,6 +306,7 @@ namespace RalsaLin.Office.Document
                 object.Equals(SpaceAfter, other.SpaceAfter) &&
                 object.Equals(LineSpacing, other.LineSpacing) &&
                 object.Equals(LineSpacingRule, other.LineSpacingRule) &&
+                object.Equals(NoSpaceBetweenParagraphsOfSameStyle, other.NoSpaceBetweenParagraphsOfSameStyle) &&
                 object.Equals(SpaceBeforeAuto, other.SpaceBeforeAuto) &&
                 object.Equals(SpaceAfterAuto, other.SpaceAfterAuto) &&
                 object.Equals(KeepLinesTogether, other.KeepLinesTogether) &&
@@ -359,6 +360,7 @@ namespace RalsaLin.Office.Document
             result.SpaceAfterAuto = SpaceAfterAuto;
             result.LineSpacing = LineSpacing;
             result.LineSpacingRule = LineSpacingRule;
+            result.NoSpaceBetweenParagraphsOfSameStyle = NoSpaceBetweenParagraphsOfSameStyle;
             result.KeepLinesTogether = KeepLinesTogether;
             result.KeepWithNext = KeepWithNext;
             result.PageBreakBefore = PageBreakBefore;
