@@ -279,6 +279,12 @@ namespace RalsaLin.Office.Document
                 return true;
             }
 
+            ParagraphStyle parentStyle = this.BaseStyle;
+            if (parentStyle != null)
+            {
+                return ((IResolver<CharacterFormatData>)parentStyle).TryResolve(resolverFunc, out value);
+            }
+
             return this.Document.DirectFormattingProvider.TryResolve(resolverFunc, out value);
         }
 
