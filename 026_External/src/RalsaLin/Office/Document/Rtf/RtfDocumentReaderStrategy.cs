@@ -245,7 +245,7 @@ namespace RalsaLin.Office.Document.Rtf
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void ReadStyleSheet()
 		{
-			if (this.Iterator.Token.Type != RtfTokenTypes.GroupStart)
+			if (this.Iterator.Token.ControlWord != RtfControlWordTypes.stylesheet)
 				throw new TorlavoRtfReaderException(SR.Error_General, RtfControlWordTypes.stylesheet.ToString());
 
 			var paragraphStyles = new List<RtfStyleInternal>();
