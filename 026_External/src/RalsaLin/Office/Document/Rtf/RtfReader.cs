@@ -781,17 +781,24 @@ namespace RalsaLin.Office.Document.Rtf
             if ((char)textReader.Peek() == '\"')
                 text = ReadQuotedText();
             else
-                foreach (string s in ReadToString(
-                    q => !((char)q == '{' || (char)q == '}' || (char)q == '\\' || (char)q == '\n' || (char)q == '\r'), false).Split(' '))
+            {
+                string raw = ReadToString(
+                    q => !((char)q == '{' || (char)q == '}' || (char)q == '\\' || (char)q == '\n' || (char)q == '\r'), false);
+                foreach (string s in raw.Split(' '))
                     if (!string.IsNullOrEmpty(s))
                     {
-                        // A single space is added only between non-empty pieces, never before the
+                        // A single space is added between non-empty pieces, never before the
                         // first one.
                         if (!string.IsNullOrEmpty(text))
                             text += ' ';
 
                         text += s;
                     }
+
+                // A trailing space before the next token is kept as one space.
+                if (!string.IsNullOrEmpty(text) && raw.EndsWith(" "))
+                    text += ' ';
+            }
 
             // When textBuilder already holds content, the new text is appended to it and the whole
             // accumulated string is returned. Otherwise only the text just read is returned.
