@@ -208,9 +208,15 @@ namespace RalsaLin.Office.Document
         /// <returns>An enumeration of the element type(s) that this element supports in its content.</returns>
         internal override IEnumerable<ElementType> GetContentTypes(ElementCollection content)
         {
-            // Sections may contain blocks and nested sections.
-            yield return ElementType.Block;
-            yield return ElementType.Section;
+            // Sections may contain blocks in their body and headers/footers in their header/footer collection.
+            if (content == this.headersFooters)
+            {
+                yield return ElementType.HeaderFooter;
+            }
+            else
+            {
+                yield return ElementType.Block;
+            }
         }
 
         /// <summary>
