@@ -49,6 +49,12 @@ namespace RalsaLin.Office.Document
 		{
 			private readonly ParagraphStyle style = null;
 
+			public ParagraphStyleTemplate(ParagraphStyle style, StyleTemplateType? baseStyle)
+				: base(baseStyle)
+			{
+				this.style = style;
+			}
+
 			public override Style Style { get { return style; } }
 
 			public override Style CloneStyle()
@@ -67,6 +73,12 @@ namespace RalsaLin.Office.Document
 		{
 			private readonly CharacterStyle style = null;
 
+			public CharacterStyleTemplate(CharacterStyle style, StyleTemplateType? baseStyle)
+				: base(baseStyle)
+			{
+				this.style = style;
+			}
+
 			public override Style Style { get { return style; } }
 
 			public override Style CloneStyle()
@@ -84,6 +96,12 @@ namespace RalsaLin.Office.Document
 		private sealed class TableStyleTemplate : StyleTemplate
 		{
 			private readonly TableStyle style = null;
+
+			public TableStyleTemplate(TableStyle style, StyleTemplateType? baseStyle)
+				: base(baseStyle)
+			{
+				this.style = style;
+			}
 
 			public override Style Style { get { return style; } }
 
