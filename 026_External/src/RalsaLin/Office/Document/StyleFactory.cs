@@ -32,7 +32,7 @@ namespace RalsaLin.Office.Document
 
 			// An unregistered template type throws KeyNotFoundException. The copy receives the
 			// key, so the shared definition stays unchanged.
-			var style = styleDefinitions[templateType].Clone() as Style;
+			var style = styleDefinitions[templateType].CloneStyle() as Style;
 
 			//스타일 ID를 생성함.
 			using (var sha = SHA512.Create())
