@@ -141,8 +141,8 @@ namespace RalsaLin.Office.Document.StyleImplementation
 
 			for (byte i = 0; i < levels.Length; ++i)
 			{
-				// Even level is numbered. Otherwise if it is odd, we use letter format.
-				bool numbered = (i % 2) == 0;
+				// Every third level, starting at level 0, is numbered. The others use letter or roman format.
+				bool numbered = (i % 3) == 0;
 
 				ListLevelNumberType number;
 				if (numbered == true)
@@ -151,9 +151,9 @@ namespace RalsaLin.Office.Document.StyleImplementation
 				}
 				else
 				{
-					// The odd levels alternate between LowerLetter and LowerRoman. Levels 1 and 5
-					// get LowerLetter, and levels 3 and 7 get LowerRoman.
-					number = ((i / 2) % 2 == 0)
+					// The remaining levels alternate between LowerLetter and LowerRoman. Levels 1, 4
+					// and 7 get LowerLetter, and levels 2, 5 and 8 get LowerRoman.
+					number = ((i % 3) == 1)
 					         	? ListLevelNumberType.LowerLetter
 					         	: ListLevelNumberType.LowerRoman;
 				}
