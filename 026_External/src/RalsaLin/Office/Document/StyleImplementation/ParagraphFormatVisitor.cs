@@ -186,8 +186,8 @@ namespace RalsaLin.Office.Document.StyleImplementation
                                 {
                                     resolvedValue = listValue;
                                     isResolved = !listRemoved;
+                                    return resolved;
                                 }
-                                return resolved;
                             }
                         }
                         if (!isResolved)
@@ -237,8 +237,8 @@ namespace RalsaLin.Office.Document.StyleImplementation
                                 {
                                     resolvedValue = listValue;
                                     isResolved = !listRemoved;
+                                    return resolved;
                                 }
-                                return resolved;
                             }
                         }
                         if (!isResolved)
@@ -323,11 +323,11 @@ namespace RalsaLin.Office.Document.StyleImplementation
                         }
                     }
                 }
-                // Outside a table cell, a run with no value ends the climb here rather than going
-                // on to its paragraph.
+                // Outside a table cell, a run with no value lets the climb go on to its
+                // paragraph.
                 if (currentCell == null)
                 {
-                    return false;
+                    return true;
                 }
                 // Inside a cell, a run nested in another run's paragraph is followed to that outer
                 // run directly.
