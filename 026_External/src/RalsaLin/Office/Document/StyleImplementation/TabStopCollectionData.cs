@@ -88,7 +88,7 @@ namespace RalsaLin.Office.Document.StyleImplementation {
 
     public static bool operator == (TabStopCollectionData first, TabStopCollectionData second) {
       if ((object)first == null || (object)second == null)
-        return false;
+        return (object)first == (object)second;
       return first.Equals(second);
     }
     
