@@ -42,6 +42,8 @@ namespace RalsaLin.Office.Document.Tables
 			: base(document)
 		{
 			this.blocks = new BlockCollection(this);
+			this.rowSpan = 1;
+			this.columnSpan = 1;
 			// New cells start from the shared default cell format, wrapped as a weak reference
 			// when the document is set to use weak references.
 			this.formatData = this.Document.UseWeakReferences ? CellStyle.DefaultCellFormat.AsWeakReference() : CellStyle.DefaultCellFormat;
