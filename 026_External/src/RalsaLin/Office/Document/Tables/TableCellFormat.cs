@@ -334,7 +334,7 @@ namespace RalsaLin.Office.Document.Tables
                 {
                     SetProperty(data =>
                     {
-                        data.Shading = data.Shading.Value.SetBackground(value);
+                        data.Shading = data.Shading.GetValueOrDefault().SetBackground(value);
                     });
                 }
                 finally
