@@ -205,10 +205,12 @@ namespace RalsaLin.Office.Document.Tables
         /// <inheritdoc />
         public TableRow Clone(bool cloneDescendants)
         {
-            // Only the cells are copied; formatData, tableOverrideFormatData and index are not, so
-            // the clone starts with no row format, no override format and an index of -1, and has
+            // The cells, formatData and tableOverrideFormatData are copied; index is not, so
+            // the clone starts with an index of -1, and has
             // no parent until it is added to a collection.
             TableRow clone = new TableRow(this.Document);
+            clone.formatData = this.formatData;
+            clone.tableOverrideFormatData = this.tableOverrideFormatData;
             if(cloneDescendants)
             {
                 foreach (TableCell cell in this.cells)
