@@ -176,7 +176,8 @@ namespace RalsaLin.Office.Document.Tables
             {
                 case TableStyleFormatType.FirstColumn: return (options & TableStyleOptions.ExcludeFirstColumn) == 0;
                 case TableStyleFormatType.LastColumn: return (options & TableStyleOptions.ExcludeLastColumn) == 0;
-                case TableStyleFormatType.EvenColumnBanding:
+                case TableStyleFormatType.OddColumnBanding:
+                case TableStyleFormatType.EvenColumnBanding: return (options & TableStyleOptions.ExcludeColumnBanding) == 0;
                 case TableStyleFormatType.LastRow: return (options & TableStyleOptions.ExcludeLastRow) == 0;
                 case TableStyleFormatType.FirstRow: return (options & TableStyleOptions.ExcludeFirstRow) == 0;
                 case TableStyleFormatType.OddRowBanding:
