@@ -319,9 +319,13 @@ namespace RalsaLin.Office.Document {
             }
             protected set {
                 // Replacing the document creates fresh format data from that document's factory,
-                // which drops any formatting set before. Assigning null leaves the format data
+                // and any formatting set before is copied into it. Assigning null leaves the format data
                 // null, after which Document and CharacterFormat can no longer be used.
+                CharacterFormatData oldFormatData = this.characterFormatData;
                 this.characterFormatData = value == null ? null : value.StyleFormatDataFactory.CharacterFormatDataFactory.Create();
+                if (this.characterFormatData != null && oldFormatData != null) {
+                    this.characterFormatData.Assign(oldFormatData);
+                }
             }
         }
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
