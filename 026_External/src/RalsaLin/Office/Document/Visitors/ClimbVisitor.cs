@@ -55,12 +55,14 @@ namespace RalsaLin.Office.Document.Visitors
 				if (container != null)
 				{
 					// Only the listed element kinds are visited as children. A child of any other
-					// kind, including Section, HeaderFooter and TableOfEntries, is skipped
-					// together with its whole subtree. A new child type must be added here or it
-					// will never be reached.
+					// kind is skipped together with its whole subtree. A new child type must be
+					// added here or it will never be reached.
 					var childVisitable =
 						from IVisitable e in container.Elements
-						where (e is Paragraph) ||
+						where (e is Section) ||
+									(e is HeaderFooter) ||
+									(e is TableOfEntries) ||
+									(e is Paragraph) ||
 									(e is Table) ||
 									(e is TableRow) ||
 									(e is TableCell) ||
