@@ -60,10 +60,10 @@ namespace External.Fixed.Content {
 						string str;
 						if(glyphList.TryGetValue(name, out str)) {
 							// The cast keeps only the low 16 bits of the code in the default
-							// unchecked context, so 65601 ends up at the same key as 65. Add
-							// throws if the same code is mapped twice, for example when a number
-							// moves the code back over names that were already assigned.
-							map.Add((char)currentCode, str);
+							// unchecked context, so 65601 ends up at the same key as 65. If the
+							// same code is mapped twice, for example when a number moves the code
+							// back over names that were already assigned, the later name wins.
+							map[(char)currentCode] = str;
 						}
 					}
 				}
