@@ -116,10 +116,10 @@ namespace External.Fixed.Content
                     // at the right place.
                     p2 = segment.EndPoint;
                 }
-                if (figure.IsClosed)
+                if (figure.IsClosed && figure.Segments.Count > 0)
                 {
-                    // A closed figure also gets its implied closing edge. Last is read without a
-                    // null check, so a closed figure is expected to hold segments here.
+                    // A closed figure also gets its implied closing edge. Last is read only when
+                    // the figure holds segments.
                     Rectangle? nullable2 = ConvertLineToNotRotatedRectangle(figure.Segments.Last.EndPoint, figure.StartPoint, transform, halfLineWidth, lineCap);
                     if (nullable2.HasValue)
                         yield return new RectangleVisual(nullable2.Value, color);
