@@ -96,7 +96,7 @@ namespace External.Fixed.Content
                     // textLength is zero.
                     if (textLength > 0)
                     {
-                        bounds = new Rectangle(x1, baseline - state.TextFont.Ascent * descent, x1 + width, baseline - state.TextFont.Descent * descent);
+                        bounds = new Rectangle(x1, baseline - (state.TextFont?.Ascent ?? 0) * descent, x1 + width, baseline - (state.TextFont?.Descent ?? 0) * descent);
                         yield return new TextVisual(bounds, baseline, Text.Substring(chunkIndex, textLength), state.TextFont, descent, state.ToFontColor().GetValueOrDefault());
                     }
 
@@ -114,7 +114,7 @@ namespace External.Fixed.Content
             // The last word has no trailing whitespace to flush it, so it is emitted here.
             if (textLength > 0)
             {
-                bounds = new Rectangle(x1, baseline - state.TextFont.Ascent * descent, x1 + width, baseline - state.TextFont.Descent * descent);
+                bounds = new Rectangle(x1, baseline - (state.TextFont?.Ascent ?? 0) * descent, x1 + width, baseline - (state.TextFont?.Descent ?? 0) * descent);
                 yield return new TextVisual(bounds, baseline, Text.Substring(chunkIndex, textLength), state.TextFont, descent, state.ToFontColor().GetValueOrDefault());
             }
         }
