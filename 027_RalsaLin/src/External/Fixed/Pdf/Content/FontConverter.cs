@@ -238,6 +238,9 @@ namespace External.Fixed.Pdf.Content
 
 		private static string GetFamilyNameAndStyles(string baseFont, ref FontStyle style, ref FontWeight weight, ref FontStretch stretch)
 		{
+			if (baseFont == null)
+				baseFont = string.Empty;
+
 			// remove any pdf subset
 			int subset = baseFont.IndexOf('+');
 			if (subset > 0)
