@@ -230,7 +230,7 @@ namespace External.Fixed.Pdf.Content {
                     case "LC": LineCap = PdfContentConvert.ToInteger(entry.Value); break;
                     case "LJ": LineJoin = PdfContentConvert.ToInteger(entry.Value); break;
                     case "ML": MiterLimit = PdfContentConvert.ToNumber(entry.Value); break;
-                    case "D": Array dashPattern = (Array)entry.Value; DashArray = PdfContentConvert.ToNumberArray(dashPattern[0]); DashPhase = PdfContentConvert.ToInteger(dashPattern[1]); break;
+                    case "D": Array dashPattern = (Array)entry.Value; DashArray = PdfContentConvert.ToNumberArray(dashPattern[0]); DashPhase = PdfContentConvert.ToNumber(dashPattern[1]); break;
                     case "RI": RenderingIntent = PdfContentConvert.ToString(entry.Value); break;
                     case "FL": Flatness = PdfContentConvert.ToNumber(entry.Value); break;
                     // The Font entry is an array of a font dictionary and a size; this font is not
