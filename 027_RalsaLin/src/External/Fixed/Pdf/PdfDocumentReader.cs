@@ -103,13 +103,13 @@ namespace External.Fixed.Pdf
 			int? rotate = (int?)GetPageInheritableProperty(page, "Rotate");
 			double[] mediaBox = PdfContentConvert.ToNumberArray(GetPageInheritableProperty(page, "MediaBox"));
 
-			Rectangle rect = new Rectangle(mediaBox[0], mediaBox[1], (rotate == 90) ? mediaBox[3] : mediaBox[2], (rotate == 90) ? mediaBox[2] : mediaBox[3]);
+			Rectangle rect = new Rectangle(mediaBox[0], mediaBox[1], (rotate == 90 || rotate == 270) ? mediaBox[3] : mediaBox[2], (rotate == 90 || rotate == 270) ? mediaBox[2] : mediaBox[3]);
 			fixedPage.Width = rect.Width;
 			fixedPage.Height = rect.Height;
 
 			byte[] contents = GetPageContent(page["Contents"]);
 			if (contents != null)
-				PdfContentReader.ReadPage(fixedPage.Content, contents, rotate, mediaBox[2], (Dictionary)GetPageInheritableProperty(page, "Resources"), context);
+				PdfContentReader.ReadPage(fixedPage.Content, contents, rotate, mediaBox[2], mediaBox[3], (Dictionary)GetPageInheritableProperty(page, "Resources"), context);
 
 			return fixedPage;
 		}

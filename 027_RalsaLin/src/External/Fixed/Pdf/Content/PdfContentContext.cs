@@ -24,11 +24,13 @@ namespace External.Fixed.Pdf.Content {
 
         public Matrix TextTransform { get; set; }
 
-        public PdfContentContext(int? rotate, double mediaBoxWidth, PdfFixedContext context, Dictionary resources) {
-            // Only a rotation of 90 changes the starting transform; any other value keeps the
-            // default.
+        public PdfContentContext(int? rotate, double mediaBoxWidth, double mediaBoxHeight, PdfFixedContext context, Dictionary resources) {
+            // Only a rotation of 90 or 270 changes the starting transform; any other value keeps
+            // the default.
             if (rotate == 90) {
                 state.Transform = new Matrix(0, -1, 1, 0, 0, -mediaBoxWidth);
+            } else if (rotate == 270) {
+                state.Transform = new Matrix(0, 1, -1, 0, mediaBoxHeight, 0);
             }
             this.context = context;
             this.resources = resources;

@@ -18,9 +18,9 @@ namespace External.Fixed.Pdf.Content {
         /// Drawings go straight into pageDrawing, so the group that ReadGroup returns is not needed
         /// here.
         /// </summary>
-        public static void ReadPage(PageDrawing pageDrawing, byte[] content, int? rotate, double mediaBoxWidth, Dictionary resources, PdfFixedContext context) {
+        public static void ReadPage(PageDrawing pageDrawing, byte[] content, int? rotate, double mediaBoxWidth, double mediaBoxHeight, Dictionary resources, PdfFixedContext context) {
             IEnumerable<Operator> operations = ((Array)PdfContentConvert.Convert(ContentReader.ReadContent(content))).ToEnumerable<Operator>();
-            ReadGroup(pageDrawing, operations.GetEnumerator(), null, new PdfContentContext(rotate, mediaBoxWidth, context, resources), false);
+            ReadGroup(pageDrawing, operations.GetEnumerator(), null, new PdfContentContext(rotate, mediaBoxWidth, mediaBoxHeight, context, resources), false);
         }
 
         /// <summary>
