@@ -1143,6 +1143,7 @@ namespace External.Fixed.StructureRecognition
                     return (c = DoubleComparer.Compare(b1.Bounds.Left, b2.Bounds.Left)) == 0 ? DoubleComparer.Compare(b1.Bounds.Top, b2.Bounds.Top) : c;
                 });
                 endIndex = 0;
+                row = table.Children[i];
                 for (int j = 0; j < segmentBlocks.Count; j++)
                 {
                     rowBlock = segmentBlocks[j];
