@@ -44,8 +44,8 @@ namespace External.Rendering.DocumentObjectModel
         }
 
         /// <summary>
-        /// Mirror image of GetNextLeaf, except that an empty container is not handled here: Last
-        /// would be null and the loop would never find a leaf.
+        /// Mirror image of GetNextLeaf: if the preceding container is empty, Last is null and the
+        /// walk climbs up instead of descending.
         /// </summary>
         public ParagraphElementLeaf GetPreviousLeaf()
         {
@@ -57,12 +57,13 @@ namespace External.Rendering.DocumentObjectModel
                 if (prev != null)
                 {
                     ParagraphElementLeaf leaf = prev as ParagraphElementLeaf;
-                    while (leaf == null)
+                    while (prev != null && leaf == null)
                     {
                         prev = (prev as IParagraphElementsContainer).Elements.Last;
                         leaf = prev as ParagraphElementLeaf;
                     }
-                    return leaf;
+                    if (leaf != null)
+                        return leaf;
                 }
                 parent = element.ParentCollection.Container as ParagraphElement;
                 element = parent;
