@@ -144,10 +144,14 @@ namespace External.Rendering.DocumentObjectModel
         {
             get
             {
-                // Reading Borders creates an empty object and bypasses the frozen check, so
-                // reading it makes HasBorders true afterwards.
+                // Reading Borders on an unfrozen object creates an empty object, so reading it
+                // makes HasBorders true afterwards. A frozen object returns a detached empty one.
                 if (borders == null)
+                {
+                    try { ExceptionIfFrozen(); }
+                    catch (Exception) { return new ParagraphBorders(); }
                     borders = new ParagraphBorders();
+                }
                 return borders;
             }
             set { ExceptionIfFrozen(); borders = value; }
