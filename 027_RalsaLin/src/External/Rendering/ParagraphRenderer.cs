@@ -987,10 +987,10 @@ namespace External.Rendering
           if (i > 0 && elements[i - 1].BidiClass == BidiClass.EuropeanNumber ||
               i + 1 < elements.Count && elements[i + 1].BidiClass == BidiClass.EuropeanNumber)
           {
-            bidiClass = FindTheClosestFittingBidiClass(elements, 1, false,
+            bidiClass = FindTheClosestFittingBidiClass(elements, i, false,
               BidiClass.RightToLeft, BidiClass.ArabicLetter);
             if (bidiClass == BidiClass.RightToLeft ||
-                (bidiClass = FindTheClosestFittingBidiClass(elements, 1, true,
+                (bidiClass = FindTheClosestFittingBidiClass(elements, i, true,
                   BidiClass.RightToLeft, BidiClass.ArabicLetter)) == BidiClass.RightToLeft)
             {
               if (current.RightToLeft)
@@ -2203,7 +2203,7 @@ namespace External.Rendering
                 result = FormatResult.NewArea;
                 formatResult = result;
                 formatInfo.isEnding = false;
-                break;
+                return result;
               }
 
               height = availableHeight;
