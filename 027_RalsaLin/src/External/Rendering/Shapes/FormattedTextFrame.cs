@@ -128,6 +128,8 @@ namespace External.Rendering.Shapes
             // pen 2 gives a text size 112 wide.
             set
             {
+                if (Drawing.Format.DoNotRotateText && IsRotatedMoreThanAHalf(Drawing.Transform.Rotation))
+                    value = new Size(value.Height, value.Width);
                 var textSize = Rect.Inflate(Rect.Inflate(new Rect(value), InternalMargin), PenThickness / 2).Size;
 
                 GeometryProvider.TextSize = textSize;
@@ -399,7 +401,7 @@ namespace External.Rendering.Shapes
 
         /// <summary>
         /// Joins text runs between line breaks and keeps the widest piece. The text after the last
-        /// break is only used when no break gave a nonempty line.
+        /// break is compared as well.
         /// </summary>
         private static string GetLongestLine(Paragraph paragraph, DocumentRenderer documentRenderer, Win32Font font)
         {
@@ -435,7 +437,10 @@ namespace External.Rendering.Shapes
                     }
                 }
             }
-            return longestLine == "" ? currentText : longestLine;
+            return documentRenderer.MeasuringContext.MeasureString(currentText, font).Width >
+                   documentRenderer.MeasuringContext.MeasureString(longestLine, font).Width
+                ? currentText
+                : longestLine;
         }
 
         private static bool IsRotatedMoreThanAHalf(double rotation)
