@@ -30,8 +30,11 @@ namespace External.Rendering.Svg
         public override SvgDocument CreateDocument(Stream stream)
         {
             ExternalSvgDocument document = new ExternalSvgDocument(global::Svg.SvgDocument.Open<global::Svg.SvgDocument>(stream));
-            // The stream is rewound after parsing so the caller can read it again from the start.
-            stream.Seek(0, SeekOrigin.Begin);
+            // A seekable stream is rewound after parsing so the caller can read it again from the start.
+            if (stream.CanSeek)
+            {
+                stream.Seek(0, SeekOrigin.Begin);
+            }
             return document;
         }
     }
