@@ -158,13 +158,14 @@ namespace External.Rendering.Tables
                                 {
                                     var w = columnWidths[i];
                                     var padding = paddingExcess > 0 ? w.Padding + (sumPadding != 0 ? paddingExcess * w.Padding / sumPadding : paddingExcess) : w.Padding;
+                                    var min = minExcess > 0 ? w.Min + (sumMin != 0 ? minExcess * w.Min / sumMin : minExcess / (cell.MergeRight + 1)) : w.Min;
                                     var preferred = preferredExcess > 0 ? w.Preferred + (sumPreferred != 0 ? preferredExcess * w.Preferred / sumPreferred : preferredExcess) : w.Preferred;
                                     var preferredPercent = preferredPercentExcess > 0 ? (w.IsPercent ? w.PreferredPercent : 0) + (sumPreferredPercent != 0 ? preferredPercentExcess * (w.IsPercent ? w.PreferredPercent : 0) / sumPreferredPercent : w.IsPercent ? preferredPercentExcess : 0) : w.PreferredPercent;
                                     // A zero or infinite preferred sum can make the share
                                     // infinite, so the column keeps its previous preferred width.
                                     if (Double.IsInfinity(preferred)) preferred = w.Preferred;
                                     
-                                    columnWidths[i] = new Width(padding, w.Min, preferred, preferredPercent, w.IsAuto && cellWidth.IsAuto, true);
+                                    columnWidths[i] = new Width(padding, min, preferred, preferredPercent, w.IsAuto && cellWidth.IsAuto, true);
                                 }
                             }
                         }
