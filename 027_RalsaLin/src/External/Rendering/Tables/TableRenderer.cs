@@ -86,8 +86,9 @@ namespace External.Rendering.Tables
             if (table.HeightSetter != null)
             {
                 int firstRowIndex = table.Rows.IndexOf(firstRow);
-                for (int i = 0; i < formattedTable.Rows.Count; i++)
-                    table.Rows[i + firstRowIndex].FormattedActualHeight = formattedTable.Rows[i].ActualHeight;
+                int headerOffset = firstRow.Format.IsHeader ? 0 : formattedTable.Rows.TakeWhile(r => r.Format.IsHeader).Count();
+                for (int i = headerOffset; i < formattedTable.Rows.Count; i++)
+                    table.Rows[i - headerOffset + firstRowIndex].FormattedActualHeight = formattedTable.Rows[i].ActualHeight;
                 if (tableFormatInfo.EndingIsComplete)
                 {
                     double[] heights = new double[table.Rows.Count];
