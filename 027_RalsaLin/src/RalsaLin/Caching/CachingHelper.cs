@@ -164,9 +164,9 @@ namespace RalsaLin.Caching
 
             if (parentProvider != null)
             {
-                // The parent's Data is enumerated directly and is not checked for null here,
-                // unlike in the other readers.
-                using (var enumerator = parentProvider.Data.GetEnumerator())
+                // The parent's Data is enumerated directly and is treated as empty when null,
+                // like in the other readers.
+                using (var enumerator = (parentProvider.Data ?? Enumerable.Empty<TValue>()).GetEnumerator())
                 {
                     while (enumerator.MoveNext())
                     {
