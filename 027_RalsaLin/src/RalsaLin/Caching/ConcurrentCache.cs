@@ -99,19 +99,19 @@ namespace RalsaLin.Caching
                 {
                     // Both dictionaries are checked again under the lock, since another thread may
                     // have added the key or promoted after the unlocked read.
-                    if (!this.immutableDictionary.TryGetValue(key, out value) && !this.lockedMutableDictionary.TryGetValue(key, out value))
-                    {
-                        // The factory runs while the lock is held, so it is called at most once
-                        // per pending key but blocks every other miss while it runs.
-                        this.lockedMutableDictionary.Add(key, value = valueFactory(key, factoryArgument));
-                    }
-
                     // Every locked lookup counts, hits included, so frequent misses cause a
                     // promotion after maxLockCount lookups even when few entries were added.
                     lockCount++;
                     if (lockCount >= this.maxLockCount)
                     {
                         PromoteUnderLock();
+                    }
+
+                    if (!this.immutableDictionary.TryGetValue(key, out value) && !this.lockedMutableDictionary.TryGetValue(key, out value))
+                    {
+                        // The factory runs while the lock is held, so it is called at most once
+                        // per pending key but blocks every other miss while it runs.
+                        this.lockedMutableDictionary.Add(key, value = valueFactory(key, factoryArgument));
                     }
                 }
             }
@@ -178,7 +178,7 @@ namespace RalsaLin.Caching
                             }
                             else
                             {
-                                ((IDisposable)pair.Value).Dispose();
+                                ((IDisposable)pair.Value)?.Dispose();
                             }
                         }
                     }
@@ -197,7 +197,7 @@ namespace RalsaLin.Caching
                             }
                             else
                             {
-                                ((IDisposable)pair.Value).Dispose();
+                                ((IDisposable)pair.Value)?.Dispose();
                             }
                         }
                     }
