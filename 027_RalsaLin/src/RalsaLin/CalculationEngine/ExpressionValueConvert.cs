@@ -63,9 +63,9 @@ namespace RalsaLin.CalculationEngine
                 return valueBool ? 1d : 0d;
             }
 
-            // This parses with the current thread culture, not EvaluationCultureInfo, so the
-            // decimal separator follows the thread.
-            if (double.TryParse(value, out double valueDouble))
+            // This parses with EvaluationCultureInfo, so the decimal separator matches the
+            // formatting and date parsing culture.
+            if (double.TryParse(value, NumberStyles.Float | NumberStyles.AllowThousands, context.EvaluationCultureInfo, out double valueDouble))
             {
                 return valueDouble;
             }
@@ -105,7 +105,7 @@ namespace RalsaLin.CalculationEngine
         {
             // Numeric text is treated as a date serial, so "1" maps through ConvertDoubleToDate
             // rather than being parsed as a date string.
-            if (!string.IsNullOrEmpty(value) && double.TryParse(value, out double valueDouble))
+            if (!string.IsNullOrEmpty(value) && double.TryParse(value, NumberStyles.Float | NumberStyles.AllowThousands, context.EvaluationCultureInfo, out double valueDouble))
             {
                 return context.ConvertDoubleToDate(valueDouble);
             }
