@@ -156,7 +156,7 @@ namespace RalsaLin.CalculationEngine.Expressions
                 return new SimpleRange(jagged);
             }
 
-            if (value is IEnumerable e) {
+            if (value is IEnumerable e && !(value is string)) {
                 var values = new List<object>();
                 foreach (var val in e) {
                     values.Add(val);
