@@ -72,9 +72,9 @@ namespace RalsaLin.CalculationEngine.Expressions
 		[CanBeNull]
 		public override object Evaluate([CanBeNull] ExpressionContext context)
 		{
-			// Dereferences context, so a null context throws here even though it is marked
-			// CanBeNull.
-			if (context.IsArrayFormula) {
+			// A null context is allowed and evaluates the operand as a single value, without
+			// spilling.
+			if (context != null && context.IsArrayFormula) {
 				return EvaluateWithSpilling(context);
 			}
 
