@@ -112,9 +112,14 @@ namespace RalsaLin.CalculationEngine.Ranges
                 return 0;
             }
 
-            // Hashes by array identity, while Equals compares contents. Two equal ranges that hold
-            // different arrays can therefore hash differently.
-            return values.GetHashCode();
+            // Hashes the dimensions and cell values, matching the content comparison in Equals.
+            unchecked {
+                var hash = RowCount * 31 + ColumnCount;
+                foreach (var v in values) {
+                    hash = hash * 31 + (v?.GetHashCode() ?? 0);
+                }
+                return hash;
+            }
         }
 
         public IEnumerator<object> GetEnumerator() {
