@@ -177,7 +177,7 @@ namespace RalsaLin.Characters
                 text = text + q.ToString();
             }
             var convertedText = ConvertToArabicGlyphs(text);
-            if (previousCharacter != null)
+            if (previousCharacter != null && !IsCombinedGlyph(previousCharacter.Value))
             {
                 convertedText = convertedText.Substring(1);
             }
@@ -288,9 +288,11 @@ namespace RalsaLin.Characters
                         // The ligature takes its final form after a joining letter and its
                         // isolated form otherwise.
                         final = prevChar == '\0' ? combinedGlyph.Isolated : combinedGlyph.Final;
-                        // Steps over text[i + 1] so the alef merged into the ligature is not
-                        // output again.
-                        i++;
+                        // Outputs any marks between lam and alef after the ligature, then steps
+                        // over them and the alef so the alef is not output again.
+                        sb.Append(final).Append(text, i + 1, next - i - 1);
+                        i = next;
+                        continue;
                     }
                     else if (prevChar != '\0' && nextChar != '\0' && glyph.Medial != '\0')
                     {
