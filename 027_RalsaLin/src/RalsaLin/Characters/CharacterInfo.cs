@@ -382,10 +382,12 @@ namespace RalsaLin.Characters
 
         public static string Correct(string text)
         {
-            // Invisible marks are removed before glyph conversion so they cannot sit between
-            // letters that need joining.
-            text = RemoveInvisibleCharacters(text);
+            // Direction marks are removed before glyph conversion so they cannot sit between
+            // letters that need joining; the zero width non-joiner stays until after conversion
+            // so it still keeps its neighbours apart.
+            text = text.Replace("\u200e", "").Replace("\u200f", "");
             text = ArabicGlyphConverter.ConvertToArabicGlyphs(text);
+            text = RemoveInvisibleCharacters(text);
             return text;
         }
 
