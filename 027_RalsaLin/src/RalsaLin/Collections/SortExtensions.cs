@@ -183,7 +183,7 @@ internal static partial class SortExtensions
         {
             // Only when T is object and the runtime types differ are the string forms compared,
             // since Comparer.Default would throw on unrelated types such as an int and a string.
-            if (typeof(T) == typeof(object) && a.GetType() != b.GetType())
+            if (typeof(T) == typeof(object) && a != null && b != null && a.GetType() != b.GetType())
             {
                 // Attempt to prevent a type comparison exception when comparing mixed object types by comparing
                 // their string representations. This is an undesirable solution because type information from the
