@@ -84,7 +84,7 @@ namespace RalsaLin.Cryptography.Impl.BouncyCastle
             {
                 var verifier = new SignerDigitalId(
                     this,
-                    PrivateKeyCertificatePair.Value.GetPublicKey(),
+                    (PrivateKeyCertificatePair.Value?.GetPublicKey() ?? PublicKeyFactory.CreateKey(subjectPublicKeyInfo)),
                     hashAlgorithm,
                     rsaSignaturePadding,
                     signatureAlgorithmName
@@ -101,7 +101,7 @@ namespace RalsaLin.Cryptography.Impl.BouncyCastle
         /// </summary>
         /// <param name="other">Other instance.</param>
         /// <returns><c>true</c> if the instances are equal, <c>false</c> otherwise.</returns>
-        public bool Equals(BouncyCastleDigitalId other) => other != null && PrivateKeyCertificatePair.Value.Equals(other.PrivateKeyCertificatePair.Value);
+        public bool Equals(BouncyCastleDigitalId other) => other != null && (PrivateKeyCertificatePair.Value?.Equals(other.PrivateKeyCertificatePair.Value) ?? (other.PrivateKeyCertificatePair.Value == null && Equals(source, other.source)));
 
         /// <summary>
         /// Equality comparison between instances of <see cref="BouncyCastleDigitalId"/> class.
@@ -119,13 +119,13 @@ namespace RalsaLin.Cryptography.Impl.BouncyCastle
         /// Gets the hash code of the instance.
         /// </summary>
         /// <returns>Hash code.</returns>
-        public override int GetHashCode() => PrivateKeyCertificatePair.Value.GetHashCode();
+        public override int GetHashCode() => PrivateKeyCertificatePair.Value?.GetHashCode() ?? source?.GetHashCode() ?? 0;
 
         /// <summary>
         /// Gets the string representation of the instance.
         /// </summary>
         /// <returns>String representation.</returns>
-        public override string ToString() => PrivateKeyCertificatePair.Value.ToString();
+        public override string ToString() => PrivateKeyCertificatePair.Value?.ToString() ?? base.ToString();
 
         /// <summary>
         /// Both members of the returned pair may be null: default for an unrecognized source or
@@ -157,7 +157,7 @@ namespace RalsaLin.Cryptography.Impl.BouncyCastle
                             // A SecureString password can only go through X509Certificate2.
                             // Exportable is cleared from the flags, so the key usually comes back
                             // as a not-exportable parameter that signs through .NET.
-                            return ConvertCertificateBackAndDispose(new X509Certificate2(bytes, secureString, keyStorageFlags & ~X509KeyStorageFlags.Exportable));
+                            return ConvertCertificateBackAndDisposeUnlessWrapped(new X509Certificate2(bytes, secureString, keyStorageFlags & ~X509KeyStorageFlags.Exportable));
                         case null:
                             // Without a password the bytes are read as a bare certificate, so the
                             // pair has no private key.
@@ -173,7 +173,7 @@ namespace RalsaLin.Cryptography.Impl.BouncyCastle
                         case string str1:
                             return ImportPrivateKeyCertificatePair(str, str1.ToCharArray());
                         case SecureString secureString:
-                            return ConvertCertificateBackAndDispose(new X509Certificate2(str, secureString, keyStorageFlags & ~X509KeyStorageFlags.Exportable));
+                            return ConvertCertificateBackAndDisposeUnlessWrapped(new X509Certificate2(str, secureString, keyStorageFlags & ~X509KeyStorageFlags.Exportable));
                         case null:
                             // Without a password the file is read as a bare certificate, so the
                             // pair has no private key.
@@ -249,6 +249,23 @@ namespace RalsaLin.Cryptography.Impl.BouncyCastle
             finally
             {
                 certificate.Reset();
+            }
+        }
+
+        /// <summary>
+        /// Resets the certificate unless the returned key signs through it.
+        /// </summary>
+        private static KeyValuePair<AsymmetricKeyParameter, X509Certificate> ConvertCertificateBackAndDisposeUnlessWrapped(X509Certificate2 certificate)
+        {
+            var pair = default(KeyValuePair<AsymmetricKeyParameter, X509Certificate>);
+            try
+            {
+                return pair = ConvertCertificateBack(certificate);
+            }
+            finally
+            {
+                if (!(pair.Key is DotNetNotExportableX509Certificate2AsymmetricKeyParameter))
+                    certificate.Reset();
             }
         }
 
