@@ -486,6 +486,10 @@ namespace RalsaLin.Cryptography.Impl.DotNet
             {
                 return new CryptoServiceOperationResult<string>(CryptoServiceOperationStatus.NotSupported);
             }
+            finally
+            {
+                dotNetDigitalId.Dispose();
+            }
         }
 
         protected override CryptoServiceOperationResult<byte[]> SignCore(byte[] data, IDigitalId digitalId, string hashAlgorithm, object rsaSignaturePadding)
@@ -494,7 +498,10 @@ namespace RalsaLin.Cryptography.Impl.DotNet
 
             // Without a private key, the result is Error rather than NotSupported.
             if (!dotNetDigitalId.Certificate.HasPrivateKey)
+            {
+                dotNetDigitalId.Dispose();
                 return new CryptoServiceOperationResult<byte[]>(CryptoServiceOperationStatus.Error);
+            }
 
             try
             {
@@ -550,6 +557,10 @@ namespace RalsaLin.Cryptography.Impl.DotNet
             catch (NotSupportedException)
             {
                 return new CryptoServiceOperationResult<byte[]>(CryptoServiceOperationStatus.NotSupported);
+            }
+            finally
+            {
+                dotNetDigitalId.Dispose();
             }
         }
 
