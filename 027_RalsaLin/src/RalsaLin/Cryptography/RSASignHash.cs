@@ -23,9 +23,10 @@ internal abstract class RSASignHash
 
     private static RSASignHash? CreateInstance()
     {
-        // GetMethod by name alone throws AmbiguousMatchException if several public SignHash
-        // overloads exist.
-        var signHash = typeof(RSA).GetMethod("SignHash");
+        // Picks the public SignHash overload taking three parameters with a byte[] hash first, since
+        // several public SignHash overloads may exist.
+        var signHash = Array.Find(typeof(RSA).GetMethods(), m => m.Name == "SignHash" &&
+            m.GetParameters() is { Length: 3 } mp && mp[0].ParameterType == typeof(byte[]));
         if (signHash is null)
         {
             return null;
@@ -57,7 +58,8 @@ internal sealed class RSASignHash<THashAlgorithmName, TRSASignaturePadding> : RS
 
     public RSASignHash()
     {
-        var signHash = typeof(RSA).GetMethod("SignHash")!;
+        var signHash = typeof(RSA).GetMethod("SignHash",
+            new[] { typeof(byte[]), typeof(THashAlgorithmName), typeof(TRSASignaturePadding) })!;
         var ps = signHash.GetParameters();
         this.signHashFunc = (Func<RSA, byte[], THashAlgorithmName, TRSASignaturePadding, byte[]>)
             Delegate.CreateDelegate(
