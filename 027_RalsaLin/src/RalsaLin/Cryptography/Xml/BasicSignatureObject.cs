@@ -21,10 +21,10 @@ namespace RalsaLin.Cryptography.Xml
             this.id = id;
         }
         /// <summary>
-        /// This returns true when the object has content, which is the opposite of what the name
-        /// says; check callers before relying on it.
+        /// This returns true when the object has neither Manifest references nor
+        /// SignatureProperties.
         /// </summary>
-        public bool IsEmpty => Manifest.Count > 0 || SignatureProperties.Count > 0;
+        public bool IsEmpty => Manifest.Count == 0 && SignatureProperties.Count == 0;
         public string ReferenceType => ObjectType;
         /// <summary>
         /// With a null id this yields "#", while Write then leaves out the Id attribute, so the
