@@ -50,11 +50,19 @@ namespace RalsaLin
             private readonly IEnumerator<T> enumerator;
 
             /// <summary>
+            /// 列挙子が有効な要素上にあるかを示す論理値。
+            /// </summary>
+            private bool hasCurrent;
+
+            /// <summary>
             /// <see cref="DisposableObjectEnumerator"/> の新しいインスタンスを初期化します。
             /// </summary>
             /// <param name="enumerator">T 型の要素を列挙子。</param>
             public DisposableObjectEnumerator(IEnumerator<T> enumerator)
-                => this.enumerator = enumerator;
+            {
+                this.enumerator = enumerator;
+                this.hasCurrent = false;
+            }
 
             /// <summary>
             /// T 型の要素を返します。
@@ -73,7 +81,12 @@ namespace RalsaLin
             {
                 // Disposing the enumerator also disposes the element it stopped on, so no element
                 // may be used after the loop ends.
-                this.enumerator.Current?.Dispose();
+                if (this.hasCurrent)
+                {
+                    this.enumerator.Current?.Dispose();
+                }
+
+                this.hasCurrent = false;
                 this.enumerator.Dispose();
             }
 
@@ -89,8 +102,13 @@ namespace RalsaLin
             {
                 // The current element is disposed before advancing, so each element is valid only
                 // until the next MoveNext.
-                this.enumerator.Current?.Dispose();
-                return this.enumerator.MoveNext();
+                if (this.hasCurrent)
+                {
+                    this.enumerator.Current?.Dispose();
+                }
+
+                this.hasCurrent = this.enumerator.MoveNext();
+                return this.hasCurrent;
             }
 
             /// <summary>
@@ -101,7 +119,12 @@ namespace RalsaLin
             public void Reset()
             {
                 // The element in hand is disposed before the inner enumerator rewinds.
-                this.enumerator.Current?.Dispose();
+                if (this.hasCurrent)
+                {
+                    this.enumerator.Current?.Dispose();
+                }
+
+                this.hasCurrent = false;
                 this.enumerator.Reset();
             }
         }
