@@ -41,6 +41,7 @@ namespace RalsaLin.Document.CalculationEngine
             {
                 // Treat as text
                 offset++;
+                return new LiteralExpression(expression.Substring(offset));
             }
             else if (expression[offset] == '=')
             {
