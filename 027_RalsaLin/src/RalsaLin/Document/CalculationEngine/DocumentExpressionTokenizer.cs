@@ -120,7 +120,7 @@ namespace RalsaLin.Document.CalculationEngine {
             case '<':
                // Looks one character past '<' for "<=" or "<>"; otherwise Position is stepped back
                // so only '<' is consumed.
-               switch(Expression[Position++]) {
+               switch(Position++ < Expression.Length ? Expression[Position - 1] : '\0') {
                   case '=':
                      Token = new ExpressionToken(ExpressionTokenType.OperatorCompare, BinaryOperation.LessOrEqual, Position - 2);
                      break;
@@ -134,9 +134,9 @@ namespace RalsaLin.Document.CalculationEngine {
                }
                break;
             case '>':
-               // Looks one character past '>' to detect ">="; when '>' is the last character this
-               // index is out of range.
-               if(Expression[Position++] == '=') {
+               // Looks one character past '>' to detect ">="; otherwise Position is stepped back
+               // so only '>' is consumed.
+               if(Position++ < Expression.Length && Expression[Position - 1] == '=') {
                   Token = new ExpressionToken(ExpressionTokenType.OperatorCompare, BinaryOperation.GreaterOrEqual, Position - 2);
                } else {
                   Position--;
@@ -189,9 +189,9 @@ namespace RalsaLin.Document.CalculationEngine {
                   }
                   hasExponent = true;
                   Position++;
-                  // After 'e' the next character is read without a bounds check, so an expression
-                  // ending in "2e" throws IndexOutOfRangeException here.
-                  currentChar = Expression[Position];
+                  // After 'e' an optional sign is consumed when a character follows; an expression
+                  // ending in "2e" leaves the sign check with no character to match.
+                  currentChar = Position < Expression.Length ? Expression[Position] : '\0';
                   if(currentChar == '-' || currentChar == '+') {
                      Position++;
                   }
