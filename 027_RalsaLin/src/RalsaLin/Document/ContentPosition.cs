@@ -183,7 +183,7 @@ namespace RalsaLin.Document
 		{
 			if (range == null) throw new ArgumentNullException("range");
 
-			var dm = parent.ElementType == ElementType.Document ? (DocumentModel)parent.CreateCloneInstance(null) : parent.Document;
+			var dm = parent.ElementType == ElementType.Document ? (DocumentModel)parent : parent.Document;
 			var elements = range.GetElements(dm);
 
 			return InsertElements(elements);
