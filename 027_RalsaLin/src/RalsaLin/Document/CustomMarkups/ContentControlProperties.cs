@@ -284,7 +284,7 @@ namespace RalsaLin.Document.CustomMarkups
                     // The value must match "yyyy-MM-ddTHH:mm:ss" exactly, for example
                     // "2020-01-31T00:00:00", and is read as UTC. Any other text is shown unchanged
                     // instead of being dropped.
-                    if (DateTime.TryParseExact(value, "yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal, out date))
+                    if (DateTime.TryParseExact(value, "yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out date))
                     {
                         Date = date;
                     }
