@@ -91,6 +91,11 @@ namespace RalsaLin.Document.CustomMarkups
                     node.InnerText = value;
                     // The whole XML document is serialized again as UTF-8 and stored, because the
                     // part keeps raw bytes rather than the parsed tree.
+                    if (node.OwnerDocument!.FirstChild is XmlDeclaration declaration)
+                    {
+                        declaration.Encoding = "utf-8";
+                    }
+
                     CustomXmlPart!.Data = Encoding.UTF8.GetBytes(node.OwnerDocument!.OuterXml);
                 }
             }
