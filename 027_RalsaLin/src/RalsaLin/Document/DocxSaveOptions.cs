@@ -36,7 +36,7 @@ namespace RalsaLin.Document
 		/// <summary>
 		/// Gets the content type.
 		/// </summary>
-		public override string ContentType => "application/vnd.openxmlformats";
+		public override string ContentType => "application/vnd.openxmlformats-officedocument.wordprocessingml.document";
 
 		/// <summary>
 		/// Occurs when the progress of the save operation changes.
