@@ -178,9 +178,8 @@ namespace RalsaLin.Document.Drawing
         internal bool IsDefaultInternalMargin => InternalMargin == DefaultInternalMargin;
 
         /// <summary>
-        /// AutoFit is assigned before the two shrink properties because their setters throw unless
-        /// AutoFit is already ShrinkTextOnOverflow. Moving it later in the initializer would make
-        /// cloning throw for shrink-mode boxes.
+        /// The two shrink values are copied through their internal backing properties, so the stored
+        /// state is kept exactly and the public setters' AutoFit check does not apply.
         /// </summary>
         internal TextBoxFormat Clone()
         {
@@ -191,8 +190,8 @@ namespace RalsaLin.Document.Drawing
                 TextDirection = TextDirection,
                 VerticalAlignment = VerticalAlignment,
                 AutoFit = AutoFit,
-                AutoFitShrinkTextFontScale = AutoFitShrinkTextFontScale,
-                AutoFitShrinkTextLineSpaceReduction = AutoFitShrinkTextLineSpaceReduction,
+                AutoFitShrinkTextFontScaleInternal = AutoFitShrinkTextFontScaleInternal,
+                AutoFitShrinkTextLineSpaceReductionInternal = AutoFitShrinkTextLineSpaceReductionInternal,
                 DoNotRotateText = DoNotRotateText,
                 Tag = Tag
             };
