@@ -518,11 +518,12 @@ namespace RalsaLin.Document
 				// A value that already sits in this collection fails verification, because its
 				// parent is already set, so it cannot be placed at a second index.
 				VerifyItem(value, "value", index, true);
-				// The old item is detached before replacement so the one-parent rule holds. Unlike
-				// Insert and RemoveAt, this setter never calls OnChange.
+				// The old item is detached before replacement so the one-parent rule holds. Like
+				// Insert and RemoveAt, this setter calls OnChange.
 				this[index].ParentCollection = null;
 				this.items[index] = value;
 				value.ParentCollection = this;
+				this.OnChange();
 			}
 		}
 		/// <summary>
