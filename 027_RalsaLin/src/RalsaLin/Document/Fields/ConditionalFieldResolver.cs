@@ -59,10 +59,14 @@ namespace RalsaLin.Document.Fields
 
 			Info = (field.FieldType == FieldType.If) ? ConditionalFieldInfo.ParseIf(Instruction) :
 				ConditionalFieldInfo.ParseCompare(Instruction);
+			if (Info == null)
+			{
+				return false;
+			}
 
 			// This list is consumed from the front in instruction order, so the four
 			// FindOtherInlines calls must run in the same order as the segments appear.
-			var itemsAfterTextRunsRemoved = this.field.InstructionInlines.Where(
+			var itemsAfterTextRunsRemoved = inputInlines.Where(
 				(inline) => inline.ElementType != ElementType.Run && inline.ElementType != ElementType.SpecialCharacter).ToList();
 
 			string[] separator = {OtherInlineTag};

@@ -1094,7 +1094,9 @@ namespace RalsaLin.Document.MailMerging
 			var resolver = new ConditionalFieldResolver(field);
 			List<Inline> instructionInlines1, instructionInlines2, instructionInlines3, instructionInlines4;
 
-			resolver.CategorizeOtherInstructionInlines(out instructionInlines1, out instructionInlines2, out instructionInlines3, out instructionInlines4);
+			// An instruction that does not parse leaves Info null, and nothing is quoted.
+			if (!resolver.CategorizeOtherInstructionInlines(out instructionInlines1, out instructionInlines2, out instructionInlines3, out instructionInlines4))
+				return list;
 
 			if (!resolver.Info.Exp1Quoted && resolver.Info.Expression1 == "[other-inline-type]")
 			{
