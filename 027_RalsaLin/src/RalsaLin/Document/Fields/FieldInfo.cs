@@ -147,7 +147,7 @@ namespace RalsaLin.Document.Fields
 						// lowercase d, y and s for day, year and second. M and H keep their case,
 						// since case already separates month from minute and 24-hour from 12-hour
 						// time.
-						formatString = switchInfo.FieldArgument.Replace("am/pm", "tt").Replace('D', 'd').Replace('Y', 'y').Replace('S', 's');
+						formatString = Regex.Replace(switchInfo.FieldArgument, "am/pm", "tt", RegexOptions.IgnoreCase | RegexOptions.CultureInvariant).Replace('D', 'd').Replace('Y', 'y').Replace('S', 's');
 						// Everything from the first double quote on is dropped, so any literal
 						// text after a quote in the picture does not reach the format string.
 						int quoteIndex = formatString.IndexOf('"');
