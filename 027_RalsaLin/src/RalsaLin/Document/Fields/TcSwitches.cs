@@ -91,9 +91,9 @@ namespace RalsaLin.Document.Fields
                             }
                             else
                             {
-                                // Any non-digit first character throws, so one malformed \l aborts
-                                // the whole TC evaluation.
-                                throw new ArgumentException("Not a valid TC switch level.");
+                                // Any non-digit first character is not a valid level, so the
+                                // default level 1 applies.
+                                this.OutlineLevel = OutlineLevel.Level1;
                             }
 
                             break;
