@@ -80,7 +80,7 @@ namespace RalsaLin.Document
         {
             if (uri != null && uri.IsFile)
             {
-                return uri.AbsolutePath;
+                return uri.LocalPath;
             }
             return null;
         }
