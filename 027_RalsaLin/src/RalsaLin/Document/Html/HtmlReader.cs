@@ -851,7 +851,12 @@ namespace RalsaLin.Document.Html
 					break;
 				case "optgroup":
 					foreach (HtmlElement option in child.Nodes.GetElements())
+					{
+						if (data.Items.Count >= 25)
+							break;
+
 						this.ReadOptionOrOptionGroup(option, data);
+					}
 					break;
 			}
 		}
