@@ -1408,7 +1408,7 @@ namespace RalsaLin.Document.Html
             }
 
             // this was a block style made inline
-            if (inlineStyle && borderStyle.HasValue && borderWidth > 0)
+            if (style["display"].StartsWith("inline", StringComparison.OrdinalIgnoreCase) && borderStyle.HasValue && borderWidth > 0)
                 format.Border = new SingleBorder(borderStyle.Value, borderColor, borderWidth);
         }
 
@@ -3103,7 +3103,7 @@ namespace RalsaLin.Document.Html
                         {
                             foreach (var format in GetCharacterFormats(inlines[i]))
                             {
-                                if (format.Data.Superscript == null)
+                                if (format.Data.Hidden == null)
                                     format.Hidden = true;
                             }
                         }
@@ -3620,7 +3620,7 @@ namespace RalsaLin.Document.Html
                     }
                     else
                     {
-                        background.Layout.Size = background.Layout.Size.ScaleWidth(div.Layout.Size.Height);
+                        background.Layout.Size = background.Layout.Size.ScaleHeight(div.Layout.Size.Height);
 
                     }
                     break;
