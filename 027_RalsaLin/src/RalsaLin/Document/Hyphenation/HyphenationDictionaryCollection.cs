@@ -66,7 +66,14 @@ namespace RalsaLin.Document.Hyphenation
 
       HyphenationDictionaryLoadingEventArgs eventArgs = new HyphenationDictionaryLoadingEventArgs(cultureInfo);
       eventHandler(null, eventArgs);
-      return eventArgs.HyphenationDictionary;
+      try
+      {
+        return eventArgs.HyphenationDictionary;
+      }
+      catch (KeyNotFoundException)
+      {
+        return null;
+      }
     }
 
     /// <summary>
