@@ -47,6 +47,11 @@ namespace RalsaLin.Document.Internal
             Execute();
 
             var elements = new List<Element>();
+            if (Root == null)
+            {
+                return elements;
+            }
+
             // The walk goes down the leftmost branch for as many levels as the left path has. When
             // the left child was removed, only one level is walked.
             GoLeft(Root, IsLeftChildRemoved ? 1 : LeftPath.Count - 1 + (SourceRange.Start.IsChildPosition ? 1 : 0), elements);
