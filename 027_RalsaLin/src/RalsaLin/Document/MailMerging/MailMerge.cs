@@ -392,7 +392,7 @@ namespace RalsaLin.Document.MailMerging
 			{
 				range = this.GetRange(rangeStart, rangeEnd);
 			}
-			else if (!string.IsNullOrEmpty(rangeName))
+			else if (rangeNameExplicit && !string.IsNullOrEmpty(rangeName))
 			{
 				throw new InvalidOperationException(Messages.MailMergeTopLevelRangeNotFound(rangeName, this.RangeStartPrefix, this.RangeEndPrefix));
 			}
