@@ -358,8 +358,9 @@ namespace RalsaLin.Document.MailMerging
 				this.entries = entries;
 				// Keys are compared by their ToString text, so keys 1 and "1" collide and the last
 				// one wins.
-				foreach (var value in entries)
-					if (value is DictionaryEntry entry)
+				var enumerator = entries.GetEnumerator();
+				while (enumerator.MoveNext())
+					if ((enumerator is IDictionaryEnumerator dictionaryEnumerator ? dictionaryEnumerator.Entry : enumerator.Current) is DictionaryEntry entry)
 						if (entry.Key != null)
 							values[entry.Key.ToString()] = entry.Value;
 			}
