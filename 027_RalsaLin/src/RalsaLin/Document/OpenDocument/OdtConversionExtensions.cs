@@ -105,8 +105,8 @@ namespace RalsaLin.Document.OpenDocument
                 case "long":
                     return "HH";
             }
-            // The short pattern uses "h", while the long one uses the 24-hour "HH".
-            return "h";
+            // The short pattern uses "H", matching the 24-hour clock of the long "HH".
+            return "H";
         }
 
         public static string FromHour(this string value)

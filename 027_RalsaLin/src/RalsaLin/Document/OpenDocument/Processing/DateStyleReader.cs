@@ -196,6 +196,9 @@ namespace RalsaLin.Document.OpenDocument.Processing
                 if (calendar != null)
                     calendars.Add(calendar);
             }
+            // Hours are read on the 24-hour clock; a style that shows AM/PM counts them on the 12-hour one.
+            if (format.Contains("AM/PM"))
+                format = format.Replace('H', 'h');
             format += "\"";
 
             // Each distinct calendar is added once after the closing quote, in set order.
