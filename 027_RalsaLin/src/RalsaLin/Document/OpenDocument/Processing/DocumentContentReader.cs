@@ -40,11 +40,23 @@ namespace RalsaLin.Document.OpenDocument.Processing
 
         private static void ReadText(OdtXmlTextReader reader, OdtReaderContext context)
         {
+            Section previous = null;
             foreach (var odtBlock in BlockContentReader.ReadBlocks(reader, context))
             {
                 var section = context.GetLastSection();
-                // Blocks always go to the last section at that moment, so a nested section read
-                // during ReadBlocks changes where later blocks land.
+                // A new last section that already holds blocks is a text:section that ended during
+                // ReadBlocks, so later blocks go to a new continuous section that copies the outer
+                // layout. A section opened by a master page change is still empty and takes them.
+                if (section != previous && section.Blocks.Count > 0)
+                {
+                    var outerSection = previous ?? context.Document.Sections[0];
+                    section = (Section)outerSection.CreateCloneInstance(context.Document);
+                    foreach (var headerFooter in outerSection.HeadersFooters)
+                        section.HeadersFooters.Add(headerFooter.Clone(true));
+                    section.PageSetup.SectionStart = SectionStart.Continuous;
+                    context.Document.Sections.Add(section);
+                }
+                previous = section;
                 section.Blocks.Add(odtBlock.Block);
                 if (odtBlock.PageNumber.HasValue)
                     section.PageSetup.PageStartingNumber = odtBlock.PageNumber;
@@ -117,9 +129,12 @@ namespace RalsaLin.Document.OpenDocument.Processing
                         break;
                 }
 
-            // The indexer throws when the section has no style name or the name is unknown.
-            var sectionStyle = context.SectionStyles[style];
-            thisSection.PageSetup.TextColumns = sectionStyle.TextColumnCollection;
+            // The copied columns are kept when the section has no style name or the name is unknown.
+            if (style != null && context.SectionStyles.ContainsKey(style))
+            {
+                var sectionStyle = context.SectionStyles[style];
+                thisSection.PageSetup.TextColumns = sectionStyle.TextColumnCollection;
+            }
 
             foreach (var odtBlock in BlockContentReader.ReadBlocks(reader, context))
             {
