@@ -81,14 +81,14 @@ namespace RalsaLin.Document.OpenDocument.Processing
 
             // Line endpoints win over svg:x, svg:y, svg:width and svg:height, but only when all
             // four are present; with any one missing the box attributes are used as read. The
-            // origin is taken from the first endpoint, so a line from (100, 50) to (40, 80) gets x
-            // = 100, y = 50, w = 60, h = 30.
+            // origin is taken from the smaller endpoint coordinates, so a line from (100, 50) to
+            // (40, 80) gets x = 40, y = 50, w = 60, h = 30.
             if (x1.HasValue && x2.HasValue && y1.HasValue && y2.HasValue)
             {
-                x = x1.Value;
-                y = y1.Value;
-                w = Math.Abs(x - x2.Value);
-                h = Math.Abs(y - y2.Value);
+                x = Math.Min(x1.Value, x2.Value);
+                y = Math.Min(y1.Value, y2.Value);
+                w = Math.Abs(x1.Value - x2.Value);
+                h = Math.Abs(y1.Value - y2.Value);
             }
 
             var size = new Size(w, h);
