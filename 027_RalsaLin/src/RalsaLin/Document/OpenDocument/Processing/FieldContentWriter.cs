@@ -134,8 +134,8 @@ namespace RalsaLin.Document.OpenDocument.Processing
                         {
                             tag = docPropertyType switch
                             {
-                                "CharactersWithSpaces" => "text:character-count",
-                                "Paragraphs" => "text:paragraph-count",
+                                _ when string.Equals(docPropertyType, "CharactersWithSpaces", StringComparison.OrdinalIgnoreCase) => "text:character-count",
+                                _ when string.Equals(docPropertyType, "Paragraphs", StringComparison.OrdinalIgnoreCase) => "text:paragraph-count",
                                 _ => null,
                             };
 
