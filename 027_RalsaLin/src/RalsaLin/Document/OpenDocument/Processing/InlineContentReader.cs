@@ -49,7 +49,7 @@ namespace RalsaLin.Document.OpenDocument.Processing
             return new CommentEnd(context.Document, comment);
         }
 
-        static Hyperlink ReadHyperlink(OdtXmlTextReader reader, OdtReaderContext context)
+        static IEnumerable<Inline> ReadHyperlink(OdtXmlTextReader reader, OdtReaderContext context)
         {
             string href = null;
             string title = null;
@@ -72,7 +72,7 @@ namespace RalsaLin.Document.OpenDocument.Processing
             if (string.IsNullOrEmpty(href))
                 href = title;
 
-            var bookmark = href[0] == '#';
+            var bookmark = !string.IsNullOrEmpty(href) && href[0] == '#';
 
             if (bookmark)
                 href = href.Substring(1);
@@ -80,12 +80,16 @@ namespace RalsaLin.Document.OpenDocument.Processing
             var inlines = ReadInlines(reader, context)
                 .Select(x => x.Inline ?? new Run(context.Document, x.Text));
 
+            // A link with no address keeps its text as plain inlines, since a hyperlink needs one.
+            if (string.IsNullOrWhiteSpace(href))
+                return inlines.ToList();
+
             var hyperlink = new Hyperlink(context.Document, href, inlines)
             {
                 IsBookmarkLink = bookmark
             };
 
-            return hyperlink;
+            return new[] { hyperlink };
         }
 
         static BookmarkStart ReadBookmarkStart(OdtXmlTextReader reader, OdtReaderContext context)
@@ -274,7 +278,8 @@ namespace RalsaLin.Document.OpenDocument.Processing
                         yield return InlineContentReader.ReadAnnotationEnd(reader, context).ToOdtInline();
                         break;
                     case "text:a":
-                        yield return InlineContentReader.ReadHyperlink(reader, context).ToOdtInline();
+                        foreach (var inline in InlineContentReader.ReadHyperlink(reader, context))
+                            yield return inline.ToOdtInline();
                         break;
                     case "text:bookmark-start":
                         yield return InlineContentReader.ReadBookmarkStart(reader, context).ToOdtInline();
