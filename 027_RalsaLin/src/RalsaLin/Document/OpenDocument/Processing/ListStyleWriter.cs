@@ -120,7 +120,7 @@ namespace RalsaLin.Document.OpenDocument.Processing
                 if (format.Count(x => x == '%') != 1)
                 {
                     indexA = format.LastIndexOf("%");
-                    format = format.Substring(indexA - indexPrefix);
+                    format = format.Substring(0, indexPrefix) + format.Substring(indexA);
                 }
 
                 prefix = format.Substring(0, indexPrefix);
