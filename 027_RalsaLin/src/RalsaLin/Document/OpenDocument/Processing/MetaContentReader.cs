@@ -1,4 +1,5 @@
 using System;
+using System.Xml;
 using System.Globalization;
 
 namespace RalsaLin.Document.OpenDocument.Processing
@@ -67,7 +68,7 @@ namespace RalsaLin.Document.OpenDocument.Processing
                 value = (valueType == "boolean") ? (object)bool.Parse(text) :
                         (valueType == "date") ? DateTime.Parse(text) :
                         (valueType == "float") ? double.Parse(text, CultureInfo.InvariantCulture) :
-                        (valueType == "time") ? DateTime.Parse(text) : (object)text;
+                        (valueType == "time") ? DateTime.MinValue.Add(XmlConvert.ToTimeSpan(text)) : (object)text;
             }
 
             context.Document.DocumentProperties.Custom.Add(name, value);
