@@ -222,9 +222,9 @@ namespace RalsaLin.Document.OpenDocument.Processing
 				case TableWidthUnit.Auto:
 					var tableWidth = table.TableFormat.PreferredWidth;
 					var tablePreferredWidth = tableWidth.Value;
-					// Inside the Auto case this test never holds, so the page-based width in the
-					// else branch is what is written.
-					if (preferredWidth.Unit == TableWidthUnit.Point)
+					// A table with a point width shares it equally among its columns; otherwise
+					// the page-based width in the else branch is what is written.
+					if (tableWidth.Unit == TableWidthUnit.Point)
 					{
 						// Text outside of its container in LibreOffice.
 						var autoColumnWidth = tablePreferredWidth / table.ColumnCount;
