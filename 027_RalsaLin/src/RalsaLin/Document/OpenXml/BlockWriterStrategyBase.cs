@@ -381,17 +381,17 @@ namespace RalsaLin.Document.OpenXml
 
         /// <summary>
         /// Writes a w:sdt as properties, then w:sdtContent, then the content. Preserved raw end
-        /// properties come first, ahead of w:sdtPr.
+        /// properties follow w:sdtPr.
         /// </summary>
         private void WriteStructuredDocumentTag(XWriter writer, IContentControlInternal contentControl, Action contentWriter)
         {
             writer.WriteStartElement("w:sdt");
             PreservedOpenXmlFragment preservedOpenXmlFragment = contentControl.PreservationData as PreservedOpenXmlFragment ?? new PreservedOpenXmlFragment();
+            WriteContentControlProperties(writer, contentControl.Properties, contentControl.ContentControlType, preservedOpenXmlFragment);
             if (!String.IsNullOrEmpty(preservedOpenXmlFragment["stdEndPr"]))
             {
                 writer.WriteRaw(preservedOpenXmlFragment["stdEndPr"]);
             }
-            WriteContentControlProperties(writer, contentControl.Properties, contentControl.ContentControlType, preservedOpenXmlFragment);
             writer.WriteStartElement("w:sdtContent");
             contentWriter();
             writer.WriteEndElement();
@@ -657,10 +657,11 @@ namespace RalsaLin.Document.OpenXml
                     }
                 }
             }
-            // The host paragraph is omitted only when its single inline is a framed text box and
-            // it carries no section properties. In every other case it is written, and
+            // The host paragraph is omitted only when its single inline is a framed text box whose
+            // paragraphs were written above and it carries no section properties. In every other
+            // case it is written, and
             // WriteInlines skips the frames recorded above.
-            if (textBox == null || textBox.TextFrameFormat == null || paragraph.Inlines.Count != 1 || sectPrWriter != null)
+            if (textBox == null || !textBoxFrames.Contains(textBox) || paragraph.Inlines.Count != 1 || sectPrWriter != null)
             {
                 WriteParagraph(writer, paragraph, sectPrWriter);
             }
@@ -1008,7 +1009,6 @@ namespace RalsaLin.Document.OpenXml
         {
             writer.WriteStartElement("w:r");
             OpenXmlWriterHelper.WriteCharacterFormat(writer, OpenXmlUtilities.GetFormatData<CharacterFormatData>(drawingElement), drawingElement.Document.FormatCache.EmptyCharacterFormatData, StyleToStyleId, isParentRowHidden);
-            WriteHiddenIfNeeded(writer);
             DrawingWriter.Write(writer, drawingElement, this);
             writer.WriteEndElement();
         }
