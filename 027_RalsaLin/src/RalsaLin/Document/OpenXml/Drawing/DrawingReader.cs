@@ -91,9 +91,9 @@ namespace RalsaLin.Document.OpenXml.Drawing {
 				}
 			}
 
-			// Null results when the Choice was rejected and the fallback was absent or not a shape
-			// matching a shape from the Choice.
-			return null;
+			// When the fallback is absent or cannot complete it, the element from the Choice, if any,
+			// is kept as read.
+			return element;
 		}
 
 		private static Inline ReadChoice(XElement Choice, IDrawingReaderContext context, out Boolean isDrawingML) {
