@@ -460,7 +460,7 @@ namespace RalsaLin.Document.OpenXml
                             return paragraph;
                         }
 
-                        Field field = ((InlineCollection)inlines)?.Parent as Field;
+                        Field field = (inlines as InlineCollection)?.Parent as Field;
                         // Only hyperlink field results may continue across a paragraph break; the
                         // field is split into two paragraphs.
                         if (inlinesPosition == InlinesPosition.FieldResult && IsBreakableField(field))
