@@ -90,12 +90,18 @@ namespace RalsaLin.Document.OpenXml {
 						style.BaseStyle = baseStyle;
 					} else {
 						AddStyleIfNeeded(basedOnStyleDefinition, document, addedStyles);
-						if(style.StyleType == basedOnStyleDefinition.style.StyleType)
+						if(style.StyleType == basedOnStyleDefinition.style.StyleType && !IsBasedOn(basedOnStyleDefinition.style, style))
 							style.BaseStyle = basedOnStyleDefinition.style;
 					}
 				}
 			}
 			document.Styles.Add(style);
+		}
+
+		private static bool IsBasedOn(Style style, Style baseStyle) {
+			for(var current = style; current != null; current = current.BaseStyle)
+				if(current == baseStyle) return true;
+			return false;
 		}
 	}
 }
