@@ -187,7 +187,7 @@ namespace RalsaLin.Document.OpenXml {
             var preserved = chart.ChartTag as PreservedChartPart ?? new PreservedChartPart ();
             // store rels to preserved package parts and external parts ("cachedDir")
             foreach (var entry in preserved.Relationships)
-                chartPart.Relationships.Add (entry.Key, entry.Value.Type, entry.Value.Target, false);
+                chartPart.Relationships.Add (entry.Key, entry.Value.Type, entry.Value.Target, entry.Value.IsExternal);
             // add style
             if (preserved.Style != null)
                 chartPart.Relationships.Add (OpenXmlTransitionalPartTypes.ChartStyle.SourceRelationship,
