@@ -344,6 +344,7 @@ namespace RalsaLin.Document
             OnlyAllowEditingOfFormFields = source.OnlyAllowEditingOfFormFields;
             VerticalAlignment = source.VerticalAlignment;
             RightToLeft = source.RightToLeft;
+            DocumentGrid = source.DocumentGrid;
             // Tag is shared by reference, not cloned; Parent is not copied, so the clone starts
             // detached.
             Tag = source.Tag;
