@@ -230,6 +230,10 @@ public sealed class ImportMapping
                     CharacterStyle sourceFormatProvider2 = (CharacterStyle)sourceStyle;
                     CharacterStyle destinationFormatProvider2 = (CharacterStyle)destinationStyle;
                     ImportFormatData<CharacterFormatData>(sourceFormatProvider2, destinationFormatProvider2, setDocument: false);
+                    if (resolveFormatValues)
+                    {
+                        destinationFormatProvider2.CharacterFormat = sourceFormatProvider2.CharacterFormat.Clone(true);
+                    }
                     break;
                 }
             case StyleType.Paragraph:
