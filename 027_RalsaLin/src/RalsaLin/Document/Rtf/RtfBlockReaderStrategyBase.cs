@@ -2954,7 +2954,7 @@ namespace RalsaLin.Document.Rtf
             }
             else if (behindText.HasValue)
             {
-                textWrappingStyle = behindText.Value ? TextWrappingStyle.Front : TextWrappingStyle.Back;
+                textWrappingStyle = behindText.Value ? TextWrappingStyle.Back : TextWrappingStyle.Front;
             }
 
             if (shapeInstruction.WrapText.HasValue)
