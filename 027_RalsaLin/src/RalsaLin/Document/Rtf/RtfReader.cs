@@ -833,7 +833,22 @@ namespace RalsaLin.Document.Rtf
 		private RtfToken NextToken()
 		{
 			RtfToken token = null;
-			var ch = SkipWhitespaces(!IsCharacterToken(currentToken), true);
+			int ch;
+			var binWordToken = currentToken as RtfControlWordToken;
+			if (binWordToken != null && binWordToken.Key == "bin")
+			{
+				// Only the single delimiter space after the parameter is skipped, because the
+				// data that follows may itself start with whitespace or NUL bytes.
+				ch = textReader.PeekChar();
+				if (ch == ' ')
+				{
+					textReader.Read();
+				}
+			}
+			else
+			{
+				ch = SkipWhitespaces(!IsCharacterToken(currentToken), true);
+			}
 
 			while (token == null)
 			{
