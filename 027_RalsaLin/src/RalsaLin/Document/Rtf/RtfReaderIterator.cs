@@ -49,8 +49,8 @@ namespace RalsaLin.Document.Rtf
         }
 
         /// <summary>
-        /// A break branch has no action and Break flow, so a match only ends the branch scan for
-        /// this pass; Iterate itself returns only on a Return branch.
+        /// A break branch has no action and Break flow, so a match ends Iterate without consuming
+        /// the token.
         /// </summary>
         public void AddBreakBranch(Func<bool> condition)
         {
@@ -104,7 +104,7 @@ namespace RalsaLin.Document.Rtf
         }
 
         /// <summary>
-        /// Runs until Eof or until a Return branch matches. Tokens that no branch matches throw
+        /// Runs until Eof or until a Return or Break branch matches. Tokens that no branch matches throw
         /// InvalidOperationException unless they are group boundaries, header keys, or
         /// breakUnconditionally is set.
         /// </summary>
@@ -222,7 +222,7 @@ namespace RalsaLin.Document.Rtf
                     {
                         if (element.Action != null)
                             element.Action();
-                        if (element.FlowAction == RtfIteratorFlowAction.Return)
+                        if (element.FlowAction == RtfIteratorFlowAction.Return || element.FlowAction == RtfIteratorFlowAction.Break)
                             foundWithReturn = true;
                         found = true;
                         break;
