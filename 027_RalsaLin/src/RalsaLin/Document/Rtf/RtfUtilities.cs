@@ -36,8 +36,8 @@ namespace RalsaLin.Document.Rtf
                     return value / (12700.0);
                 case RtfUnit.CharUnit100:
                     // One hundredth of a character unit is taken as 12 points divided by 100, so
-                    // 1200 gives 1.0.
-                    return value / 1200.0;
+                    // 100 gives 12.0.
+                    return value * 12.0 / 100.0;
                 default:
                     return value;
             }
