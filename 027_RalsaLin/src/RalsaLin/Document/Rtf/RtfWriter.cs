@@ -72,8 +72,8 @@ namespace RalsaLin.Document.Rtf
                 }
             }
 
-            // The flag is cleared only when plain text was written last; if the text ended on a
-            // Unicode escape, the next text still gets a delimiting space.
+            // The flag is cleared here when plain text was written last; a Unicode escape clears
+            // it itself, since its replacement character already ends the control word.
             if (textBuilder.Length > 0)
             {
                 textWriter.Write(textBuilder.ToString());
@@ -119,6 +119,7 @@ namespace RalsaLin.Document.Rtf
         {
             WriteControl("u", ch > 32767 ? (short)(ch - 65536) : (short)ch);
             textWriter.Write("?");
+            lastWasControl = false;
         }
 
         /// <summary>Creates a non-spacing explicit reference to a preceding or subsequent control.</summary>
