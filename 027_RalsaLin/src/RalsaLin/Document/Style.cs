@@ -170,9 +170,9 @@ namespace RalsaLin.Document {
             Style styleWithNewName = null;
             if (document != null) {
                 styleWithNewName = document.Styles.FindStyle(newName);
-                // Throws only when the existing match shares this style's Id but is a different
-                // instance.
-                if (styleWithNewName != null && styleWithNewName.Id == Id && document.Styles[newName] != this)
+                // Throws when the existing match is a different instance, except where both carry
+                // their own different Ids: a file may give one name to several styles.
+                if (styleWithNewName != null && (styleWithNewName.Id == Id || Id == null || styleWithNewName.Id == null) && document.Styles[newName] != this)
                     throw new ArgumentException("Style with that name already exists in the collection.");
             }
         }
