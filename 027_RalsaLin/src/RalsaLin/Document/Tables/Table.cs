@@ -433,15 +433,17 @@ namespace RalsaLin.Document.Tables
         [SuppressMessage("Microsoft.Maintainability", "CA1506:AvoidExcessiveClassCoupling", Justification = "Reviewed.")]
         internal void RecalculateRowColumnIndices()
         {
-            // The grid width is taken from the spans in the first row only. Later rows that are
-            // wider lose their extra cells, which keep ColumnIndex -1.
+            // The grid width is taken from the row whose cell spans add up to the most columns.
             int colCount = 0;
-            if (Rows.Count > 0)
+            foreach (TableRow spanRow in Rows)
             {
-                foreach (TableCell cell in Rows[0].Cells)
+                int rowColCount = 0;
+                foreach (TableCell cell in spanRow.Cells)
                 {
-                    colCount += cell.ColumnSpan;
+                    rowColCount += cell.ColumnSpan;
                 }
+
+                colCount = Math.Max(colCount, rowColCount);
             }
 
             ColumnCount = colCount;
