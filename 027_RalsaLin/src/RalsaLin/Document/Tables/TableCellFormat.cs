@@ -488,7 +488,8 @@ namespace RalsaLin.Document.Tables
 
 		internal void Merge(TableCellFormat other)
 		{
-			Data.Merge(other.Data);
+			InteropDocumentStyleImplementation.TableCellFormatData otherData = other.Data;
+			SetProperty(data => data.Merge(otherData));
 		}
 
 		T ResolveValue<T>(Func<InteropDocumentStyleImplementation.TableCellFormatData, T> resolverFunc)
