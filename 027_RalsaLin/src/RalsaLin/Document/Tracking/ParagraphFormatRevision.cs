@@ -77,7 +77,9 @@ public class ParagraphFormatRevision : Revision, IFormatProvider<ParagraphFormat
 	{
 		get
 		{
-			// The list level is read from the paragraph style; without a style it is 0.
+			// The list level is read from the revision's own list format, then the paragraph style; otherwise it is 0.
+			if (listFormatData?.Ilvl is int level)
+				return level;
 			if (paragraphFormatData != null && paragraphFormatData.Style != null)
 				return ((IListFormatProvider)paragraphFormatData.Style).ListLevelNumber;
 			return 0;
@@ -100,8 +102,10 @@ public class ParagraphFormatRevision : Revision, IFormatProvider<ParagraphFormat
 
 	bool IResolver<ListFormatData>.TryResolve<U>(Func<ListFormatData, U> resolverFunc, out U value)
 	{
-		// List values resolve only through the paragraph style; without one the lookup fails and
-		// gives the default value.
+		// List values resolve from the revision's own list format, then through the paragraph style;
+		// without either the lookup fails and gives the default value.
+		if (listFormatData != null && listFormatData.TryResolve(resolverFunc, out value))
+			return true;
 		if (paragraphFormatData?.Style != null)
 			return ((IResolver<ListFormatData>)this.paragraphFormatData.Style).TryResolve(resolverFunc, out value);
 
