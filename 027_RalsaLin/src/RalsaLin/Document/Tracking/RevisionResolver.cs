@@ -79,7 +79,7 @@ namespace RalsaLin.Document.Tracking
                 // A table left with no rows is removed as well.
                 if (parent.Rows.Count == 0)
                 {
-                    parent.ParentCollection.Remove(tableRow.Parent);
+                    parent.ParentCollection.Remove(parent);
                     return;
                 }
             }
@@ -323,7 +323,7 @@ namespace RalsaLin.Document.Tracking
                 tableRow.Revision = null;
 
                 if (table.Rows.Count == 0)
-                    table.ParentCollection.Remove(tableRow.Parent);
+                    table.ParentCollection.Remove(table);
             }
             else if (revision.RevisionType == RevisionType.Delete)
             {
@@ -450,8 +450,8 @@ namespace RalsaLin.Document.Tracking
         }
 
         /// <summary>
-        /// Scans siblings outward from the element, looking inside each sibling for its last
-        /// separator, then climbs to the parent; returns null at the top of the tree.
+        /// Scans siblings outward from the element, looking inside each sibling for its separator
+        /// nearest the element, then climbs to the parent; returns null at the top of the tree.
         /// </summary>
         private static MoveRangeSeparator FindTheClosestMoveRangeSeparator(Element element, bool left)
         {
@@ -466,8 +466,9 @@ namespace RalsaLin.Document.Tracking
                 Element parentElement = element.ParentCollection[index];
                 if (parentElement is MoveRangeSeparator moveRangeSeparator)
                     return moveRangeSeparator;
-                Element lastMoveRangeSeparator = parentElement.GetChildElements(true,
-                    new ElementType[] {ElementType.MoveRangeSeparator}).LastOrDefault();
+                var moveRangeSeparators = parentElement.GetChildElements(true,
+                    new ElementType[] {ElementType.MoveRangeSeparator});
+                Element lastMoveRangeSeparator = left ? moveRangeSeparators.LastOrDefault() : moveRangeSeparators.FirstOrDefault();
                 if (lastMoveRangeSeparator != null)
                     return (MoveRangeSeparator)lastMoveRangeSeparator;
                 
