@@ -44,11 +44,15 @@ namespace RalsaLin.Document.Visitors
 		/// <returns>Reset instance.</returns>
 		public InsertElementVisitor Reset(Element nextInsertingElement, ContentPosition position)
 		{
-			// Reset changes only the element and the base position. The import map from the
-			// constructor is kept, so a new element from a different document keeps the old
-			// mapping.
+			// Reset changes the element and the base position. The import map is set again only
+			// when the source or target document changes, so elements of one document keep the
+			// mappings (styles, list numbering) gathered for the elements before them.
 			this.insertingElement = (ElementNode)nextInsertingElement;
 			this.Reset(position);
+			var importMap = position.Parent.Document.ImportMap;
+			if (importMap == null || importMap.SourceDocument != nextInsertingElement.Document || importMap.DestinationDocument != position.Parent.Document)
+				position.Parent.Document.ImportMap =
+					new ImportMapping(nextInsertingElement.Document, position.Parent.Document, true);
 			return this;
 		}
 		#endregion
