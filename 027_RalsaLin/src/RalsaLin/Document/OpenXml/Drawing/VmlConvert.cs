@@ -960,8 +960,8 @@ namespace RalsaLin.Document.OpenXml.Drawing
         public static float ToContrast(string text)
         {
             // The stored value is the model's contrast plus one, so "1.5" reads as 0.5. Empty or
-            // unreadable text is read as 0 and so gives -1.
-            return (float)Math.Round(VmlConvert.ToPercent(text, 0D) - 1, 2, MidpointRounding.AwayFromZero);
+            // unreadable text is read as 1 and so gives 0, no change.
+            return (float)Math.Round(VmlConvert.ToPercent(text, 1D) - 1, 2, MidpointRounding.AwayFromZero);
         }
 
         public static string FromContrast(float contrast)

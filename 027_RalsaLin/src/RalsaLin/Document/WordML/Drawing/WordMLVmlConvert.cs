@@ -733,10 +733,10 @@ namespace RalsaLin.Document.WordML.Drawing
 
         /// <summary>
         /// Contrast is stored as the written fraction minus one, so "1.5" gives 0.5. Missing text
-        /// gives 0 - 1 = -1.
+        /// gives 1 - 1 = 0.
         /// </summary>
         public static float ToContrast(string text)
-        { return (float)Math.Round(ToPercent(text, 0) - 1, 2, MidpointRounding.AwayFromZero); }
+        { return (float)Math.Round(ToPercent(text, 1) - 1, 2, MidpointRounding.AwayFromZero); }
 
         public static string FromContrast(float contrast)
         { return FromPercent(contrast + 1); }
