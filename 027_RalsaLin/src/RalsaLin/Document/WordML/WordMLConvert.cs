@@ -405,6 +405,7 @@ namespace RalsaLin.Document.WordML
                 default:
                     // The six characters are split into hex pairs, so "FF8000" gives R=255, G=128,
                     // B=0. Any other length goes to the fallback parser.
+                    value = value.TrimStart('#');
                     return value.Length == 6 ? new Color(GetColorComponent(value, 0), GetColorComponent(value, 2), GetColorComponent(value, 4)) : ParseInvalidColorValue(value);
             }
         }
