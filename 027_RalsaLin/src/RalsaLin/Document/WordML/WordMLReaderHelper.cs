@@ -812,7 +812,7 @@ namespace RalsaLin.Document.WordML
         {
             bool lineBetween = colsElement.AttributeAsBoolean("sep", false);
 
-            if (colsElement.AttributeAsBoolean("equalWidth", false))
+            if (colsElement.AttributeAsBoolean("equalWidth", colsElement["num"] != null && !colsElement.Elements.Any(e => e.Name == "col")))
             {
                 // Only a count above 1 replaces the column collection. With num 1 or no num, the
                 // existing collection receives the space and the separator setting.
