@@ -262,7 +262,7 @@ namespace RalsaLin.Drawing
             }
             var converted = new double[colorSpace.ComponentCount];
             colorSpace.Convert(this, converted, convertContext);
-            return new Color(colorSpace, this.opacity, converted);
+            return new Color(colorSpace, this.Opacity, converted);
         }
 
         /// <summary>
@@ -442,10 +442,9 @@ namespace RalsaLin.Drawing
         }
 
         /// <summary>
-        /// Reads argb directly, so component-form colors convert as transparent black here. Use
-        /// TryGetArgb for those.
+        /// Packed colors read argb directly; component-form colors go through ToArgb.
         /// </summary>
-        public static implicit operator System.Drawing.Color (Color value) => System.Drawing.Color.FromArgb((int)(byte)(value.argb >> 24), (int)(byte)(value.argb >> 16), (int)(byte)(value.argb >> 8), (int)(byte)(value.argb >> 0));
+        public static implicit operator System.Drawing.Color (Color value) => System.Drawing.Color.FromArgb(value.components == null ? value.argb : value.ToArgb());
 
         /// <summary>
         /// Equal R, G and B values come in as Gray space, other values as RGB.
