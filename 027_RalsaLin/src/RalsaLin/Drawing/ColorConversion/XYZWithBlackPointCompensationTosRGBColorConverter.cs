@@ -19,7 +19,7 @@ namespace RalsaLin.Drawing.ColorConversion
     {
       // An empty matrix here means no adaptation step is applied in Convert.
       chromaticAdaptationToEMatrix = CalculateChromaticAdaptationMatrix(white, WhiteE);
-      var blackEMatrix = CalculateChromaticAdaptationMatrix(white, WhiteD65);
+      var blackEMatrix = CalculateChromaticAdaptationMatrix(white, WhiteE);
       if (!blackEMatrix.IsEmpty)
         black = blackEMatrix * black;
       // Maps the black point's Y to 0 and keeps 1 at 1: with black.Y = 0.2, scale = 1.25 and
