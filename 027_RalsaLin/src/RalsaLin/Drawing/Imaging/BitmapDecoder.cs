@@ -118,6 +118,8 @@ internal abstract class BitmapDecoder<TNativePixelFormat> : BitmapDecoder
                         pixelFormatConverter, rect, arrayPool, width, height, ref allocatedStride, ref buffer);
                 }
             }
+            if (!success)
+                throw new InvalidOperationException("The frame pixels could not be read in any supported format.");
             // The segment length uses the output format's stride, which can be shorter than the
             // rented buffer and than the decoded stride.
             readAction(new ArraySegment<byte>(buffer!, 0,
