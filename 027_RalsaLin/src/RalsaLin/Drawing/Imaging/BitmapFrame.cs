@@ -151,10 +151,10 @@ internal abstract class BitmapFrame
         }
         if (pixelFormat == BitmapPixelFormat.Default)
             pixelFormat = PixelFormat;
-        // Width and Height stay the source's even when rect crops the pixels.
+        // Width and Height follow rect when it crops the pixels.
         return Create(
-            Width,
-            Height,
+            rect.IsEmpty ? Width : rect.Width,
+            rect.IsEmpty ? Height : rect.Height,
             pixelFormat,
             pixels,
             pixelFormat.IsPalettized() ? Palette : null,
