@@ -1193,9 +1193,10 @@ namespace RalsaLin.Drawing.Imaging
             public override BitmapPixelFormat ResultBitmapPixelFormat => BitmapPixelFormat.Cmyk32;
 
             /// <summary>
-            /// Moves the shared part of the first three bytes into the fourth. K is the smallest of
-            /// the three, and each is reduced by it. Example: 200, 150, 100 become 100, 50, 0 with
-            /// K = 100. The original fourth byte is overwritten.
+            /// Inverts the first three bytes to ink amounts and moves their shared part into the
+            /// fourth. K is the smallest of the three inverted values, and each is reduced by it.
+            /// Example: 200, 150, 100 invert to 55, 105, 155 and become 0, 50, 100 with K = 55.
+            /// The original fourth byte is overwritten.
             /// </summary>
             public override void Convert(byte[] p, int offset, int width, int height)
             {
@@ -1207,13 +1208,13 @@ namespace RalsaLin.Drawing.Imaging
                     ref var m = ref p[offset + 1];
                     ref var y = ref p[offset + 2];
                     ref var k = ref p[offset + 3];
-                    byte cv = c, mv = m, yv = y;
+                    byte cv = (byte)(255 - c), mv = (byte)(255 - m), yv = (byte)(255 - y);
                     byte K = Math.Min(Math.Min(cv, mv), yv);
-                    // c - K is never negative because K is the minimum, so the clamps leave the
+                    // cv - K is never negative because K is the minimum, so the clamps leave the
                     // value unchanged.
-                    c = (byte)Math.Min(255, Math.Max(0, c - K));
-                    m = (byte)Math.Min(255, Math.Max(0, m - K));
-                    y = (byte)Math.Min(255, Math.Max(0, y - K));
+                    c = (byte)Math.Min(255, Math.Max(0, cv - K));
+                    m = (byte)Math.Min(255, Math.Max(0, mv - K));
+                    y = (byte)Math.Min(255, Math.Max(0, yv - K));
                     k = K;
                     i++;
                     offset += 4;
