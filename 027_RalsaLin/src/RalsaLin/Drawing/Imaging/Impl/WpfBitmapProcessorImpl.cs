@@ -589,7 +589,7 @@ namespace RalsaLin.Drawing.Imaging.Impl
                 {
                     // Keys are turned back into query strings with ToString, matching the prefixed
                     // query paths produced when the metadata was read.
-                    bitmapMetadada.SetQuery(keyValuePair.Key.ToString(), keyValuePair.Value);
+                    bitmapMetadada.SetQuery(keyValuePair.Key.ToString(), keyValuePair.Value is ValueTuple<object, Type> typedValue ? typedValue.Item1 : keyValuePair.Value);
                 }
 
                 return bitmapMetadada;
