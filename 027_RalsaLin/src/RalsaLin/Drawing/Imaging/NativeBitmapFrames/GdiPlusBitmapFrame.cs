@@ -89,7 +89,7 @@ namespace RalsaLin.Drawing.Imaging.NativeBitmapFrames
             var result = new Bitmap(bitmapFrame.Width, bitmapFrame.Height, this.BitmapPixelFormatAdjusted.PixelFormat);
 
             var rect = new Rectangle(0, 0, bitmapFrame.Width, bitmapFrame.Height);
-            var bitmapData = result.LockBits(rect, ImageLockMode.ReadOnly, result.PixelFormat);
+            var bitmapData = result.LockBits(rect, ImageLockMode.WriteOnly, result.PixelFormat);
             try
             {
                 // When the incoming rows are packed exactly to the GDI+ stride, the whole block is
