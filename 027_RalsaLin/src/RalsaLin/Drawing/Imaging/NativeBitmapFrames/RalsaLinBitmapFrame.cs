@@ -71,7 +71,7 @@ namespace RalsaLin.Drawing.Imaging.NativeBitmapFrames
 
         public void Dispose()
         {
-            if (this.disposed)
+            if (this.disposed || this.Data == null)
             {
                 return;
             }
