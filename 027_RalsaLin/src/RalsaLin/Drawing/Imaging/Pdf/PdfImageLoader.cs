@@ -353,7 +353,7 @@ namespace RalsaLin.Drawing.Imaging.Pdf
 
         private static void LoadRgba64(IPdfImage image, BitmapFrame bitmapFrame, BitmapPixelFormat pixelFormat, IPdfImageLoadOptions options, ArrayPool<byte> arrayPool)
         {
-            if (options.Version >= 15)
+            if (options.Version >= 15 && options.AllowTransparency)
             {
                 image.SetColorSpace(ColorSpaceType.Rgb, null, bitmapFrame.ColorProfile, false);
                 image.SetBitsPerComponent(16);
@@ -374,7 +374,8 @@ namespace RalsaLin.Drawing.Imaging.Pdf
             }
             else
             {
-                // Below PDF 1.5 the 64-bit image is read as 8-bit BGRA.
+                // Below PDF 1.5, or when transparency is not allowed, the 64-bit image is read as
+                // 8-bit BGRA.
                 LoadBgra(image, bitmapFrame, BitmapPixelFormat.Bgra32, options, arrayPool);
             }
         }
