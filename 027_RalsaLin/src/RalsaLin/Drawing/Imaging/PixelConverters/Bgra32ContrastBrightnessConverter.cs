@@ -40,9 +40,9 @@ internal sealed class Bgra32ContrastBrightnessConverter : BitmapPixelFormatConve
         for (int length = width * height; i < length; i++)
         {
             // The + 0.5 rounds before the cast, then the result is clamped to 0..255.
-            p[offset + 0] = (byte)Int32Interval.Byte.Coerce((int)(contrast * (p[offset + 0] + brightness - 128d) + 128d + brightness + 0.5));
-            p[offset + 1] = (byte)Int32Interval.Byte.Coerce((int)(contrast * (p[offset + 1] + brightness - 128d) + 128d + brightness + 0.5));
-            p[offset + 2] = (byte)Int32Interval.Byte.Coerce((int)(contrast * (p[offset + 2] + brightness - 128d) + 128d + brightness + 0.5));
+            p[offset + 0] = (byte)Int32Interval.Byte.Coerce((int)(contrast * (p[offset + 0] + brightness - 128d) + 128d + 0.5));
+            p[offset + 1] = (byte)Int32Interval.Byte.Coerce((int)(contrast * (p[offset + 1] + brightness - 128d) + 128d + 0.5));
+            p[offset + 2] = (byte)Int32Interval.Byte.Coerce((int)(contrast * (p[offset + 2] + brightness - 128d) + 128d + 0.5));
             offset += 4;
         }
     }
