@@ -379,7 +379,7 @@ namespace RalsaLin.Document.Drawing
 
                 // Formatting runs the whole document paginator, so its cost grows with the owning
                 // document, not only with this drawing.
-                DocumentModelPaginator paginator = this.Document.GetPaginator((PaginatorOptions)null, new DocumentProgressTracker(null, this.Document, null, 0), formattedText, false);
+                DocumentModelPaginator paginator = this.Document.GetPaginator(options, new DocumentProgressTracker(null, this.Document, null, 0), formattedText, false);
 
                 RalsaLin.Document.Rendering.DocumentConverter converter = paginator.GetContext<RalsaLin.Document.Rendering.DocumentConverter>();
 
@@ -416,8 +416,8 @@ namespace RalsaLin.Document.Drawing
                 {
                     // For auto-fit text boxes the measured bounds replace the requested size, and
                     // the layout height is updated to match, which changes this element.
-                    width = formattedDrawing.Bounds.Width;
-                    height = formattedDrawing.Bounds.Height;
+                    width = LengthUnitConverter.Convert(formattedDrawing.Bounds.Width, LengthUnit.Point, unit);
+                    height = LengthUnitConverter.Convert(formattedDrawing.Bounds.Height, LengthUnit.Point, unit);
                     this.layout.Size = new Size(this.layout.Size.Width, LengthUnitConverter.Convert(height, unit, LengthUnit.Point));
                 }
 
