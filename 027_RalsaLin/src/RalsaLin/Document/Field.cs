@@ -134,6 +134,8 @@ namespace RalsaLin.Document
 			// Info is shared with the source rather than re-parsed, while form data gets its own
 			// copy so edits to one field's form data do not reach the other.
 			Info = source.Info;
+			IsLocked = source.IsLocked;
+			IsDirty = source.IsDirty;
 			if (source.formData != null)
 				FormData = source.formData.Clone();
 		}
@@ -392,8 +394,8 @@ namespace RalsaLin.Document
 
 		internal override Element CreateCloneInstance(DocumentModel destinationDocument)
 		{
-			// The revision is cloned separately because the cloning constructor copies only info
-			// and form data.
+			// The revision is cloned separately because the cloning constructor copies only info,
+			// the lock and dirty flags and form data.
 			return new Field(destinationDocument, this) { Revision = Revision?.Clone() };
 		}
 
