@@ -19,7 +19,7 @@ namespace Torlavo.Tests.CS
 
         private static Type TypeOf(string name) => RalsaLin.GetType(name, true);
 
-        private static object Create(string type, params object[] args)
+        internal static object Create(string type, params object[] args)
         {
             try
             {
