@@ -80,7 +80,14 @@ namespace RalsaLin.Document.Rendering
             {
                 var firstBreak = GetFirstBreak(para.Inlines);
                 if (firstBreak != null)
+                {
+                    var oldBlockElements = exBlockElements;
+                    var oldParagraphElements = exParagraphElements;
+                    exBlockElements = exBlocks;
                     AddBreak(firstBreak.CharacterType == SpecialCharacterType.PageBreak, firstBreak.Parent);
+                    exBlockElements = oldBlockElements;
+                    exParagraphElements = oldParagraphElements;
+                }
                 return;
             }
 
