@@ -16,21 +16,21 @@ namespace Torlavo.Tests.CS
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 
-        private static Type TypeOf(string name) => RalsaLin.GetType(name, true);
+        internal static Type TypeOf(string name) => RalsaLin.GetType(name, true);
 
         private const BindingFlags Any = BindingFlags.Static | BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic;
 
-        private static object Create(string type, params object[] args) =>
+        internal static object Create(string type, params object[] args) =>
             Activator.CreateInstance(TypeOf(type), Any, null, args, null);
 
-        private static object Call(object target, string method, params object[] args) =>
+        internal static object Call(object target, string method, params object[] args) =>
             Issue37EMendsTests.Invoke((target as Type ?? target.GetType()).GetMethods(Any).First(m => m.Name == method && m.GetParameters().Length == args.Length),
                 target is Type ? null : target, args);
 
-        private static object Get(object target, string property) => target.GetType().GetProperty(property, Any).GetValue(target);
+        internal static object Get(object target, string property) => target.GetType().GetProperty(property, Any).GetValue(target);
 
         /// <summary>A dictionary of the fixed-content reader holding the given keys and values.</summary>
-        private static object Dictionary(params object[] entries)
+        internal static object Dictionary(params object[] entries)
         {
             object dictionary = Create("External.Fixed.Pdf.Dictionary");
             for (int i = 0; i < entries.Length; i += 2)
@@ -39,7 +39,7 @@ namespace Torlavo.Tests.CS
         }
 
         /// <summary>An array of the fixed-content reader holding the given items (ints, doubles, names, arrays).</summary>
-        private static object Array(params object[] items)
+        internal static object Array(params object[] items)
         {
             object array = Create("External.Fixed.Pdf.Array");
             foreach (object item in items)
@@ -53,7 +53,7 @@ namespace Torlavo.Tests.CS
         private static object[] PageDrawings(string operators, object resources)
         {
             object page = Create("External.Fixed.Content.PageDrawing");
-            Call(TypeOf("External.Fixed.Pdf.Content.PdfContentReader"), "ReadPage", page, Encoding.ASCII.GetBytes(operators), null, 200.0,
+            Call(TypeOf("External.Fixed.Pdf.Content.PdfContentReader"), "ReadPage", page, Encoding.ASCII.GetBytes(operators), null, 200.0, 100.0,
                 resources, Create("External.Fixed.Pdf.PdfFixedContext", new object[] { null }));
             return ((IEnumerable)Call(page, "GetContentDrawings")).Cast<object>().ToArray();
         }
