@@ -81,12 +81,7 @@ namespace RalsaLin
             {
                 // Disposing the enumerator also disposes the element it stopped on, so no element
                 // may be used after the loop ends.
-                if (this.hasCurrent)
-                {
-                    this.enumerator.Current?.Dispose();
-                }
-
-                this.hasCurrent = false;
+                this.DisposeCurrent();
                 this.enumerator.Dispose();
             }
 
@@ -102,11 +97,7 @@ namespace RalsaLin
             {
                 // The current element is disposed before advancing, so each element is valid only
                 // until the next MoveNext.
-                if (this.hasCurrent)
-                {
-                    this.enumerator.Current?.Dispose();
-                }
-
+                this.DisposeCurrent();
                 this.hasCurrent = this.enumerator.MoveNext();
                 return this.hasCurrent;
             }
@@ -119,13 +110,21 @@ namespace RalsaLin
             public void Reset()
             {
                 // The element in hand is disposed before the inner enumerator rewinds.
+                this.DisposeCurrent();
+                this.enumerator.Reset();
+            }
+
+            /// <summary>
+            /// 列挙子が有効な要素上にある場合、その要素を Dispose します。
+            /// </summary>
+            private void DisposeCurrent()
+            {
                 if (this.hasCurrent)
                 {
                     this.enumerator.Current?.Dispose();
                 }
 
                 this.hasCurrent = false;
-                this.enumerator.Reset();
             }
         }
     }

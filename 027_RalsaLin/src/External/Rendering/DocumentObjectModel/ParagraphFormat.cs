@@ -148,8 +148,8 @@ namespace External.Rendering.DocumentObjectModel
                 // makes HasBorders true afterwards. A frozen object returns a detached empty one.
                 if (borders == null)
                 {
-                    try { ExceptionIfFrozen(); }
-                    catch (Exception) { return new ParagraphBorders(); }
+                    if (IsFrozen)
+                        return new ParagraphBorders();
                     borders = new ParagraphBorders();
                 }
                 return borders;

@@ -48,14 +48,7 @@ namespace RalsaLin.Document.OpenDocument.Processing
                 // ReadBlocks, so later blocks go to a new continuous section that copies the outer
                 // layout. A section opened by a master page change is still empty and takes them.
                 if (section != previous && section.Blocks.Count > 0)
-                {
-                    var outerSection = previous ?? context.Document.Sections[0];
-                    section = (Section)outerSection.CreateCloneInstance(context.Document);
-                    foreach (var headerFooter in outerSection.HeadersFooters)
-                        section.HeadersFooters.Add(headerFooter.Clone(true));
-                    section.PageSetup.SectionStart = SectionStart.Continuous;
-                    context.Document.Sections.Add(section);
-                }
+                    section = AddContinuousCopy(previous ?? context.Document.Sections[0], context);
                 previous = section;
                 section.Blocks.Add(odtBlock.Block);
                 if (odtBlock.PageNumber.HasValue)
@@ -103,18 +96,26 @@ namespace RalsaLin.Document.OpenDocument.Processing
                 }
         }
 
+        /// <summary>
+        /// Adds a section that copies the given one, including cloned headers and footers, and
+        /// starts continuous so no page break is added.
+        /// </summary>
+        private static Section AddContinuousCopy(Section section, OdtReaderContext context)
+        {
+            var copy = (Section)section.CreateCloneInstance(context.Document);
+
+            foreach (var headerFooter in section.HeadersFooters)
+                copy.HeadersFooters.Add(headerFooter.Clone(true));
+
+            copy.PageSetup.SectionStart = SectionStart.Continuous;
+            context.Document.Sections.Add(copy);
+            return copy;
+        }
+
         public static void ReadSection(OdtXmlTextReader reader, OdtReaderContext context)
         {
-            var initialSection = context.GetLastSection();
-            // The new section copies the current last section, including cloned headers and
-            // footers, and starts continuous so no page break is added.
-            var thisSection = (Section)initialSection.CreateCloneInstance(context.Document);
-
-            foreach (var headerFooter in initialSection.HeadersFooters)
-                thisSection.HeadersFooters.Add(headerFooter.Clone(true));
-
-            thisSection.PageSetup.SectionStart = SectionStart.Continuous;
-            context.Document.Sections.Add(thisSection);
+            // The new section copies the current last section.
+            var thisSection = AddContinuousCopy(context.GetLastSection(), context);
 
             string style = null;
             foreach (var attr in reader.GetAttributes())
