@@ -71,8 +71,8 @@ namespace RalsaLin.Drawing.Imaging
         // Rent may return a larger array than asked for; the segment limits the visible count to
         // newSize.
         var newArray = ArrayPool.Rent(newSize);
-        // Buffer.BlockCopy counts bytes, so this copies whole elements only when T is byte.
-        Buffer.BlockCopy(Value.Array, Value.Offset, newArray, 0, Value.Count);
+        // Array.Copy counts elements, so this copies whole elements for any T.
+        Array.Copy(Value.Array, Value.Offset, newArray, 0, Value.Count);
         ReturnArray();
         Value = new ArraySegment<T>(newArray, 0, newSize);
         return;
@@ -87,7 +87,7 @@ namespace RalsaLin.Drawing.Imaging
       // The clone always owns a freshly rented array, even when this instance does not.
       var clone = ResizeableArray<T>.Create(newSize ?? Value.Count, ArrayPool);
       var count = Math.Min(Value.Count, clone.Value.Count);
-      Buffer.BlockCopy(Value.Array, Value.Offset, clone.Value.Array, 0, count);
+      Array.Copy(Value.Array, Value.Offset, clone.Value.Array, 0, count);
       return clone;
     }
 
