@@ -97,9 +97,15 @@ namespace RalsaLin.Drawing.Legacy
                     fontFamilies.Add(key.FontName, fontFamily);
 
                 var fontFile = fontFileCreator(typeface, glyphTypeface);
-                // The selector may replace the created font file; its result is cached as is.
+                // The selector may replace the created font file; a null result rejects this source.
                 if (fontFileSelector != null)
                     fontFile = fontFileSelector(key.FontName, key.IsItalic, key.IsBold, character, fontFile);
+
+                if (fontFile == null)
+                {
+                    cachedTypeface = null;
+                    return false;
+                }
 
                 typefaces.Add(key, cachedTypeface = new CachedTypeface(fontFile));
                 return true;
