@@ -884,10 +884,18 @@ namespace RalsaLin.Drawing
                     rect.X += w;
                     rect.Width = -w;
                 }
+                else
+                {
+                    rect.Width = w;
+                }
                 if (h < 0)
                 {
                     rect.Y += h;
                     rect.Height = -h;
+                }
+                else
+                {
+                    rect.Height = h;
                 }
             }
 
