@@ -305,10 +305,11 @@ namespace RalsaLin.Drawing.Text
 			if (string.IsNullOrEmpty(familyName))
 				return null;
 			familyName = familyName.Trim();
+			string familyNameUpper = familyName.ToUpperInvariant();
 			CanonicalTypeface typeface = null;
-			if (allFontFamilies.TryGetValue(familyName, out CanonicalFontFamily fontFamily))
+			if (allFontFamilies.TryGetValue(familyNameUpper, out CanonicalFontFamily fontFamily))
 				typeface = fontFamily.Typefaces[typefaceAxes];
-			else if (allWin32FontFamilies.TryGetValue(familyName, out CanonicalWin32FontFamily win32FontFamily))
+			else if (allWin32FontFamilies.TryGetValue(familyNameUpper, out CanonicalWin32FontFamily win32FontFamily))
 				typeface = win32FontFamily[typefaceAxes.ToWin32Styles()];
 			else
 			{
@@ -323,7 +324,7 @@ namespace RalsaLin.Drawing.Text
 					typefaceNameBuilder.Insert(0, familyName.Substring(index));
 					familyName = familyName.Substring(0, index);
 				}
-				while (!allFontFamilies.TryGetValue(familyName, out fontFamily));
+				while (!allFontFamilies.TryGetValue(familyName.ToUpperInvariant(), out fontFamily));
 				// If no shorter name matches, fontFamily stays null after the failed lookups and
 				// the method returns null.
 				if (fontFamily != null)
