@@ -47,9 +47,9 @@ namespace RalsaLin.Drawing.Text
                 {
                     systemBaseUris = Empty<Uri>.Array;
                 }
-                // This resets only the current instance; the per-instance caches keep entries
+                // This swaps in a fresh instance, so no per-instance cache keeps entries
                 // built against the old base URIs.
-                instance.ResetSystem();
+                Reset();
             }
         }
 
@@ -192,9 +192,9 @@ namespace RalsaLin.Drawing.Text
                                 var path = SystemFallbackFontsProvider.GetCurrentDirectory();
                                 if (path != null)
                                 {
-                                    // The directory is registered with no files; only its URI is
+                                    // The directory is enumerated so that its files are
                                     // added to the directory list.
-                                    directories.Add(new FontDirectory(UriHelper.CreateFileUri(path), Empty<FontFile>.Array));
+                                    directories.Add(GetFontFiles(UriHelper.CreateFileUri(path)));
                                 }
                                 else
                                 {
