@@ -20,6 +20,10 @@ namespace RalsaLin.Drawing.Text.Common {
    // Read-only collections get an array of Count null slots that the indexer fills on demand.
    // Through IList<T>, the array rejects Add, Insert and Remove, which matches IsReadOnly.
    this.items = this.canonicalTypefaces.IsReadOnly ? (IList<FamilyTypeface>)new FamilyTypeface[this.canonicalTypefaces.Count] : new List<FamilyTypeface>(this.canonicalTypefaces.Count);
+   // Writable collections get one wrapper per existing canonical entry, at the same index.
+   if (!this.canonicalTypefaces.IsReadOnly)
+    for (int i = 0; i < this.canonicalTypefaces.Count; i++)
+     this.items.Add(new FamilyTypeface(this.canonicalTypefaces[i]));
   }
 
   #region IList<FamilyTypeface> Members
