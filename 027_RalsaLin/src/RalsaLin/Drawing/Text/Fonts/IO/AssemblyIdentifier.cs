@@ -158,7 +158,7 @@ namespace RalsaLin.Drawing.Text.Fonts.IO
         public override int GetHashCode()
         {
             // Hash and Equals both ignore case so they agree. Missing parts are skipped.
-            int num = StringComparer.OrdinalIgnoreCase.GetHashCode(Name);
+            int num = (Name == null) ? 0 : StringComparer.OrdinalIgnoreCase.GetHashCode(Name);
             if (version != null)
             {
                 num = Hash.Multiply(num) + StringComparer.OrdinalIgnoreCase.GetHashCode(version);
