@@ -24,7 +24,7 @@ namespace RalsaLin.Drawing.Text.Fonts.IO {
         internal override DateTime LastWriteTimeUtc {
             // Content files always resolve against the application assembly, whatever assembly
             // identifier this file carries.
-            get { return File.GetLastWriteTimeUtc(Path.Combine(this.packApplicationFontFileContainer.ApplicationAssemblyFontFileContainer.AssemblyLocation, this.relativeContentFilePath)); }
+            get { return File.GetLastWriteTimeUtc(new Uri(new Uri(this.packApplicationFontFileContainer.ApplicationAssemblyFontFileContainer.AssemblyLocation), this.relativeContentFilePath).LocalPath); }
         }
 
         internal override Stream Open() {
