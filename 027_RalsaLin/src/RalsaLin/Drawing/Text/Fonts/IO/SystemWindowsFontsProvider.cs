@@ -77,7 +77,7 @@ namespace RalsaLin.Drawing.Text.Fonts.IO
 
         private static IList<string> GetRegistryFiles(string registryKey, string windowsFontsPath)
         {
-            char[] invalidChars = Path.GetInvalidFileNameChars();
+            char[] invalidChars = Path.GetInvalidPathChars();
             List<string> files = new List<string>();
 
             using (RegistryKey windowsKeys = OpenRegistryKey(registryKey))
@@ -88,7 +88,7 @@ namespace RalsaLin.Drawing.Text.Fonts.IO
                     for (int index = 0; index < valueNames.Length; index++)
                     {
                         string fileName = windowsKeys.GetValue(valueNames[index]) as string;
-                        // Non-string values and values with characters invalid in a file name are
+                        // Non-string values and values with characters invalid in a path are
                         // skipped.
                         if (fileName != null && fileName.IndexOfAny(invalidChars) < 0)
                         {
