@@ -31,7 +31,7 @@ internal sealed class TrueTypeOpenFontMemoryTableData : TrueTypeOpenFontTableDat
 
     internal override uint Write(TrueTypeOpenWriter writer, out uint? checkSum) {
         // Sets the length before copying so that the shared buffer grows to hold the padded bytes.
-        writer.Length = (uint)paddedBytes.Length;
+        writer.Length += (uint)paddedBytes.Length;
         writer.Write(paddedBytes, 0, paddedBytes.Length);
 
         checkSum = this.checkSum;
