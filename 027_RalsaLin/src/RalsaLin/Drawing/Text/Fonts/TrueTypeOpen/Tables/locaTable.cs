@@ -234,8 +234,9 @@ namespace RalsaLin.Drawing.Text.Fonts.TrueTypeOpen.Tables
 					subsetLongOffsets[i - 1] = loc; // fixup starting offset
 
 					var diff = offset - longOffsets[i - 1];
-					// Each odd glyph length increases adjustment, which then pads every later
-					// glyph, so offsets stay even enough to halve into the short format.
+					// An odd glyph length is padded by one byte, so offsets stay even enough
+					// to halve into the short format.
+					adjustment = 0;
 					if ((diff % 2) != 0)
 						adjustment++;
 					loc += diff + adjustment;
