@@ -286,7 +286,7 @@ namespace RalsaLin.Office.Drawing.Text.Fonts.TrueTypeOpen
                     var noSubsetting = (r & (1 << 8)) != 0;
                     var bitmapOnly = (r & (1 << 9)) != 0;
                     // The usage nibble picks the level, and bits 8 and 9 (no subsetting, bitmap
-                    // embedding only) refine it. Values 6 and 14 are mapped like 4 and 8.
+                    // embedding only) refine it. Value 6 is mapped like 4, and 10, 12 and 14 like 8.
                     // Combinations that are left over fall through to the base implementation.
                     switch (r & 15) {
                         case 0:
@@ -310,6 +310,8 @@ namespace RalsaLin.Office.Drawing.Text.Fonts.TrueTypeOpen
                         case 7:
                             break;
                         case 8:
+                        case 10:
+                        case 12:
                         case 14:
                             return
                                 noSubsetting && bitmapOnly ? FontEmbeddingRight.EditableButNoSubsettingAndWithBitmapsOnly :

@@ -413,6 +413,8 @@ namespace RalsaLin.Drawing.Text.Fonts.TrueTypeOpen
                             if (noSubsetting) return FontEmbeddingRight.PreviewAndPrintButWithBitmapsOnly;
                             return FontEmbeddingRight.PreviewAndPrint;
                         case 0x0008: 
+                        case 0x000A:
+                        case 0x000C:
                         case 0x000E:
                             if (bitmapOnly && noSubsetting) return FontEmbeddingRight.EditableButNoSubsettingAndWithBitmapsOnly;
                             if (bitmapOnly) return FontEmbeddingRight.EditableButNoSubsetting;
