@@ -36,9 +36,9 @@ namespace RalsaLin.Drawing.Text.Formatting {
 
         public GdiPlusSimpleTextFormatter(double pixelsPerDip) {
             bitmap = new Bitmap(1, 1);
-            // A NaN scale falls back to 96 dpi; a scale of 1.0 gives 72 dpi, so one pixel equals
-            // one point.
-            float dpi = double.IsNaN(pixelsPerDip) ? 96f : (float)(pixelsPerDip * 72d);
+            // A NaN scale falls back to 96 dpi; a scale of 1.0 gives 96 dpi, so one pixel equals
+            // one device-independent pixel.
+            float dpi = double.IsNaN(pixelsPerDip) ? 96f : (float)(pixelsPerDip * 96d);
             bitmap.SetResolution(dpi, dpi);
             graphics = Graphics.FromImage(bitmap);
             graphics.PageUnit = GraphicsUnit.Point;
