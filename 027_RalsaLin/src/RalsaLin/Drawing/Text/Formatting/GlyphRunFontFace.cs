@@ -70,7 +70,7 @@ namespace RalsaLin.Drawing.Text.Formatting {
                 if (!boldSimulationAdvanceIncrementInitialized) {
                     // Only bold-simulated faces get an advance increment; otherwise this stays
                     // null.
-                    if (Typeface.IsBoldSimulated) {
+                    if (Typeface?.IsBoldSimulated == true) {
                         boldSimulationAdvanceIncrement = new BoldSimulationGlyphAdvanceIncrementProvider(UnitsPerEm, Typeface.NumberOfContours);
                     }
                     boldSimulationAdvanceIncrementInitialized = true;
@@ -114,7 +114,7 @@ namespace RalsaLin.Drawing.Text.Formatting {
         /// <summary>
         /// Faces are equal when their typeface ids and device font names match.
         /// </summary>
-        public bool Equals(GlyphRunFontFace other) => (Typeface is null ? other.Typeface is null : Typeface.Id.Equals(other.Typeface.Id)) && DeviceFontName == other.DeviceFontName;
+        public bool Equals(GlyphRunFontFace other) => (Typeface is null ? other.Typeface is null : other.Typeface is not null && Typeface.Id.Equals(other.Typeface.Id)) && DeviceFontName == other.DeviceFontName;
 
         public override int GetHashCode() {
             int hash;
@@ -124,7 +124,7 @@ namespace RalsaLin.Drawing.Text.Formatting {
                     hash = Hash.Multiply(hash) + DeviceFontName.GetHashCode();
                 }
             } else {
-                hash = DeviceFontName.GetHashCode();
+                hash = DeviceFontName?.GetHashCode() ?? 0;
             }
             return Hash.Scramble(hash);
         }
