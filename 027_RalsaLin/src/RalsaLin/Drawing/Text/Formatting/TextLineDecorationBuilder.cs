@@ -123,9 +123,9 @@ namespace RalsaLin.Drawing.Text.Formatting
 								if (runDecoration != null && runDecoration.WordsOnly)
 								{
 									int codePoint = RalsaLin.UnicodeUtility.GetCodePoint(line.Paragraph.Text, characterIndex, out int nextCharacterIndex, out bool isSurrogatePair);
-									// With WordsOnly, whitespace is undecorated. It is tested only
-									// when the code point is a surrogate pair.
-									SetTextDecoration(isSurrogatePair && UnicodeUtility.IsJustifyWhitespace(codePoint) ? null : runDecoration);
+									// With WordsOnly, whitespace is undecorated. It is tested one
+									// code point at a time.
+									SetTextDecoration(UnicodeUtility.IsJustifyWhitespace(codePoint) ? null : runDecoration);
 								}
 
 								Advance(glyphRun.GetAdvance(glyphIndex, glyphSize.GlyphCount));
@@ -152,7 +152,7 @@ namespace RalsaLin.Drawing.Text.Formatting
 					var sizeEnumerator = glyphRun.ReversedClusterSizes;
 					while (elementLength > 0)
 					{
-						var decoration = GeRightToLeftTextDecoration(line.Paragraph, characterIndex, elementLength, out int nextDecorationLength);
+						var decoration = GeRightToLeftTextDecoration(line.Paragraph, characterIndex - elementLength, elementLength, out int nextDecorationLength);
 						SetTextDecoration(decoration);
 						elementLength -= nextDecorationLength;
 
@@ -164,7 +164,7 @@ namespace RalsaLin.Drawing.Text.Formatting
 								if (decoration != null && decoration.WordsOnly)
 								{
 									int codePoint = RalsaLin.UnicodeUtility.GetCodePoint(line.Paragraph.Text, characterIndex - glyphSize.CharCount, out int nextCharacterIndex, out bool isSurrogatePair);
-									SetTextDecoration(isSurrogatePair && UnicodeUtility.IsJustifyWhitespace(codePoint) ? null : decoration);
+									SetTextDecoration(UnicodeUtility.IsJustifyWhitespace(codePoint) ? null : decoration);
 								}
 
 								Advance(glyphRun.GetAdvance(glyphIndex - glyphSize.GlyphCount, glyphSize.GlyphCount));
