@@ -58,9 +58,9 @@ namespace RalsaLin.Office.Drawing
             if (!HasWpf) 
                 throw new NotSupportedException("No WPF on the system.");
 
-            // The dispatcher check applies only in the default AppDomain and can be skipped by the
+            // The dispatcher check applies only in non-default AppDomains and can be skipped by the
             // caller.
-            if (verifyCanShutdownDispatcher && IsDefaultAppDomain() && !WpfDispatcherHandler.CanShutdownIfRequired()) 
+            if (verifyCanShutdownDispatcher && !IsDefaultAppDomain() && !WpfDispatcherHandler.CanShutdownIfRequired()) 
                 throw new NotSupportedException("The requested operation is not supported because it uses WPF that creates an instance of a System.Windows.Threading.Dispatcher that cannot be shut down because that demands unrestricted System.Security.Permissions.ReflectionPermission thus resulting in a resource leak.");
         }
 

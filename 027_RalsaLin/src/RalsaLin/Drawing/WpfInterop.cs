@@ -62,9 +62,9 @@ namespace RalsaLin.Drawing
                 throw new NotSupportedException("No WPF on the system.");
             }
 
-            // The dispatcher check runs only in the default AppDomain; in other AppDomains it is
+            // The dispatcher check runs only in non-default AppDomains; in the default AppDomain it is
             // skipped.
-            if (verifyCanShutdownDispatcher && IsDefaultAppDomain() && !WpfDispatcherHandler.CanShutdownIfRequired())
+            if (verifyCanShutdownDispatcher && !IsDefaultAppDomain() && !WpfDispatcherHandler.CanShutdownIfRequired())
             {
                 throw new NotSupportedException("The requested operation is not supported because it uses WPF that creates an instance of a System.Windows.Threading.Dispatcher that cannot be shut down because that demands unrestricted System.Security.Permissions.ReflectionPermission thus resulting in a resource leak.");
             }
