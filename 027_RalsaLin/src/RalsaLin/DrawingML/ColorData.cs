@@ -97,7 +97,11 @@ namespace RalsaLin.DrawingML {
 		/// </summary>
 		protected virtual bool EqualsData( ColorData other ) => CalculateValue( null ).Equals( other.CalculateValue( null ) );
 
-		protected virtual int GetDataHashCode() => (int)ColorName;
+		/// <summary>
+		/// Scheme and system colours compare by name; a preset compares by its resolved colour, so it
+		/// hashes by that colour's standard name, as hex, percent and HSL colours do.
+		/// </summary>
+		protected virtual int GetDataHashCode() => (int)( ColorType == ColorDataType.Preset ? ColorContext.GetStandardColorName( CalculateValue( null ).Argb ) : ColorName );
 
 		public bool Equals( ColorData other ) {
 			if( other == null ) {
