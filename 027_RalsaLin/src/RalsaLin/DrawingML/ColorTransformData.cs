@@ -31,8 +31,8 @@ namespace RalsaLin.DrawingML {
 					value.B = value.B * Parameter;
 					break;
 				case ColorTransformDataType.Comp:
-					// Complement flips hue, assuming hue lies in 0 to 1.
-					value.H = 1 - value.H;
+					// Complement shifts hue by half a turn, assuming hue lies in 0 to 1.
+					value.H = ( value.H + 0.5 ) % 1;
 					break;
 				case ColorTransformDataType.Inv:
 					value.R = 1 - value.R;
