@@ -53,6 +53,10 @@ namespace RalsaLin.DrawingML {
 				// Writing a channel invalidates HSL and only that channel's byte cache; unchanged
 				// values leave caches intact.
 				if( value != r ) {
+					if( double.IsNaN( r ) && !double.IsNaN( h ) ) {
+						ColorHelper.HslToScRgb( h, s, l, out r, out g, out b );
+						red = green = blue = -1;
+					}
 					h = s = l = double.NaN;
 					red = -1;
 					r = value;
@@ -70,6 +74,10 @@ namespace RalsaLin.DrawingML {
 			}
 			set {
 				if( value != g ) {
+					if( double.IsNaN( g ) && !double.IsNaN( h ) ) {
+						ColorHelper.HslToScRgb( h, s, l, out r, out g, out b );
+						red = green = blue = -1;
+					}
 					h = s = l = double.NaN;
 					green = -1;
 					g = value;
@@ -87,6 +95,10 @@ namespace RalsaLin.DrawingML {
 			}
 			set {
 				if( value != b ) {
+					if( double.IsNaN( b ) && !double.IsNaN( h ) ) {
+						ColorHelper.HslToScRgb( h, s, l, out r, out g, out b );
+						red = green = blue = -1;
+					}
 					h = s = l = double.NaN;
 					blue = -1;
 					b = value;
