@@ -93,9 +93,8 @@ namespace RalsaLin.DrawingML
 			{
 				DashType = LineFormatDataDashType.Custom;
 			}
-			// This is also true when the type was already Custom, and then presetDashes is indexed
-			// with Custom.
-			if (dashType.HasValue)
+			// Only a preset's stops are copied in; Custom stops are already in the provider's cache.
+			if (dashType.HasValue && dashType.Value != LineFormatDataDashType.Custom)
 			{
 				CachingHelper.SetData(provider, new ValueTypeCollection<DashStop>(presetDashes[(int)(object)dashType.Value]));
 			}
