@@ -44,7 +44,7 @@ namespace RalsaLin
 
         public static IDictionary<TEnum, string> ToDescriptionDictionary<TEnum>(bool skipDuplicates)
                 where TEnum : struct, Enum
-            => ToAttributeValueDictionary<TEnum, DescriptionAttribute, string>(attr => attr.Description, skipDuplicates);
+            => ToAttributeValueDictionary<TEnum, DescriptionAttribute, string>(attr => attr?.Description!, skipDuplicates);
 
         public static IDictionary<TEnum, string> ToDescriptionDictionary<TEnum>()
                 where TEnum : struct, Enum
