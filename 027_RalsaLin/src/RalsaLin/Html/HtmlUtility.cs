@@ -989,11 +989,19 @@ namespace RalsaLin.Html
         public static void UrlEncode(string text, StringBuilder output) {
             // text must not be null. Unlike UrlEncode(string), this overload does not check for
             // it.
-            foreach (char c in text) {
+            for (int i = 0; i < text.Length; i++) {
+                char c = text[i];
                 if (IsUrlSafe(c)) {
                     output.Append(c);
                 } else if (c == ' ') {
                     output.Append('+');
+                } else if (c > (char) 0xFF) {
+                    int count = char.IsSurrogatePair(text, i) ? 2 : 1;
+                    foreach (byte b in Encoding.UTF8.GetBytes(text.Substring(i, count))) {
+                        output.Append('%');
+                        output.Append(b.ToString("X2", CultureInfo.InvariantCulture));
+                    }
+                    i += count - 1;
                 } else {
                     output.Append('%');
                     output.Append(((byte) c).ToString("X2", CultureInfo.InvariantCulture));
@@ -1120,7 +1128,7 @@ namespace RalsaLin.Html
                             && StyleUtility.TryParseNumber(split[1], out int green)
                             && StyleUtility.TryParseNumber(split[2], out int blue)
                             && StyleUtility.TryParseNumber(split[3], out int alpha)) {
-                        colorArgb = ((byte) red << 24) | ((byte) green << 16) | ((byte) blue << 8) | (byte) alpha;
+                        colorArgb = ((byte) alpha << 24) | ((byte) red << 16) | ((byte) green << 8) | (byte) blue;
                         return true;
                     }
                 } else {
