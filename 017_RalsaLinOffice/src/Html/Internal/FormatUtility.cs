@@ -93,9 +93,13 @@ namespace RalsaLin.Office.Html.Internal
 		public static bool ContainsWord(string text, string word, StringComparison comparisonType)
 		{
 			int index = text.IndexOf(word, comparisonType);
-			// Only the first match is checked, and only its end. Text before the word does not
-			// matter: "xbold" contains the word "bold".
-			return (index >= 0 && (text.Length == (index + word.Length) || IsWhitespace(text[index + word.Length])));
+			// Every match is checked, with whitespace or a text edge before and after it.
+			while (index >= 0) {
+				if ((index == 0 || IsWhitespace(text[index - 1])) && (text.Length == (index + word.Length) || IsWhitespace(text[index + word.Length])))
+					return true;
+				index = index < text.Length ? text.IndexOf(word, index + 1, comparisonType) : -1;
+			}
+			return false;
 		}
 
 		public static bool StartsWithWord(string text, string word, StringComparison comparisonType)

@@ -125,9 +125,16 @@ namespace RalsaLin.Html.Internal
         public static bool ContainsWord(string text, string word, StringComparison comparisonType)
         {
             var index = text.IndexOf(word, comparisonType);
-            // Only the first occurrence is tested, and only whitespace after it, not before.
+            // Every occurrence is tested, with whitespace or a text edge required before and after it.
             // Example: "ab cd" contains the word "cd" at index 3, with the end of text after it.
-            return index >= 0 && (text.Length == index + word.Length || IsWhitespace(text[index + word.Length]));
+            while (index >= 0)
+            {
+                if ((index == 0 || IsWhitespace(text[index - 1])) &&
+                    (text.Length == index + word.Length || IsWhitespace(text[index + word.Length])))
+                    return true;
+                index = index < text.Length ? text.IndexOf(word, index + 1, comparisonType) : -1;
+            }
+            return false;
         }
 
         public static bool StartsWithWord(string text, string word, StringComparison comparisonType)
