@@ -619,7 +619,7 @@ namespace RalsaLin.Html.Internal
             if (node == null && endTagName != null)
                 return new HtmlElement(endTagName);
 
-            if (node != null && node.NodeType == HtmlNodeType.Element && ((HtmlElement)node).TagName == "table")
+            if (validateTables && node != null && node.NodeType == HtmlNodeType.Element && ((HtmlElement)node).TagName == "table")
                 new HtmlTableFormatter((HtmlElement)node, null).Format();
 
             return node;
