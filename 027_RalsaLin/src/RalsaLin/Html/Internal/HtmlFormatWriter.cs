@@ -28,12 +28,12 @@ namespace RalsaLin.Html.Internal
             {
                 writer.Write(' ');
                 writer.Write(attribute.Key);
-                // An empty value is written as a bare attribute name. Values are written without
-                // escaping.
+                // An empty value is written as a bare attribute name. Values are written
+                // HTML-encoded, with double quotes encoded as well.
                 if (attribute.Value != string.Empty)
                 {
                     writer.Write("=\"");
-                    writer.Write(attribute.Value);
+                    writer.Write(attribute.Value.HtmlEncode());
                     writer.Write('"');
                 }
             }
@@ -113,9 +113,9 @@ namespace RalsaLin.Html.Internal
                 writer.Write('>');
                 return;
             }
-            // Non-void elements with no children are written as "<tag />".
+            // Non-void elements with no children are written as "<tag></tag>".
             if (node.Nodes.Count == 0)
-                writer.Write(" />");
+                writer.Write("></" + node.TagName + ">");
             else
             {
                 writer.Write('>');
