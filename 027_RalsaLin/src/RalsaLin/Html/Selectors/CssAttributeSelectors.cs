@@ -38,11 +38,14 @@ namespace RalsaLin.Html.Selectors
                     return new CssSimpleSelector(CssSpecificity.Attribute, text,
                         element => FormatUtility.ContainsWord(element.GetAttributeOrDefault(CssAttributeSelectors.GetName(name), String.Empty), value, StringComparison.OrdinalIgnoreCase));
 
-                // This branch matches only an exact value; a value followed by a hyphen does not
-                // match.
+                // This branch matches an exact value or the value followed by a hyphen.
                 case '|':
                     return new CssSimpleSelector(CssSpecificity.Attribute, text,
-                        element => String.Equals(element.GetAttributeOrDefault(CssAttributeSelectors.GetName(name), String.Empty), value, StringComparison.OrdinalIgnoreCase));
+                        element =>
+                        {
+                            var attr = element.GetAttributeOrDefault(CssAttributeSelectors.GetName(name), String.Empty);
+                            return String.Equals(attr, value, StringComparison.OrdinalIgnoreCase) || attr.StartsWith(value + "-", StringComparison.OrdinalIgnoreCase);
+                        });
 
                 case '^':
                     return new CssSimpleSelector(CssSpecificity.Attribute, text,
