@@ -30,10 +30,13 @@ namespace RalsaLin.Html.Selectors
 
             if (cssCombinedSelector != null)
             {
-                if (!cssCombinedSelector.MatchInternal(ref element))
+                foreach (var candidate in this.Candidates(element))
                 {
-                    return false;
+                    element = candidate;
+                    return true;
                 }
+
+                return false;
             }
             else if (!base.Right.Match(element, out cssSelector))
             {
@@ -51,6 +54,29 @@ namespace RalsaLin.Html.Selectors
             }
 
             return default(System.Boolean);
+        }
+
+        /// <summary>
+        /// Yields every related element that matches the left side, trying all candidates of a
+        /// nested chain.
+        /// </summary>
+        private IEnumerable<HtmlElement> Candidates(HtmlElement element)
+        {
+            ICssSelector cssSelector;
+            var cssCombinedSelector = base.Right as CssCombinedSelector;
+            IEnumerable<HtmlElement> starts = cssCombinedSelector != null ? cssCombinedSelector.Candidates(element)
+                : base.Right.Match(element, out cssSelector) ? new HtmlElement[] { element } : new HtmlElement[0];
+
+            foreach (var start in starts)
+            {
+                foreach (var item in this.filter(start))
+                {
+                    if (base.Left.Match(item, out cssSelector))
+                    {
+                        yield return item;
+                    }
+                }
+            }
         }
 
         public override System.Boolean Match(HtmlElement element, out ICssSelector selector)
