@@ -277,9 +277,8 @@ namespace RalsaLin.Html.Style
         if (defaults.TryGetValue(name, out String defaultValue))
         {
           // An empty default on a name containing "color" (for example "border-top-color")
-          // resolves to the default "color", which is "black". It does not resolve to the
-          // element's actual color.
-          return (defaultValue.Length > 0 || name.IndexOf("color", StringComparison.OrdinalIgnoreCase) < 0) ? defaultValue : defaults["color"];
+          // resolves to the element's actual color.
+          return (defaultValue.Length > 0 || name.IndexOf("color", StringComparison.OrdinalIgnoreCase) < 0) ? defaultValue : this["color"];
         }
 
         // The property is neither in our default store nor inherited.
@@ -361,6 +360,36 @@ namespace RalsaLin.Html.Style
     }
 
     /// <summary>
+    /// True when the variable's raw value, followed through its var() references, reaches a
+    /// variable already on the current path.
+    /// </summary>
+    private bool IsCyclic(String variable, HashSet<String> visiting)
+    {
+      if (!visiting.Add(variable))
+      {
+        return true;
+      }
+
+      if (TryGetValueRecursive(variable, out Tuple<String, StyleValueOptions> entry))
+      {
+        String raw = entry.Item1;
+
+        for (int pos = 0; (pos = raw.IndexOf("var(", pos)) >= 0; pos += 4)
+        {
+          int end = pos;
+
+          if (StyleUtility.TryParseVar(raw, ref end, out String inner, out String fallback) && IsCyclic(inner, visiting))
+          {
+            return true;
+          }
+        }
+      }
+
+      visiting.Remove(variable);
+      return false;
+    }
+
+    /// <summary>
     /// Replaces each var() in the value with the variable's raw value, found here or in an
     /// ancestor. Substituted text is rescanned from the same offset, so nested var() in it is
     /// expanded too.
@@ -395,10 +424,11 @@ namespace RalsaLin.Html.Style
           // Try to get the actual variable value.
           if (TryGetValueRecursive(variable, out entry))
           {
-            data = entry.Item1;
+            data = IsCyclic(variable, new HashSet<String>(StringComparer.OrdinalIgnoreCase)) ? data : entry.Item1;
           }
 
-          // When the variable is undefined and var() carried no fallback, data is null.
+          // When the variable is undefined or refers back to itself and var() carried no
+          // fallback, data is null.
           if (data == null)
           {
             data = GetDefaultValue(name);
