@@ -422,6 +422,12 @@ namespace RalsaLin.Html.Style
             // may itself hold commas.
             var parts = value2.Substring(4, value2.Length - 5).Split(varValueSeparator, 2, RemoveEmptyEntries);
 
+            if (parts.Length == 0)
+            {
+                result = fallback = null;
+                return false;
+            }
+
             result = parts[0].Trim();
             fallback = parts.Length == 2 ? parts[1].Trim() : null;
             // The name must begin with "--" and have at least one more character; the outputs are
