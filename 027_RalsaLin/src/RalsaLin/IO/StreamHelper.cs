@@ -127,8 +127,9 @@ namespace RalsaLin.IO
 			if (stream.CanSeek)
 			{
 				var data = new byte[stream.Length];
+				stream.Position = 0;
 				stream.ReadByteArray(data);
-				// Reads Length bytes from the current position into a read-only stream.
+				// Reads Length bytes from the start into a read-only stream.
 				return new MemoryStream(data, 0, data.Length, false);
 			}
 
