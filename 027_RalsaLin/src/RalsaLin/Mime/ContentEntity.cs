@@ -85,7 +85,7 @@ namespace RalsaLin.Mime
             get
             {
                 return ContentTypeStructure?.MediaType == MediaTypes.ApplicationPKCS7Signature &&
-                    ContentTypeStructure?.Name == "smime.p7m" ||
+                    ContentTypeStructure?.Name == "smime.p7s" ||
                     ContentDispositionStructure?.DispositionType == "attachment" &&
                     ContentDispositionStructure?.FileName == "smime.p7s";
             }
