@@ -271,6 +271,8 @@ namespace RalsaLin.Mime.HeaderStructures {
 		/// part.Length afterwards, or the offsets of later parts drift.
 		/// </summary>
 		private void ReplaceBodyPart(IHeaderBodyPart part, string value) {
+			if (this.Parent == null)
+				return;
 			int offset = HeaderBodyPartCollection.GetOffset(part);
 			var body = new StringBuilder(this.Parent.Body);
 			body.Remove(offset, part.Length);
@@ -296,7 +298,8 @@ namespace RalsaLin.Mime.HeaderStructures {
         /// links.
         /// </summary>
         protected void RemoveBodyPart(IHeaderBodyPart part) {
-            UpdateBody(Parent.Body.Remove(HeaderBodyPartCollection.GetOffset(part), part.Length));
+            if (Parent != null)
+                UpdateBody(Parent.Body.Remove(HeaderBodyPartCollection.GetOffset(part), part.Length));
             parts.UnsafeRemove(part);
         }
 
@@ -316,7 +319,8 @@ namespace RalsaLin.Mime.HeaderStructures {
 			}
 			else if (part == null) {
 				string data = string.Format(CultureInfo.InvariantCulture, "; {0}={1}", name, formatter(value));
-				UpdateBody(this.Parent.Body + data);
+				if (this.Parent != null)
+					UpdateBody(this.Parent.Body + data);
 				// The part length includes the "; " prefix, so offsets stay aligned with the body
 				// text.
 				part = new HeaderBodyParameter<T>(name, value, data.Length, formatter);
