@@ -130,9 +130,9 @@ namespace RalsaLin.Mime
         public static readonly MediaType ImagePng = "image/png";
 
         /// <summary>
-        /// Gets "image/svg" image media type.
+        /// Gets "image/svg+xml" image media type.
         /// </summary>
-        public static readonly MediaType ImageSvg = "image/svg";
+        public static readonly MediaType ImageSvg = "image/svg+xml";
 
         /// <summary>
         /// Gets "image/tiff" image media type.
