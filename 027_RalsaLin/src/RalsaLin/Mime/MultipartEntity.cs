@@ -98,6 +98,9 @@ namespace RalsaLin.Mime
             get { return children[index]; }
             set
             {
+                if (IsSignedOrIsInsideSignedEntity)
+                    throw new InvalidOperationException("Cannot change a signed mail. See MailMessage.Sign() and MailMessage.Unsign() for more information on how the API handles signed messages.");
+
                 if (value == null)
                     throw new ArgumentNullException("value");
 
