@@ -14,7 +14,7 @@ namespace RalsaLin.Mime.Serialization {
 
         public override bool ReadNext() {
             if(this.Current < 0) return false;
-            if(this.readerOffset == this.data.Count) {
+            if(this.readerOffset == this.data.Offset + this.data.Count) {
                 // remainingLenght is passed by ref so the connection can count down what is left;
                 // a null array marks the end.
                 this.data = connection.ReadMessageData(ref remainingLenght);
