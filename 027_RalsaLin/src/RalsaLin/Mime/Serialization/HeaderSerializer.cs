@@ -199,6 +199,11 @@ namespace RalsaLin.Mime.Serialization
             int i = 0;
             // The first word is raised to the strongest type and charset found, so all written
             // lines share one style.
+            if (words.Count == 0)
+            {
+                return;
+            }
+
             words[0].Upgrade(words.MaxWordType, words.MaxWordCarsetType);
             while (i + 1 < words.Count)
             {
