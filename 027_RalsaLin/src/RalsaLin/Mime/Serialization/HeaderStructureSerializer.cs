@@ -366,6 +366,7 @@ namespace RalsaLin.Mime.Serialization
 					break;
 				else if (input.Current != ',')
 					throw new FormatException ("Invalid keyword separator char.");
+				input.ReadNext ();
 			}
 			structure.Items.Update (keywords);
 		}
