@@ -32,7 +32,7 @@ namespace RalsaLin.Mime.Serialization {
 
         public override bool ReadNext() {
             if(this.Current >= 0) {
-                if(!this.inner.ReadNext()) {
+                if(!this.inner.ReadNext() && this.Index + 1 < this.length) {
                     CharProcessor.ThrowEndOfStream();
                 }
                 this.Index++;
