@@ -49,7 +49,14 @@ namespace RalsaLin.OpenXml {
 		}
 
 		public bool Remove(string name) {
-			return elements.Remove(name);
+			if (!elements.Remove(name))
+				return false;
+			// Re-add the remaining entries so later additions go to the end of the write order.
+			var rest = elements.ToList();
+			elements.Clear();
+			foreach (var pair in rest)
+				elements.Add(pair.Key, pair.Value);
+			return true;
 		}
 
 		/// <summary>
