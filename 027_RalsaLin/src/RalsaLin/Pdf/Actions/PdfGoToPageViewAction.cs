@@ -54,7 +54,7 @@ namespace RalsaLin.Pdf.Actions
    get
    {
     PdfBasicObject destinationObject = dictionary[DEntryInfo];
-    switch( destinationObject.ObjectType )
+    switch( destinationObject?.ObjectType )
     {
      case PdfBasicObjectType.Name:
      case PdfBasicObjectType.String:
@@ -85,7 +85,7 @@ namespace RalsaLin.Pdf.Actions
    get
    {
     PdfBasicObject destinationObject = dictionary[DEntryInfo];
-    switch( destinationObject.ObjectType )
+    switch( destinationObject?.ObjectType )
     {
      case PdfBasicObjectType.Name: return destinationObject.ToString();
      case PdfBasicObjectType.String: return ((PdfString)destinationObject).ToString( PdfEncoding.Byte );
@@ -109,7 +109,7 @@ namespace RalsaLin.Pdf.Actions
    get
    {
     PdfBasicObject destinationObject = dictionary[DEntryInfo];
-    switch( destinationObject.ObjectType )
+    switch( destinationObject?.ObjectType )
     {
      case PdfBasicObjectType.Name:
      case PdfBasicObjectType.String:
