@@ -1009,6 +1009,9 @@ internal abstract class PdfAppearance
         else
         {
             var triggerEntryInfo = AppearanceDictionaryEntryInfos[(int)trigger];
+            if (value is null && (!apDictionary.ContainsKey(triggerEntryInfo.Key)
+                || apDictionary[triggerEntryInfo].ObjectType == PdfBasicObjectType.Stream))
+                return;
             PdfDictionary apEntry;
             if (apDictionary.ContainsKey(triggerEntryInfo.Key))
             {
@@ -1026,8 +1029,15 @@ internal abstract class PdfAppearance
             }
             else
                 apDictionary[triggerEntryInfo] = apEntry = PdfDictionary.Create(1);
-            // Here value must not be null; this branch has no remove path.
-            apEntry[state.value] = value.Dictionary.ParentStream.IndirectParent;
+            // A null value removes the substate, and empty containers are removed with it.
+            if (value is null)
+            {
+                if (apEntry.Remove(state.value) && apEntry.Count == 0
+                    && apDictionary.Remove(triggerEntryInfo.Key) && apDictionary.Count == 0)
+                    AP = null;
+            }
+            else
+                apEntry[state.value] = value.Dictionary.ParentStream.IndirectParent;
         }
     }
 
