@@ -103,7 +103,7 @@ set
 {
 // Stores the stream's indirect parent, so the entry refers to the stream object rather than
 // embedding it.
-dictionary[SoundEntryInfo]=value.IndirectParent;
+dictionary[SoundEntryInfo]=value?.IndirectParent;
 }
 }
 
@@ -149,7 +149,7 @@ Sound=(PdfStream)sound?.AsSettable(true);
 
 else
 {
-Sound=(PdfStream)Document.cloneContext.GetOrClone(sound);
+Sound=sound!=null ? (PdfStream)Document.cloneContext.GetOrClone(sound) : null;
 }
 
 // Name is copied raw so the default icon stays unwritten.
