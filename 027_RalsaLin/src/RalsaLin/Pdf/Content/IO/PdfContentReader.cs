@@ -220,12 +220,19 @@ namespace RalsaLin.Pdf.Content.IO
                 }
                 else
                 {
+                    // true, false and null add an operand instead of ending an operation, so the
+                    // pending operands are kept for the operator that follows.
+                    int count = this.operands.Count;
                     this.ReadUnknownOperation();
+                    if (this.operands.Count != count)
+                    {
+                        return;
+                    }
                 }
             }
 
             // Operands are dropped after every operator, handled or not, so none carries over to
-            // the next one.
+            // the next one. The keywords true, false and null are operands, not operators.
             this.operands.Clear();
         }
 
@@ -452,15 +459,15 @@ namespace RalsaLin.Pdf.Content.IO
             {
                 // These three keywords are not reported as unknown operations.
                 case "null":
-                    this.operands.Add(PdfBasicObject.Null);
+                    this.AddOperand(PdfBasicObject.Null);
                     break;
 
                 case "false":
-                    this.operands.Add(PdfBoolean.False);
+                    this.AddOperand(PdfBoolean.False);
                     break;
 
                 case "true":
-                    this.operands.Add(PdfBoolean.True);
+                    this.AddOperand(PdfBoolean.True);
                     break;
 
                 default:
