@@ -428,7 +428,10 @@ namespace RalsaLin.Pdf.Content
                                     break;
 
                                 default:
-                                    BitmapPixelFormatConverter.Rgb32ToRgb24.Convert(data, 0, width, height);
+                                    if (colorSpace.ColorantCount != 4)
+                                    {
+                                        BitmapPixelFormatConverter.Rgb32ToRgb24.Convert(data, 0, width, height);
+                                    }
                                     break;
                             }
                             break;
