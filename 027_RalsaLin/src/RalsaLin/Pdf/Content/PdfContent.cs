@@ -31,11 +31,14 @@ namespace RalsaLin.Pdf.Content
         MarkedContentIdCache markedContentIds;
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
         internal readonly ByteArrayRefBuilder stringBuffer = new ByteArrayRefBuilder();
+        [DebuggerBrowsable(DebuggerBrowsableState.Never)]
+        private readonly PdfContentFormatData initialFormatData;
 
         internal PdfContent(IPdfContentProvider provider, PdfContentFormatData initialFormatData = null) : base(null, PdfContentFormatData.Initial)
         {
             this.provider = provider;
             this.document = provider.Document;
+            this.initialFormatData = initialFormatData;
             // The version counter moves while elements are read, so the baseline is taken
             // afterwards; otherwise freshly read content would count as edited.
             ReadElements(initialFormatData);
@@ -132,7 +135,7 @@ namespace RalsaLin.Pdf.Content
                 // Cleared before reading so that ReadElements leaves it false; the reload itself
                 // does not count as an edit.
                 isEditing = false;
-                ReadElements(null);
+                ReadElements(this.initialFormatData);
                 // Version is restored to the baseline so IsEdited reads false; both caches are
                 // reset because their stored versions could match again.
                 version = basicVersion;
