@@ -60,7 +60,10 @@ namespace RalsaLin.Pdf.Content
         /// </summary>
         internal IEnumerable<PdfContentElement> GetAllPrevious()
         {
-            var element = Previous;
+            var element = this;
+            while (element.Previous == null && element.collection != null)
+                element = element.collection.parent;
+            element = element.Previous;
             while (element != null)
             {
                 if (element.ElementType != PdfContentElementType.Group)
@@ -86,7 +89,10 @@ namespace RalsaLin.Pdf.Content
         /// </summary>
         internal IEnumerable<PdfContentElement> GetAllNext()
         {
-            var element = Next;
+            var element = this;
+            while (element.Next == null && element.collection != null)
+                element = element.collection.parent;
+            element = element.Next;
             while (element != null)
             {
                 if (element.ElementType != PdfContentElementType.Group)
