@@ -202,6 +202,7 @@ namespace RalsaLin.Pdf.Content
 							PdfIndirectObject.Create(value);
 
 						this.startMark.properties = PdfContentMarkProperties.FromDictionaryOrArray(value);
+						this.startMark.OnChanged();
 					}
 					else
 					{
@@ -214,6 +215,7 @@ namespace RalsaLin.Pdf.Content
 							array = PdfArray.Create();
 							PdfIndirectObject.Create(array);
 							this.startMark.properties = PdfContentMarkProperties.FromDictionaryOrArray(array);
+							this.startMark.OnChanged();
 						}
 					}
 				}
