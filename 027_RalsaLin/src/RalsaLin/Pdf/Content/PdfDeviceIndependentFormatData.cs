@@ -120,23 +120,22 @@ internal sealed class PdfDeviceIndependentFormatData : PdfFormatData<PdfDeviceIn
 
 	protected override bool EqualsData(PdfDeviceIndependentFormatData other)
 	{
-		// Unlike the device-dependent type, blendMode and softMask are compared with instance
-		// Equals, so a null field here throws instead of comparing.
+		// blendMode and softMask are compared with static Equals, so a null field compares
+		// instead of throwing.
 		return alphaSource == other.alphaSource &&
 			entries == other.entries &&
 			renderingIntent.Equals(other.renderingIntent) &&
 			blackPointCompensation.Equals(other.blackPointCompensation) &&
-			blendMode.Equals(other.blendMode) &&
-			softMask.Equals(other.softMask);
+			Equals(blendMode, other.blendMode) &&
+			Equals(softMask, other.softMask);
 	}
 
 	protected override void AddHashCodes(ref HashCode hashCode)
 	{
 		hashCode.Add(renderingIntent.GetHashCode());
-		// The hash uses instance GetHashCode as well, which also needs blendMode and softMask to
-		// be non-null.
-		hashCode.Add(blendMode.GetHashCode());
-		hashCode.Add(softMask.GetHashCode());
+		// The hash treats a null blendMode or softMask as zero.
+		hashCode.Add(blendMode?.GetHashCode() ?? 0);
+		hashCode.Add(softMask?.GetHashCode() ?? 0);
 		hashCode.Add(alphaSource.GetHashCode());
 		hashCode.Add(blackPointCompensation.GetHashCode());
 		hashCode.Add(entries.GetHashCode());

@@ -770,7 +770,7 @@ namespace RalsaLin.Pdf.Content
         public static bool SetDeviceIndependentBlendMode(this IPdfContentFormatDataProvider provider, PdfBasicObject value, bool isEntrySet = true)
         {
             var deviceIndependentData = provider.FormatData.DeviceIndependent;
-            if (!deviceIndependentData.BlendMode.Equals(value))
+            if (!Equals(deviceIndependentData.BlendMode, value))
             {
                 provider.GetEditableDeviceIndependentFormatData().BlendMode = value;
                 return true;
@@ -788,7 +788,7 @@ namespace RalsaLin.Pdf.Content
         public static bool SetDeviceIndependentSoftMask(this IPdfContentFormatDataProvider provider, PdfBasicObject value, bool isEntrySet = true)
         {
             var deviceIndependentData = provider.FormatData.DeviceIndependent;
-            if (!deviceIndependentData.SoftMask.Equals(value))
+            if (!Equals(deviceIndependentData.SoftMask, value))
             {
                 provider.GetEditableDeviceIndependentFormatData().SoftMask = value;
                 return true;
