@@ -766,7 +766,7 @@ namespace RalsaLin.Pdf.Content
                             0,
                             array);
 
-                        break;
+                        return;
                 }
             }
 
