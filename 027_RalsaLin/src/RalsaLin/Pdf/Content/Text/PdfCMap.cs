@@ -76,8 +76,10 @@ namespace RalsaLin.Pdf.Content.Text
         public virtual Int32 GetCodeLength(ref ByteArraySegment code)
         {
             // Ranges must be sorted by the range comparer for the binary search to be meaningful;
-            // a null result here throws.
+            // a null result here gives -1.
             var ranges = this.CodespaceRanges;
+            if (ranges == null)
+                return -1;
             Int32 position = ranges.BinarySearch(ref code, PdfCMapCodespaceRangeComparer.Instance);
             if (position < 0)
             {
