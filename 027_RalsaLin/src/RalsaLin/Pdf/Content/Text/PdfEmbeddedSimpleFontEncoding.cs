@@ -87,11 +87,12 @@ namespace RalsaLin.Pdf.Content.Text
                     var nameStringBuilder = StringBuilderCache.Acquire(this.dictionary.Count);
                     foreach (var item in this.dictionary)
                     {
-                        // The builder is not cleared between names, so each name's text is
-                        // appended and its last character is taken.
+                        // The builder is cleared for each name, and the last character of its text is taken.
+                        nameStringBuilder.Clear();
                         AdobeGlyphList.ToString(item.Value, false, nameStringBuilder);
-                        // Two codes whose names end in the same character make Add throw.
-                        map.Add(nameStringBuilder[nameStringBuilder.Length - 1], item.Key);
+                        // Names with no text are skipped; the first code for a character is kept.
+                        if (nameStringBuilder.Length > 0 && !map.ContainsKey(nameStringBuilder[nameStringBuilder.Length - 1]))
+                            map.Add(nameStringBuilder[nameStringBuilder.Length - 1], item.Key);
                     }
                     StringBuilderCache.Release(nameStringBuilder);
                     this.charToByteMap = map;
@@ -110,9 +111,8 @@ namespace RalsaLin.Pdf.Content.Text
         {
             get
             {
-                // Reads the field, not the lazy property, so it is null unless built by Add or
-                // CharToByteMap.
-                var keys = this.charToByteMap.Keys;
+                // Reads the lazy property, so the map is built on first use.
+                var keys = this.CharToByteMap.Keys;
                 var keysArray = new Char[keys.Count];
                 keys.CopyTo(keysArray, 0);
                 return keysArray;
