@@ -23,12 +23,11 @@ namespace RalsaLin.Pdf.Content.Text
         /// <param name="value">The value.</param>
         public static PdfFontDescriptorFlags SetSymbolic(this PdfFontDescriptorFlags flags, bool value)
         {
-            // Clearing never removes Symbolic; passing false adds the Nonsymbolic bit instead,
-            // leaving any Symbolic bit in place.
+            // Passing false removes the Symbolic bit and adds the Nonsymbolic bit instead.
             if (value)
                 return flags | PdfFontDescriptorFlags.Symbolic;
             else
-                return flags | PdfFontDescriptorFlags.Nonsymbolic;
+                return (flags & ~PdfFontDescriptorFlags.Symbolic) | PdfFontDescriptorFlags.Nonsymbolic;
         }
 
         /// <summary>
