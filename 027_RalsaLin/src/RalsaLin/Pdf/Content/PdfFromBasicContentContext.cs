@@ -623,7 +623,7 @@ namespace RalsaLin.Pdf.Content
                     PdfStandardFontName standardFontName = new PdfFontName(font).Standard;
                     // Names that are not standard fonts, or a resources object with no document,
                     // leave textFont null. The lookup message below is then used.
-                    if (standardFontName != PdfStandardFontName.Undefined)
+                    if (standardFontName != PdfStandardFontName.Unknown)
                         textFont = (resources.Document != null) ? resources.Document.GetNotSubsetStandardFont(PdfEnum.GetName(standardFontName).ToString()) : null;
                 }
 

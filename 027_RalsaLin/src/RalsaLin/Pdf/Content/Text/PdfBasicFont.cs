@@ -258,7 +258,7 @@ namespace RalsaLin.Pdf.Content.Text
                     baseFontStandard = baseFont.Standard;
                     // Standard 14 names map to built-in faces. Any other Type 1 name goes through
                     // the resolver, like TrueType.
-                    if (baseFontStandard != PdfStandardFontName.None)
+                    if (baseFontStandard != PdfStandardFontName.Unknown)
                     {
                         face = PdfFonts.GetStandardFontFace(PdfEnum.GetName(baseFontStandard).ToString());
                     }

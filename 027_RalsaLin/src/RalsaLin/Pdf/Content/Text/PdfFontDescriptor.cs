@@ -403,7 +403,7 @@ namespace RalsaLin.Pdf.Content.Text
             var fontType = fontName.Standard;
             // A standard font name alone is not enough: if any of the three font file entries is
             // present, the embedded program or resolver path is used instead of the built-in face.
-            if (fontType != PdfStandardFontName.None
+            if (fontType != PdfStandardFontName.Unknown
                 && !this.dictionary.ContainsKey(FontFileEntryInfo.Key)
                 && !this.dictionary.ContainsKey(FontFile2EntryInfo.Key)
                 && !this.dictionary.ContainsKey(FontFile3EntryInfo.Key))

@@ -73,8 +73,6 @@ namespace RalsaLin.Pdf.Content.Text
 
 		[ManifestResourceInfo("RalsaLin.Pdf.Resources.Core14_AFMs.zip", "ZapfDingbats.afm")]
 		ZapfDingbats,
-		Undefined,
-		None,
 	}
 
 	/// <summary>

@@ -99,7 +99,7 @@ namespace RalsaLin.Pdf.Content.Text
 
         public static PdfStandardFontInfo GetInfo(this PdfStandardFontName name)
         {
-            if (name == PdfStandardFontName.None) return null;
+            if (name == PdfStandardFontName.Unknown) return null;
 
             PdfStandardFontInfo result = infos[(int)name];
             if (result == null)
