@@ -341,9 +341,8 @@ namespace RalsaLin.Pdf
         private protected sealed override int AddObject( object value )
         {
             AddItem( (T) value );
-            // This returns the count after the add, which is one more than the index the item
-            // took.
-            return ItemCount;
+            // The item is appended, so its index is one less than the count after the add.
+            return ItemCount - 1;
         }
 
         private protected sealed override void InsertObject( int index, object value ) => InsertItem( index, (T) value );

@@ -405,7 +405,7 @@ namespace RalsaLin.Drawing.Text
         int IList.Add(object value)
         {
             Add((FontFamilyMap)value);
-            return Count;
+            return Count - 1;
         }
 
         void IList.Remove(object value)
