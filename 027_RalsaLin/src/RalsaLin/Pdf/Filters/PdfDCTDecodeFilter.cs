@@ -23,7 +23,22 @@ internal sealed class PdfDCTDecodeFilter : PdfFilter
 		{
 			jpeg_decompress_struct decompressor = new jpeg_decompress_struct(new jpeg_error_mgr());
 			decompressor.jpeg_stdio_src(inputStream);
+			// An Adobe marker (APP14) states the transform itself and overrides ColorTransform.
+			decompressor.jpeg_save_markers((int)JPEG_MARKER.APP14, 12);
 			decompressor.jpeg_read_header(true);
+			if (colorTransform.HasValue && decompressor.Marker_list.Count == 0)
+			{
+				if (decompressor.Num_components == 3)
+				{
+					decompressor.Jpeg_color_space = colorTransform.Value ? J_COLOR_SPACE.JCS_YCbCr : J_COLOR_SPACE.JCS_RGB;
+					decompressor.Out_color_space = J_COLOR_SPACE.JCS_RGB;
+				}
+				else if (decompressor.Num_components == 4)
+				{
+					decompressor.Jpeg_color_space = colorTransform.Value ? J_COLOR_SPACE.JCS_YCCK : J_COLOR_SPACE.JCS_CMYK;
+					decompressor.Out_color_space = J_COLOR_SPACE.JCS_CMYK;
+				}
+			}
 			decompressor.jpeg_start_decompress();
 			int rowLength = decompressor.Output_width * decompressor.Output_components;
 			byte[][] scanlines = jpeg_common_struct.AllocJpegSamples(rowLength, 1);
