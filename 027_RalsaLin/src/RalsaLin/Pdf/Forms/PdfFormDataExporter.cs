@@ -61,9 +61,8 @@ namespace RalsaLin.Pdf.Forms
         private static bool IsFieldGroupTerminal(PdfFieldGroup fieldGroup)
         {
             PdfFieldObjectCollection fieldObjects = fieldGroup.FieldObjects;
-            // At least two children are required, so a single unnamed child leaves the group
-            // treated as a plain group.
-            if (fieldObjects.Count < 2)
+            // At least one child is required, so an empty group is treated as a plain group.
+            if (fieldObjects.Count < 1)
             {
                 return false;
             }
