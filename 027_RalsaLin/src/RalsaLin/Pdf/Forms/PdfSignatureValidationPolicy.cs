@@ -14,7 +14,7 @@ namespace RalsaLin.Pdf.Forms
         private readonly HashSet<PdfCertificate> trustedCertificates = new HashSet<PdfCertificate>();
 
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-        internal IList<PdfCertificate> ExtraStore { get; }
+        internal IList<PdfCertificate> ExtraStore { get; } = new List<PdfCertificate>();
 
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
         internal bool IncludeCertificates { get; set; }
