@@ -223,7 +223,7 @@ namespace RalsaLin.Pdf.Forms
                     }
 					else
                     {
-						double boundsHeight = size.Height - (padding.Right + padding.Left), textHeight = content.Height;
+						double boundsHeight = size.Height - (padding.Bottom + padding.Top), textHeight = content.Height;
 						if (FontSize == 0)
 						{
 							// Auto size only shrinks, never enlarges, and a scale of 1 is the
@@ -251,7 +251,7 @@ namespace RalsaLin.Pdf.Forms
 							contentWidth = content.Width;
 							textHeight = content.Height;
 						}
-						totalHeight = size.Height - padding.Left - fontSize * textHeight;
+						totalHeight = size.Height - padding.Top - fontSize * textHeight;
 					}
 				}
 				else
@@ -265,9 +265,15 @@ namespace RalsaLin.Pdf.Forms
 					}
 					else if (PdfFieldFlagsHelper.Has(fieldFlags, PdfFieldFlags.DoNotScroll) && !content.Lines.FitsWidth(boundsWidth, out int lastIncludedCharacter))
 					{
-						initialText = content.ToString().Substring(0, lastIncludedCharacter);
+						if (isPassword)
+						{
+							passwordInitialText = passwordInitialText.Substring(0, lastIncludedCharacter);
+							initialText = initialText.Substring(0, lastIncludedCharacter);
+						}
+						else
+							initialText = content.ToString().Substring(0, lastIncludedCharacter);
 						content.Clear();
-						content.Append(initialText);
+						content.Append(passwordInitialText ?? initialText);
 						contentWidth = content.Width;
 						textHeight = content.Height;
 					}
