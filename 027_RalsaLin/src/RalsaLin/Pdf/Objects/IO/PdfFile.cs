@@ -84,8 +84,8 @@ namespace RalsaLin.Pdf.Objects.IO
                 section.Documents.Clear();
             }
 
-            // Assumes a reader has been set before Close is called.
-            reader.Settings.TrimBuffers();
+            // A reader may not have been set yet, e.g. after a failed open.
+            reader?.Settings.TrimBuffers();
 
             if (disposeStream) Stream.Dispose();
         }
