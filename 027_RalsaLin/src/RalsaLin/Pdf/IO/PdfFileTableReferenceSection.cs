@@ -53,7 +53,7 @@ namespace RalsaLin.Pdf.IO
 		// gets the previous document section associated with the file reference section
 		internal override PdfFileSection PreviousDocumentSection => xRefStm == null
 			? base.PreviousDocumentSection
-			: PreviousSection.PreviousDocumentSection;
+			: PreviousSection?.PreviousDocumentSection;
 
 		// gets the hybrid file stream of the file reference section
 		protected override PdfDictionary XRefStmDictionary => xRefStm?.Dictionary;

@@ -196,7 +196,7 @@ namespace RalsaLin.Pdf.Objects.IO
       {
         // Sections chained by Prev need not lie in file order; walk back until one starts at or
         // before this one.
-        if (this.PreviousSection.Position <= this.Position)
+        if (this.PreviousSection == null || this.PreviousSection.Position <= this.Position)
           return this.PreviousSection;
 
         return this.PreviousSection.PreviousDocumentSection;
