@@ -260,6 +260,8 @@ namespace RalsaLin.Pdf.Objects.IO.Serialization
 						// replaced rather than edited in place.
 						return ReplaceLastBufferedString(value, dataBuffer, dataOffset, dataLength);
 					}
+					if (dataOffset != offset || dataLength != count)
+						return value.GetRange(dataOffset - offset, dataLength);
 					return value;
 				}
 			}
@@ -407,6 +409,8 @@ namespace RalsaLin.Pdf.Objects.IO.Serialization
 						SetReaderPosition(Position + crLength);
 					}
 				}
+				else
+					SetReaderPosition(Position + (long)subsection.Count * crLength);
 			}
 			//Note:POSSIBLY_CORRUPT_REVISION
 			if (Settings.isNotStrict && subsections.Count > 0 && subsections[0].FirstObjectNumber == 1)
