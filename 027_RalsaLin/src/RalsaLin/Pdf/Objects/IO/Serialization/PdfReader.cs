@@ -596,7 +596,7 @@ namespace RalsaLin.Pdf.Objects.IO.Serialization {
                             // The first byte after '#' has already been read, and only the second
                             // byte was peeked, so moving back exactly one byte restores the first
                             // one.
-                            streamReader.Position -= 1;
+                            if (firstByte >= 0) streamReader.Position -= 1;
                             continue;
                         }
                         // The strict path accepts only two hex digits after '#'. The handler is
