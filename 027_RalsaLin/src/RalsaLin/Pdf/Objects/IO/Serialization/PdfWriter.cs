@@ -387,13 +387,13 @@ namespace RalsaLin.Pdf.Objects.IO.Serialization {
 									// Ensure that octal digits are long enough to not be confused with following octal-digits, e.g., '\1' followed by '23' would be read as '\123'.
 									// Therefore, '\1' followed by '23' is written as '\00123' (fixed to 3 octal-digits).
 									Int32 bits0 = b & 7; // To octal-digits.
-									if ( bits0 > 0 ) {
+									if ( b > 0 ) {
 										b = (Byte)( b >> 3 );
 										Int32 bits1 = b & 7;
-										if ( bits1 > 0 ) {
+										if ( b > 0 ) {
 											b = (Byte)( b >> 3 );
 											Int32 bits2 = b & 7;
-											if ( bits2 > 0 ) {
+											if ( b > 0 ) {
 												this.WriteByte( (Byte)( bits2 + PdfCharInfo.Digit0 ) );
 												this.WriteByte( (Byte)( bits1 + PdfCharInfo.Digit0 ) );
 												this.WriteByte( (Byte)( bits0 + PdfCharInfo.Digit0 ) );
