@@ -209,10 +209,10 @@ namespace RalsaLin.Pdf.Objects
             get
             {
                 if (data.decodedSource != null)
-                    return data.decodedSource.Value.Count > 0;
+                    return data.decodedSource.Value.Count == 0;
 
                 using (var stream = Open(PdfStreamDataMode.Read, PdfStreamDataState.Decoded))
-                    return stream.ReadByte() >= 0;
+                    return stream.ReadByte() < 0;
             }
         }
 
@@ -466,6 +466,7 @@ namespace RalsaLin.Pdf.Objects
             protected PdfDataStream(PdfStream stream, Stream baseStream) : base(baseStream, false)
             {
                 this.stream = stream;
+                stream.isOpened = true;
             }
 
             /// <summary>
