@@ -184,7 +184,7 @@ namespace RalsaLin.Pdf.Rendering
                             PdfPathContent pathContent = (PdfPathContent)element;
                             groupContext.SetTransform(pathContent);
                             this.DrawPath(pathContent, drawingContext, out Geometry pathClipGeometry);
-                            // A single straight-edged subpath none of whose points lie on the
+                            // A single straight-edged subpath all of whose points lie on the
                             // group bounds is not clipped.
                             if (pathClipGeometry != null && WpfRenderer.ShouldClip(contentGroup.Bounds, pathContent.Subpaths))
                             {
