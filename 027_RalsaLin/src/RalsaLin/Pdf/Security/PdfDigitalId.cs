@@ -14,8 +14,8 @@ namespace RalsaLin.Pdf.Security
     internal class PdfDigitalId : IDigitalId
     {
         /// <summary>
-        /// Set again whenever a certificate is assigned, so IDigitalId consumers see the same
-        /// source as the certificate.
+        /// Set again whenever a certificate is assigned to a digital ID without its own private key,
+        /// so IDigitalId consumers see the same source as the certificate.
         /// </summary>
         [DebuggerBrowsable(DebuggerBrowsableState.Never)]
         private object source;                 // string, byte[], X509Certificate2, CspParameters or a certificate source
@@ -55,9 +55,10 @@ namespace RalsaLin.Pdf.Security
             if (value == null) throw new ArgumentNullException(nameof(value));
 
             certificate = value;
-            // The source is replaced with the certificate's own source, for example its raw bytes,
-            // so any file, container or password-based source is superseded.
-            source = value.Source;
+            // Without an own private key, the source is replaced with the certificate's own source,
+            // for example its raw bytes. A key-bearing source is kept so the private key can be reloaded.
+            if (!hasPrivateKey)
+                source = value.Source;
         }
 
         /// <summary>Initializes a new instance of the <see cref="PdfDigitalId"/> class from a certificate.</summary>
