@@ -374,14 +374,22 @@ namespace RalsaLin.Pdf.Security
 
 			private protected override int IndexOfItem(T item)
 			{
-				// Searches the cache, whose unread slots are null, so an item not yet read from
-				// the file is never found; equality is whatever T defines.
-				return items.IndexOf(item);
+				// Searches the cache, decoding any slot not yet read from the file before
+				// comparing; equality is whatever T defines.
+				EqualityComparer<T> comparer = EqualityComparer<T>.Default;
+				for (int i = 0; i < items.Count; i++)
+				{
+					if (comparer.Equals(GetItem(i), item))
+					{
+						return i;
+					}
+				}
+				return -1;
 			}
 
 			private protected override bool ContainsItem(T item)
 			{
-				return items.Contains(item);
+				return IndexOfItem(item) >= 0;
 			}
 
 			private protected override void VerifyItem(int index, T item, bool replace)
