@@ -353,7 +353,7 @@ namespace Torlavo.mDPE
                     FC = Valeur_a_Convertir_PCS * 273.15 * 288.15 / (PCI_Gaz_Naturel * 1013.25 * 0.994);
                     // (étape 2)
                     // PCS pour le GN (Gaz naturel)) = FC(GN) x PCI(GN)
-                    PCI = FC * Valeur_a_Convertir_PCS;
+                    PCI = FC * PCI_Gaz_Naturel;
                 }
                 else
                 {
@@ -825,9 +825,9 @@ namespace Torlavo.mDPE
 
 
         /// <summary>
-        /// The branches below fire only when the whole-day difference from the base date is exactly
-        /// 0, i.e. within a day before that date. At any other time only the default values come
-        /// back.
+        /// The 2012 branches below fire only when the whole-day difference from their base date is
+        /// exactly 0, i.e. within a day before that date. The 2013 branches fire from within a day
+        /// before 2 February 2013 onward.
         /// </summary>
         public static C_Calcul_Abonnement_Tarifs Calculer_Prix_energie_2015(string type_energie, string Tarif_Abonnement, string Puissance)
         {
@@ -891,9 +891,9 @@ namespace Torlavo.mDPE
                 TimeSpan dif2013 = basedate2013 - Today2013;
                 int _diff_j2013 = dif2013.Days;
 
-                // Same rule against 2 February 2013. The amounts here are per month, as the inline
+                // Compared with 2 February 2013. The amounts here are per month, as the inline
                 // notes say, unlike the annual amounts above.
-                if (_diff_j2013 == 0)
+                if (_diff_j2013 <= 0)
                 {
 
                     //changement d'abonnement pour point 3
@@ -986,7 +986,7 @@ namespace Torlavo.mDPE
                 TimeSpan dif2013 = basedate2013 - Today2013;
                 int _diff_j2013 = dif2013.Days;
 
-                if (_diff_j2013 == 0)
+                if (_diff_j2013 <= 0)
                 {
                     if (Tarif_Abonnement == "1")
                     {
