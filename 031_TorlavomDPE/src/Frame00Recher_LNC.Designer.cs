@@ -11,6 +11,17 @@ namespace Torlavo.mDPE
         [System.Diagnostics.DebuggerNonUserCode()]
         protected override void Dispose(bool disposing)
         {
+            try
+            {
+                if (disposing && components != null)
+                {
+                    components.Dispose();
+                }
+            }
+            finally
+            {
+                base.Dispose(disposing);
+            }
         }
 
         // REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
