@@ -19,6 +19,7 @@ namespace Torlavo.mDPE
         private System.Drawing.Color Couleur_valeur_a_100;
         private System.Drawing.Color Couleur_valeur_a_50;
         private bool _Is_Reloaded;
+        private bool _composantEnregistre;
 
         // -------------------------------------------------
         public Frame04Pont()
@@ -59,12 +60,14 @@ namespace Torlavo.mDPE
             {
                 Console.WriteLine(RessourcesMdpe.Chaine377 + Clef_code_Composant + RessourcesMdpe.Chaine378);
                 this.Close();
+                return;
             }
 
             if (c.Type_Elem != Configuration.Type_Pont)
             {
                 Console.WriteLine(RessourcesMdpe.Chaine377 + Clef_code_Composant + RessourcesMdpe.Chaine379);
                 this.Close();
+                return;
             }
 
             System.DateTime d1;
@@ -205,7 +208,8 @@ namespace Torlavo.mDPE
         internal void EnregisterComposant()
         {
             // Nothing is written if the user declines one of the completeness prompts.
-            if (verifier_composant_complet() == false)
+            _composantEnregistre = verifier_composant_complet();
+            if (_composantEnregistre == false)
             {
                 return;
             }
@@ -219,7 +223,7 @@ namespace Torlavo.mDPE
                 var withBlock = DTGVPonts_thermiques;
 
                 Champs_PSI = Conversions.ToString(withBlock.Rows[7].Cells[1].Value);
-                Psi = Conversions.ToDouble(Champs_PSI);
+                Psi = Information.IsNumeric(Champs_PSI) ? Conversions.ToDouble(Champs_PSI) : ResultMdpe.np;
             }
 
             {
@@ -268,14 +272,14 @@ namespace Torlavo.mDPE
             {
                 var withBlock = DTGVPonts_thermiques;
                 Champs_PSI = Conversions.ToString(withBlock.Rows[7].Cells[1].Value);
-                Psi = Conversions.ToDouble(Champs_PSI);
+                Psi = Information.IsNumeric(Champs_PSI) ? Conversions.ToDouble(Champs_PSI) : ResultMdpe.np;
 
                 // The same variable is reused here. After this line it holds the row 0 text, which
                 // becomes the linear value.
                 Champs_PSI = Conversions.ToString(DTGVPonts_thermiques.Rows[0].Cells[1].Value);
             }
 
-            Linéaire = Conversions.ToDouble(Champs_PSI);
+            Linéaire = Information.IsNumeric(Champs_PSI) ? Conversions.ToDouble(Champs_PSI) : ResultMdpe.np;
 
             // NaN is mapped to the np marker so the checks below test a single "no value"
             // sentinel.
@@ -448,9 +452,10 @@ namespace Torlavo.mDPE
         // --------------------------------------------------------
         private void Btnvalider_Click(object sender, System.EventArgs e)
         {
-            // Closes even when the completeness check refused the save.
+            // Closes only when the completeness check accepted the save.
             EnregisterComposant();
-            this.Close();
+            if (_composantEnregistre)
+                this.Close();
         }
 
         // -----------------------------------------------------------
