@@ -66,6 +66,17 @@ internal partial class Frame11Facture : global::System.Windows.Forms.Form
     [global::System.Diagnostics.DebuggerNonUserCode]
     protected override void Dispose(bool disposing)
     {
+        try
+        {
+            if (disposing && components != null)
+            {
+                components.Dispose();
+            }
+        }
+        finally
+        {
+            base.Dispose(disposing);
+        }
     }
 
     [global::System.Diagnostics.DebuggerStepThrough]
