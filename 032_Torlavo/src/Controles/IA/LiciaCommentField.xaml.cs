@@ -42,6 +42,9 @@ namespace Torlavo.Controles.IA
         // Inhibition explicite de la vérification orthographique.
         private bool _spellCheckProhibited;
 
+        // Inhibition posée par le bouton "Aide" (placeholder inséré), levée à la prochaine saisie.
+        private bool _inhibitionAide;
+
         // Disposition v3 : bandeau bas disponible + état replié / affiché.
         // Le bandeau bas est disponible seulement si la hauteur du composant atteint 100 px.
         private bool _barAvailable;
@@ -217,6 +220,7 @@ namespace Torlavo.Controles.IA
         private void Rtb_TextChanged(object sender, TextChangedEventArgs e)
         {
             if (_suppress) { return; }
+            if (_inhibitionAide) { _inhibitionAide = false; _spellCheckProhibited = false; }
 
             UpdateCueVisibility();
             if (!_formatting) { TextChanged?.Invoke(this, EventArgs.Empty); }
@@ -317,6 +321,7 @@ namespace Torlavo.Controles.IA
 #endif
 
             List<string> corrections = HunspellRunner.ReplaceWord(word);
+            if (corrections.Count == 0) { return; }
             if (corrections.Count > 0) {
                 foreach (var suggestion in corrections) {
                     string capture = suggestion;
@@ -332,8 +337,8 @@ namespace Torlavo.Controles.IA
             }
 
             e.Handled = true;
-            Rtb.ContextMenu = menu;
-            Rtb.ContextMenu.IsOpen = true;
+            menu.PlacementTarget = Rtb;
+            menu.IsOpen = true;
         }
 
         /// <summary>
@@ -485,6 +490,7 @@ namespace Torlavo.Controles.IA
         private async void AideButton_Click(object sender, RoutedEventArgs e)
         {
             if (HasCue && String.IsNullOrWhiteSpace(Text)) {
+                _inhibitionAide = !_spellCheckProhibited;
                 _spellCheckProhibited = true;            // Pour que le texte n'apparaisse pas en rouge à l'écran.
                 _hauteurBandeau = 0;                    // Pour la réduction du cadre destiné aux placeholders.
 
