@@ -234,7 +234,7 @@ internal class C_Missions_Nom_Missions_Starndards
 	internal static string? Ctrl_Period_Levage_Crt = (S_Etendu_Custom.W_Est_Compile_en_KPH == false) ? "Levage" : Resource_Misc.Controle_Periodique_de_Levage;
 	internal static string? Ctrl_Period_Levage_Init = Resource_Misc.Controle_Periodique_de_Levage;
 	internal static string? Handicape_Lng = (S_Etendu_Custom.W_Est_Compile_en_KPH == false) ? "Handicape" : Resource_Misc.DIAG_HAND_cl__occ_gr_1004_cl__occ;
-	internal static string? Handicape_Crt = (S_Etendu_Custom.W_Est_Compile_en_KPH == false) ? "Handicape" : Resource_Misc.Controle_Periodique_de_Levage;
+	internal static string? Handicape_Crt = (S_Etendu_Custom.W_Est_Compile_en_KPH == false) ? "Handicape" : Resource_Misc.DIAG_HAND_cl__occ_gr_1004_cl__occ;
 	internal static string? Handicape_Init = Resource_Misc.DIAG_HAND_cl__occ_gr_1004_cl__occ;
 	internal static string? Logement_Decent_Lng = (S_Etendu_Custom.W_Est_Compile_en_KPH == false) ? "DIP" : Resource_Misc.DIP_Diagnostic_Initial_Performance__slash__Decennale;
 	internal static string? Logement_Decent_Crt = (S_Etendu_Custom.W_Est_Compile_en_KPH == false) ? "DIP" : Resource_Misc.DIP_Diagnostic_Initial_Performance__slash__Decennale;
