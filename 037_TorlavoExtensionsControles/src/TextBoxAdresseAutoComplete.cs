@@ -54,7 +54,7 @@ namespace Torlavo.ExtensionsControles
             _timerAdresseAutocomplete.Tick += TimerAdresseAutocomplete_Tick;
 
             // The list is normally still null here because it is only built when suggestions are
-            // first shown, so this LostFocus subscription usually does not happen.
+            // first shown; it is subscribed then.
             if( _listBoxAdresseSuggestions != null )
             {
                 _listBoxAdresseSuggestions.LostFocus += hideSuggestionsOnLostFocus;
@@ -64,8 +64,8 @@ namespace Torlavo.ExtensionsControles
             _txt_Adresse.Resize += hideSuggestionsOnLostFocus;
             _txt_Adresse.LostFocus += hideSuggestionsOnLostFocus;
 
-            // Height captured here is what the form is restored to after a resize; a zero is
-            // stored if the text box is not yet on a form.
+            // Initial height; it is replaced by the height read just before the form grows, which
+            // is what the form is restored to.
             _originalFormHeight = _txt_Adresse.FindForm()?.Height ?? 0;
         }
 
@@ -247,6 +247,7 @@ namespace Torlavo.ExtensionsControles
 
                     _listBoxAdresseSuggestions.Click += SuggestionAdresse_Click;
                     _listBoxAdresseSuggestions.KeyDown += SuggestionAdresse_KeyDown;
+                    _listBoxAdresseSuggestions.LostFocus += hideSuggestionsOnLostFocus;
 
                     _txt_Adresse.Parent.Controls.Add( _listBoxAdresseSuggestions );
 
@@ -322,6 +323,8 @@ namespace Torlavo.ExtensionsControles
 
                 if( bottomOfListInScreen.Y > bottomOfFormInScreen.Y )
                 {
+                    if( ! _isResized )
+                        _originalFormHeight = parentForm.Height;
                     _isResized = true;
 
                     int bottomDifference = bottomOfListInScreen.Y - bottomOfFormInScreen.Y;
@@ -342,8 +345,7 @@ namespace Torlavo.ExtensionsControles
                 if( _labelBANSource != null )
                     _labelBANSource.Visible = false;
                 
-                // Restores the height read in Initialize, not the height just before growing, so a
-                // user resize made in between is lost.
+                // Restores the height read just before the form grew.
                 if( _isResized )
                 {
                     Form parentForm = _txt_Adresse.FindForm();
@@ -427,9 +429,9 @@ namespace Torlavo.ExtensionsControles
                 if( _cb_Ville != null )
                     _cb_Ville.Text = item.City.ToUpper();
 
-                // Storing Name prevents the next tick from searching again for the text just
-                // written when Name was used.
-                lastSearchedAdresse = item.Name;
+                // Storing the text just written prevents the next tick from searching again for
+                // it.
+                lastSearchedAdresse = _txt_Adresse.Text.Trim();
 
                 _isSelectingFromSuggestions = false;
 
