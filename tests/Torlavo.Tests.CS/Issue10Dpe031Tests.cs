@@ -90,6 +90,13 @@ namespace Torlavo.Tests.DPE031
         }
 
         [Fact]
+        public void The_prices_of_a_year_after_2011_are_the_tariffs_in_force_since_2013()
+        {
+            C_Calcul_Abonnement_Tarifs prix = C_Constantes_DPE.Calculer_Prix_energie("2015", "Gaz naturel", "1", "9");
+            Assert.Equal(new[] { 8.64, 0.06672 }, new[] { prix.Abonnement, prix.Energie });
+        }
+
+        [Fact]
         public void The_U_values_are_read_in_the_PT_Deperdition_table_by_band_and_year()
         {
             string baseCommun = Path.Combine(Path.GetTempPath(), "t031_" + Guid.NewGuid().ToString("N") + ".db");

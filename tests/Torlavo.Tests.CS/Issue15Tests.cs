@@ -316,6 +316,30 @@ namespace Torlavo.Tests.Issue15
         }
 
         [Fact]
+        public void AddressBoxDoesNotSearchAgainForTheAddressChosenFromItsList()
+        {
+            Process serveur = ServeurAdresses();
+            try
+            {
+                using (var fenetre = new Form())
+                {
+                    var adresse = new TextBox { Width = 300 };
+                    fenetre.Controls.Add(adresse);
+                    new TextBoxAdresseAutoComplete().Initialize(adresse, null, null, null);
+                    ListBox suggestions = Saisir(fenetre, adresse, "12 rue de la pa");
+                    typeof(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(suggestions, new object[] { new KeyEventArgs(Keys.Enter) });
+                    // The Enter key is released in the address box, which the choice has focused.
+                    typeof(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(adresse, new object[] { new KeyEventArgs(Keys.Enter) });
+                    for (DateTime limite = DateTime.Now.AddSeconds(2); DateTime.Now < limite; Thread.Sleep(20))
+                        Application.DoEvents();
+                    Assert.Equal("12 Rue de la Paix 75002 Paris", adresse.Text);
+                    Assert.False(suggestions.Visible);
+                }
+            }
+            finally { serveur.Kill(); }
+        }
+
+        [Fact]
         public void AddressBoxShowsAtMostTheSettingsCountOfResultsAndNoneWhenItIsZero()
         {
             Process serveur = ServeurAdresses();
