@@ -61,6 +61,8 @@ namespace RalsaLin.Office.Mime.Serialization  {
 						case WordCharsetType.Latin:
 							this.Charset = LatinEncoding;
 							break;
+						case WordCharsetType.Custom:
+							break;
 						default:
 							this.Charset = DefaultEncoding;
 							break;

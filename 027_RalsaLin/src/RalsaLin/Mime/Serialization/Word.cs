@@ -85,6 +85,10 @@ namespace RalsaLin.Mime.Serialization
                             this.Charset = Word.LatinEncoding;
                             break;
 
+                        case WordCharsetType.Custom:
+
+                            break;
+
                         default:
 
                             this.Charset = Word.DefaultEncoding;
