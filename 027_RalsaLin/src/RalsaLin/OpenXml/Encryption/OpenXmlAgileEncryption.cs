@@ -3,6 +3,7 @@ namespace RalsaLin.OpenXml.Encryption
     using System;
     using System.Globalization;
     using System.IO;
+    using System.Linq;
     using System.Security.Cryptography;
     using System.Text;
     using System.Xml;
@@ -153,7 +154,7 @@ namespace RalsaLin.OpenXml.Encryption
                 byte[] verifierHashInput = this.DecryptWithSymmetricKeyAlgorithm(key1, saltValue, encryptedVerifierHashInputData, out hashBufCorrectLength);
 
                 // Hash the decrypted verifier hash input value.
-                hashAlg.ComputeHash(verifierHashInput);
+                byte[] verifierHash = hashAlg.ComputeHash(verifierHashInput);
 
                 byte[] encryptedVerifierHashValueData = Convert.FromBase64String(encryptedVerifierHashValue);
 
@@ -163,7 +164,11 @@ namespace RalsaLin.OpenXml.Encryption
                     hashAlg, saltValue, Encoding.Unicode.GetBytes(password), encryptedVerifierHashValueBlockKey, keyBits >> 3);
 
                 // Decrypt the verifier hash value.
-                this.DecryptWithSymmetricKeyAlgorithm(key2, saltValue, encryptedVerifierHashValueData, out hashBufCorrectLength);
+                byte[] verifierHashValue = this.DecryptWithSymmetricKeyAlgorithm(key2, saltValue, encryptedVerifierHashValueData, out hashBufCorrectLength);
+                if (!verifierHash.SequenceEqual(verifierHashValue.Take(verifierHash.Length)))
+                {
+                    throw new InvalidOpenXmlEncryptionPasswordException();
+                }
                 
                 byte[] key3 = this.GenerateAgileEncryptionKey(
                     hashAlg, saltValue, Encoding.Unicode.GetBytes(password), encryptedKeyValueBlockKey, keyBits >> 3);
@@ -182,14 +187,15 @@ namespace RalsaLin.OpenXml.Encryption
                 byte[] hmacKey = this.DecryptWithSymmetricKeyAlgorithm(decryptedKeyValue, iv, saltDecrypt, out hashBufCorrectLength);
 
                 // Create HmackKey using HashKeyed used which is set from the DataIntegrity section.
+                byte[] computedHmac;
                 using (KeyedHashAlgorithm hmac = KeyedHashAlgorithm.Create("HMAC" + hashAlgo))
                 {
                     // Copy to the hmac key.
-                    System.Array.Copy(hmacKey, hmac.Key, hashSize);
+                    hmac.Key = CorrectHashSize(hmacKey, hashSize, 0);
 
                     // Update keyed has object for the encrypted datga.
                     // This is because HMAC is computed over encrypted data in MS offices structured opc files.
-                    hmac.ComputeHash(ePackage);
+                    computedHmac = hmac.ComputeHash(ePackage);
                 }
 
                 // Find actual data
@@ -201,7 +207,11 @@ namespace RalsaLin.OpenXml.Encryption
                 iv = CorrectHashSize(iv, keyDataBlockSize, 0);
 
                 // Decrypt the hmac from the encrypted data.
-                this.DecryptWithSymmetricKeyAlgorithm(decryptedKeyValue, iv, hmacValueDecrypt, out hashBufCorrectLength);
+                byte[] hmacValue = this.DecryptWithSymmetricKeyAlgorithm(decryptedKeyValue, iv, hmacValueDecrypt, out hashBufCorrectLength);
+                if (!computedHmac.SequenceEqual(hmacValue.Take(computedHmac.Length)))
+                {
+                    throw new OpenXmlEncryptException("Encrypted package data integrity check failed");
+                }
 
                 // Create the decrypted document.
                 byte[] dataValueDecrypt = new byte[ePackage.Length];
