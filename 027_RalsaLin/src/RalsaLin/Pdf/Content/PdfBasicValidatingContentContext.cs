@@ -61,7 +61,6 @@ namespace RalsaLin.Pdf.Content
         private PdfMatrix? lastTextMatrix = null;
         /// <summary>
         /// This is the outcome of the latest colour check or local validation.
-        /// PostponeOrReportOperation reads it.
         /// </summary>
         private PdfContentOperationAction currentAction;
 
@@ -2280,8 +2279,7 @@ namespace RalsaLin.Pdf.Content
         {
             if (allowColorOperators)
             {
-                // Every colour check also stores its result in currentAction, which the report
-                // helpers read.
+                // Every colour check also stores its result in currentAction.
                 return currentAction = PdfContentOperationAction.Execute;
             }
             else if (invalidOperationAction == PdfInvalidContentOperationAction.TryFix)
@@ -2296,7 +2294,7 @@ namespace RalsaLin.Pdf.Content
 
         private void PostponeOrReportOperation(PdfContentOperator @operator, params PdfBasicObject[] operands)
         {
-            if (currentAction == PdfContentOperationAction.Postpone)
+            if (postponeOperations)
             {
                 PostponeOperation(@operator, operands);
             }
