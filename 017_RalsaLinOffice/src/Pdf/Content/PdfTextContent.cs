@@ -154,7 +154,7 @@ namespace RalsaLin.Office.Pdf.Content {
 				var unit = size * 0.001;
 
 				if (font.IsVerticalWritingMode) {
-					var maxWidth = fontDescriptor.MaxWidth;
+					var maxWidth = fontDescriptor?.MaxWidth ?? 0;
 					var displacement = this.Displacement;
 					// A missing MaxWidth falls back to the font box width, then to 1000 units (one
 					// em).

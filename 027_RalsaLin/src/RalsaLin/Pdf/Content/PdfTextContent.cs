@@ -121,13 +121,12 @@ namespace RalsaLin.Pdf.Content
                 PdfBasicFont font = textFormat.Font;
                 PdfFontDescriptor descriptor = font.FontDescriptor;
                 // Fonts without a descriptor fall back to a Type 3 font's own box; for other fonts
-                // both may be null, and the vertical branch then reads MaxWidth from a null
-                // descriptor.
+                // both may be null, and the fallback values below are then used.
                 PdfRectangle fontBBox = descriptor != null ? descriptor.FontBBox : (font as PdfType3Font)?.FontBBox;
                 double factor = size * 0.001;
                 if (font.IsVerticalWritingMode)
                 {
-                    double maxWidth = descriptor.MaxWidth;
+                    double maxWidth = descriptor?.MaxWidth ?? 0;
                     double displacement = this.Displacement;
                     if (maxWidth == 0)
                     {
