@@ -141,16 +141,17 @@ namespace RalsaLin.Office.Pdf.IO
 
         /// <summary>
         /// Follows the Extends chain to its end and returns the object number of the last stream,
-        /// so every stream in one chain reports the same collection id. A cycle in Extends would
-        /// never end this loop.
+        /// so every stream in one chain reports the same collection id. A cycle in Extends ends
+        /// the walk at the first repeated stream.
         /// </summary>
         public int CollectionId
         {
             get
             {
                 var dictionary = this.dictionary;
+                var visited = new HashSet<PdfDictionary> { dictionary };
                 var nextDictionary = ((PdfStream)dictionary[ExtendsEntryInfo])?.Dictionary;
-                while (nextDictionary != null)
+                while (nextDictionary != null && visited.Add(nextDictionary))
                 {
                     dictionary = nextDictionary;
                     nextDictionary = ((PdfStream)dictionary[ExtendsEntryInfo])?.Dictionary;

@@ -138,14 +138,16 @@ namespace RalsaLin.Pdf.IO
 
         /// <summary>
         /// Follows the Extends chain to its end and returns the object number of the last stream,
-        /// so every stream in one chain reports the same id. A cycle in Extends would loop forever.
+        /// so every stream in one chain reports the same id. A cycle in Extends ends the walk at the
+        /// first repeated stream.
         /// </summary>
         public int CollectionId
         {
             get
             {
                 var collection = this.dictionary;
-                while (collection[ExtendsEntryInfo] is PdfStream stm)
+                var visited = new HashSet<PdfDictionary>();
+                while (visited.Add(collection) && collection[ExtendsEntryInfo] is PdfStream stm)
                 {
                     collection = stm.Dictionary;
                 }
