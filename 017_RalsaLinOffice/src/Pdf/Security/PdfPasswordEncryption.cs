@@ -404,7 +404,7 @@ namespace RalsaLin.Office.Pdf.Security
             O = PdfString.Create(
                 PdfStringForm.Literal,
                 PdfEncryptionAlgorithms.Algorithm9(
-                    permissionsPassword,
+                    PermissionsPassword,
                     fileEncryptionKey,
                     userStr,
                     aes,

@@ -584,7 +584,7 @@ namespace RalsaLin.Pdf.Security
                 fileEncryptionKey, aes, sha256, sha384, sha512, rng, out userEncryptedKey));
             byte[] ownerEncryptedKey;
             this.O = PdfString.Create(PdfStringForm.Literal,
-                PdfEncryptionAlgorithms.Algorithm9(this.permissionsPassword, fileEncryptionKey, userKey, aes, sha256,
+                PdfEncryptionAlgorithms.Algorithm9(this.PermissionsPassword, fileEncryptionKey, userKey, aes, sha256,
                     sha384, sha512, rng, out ownerEncryptedKey));
             this.U = userKey;
             this.OE = PdfString.Create(PdfStringForm.Literal, ownerEncryptedKey);
