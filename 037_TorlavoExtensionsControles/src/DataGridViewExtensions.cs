@@ -37,6 +37,10 @@ namespace Torlavo.ExtensionsControles
 
             foreach( DataGridViewRow row in dtgv.Rows )
             {
+                // The new-row placeholder cannot be hidden and stays visible.
+                if( row.IsNewRow )
+                    continue;
+
                 if( string.IsNullOrEmpty( filter ) )
                 {
                     row.Visible = true;
