@@ -44,8 +44,7 @@ namespace RalsaLin.DrawingML {
 		public double R {
 			get {
 				if( double.IsNaN( r ) ) {
-					ColorHelper.HslToScRgb( h, s, l, out r, out g, out b );
-					red = green = blue = -1;
+					RgbFromHsl();
 				}
 				return r;
 			}
@@ -54,8 +53,7 @@ namespace RalsaLin.DrawingML {
 				// values leave caches intact.
 				if( value != r ) {
 					if( double.IsNaN( r ) && !double.IsNaN( h ) ) {
-						ColorHelper.HslToScRgb( h, s, l, out r, out g, out b );
-						red = green = blue = -1;
+						RgbFromHsl();
 					}
 					h = s = l = double.NaN;
 					red = -1;
@@ -67,16 +65,14 @@ namespace RalsaLin.DrawingML {
 		public double G {
 			get {
 				if( double.IsNaN( g ) ) {
-					ColorHelper.HslToScRgb( h, s, l, out r, out g, out b );
-					red = green = blue = -1;
+					RgbFromHsl();
 				}
 				return g;
 			}
 			set {
 				if( value != g ) {
 					if( double.IsNaN( g ) && !double.IsNaN( h ) ) {
-						ColorHelper.HslToScRgb( h, s, l, out r, out g, out b );
-						red = green = blue = -1;
+						RgbFromHsl();
 					}
 					h = s = l = double.NaN;
 					green = -1;
@@ -88,22 +84,28 @@ namespace RalsaLin.DrawingML {
 		public double B {
 			get {
 				if( double.IsNaN( b ) ) {
-					ColorHelper.HslToScRgb( h, s, l, out r, out g, out b );
-					red = green = blue = -1;
+					RgbFromHsl();
 				}
 				return b;
 			}
 			set {
 				if( value != b ) {
 					if( double.IsNaN( b ) && !double.IsNaN( h ) ) {
-						ColorHelper.HslToScRgb( h, s, l, out r, out g, out b );
-						red = green = blue = -1;
+						RgbFromHsl();
 					}
 					h = s = l = double.NaN;
 					blue = -1;
 					b = value;
 				}
 			}
+		}
+
+		/// <summary>
+		/// Recomputes all three RGB channels from HSL and drops their byte caches.
+		/// </summary>
+		private void RgbFromHsl() {
+			ColorHelper.HslToScRgb( h, s, l, out r, out g, out b );
+			red = green = blue = -1;
 		}
 
 		public double H {

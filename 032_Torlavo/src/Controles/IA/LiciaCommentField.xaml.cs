@@ -322,18 +322,16 @@ namespace Torlavo.Controles.IA
 
             List<string> corrections = HunspellRunner.ReplaceWord(word);
             if (corrections.Count == 0) { return; }
-            if (corrections.Count > 0) {
-                foreach (var suggestion in corrections) {
-                    string capture = suggestion;
-                    MenuItem item = new MenuItem();
-                    item.Header = capture;
-                    item.FontWeight = FontWeights.Bold;
-                    item.Click += delegate (object a, RoutedEventArgs b) {
-                        wordRange.Text = capture;
-                        RunSpellCheck();
-                    };
-                    menu.Items.Add(item);
-                }
+            foreach (var suggestion in corrections) {
+                string capture = suggestion;
+                MenuItem item = new MenuItem();
+                item.Header = capture;
+                item.FontWeight = FontWeights.Bold;
+                item.Click += delegate (object a, RoutedEventArgs b) {
+                    wordRange.Text = capture;
+                    RunSpellCheck();
+                };
+                menu.Items.Add(item);
             }
 
             e.Handled = true;

@@ -121,7 +121,7 @@ namespace RalsaLin.Pdf.Forms
         {
             get
             {
-                return GetFieldObjectFullName();
+                return GetFieldObjectFullName(this);
             }
             set
             {
@@ -534,13 +534,13 @@ namespace RalsaLin.Pdf.Forms
             }
         }
 
-        private string GetFieldObjectFullName()
+        internal static string GetFieldObjectFullName(IPdfFieldObject fieldObject)
         {
             StringBuilder name = new StringBuilder();
 
             // Joins the partial names from the root down with dots; unnamed levels are skipped.
             // For example root "a", unnamed group, leaf "b" gives "a.b".
-            for (IPdfFieldObject field = this; field != null; field = field.ParentCollection?.ParentField)
+            for (IPdfFieldObject field = fieldObject; field != null; field = field.ParentCollection?.ParentField)
             {
                 if (!string.IsNullOrEmpty(field.PartialName))
                 {

@@ -195,16 +195,9 @@ namespace RalsaLin.Pdf.Forms
 			PdfDictionary dictionary = obj as PdfDictionary;
 			if (dictionary != null)
 			{
-				// A group already wrapped has no field to ask: its partial names are joined from the root
-				// down, unnamed levels skipped, as PdfField.Name does.
+				// A group already wrapped has no field to ask: its full name is joined as PdfField.Name does.
 				if (dictionary.AttachedObject is PdfFieldGroup group)
-				{
-					string name = null;
-					for (IPdfFieldObject fieldObject = group; fieldObject != null; fieldObject = fieldObject.ParentCollection?.ParentField)
-						if (!string.IsNullOrEmpty(fieldObject.PartialName))
-							name = name == null ? fieldObject.PartialName : fieldObject.PartialName + "." + name;
-					return name ?? string.Empty;
-				}
+					return PdfField.GetFieldObjectFullName(group);
 				return (dictionary.AttachedObject != null ? (PdfField)dictionary.AttachedObject : PdfField.CreateField(dictionary)).Name;
 			}
 			PdfString pdfString = obj as PdfString;
