@@ -8,8 +8,8 @@ namespace Torlavo.Fonction_Communes
   public class C_Bases_de_Donnees
   {
     /// <summary>
-    /// Every name field is static, so it is shared by the whole process; the names are those of
-    /// 033's copy (bare file names, without a folder).
+    /// Every name field is static, so it is shared by the whole process; the names are bare file
+    /// names, without a folder.
     /// </summary>
     public static string Nom_Base_Amiante = "Base_DB_Amiante.accdb";
     public static string Nom_Base_DPE_2013 = "Base_DB_DPE_2013.accdb";

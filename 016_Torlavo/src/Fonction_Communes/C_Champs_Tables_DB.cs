@@ -3,8 +3,7 @@ namespace Torlavo.Fonction_Communes
   using System.Windows.Forms;
 
   /// <summary>
-  /// Static column type names (the labels of 033's copy); not readonly, so any code can reassign
-  /// them.
+  /// Static column type names; not readonly, so any code can reassign them.
   /// </summary>
   public class C_Champs_Tables_DB_Types
   {

@@ -1,4 +1,4 @@
-// The key of this computer and its AES form, as Frm_GestionMDP shows them; declared nowhere in the parts.
+// The key of this computer and its AES form, as Frm_GestionMDP shows them.
 // The key is three groups of five digits (the form's "00000-00000-00000") drawn from the machine's name;
 // the encryption is C_Crypto's AES-256, in base 64.
 using System.Security.Cryptography;

@@ -2,7 +2,7 @@ using System;
 
 namespace Torlavo.Fonction_Communes
 {
-    /// <summary>Small calculations of the forms (declared nowhere in the sources).</summary>
+    /// <summary>Small calculations of the forms.</summary>
     public static class C_Code_Calcul
     {
         /// <summary>

@@ -1,4 +1,4 @@
-// The file helpers, folder names and news channels that Mdl_Actualite names; declared nowhere in the parts.
+// The file helpers, folder names and news channels that Mdl_Actualite names.
 // C_Fichier reads and writes a text file (UTF-8); C_Lettre_24200.actualite is the news' folder;
 // CRepertoire names the channels of the news kept by the program.
 using System.IO;

@@ -105,7 +105,7 @@ namespace Torlavo.Fonction_Communes
             exclus_telechargement = _C_Fichier_to_download.exclus_telechargement;
         }
 
-        /// <summary>The file name of a local path (ChargerFichier is declared nowhere else in this form).</summary>
+        /// <summary>The file name of a local path.</summary>
         private static void ChargerFichier(string chemin, ref string nom) { nom = System.IO.Path.GetFileName(chemin); }
 
         /// <summary>

@@ -1,9 +1,8 @@
 namespace Torlavo.Fonction_Communes
 {
     /// <summary>
-    /// Declared nowhere in the parts; written from its caller (C_Composants_Formulaire_Libre_DATA, the
-    /// headers of a free form's tabs): a name is shown without its surrounding blanks, and a name never
-    /// set as an empty text.
+    /// The names that C_Composants_Formulaire_Libre_DATA shows (the headers of a free form's tabs): a
+    /// name is shown without its surrounding blanks, and a name never set as an empty text.
     /// </summary>
     public static class C_Filtre
     {

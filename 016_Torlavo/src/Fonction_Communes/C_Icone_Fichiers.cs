@@ -5,8 +5,8 @@ using System.IO;
 namespace Torlavo.Fonction_Communes
 {
     /// <summary>
-    /// The icon of a file's kind, for the lists of files (012's restoration window asks for it; declared
-    /// nowhere in the sources): the icon that the system associates with the file, at the size asked.
+    /// The icon of a file's kind, for the lists of files (012's restoration window asks for it): the
+    /// icon that the system associates with the file, at the size asked.
     /// </summary>
     public static class C_Icone_Fichiers
     {

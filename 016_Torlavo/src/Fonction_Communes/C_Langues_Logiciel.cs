@@ -47,7 +47,7 @@ namespace Torlavo.Fonction_Communes
 
         /// <summary>
         /// The texts of 003's input box of many choices (Input_Long_texte_Choix_multiples), as it asks them:
-        /// MyLangue.Create[set, language]. No translation ships with the sources: every language has the
+        /// MyLangue.Create[set, language]. There is no translation: every language has the
         /// program's own texts, those of the menu that the box dispatches on.
         /// </summary>
         public class MyLangue

@@ -1,5 +1,5 @@
 // The translation of a window's texts, which 003's copies of the windows ask of the language
-// (_Langue.Traduire(Me, "Frm_Changer_Langue")) and 016.b's Mdl_Traduction hands on to; declared nowhere in the parts.
+// (_Langue.Traduire(Me, "Frm_Changer_Langue")) and 016.b's Mdl_Traduction hands on to.
 // The texts are those of the table Traductions_Formulaires.txt (embedded in 016): one line a text,
 // "Window.Control|French|English|Spanish" (the window's own title under "Window"), in the order of C_Langue_Logiciel.
 // The window and each control of it (a grid's columns too) that the table names for that window take the text of the

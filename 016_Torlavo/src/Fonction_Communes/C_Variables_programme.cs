@@ -903,12 +903,12 @@ namespace Torlavo.Fonction_Communes
         }
         private List<string> _Procedures_sous_surveillance_Noms;
 
-        /// <summary>
-        /// Permet de gérer la procédure sous surveillance
-        /// </summary>
         /// <summary>The developers' debug mode (news of the development server): off.</summary>
         public bool DEBUG_GALVENIX { get; set; }
 
+        /// <summary>
+        /// Permet de gérer la procédure sous surveillance
+        /// </summary>
         public bool Procedures_sous_surveillance_activee
         {
             // ---- Gets ----`

@@ -1,5 +1,5 @@
 // The launcher of the external modules, which the list of additional missions (Frm_Modif_Missions_Suppl_Liste)
-// calls and no part declares, written from its calls: a module is named by the path of its program (the
+// calls: a module is named by the path of its program (the
 // "not found" message shows it as {Chemin}), its current configuration is the program's ".config" file
 // beside it, and it is run with the configuration (and the dossier, establishment and user) as arguments.
 using System;

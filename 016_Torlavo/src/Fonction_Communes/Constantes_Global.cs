@@ -3,7 +3,7 @@ using System.Drawing;
 namespace Torlavo.Fonction_Communes
 {
     /// <summary>
-    /// Constants shared by the settings (declared nowhere in the sources): the default colours of
+    /// Constants shared by the settings: the default colours of
     /// the asbestos results, green for absence, red for presence, orange for a material that may
     /// hold some.
     /// </summary>

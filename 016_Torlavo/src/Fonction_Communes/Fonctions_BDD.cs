@@ -5,7 +5,7 @@ using Torlavo.Fonction_Communes;
 namespace ConstDeclarations
 {
     /// <summary>
-    /// The bases the reference lists read (declared nowhere in the sources). OU gives the
+    /// The bases the reference lists read. OU gives the
     /// connection to the common SQLite base, Commun.db in the program's folder (or the file set
     /// in Chemin_Base_Commun); its tables and views are in Fonction_Communes/BDD/Commun_SQLite.sql.
     /// </summary>

@@ -9,8 +9,8 @@ using Newtonsoft.Json;
 namespace Torlavo.Fonctions_Modules
 {
     /// <summary>
-    /// The module that the electricity and CREP reference lists read their rows through
-    /// (declared nowhere in the sources): the reference server is a MySQL base.
+    /// The module that the electricity and CREP reference lists read their rows through: the
+    /// reference server is a MySQL base.
     /// </summary>
     public static class BDD
     {
@@ -91,9 +91,8 @@ namespace Torlavo.Fonctions_Modules
 namespace Torlavo.imports
 {
     /// <summary>
-    /// The loader of the reference lists read whole from the reference server (declared nowhere
-    /// in the sources): each row becomes an object whose properties take the columns of the
-    /// same name.
+    /// The loader of the reference lists read whole from the reference server: each row becomes
+    /// an object whose properties take the columns of the same name.
     /// </summary>
     public static class Fonctions
     {

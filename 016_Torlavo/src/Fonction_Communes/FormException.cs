@@ -1,5 +1,5 @@
-// The error window that ClassException.ShowDialogInternal_tr is handed; declared nowhere in the parts,
-// and no member of it is used: a plain form.
+// The error window that ClassException.ShowDialogInternal_tr is handed; no member of it is used: a
+// plain form.
 using System.Windows.Forms;
 
 namespace Torlavo.Fonction_Communes

@@ -3,7 +3,7 @@ using System.Windows.Forms;
 namespace Torlavo.Fonction_Communes
 {
     /// <summary>
-    /// The debug window that C_Debug opens (declared nowhere in the sources): it lists the errors
+    /// The debug window that C_Debug opens: it lists the errors
     /// that Message_erreur recorded, newest last.
     /// </summary>
     internal class Frm_Debug : Form

@@ -1,4 +1,4 @@
-// The reader of the costing service's login file (Mdl_ChiffrageBatiprix); declared nowhere in the parts.
+// The reader of the costing service's login file (Mdl_ChiffrageBatiprix).
 // Lire gives the value of a "name=value" line of the file, or "" when the file or the name is missing.
 using System.IO;
 using System.Linq;

@@ -1,4 +1,4 @@
-// Constants that ClassException names and no part declares: the character put between the parts of a
+// Constants that ClassException names: the character put between the parts of a
 // file name built from the date (the screenshot's name).
 namespace Torlavo.Fonction_Communes
 {

@@ -7,7 +7,7 @@ namespace Torlavo.Fonction_Communes
 {
     /// <summary>
     /// Le système du poste tel qu'une demande de support le décrit : version, mémoire, processeur et
-    /// droits d'administrateur (declared nowhere; written from its caller, 013's FrmDemandeModification).
+    /// droits d'administrateur (asked by 013's FrmDemandeModification).
     /// </summary>
     [StandardModule]
     public sealed class Mdl_Operation_Systeme

@@ -1,5 +1,5 @@
-// The XML helper that C_Detail_Chiffrage_Batiprix calls (Drawing.Funcs.XmlParser); declared nowhere in
-// the parts. ReplacingBadXMlChar escapes the characters that XML text cannot hold as they are.
+// The XML helper that C_Detail_Chiffrage_Batiprix calls (Drawing.Funcs.XmlParser).
+// ReplacingBadXMlChar escapes the characters that XML text cannot hold as they are.
 namespace Torlavo.Drawing.Funcs
 {
     public static class XmlParser

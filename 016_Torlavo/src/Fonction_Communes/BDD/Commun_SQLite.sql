@@ -1,4 +1,4 @@
--- The common SQLite base (Commun.db) in its plainest form: the tables and views that the
+-- The common SQLite base (Commun.db): the tables and views that the
 -- reference lists read (Liste_General_Lieux, Liste_General_Particules_noms).
 CREATE TABLE IF NOT EXISTS GEN_LIEUX (CodeLieux TEXT PRIMARY KEY, NomLieux TEXT);
 CREATE VIEW IF NOT EXISTS v_GEN_LIEUX AS SELECT CodeLieux, NomLieux FROM GEN_LIEUX;
