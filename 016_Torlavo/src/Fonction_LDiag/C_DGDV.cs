@@ -1,5 +1,5 @@
-// The grid helper that Frm_Changer_Langue.Ajouter_une_ligne hands on to; declared nowhere in the parts.
-// It fills a row as 003's copy of the form does: the check, the text, the value.
+// The grid helper that Frm_Changer_Langue.Ajouter_une_ligne hands on to.
+// It fills a row: the check, the text, the value.
 using System.Windows.Forms;
 
 namespace Torlavo.Controles

@@ -2,7 +2,7 @@ using System.Drawing;
 
 namespace Torlavo.Fonction_LDiag
 {
-    /// <summary>The finishing colours of the input forms (declared nowhere in the sources).</summary>
+    /// <summary>The finishing colours of the input forms.</summary>
     internal static class C_Finalisation_Ldiag
     {
         /// <summary>The background of a field whose entry is accepted.</summary>

@@ -1,5 +1,5 @@
-// Written here: the link to the tablet that 003's US keyboard (Frm_Clavier_US) opens through C_OCR, declared
-// nowhere in the parts. A TCP connection to the tablet's address and port, tried for at most half a second.
+// The link to the tablet that 003's US keyboard (Frm_Clavier_US) opens through C_OCR: a TCP connection
+// to the tablet's address and port, tried for at most half a second.
 using System.Net.Sockets;
 
 namespace Torlavo.Fonction_LDiag

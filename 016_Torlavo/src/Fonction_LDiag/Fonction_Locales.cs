@@ -1,4 +1,4 @@
-// The program's own folders, as the logs window (Frm_Logs_logiciel) names them; declared nowhere in the parts.
+// The program's own folders, as the logs window (Frm_Logs_logiciel) names them.
 // PossibleDirIFI: the program's folder, its name, and "IFI" when the program runs from an IFI edition's
 // folder (its name holds "IFI"), else "". The logs then sit in "<program>\Logs_[IFI]<version>".
 using System.IO;

@@ -29,9 +29,9 @@ namespace Torlavo.Fonction_LDiag
         [global::System.Diagnostics.DebuggerStepThrough()]
         private void InitializeComponent()
         {
-            // The plainest form of the window (its designer is empty in the sources): the languages' and the
-            // countries' grids (a check, the name, and the enum's value in a hidden third column, as
-            // Ajouter_une_ligne fills them), the three flags (their pictures are not in the sources) and the button.
+            // The window's controls: the languages' and the countries' grids (a check, the name, and the
+            // enum's value in a hidden third column, as Ajouter_une_ligne fills them), the three flags
+            // (without pictures) and the button.
             DTGV_Langue = new DataGridView();
             DTGV_Langue_Chk = new DataGridViewCheckBoxColumn();
             DTGV_Langue_Valeur = new DataGridViewTextBoxColumn();
@@ -137,7 +137,7 @@ namespace Torlavo.Fonction_LDiag
 
         public void Traduction(Torlavo.Fonction_Communes.C_Langues_Logiciel.C_Langue_Logiciel _Langue)
         {
-            // Traduction du logiciel (003's copy)
+            // Traduction du logiciel
             _Langue.Traduire(this, "Frm_Changer_Langue");
         }
 

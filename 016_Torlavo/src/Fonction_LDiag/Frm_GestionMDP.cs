@@ -60,7 +60,7 @@ namespace Torlavo.Fonction_LDiag
 
         public void Traduction(Torlavo.Fonction_Communes.C_Langues_Logiciel.C_Langue_Logiciel _Langue)
         {
-            // Traduction du logiciel (003's copy)
+            // Traduction du logiciel
             _Langue.Traduire(this, "Frm_GestionMDP");
         }
 

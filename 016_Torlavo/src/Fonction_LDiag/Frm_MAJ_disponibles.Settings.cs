@@ -1,4 +1,4 @@
-// The other half of Frm_MAJ_disponibles, declared nowhere in the parts: the settings text file of the
+// The other half of Frm_MAJ_disponibles: the settings text file of the
 // updates (LIC_SETTINGS.Fichier, "name=value" lines, beside 003's settings in <ApplicationData>/TORLAVO/Parametres)
 // and the releases it lists, one line "Release=name|install address|program address|notes" each.
 // Globals.GB___DOSSIER_13_Server: the update channel of the support (the "Stable" releases), off by default.

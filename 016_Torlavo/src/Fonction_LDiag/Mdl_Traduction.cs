@@ -10,7 +10,7 @@ namespace Torlavo.Fonction_LDiag
     /// StandardModule gives this sealed class the Visual Basic module form, in which all members
     /// are static and callers can use them without naming the class. Each form entry point gives
     /// the form the texts of the program's language (C_Traduction_Formulaires.Traduire, keyed by
-    /// the form's class name); the forms that no part holds are taken as plain forms.
+    /// the form's class name); the forms whose class this project lacks are taken as plain forms.
     /// </summary>
     [StandardModule]
     public sealed class Mdl_Traduction

@@ -1,5 +1,5 @@
 // What the keyboards (Frm_Clavier_ES) ask of the program: its language and the calculation of what was
-// typed; declared nowhere in the parts. Calcul_Math works out an arithmetic expression (+ - * / and
+// typed. Calcul_Math works out an arithmetic expression (+ - * / and
 // brackets, a comma taken as the decimal point).
 using System.Data;
 using System.Globalization;
