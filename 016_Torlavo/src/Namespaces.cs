@@ -1,5 +1,5 @@
 // Namespaces that files of this project import (`using`) and from which they use no type: most are
-// declared nowhere in the suite; Torlavo.Controles and Torlavo.ExportExcelCalc are declared only in
+// declared nowhere else in the suite; Torlavo.Controles and Torlavo.ExportExcelCalc are declared only in
 // projects built above this one (013/032, 003/015) and hold nothing these files use. Declared empty here
 // so that the directives resolve; an empty namespace adds nothing to the built assembly.
 namespace CrypIni { }
@@ -158,7 +158,7 @@ namespace WindowsApp2 { }
 namespace XML_Ralbenex.Commun_XML_Ralbenex.Actions { }
 namespace XML_Tchookit { }
 
-// Classes that files import with `using static` and that are declared nowhere in the suite; nothing of
+// Classes that files import with `using static` and that are declared nowhere else in the suite; nothing of
 // them is used. Declared empty (internal) so that the directives resolve.
 internal static class C_Fonctions_Autres { }
 internal static class C_General_Console { }

@@ -1,5 +1,5 @@
 // The database-cache helpers that the built-in lists (test cases, means used) call before they build
-// their entries: declared nowhere in the suite, written from those callers.
+// their entries.
 using System;
 
 namespace Torlavo.OutilsADP.Common.BDD.Controlleur

@@ -1,5 +1,5 @@
 // A row of the French towns' climate table (pour_general_cp in the common SQLite base), as
-// Liste_General_CP_FR reads it, and the resource texts it asks for (declared nowhere in the suite).
+// Liste_General_CP_FR reads it, and the resource texts it asks for.
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -7,7 +7,7 @@ using System.Data.SQLite;
 
 namespace Torlavo.OutilsADP.Common
 {
-    /// <summary>The program's resource texts: none ships, so a text is "".</summary>
+    /// <summary>The program's resource texts: there are none, so a text is "".</summary>
     public static class Ressources
     {
         public static string Get(string clef) => "";

@@ -1,5 +1,5 @@
 // The pictures of the pollution and classified-site maps that C_ERNT_Fn shows (Torlavo.Properties.Resources);
-// the pictures are not in the sources: each is a blank 16x16 placeholder.
+// each picture is a blank 16x16 placeholder.
 using System.Drawing;
 
 namespace Torlavo.Properties
