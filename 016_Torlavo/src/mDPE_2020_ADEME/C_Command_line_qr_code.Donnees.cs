@@ -1,4 +1,4 @@
-// What the QR-code command (C_Command_line_qr_code) calls and no part declares, written from it:
+// What the QR-code command (C_Command_line_qr_code) calls:
 // - C_Virtualisation's ADEME call (the QR code of a DPE number, through Ctrltransmission.RecupererDpeQrCode, the copy
 //   that does it, with the current account),
 //   the reading of the field dossiers of an answer (a JSON array of records) and the DPE zones known by number

@@ -1,6 +1,6 @@
-// The web-service side of the ADEME transmission (token, headers, address, HTTPS calls, JSON reading),
-// missing from the sources: written from what CtrlTransmission.cs and Class_Envoie_ADEME.cs call, in
-// the namespaces that CtrlTransmission.cs imports. The observatory's address is a setting: the
+// The web-service side of the ADEME transmission (token, headers, address, HTTPS calls, JSON reading)
+// that CtrlTransmission.cs and Class_Envoie_ADEME.cs call, in the namespaces that CtrlTransmission.cs
+// imports. The observatory's address is a setting: the
 // variable ADEME_API_URL (e.g. http://127.0.0.1:8790/ for stubs/AdemeObservatoire) replaces the default.
 using System;
 using System.Collections.Generic;

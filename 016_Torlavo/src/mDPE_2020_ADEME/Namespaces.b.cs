@@ -128,7 +128,7 @@ namespace Torlavo.XmlPlugins { }
 namespace Torlavo.code.calcul { }
 namespace TorlavoDPE.Helpers { }
 // Classes named only by a `using static` line of a 016.b file (Liste, Mdl_000_Virtualiser_Champs_Module,
-// Mdl_Conversion_Champs_Operateurs, M_Internet), declared nowhere, from which nothing is used.
+// Mdl_Conversion_Champs_Operateurs, M_Internet), declared nowhere else, from which nothing is used.
 namespace Formulaire_Torlavo_Ademe { internal static class F_General { } }
 namespace Rapport { internal static class Mdl_001_Editeur_Hub { } }
 namespace Torlavo.Virtualisation { internal static class Dossier { } }
