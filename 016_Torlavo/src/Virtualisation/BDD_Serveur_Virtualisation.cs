@@ -1,5 +1,5 @@
-// The shared query object of the Virtualisation lists (declared nowhere in the suite, written from its
-// callers: Personnalisation_par_*, Classe_Benchmark2, Croquis): the SQL text is set in Code_MySql.Sql,
+// The shared query object of the Virtualisation lists (used by Personnalisation_par_*, Classe_Benchmark2,
+// Croquis): the SQL text is set in Code_MySql.Sql,
 // then run on one of the connections of label_Licience_Ok_0_0_1 (TableBDD reads, Query writes) or read
 // cell by cell through Serveur_Database. Every connection reaches the MySQL reference server of
 // Torlavo.Fonctions_Modules.BDD (TORLAVO_MYSQL, else MariaDB on this machine).

@@ -7,7 +7,7 @@ using Serilog;
 namespace Torlavo.Virtualisation
 {
     /// <summary>
-    /// Declared nowhere in the parts; written from its caller, C_Donnees_Dossier: the dossier's identity
+    /// Used by C_Donnees_Dossier: the dossier's identity
     /// file, RECUP_INFO_ORIGINE\Ident_Dossier.txt in its folder, lines of fields separated by '|', each
     /// field at the place where C_Donnees_Dossier.ChargerDossierNo_FROM_XML reads it (line 21 the
     /// dossier, 0 the property, 17 the owner, 24 and 25 the joint contacts), in UTF-16 as that caller

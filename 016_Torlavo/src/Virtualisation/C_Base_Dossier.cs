@@ -11,9 +11,9 @@ using Newtonsoft.Json.Serialization;
 namespace Torlavo.Virtualisation
 {
     /// <summary>
-    /// The base of a dossier, written for the loads and saves of its parts (Mdl_000_Virtualiser_Dossier_Client,
+    /// The base of a dossier, used by the loads and saves of its parts (Mdl_000_Virtualiser_Dossier_Client,
     /// C__Dossier's lines, C_Sauvegarde_Base_Centrale), which all name it by folder and base
-    /// (chemin_base_de_donnee, base_de_donnee). The bases were Access files; Access has no provider here,
+    /// (chemin_base_de_donnee, base_de_donnee). The names are those of Access files; Access has no provider here,
     /// so the base is the SQLite file of that name, with ".db" in place of ".accdb" or ".mdb". Each part of
     /// the dossier (a property of the dossier object: a record or a list of records) is a table of its
     /// name, one row a record, in order, the record in JSON (as the DPE details already keep theirs).

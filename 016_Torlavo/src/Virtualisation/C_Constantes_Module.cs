@@ -1,8 +1,7 @@
 namespace Torlavo.Virtualisation
 {
     /// <summary>
-    /// Code of each inspection module (three characters for most), as C_Modules_Code_3Chr copies them;
-    /// the values are those of the VB copy of C_Modules_Code_3Chr (part 003).
+    /// Code of each inspection module (three characters for most), as C_Modules_Code_3Chr copies them.
     /// </summary>
     public static class C_Constantes_Module
     {

@@ -2,10 +2,9 @@ using System;
 using System.Collections.Generic;
 using Torlavo.Fonction_Communes;
 
-// The DPE 2020 calculation engine (its shared state C_DPE2020_Inter and RootCalcul, its lists and the
-// library Torlavo.BiblioDPE2020) is declared nowhere in the parts. Written here from the one caller,
-// C_DPE2020_Ecs_Details: only the values it reads, held as the engine's state (zero until a calculation
-// sets them), and the two small rules it calls.
+// What C_DPE2020_Ecs_Details reads of the DPE 2020 calculation engine (its shared state C_DPE2020_Inter
+// and RootCalcul, its lists and the library Torlavo.BiblioDPE2020): only the values it reads, held as the
+// engine's state (zero until a calculation sets them), and the two small rules it calls.
 namespace Torlavo.Virtualisation
 {
     /// <summary>Errors of the hot-water details, recorded as the other errors (Mdl_Debug).</summary>

@@ -4,7 +4,7 @@ using Newtonsoft.Json.Linq;
 namespace Torlavo.Virtualisation
 {
     /// <summary>
-    /// Written from the callers in C_DPE2020_Chauffage_details and C_DPE2020_Ecs_Details, which keep each
+    /// Used by C_DPE2020_Chauffage_details and C_DPE2020_Ecs_Details, which keep each
     /// generator and emitter both as an object and as its stored text (JSON): Json_Save gives the text
     /// of the object, Json_Load fills the object from a text (an empty text leaves it as it is).
     /// Set_… writes an object over a stored text, keeping the entries the object does not hold;

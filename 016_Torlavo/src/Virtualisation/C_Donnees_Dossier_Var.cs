@@ -7,8 +7,8 @@ using System.Xml.Linq;
 namespace Torlavo.Virtualisation
 {
     /// <summary>
-    /// Declared nowhere in the parts; written from C_Donnees_Dossier (016), which derives from it, and
-    /// from the callers of its admin data (C__Dossier, 007's printing): the record card of a dossier
+    /// The base class of C_Donnees_Dossier (016), whose admin data C__Dossier and 007's printing read:
+    /// the record card of a dossier
     /// (Fiche_Bien, the dossier itself unless another card is given), in the order its central base
     /// fills it, and the forms it is read and written in: the fields joined by '|' in that order
     /// (Champs_classe_Admin), and the file DONNEES_ADMINISTRATIVES.XML, one element a field.

@@ -8,8 +8,8 @@ using System.Windows.Forms;
 namespace Torlavo.Virtualisation
 {
     /// <summary>
-    /// Company and operator data holder. The operators listed, and their initials, are those of
-    /// 003's copy of the class (its one example operator).
+    /// Company and operator data holder. The operators listed are one example operator, with its
+    /// initials.
     /// </summary>
     public class C_Donnees_Entreprises
     {
@@ -162,7 +162,7 @@ namespace Torlavo.Virtualisation
         }
 
         /// <summary>
-        /// A new list on each call (003's copy of this class gives its one example operator), so
+        /// A new list on each call (its one example operator), so
         /// changes made by one caller reach no other.
         /// </summary>
         public static List<C_Donnees_Entreprises> Lister_les_operateurs()
@@ -189,7 +189,7 @@ namespace Torlavo.Virtualisation
         }
 
         /// <summary>
-        /// The initials of the operator of that name (003's copy): the last match with initials wins;
+        /// The initials of the operator of that name: the last match with initials wins;
         /// none gives "UNK".
         /// </summary>
         public static String Retourner_Initiales_ListeOperateurs(String _Nom_Opérateur)

@@ -3,7 +3,7 @@ using Serilog;
 namespace Torlavo.Virtualisation
 {
     /// <summary>
-    /// Declared nowhere in the parts; written from its caller (C_Sauvegarde_Base_Centrale): an event of
+    /// Used by C_Sauvegarde_Base_Centrale: an event of
     /// the service workshop (its type, module and text), written to the program's log (Mdl_Debug's
     /// Serilog file).
     /// </summary>

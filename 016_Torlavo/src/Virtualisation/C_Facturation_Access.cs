@@ -7,8 +7,7 @@ using Torlavo.Fonction_Communes;
 namespace Torlavo.Virtualisation
 {
     /// <summary>
-    /// Declared nowhere in the parts; written from its callers (C__Dossier, C_Sauvegarde_Base_Centrale):
-    /// the program-wide settings of the invoice base.
+    /// The program-wide settings of the invoice base (read by C__Dossier and C_Sauvegarde_Base_Centrale).
     /// </summary>
     public static class C__Global_Var
     {
@@ -23,8 +22,8 @@ namespace Torlavo.Virtualisation
 namespace Torlavo.Facturation
 {
     /// <summary>
-    /// Declared nowhere in the parts; written from its caller, C__Dossier (the invoice and payment lines
-    /// of a dossier): an Access base, opened through OLE DB. Access has no provider under Mono: there
+    /// An Access base, opened through OLE DB (C__Dossier reads the invoice and payment lines of a
+    /// dossier through it). Access has no provider under Mono: there
     /// opening a base throws PlatformNotSupportedException.
     /// </summary>
     public class Database

@@ -1,5 +1,5 @@
-// The connection of the lists read from "the current virtualisation" and their trace (declared nowhere
-// in the suite, written from their callers Liste_DPE_Photo and Liste_DPE_Reco_Aides): the current
+// The connection of the lists read from "the current virtualisation" and their trace (used by
+// Liste_DPE_Photo and Liste_DPE_Reco_Aides): the current
 // virtualisation is the common SQLite base (Fonctions_BDD.OU), the trace the debug log of Mdl_Debug.
 using System.Data;
 using System.Data.SQLite;

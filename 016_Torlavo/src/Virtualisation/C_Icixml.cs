@@ -1,7 +1,7 @@
-// What the translated windows of Virtualisation read (declared nowhere in the suite, written from their
-// callers Frm_Edition_Meteo and Frame_Avertissement_Fil_Rouge): the program's description table, the
+// What the translated windows of Virtualisation read (Frm_Edition_Meteo and Frame_Avertissement_Fil_Rouge):
+// the program's description table, the
 // texts of a window's controls in a language, the markers of a choice inside a text and the fixed
-// texts by language. No translation table ships: a control keeps its designer text.
+// texts by language. There is no translation table: a control keeps its designer text.
 using System.Data;
 using System.Data.SQLite;
 using Torlavo.Fonction_Communes;
@@ -28,7 +28,7 @@ namespace Torlavo.Virtualisation
 
     public static class C_Langue_Textes
     {
-        /// <summary>The texts of the dossier-number and base-migration windows (the same in every language: no translation table ships).</summary>
+        /// <summary>The texts of the dossier-number and base-migration windows (the same in every language: there is no translation table).</summary>
         extension(C_Langues_Logiciel.C_Langue_Logiciel langue)
         {
             public string btnchanger_num => "Générer un numéro";
@@ -60,7 +60,7 @@ namespace Torlavo.Virtualisation
 
     public static class Traduction_Langue
     {
-        /// <summary>A fixed French text in the language named: the text itself, no translation table ships.</summary>
+        /// <summary>A fixed French text in the language named: the text itself, there is no translation table.</summary>
         public static string Retourner_Texte(string texte, object langue) => texte;
     }
 

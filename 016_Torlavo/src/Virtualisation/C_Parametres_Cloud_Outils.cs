@@ -1,5 +1,5 @@
-// What C_Parametres_Cloud reads besides its own fields (declared nowhere in the suite, written from its
-// callers): the translated labels, the local settings file, its log and the XML of the cloud settings.
+// What C_Parametres_Cloud reads besides its own fields: the translated labels, the local settings file,
+// its log and the XML of the cloud settings.
 using System;
 using System.IO;
 using System.Xml;
@@ -9,7 +9,7 @@ namespace Torlavo.Virtualisation
 {
     internal static class Variables
     {
-        /// <summary>The program's texts; no translation table ships, so a text is its key.</summary>
+        /// <summary>The program's texts; there is no translation table, so a text is its key.</summary>
         internal static readonly C_Traduction_Chaines traduction = new C_Traduction_Chaines();
 
         /// <summary>The local folder of the program's settings: its data folder.</summary>

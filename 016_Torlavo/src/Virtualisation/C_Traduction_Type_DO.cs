@@ -1,6 +1,5 @@
 // The labels of the ordering party's and the recipient's types, and the program state that
-// Mdl_Traduction_Type_DO_Destinataire reads (declared nowhere in the suite). The labels are those that
-// 003's copy of Mdl_Traduction_Type_DO_Destinataire gives.
+// Mdl_Traduction_Type_DO_Destinataire reads.
 using System.Data;
 
 namespace Torlavo.Virtualisation

@@ -4,8 +4,8 @@ using System.Linq;
 namespace Torlavo.Virtualisation
 {
     /// <summary>
-    /// Declared nowhere in the parts; written from its caller (C_Z_Amiante_EmpoussStatique_Prelevement.
-    /// Trier_Prelevement, "dans l'ordre des identifiants"): the samples of one zone in the order of their
+    /// Used by C_Z_Amiante_EmpoussStatique_Prelevement.Trier_Prelevement ("dans l'ordre des
+    /// identifiants"): the samples of one zone in the order of their
     /// numbers, read as numbers ("2" before "10"); a number that is not one comes last, in text order.
     /// </summary>
     public static class C_Z_Amiante_AirDomicileBati_ESATES_RecapitulatifProlevement

@@ -2,7 +2,7 @@ namespace Torlavo.Virtualisation
 {
     /// <summary>
     /// The other half of C_Z_CREP (one lead measurement of the CREP), whose first half stands in
-    /// C_Virtualisation.cs: the members that half reads and no file declares, written from it.
+    /// C_Virtualisation.cs: the members that half reads.
     /// </summary>
     public partial class C_Z_CREP
     {

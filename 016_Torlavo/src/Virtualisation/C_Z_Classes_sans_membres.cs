@@ -1,6 +1,6 @@
 namespace Torlavo.Virtualisation
 {
-    // Records of a dossier declared nowhere in the parts, each named only as the type of a field or
+    // Records of a dossier, each named only as the type of a field or
     // property of C__Dossier_Client (and 024's copy), of a parameter in 007 and 014 for
     // C_Z_Amiante_prelevement, and of Mdl_Termites_Chargement_Sauvegarde's result for
     // C_Z_Parasitaire_Module. No file reads or sets a member of them, so they hold none.

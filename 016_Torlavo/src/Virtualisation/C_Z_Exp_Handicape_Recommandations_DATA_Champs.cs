@@ -1,7 +1,7 @@
 namespace Torlavo.Virtualisation
 {
     /// <summary>
-    /// Written for C_Z_Exp_Handicape_Recommandations.Conversion_class, which reads the stored form of a
+    /// For C_Z_Exp_Handicape_Recommandations.Conversion_class, which reads the stored form of a
     /// finding by field name: the stored form built here (C_Z_Exp_Handicape_Recommandations_DATA) keeps the
     /// key and id by name and the other fields as Data_0, Data_1... in the order the finding declares them
     /// (Critere first). Each stored text is its own value (Valeur).

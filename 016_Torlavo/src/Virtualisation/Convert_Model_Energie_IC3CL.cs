@@ -3,12 +3,12 @@ using System;
 namespace Torlavo.Virtualisation
 {
     /// <summary>
-    /// Declared nowhere in the parts; written from its caller, C_Z_DPE_2020_Zones_homogenes.Calcul_Becs_*:
-    /// the hot-water need of a dwelling (kWh a year) by the 3CL method: 56 litres a day for each
-    /// adult-equivalent, heated from the month's cold-water temperature Tefs to the temperature given,
-    /// over the month's days nj (1.163 Wh per litre and degree). The adult-equivalents come from the
-    /// surface, for a house or for a flat. The consumption cef serves the rest of the model (its
-    /// primary energy), which is not in the parts: the need does not depend on it.
+    /// Used by C_Z_DPE_2020_Zones_homogenes.Calcul_Becs_*: the hot-water need of a dwelling (kWh a
+    /// year) by the 3CL method: 56 litres a day for each adult-equivalent, heated from the month's
+    /// cold-water temperature Tefs to the temperature given, over the month's days nj (1.163 Wh per
+    /// litre and degree). The adult-equivalents come from the
+    /// surface, for a house or for a flat. The consumption cef is not used: the need does not depend
+    /// on it.
     /// </summary>
     public static class Convert_Model_Energie_IC3CL
     {

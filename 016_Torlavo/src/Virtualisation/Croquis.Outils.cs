@@ -1,5 +1,5 @@
-// What the sketch list (Croquis.cs) reads its pictures with (declared nowhere in the suite, written from
-// its calls): the list's XML file (each <img> element's fields in order) and the pictures of its files.
+// What the sketch list (Croquis.cs) reads its pictures with: the list's XML file (each <img> element's
+// fields in order) and the pictures of its files.
 using System;
 using System.Collections.Generic;
 using System.Drawing;

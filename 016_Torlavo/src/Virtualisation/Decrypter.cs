@@ -1,9 +1,8 @@
 namespace Torlavo.CommonTorlavo
 {
     /// <summary>
-    /// Declared nowhere in the parts; written from its caller (C_Z_ERNT_ERPS_TYPES, whose file imports
-    /// this namespace). The labels it is given are already plain text: it hands each back as it is and
-    /// decodes nothing.
+    /// Used by C_Z_ERNT_ERPS_TYPES, whose file imports this namespace. The labels it is given are
+    /// already plain text: it hands each back as it is and decodes nothing.
     /// </summary>
     public static class Décrypter
     {

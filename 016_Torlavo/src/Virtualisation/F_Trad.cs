@@ -6,8 +6,8 @@ namespace Torlavo.Virtualisation
     public static class F_Trad
     {
         /// <summary>
-        /// Gives the text in the software's language. The texts are written in French and no
-        /// translation table ships with the code, so the French text is given back.
+        /// Gives the text in the software's language. The texts are written in French and there is
+        /// no translation table, so the French text is given back.
         /// sEcrireTraduction asks that a text without translation be recorded; with no table
         /// there is nowhere to record it.
         /// </summary>

@@ -10,9 +10,8 @@ using Torlavo.Fonctions_Modules;
 namespace Torlavo.Virtualisation
 {
     /// <summary>
-    /// Declared nowhere in the parts; written from its caller, C_Donnees_Dossier.ChargerDossierNo_FROM_BDD:
-    /// the ADO.NET steps of a read of the central base, SQLite (a file) or MySQL (the reference server of
-    /// Torlavo.Fonctions_Modules.BDD).
+    /// Used by C_Donnees_Dossier.ChargerDossierNo_FROM_BDD: the ADO.NET steps of a read of the central
+    /// base, SQLite (a file) or MySQL (the reference server of Torlavo.Fonctions_Modules.BDD).
     /// </summary>
     public static class Fn_BDD_H
     {

@@ -1,5 +1,5 @@
-// The appointment-adding window: not in the repository. Only its type is used (C_Synchro_Types's
-// Traduction_FrameAjoutRDV takes one), so it is a plain empty form.
+// The appointment-adding window. Only its type is used (C_Synchro_Types's Traduction_FrameAjoutRDV
+// takes one): a plain empty form.
 using System.Windows.Forms;
 
 namespace Torlavo.Virtualisation

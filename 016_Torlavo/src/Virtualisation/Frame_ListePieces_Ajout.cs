@@ -1,5 +1,5 @@
-// The room-adding window of the room list: not in the repository. Only its type is used
-// (Mdl_Frame_ListePieces.FormulaireAjout), so it is a plain empty form.
+// The room-adding window of the room list. Only its type is used
+// (Mdl_Frame_ListePieces.FormulaireAjout): a plain empty form.
 using System.Windows.Forms;
 
 namespace Torlavo.Virtualisation

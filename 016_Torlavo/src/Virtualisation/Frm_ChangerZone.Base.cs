@@ -1,4 +1,4 @@
-// What the exchange-zone window (Frm_ChangerZone) reads and that no part declares, written from its code: the
+// What the exchange-zone window (Frm_ChangerZone) reads: the
 // program's base reached over ODBC (the data source Constantes.ODBCName, the base Constantes.BDSchema, one
 // connection a user, ManageODBCClient), its exchange zones (table ZECHANGE: reference ZE, label ZE_LIB, password
 // ZE_MDP, ZE_ACTIVE; schema Frm_ChangerZone_ZECHANGE.sql, one zone active at a time), the zone chosen

@@ -28,8 +28,8 @@ namespace Torlavo.Virtualisation
         [global::System.Diagnostics.DebuggerStepThrough()]
         private void InitializeComponent()
         {
-            // The plainest form of the window (empty in the sources): the server's address, port, user,
-            // password and base, the SSL mode, and the two buttons.
+            // The window's controls: the server's address, port, user, password and base, the SSL mode,
+            // and the two buttons.
             Label1 = new global::System.Windows.Forms.Label { Name = "Label1", Text = "Serveur", Location = new global::System.Drawing.Point(12, 15), AutoSize = true };
             Label2 = new global::System.Windows.Forms.Label { Name = "Label2", Text = "Port", Location = new global::System.Drawing.Point(12, 45), AutoSize = true };
             Label3 = new global::System.Windows.Forms.Label { Name = "Label3", Text = "Identifiant", Location = new global::System.Drawing.Point(12, 75), AutoSize = true };

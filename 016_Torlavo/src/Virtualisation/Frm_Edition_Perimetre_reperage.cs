@@ -281,8 +281,8 @@ internal partial class Frm_Edition_Perimetre_reperage : Form
 	[DebuggerStepThrough]
 	private void InitializeComponent()
 	{
-		// The plainest form of the window (empty in the sources): the wall list and the four state lists with their
-		// labels, the check, the quick save and load buttons and Valider.
+		// The window's controls: the wall list and the four state lists with their labels, the check, the
+		// quick save and load buttons and Valider.
 		Cmb_Reperage = new ComboBox { Name = "Cmb_Reperage", DropDownStyle = ComboBoxStyle.DropDownList, Location = new Point(170, 12), Width = 300 };
 		ComboBox30 = new ComboBox { Name = "ComboBox30", DropDownStyle = ComboBoxStyle.DropDownList, Location = new Point(170, 42), Width = 300 };
 		ComboBox31 = new ComboBox { Name = "ComboBox31", DropDownStyle = ComboBoxStyle.DropDownList, Location = new Point(170, 72), Width = 300 };

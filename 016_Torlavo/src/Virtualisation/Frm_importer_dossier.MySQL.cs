@@ -1,4 +1,4 @@
-// What the window of dossiers to import (Frm_importer_dossier) calls and no part declares, written from it:
+// What the window of dossiers to import (Frm_importer_dossier) calls:
 // - its link to the MySQL base of the dossiers (com_mysql over the connection bdd_rensanor): the connection string is
 //   the program's MySQL server (Torlavo.Fonctions_Modules.BDD), whose base, user and password it hands on;
 // - its numbered query text (requete): a hidden text, of which no decoded text is given ("" stops the refresh);

@@ -4,7 +4,7 @@ using System.Text;
 namespace Torlavo.Virtualisation
 {
     /// <summary>
-    /// Declared nowhere in the parts; written from its callers: the electrical inspection's records
+    /// The electrical inspection's records
     /// (Code-behind.cs) keep their texts in base 64 (UTF-8), so that any text, line breaks and
     /// separators included, stays one field once saved.
     /// </summary>

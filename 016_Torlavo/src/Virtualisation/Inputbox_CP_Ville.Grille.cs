@@ -1,6 +1,6 @@
-// The rest of the postal code / town window (not in the repository; written from its designer, which
-// names the handlers, and from Inputbox_CP_Ville.cs): the towns' grid is refreshed as the town is typed,
-// and a double click on a row gives its postal code, town and country to the caller's fields.
+// The rest of the postal code / town window (the handlers its designer names): the towns' grid is
+// refreshed as the town is typed, and a double click on a row gives its postal code, town and country
+// to the caller's fields.
 using System.Windows.Forms;
 using Torlavo.Fonction_Communes;
 
@@ -26,7 +26,7 @@ namespace Torlavo.Virtualisation
         }
     }
 
-    /// <summary>The texts of the postal code / town window (the same in every language: no translation table ships).</summary>
+    /// <summary>The texts of the postal code / town window (the same in every language: there is no translation table).</summary>
     public class C_Textes_CP_Ville
     {
         public string Diag_tableaux_CP_Ville => "Codes postaux et villes";

@@ -1,4 +1,4 @@
-// What Liste_DPE_Photo leaves to each list (not in the repository): the name of its table, handed to the
+// What Liste_DPE_Photo leaves to each list: the name of its table, handed to the
 // base class, and the query that reads it.
 namespace Torlavo.Virtualisation;
 

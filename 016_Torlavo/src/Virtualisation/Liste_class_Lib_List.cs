@@ -8,10 +8,9 @@ using Torlavo.Fonction_Communes;
 
 namespace Torlavo.Virtualisation
 {
-    // The loading halves of the Liste_* classes of the Liste_class_C_*.cs files (declared nowhere in
-    // the sources): each list is the table of its own Access base, Table_<name>.mdb in the program's
-    // data folder. Access has no provider under Mono: there the load fails, and the list's Creer_*
-    // reports it as its code says.
+    // The loading halves of the Liste_* classes of the Liste_class_C_*.cs files: each list is the table
+    // of its own Access base, Table_<name>.mdb in the program's data folder. Access has no provider under
+    // Mono: there the load fails, and the list's Creer_* reports it as its code says.
 
     /// <summary>Reads the table of an Access base of the program's folder into a list of objects.</summary>
     internal static class Lib_List_Access

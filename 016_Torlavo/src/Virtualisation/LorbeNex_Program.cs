@@ -4,7 +4,7 @@ using Torlavo.Virtualisation;
 namespace LorbeNex
 {
     /// <summary>
-    /// The program's shared lists that Liste.cs's Creer_* methods fill and hand on (declared nowhere).
+    /// The program's shared lists that Liste.cs's Creer_* methods fill and hand on.
     /// </summary>
     public static class Program
     {
@@ -21,7 +21,7 @@ namespace Torlavo.Virtualisation
 {
     /// <summary>
     /// The numbered texts of the language table that Liste.cs reads (the names of the countries'
-    /// postal-code bases), declared nowhere; no file ships the table, so each text is empty.
+    /// postal-code bases); there is no table file, so each text is empty.
     /// </summary>
     internal static class _langue_vue
     {

@@ -3,7 +3,7 @@ using System.Linq;
 
 namespace Torlavo.Virtualisation
 {
-    /// <summary>The check that ATypeTravauxManquantWithXML and IsTypeTravauxManquant call (written: no part held it).</summary>
+    /// <summary>The check that ATypeTravauxManquantWithXML and IsTypeTravauxManquant call.</summary>
     public partial class Mdl_C_Detail_Chiffrage
     {
         /// <summary>

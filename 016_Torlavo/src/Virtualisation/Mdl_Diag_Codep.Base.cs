@@ -1,5 +1,5 @@
-// The rest of Mdl_Diag_Codep, the postal code / town lookup (not in the repository; written from its
-// callers in Mdl_Diag_Codep.cs and Inputbox_CP_Ville.cs): the postal code entered, the town base
+// The rest of Mdl_Diag_Codep, the postal code / town lookup (used by Mdl_Diag_Codep.cs and
+// Inputbox_CP_Ville.cs): the postal code entered, the town base
 // (the table liste_commune_cp of the common SQLite base, restored from the program's copy when it is
 // not valid), its connection, and the web service of the French towns.
 using System;

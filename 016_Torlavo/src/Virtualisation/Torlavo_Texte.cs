@@ -1,9 +1,8 @@
 namespace Torlavo.Virtualisation
 {
     /// <summary>
-    /// Declared nowhere in the parts; written from its caller (C_Z_Carrez_Resume): the texts of the
-    /// screens, looked up by control and variable name. No file of texts ships with the parts, so
-    /// every lookup gives an empty text.
+    /// The texts of the screens (C_Z_Carrez_Resume), looked up by control and variable name. There is
+    /// no file of texts, so every lookup gives an empty text.
     /// </summary>
     public static class Torlavo_Texte
     {

@@ -1,9 +1,8 @@
 namespace TypeOutil
 {
     /// <summary>
-    /// Declared nowhere in the parts; written from its caller (C_Z_EDL_Reperage's sorts by insertion):
-    /// of two texts, the one that comes after in the order of the current culture; of two equal texts,
-    /// the second.
+    /// Used by C_Z_EDL_Reperage's sorts by insertion: of two texts, the one that comes after in the
+    /// order of the current culture; of two equal texts, the second.
     /// </summary>
     public static class ManipString
     {

@@ -3,8 +3,8 @@ using System.Xml.Linq;
 namespace Torlavo.Virtualisation
 {
     /// <summary>
-    /// The DPE 2020 texts named by a key (written from the costing and aid lists, no part declared them).
-    /// No text table ships with the sources: a key stands for its text, and a caption given as
+    /// The DPE 2020 texts named by a key (read by the costing and aid lists).
+    /// There is no text table: a key stands for its text, and a caption given as
     /// "key$default text" gives its default text.
     /// </summary>
     public static class Variables_DPE2020
@@ -22,7 +22,7 @@ namespace Torlavo.Virtualisation
     }
 
     /// <summary>
-    /// The costing's recommendations of works (RecoERE): its XML's schema (written from its readers,
+    /// The costing's recommendations of works (RecoERE): its XML's schema (read by
     /// Mdl_C_Detail_Chiffrage and Mdl_C_Detail_Aides). Its namespace is the costing's own
     /// (C_DPE2020_Detail_Chiffrage.Get_List_composant), the schema's name and version joined.
     /// </summary>

@@ -1,9 +1,9 @@
 namespace y_v2
 {
     /// <summary>
-    /// Declared nowhere in the parts; written from its callers (C_Z_Conclusions_ModuleFilRouge, C_Z_CREP),
-    /// which open and close each guarded block with it and handle the error in their own catch. It keeps
-    /// how many guarded blocks are open on this thread.
+    /// Used by C_Z_Conclusions_ModuleFilRouge and C_Z_CREP, which open and close each guarded block
+    /// with it and handle the error in their own catch. It keeps how many guarded blocks are open on
+    /// this thread.
     /// </summary>
     public static class Int_Gestion
     {

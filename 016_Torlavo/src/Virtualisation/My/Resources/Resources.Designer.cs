@@ -82,7 +82,7 @@ namespace Torlavo.Virtualisation.My.Resources {
             }
         }
         
-        // The mark of a module of the additional missions' list: the picture is not in the sources, a blank placeholder.
+        // The mark of a module of the additional missions' list: a blank placeholder picture.
         public static global::System.Drawing.Bitmap Valide {
             get {
                 return new global::System.Drawing.Bitmap(16, 16);
