@@ -9,8 +9,12 @@ using Xunit;
 
 namespace Torlavo.Tests.Part016
 {
-    /// <summary>016's mends of issue 35 (Fonction_Communes, Fonction_LDiag, Virtualisation), through the program's own code.</summary>
-    public class Issue35cMendsTests
+    /// <summary>
+    /// 016's Fonction_Communes, Fonction_LDiag and Virtualisation, through the program's own code: the sorts of
+    /// mail-merge fields and of models, the calculation result of the hot water details, the keyboard's delete
+    /// key, and a choice box with a timeout.
+    /// </summary>
+    public class Part016SortingHotWaterKeyboardInputBoxTests
     {
         [Fact]
         public void Sorting_the_mail_merge_fields_puts_the_custom_ones_first_and_ends()

@@ -9,8 +9,8 @@ using static Torlavo.Fonction_Communes.Mdl_Operations_Fichiers;
 
 namespace Torlavo.Tests.Part016
 {
-    /// <summary>016's common functions, as the programs and the other parts call them (issue 5).</summary>
-    public class Issue05FonctionsCommunesTests
+    /// <summary>016's common functions, as the programs and the other parts call them.</summary>
+    public class Part016FonctionsCommunesTests
     {
         static string Dossier()
         {

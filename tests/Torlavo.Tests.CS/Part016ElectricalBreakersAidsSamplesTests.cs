@@ -8,11 +8,11 @@ using Xunit;
 namespace Torlavo.Tests.Part016
 {
     /// <summary>
-    /// Issue 35, 016's Virtualisation lists and records: the electrical criteria keep the names of
+    /// 016's Virtualisation lists and records: the electrical criteria keep the names of
     /// their rows, the breakers sort by their numbers, a proposal's aids and the steps of its costing
     /// are read and labelled, and the samples of a zone are numbered in their order.
     /// </summary>
-    public class Issue35dMendsTests
+    public class Part016ElectricalBreakersAidsSamplesTests
     {
         static List<string> Lire_MySQL(string requete)
         {

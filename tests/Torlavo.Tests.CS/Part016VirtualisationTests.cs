@@ -13,9 +13,9 @@ namespace Torlavo.Tests.Part016
 {
     /// <summary>
     /// 016's reference lists give their entries from the common SQLite base and from the MySQL
-    /// reference server (MariaDB, started by .ci/run; TORLAVO_MYSQL names another one) (issue 4).
+    /// reference server (MariaDB, started by .ci/run; TORLAVO_MYSQL names another one).
     /// </summary>
-    public class Issue04VirtualisationTests
+    public class Part016VirtualisationTests
     {
         static void Sql_MySQL(string requete)
         {

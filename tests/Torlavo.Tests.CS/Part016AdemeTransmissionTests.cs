@@ -7,18 +7,18 @@ using System.Xml.Serialization;
 using Torlavo.mDPE_2020_ADEME;
 using Xunit;
 
-namespace Torlavo.Tests.Issue06
+namespace Torlavo.Tests.Part016
 {
     /// <summary>
     /// 016's mDPE_2020_ADEME: the DPE 2021 XML and its transmission (Ctrltransmission), against the
     /// observatory stand-in stubs/AdemeObservatoire/server.py started on a free port for each test.
     /// </summary>
-    public class Issue06AdemeTests : IDisposable
+    public class Part016AdemeTransmissionTests : IDisposable
     {
         private readonly Process serveur;
         private readonly string fichier = Path.Combine(Path.GetTempPath(), "dpe_" + Guid.NewGuid().ToString("N") + ".xml");
 
-        public Issue06AdemeTests()
+        public Part016AdemeTransmissionTests()
         {
             string depot = AppDomain.CurrentDomain.BaseDirectory;
             while (!File.Exists(Path.Combine(depot, "Torlavo.sln")))
