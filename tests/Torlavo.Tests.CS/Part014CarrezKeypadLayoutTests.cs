@@ -5,8 +5,8 @@ using Xunit;
 
 namespace Torlavo.Tests.Part014
 {
-    // Issue 25: the Carrez keypad shows each of its controls in its window, apart from the others, where it can be clicked.
-    public class Issue25cLayoutTests
+    // The Carrez keypad shows each of its controls in its window, apart from the others, where it can be clicked.
+    public class Part014CarrezKeypadLayoutTests
     {
         [Fact]
         public void The_Carrez_keypad_shows_each_control_in_its_own_place()

@@ -7,8 +7,8 @@ using Xunit;
 
 namespace Torlavo.Tests.Part032
 {
-    /// <summary>Windows whose controls must be seen and reached where they stand (issue 25).</summary>
-    public class Issue25LayoutTests
+    /// <summary>Windows whose controls must be seen and reached where they stand.</summary>
+    public class Part032DiscountBoxLayoutTests
     {
         static Point Milieu(Control c) => new Point(c.Left + c.Width / 2, c.Top + c.Height / 2);
 

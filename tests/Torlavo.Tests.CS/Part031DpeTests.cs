@@ -12,7 +12,7 @@ using Xunit;
 
 namespace Torlavo.Tests.DPE031
 {
-    public class Issue10Dpe031Tests
+    public class Part031DpeTests
     {
         // One heating installation of use code `code`, assembled by C_Calcul_DPE_DLL_Gouv from the
         // building's components.

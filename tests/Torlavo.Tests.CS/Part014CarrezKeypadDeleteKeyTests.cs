@@ -7,8 +7,8 @@ using Xunit;
 
 namespace Torlavo.Tests.Part014
 {
-    // Issue 29: the Carrez keypad's Delete key erases the last character of the length typed.
-    public class Issue29CarrezTests
+    // The Carrez keypad's Delete key erases the last character of the length typed.
+    public class Part014CarrezKeypadDeleteKeyTests
     {
         [Fact]
         public void Delete_on_the_keypad_erases_the_last_character()

@@ -3,18 +3,18 @@ using System.Globalization;
 using Xunit;
 using ZalmeRix;
 
-namespace Torlavo.Tests.Issue35
+namespace Torlavo.Tests.Part009
 {
     /// <summary>
-    /// Issue 35, mends of parts 001, 007, 009 and 013: the wait control of TORLAVO Synchro (009) reads the
-    /// progress of a transfer from the status text it is given.
+    /// The wait control of TORLAVO Synchro (part 009) reads the progress of a transfer from the status text it
+    /// is given.
     /// </summary>
-    public class Issue35aMendsTests : IDisposable
+    public class Part009SynchroWaitControlTests : IDisposable
     {
         readonly Frm_TORLAVO_Synchro fenetre;
         readonly Ctrl_Wait_frm attente;
 
-        public Issue35aMendsTests()
+        public Part009SynchroWaitControlTests()
         {
             fenetre = TORLAVO_Synchro.Formulaire = new Frm_TORLAVO_Synchro(new string[0]);
             attente = new Ctrl_Wait_frm { Fenetre_Frm_Gestion_Clients = fenetre };

@@ -15,7 +15,7 @@ namespace Torlavo.Tests.Part032
     /// <summary>
     /// Part 032, PelneLix: the mission order of a dossier (Torlavo.Odm), its operators and its invoicing.
     /// </summary>
-    public class Issue13PelneLixTests
+    public class Part032PelneLixTests
     {
         /// <summary>Acts once on the first open form of type T that fits, from a timer, while a modal dialog runs.</summary>
         static void Pendant<T>(Action<T> agir, Func<T, bool> choisir = null) where T : Form

@@ -17,13 +17,13 @@ namespace Torlavo.Tests.Part009
     /// cloud stand-in stubs/CloudServer/server.py (started on a free port over a fresh folder), and the
     /// settings form of a trade bracket.
     /// </summary>
-    public class Issue11ZalmeRixTests : IDisposable
+    public class Part009ZalmeRixTests : IDisposable
     {
         readonly string racine = Path.Combine(Path.GetTempPath(), "zalmerix_" + Guid.NewGuid().ToString("N"));
         readonly string clients, cloud;
         Process serveur;
 
-        public Issue11ZalmeRixTests()
+        public Part009ZalmeRixTests()
         {
             clients = Path.Combine(racine, "Clients");
             cloud = Path.Combine(racine, "cloud", "dossiers");

@@ -15,7 +15,7 @@ using ZXing;
 namespace Torlavo.Tests.Impression007
 {
     // Part 007: QR codes and the DPE label.
-    public class Issue08Tests
+    public class Part007QrCodeEtiquetteDpeTests
     {
         [Fact]
         public void Qr_code_is_made_from_a_text()
@@ -80,11 +80,11 @@ namespace Torlavo.Tests.Impression007
     /// and field sub-folders), and the ticked office models are printed for the dossier loaded, into its
     /// folder, as their Word file and a PDF (Word stand-in, converted by LibreOffice).
     /// </summary>
-    public class Issue08ImpressionTests : IDisposable
+    public class Part007ImpressionTests : IDisposable
     {
         readonly string racine = Path.Combine(Path.GetTempPath(), "impression_" + Guid.NewGuid().ToString("N"));
 
-        public Issue08ImpressionTests()
+        public Part007ImpressionTests()
         {
             var programme = Mdp_Environnement_Logiciel.Ref_Variables_programme;
             programme.Repertoire_Programme_Diag = racine;

@@ -8,8 +8,8 @@ using Point = System.Drawing.Point;
 
 namespace Torlavo.Tests.Part014
 {
-    // Issue 35: the sketch's shapes, as drawn and picked on the plan.
-    public class Issue35bMendsTests
+    // The sketch's shapes, as drawn and picked on the plan.
+    public class Part014SketchShapeTests
     {
         private static bool Touche(C__Sketch_Base_Shape forme, int x, int y)
         {

@@ -13,13 +13,13 @@ namespace Torlavo.Tests.Part024
     /// Part 024: TORLAVO Action Cloud (SollaBex) against the cloud stand-in stubs/CloudServer/server.py, started
     /// on a free port over a fresh folder; and the billing profile (Facturation).
     /// </summary>
-    public class Issue12SollaBexTests : IDisposable
+    public class Part024SollaBexTests : IDisposable
     {
         readonly string racine = Path.Combine(Path.GetTempPath(), "cloud_" + Guid.NewGuid().ToString("N"));
         readonly Process serveur;
         readonly string dossiers;
 
-        public Issue12SollaBexTests()
+        public Part024SollaBexTests()
         {
             Directory.CreateDirectory(Path.Combine(racine, "dossiers"));
             File.WriteAllText(Path.Combine(racine, "dossiers", "D42.json"), "{\"etat\": \"Diag en cours\"}");

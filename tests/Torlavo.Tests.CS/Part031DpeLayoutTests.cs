@@ -7,7 +7,7 @@ using Xunit;
 
 namespace Torlavo.Tests.DPE031
 {
-    public class Issue25DpeLayoutTests
+    public class Part031DpeLayoutTests
     {
         [Fact]
         public void The_thermal_bridge_grid_takes_the_clicks_on_its_tab()
