@@ -22,14 +22,14 @@ using Torlavo.SpellCheck;
 using Xunit;
 using ZipArchive = Torlavo.ExtensionsBasiques.Archive.Archive;
 
-namespace Torlavo.Tests.Issue15
+namespace Torlavo.Tests.CS
 {
     /// <summary>
     /// Parts 013, 023, 028 and 037: archives (028 over the ZipForge stand-in), change requests (013), spell checking
     /// (023 over the NHunspell stand-in), the PPPT report model (028, read from examples/RapportEtControles' export)
     /// and the address box (037, against the address stand-in stubs/AdresseBAN).
     /// </summary>
-    public class Issue15Tests : IDisposable
+    public class ArchiveChangeRequestSpellCheckPpptAddressTests : IDisposable
     {
         // The support-desk stand-in, on a free port of 127.0.0.1 named by the setting ZendeskService reads.
         static readonly Lazy<SupportDeskServer> desk = new Lazy<SupportDeskServer>(() =>
@@ -44,7 +44,7 @@ namespace Torlavo.Tests.Issue15
 
         readonly string dir = Path.Combine(Path.GetTempPath(), "issue15-" + Guid.NewGuid().ToString("N"));
 
-        public Issue15Tests() { Directory.CreateDirectory(dir); }
+        public ArchiveChangeRequestSpellCheckPpptAddressTests() { Directory.CreateDirectory(dir); }
 
         public void Dispose() { try { Directory.Delete(dir, true); } catch (IOException) { } }
 

@@ -6,12 +6,15 @@ using ZipArchive = Torlavo.ExtensionsBasiques.Archive.Archive;
 
 namespace Torlavo.Tests.CS
 {
-    /// <summary>Issue 26: a harmless mistake ends in the result the code promises, not in an exception.</summary>
-    public class Issue26Tests : IDisposable
+    /// <summary>
+    /// A harmless mistake ends in the result the code promises, not in an exception: a name not in an archive
+    /// (028), an RTF file that is missing (020).
+    /// </summary>
+    public class MissingArchiveEntryAndRtfFileTests : IDisposable
     {
         readonly string dir = Path.Combine(Path.GetTempPath(), "issue26-" + Guid.NewGuid().ToString("N"));
 
-        public Issue26Tests() { Directory.CreateDirectory(dir); }
+        public MissingArchiveEntryAndRtfFileTests() { Directory.CreateDirectory(dir); }
 
         public void Dispose() { Directory.Delete(dir, true); }
 

@@ -6,8 +6,8 @@ using Xunit;
 
 namespace Torlavo.Tests.CS
 {
-    /// <summary>Issue 17, part 020: RTF is converted to PDF by RtfPdfConverter (its RTF reader and PdfDocument).</summary>
-    public class Issue17RalsaLinPdfTests
+    /// <summary>Part 020: RTF is converted to PDF by RtfPdfConverter (its RTF reader and PdfDocument).</summary>
+    public class Part020RtfPdfConverterTests
     {
         [Fact]
         public void RtfToPdf_WritesTheParagraphsInTheirFontsStylesAndSizes()
