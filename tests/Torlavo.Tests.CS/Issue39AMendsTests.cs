@@ -38,8 +38,8 @@ namespace Torlavo.Tests.CS
             // <w:tc><w:tcPr><w:gridSpan w:val="0"/></w:tcPr>...</w:tc><w:tc><w:tcPr><w:vMerge w:val="restart"/></w:tcPr>...</w:tc>
             foreach (object state in new[] { MergeState("None", 0), MergeState("Restart", 1) })
             {
-                Issue37EMendsTests.Invoke(isContinuing, context, state, null, cell);
-                Issue37EMendsTests.Invoke(nextCell, context, state);
+                RalsaLinCssJpegMimeTests.Invoke(isContinuing, context, state, null, cell);
+                RalsaLinCssJpegMimeTests.Invoke(nextCell, context, state);
             }
 
             var starts = (IDictionary)contextType.GetField("vMergeStarts", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(context);

@@ -24,7 +24,7 @@ namespace Torlavo.Tests.CS
             Activator.CreateInstance(TypeOf(type), Any, null, args, null);
 
         internal static object Call(object target, string method, params object[] args) =>
-            Issue37EMendsTests.Invoke((target as Type ?? target.GetType()).GetMethods(Any).First(m => m.Name == method && m.GetParameters().Length == args.Length),
+            RalsaLinCssJpegMimeTests.Invoke((target as Type ?? target.GetType()).GetMethods(Any).First(m => m.Name == method && m.GetParameters().Length == args.Length),
                 target is Type ? null : target, args);
 
         internal static object Get(object target, string property) => target.GetType().GetProperty(property, Any).GetValue(target);

@@ -37,8 +37,8 @@ namespace Torlavo.Tests.CS
             object cache = Activator.CreateInstance(cacheType, BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic, null, new object[] { 1, 0, 1, 1 }, null);
             MethodInfo getOrAdd = cacheType.GetMethod("GetOrAdd", new[] { typeof(int), typeof(Func<int, Resource>) });
 
-            var missing = (Resource)Issue37EMendsTests.Invoke(getOrAdd, cache, 1, new Func<int, Resource>(key => null));
-            var found = (Resource)Issue37EMendsTests.Invoke(getOrAdd, cache, 2, new Func<int, Resource>(key => new Resource()));
+            var missing = (Resource)RalsaLinCssJpegMimeTests.Invoke(getOrAdd, cache, 1, new Func<int, Resource>(key => null));
+            var found = (Resource)RalsaLinCssJpegMimeTests.Invoke(getOrAdd, cache, 2, new Func<int, Resource>(key => new Resource()));
 
             Assert.Null(missing);
             Assert.False(found.Disposed);
@@ -56,7 +56,7 @@ namespace Torlavo.Tests.CS
             {
                 Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture;
 
-                Assert.Equal(1.5, (double)Issue37EMendsTests.Invoke(Static("RalsaLin.CalculationEngine.ExpressionValueConvert", "ToDouble", 2), null, "1,5", context));
+                Assert.Equal(1.5, (double)RalsaLinCssJpegMimeTests.Invoke(Static("RalsaLin.CalculationEngine.ExpressionValueConvert", "ToDouble", 2), null, "1,5", context));
             }
             finally
             {
@@ -68,7 +68,7 @@ namespace Torlavo.Tests.CS
         public void AnObjectTableWithAnEmptyCellSortsAndAnArrayOfDisposableObjectsEnumerates()
         {
             var table = new object[,] { { "b", 1 }, { null, 2 }, { "a", 3 } };
-            Issue37EMendsTests.Invoke(Static("RalsaLin.Collections.SortExtensions", "Sort", 4).MakeGenericMethod(typeof(object)), null, table, 0, true, true);
+            RalsaLinCssJpegMimeTests.Invoke(Static("RalsaLin.Collections.SortExtensions", "Sort", 4).MakeGenericMethod(typeof(object)), null, table, 0, true, true);
 
             Assert.Equal(new object[] { 2, 3, 1 }, Enumerable.Range(0, 3).Select(row => table[row, 1]));
 
@@ -86,9 +86,9 @@ namespace Torlavo.Tests.CS
             MethodInfo convertInContext = Static("RalsaLin.Characters.ArabicGlyphConverter", "ConvertToArabicGlyphs", 3);
 
             // "kitab" after a run ending in the lam of "al": the lam is not prepended, so the text shapes as on its own.
-            Assert.Equal(Issue37EMendsTests.Invoke(convert, null, "\u0643\u062A\u0627\u0628"), Issue37EMendsTests.Invoke(convertInContext, null, "\u0643\u062A\u0627\u0628", (char?)'\u0644', null));
+            Assert.Equal(RalsaLinCssJpegMimeTests.Invoke(convert, null, "\u0643\u062A\u0627\u0628"), RalsaLinCssJpegMimeTests.Invoke(convertInContext, null, "\u0643\u062A\u0627\u0628", (char?)'\u0644', null));
             // Lam, fatha, alef: the lam-alef ligature, then the fatha.
-            Assert.Equal("\uFEFB\u064E", Issue37EMendsTests.Invoke(convert, null, "\u0644\u064E\u0627"));
+            Assert.Equal("\uFEFB\u064E", RalsaLinCssJpegMimeTests.Invoke(convert, null, "\u0644\u064E\u0627"));
         }
     }
 }

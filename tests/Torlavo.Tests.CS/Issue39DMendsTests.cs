@@ -21,7 +21,7 @@ namespace Torlavo.Tests.CS
         private static Type TypeOf(string name) => RalsaLin.GetType(name, true);
 
         private static object Call(Type type, string method, object target, params object[] args)
-            => Issue37EMendsTests.Invoke(type.GetMethod(method, BindingFlags.Instance | BindingFlags.Static | BindingFlags.Public | BindingFlags.NonPublic), target, args);
+            => RalsaLinCssJpegMimeTests.Invoke(type.GetMethod(method, BindingFlags.Instance | BindingFlags.Static | BindingFlags.Public | BindingFlags.NonPublic), target, args);
 
         [Fact]
         public void ATextBoxFormatThatLeftShrinkModeWithAScaleStillClones()
@@ -40,7 +40,7 @@ namespace Torlavo.Tests.CS
         [Fact]
         public void ATcEntryWhoseLevelIsNotADigitIsAtLevelOne()
         {
-            object tc = Issue37EMendsTests.Create("RalsaLin.Document.Fields.TcSwitches", "\"Diagnostic amiante\" \\l a");
+            object tc = RalsaLinCssJpegMimeTests.Create("RalsaLin.Document.Fields.TcSwitches", "\"Diagnostic amiante\" \\l a");
 
             Assert.Equal(OutlineLevel.Level1, tc.GetType().GetProperty("OutlineLevel").GetValue(tc));
             Assert.Equal("Diagnostic amiante", tc.GetType().GetProperty("Text").GetValue(tc));

@@ -23,7 +23,7 @@ namespace Torlavo.Tests.CS
 
         /// <summary>Calls a static method of the OpenDocument readers and writers; out values land in args.</summary>
         private static void Call(string type, string name, params object[] args)
-            => Issue37EMendsTests.Invoke(TypeOf("RalsaLin.Document.OpenDocument.Processing." + type)
+            => RalsaLinCssJpegMimeTests.Invoke(TypeOf("RalsaLin.Document.OpenDocument.Processing." + type)
                 .GetMethods(BindingFlags.Static | BindingFlags.NonPublic | BindingFlags.Public)
                 .First(m => m.Name == name && m.GetParameters().Length == args.Length), null, args);
 

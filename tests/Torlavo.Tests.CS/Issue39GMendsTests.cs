@@ -15,10 +15,10 @@ namespace Torlavo.Tests.CS
     public class Issue39GMendsTests
     {
         private static object Reader(byte[] rtf) =>
-            Issue37EMendsTests.Create("RalsaLin.Document.Rtf.RtfReader", new MemoryStream(rtf), Encoding.GetEncoding(28591));
+            RalsaLinCssJpegMimeTests.Create("RalsaLin.Document.Rtf.RtfReader", new MemoryStream(rtf), Encoding.GetEncoding(28591));
 
         private static object Call(object target, string method, params object[] args) =>
-            Issue37EMendsTests.Invoke(target.GetType().GetMethod(method, args.Select(a => a.GetType()).ToArray()), target, args);
+            RalsaLinCssJpegMimeTests.Invoke(target.GetType().GetMethod(method, args.Select(a => a.GetType()).ToArray()), target, args);
 
         private static object Token(object reader) => reader.GetType().GetProperty("CurrentToken").GetValue(reader);
 
@@ -29,8 +29,8 @@ namespace Torlavo.Tests.CS
         {
             object reader = Reader(Encoding.ASCII.GetBytes(@"{\rtf1 Bonjour\par Fin}"));
             Call(reader, "ReadToken");
-            object iterator = Issue37EMendsTests.Create("RalsaLin.Document.Rtf.RtfReaderIterator", reader,
-                Issue37EMendsTests.Create("RalsaLin.Document.Rtf.RtfFormatContext"));
+            object iterator = RalsaLinCssJpegMimeTests.Create("RalsaLin.Document.Rtf.RtfReaderIterator", reader,
+                RalsaLinCssJpegMimeTests.Create("RalsaLin.Document.Rtf.RtfFormatContext"));
             Call(iterator, "AddBreakBranch", (Func<bool>)(() => Key(Token(reader)) == "par"));
             Call(iterator, "AddSkipBranch", (Func<bool>)(() => true));
 
@@ -61,7 +61,7 @@ namespace Torlavo.Tests.CS
         public void TextWrittenAfterAnAccentedLetterGetsNoSpaceBeforeIt()
         {
             var text = new StringWriter();
-            object writer = Issue37EMendsTests.Create("RalsaLin.Document.Rtf.RtfWriter", text);
+            object writer = RalsaLinCssJpegMimeTests.Create("RalsaLin.Document.Rtf.RtfWriter", text);
             Call(writer, "WriteControl", "b");
             Call(writer, "WriteText", "Visit\u00e9", false);
             Call(writer, "WriteText", "s", false);

@@ -9,7 +9,7 @@ namespace Torlavo.Tests.CS
     /// <summary>
     /// Issue 39, mends of the document library (part 027): the columns and colours of a Word 2003 XML file,
     /// the ink of pixels converted to CMYK, a colour given by its components handed to GDI+, and the
-    /// brightness of a picture. A document cannot be built without a key (see Issue17RalsaLinTests), so
+    /// brightness of a picture. A document cannot be built without a key (see RalsaLinLicenceCheckTests), so
     /// these cases go through what stands without one.
     /// </summary>
     public class Issue39HMendsTests
@@ -33,12 +33,12 @@ namespace Torlavo.Tests.CS
                 System.Xml.Linq.XElement.Parse("<w:cols xmlns:w='" + w + "' w:num='2' w:space='720'/>"), null);
             var pageSetup = new PageSetup();
 
-            Issue37EMendsTests.Invoke(Method(TypeOf("RalsaLin.Document.WordML.WordMLReaderHelper"), "ReadPageColumns", 2), null, cols, pageSetup);
+            RalsaLinCssJpegMimeTests.Invoke(Method(TypeOf("RalsaLin.Document.WordML.WordMLReaderHelper"), "ReadPageColumns", 2), null, cols, pageSetup);
 
             Assert.Equal(2, pageSetup.TextColumns.Count);
             Assert.Equal(36, pageSetup.TextColumns.SpaceAfter, 3);
 
-            object colour = Issue37EMendsTests.Invoke(Method(TypeOf("RalsaLin.Document.WordML.WordMLConvert"), "ToColor", 2), null, "#FF8000", false);
+            object colour = RalsaLinCssJpegMimeTests.Invoke(Method(TypeOf("RalsaLin.Document.WordML.WordMLConvert"), "ToColor", 2), null, "#FF8000", false);
             Assert.Equal(new Color(255, 128, 0), colour);
         }
 
@@ -52,13 +52,13 @@ namespace Torlavo.Tests.CS
             var pixels = (byte[])bgra.Clone();
 
             object toCmyk = get.Invoke(null, new[] { bgra32, cmyk32 });
-            Issue37EMendsTests.Invoke(Method(toCmyk.GetType(), "Convert", 4), toCmyk, pixels, 0, 2, 1);
+            RalsaLinCssJpegMimeTests.Invoke(Method(toCmyk.GetType(), "Convert", 4), toCmyk, pixels, 0, 2, 1);
 
             // White takes no ink; red is full magenta and yellow.
             Assert.Equal(new byte[] { 0, 0, 0, 0, 0, 255, 255, 0 }, pixels);
 
             object toBgra = get.Invoke(null, new[] { cmyk32, bgra32 });
-            Issue37EMendsTests.Invoke(Method(toBgra.GetType(), "Convert", 4), toBgra, pixels, 0, 2, 1);
+            RalsaLinCssJpegMimeTests.Invoke(Method(toBgra.GetType(), "Convert", 4), toBgra, pixels, 0, 2, 1);
             Assert.Equal(bgra, pixels);
         }
 
@@ -86,7 +86,7 @@ namespace Torlavo.Tests.CS
             object processor = Field("RalsaLin.Drawing.Imaging.BitmapProcessor", "Default");
 
             // Brightness 0.5 adds a quarter of the range (63.75) to each channel.
-            var adjusted = (System.IO.Stream)Issue37EMendsTests.Invoke(Method(processor.GetType(), "Adjust", 10), processor,
+            var adjusted = (System.IO.Stream)RalsaLinCssJpegMimeTests.Invoke(Method(processor.GetType(), "Adjust", 10), processor,
                 png, 0d, 0d, 0d, 0d, 0.5, 0d, 1d, null, null);
 
             using (var bitmap = new System.Drawing.Bitmap(adjusted))

@@ -9,7 +9,7 @@ namespace Torlavo.Tests.CS
     /// <summary>
     /// Issue 41, mends of the document library (part 027), DrawingML colours: the complement of a hue, a
     /// channel set on a colour held as hue, saturation and luminance, and the hash of a preset colour with a
-    /// transform. A document cannot be built without a key (see Issue17RalsaLinTests), so these cases go
+    /// transform. A document cannot be built without a key (see RalsaLinLicenceCheckTests), so these cases go
     /// through what stands without one.
     /// </summary>
     public class Issue41BMendsTests
@@ -31,11 +31,11 @@ namespace Torlavo.Tests.CS
         }
 
         private static object Preset(string name, IList transforms) =>
-            Issue37EMendsTests.Create("RalsaLin.DrawingML.PresetColorData", Enum.Parse(TypeOf("RalsaLin.DrawingML.ColorDataName"), name), transforms);
+            RalsaLinCssJpegMimeTests.Create("RalsaLin.DrawingML.PresetColorData", Enum.Parse(TypeOf("RalsaLin.DrawingML.ColorDataName"), name), transforms);
 
         private static int Argb(object colorData)
         {
-            object value = Issue37EMendsTests.Invoke(colorData.GetType().GetMethod("CalculateValue"), colorData, new object[] { null });
+            object value = RalsaLinCssJpegMimeTests.Invoke(colorData.GetType().GetMethod("CalculateValue"), colorData, new object[] { null });
             return (int)value.GetType().GetProperty("Argb").GetValue(value);
         }
 
@@ -61,7 +61,7 @@ namespace Torlavo.Tests.CS
         public void APresetColourWithATransformHashesAsTheEqualHexColour()
         {
             object presetHalfBlack = Preset("Black", Transforms(Transform("Alpha", 0.5)));
-            object hexHalfBlack = Issue37EMendsTests.Create("RalsaLin.DrawingML.RgbHexColorData", 0, Transforms(Transform("Alpha", 0.5)));
+            object hexHalfBlack = RalsaLinCssJpegMimeTests.Create("RalsaLin.DrawingML.RgbHexColorData", 0, Transforms(Transform("Alpha", 0.5)));
             Assert.Equal(hexHalfBlack, presetHalfBlack);
 
             var colours = new HashSet<object> { hexHalfBlack };

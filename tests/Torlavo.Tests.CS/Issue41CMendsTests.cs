@@ -12,7 +12,7 @@ namespace Torlavo.Tests.CS
     /// Issue 41, mends of the document library's HTML reading (part 027): the style sheet rules that an
     /// element of a loaded page takes (a chained selector, the hyphen and word attribute selectors), the
     /// border colour and the custom properties of its style, and a stream read whole after its header. A
-    /// document cannot be built without a key (see Issue17RalsaLinTests), so these cases go through the
+    /// document cannot be built without a key (see RalsaLinLicenceCheckTests), so these cases go through the
     /// HTML document and its styles.
     /// </summary>
     public class Issue41CMendsTests
@@ -24,9 +24,9 @@ namespace Torlavo.Tests.CS
         /// <summary>The style, as the HTML reader resolves it, of the element of id "t" in the page.</summary>
         private static object StyleOf(string html)
         {
-            object document = Issue37EMendsTests.Invoke(TypeOf("RalsaLin.Html.HtmlDocument").GetMethod("Parse", new[] { typeof(string) }), null, html);
+            object document = RalsaLinCssJpegMimeTests.Invoke(TypeOf("RalsaLin.Html.HtmlDocument").GetMethod("Parse", new[] { typeof(string) }), null, html);
             object element = Find(document.GetType().GetProperty("Body").GetValue(document));
-            return Issue37EMendsTests.Invoke(element.GetType().GetMethod("GetStyle"), element);
+            return RalsaLinCssJpegMimeTests.Invoke(element.GetType().GetMethod("GetStyle"), element);
         }
 
         private static object Find(object element)
@@ -115,7 +115,7 @@ namespace Torlavo.Tests.CS
                 {
                     file.Read(new byte[4], 0, 4);
 
-                    var read = (MemoryStream)Issue37EMendsTests.Invoke(TypeOf("RalsaLin.IO.StreamHelper").GetMethod("ReadAll", new[] { typeof(Stream) }), null, file);
+                    var read = (MemoryStream)RalsaLinCssJpegMimeTests.Invoke(TypeOf("RalsaLin.IO.StreamHelper").GetMethod("ReadAll", new[] { typeof(Stream) }), null, file);
 
                     Assert.Equal(content, read.ToArray());
                 }

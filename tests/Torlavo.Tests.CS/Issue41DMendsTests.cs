@@ -28,7 +28,7 @@ namespace Torlavo.Tests.CS
         [Fact]
         public void AKeywordsHeaderOfTwoKeywordsGivesTwoKeywords()
         {
-            object header = Issue37EMendsTests.Create("RalsaLin.Mime.Header", "Keywords", "amiante, plomb");
+            object header = RalsaLinCssJpegMimeTests.Create("RalsaLin.Mime.Header", "Keywords", "amiante, plomb");
             object keywords = null;
             // Without the comma read, the list grows without end: the reading is given ten seconds.
             var reading = new Thread(() => { try { keywords = Get(Get(header, "Structure"), "Items"); } catch (Exception) { } }) { IsBackground = true };
@@ -41,7 +41,7 @@ namespace Torlavo.Tests.CS
         [Fact]
         public void AnSvgFileIsOfTheSvgMediaType()
         {
-            object mediaType = Issue37EMendsTests.Invoke(Issue39HMendsTests.Method(TypeOf("RalsaLin.Mime.MediaTypes"), "GetMediaType", 1), null, "plan-niveau-1.svg");
+            object mediaType = RalsaLinCssJpegMimeTests.Invoke(Issue39HMendsTests.Method(TypeOf("RalsaLin.Mime.MediaTypes"), "GetMediaType", 1), null, "plan-niveau-1.svg");
 
             Assert.Equal("image/svg+xml", mediaType.ToString());
         }
@@ -49,10 +49,10 @@ namespace Torlavo.Tests.CS
         [Fact]
         public void ASubjectOfSpacesIsWritten()
         {
-            object header = Issue37EMendsTests.Create("RalsaLin.Mime.Header", "Subject", "   ");
+            object header = RalsaLinCssJpegMimeTests.Create("RalsaLin.Mime.Header", "Subject", "   ");
             var output = new MemoryStream();
 
-            Issue37EMendsTests.Invoke(TypeOf("RalsaLin.Mime.Serialization.HeaderSerializer").GetMethod("Serialize"), null, header, output);
+            RalsaLinCssJpegMimeTests.Invoke(TypeOf("RalsaLin.Mime.Serialization.HeaderSerializer").GetMethod("Serialize"), null, header, output);
 
             Assert.StartsWith("Subject:", Encoding.ASCII.GetString(output.ToArray()));
         }
@@ -60,11 +60,11 @@ namespace Torlavo.Tests.CS
         [Fact]
         public void AContentOfAGivenLengthEndingWithItsInputIsDecoded()
         {
-            object encoding = Issue37EMendsTests.Invoke(TypeOf("RalsaLin.Mime.Serialization.TransferEncoding").GetMethod("GetEncoding", new[] { typeof(string) }), null, "7bit");
-            object input = Issue37EMendsTests.Create("RalsaLin.Mime.Serialization.ListReader", (System.Collections.Generic.IList<byte>)Encoding.ASCII.GetBytes("Rapport"));
+            object encoding = RalsaLinCssJpegMimeTests.Invoke(TypeOf("RalsaLin.Mime.Serialization.TransferEncoding").GetMethod("GetEncoding", new[] { typeof(string) }), null, "7bit");
+            object input = RalsaLinCssJpegMimeTests.Create("RalsaLin.Mime.Serialization.ListReader", (System.Collections.Generic.IList<byte>)Encoding.ASCII.GetBytes("Rapport"));
             var output = new MemoryStream();
 
-            Issue37EMendsTests.Invoke(Issue39HMendsTests.Method(encoding.GetType(), "Decode", 3)
+            RalsaLinCssJpegMimeTests.Invoke(Issue39HMendsTests.Method(encoding.GetType(), "Decode", 3)
                 .DeclaringType.GetMethod("Decode", new[] { input.GetType().BaseType, typeof(Stream), typeof(int) }), encoding, input, output, 7);
 
             Assert.Equal("Rapport", Encoding.ASCII.GetString(output.ToArray()));
@@ -73,7 +73,7 @@ namespace Torlavo.Tests.CS
         [Fact]
         public void AGoToActionWithoutADestinationHasNone()
         {
-            object action = Issue37EMendsTests.Invoke(TypeOf("RalsaLin.Pdf.Actions.PdfGoToPageViewAction").GetMethod("Create", Any), null);
+            object action = RalsaLinCssJpegMimeTests.Invoke(TypeOf("RalsaLin.Pdf.Actions.PdfGoToPageViewAction").GetMethod("Create", Any), null);
 
             Assert.Null(Get(action, "Destination"));
             Assert.Null(Get(action, "DestinationName"));
@@ -83,7 +83,7 @@ namespace Torlavo.Tests.CS
         public void TheNormalAppearanceOfTheCurrentStateIsRemoved()
         {
             object document = Activator.CreateInstance(TypeOf("RalsaLin.Pdf.PdfDocument"));
-            object dictionary = Issue37AMendsTests.Dictionary("Type", Issue37AMendsTests.Name("Annot"), "Subtype", Issue37AMendsTests.Name("Link"));
+            object dictionary = RalsaLinPdfTextFontTests.Dictionary("Type", RalsaLinPdfTextFontTests.Name("Annot"), "Subtype", RalsaLinPdfTextFontTests.Name("Link"));
             object link = dictionary.GetType().GetMethod("GetOrCreateAttachedObject", Any).MakeGenericMethod(TypeOf("RalsaLin.Pdf.Annotations.PdfLinkAnnotation")).Invoke(dictionary, null);
             Type appearanceType = TypeOf("RalsaLin.Pdf.Annotations.PdfAppearance");
             object appearance = TypeOf("RalsaLin.Pdf.Annotations.PdfAnnotation").GetProperty("Appearance").GetValue(link);
@@ -92,12 +92,12 @@ namespace Torlavo.Tests.CS
             object checkedForm = Activator.CreateInstance(form, document, Activator.CreateInstance(TypeOf("RalsaLin.Pdf.Content.PdfSize"), 20d, 20d));
             MethodInfo set = appearanceType.GetMethod("Set", new[] { form });
             MethodInfo get = appearanceType.GetMethod("Get", Type.EmptyTypes);
-            Issue37EMendsTests.Invoke(set, appearance, checkedForm);
-            Assert.NotNull(Issue37EMendsTests.Invoke(get, appearance));
+            RalsaLinCssJpegMimeTests.Invoke(set, appearance, checkedForm);
+            Assert.NotNull(RalsaLinCssJpegMimeTests.Invoke(get, appearance));
 
-            Issue37EMendsTests.Invoke(set, appearance, new object[] { null });
+            RalsaLinCssJpegMimeTests.Invoke(set, appearance, new object[] { null });
 
-            Assert.Null(Issue37EMendsTests.Invoke(get, appearance));
+            Assert.Null(RalsaLinCssJpegMimeTests.Invoke(get, appearance));
         }
     }
 }

@@ -20,23 +20,23 @@ namespace Torlavo.Tests.CS
         private static Type TypeOf(string name) => RalsaLin.GetType(name, true);
 
         private static object Get(object target, string property) =>
-            Issue37EMendsTests.Invoke(target.GetType().GetProperties(BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic)
+            RalsaLinCssJpegMimeTests.Invoke(target.GetType().GetProperties(BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic)
                 .First(p => p.Name == property).GetGetMethod(true), target);
 
         private static object Call(object target, string method, params object[] args) =>
-            Issue37EMendsTests.Invoke(Issue39HMendsTests.Method(target as Type ?? target.GetType(), method, args.Length), target is Type ? null : target, args);
+            RalsaLinCssJpegMimeTests.Invoke(Issue39HMendsTests.Method(target as Type ?? target.GetType(), method, args.Length), target is Type ? null : target, args);
 
         private static Type Helper => TypeOf("RalsaLin.Pdf.Content.PdfContentProviderHelper");
 
         /// <summary>A new form of a new document whose content stream is the given operators.</summary>
         private static object Form(string operators, object resources = null)
         {
-            object document = Issue37EMendsTests.Create("RalsaLin.Pdf.PdfDocument");
-            object form = Issue37EMendsTests.Create("RalsaLin.Pdf.Content.PdfForm", document, Issue37EMendsTests.Create("RalsaLin.Pdf.Content.PdfSize", 100d, 100d));
+            object document = RalsaLinCssJpegMimeTests.Create("RalsaLin.Pdf.PdfDocument");
+            object form = RalsaLinCssJpegMimeTests.Create("RalsaLin.Pdf.Content.PdfForm", document, RalsaLinCssJpegMimeTests.Create("RalsaLin.Pdf.Content.PdfSize", 100d, 100d));
             Call(Helper, "SetContentStreamAsString", form, operators, 256);
             object dictionary = Get(form, "Dictionary");
             dictionary.GetType().GetMethod("Add", new[] { TypeOf("RalsaLin.Pdf.Objects.PdfName"), TypeOf("RalsaLin.Pdf.Objects.PdfBasicObject") })
-                .Invoke(dictionary, new[] { Issue37AMendsTests.Name("Resources"), resources ?? Issue37AMendsTests.Dictionary() });
+                .Invoke(dictionary, new[] { RalsaLinPdfTextFontTests.Name("Resources"), resources ?? RalsaLinPdfTextFontTests.Dictionary() });
             return form;
         }
 
@@ -51,7 +51,7 @@ namespace Torlavo.Tests.CS
             object source = Form("BX 1 true /N foo EX");
             object target = Form("");
             var writer = (IDisposable)Issue39HMendsTests.Method(Helper, "OpenBasicContentWriter", 1).Invoke(null, new[] { target });
-            Issue37EMendsTests.Invoke(Helper.GetMethods(BindingFlags.Static | BindingFlags.NonPublic | BindingFlags.Public)
+            RalsaLinCssJpegMimeTests.Invoke(Helper.GetMethods(BindingFlags.Static | BindingFlags.NonPublic | BindingFlags.Public)
                 .First(m => m.Name == "ReadBasicContent" && m.GetParameters().Length == 2), null, source, writer);
             writer.Dispose();
 
@@ -84,9 +84,9 @@ namespace Torlavo.Tests.CS
         public void AGraphicsStateWhoseSoftMaskIsNullIsRead()
         {
             // GS1's soft mask refers to an object that holds null, as a missing object reads.
-            object resources = Issue37AMendsTests.Dictionary("ExtGState", Issue37AMendsTests.Dictionary(
-                "GS1", Issue37AMendsTests.Dictionary("SMask", Call(TypeOf("RalsaLin.Pdf.Objects.PdfIndirectObject"), "Create")),
-                "GS2", Issue37AMendsTests.Dictionary("SMask", Issue37AMendsTests.Name("None"))));
+            object resources = RalsaLinPdfTextFontTests.Dictionary("ExtGState", RalsaLinPdfTextFontTests.Dictionary(
+                "GS1", RalsaLinPdfTextFontTests.Dictionary("SMask", Call(TypeOf("RalsaLin.Pdf.Objects.PdfIndirectObject"), "Create")),
+                "GS2", RalsaLinPdfTextFontTests.Dictionary("SMask", RalsaLinPdfTextFontTests.Name("None"))));
 
             object[] elements = Elements(Get(Form("/GS1 gs 0 0 10 10 re f /GS2 gs 20 20 10 10 re f", resources), "Content"));
 
@@ -115,7 +115,7 @@ namespace Torlavo.Tests.CS
             object sound = Call(type, "Create", bounds);
             object clone = Call(sound, "CreateClone", bounds);
 
-            Issue37EMendsTests.Invoke(type.GetMethod("CloneMembers", BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { TypeOf("RalsaLin.Pdf.Annotations.PdfAnnotation") }, null), clone, sound);
+            RalsaLinCssJpegMimeTests.Invoke(type.GetMethod("CloneMembers", BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { TypeOf("RalsaLin.Pdf.Annotations.PdfAnnotation") }, null), clone, sound);
 
             Assert.Null(Get(clone, "Sound"));
         }

@@ -57,7 +57,7 @@ namespace Torlavo.Tests.CS
         /// <summary>The first pixel that the DCTDecode filter gives for the JPEG under the given ColorTransform.</summary>
         private static byte[] DecodedPixel(byte[] jpeg, bool colorTransform)
         {
-            object decoder = Issue37EMendsTests.Create("RalsaLin.Pdf.Filters.PdfDCTDecodeFilter+Decoder", colorTransform);
+            object decoder = RalsaLinCssJpegMimeTests.Create("RalsaLin.Pdf.Filters.PdfDCTDecodeFilter+Decoder", colorTransform);
             var pixels = new MemoryStream();
             Call(decoder, "Decode", new MemoryStream(jpeg), pixels);
             return pixels.ToArray().Take(3).ToArray();
@@ -89,9 +89,9 @@ namespace Torlavo.Tests.CS
             object differences = Call(TypeOf("RalsaLin.Pdf.Objects.PdfArray"), "Create", 0);
             MethodInfo add = differences.GetType().GetMethod("Add", new[] { TypeOf("RalsaLin.Pdf.Objects.PdfBasicObject") });
             foreach (object item in new object[] { 32, "space", 65, "A", "B", 160, "space" })
-                add.Invoke(differences, new[] { item is int number ? Call(TypeOf("RalsaLin.Pdf.Objects.PdfInteger"), "Create", number) : Issue37AMendsTests.Name((string)item) });
+                add.Invoke(differences, new[] { item is int number ? Call(TypeOf("RalsaLin.Pdf.Objects.PdfInteger"), "Create", number) : RalsaLinPdfTextFontTests.Name((string)item) });
             object encoding = Call(TypeOf("RalsaLin.Pdf.Content.Text.PdfSimpleFontEncoding"), "FromNameOrDictionary",
-                Issue37AMendsTests.Dictionary("Differences", differences));
+                RalsaLinPdfTextFontTests.Dictionary("Differences", differences));
 
             var bytes = new byte[3];
             Call(encoding, "GetBytes", "A B", bytes, 0);
@@ -109,7 +109,7 @@ namespace Torlavo.Tests.CS
             Set(widget, "Text", "Dupont");
 
             var args = new object[] { group, null };
-            bool skipped = (bool)Issue37EMendsTests.Invoke(TypeOf(Forms + "PdfFormDataExporter").GetMethods(BindingFlags.Static | BindingFlags.NonPublic)
+            bool skipped = (bool)RalsaLinCssJpegMimeTests.Invoke(TypeOf(Forms + "PdfFormDataExporter").GetMethods(BindingFlags.Static | BindingFlags.NonPublic)
                 .First(m => m.Name == "IsNotExportableTerminalField" && m.GetParameters().Length == 2), null, args);
 
             // Exported as the field "Nom" with the value of its widget, not as a group of a nameless kid.

@@ -16,7 +16,7 @@ namespace Torlavo.Tests.CS
     /// strictly, a name that ends with '#' at the end of the data, a digital ID made of a PKCS#12 file and its
     /// password, a certificate of a document security store not yet read from its stream, and a stream opened
     /// again before its first reader is closed. A document cannot be built without a key (see
-    /// Issue17RalsaLinTests), so these cases reach the PDF types by reflection.
+    /// RalsaLinLicenceCheckTests), so these cases reach the PDF types by reflection.
     /// </summary>
     public class Issue41GMendsTests
     {
@@ -38,7 +38,7 @@ namespace Torlavo.Tests.CS
         private static Stream Open(object stream, string mode)
         {
             Type modes = TypeOf("RalsaLin.Pdf.Objects.PdfStreamDataMode");
-            return (Stream)Issue37EMendsTests.Invoke(stream.GetType().GetMethod("Open", new[] { modes }), stream, Enum.Parse(modes, mode));
+            return (Stream)RalsaLinCssJpegMimeTests.Invoke(stream.GetType().GetMethod("Open", new[] { modes }), stream, Enum.Parse(modes, mode));
         }
 
         [Fact]
@@ -90,7 +90,7 @@ namespace Torlavo.Tests.CS
             certs.GetType().GetMethod("Add", new[] { TypeOf("RalsaLin.Pdf.Objects.PdfBasicObject") }).Invoke(certs, new[] { certificateStream });
             object catalog = Issue39BMendsTests.Get(document, "CatalogDictionary");
             catalog.GetType().GetMethod("Add", new[] { TypeOf("RalsaLin.Pdf.Objects.PdfName"), TypeOf("RalsaLin.Pdf.Objects.PdfBasicObject") })
-                .Invoke(catalog, new[] { Issue37AMendsTests.Name("DSS"), Issue37AMendsTests.Dictionary("Certs", certs) });
+                .Invoke(catalog, new[] { RalsaLinPdfTextFontTests.Name("DSS"), RalsaLinPdfTextFontTests.Dictionary("Certs", certs) });
             var certificates = (IList)Issue39BMendsTests.Get(Issue39BMendsTests.Get(document, "SecurityStore"), "Certificates");
             object sameCertificate = Issue39BMendsTests.Create("RalsaLin.Pdf.Security.PdfCertificate", der);
 

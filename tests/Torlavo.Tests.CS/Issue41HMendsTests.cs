@@ -28,7 +28,7 @@ namespace Torlavo.Tests.CS
             var output = new MemoryStream();
             object[] args = { "Café", output, Encoding.GetEncoding("iso-8859-1"), false, 0, 78 };
 
-            Issue37EMendsTests.Invoke(Issue39HMendsTests.Method(TypeOf("RalsaLin.Mime.Serialization.HeaderSerializer"), "Encode", 6), null, args);
+            RalsaLinCssJpegMimeTests.Invoke(Issue39HMendsTests.Method(TypeOf("RalsaLin.Mime.Serialization.HeaderSerializer"), "Encode", 6), null, args);
 
             Assert.Equal("=?iso-8859-1?B?Q2Fm6Q==?=", Encoding.ASCII.GetString(output.ToArray()));
         }
@@ -43,12 +43,12 @@ namespace Torlavo.Tests.CS
 
             Type stringForm = TypeOf("RalsaLin.Pdf.Objects.PdfStringForm");
             MethodInfo createString = TypeOf("RalsaLin.Pdf.Objects.PdfString").GetMethod("Create", AnyStatic, null, new[] { stringForm, typeof(byte[]) }, null);
-            object documentId = Issue37EMendsTests.Invoke(createString, null, Enum.Parse(stringForm, "Hexadecimal"), new byte[16]);
-            Issue37EMendsTests.Invoke(encryptionType.GetMethod("CreateSecurityHandler", AnyInstance), encryption, documentId, null);
+            object documentId = RalsaLinCssJpegMimeTests.Invoke(createString, null, Enum.Parse(stringForm, "Hexadecimal"), new byte[16]);
+            RalsaLinCssJpegMimeTests.Invoke(encryptionType.GetMethod("CreateSecurityHandler", AnyInstance), encryption, documentId, null);
 
             MethodInfo setPassword = encryptionType.GetMethod("SetPassword", AnyInstance);
-            Assert.Equal("Invalid", Issue37EMendsTests.Invoke(setPassword, encryption, "", documentId).ToString());
-            Assert.Equal("Correct", Issue37EMendsTests.Invoke(setPassword, encryption, "diag", documentId).ToString());
+            Assert.Equal("Invalid", RalsaLinCssJpegMimeTests.Invoke(setPassword, encryption, "", documentId).ToString());
+            Assert.Equal("Correct", RalsaLinCssJpegMimeTests.Invoke(setPassword, encryption, "diag", documentId).ToString());
         }
     }
 }

@@ -5,11 +5,11 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 37, mends of the document library's PDF parts (part 027, the copy that is built): the revision
+    /// The document library's PDF parts (part 027, the copy that is built): the revision
     /// written for 40-bit RC4 encryption with a withheld permission, the scaling of a dash style made of an
     /// offset alone, the lookup of a package relationship by its id, and the encoding of an empty string.
     /// </summary>
-    public class Issue37CMendsTests
+    public class RalsaLinPdfEncryptionDashRelationshipEncodingTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 
@@ -34,10 +34,10 @@ namespace Torlavo.Tests.CS
 
             Type stringForm = TypeOf("RalsaLin.Pdf.Objects.PdfStringForm");
             MethodInfo createString = TypeOf("RalsaLin.Pdf.Objects.PdfString").GetMethod("Create", AnyStatic, null, new[] { stringForm, typeof(byte[]) }, null);
-            object documentId = Issue37EMendsTests.Invoke(createString, null, Enum.Parse(stringForm, "Hexadecimal"), new byte[16]);
+            object documentId = RalsaLinCssJpegMimeTests.Invoke(createString, null, Enum.Parse(stringForm, "Hexadecimal"), new byte[16]);
             Type version = TypeOf("RalsaLin.Pdf.PdfVersion");
             object pdf14 = Enum.Parse(version, "PDF_1_4");
-            Issue37EMendsTests.Invoke(encryptionType.GetMethod("CreateSecurityHandler", AnyInstance), encryption, documentId, pdf14);
+            RalsaLinCssJpegMimeTests.Invoke(encryptionType.GetMethod("CreateSecurityHandler", AnyInstance), encryption, documentId, pdf14);
 
             // Revision 2 cannot state the withheld permissions, so a reader would grant them.
             Assert.Equal(3.0, (double)Get(encryption, "R"));
@@ -48,9 +48,9 @@ namespace Torlavo.Tests.CS
         {
             Type dashStyle = TypeOf("RalsaLin.Drawing.DashStyle");
             object solid = TypeOf("RalsaLin.Drawing.DashStyles").GetField("Solid", AnyStatic).GetValue(null);
-            object offsetOnly = Issue37EMendsTests.Invoke(dashStyle.GetMethod("SetOffset", AnyInstance), solid, 1.5);
+            object offsetOnly = RalsaLinCssJpegMimeTests.Invoke(dashStyle.GetMethod("SetOffset", AnyInstance), solid, 1.5);
 
-            object scaled = Issue37EMendsTests.Invoke(dashStyle.GetMethod("op_Multiply", AnyStatic, null, new[] { dashStyle, typeof(double) }, null), null, offsetOnly, 2.0);
+            object scaled = RalsaLinCssJpegMimeTests.Invoke(dashStyle.GetMethod("op_Multiply", AnyStatic, null, new[] { dashStyle, typeof(double) }, null), null, offsetOnly, 2.0);
 
             Assert.Equal(3.0, (double)Get(scaled, "Offset"));
             Assert.Equal(0, (int)Get(scaled, "DashesCount"));
@@ -62,8 +62,8 @@ namespace Torlavo.Tests.CS
             Type collectionType = TypeOf("RalsaLin.OpenXml.IO.Packaging.RelationshipCollection");
             object relationships = Activator.CreateInstance(collectionType, true);
             MethodInfo getOrAdd = collectionType.GetMethod("GetOrAdd", AnyInstance);
-            Issue37EMendsTests.Invoke(getOrAdd, relationships, "http://schemas.openxmlformats.org/officeDocument/2006/relationships/image", "media/image1.png", false);
-            var id = (string)Issue37EMendsTests.Invoke(getOrAdd, relationships, "http://schemas.openxmlformats.org/officeDocument/2006/relationships/hyperlink", "https://www.ademe.fr", true);
+            RalsaLinCssJpegMimeTests.Invoke(getOrAdd, relationships, "http://schemas.openxmlformats.org/officeDocument/2006/relationships/image", "media/image1.png", false);
+            var id = (string)RalsaLinCssJpegMimeTests.Invoke(getOrAdd, relationships, "http://schemas.openxmlformats.org/officeDocument/2006/relationships/hyperlink", "https://www.ademe.fr", true);
 
             PropertyInfo indexer = collectionType.GetProperty("Item", AnyInstance | BindingFlags.DeclaredOnly);
             object found = indexer.GetValue(relationships, new object[] { id });
@@ -78,7 +78,7 @@ namespace Torlavo.Tests.CS
             object pdfDoc = TypeOf("RalsaLin.Pdf.Text.PdfEncoding").GetProperty("PDFDoc", AnyStatic).GetValue(null);
             MethodInfo getBytes = TypeOf("RalsaLin.Pdf.Text.PdfEncodingExtensions").GetMethod("GetBytes", AnyStatic, null, new[] { TypeOf("RalsaLin.Pdf.Text.IPdfEncoding"), typeof(string) }, null);
 
-            var bytes = (byte[])Issue37EMendsTests.Invoke(getBytes, null, pdfDoc, string.Empty);
+            var bytes = (byte[])RalsaLinCssJpegMimeTests.Invoke(getBytes, null, pdfDoc, string.Empty);
 
             Assert.Empty(bytes);
         }

@@ -6,10 +6,10 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 37, mends of the document library's renderer (part 027, the copy that is built): preset
+    /// The document library's renderer (part 027, the copy that is built): preset
     /// shapes drawn around a text, and a drawing placed relative to the outside margin.
     /// </summary>
-    public class Issue37DMendsTests
+    public class RalsaLinShapeTextAreaMarginTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 

@@ -5,12 +5,12 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 17, the document library (part 027). No key is set, so the tests stop at the licence check
+    /// The document library (part 027). No key is set, so the tests stop at the licence check
     /// that every document passes through: the check of ComponentInfo, built on the library's
     /// LicenseValidator, refuses a document built without a key and refuses a key whose signature is not
     /// the maker's.
     /// </summary>
-    public class Issue17RalsaLinTests
+    public class RalsaLinLicenceCheckTests
     {
         private static readonly Type ValidatorType = Type.GetType("RalsaLin.Licensing.LicenseValidator, RalsaLin027", true);
 

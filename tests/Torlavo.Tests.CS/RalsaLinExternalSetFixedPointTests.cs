@@ -7,10 +7,10 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 37, mends of 026's External helpers carried to part 027 (the copy that is built): a set whose
+    /// The External helpers of part 027 (the copy that is built of 026's files): a set whose
     /// item is overwritten with a value it already holds elsewhere, and the angle of a zero fixed-point number.
     /// </summary>
-    public class Issue37FMendsTests
+    public class RalsaLinExternalSetFixedPointTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 

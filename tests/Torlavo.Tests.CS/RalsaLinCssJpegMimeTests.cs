@@ -9,11 +9,11 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 37, mends of the document library (part 027, the copy that is built of 017's files): a CSS
+    /// The document library (part 027, the copy that is built of 017's files): a CSS
     /// pseudo selector with nested parentheses, the colour profile of a JPEG, and a signed message read from
     /// a stream and written again.
     /// </summary>
-    public class Issue37EMendsTests
+    public class RalsaLinCssJpegMimeTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 

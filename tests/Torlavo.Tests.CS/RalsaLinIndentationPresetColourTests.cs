@@ -6,10 +6,11 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 35, the document library (part 027, copies of 017's mends). A document cannot be built
-    /// without a key (see Issue17RalsaLinTests), so these cases go through what stands without one.
+    /// The document library (part 027, the copy that is built of 017's files): the first-line indentation of a
+    /// paragraph format, and the preset colour LightGoldenrodYellow. A document cannot be built without a key
+    /// (see RalsaLinLicenceCheckTests), so these cases go through what stands without one.
     /// </summary>
-    public class Issue35fMendsTests
+    public class RalsaLinIndentationPresetColourTests
     {
         [Fact]
         public void ChangingTheFirstLineIndentation_KeepsTheLeftIndentation()

@@ -11,11 +11,11 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 35, mends of the document library (part 027, the copy that is built of 017's files): a table
+    /// The document library (part 027, the copy that is built of 017's files): a table
     /// formula's MOD, the shared frozen collections of the style cache, and the custom properties written to
     /// an OpenDocument file on a French machine.
     /// </summary>
-    public class Issue35eMendsTests
+    public class RalsaLinFormulaStyleCacheOdfPropertiesTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 

@@ -5,11 +5,11 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 37, mends of the PDF library (part 027, the copy that is built of 017's Pdf files): a content laid
+    /// The PDF library (part 027, the copy that is built of 017's Pdf files): a content laid
     /// out twice in a box, a form field group read as its own parent, and the author permission of a
     /// certification lock without parameters.
     /// </summary>
-    public class Issue37BMendsTests
+    public class RalsaLinPdfLayoutFormFieldLockTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 
@@ -64,7 +64,7 @@ namespace Torlavo.Tests.CS
         [Fact]
         public void AFieldGroupWhoseParentEntryNamesItselfHasNoParent()
         {
-            object group = Issue37AMendsTests.Dictionary("T", TypeOf("RalsaLin.Pdf.Objects.PdfString").GetMethod("Create", new[] { typeof(string) }).Invoke(null, new object[] { "Diagnostics" }));
+            object group = RalsaLinPdfTextFontTests.Dictionary("T", TypeOf("RalsaLin.Pdf.Objects.PdfString").GetMethod("Create", new[] { typeof(string) }).Invoke(null, new object[] { "Diagnostics" }));
             object indirect = TypeOf("RalsaLin.Pdf.Objects.PdfIndirectObject").GetMethod("Create", new[] { TypeOf("RalsaLin.Pdf.Objects.PdfBasicObject") }).Invoke(null, new[] { group });
             group.GetType().GetProperty("Item", new[] { typeof(string) }).SetValue(group, indirect, new object[] { "Parent" });
             object fieldGroup = Attached(group, "RalsaLin.Pdf.Forms.PdfFieldGroup");
@@ -75,7 +75,7 @@ namespace Torlavo.Tests.CS
         [Fact]
         public void ACertificationLockWithoutParametersGivesNoAuthorPermission()
         {
-            object docMdp = Attached(Issue37AMendsTests.Dictionary("Type", Issue37AMendsTests.Name("SigRef"), "TransformMethod", Issue37AMendsTests.Name("DocMDP")), "RalsaLin.Pdf.Forms.PdfSignatureLock");
+            object docMdp = Attached(RalsaLinPdfTextFontTests.Dictionary("Type", RalsaLinPdfTextFontTests.Name("SigRef"), "TransformMethod", RalsaLinPdfTextFontTests.Name("DocMDP")), "RalsaLin.Pdf.Forms.PdfSignatureLock");
 
             Assert.Null(Get(docMdp, "AuthorPermission"));
         }

@@ -9,11 +9,11 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 37, mends of the PDF content of the document library (part 027, the copy that is built of 017's
+    /// The PDF content of the document library (part 027, the copy that is built of 017's
     /// Pdf/Content files): text placed after a one-number TJ array, a font encoding whose Differences name a
     /// code twice, and an embedded Type 1 program with carriage-return lines.
     /// </summary>
-    public class Issue37AMendsTests
+    public class RalsaLinPdfTextFontTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 
