@@ -6,10 +6,10 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 39, mends of the document library (part 027, the copy that is built). Its fixed-content reader (the
+    /// The document library (part 027, the copy that is built). Its fixed-content reader (the
     /// PDF load): a page turned by 270 degrees.
     /// </summary>
-    public class Issue39IMendsTests
+    public class RalsaLinPdfLoadRotatedPageTests
     {
         [Fact]
         public void APageTurnedBy270DegreesKeepsItsContentOnThePage()
