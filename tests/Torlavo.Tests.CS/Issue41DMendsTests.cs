@@ -41,7 +41,7 @@ namespace Torlavo.Tests.CS
         [Fact]
         public void AnSvgFileIsOfTheSvgMediaType()
         {
-            object mediaType = RalsaLinCssJpegMimeTests.Invoke(Issue39HMendsTests.Method(TypeOf("RalsaLin.Mime.MediaTypes"), "GetMediaType", 1), null, "plan-niveau-1.svg");
+            object mediaType = RalsaLinCssJpegMimeTests.Invoke(RalsaLinWordXmlImageColourTests.Method(TypeOf("RalsaLin.Mime.MediaTypes"), "GetMediaType", 1), null, "plan-niveau-1.svg");
 
             Assert.Equal("image/svg+xml", mediaType.ToString());
         }
@@ -64,7 +64,7 @@ namespace Torlavo.Tests.CS
             object input = RalsaLinCssJpegMimeTests.Create("RalsaLin.Mime.Serialization.ListReader", (System.Collections.Generic.IList<byte>)Encoding.ASCII.GetBytes("Rapport"));
             var output = new MemoryStream();
 
-            RalsaLinCssJpegMimeTests.Invoke(Issue39HMendsTests.Method(encoding.GetType(), "Decode", 3)
+            RalsaLinCssJpegMimeTests.Invoke(RalsaLinWordXmlImageColourTests.Method(encoding.GetType(), "Decode", 3)
                 .DeclaringType.GetMethod("Decode", new[] { input.GetType().BaseType, typeof(Stream), typeof(int) }), encoding, input, output, 7);
 
             Assert.Equal("Rapport", Encoding.ASCII.GetString(output.ToArray()));

@@ -24,7 +24,7 @@ namespace Torlavo.Tests.CS
                 .First(p => p.Name == property).GetGetMethod(true), target);
 
         private static object Call(object target, string method, params object[] args) =>
-            RalsaLinCssJpegMimeTests.Invoke(Issue39HMendsTests.Method(target as Type ?? target.GetType(), method, args.Length), target is Type ? null : target, args);
+            RalsaLinCssJpegMimeTests.Invoke(RalsaLinWordXmlImageColourTests.Method(target as Type ?? target.GetType(), method, args.Length), target is Type ? null : target, args);
 
         private static Type Helper => TypeOf("RalsaLin.Pdf.Content.PdfContentProviderHelper");
 
@@ -50,7 +50,7 @@ namespace Torlavo.Tests.CS
         {
             object source = Form("BX 1 true /N foo EX");
             object target = Form("");
-            var writer = (IDisposable)Issue39HMendsTests.Method(Helper, "OpenBasicContentWriter", 1).Invoke(null, new[] { target });
+            var writer = (IDisposable)RalsaLinWordXmlImageColourTests.Method(Helper, "OpenBasicContentWriter", 1).Invoke(null, new[] { target });
             RalsaLinCssJpegMimeTests.Invoke(Helper.GetMethods(BindingFlags.Static | BindingFlags.NonPublic | BindingFlags.Public)
                 .First(m => m.Name == "ReadBasicContent" && m.GetParameters().Length == 2), null, source, writer);
             writer.Dispose();

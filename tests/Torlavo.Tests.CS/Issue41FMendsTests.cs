@@ -19,11 +19,11 @@ namespace Torlavo.Tests.CS
     {
         private const string Forms = "RalsaLin.Pdf.Forms.";
 
-        private static Type TypeOf(string name) => Issue39BMendsTests.TypeOf(name);
+        private static Type TypeOf(string name) => RalsaLinPdfLoadRendererTests.TypeOf(name);
 
-        private static object Call(object target, string method, params object[] args) => Issue39BMendsTests.Call(target, method, args);
+        private static object Call(object target, string method, params object[] args) => RalsaLinPdfLoadRendererTests.Call(target, method, args);
 
-        private static object Get(object target, string property) => Issue39BMendsTests.Get(target, property);
+        private static object Get(object target, string property) => RalsaLinPdfLoadRendererTests.Get(target, property);
 
         private static void Set(object target, string property, object value) =>
             target.GetType().GetProperty(property, BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic).SetValue(target, value);

@@ -23,13 +23,13 @@ namespace Torlavo.Tests.CS
         /// <summary>A self-signed RSA certificate with its private key, the password being "torlavo".</summary>
         private static readonly byte[] DigitalId = Convert.FromBase64String("MIIGEQIBAzCCBdcGCSqGSIb3DQEHAaCCBcgEggXEMIIFwDCCAr8GCSqGSIb3DQEHBqCCArAwggKsAgEAMIICpQYJKoZIhvcNAQcBMBwGCiqGSIb3DQEMAQMwDgQI6m6FDinaAIACAggAgIICeDTO2K/o52boLnaNOW1gPM5M/hEgMzyR8wWVBA5XVNhlMtNWlv+5UDgrrpaiWp95W4XuGK3aukAAychq2Y9JfYKihc0KF/AdNoQPLora5oHqstn29zs5qSjr8g8QpCBdR8rYmdli0FOxyR2iB1VKgSAHCV98sSUqNLcj/OXPIIN7t+FRpNIisvGkzst8vM3GyxjR0thgDEHWWOZ/ANEynXTICVmbFj87FsMLZhUE4STAJNwwRKZp2wuDJujDh56aaLZFZIK/VVn+FryvTL9Wi0TXZlHw08eO95R7ROZ5glmSca6hj7Wyd6YOa4ai+C9rFqR0NbTsBFe44ErEMUfT9QxDYDDR6UFR6uF6vwcEGw1VWVefWYGXrUdRcp2W/u3LNcRJBGriPcZddSmyObanWJFoTIa+3khrIhHlW51cf4WH8zT2sBb5TGLccB4lMle3Wf0RuqgxuW/wIh7wL5pnu4R6kva5ub99TE8tbGnKovkDpV0HM5eOGE94vQIdUFGfCiH3GVfytmPosHxPHEhFNLpl5JFLvblz392lR2pyBAOCvbI6JWiEg6ynGWa432rH3oFC7LVJDlMJR86673mTrCH8fNxCdAAfH1v3bWlX/HvTrPFoWeoj2G4VCZfi7Rk+rVNt13slt/SUaS5BrTn9SP0E1OBIdqaF5hh2ktQKjVjrbVN28BEdJyKDBlrjEY6OlD/8+v6fsJv1ZRFwqfyxs1nhWJXWIFLVj81aMjVeLYSMixRBtw7aBKgkAhQF4OECTT4oghFjX96FqfvVlPkEHUPxwKqScq91oW1UxhK3cEvg2g9j/wqudmvVk3Bdr38h1aS0jRWkXJJiMIIC+QYJKoZIhvcNAQcBoIIC6gSCAuYwggLiMIIC3gYLKoZIhvcNAQwKAQKgggKmMIICojAcBgoqhkiG9w0BDAEDMA4ECJtQUHvqe6irAgIIAASCAoBTSBeuPkLFhKXdbTX7rS8OammdcM+krUUja6RemlKfZywD8bLLTVz5wVgbukQGj1/vUQKtQOG5KMTbSk2O958knRoN/NtpwHd1Iv81J3T1BuRI+WEc96VmRvrGiqIPaEqgZDEqweI1kDgmaiO0pkuOYGztfNMSLpnDQrIcjIeZn7bM8KwlM8BSMtcCvReE1SjpcWb+WGyhl9bwKvSe5nLlcEkw2AXpumq9mhKPP7occUET3LtkJefM0WxFKSrwB6wthQXv16kMNK0XdGXUz8ZDvUXrfckw7aM/PNbAIippncIDpqHUvPI+cFeVZnU5OfC8AKtnEREt2/tatkmm4mrQDPhMLqntZfqcHr/bGoN/QBEEIo96dr35IC/drHRJlxqeE/qqD681Mr29e1rsa/iCTEmEeiPqY7Xfp2mu0dYUBqNVXz6mbqE3d7MZL9WSrs8wviPlvhBiEUJwPQF5x0N1Jnp1v8yIC+crgDcp68xB+Ky0uwCbIAplqDXBm6T6xsXaxux8L3OiifH+bz1/tWSlYw/w8dGMTjSMc0jxH5UAVnZbZKDhWmDGokw4LdLP03mVo+xdA9SLY49iQ36fdAjsJ2thbnTYA/QiCvvXuYGZ37Cd16zMxV8Wq9WaESszxJRRwt2s6XUotBOE+qKw1kMn9jMabMGMmdnkGKTuRXvD7VUGwD5hgP1Uj5dI/wwiIguVlbAncQtEwAYbVg2+RMaWGsx/SrtX71sEIFUESnYIUJUj4m9mZn9DrlcaMX2u6wjjvoOTkdP8NfMklFDI6VnRyq0iXxr9vmaf4+Gtp9Xq8PFdVHRcSSalbknOWELImkCO59w7zzqyk44lCTO7YwSgMSUwIwYJKoZIhvcNAQkVMRYEFJuClwiDXqbOC33CmGaMS90LROENMDEwITAJBgUrDgMCGgUABBSVu42a78ZeCPvWZtqqkEq1DRdeJwQIn4cVVrq/jgQCAggA");
 
-        private static Type TypeOf(string name) => Issue39BMendsTests.TypeOf(name);
+        private static Type TypeOf(string name) => RalsaLinPdfLoadRendererTests.TypeOf(name);
 
         /// <summary>A file reader over the bytes, strict as a saved file is read, or lenient as a loaded one.</summary>
         private static object Reader(string data, bool strict)
         {
             object options = Activator.CreateInstance(TypeOf(strict ? "RalsaLin.Pdf.PdfSaveOptions" : "RalsaLin.Pdf.PdfLoadOptions"), true);
-            object settings = Issue39BMendsTests.Call(options, "CreateReaderSettings");
+            object settings = RalsaLinPdfLoadRendererTests.Call(options, "CreateReaderSettings");
             return TypeOf("RalsaLin.Pdf.Objects.IO.Serialization.PdfFileReader").GetConstructors(BindingFlags.Instance | BindingFlags.NonPublic)
                 .Single().Invoke(new[] { new MemoryStream(Encoding.ASCII.GetBytes(data)), settings });
         }
@@ -46,10 +46,10 @@ namespace Torlavo.Tests.CS
         {
             object reader = Reader("xref\n0 2\n0000000000 65535 f\r\n0000000017 00000 n\r\n5 1\n0000000120 00000 n\r\ntrailer\n<< /Size 6 >>", true);
 
-            var subsections = ((IEnumerable)Issue39BMendsTests.Call(reader, "ReadCrossReferenceTableSection")).Cast<object>().ToArray();
+            var subsections = ((IEnumerable)RalsaLinPdfLoadRendererTests.Call(reader, "ReadCrossReferenceTableSection")).Cast<object>().ToArray();
 
-            Assert.Equal(new[] { 0, 5 }, subsections.Select(s => (int)Issue39BMendsTests.Get(s, "FirstObjectNumber")));
-            Assert.Equal(new[] { 2, 1 }, subsections.Select(s => (int)Issue39BMendsTests.Get(s, "Count")));
+            Assert.Equal(new[] { 0, 5 }, subsections.Select(s => (int)RalsaLinPdfLoadRendererTests.Get(s, "FirstObjectNumber")));
+            Assert.Equal(new[] { 2, 1 }, subsections.Select(s => (int)RalsaLinPdfLoadRendererTests.Get(s, "Count")));
         }
 
         [Fact]
@@ -57,7 +57,7 @@ namespace Torlavo.Tests.CS
         {
             object reader = Reader("/Mesure#", false);
 
-            var read = Task.Run(() => Issue39BMendsTests.Call(reader, "ReadObject", false));
+            var read = Task.Run(() => RalsaLinPdfLoadRendererTests.Call(reader, "ReadObject", false));
 
             Assert.True(read.Wait(TimeSpan.FromSeconds(20)), "the name is still being read");
             Assert.Equal("Mesure#", read.Result.ToString().TrimStart('/'));
@@ -66,11 +66,11 @@ namespace Torlavo.Tests.CS
         [Fact]
         public void ADigitalIdMadeOfAPkcs12FileSignsWithItsPrivateKey()
         {
-            object id = Issue39BMendsTests.Create("RalsaLin.Pdf.Security.PdfDigitalId", DigitalId, "torlavo");
+            object id = RalsaLinPdfLoadRendererTests.Create("RalsaLin.Pdf.Security.PdfDigitalId", DigitalId, "torlavo");
             object service = TypeOf("RalsaLin.Pdf.Security.PdfCryptoService").GetField("Default").GetValue(null);
             byte[] data = Encoding.UTF8.GetBytes("Rapport de diagnostic");
 
-            var signature = (byte[])Issue39BMendsTests.Call(service, "Sign", data, id, "SHA256", null);
+            var signature = (byte[])RalsaLinPdfLoadRendererTests.Call(service, "Sign", data, id, "SHA256", null);
 
             using (var certificate = new X509Certificate2(DigitalId, "torlavo"))
                 Assert.True(certificate.GetRSAPublicKey().VerifyData(data, signature, HashAlgorithmName.SHA256, RSASignaturePadding.Pkcs1));
@@ -83,16 +83,16 @@ namespace Torlavo.Tests.CS
             using (var certificate = new X509Certificate2(DigitalId, "torlavo"))
                 der = certificate.RawData;
             object document = Activator.CreateInstance(TypeOf("RalsaLin.Pdf.PdfDocument"));
-            object certificateStream = Issue39BMendsTests.Call(TypeOf("RalsaLin.Pdf.Objects.PdfStream"), "Create");
+            object certificateStream = RalsaLinPdfLoadRendererTests.Call(TypeOf("RalsaLin.Pdf.Objects.PdfStream"), "Create");
             using (var data = Open(certificateStream, "Write"))
                 data.Write(der, 0, der.Length);
-            object certs = Issue39BMendsTests.Call(TypeOf("RalsaLin.Pdf.Objects.PdfArray"), "Create", 0);
+            object certs = RalsaLinPdfLoadRendererTests.Call(TypeOf("RalsaLin.Pdf.Objects.PdfArray"), "Create", 0);
             certs.GetType().GetMethod("Add", new[] { TypeOf("RalsaLin.Pdf.Objects.PdfBasicObject") }).Invoke(certs, new[] { certificateStream });
-            object catalog = Issue39BMendsTests.Get(document, "CatalogDictionary");
+            object catalog = RalsaLinPdfLoadRendererTests.Get(document, "CatalogDictionary");
             catalog.GetType().GetMethod("Add", new[] { TypeOf("RalsaLin.Pdf.Objects.PdfName"), TypeOf("RalsaLin.Pdf.Objects.PdfBasicObject") })
                 .Invoke(catalog, new[] { RalsaLinPdfTextFontTests.Name("DSS"), RalsaLinPdfTextFontTests.Dictionary("Certs", certs) });
-            var certificates = (IList)Issue39BMendsTests.Get(Issue39BMendsTests.Get(document, "SecurityStore"), "Certificates");
-            object sameCertificate = Issue39BMendsTests.Create("RalsaLin.Pdf.Security.PdfCertificate", der);
+            var certificates = (IList)RalsaLinPdfLoadRendererTests.Get(RalsaLinPdfLoadRendererTests.Get(document, "SecurityStore"), "Certificates");
+            object sameCertificate = RalsaLinPdfLoadRendererTests.Create("RalsaLin.Pdf.Security.PdfCertificate", der);
 
             Assert.True(certificates.Contains(sameCertificate));
             certificates.Remove(sameCertificate);
@@ -102,7 +102,7 @@ namespace Torlavo.Tests.CS
         [Fact]
         public void AStreamBeingReadCannotBeRewrittenBeforeTheReadingIsDone()
         {
-            object stream = Issue39BMendsTests.Call(TypeOf("RalsaLin.Pdf.Objects.PdfStream"), "Create");
+            object stream = RalsaLinPdfLoadRendererTests.Call(TypeOf("RalsaLin.Pdf.Objects.PdfStream"), "Create");
             using (var writing = Open(stream, "Write"))
                 writing.Write(Encoding.ASCII.GetBytes("BT ET"), 0, 5);
 

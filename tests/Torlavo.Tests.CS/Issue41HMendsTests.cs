@@ -28,7 +28,7 @@ namespace Torlavo.Tests.CS
             var output = new MemoryStream();
             object[] args = { "Café", output, Encoding.GetEncoding("iso-8859-1"), false, 0, 78 };
 
-            RalsaLinCssJpegMimeTests.Invoke(Issue39HMendsTests.Method(TypeOf("RalsaLin.Mime.Serialization.HeaderSerializer"), "Encode", 6), null, args);
+            RalsaLinCssJpegMimeTests.Invoke(RalsaLinWordXmlImageColourTests.Method(TypeOf("RalsaLin.Mime.Serialization.HeaderSerializer"), "Encode", 6), null, args);
 
             Assert.Equal("=?iso-8859-1?B?Q2Fm6Q==?=", Encoding.ASCII.GetString(output.ToArray()));
         }

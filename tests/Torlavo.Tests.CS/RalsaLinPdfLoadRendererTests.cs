@@ -8,11 +8,11 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 39, mends of the document library (part 027, the copy that is built). Its fixed-content reader (the
+    /// The document library (part 027, the copy that is built). Its fixed-content reader (the
     /// PDF load): a font encoding whose Differences name a code twice, a graphics state whose dash phase is a
     /// real number, a figure closed and stroked without segments. Its renderer: a word after an empty hyperlink.
     /// </summary>
-    public class Issue39BMendsTests
+    public class RalsaLinPdfLoadRendererTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 

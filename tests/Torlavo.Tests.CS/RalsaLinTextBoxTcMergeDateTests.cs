@@ -10,11 +10,11 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 39, mends of the document library (part 027): a text box format cloned after its shrink mode
+    /// The document library (part 027): a text box format cloned after its shrink mode
     /// was left, a TC entry whose level is not a digit, a mail-merge record given as a dictionary of numbers,
     /// and a date picture that writes AM/PM in capitals.
     /// </summary>
-    public class Issue39DMendsTests
+    public class RalsaLinTextBoxTcMergeDateTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 

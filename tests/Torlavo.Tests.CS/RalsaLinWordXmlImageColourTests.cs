@@ -7,12 +7,12 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 39, mends of the document library (part 027): the columns and colours of a Word 2003 XML file,
+    /// The document library (part 027): the columns and colours of a Word 2003 XML file,
     /// the ink of pixels converted to CMYK, a colour given by its components handed to GDI+, and the
     /// brightness of a picture. A document cannot be built without a key (see RalsaLinLicenceCheckTests), so
     /// these cases go through what stands without one.
     /// </summary>
-    public class Issue39HMendsTests
+    public class RalsaLinWordXmlImageColourTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 
@@ -29,7 +29,7 @@ namespace Torlavo.Tests.CS
         public void WordXmlColumnsGivenByTheirCountAndAColourAfterAHashSignAreRead()
         {
             const string w = "http://schemas.microsoft.com/office/word/2003/wordml";
-            object cols = Issue39BMendsTests.Create("RalsaLin.OpenXml.Xml.XElement",
+            object cols = RalsaLinPdfLoadRendererTests.Create("RalsaLin.OpenXml.Xml.XElement",
                 System.Xml.Linq.XElement.Parse("<w:cols xmlns:w='" + w + "' w:num='2' w:space='720'/>"), null);
             var pageSetup = new PageSetup();
 

@@ -10,17 +10,17 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 39, mends of the document library (part 027): a full cache of disposable values, text numbers
+    /// The document library (part 027): a full cache of disposable values, text numbers
     /// read in the evaluation culture of a formula, an object table with an empty cell sorted, an array of
     /// disposable objects enumerated, and Arabic text shaped after a lam or with a mark between lam and alef.
     /// </summary>
-    public class Issue39CMendsTests
+    public class RalsaLinCacheFormulaSortArabicTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 
         private static Type TypeOf(string name) => RalsaLin.GetType(name, true);
 
-        private static MethodInfo Static(string type, string method, int parameters) => Issue39HMendsTests.Method(TypeOf(type), method, parameters);
+        private static MethodInfo Static(string type, string method, int parameters) => RalsaLinWordXmlImageColourTests.Method(TypeOf(type), method, parameters);
 
         private sealed class Resource : IDisposable
         {

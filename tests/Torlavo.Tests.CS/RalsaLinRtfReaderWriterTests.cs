@@ -8,11 +8,11 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 39, mends of the RTF reader and writer of the document library (part 027): a read loop that
+    /// The RTF reader and writer of the document library (part 027): a read loop that
     /// stops on a break branch, the data of a \bin group that begins with a newline or NUL byte, and text
     /// written after an accented letter.
     /// </summary>
-    public class Issue39GMendsTests
+    public class RalsaLinRtfReaderWriterTests
     {
         private static object Reader(byte[] rtf) =>
             RalsaLinCssJpegMimeTests.Create("RalsaLin.Document.Rtf.RtfReader", new MemoryStream(rtf), Encoding.GetEncoding(28591));

@@ -6,12 +6,11 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 39, mends of the document library (part 027): the copy of a page setup keeps its document
-    /// grid. The other mends of this group (DOCX reading and writing, rendering, style import) work on
-    /// elements, which all need a DocumentModel, and a DocumentModel is refused at the licence check
-    /// without a key.
+    /// The document library (part 027): the copy of a page setup keeps its document grid. DOCX reading and
+    /// writing, rendering and style import are not tested here: they work on elements, which all need a
+    /// DocumentModel, and a DocumentModel is refused at the licence check without a key.
     /// </summary>
-    public class Issue39FMendsTests
+    public class RalsaLinPageSetupGridTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 

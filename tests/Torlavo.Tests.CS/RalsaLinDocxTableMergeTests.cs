@@ -8,10 +8,10 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 39 (A), mends of the document library: the 026 copy is out of the build, so the case runs the
-    /// same fault in part 027's built copy, the merge context that reads the cells of a DOCX table row.
+    /// The document library (part 027, the copy that is built; 026's copy is out of the build): the merge
+    /// context that reads the cells of a DOCX table row.
     /// </summary>
-    public class Issue39AMendsTests
+    public class RalsaLinDocxTableMergeTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 

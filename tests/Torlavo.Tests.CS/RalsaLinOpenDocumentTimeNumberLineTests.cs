@@ -11,11 +11,11 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 39, mends of the OpenDocument reading and writing of the document library (part 027): the hours of
+    /// The OpenDocument reading and writing of the document library (part 027): the hours of
     /// a time style, the text before the first level of a multi-level number, and a line drawn from right to
     /// left.
     /// </summary>
-    public class Issue39EMendsTests
+    public class RalsaLinOpenDocumentTimeNumberLineTests
     {
         private static readonly Assembly RalsaLin = typeof(Layout).Assembly;
 
