@@ -9,13 +9,13 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 41, mends of the document library's HTML reading (part 027): the style sheet rules that an
+    /// The document library's HTML reading (part 027): the style sheet rules that an
     /// element of a loaded page takes (a chained selector, the hyphen and word attribute selectors), the
     /// border colour and the custom properties of its style, and a stream read whole after its header. A
     /// document cannot be built without a key (see RalsaLinLicenceCheckTests), so these cases go through the
     /// HTML document and its styles.
     /// </summary>
-    public class Issue41CMendsTests
+    public class RalsaLinHtmlStyleTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 

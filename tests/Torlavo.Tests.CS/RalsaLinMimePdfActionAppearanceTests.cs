@@ -10,11 +10,11 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 41, mends of the document library (part 027): a Keywords header of two keywords, an SVG file's
+    /// The document library (part 027): a Keywords header of two keywords, an SVG file's
     /// media type, a subject of spaces written out, a content read to the last byte of its input, a go-to
     /// action without a destination, and the normal appearance of an annotation's current state removed.
     /// </summary>
-    public class Issue41DMendsTests
+    public class RalsaLinMimePdfActionAppearanceTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 

@@ -7,12 +7,12 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 41, mends of the document library (part 027), DrawingML colours: the complement of a hue, a
+    /// The document library (part 027), DrawingML colours: the complement of a hue, a
     /// channel set on a colour held as hue, saturation and luminance, and the hash of a preset colour with a
     /// transform. A document cannot be built without a key (see RalsaLinLicenceCheckTests), so these cases go
     /// through what stands without one.
     /// </summary>
-    public class Issue41BMendsTests
+    public class RalsaLinDrawingMLColourTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 

@@ -7,11 +7,11 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 41, mends of document library files (part 027) that the apply script skipped: the charset a
+    /// The document library (part 027): the charset a
     /// caller gives for an encoded MIME header, and the owner entry of an AES-256 PDF encryption that has a
     /// document-open password only.
     /// </summary>
-    public class Issue41HMendsTests
+    public class RalsaLinMimeHeaderPdfEncryptionTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 

@@ -9,13 +9,13 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 41, mends of the document library (part 027, its PDF side): a JPEG image whose decode parameters
+    /// The document library (part 027, its PDF side): a JPEG image whose decode parameters
     /// state its colour transform, a font encoding whose Differences give one glyph to two codes, a form field
     /// kept as a group over its one unnamed widget when the form data are exported, and the fields that a
-    /// reset-form action lists. The library's types are internal: these cases reach them by reflection, as the
-    /// Issue 39 cases do.
+    /// reset-form action lists. The library's types are internal: these cases reach them by reflection, with the
+    /// helpers of RalsaLinPdfLoadRendererTests.
     /// </summary>
-    public class Issue41FMendsTests
+    public class RalsaLinPdfJpegFontFormTests
     {
         private const string Forms = "RalsaLin.Pdf.Forms.";
 

@@ -7,13 +7,13 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 41, mends of the PDF content of the document library (part 027): a content stream whose operands
+    /// The PDF content of the document library (part 027): a content stream whose operands
     /// hold true, false or null, a marked-content end that opens a saved graphics state, the associated files
     /// of a marked-content sequence, a graphics state whose soft mask is null, content read with an initial
     /// format and read again, and a sound annotation without a sound that is cloned. The PDF layer is internal,
     /// so these cases reach it by reflection.
     /// </summary>
-    public class Issue41EMendsTests
+    public class RalsaLinPdfContentStreamTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 

@@ -12,13 +12,13 @@ using Xunit;
 namespace Torlavo.Tests.CS
 {
     /// <summary>
-    /// Issue 41, mends of the PDF part of the document library (part 027): a cross-reference table read
+    /// The PDF part of the document library (part 027): a cross-reference table read
     /// strictly, a name that ends with '#' at the end of the data, a digital ID made of a PKCS#12 file and its
     /// password, a certificate of a document security store not yet read from its stream, and a stream opened
     /// again before its first reader is closed. A document cannot be built without a key (see
     /// RalsaLinLicenceCheckTests), so these cases reach the PDF types by reflection.
     /// </summary>
-    public class Issue41GMendsTests
+    public class RalsaLinPdfReaderSecurityTests
     {
         /// <summary>A self-signed RSA certificate with its private key, the password being "torlavo".</summary>
         private static readonly byte[] DigitalId = Convert.FromBase64String("MIIGEQIBAzCCBdcGCSqGSIb3DQEHAaCCBcgEggXEMIIFwDCCAr8GCSqGSIb3DQEHBqCCArAwggKsAgEAMIICpQYJKoZIhvcNAQcBMBwGCiqGSIb3DQEMAQMwDgQI6m6FDinaAIACAggAgIICeDTO2K/o52boLnaNOW1gPM5M/hEgMzyR8wWVBA5XVNhlMtNWlv+5UDgrrpaiWp95W4XuGK3aukAAychq2Y9JfYKihc0KF/AdNoQPLora5oHqstn29zs5qSjr8g8QpCBdR8rYmdli0FOxyR2iB1VKgSAHCV98sSUqNLcj/OXPIIN7t+FRpNIisvGkzst8vM3GyxjR0thgDEHWWOZ/ANEynXTICVmbFj87FsMLZhUE4STAJNwwRKZp2wuDJujDh56aaLZFZIK/VVn+FryvTL9Wi0TXZlHw08eO95R7ROZ5glmSca6hj7Wyd6YOa4ai+C9rFqR0NbTsBFe44ErEMUfT9QxDYDDR6UFR6uF6vwcEGw1VWVefWYGXrUdRcp2W/u3LNcRJBGriPcZddSmyObanWJFoTIa+3khrIhHlW51cf4WH8zT2sBb5TGLccB4lMle3Wf0RuqgxuW/wIh7wL5pnu4R6kva5ub99TE8tbGnKovkDpV0HM5eOGE94vQIdUFGfCiH3GVfytmPosHxPHEhFNLpl5JFLvblz392lR2pyBAOCvbI6JWiEg6ynGWa432rH3oFC7LVJDlMJR86673mTrCH8fNxCdAAfH1v3bWlX/HvTrPFoWeoj2G4VCZfi7Rk+rVNt13slt/SUaS5BrTn9SP0E1OBIdqaF5hh2ktQKjVjrbVN28BEdJyKDBlrjEY6OlD/8+v6fsJv1ZRFwqfyxs1nhWJXWIFLVj81aMjVeLYSMixRBtw7aBKgkAhQF4OECTT4oghFjX96FqfvVlPkEHUPxwKqScq91oW1UxhK3cEvg2g9j/wqudmvVk3Bdr38h1aS0jRWkXJJiMIIC+QYJKoZIhvcNAQcBoIIC6gSCAuYwggLiMIIC3gYLKoZIhvcNAQwKAQKgggKmMIICojAcBgoqhkiG9w0BDAEDMA4ECJtQUHvqe6irAgIIAASCAoBTSBeuPkLFhKXdbTX7rS8OammdcM+krUUja6RemlKfZywD8bLLTVz5wVgbukQGj1/vUQKtQOG5KMTbSk2O958knRoN/NtpwHd1Iv81J3T1BuRI+WEc96VmRvrGiqIPaEqgZDEqweI1kDgmaiO0pkuOYGztfNMSLpnDQrIcjIeZn7bM8KwlM8BSMtcCvReE1SjpcWb+WGyhl9bwKvSe5nLlcEkw2AXpumq9mhKPP7occUET3LtkJefM0WxFKSrwB6wthQXv16kMNK0XdGXUz8ZDvUXrfckw7aM/PNbAIippncIDpqHUvPI+cFeVZnU5OfC8AKtnEREt2/tatkmm4mrQDPhMLqntZfqcHr/bGoN/QBEEIo96dr35IC/drHRJlxqeE/qqD681Mr29e1rsa/iCTEmEeiPqY7Xfp2mu0dYUBqNVXz6mbqE3d7MZL9WSrs8wviPlvhBiEUJwPQF5x0N1Jnp1v8yIC+crgDcp68xB+Ky0uwCbIAplqDXBm6T6xsXaxux8L3OiifH+bz1/tWSlYw/w8dGMTjSMc0jxH5UAVnZbZKDhWmDGokw4LdLP03mVo+xdA9SLY49iQ36fdAjsJ2thbnTYA/QiCvvXuYGZ37Cd16zMxV8Wq9WaESszxJRRwt2s6XUotBOE+qKw1kMn9jMabMGMmdnkGKTuRXvD7VUGwD5hgP1Uj5dI/wwiIguVlbAncQtEwAYbVg2+RMaWGsx/SrtX71sEIFUESnYIUJUj4m9mZn9DrlcaMX2u6wjjvoOTkdP8NfMklFDI6VnRyq0iXxr9vmaf4+Gtp9Xq8PFdVHRcSSalbknOWELImkCO59w7zzqyk44lCTO7YwSgMSUwIwYJKoZIhvcNAQkVMRYEFJuClwiDXqbOC33CmGaMS90LROENMDEwITAJBgUrDgMCGgUABBSVu42a78ZeCPvWZtqqkEq1DRdeJwQIn4cVVrq/jgQCAggA");
