@@ -3,10 +3,10 @@ Imports System.Threading
 Imports TalleFen
 
 ''' <summary>
-''' Part 003's TalleFen (issue 3) against a real WebDAV server: Debian's lighttpd with mod_webdav, started by
+''' Part 003's TalleFen against a real WebDAV server: Debian's lighttpd with mod_webdav, started by
 ''' stubs/WebDAV/serveur.sh on a free port over a fresh folder for each test.
 ''' </summary>
-Public Class Issue03TalleFenTests
+Public Class TalleFenWebDavTests
     Implements IDisposable
 
     Private ReadOnly racine As String = Path.Combine(Path.GetTempPath(), "tallefen_" & Guid.NewGuid().ToString("N"))
