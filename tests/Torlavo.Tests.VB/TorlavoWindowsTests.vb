@@ -7,13 +7,13 @@ Imports Torlavo.Fonction_LDiag
 Imports Torlavo.Fonction_Communes.Mdp_Environnement_Logiciel
 
 ''' <summary>
-''' Parts 003 and 022 (issue 7): the settings window and its screens, over a fresh settings folder, and the import
+''' Parts 003 and 022: the settings window and its screens, over a fresh settings folder, and the import
 ''' and export of settings; the Outlook mail through the Outlook stand-in (stubs/Outlook),
 ''' whose sent mails land as .eml files in the outbox folder of the setting TORLAVO_BOITE_ENVOI; the updater against
 ''' the update server stand-in (stubs/UpdateServer/server.py), started on a free port over a fresh folder; the
 ''' activation window against the licence server stand-in (stubs/LicenceServer/server.py), which refuses every licence.
 ''' </summary>
-Public Class Issue07Tests
+Public Class TorlavoWindowsTests
     Implements IDisposable
 
     Private ReadOnly dossier As String = Path.Combine(Path.GetTempPath(), "issue07_" & Guid.NewGuid().ToString("N"))
