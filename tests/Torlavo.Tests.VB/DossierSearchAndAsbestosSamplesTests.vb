@@ -4,10 +4,10 @@ Imports Torlavo.Fonction_Communes
 Imports Torlavo.Virtualisation
 
 ''' <summary>
-''' Issue 13: JalviTia's dossier search (033) and the asbestos samples sent to a laboratory and synchronised
+''' JalviTia's dossier search (033) and the asbestos samples sent to a laboratory and synchronised
 ''' (025), against the laboratory stand-in stubs/LaboAmiante/server.py started on a free port over a fresh folder.
 ''' </summary>
-Public Class Issue13JalviMelviTests
+Public Class DossierSearchAndAsbestosSamplesTests
     Implements IDisposable
 
     Private ReadOnly racine As String = Path.Combine(Path.GetTempPath(), "issue13_" & Guid.NewGuid().ToString("N"))
