@@ -7,7 +7,7 @@ Imports Torlavo.UpdateHTTPS.Mdl_HTTPS_Main
 ''' Part 012 (Torlavo.UpdateHTTPS) against the transfer stand-in stubs/HttpsTransfer/server.py, started on a
 ''' free port over a fresh folder, with the settings and the queue files in a fresh folder, for each test.
 ''' </summary>
-Public Class Issue14Https012Tests
+Public Class UpdateHttpsTransferTests
     Implements IDisposable
 
     Private ReadOnly racine As String = Path.Combine(Path.GetTempPath(), "https012_" & Guid.NewGuid().ToString("N"))
