@@ -7,11 +7,11 @@ Imports Torlavo.MsOutlook
 Imports Torlavo.PDF
 
 ''' <summary>
-''' Issue 14's small parts, each job through the part's own code, in a fresh folder per test: 002's address
+''' Parts 002, 010, 015 and 019, each job through the part's own code, in a fresh folder per test: 002's address
 ''' book (Outlook's contacts: the vCard folder of the Outlook stand-in), 010's mail (the outbox of the stand-ins),
 ''' 015's spreadsheet export and load (refused at the spreadsheet library's licence check), 019's PDF tools.
 ''' </summary>
-Public Class Issue14SmallPartsTests
+Public Class AddressBookMailSpreadsheetPdfTests
     Implements IDisposable
 
     Private ReadOnly racine As String = Path.Combine(Path.GetTempPath(), "petites_parties_" & Guid.NewGuid().ToString("N"))
