@@ -1,10 +1,10 @@
-Namespace Issue25
+Namespace Part011
 
-    Public Class Issue25PervalLayoutTests
+    Public Class PervalFrameLayoutTests
 
         ''' <summary>
         ''' Each control of the apartment's and the premises' description frames lies inside the window, apart from the
-        ''' others, so that it shows and takes the clicks; each check box shows a caption (issue 32).
+        ''' others, so that it shows and takes the clicks; each check box shows a caption.
         ''' </summary>
         <Theory>
         <InlineData("A", 145)>
