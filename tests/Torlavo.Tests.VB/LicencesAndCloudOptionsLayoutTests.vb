@@ -3,10 +3,10 @@ Imports Torlavo.Param
 Imports Torlavo.Virtualisation
 
 ''' <summary>
-''' Issue 25: the licences' window and the cloud options show each of their controls in the window, apart from the
+''' The licences' window and the cloud options show each of their controls in the window, apart from the
 ''' others, where it can be clicked (over a fresh settings folder).
 ''' </summary>
-Public Class Issue25cLayoutTests
+Public Class LicencesAndCloudOptionsLayoutTests
     Implements IDisposable
 
     Private ReadOnly dossier As String = Path.Combine(Path.GetTempPath(), "issue25c_" & Guid.NewGuid().ToString("N"))
