@@ -2,10 +2,10 @@ Imports System.Threading
 Imports TalleFen
 
 ''' <summary>
-''' Issue 26, under Mono: TalleFen's "Quitter" with its icon in a system tray (Debian's trayer), and quavelia's
+''' Under Mono: TalleFen's "Quitter" with its icon in a system tray (Debian's trayer), and quavelia's
 ''' second start, run twice as the README starts it. Every program a test starts is ended by Dispose.
 ''' </summary>
-Public Class Issue26Tests
+Public Class TalleFenQuitAndQuaveliaSecondStartTests
     Implements IDisposable
 
     Private ReadOnly racine As String = Path.Combine(Path.GetTempPath(), "issue26_" & Guid.NewGuid().ToString("N"))
