@@ -1,8 +1,8 @@
 ''' <summary>
-''' Issue 28: with several laboratories, 025's sending frame lets the user pick one and sends the order to it,
+''' With several laboratories, 025's sending frame lets the user pick one and sends the order to it,
 ''' against the laboratory stand-in stubs/LaboAmiante/server.py started on a free port over a fresh folder.
 ''' </summary>
-Public Class Issue28ChoixLaboratoireTests
+Public Class AsbestosLaboratoryChoiceTests
     Implements IDisposable
 
     Private ReadOnly racine As String = Path.Combine(Path.GetTempPath(), "issue28_" & Guid.NewGuid().ToString("N"))
