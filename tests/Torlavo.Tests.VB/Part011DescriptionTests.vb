@@ -59,7 +59,7 @@ Namespace Part011
 
         ''' <summary>
         ''' The premises frame saves the usage and year boxes ticked on "Valider" in the dossier's table PVLlocal, and
-        ''' shows them ticked again when reopened (issue 32).
+        ''' shows them ticked again when reopened.
         ''' </summary>
         <Fact>
         Public Sub The_premises_frame_saves_and_shows_again_its_usages_and_year()
