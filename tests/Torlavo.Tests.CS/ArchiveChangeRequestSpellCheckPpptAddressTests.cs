@@ -42,7 +42,7 @@ namespace Torlavo.Tests.CS
             return new SupportDeskServer("http://127.0.0.1:" + port + "/");
         });
 
-        readonly string dir = Path.Combine(Path.GetTempPath(), "issue15-" + Guid.NewGuid().ToString("N"));
+        readonly string dir = Path.Combine(Path.GetTempPath(), "archive-change-request-" + Guid.NewGuid().ToString("N"));
 
         public ArchiveChangeRequestSpellCheckPpptAddressTests() { Directory.CreateDirectory(dir); }
 

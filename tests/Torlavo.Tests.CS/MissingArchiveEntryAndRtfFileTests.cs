@@ -12,7 +12,7 @@ namespace Torlavo.Tests.CS
     /// </summary>
     public class MissingArchiveEntryAndRtfFileTests : IDisposable
     {
-        readonly string dir = Path.Combine(Path.GetTempPath(), "issue26-" + Guid.NewGuid().ToString("N"));
+        readonly string dir = Path.Combine(Path.GetTempPath(), "missing-archive-entry-" + Guid.NewGuid().ToString("N"));
 
         public MissingArchiveEntryAndRtfFileTests() { Directory.CreateDirectory(dir); }
 

@@ -12,7 +12,7 @@ namespace Torlavo.Tests.CS
         [Fact]
         public void RtfToPdf_WritesTheParagraphsInTheirFontsStylesAndSizes()
         {
-            string dir = Path.Combine(Path.GetTempPath(), "issue17-020");
+            string dir = Path.Combine(Path.GetTempPath(), "rtf-pdf-converter");
             Directory.CreateDirectory(dir);
             string rtf = Path.Combine(dir, "t.rtf"), pdf = Path.Combine(dir, "t.pdf");
             string longText = string.Join(" ", Enumerable.Repeat("mesure", 1200));

@@ -5,7 +5,7 @@
 Public Class AsbestosLaboratoryChoiceTests
     Implements IDisposable
 
-    Private ReadOnly racine As String = Path.Combine(Path.GetTempPath(), "issue28_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly racine As String = Path.Combine(Path.GetTempPath(), "choix_laboratoire_" & Guid.NewGuid().ToString("N"))
     Private ReadOnly serveur As Process
 
     Public Sub New()

@@ -10,7 +10,7 @@ Imports Torlavo.Virtualisation
 Public Class DossierSearchAndAsbestosSamplesTests
     Implements IDisposable
 
-    Private ReadOnly racine As String = Path.Combine(Path.GetTempPath(), "issue13_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly racine As String = Path.Combine(Path.GetTempPath(), "recherche_dossiers_" & Guid.NewGuid().ToString("N"))
     Private ReadOnly labo As String = Path.Combine(racine, "labo")
     Private ReadOnly clients As String = Path.Combine(racine, "clients")
     Private ReadOnly serveur As Process

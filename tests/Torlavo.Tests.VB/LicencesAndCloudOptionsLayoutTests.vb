@@ -9,7 +9,7 @@ Imports Torlavo.Virtualisation
 Public Class LicencesAndCloudOptionsLayoutTests
     Implements IDisposable
 
-    Private ReadOnly dossier As String = Path.Combine(Path.GetTempPath(), "issue25c_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly dossier As String = Path.Combine(Path.GetTempPath(), "licences_cloud_" & Guid.NewGuid().ToString("N"))
 
     Public Sub New()
         Mdl_Parametres.Repertoire_Parametres = Path.Combine(dossier, "Parametres")

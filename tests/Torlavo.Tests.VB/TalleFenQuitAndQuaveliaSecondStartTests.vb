@@ -8,7 +8,7 @@ Imports TalleFen
 Public Class TalleFenQuitAndQuaveliaSecondStartTests
     Implements IDisposable
 
-    Private ReadOnly racine As String = Path.Combine(Path.GetTempPath(), "issue26_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly racine As String = Path.Combine(Path.GetTempPath(), "tallefen_quavelia_" & Guid.NewGuid().ToString("N"))
     Private ReadOnly depot As String = AppDomain.CurrentDomain.BaseDirectory
     Private ReadOnly lances As New List(Of Process)
 

@@ -16,7 +16,7 @@ Imports Torlavo.Fonction_Communes.Mdp_Environnement_Logiciel
 Public Class TorlavoWindowsTests
     Implements IDisposable
 
-    Private ReadOnly dossier As String = Path.Combine(Path.GetTempPath(), "issue07_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly dossier As String = Path.Combine(Path.GetTempPath(), "fenetres_torlavo_" & Guid.NewGuid().ToString("N"))
 
     Public Sub New()
         Directory.CreateDirectory(dossier)
