@@ -1,5 +1,4 @@
-' Written here: the on-screen keyboard that Mdl_Clavier keeps (Clavier) is declared nowhere in the parts;
-' nothing opens it, so it is the plainest window.
+' The on-screen keyboard that Mdl_Clavier keeps (Clavier): a plain window, which nothing opens.
 Namespace Fonction_LDiag
 Friend Class Frm_Clavier
     Inherits System.Windows.Forms.Form

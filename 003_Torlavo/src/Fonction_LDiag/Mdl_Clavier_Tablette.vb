@@ -1,6 +1,6 @@
 Namespace Fonction_LDiag
 ''' <summary>
-''' Written here: what the US keyboard (Frm_Clavier_US) asks and the parts declare nowhere. The tablet it links to
+''' The tablet link and theme of the US keyboard (Frm_Clavier_US). The tablet it links to
 ''' (C_OCR) is named by the settings TORLAVO_TABLETTE_IP and TORLAVO_TABLETTE_PORT, else this machine on the port
 ''' that the keyboard falls back to.
 ''' </summary>

@@ -3,8 +3,8 @@ Imports Torlavo.Fonction_Communes
 
 Namespace Fonction_LDiag
 ''' <summary>
-''' Written here: what the column managers of a grid (C_Gestion_Colonnes_DTGV, FrmGestion_Colonnes_DTGV,
-''' Mdl_Modif_Colonnes_Listview) call and the parts declare nowhere. A layout is a string of entries
+''' What the column managers of a grid (C_Gestion_Colonnes_DTGV, FrmGestion_Colonnes_DTGV,
+''' Mdl_Modif_Colonnes_Listview) call. A layout is a string of entries
 ''' "index¤title¤width¤visible§" (separerchaine_champ, separerchaine_2), one per column shown, in order; an
 ''' empty width is the column's present width, an empty visible means shown. The label table
 ''' (_Libellés_data_Table, column ID_LD_Libelles) lists the grid's columns (their Index) of the layout applied.
@@ -93,8 +93,8 @@ Friend Module Mdl_Colonnes_DTGV
     End Function
 
     ''' <summary>
-    ''' The conversion of a layout of the older two-column format, run without a window or a message: its
-    ''' steps are not in the sources, so such a layout is left as it is.
+    ''' The conversion of a layout of the older two-column format, run without a window or a message: it
+    ''' does nothing, so such a layout is left as it is.
     ''' </summary>
     Friend Sub Données_Utilis_Lancer(ByVal _Etape As Integer)
     End Sub
@@ -133,7 +133,7 @@ Friend Module Mdl_Colonnes_DTGV
         End Get
     End Property
 
-    ' Their texts: only the program's French ships (the texts their names and the designer give).
+    ' Their texts: only the program's French (the texts their names and the designer give).
     <Extension> Friend Function Txt_0109_Titre(ByVal _L As C_Langues_Logiciel.C_Langue_Logiciel) As String
         Return "Titre"
     End Function
@@ -173,7 +173,7 @@ End Class
 End Namespace
 
 Namespace Fonctions_Dossier_Ressources
-''' <summary>The buttons' image list of the windows: the pictures are not in the sources (16 blank placeholders).</summary>
+''' <summary>The buttons' image list of the windows: 16 blank placeholders.</summary>
 Friend Class RessourcesFormes
     Friend Shared ReadOnly ImageListBoutons16x16 As ImageList = Images_vides()
 

@@ -3,9 +3,9 @@ Imports Torlavo.Fonction_Communes
 
 Namespace Fonction_LDiag
 ''' <summary>
-''' Written here: the form helpers and language texts that the windows of Fonction_LDiag, MsOutlook and
-''' Virtualisation call and that the parts declare nowhere. The language of the windows is the program's
-''' (C_Langues_Logiciel.Langue_Programme). No translation of their texts ships with the sources: a text asked
+''' The form helpers and language texts that the windows of Fonction_LDiag, MsOutlook and
+''' Virtualisation call. The language of the windows is the program's
+''' (C_Langues_Logiciel.Langue_Programme). No translation of their texts is held: a text asked
 ''' of the language fails as a translation that cannot be loaded, and the windows keep their designer texts
 ''' (their Traduction catches that failure).
 ''' </summary>
@@ -73,7 +73,7 @@ Friend Module Mdl_Formulaires_Langue
         _Control.ContextMenuStrip = _Menu
     End Sub
 
-    ' The texts asked of the language (none ships).
+    ' The texts asked of the language (none is held).
     Private Function Texte_non_traduit() As String
         Throw New InvalidOperationException("Aucune traduction des textes n'est chargée.")
     End Function
@@ -131,8 +131,8 @@ Friend Module Mdl_Formulaires_Langue
     Friend ReadOnly _Langue_Italien As C_Langues_Logiciel.C_Langue_Logiciel = CType(3, C_Langues_Logiciel.C_Langue_Logiciel)
 
     ''' <summary>
-    ''' The translation table, numbered texts by language: the table is not in the sources, only the French texts
-    ''' that the windows' designers carry (and the licence kinds their comments name) are; other languages get them.
+    ''' The translation table, numbered texts by language: it holds only the French texts that the windows'
+    ''' designers carry (and the licence kinds their comments name); other languages get them.
     ''' </summary>
     Private ReadOnly Textes_francais As New Dictionary(Of Integer, String) From {
         {554, "N° de facture"}, {555, "Date facture"}, {556, "Montant (€)"}, {557, "Description"},
@@ -149,7 +149,7 @@ End Module
 
 ''' <summary>
 ''' The translation of a text written in French (the program's language) into the language given: no
-''' translation ships with the sources, so the text stays as written.
+''' translation is held, so the text stays as written.
 ''' </summary>
 Friend Class VIBlend_Utilities
     Friend Shared Function Traduction(ByVal _Texte As String, ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As String
@@ -166,7 +166,7 @@ End Class
 End Namespace
 
 Namespace Virtualisation
-''' <summary>The texts that Frm_Edition_Precision_lieux asks of the language (none ships: empty).</summary>
+''' <summary>The texts that Frm_Edition_Precision_lieux asks of the language (none is held: empty).</summary>
 Friend Module Mdl_Textes_Langue_Virtualisation
     <Extension> Friend Function Parametres_BDD(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As C_Textes_Parametres_BDD
         Return New C_Textes_Parametres_BDD

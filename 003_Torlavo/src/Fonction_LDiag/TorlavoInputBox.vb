@@ -1,7 +1,7 @@
 Namespace Fonction_LDiag
 ''' <summary>
-''' Written here: the input box that Input_Long_texte_Choix_multiples opens to edit a button's text, declared
-''' nowhere in the parts. It shows the message and the value given in Input; Valider keeps what is typed,
+''' The input box that Input_Long_texte_Choix_multiples opens to edit a button's text.
+''' It shows the message and the value given in Input; Valider keeps what is typed,
 ''' Annuler, closing the window or the time-out (timout_ms, -1: none) set Annulation.
 ''' </summary>
 Friend Class TorlavoInputBox

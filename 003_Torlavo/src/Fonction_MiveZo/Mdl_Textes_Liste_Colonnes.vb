@@ -3,8 +3,8 @@ Imports Torlavo.Fonction_Communes
 
 Namespace Fonction_MiveZo
 ''' <summary>
-''' Written here: what FrameParam_Liste_Colonnes asks and the parts declare nowhere. Its texts asked of the
-''' language by name (none ships: a text asked fails as a translation that cannot be loaded, as
+''' What FrameParam_Liste_Colonnes asks of its module. Its texts asked of the
+''' language by name (none is held: a text asked fails as a translation that cannot be loaded, as
 ''' Fonction_LDiag's Mdl_Formulaires_Langue says), and the sizing of the window by its C_Sizer.
 ''' </summary>
 Friend Module Mdl_Textes_Liste_Colonnes

@@ -15,8 +15,8 @@ Partial Class FrameParam_Parametres
     'Requise par le Concepteur Windows Form
     Private components As System.ComponentModel.IContainer
 
-    ' The plainest form of the settings window, which the sources name (Mdl_Variables_et_Fonctions,
-    ' Mdl_Traduction) and declare nowhere: one tab for each settings screen of Param.
+    ' The settings window that Mdl_Variables_et_Fonctions and Mdl_Traduction name: one tab for each
+    ' settings screen of Param.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container

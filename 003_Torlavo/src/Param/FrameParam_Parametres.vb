@@ -3,7 +3,7 @@ Imports Torlavo.Fonction_Communes
 
 Namespace Param
 ''' <summary>
-''' The settings window (declared nowhere in the sources, written from what names it): each tab
+''' The settings window: each tab
 ''' opens one settings screen of Param on the saved settings, and what a screen changes is saved
 ''' (Mdl_Parametres.Enregistrer_Parametres) once it is closed.
 ''' </summary>

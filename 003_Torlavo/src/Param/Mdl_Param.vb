@@ -2,8 +2,8 @@ Imports Torlavo.Fonction_Communes
 
 Namespace Param
 ''' <summary>
-''' Written here: the reading of one setting by its name, which MsOutlook's Mdl_Traduction asks as
-''' Param.Param(C_Constantes_Parametres.X) and which the parts declare nowhere. The settings are the
+''' The reading of one setting by its name, which MsOutlook's Mdl_Traduction asks as
+''' Param.Param(C_Constantes_Parametres.X). The settings are the
 ''' fields of Ref_Config (saved and loaded by Mdl_Parametres).
 ''' </summary>
 Friend Module Mdl_Param

@@ -4,8 +4,8 @@ Imports Torlavo.Fonction_Communes
 Namespace Param
 ''' <summary>
 ''' What the numbering screen (FrameNumerotation) reads from the main program's general settings
-''' (Param's modules import them from TalleFen.Formulaire.Parametres_Généraux, which is not in the
-''' parts): the software's settings object Logiciel, Init_Param_Manager that applies them, the
+''' (Param's modules import them from TalleFen.Formulaire.Parametres_Généraux): the software's
+''' settings object Logiciel, Init_Param_Manager that applies them, the
 ''' computer's name and the search of an open window.
 ''' </summary>
 Friend Module mDL_Variables_Formulaire_General
@@ -103,7 +103,7 @@ Friend Class C_Numerotation
 End Class
 
 ''' <summary>
-''' Stand-in for the main program's general settings window (not in the parts), which shows the
+''' Stand-in for the main program's general settings window, which shows the
 ''' dossier in progress: here its title.
 ''' </summary>
 Friend Class ParamGeneraux
@@ -114,7 +114,7 @@ Friend Class ParamGeneraux
     End Sub
 End Class
 
-''' <summary>Puts a translated text on a label; without a text (none ships) the label keeps its own.</summary>
+''' <summary>Puts a translated text on a label; without a text (none is held) the label keeps its own.</summary>
 Friend Class LabelTraduction
     Friend Shared Sub Traduction(ByVal _Label As Control, ByVal _Texte As String)
         If Not String.IsNullOrEmpty(_Texte) Then _Label.Text = _Texte
@@ -122,8 +122,8 @@ Friend Class LabelTraduction
 End Class
 
 ''' <summary>
-''' The label texts that FrameNumerotation asks of the language: no translation of them ships with
-''' the sources, so the labels keep their French texts.
+''' The label texts that FrameNumerotation asks of the language: no translation of them is held,
+''' so the labels keep their French texts.
 ''' </summary>
 Friend Module C_Langue_Logiciel_Textes_Numerotation
     <Extension> Friend Function Lbl_Prefixes(ByVal _Langue As C_Langues_Logiciel.C_Langue_Logiciel) As String
@@ -146,9 +146,8 @@ Friend Module C_Langue_Logiciel_Textes_Numerotation
     End Function
 End Module
 
-' Sub-windows of the settings window that Mdl_Traduction names and the sources declare nowhere
-' (operators, towns, IT settings, products, components, asbestos legend): what they hold is not in
-' the sources, so they are plain windows, opened by nothing yet.
+' Sub-windows of the settings window that Mdl_Traduction names (operators, towns, IT settings,
+' products, components, asbestos legend): plain windows, which nothing opens.
 Friend Class Frm_Operateur_Edition
     Inherits Form
 End Class

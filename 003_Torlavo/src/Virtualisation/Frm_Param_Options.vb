@@ -3,11 +3,11 @@ Imports Torlavo.Fonction_Communes
 
 Namespace Virtualisation
 ''' <summary>
-''' Written here, declared nowhere in the parts: the cloud options window (an MDI window that hosts
+''' The cloud options window (an MDI window that hosts
 ''' Frm_Options_Synchronisation_Cloud and names the company and the computer), the cloud settings of this
 ''' computer (C_Params_Enc, Class_Params_Enc), kept in Options_Cloud.xml beside the other settings
 ''' (Mdl_Parametres.Repertoire_Parametres) and saved when the window closes, and the date menu of the
-''' synchronisation window (Type_Param_Define_Dates). Nothing of the sources opens the window.
+''' synchronisation window (Type_Param_Define_Dates). Nothing of the program opens the window.
 ''' </summary>
 Friend Class Frm_Param_Options
     Inherits Form

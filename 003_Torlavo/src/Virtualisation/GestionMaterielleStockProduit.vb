@@ -3,8 +3,8 @@ Imports Torlavo.Fonction_Communes
 
 Namespace Virtualisation
 ''' <summary>
-''' Written here: the loading of the reference lists that the Liste_* classes of Virtualisation ask of
-''' GestionMaterielleStockProduit, Liste_General_Elements and DAO_* (declared nowhere in the parts). As
+''' The loading of the reference lists that the Liste_* classes of Virtualisation ask of
+''' GestionMaterielleStockProduit, Liste_General_Elements and DAO_*. As
 ''' 016's Lib_List_Access does for the other lists, each list is the table of its own Access base,
 ''' Table_name.mdb in the program's data folder, read column by column into the properties of the same
 ''' name. Access has no provider under Mono: there the load fails and says so.

@@ -1,8 +1,8 @@
 Namespace Virtualisation
 ''' <summary>
-''' Written here: what the DPE test cases' window (Frm_DPE_CasTest) asks and the parts declare nowhere. Its host, the
-''' bases' MDI window, is not in the sources: MDI_Parent_Bases holds the test cases' columns that it shares with the
-''' window (one list a column, a test case at the same index in each).
+''' What the DPE test cases' window (Frm_DPE_CasTest) asks of its module. MDI_Parent_Bases stands for its host, the
+''' bases' MDI window: it holds the test cases' columns that the host shares with the window (one list a column, a
+''' test case at the same index in each).
 ''' </summary>
 Friend Module MDI_Parent_Bases
     Friend ReadOnly DTGV_CasTest_Type As New List(Of String)

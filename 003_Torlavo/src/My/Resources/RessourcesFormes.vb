@@ -1,7 +1,7 @@
 Namespace My.Resources
 ''' <summary>
-''' The buttons' pictures of the windows (RessourcesFormes), declared nowhere: entries of My.Resources
-''' (blank placeholders, the pictures are not in the sources).
+''' The buttons' pictures of the windows (RessourcesFormes): entries of My.Resources
+''' (blank placeholders).
 ''' </summary>
 Friend Module RessourcesFormes
     Private Function Image(ByVal _Nom As String) As System.Drawing.Bitmap
