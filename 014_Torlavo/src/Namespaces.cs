@@ -1,6 +1,5 @@
-// Namespaces that files of this part name in `using` directives, that are declared nowhere in the
-// repository and from which these files use nothing: declared here, empty, so that the directives
-// compile.
+// Namespaces that files of this part name in `using` directives and from which these files use
+// nothing: declared empty, so that the directives compile.
 namespace Torlavo.StructureDynamique { }
 namespace Torlavo.GestionSqlXML { }
 namespace Torlavo.lib.Dashboard { }

@@ -4,7 +4,7 @@ using Startup2;
 namespace Resources2
 {
     /// <summary>
-    /// The half of ResourceLoader that the sources lack: LoadResources, which ListResources and OnResourceResolve
+    /// The half of ResourceLoader that loads the resources: LoadResources, which ListResources and OnResourceResolve
     /// call before reading the hidden resources' assembly. Those resources belong to the obfuscator's native part,
     /// absent here (stubs/ObfuscatorRuntime): its stand-in assembly holds none, so none is listed or resolved.
     /// </summary>

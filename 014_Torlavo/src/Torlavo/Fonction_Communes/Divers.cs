@@ -35,8 +35,8 @@ namespace Torlavo.Fonction_Communes.Divers
         }
 
         /// <summary>
-        /// Message number <paramref name="numero"/> of a section. The translated messages are not
-        /// in the repository, so this gives the section and number.
+        /// Message number <paramref name="numero"/> of a section. No translated message is held,
+        /// so this gives the section and number.
         /// </summary>
         internal static string _Msg(string section, int numero)
         {

@@ -2,9 +2,9 @@ using System.Windows.Forms;
 
 namespace Torlavo.Logiciel_Dessin
 {
-    // Shapes and the plan control that the drawing code names and whose files are not in the
-    // repository: a freehand pencil line, a picture placed on the plan, a window, and the control
-    // showing one plan. Only their names are used, and the plan the control holds.
+    // Shapes and the plan control that the drawing code names: a freehand pencil line, a picture
+    // placed on the plan, a window, and the control showing one plan. Only their names are used,
+    // and the plan the control holds.
     internal class C_Shape_Line_Pencil : C__Sketch_Base_Shape { }
     internal class C_Shape_Image_Sketch : C__Sketch_Base_Shape { }
     internal class C_Shape_Window : C__Sketch_Base_Shape { }

@@ -4,7 +4,7 @@ using System.Drawing;
 namespace Torlavo.Logiciel_Dessin
 {
     /// <summary>
-    /// What the door's resizing calls and its file does not hold: the opening angle worked out
+    /// What the door's resizing calls: the opening angle worked out
     /// from its points, a point brought back onto the door's line, and how the door stands to the
     /// shape it is linked to.
     /// </summary>

@@ -3,7 +3,7 @@ using System.Drawing;
 namespace Torlavo.Logiciel_Dessin
 {
     /// <summary>
-    /// What the door's white zone and opening angle use and its file does not hold.
+    /// What the door's white zone and opening angle use.
     /// </summary>
     partial class C_Shape_Door_Specific
     {

@@ -4,7 +4,7 @@ using System.Linq;
 namespace Torlavo.Logiciel_Dessin
 {
     /// <summary>
-    /// What the plan's properties read from a layer and the layer file does not hold.
+    /// What the plan's properties read from a layer: whether it is drawn on top, and its shapes by component.
     /// </summary>
     partial class C_Sketch_Layer
     {

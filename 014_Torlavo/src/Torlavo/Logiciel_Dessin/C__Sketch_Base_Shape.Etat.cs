@@ -5,9 +5,8 @@ using System.Drawing;
 namespace Torlavo.Logiciel_Dessin
 {
     /// <summary>
-    /// The members of the base shape that the shapes use and that no file of the repository holds:
-    /// the construction from a parameter set, the drawing state, the reference points of an edit
-    /// and the bounds. Written from their callers (the 20 shape classes).
+    /// The members of the base shape that the shapes (the 20 shape classes) use: the construction
+    /// from a parameter set, the drawing state, the reference points of an edit and the bounds.
     /// </summary>
     partial class C__Sketch_Base_Shape
     {

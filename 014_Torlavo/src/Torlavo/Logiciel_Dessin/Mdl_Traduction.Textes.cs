@@ -6,7 +6,7 @@ namespace Torlavo.Logiciel_Dessin
     internal sealed partial class Mdl_Traduction
     {
         /// <summary>
-        /// Text of the entry named by the calling method. No text table ships with the part, so
+        /// Text of the entry named by the calling method. No text table is held, so
         /// the entry's name is given, followed by the values put into it.
         /// </summary>
         internal static string GetTranslation(DictionnaireObj _valeurs = null, [CallerMemberName] string _entree = "")

@@ -4,8 +4,7 @@ using System.Drawing;
 namespace Torlavo.Logiciel_Dessin
 {
     /// <summary>
-    /// The members of a plan's properties that its own constructor, the shapes and the rulers use
-    /// and that no file of the repository holds.
+    /// The members of a plan's properties that its own constructor, the shapes and the rulers use.
     /// </summary>
     partial class C_Sketch_Properties
     {

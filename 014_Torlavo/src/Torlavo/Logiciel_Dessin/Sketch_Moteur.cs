@@ -4,9 +4,9 @@ using System.Drawing;
 using System.Windows.Forms;
 
 // The drawing engine's shared pieces that the shapes, the plan's properties and the program
-// parameters name and that no file of the repository declares: the shape states, the default
-// colours and the plan's origin, the geometry helpers, the constants of a plan, the measure units
-// and the names of the hover handles. Written from their callers, with only what they call.
+// parameters name: the shape states, the default colours and the plan's origin, the geometry
+// helpers, the constants of a plan, the measure units and the names of the hover handles, with
+// only what those callers use.
 namespace Torlavo.Logiciel_Dessin
 {
     /// <summary>Where a shape stands in its life: being drawn, finished, or selected.</summary>
@@ -171,7 +171,7 @@ namespace Torlavo.Logiciel_Dessin
             public const int Maximum_WallThickness = 60;
         }
 
-        /// <summary>Cursor images; no image ships with the part, so both are blank.</summary>
+        /// <summary>Cursor images: both are blank.</summary>
         internal static class Image_Resources
         {
             public static Bitmap Image_Cursor_White = new Bitmap(32, 32);
@@ -193,7 +193,7 @@ namespace Torlavo.Logiciel_Dessin
     }
 
     /// <summary>
-    /// Texts of the interface by class and number. No text table ships with the part, so the
+    /// Texts of the interface by class and number. No text table is held, so the
     /// key itself is given.
     /// </summary>
     internal static class Class_Multilingue

@@ -4,7 +4,7 @@ using System.Drawing;
 namespace Torlavo.Logiciel_Dessin
 {
     /// <summary>
-    /// What an imported room uses and its file does not hold: the holes of the room, where the
+    /// What an imported room uses: the holes of the room, where the
     /// room stands on the plan (its origin, in pixels), its outline colours and the size
     /// Calculate_MinMax_Coordinates works out.
     /// </summary>
