@@ -1,5 +1,5 @@
-' The resources of 019: PDF_Erreur, the page put in place of a page that cannot be merged. The file is
-' not in the sources: a blank one-page PDF stands in for it.
+' The resources of 019: PDF_Erreur, the page put in place of a page that cannot be merged: a blank
+' one-page PDF.
 Imports System.IO
 Imports iTextSharp.text
 Imports iTextSharp.text.pdf
