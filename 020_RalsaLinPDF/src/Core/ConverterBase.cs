@@ -4,8 +4,7 @@ namespace RalsaLin.PDF
 {
     /// <summary>
     /// The base of the converters (PDF document, RTF reader, DOCX writer): the Win32 drawing
-    /// records they share. Written from its callers, which use these records as field and
-    /// parameter types only.
+    /// records they share, used as field and parameter types only.
     /// </summary>
     public class ConverterBase
     {
@@ -46,7 +45,7 @@ namespace RalsaLin.PDF
 namespace RalsaLin.PDF.Core
 {
     // The helpers a PDF context holds (object writer, miscellany, deflate and encryption stages).
-    // Written from their caller, PdfContext, which holds them as fields only.
+    // PdfContext holds them as fields only.
     internal class PdfWriter2
     {
     }

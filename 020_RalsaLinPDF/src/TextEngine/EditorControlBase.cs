@@ -3,14 +3,14 @@ using System.Windows.Forms;
 
 namespace RalsaLin.PDF.TextEngine
 {
-    /// <summary>The base of the text engine's parts (CInit, TextEngine2). Written from its derived classes, which use none of its members.</summary>
+    /// <summary>The base of the text engine's parts (CInit, TextEngine2), which use no member of it.</summary>
     internal class EditorControlBase
     {
     }
 
     /// <summary>
-    /// The expression editor control that the term and style dialogs work on. Written from the
-    /// dialogs: its current style (gpx), its styles, its selection (PD) and a redraw.
+    /// The expression editor control that the term and style dialogs work on: its current style
+    /// (gpx), its styles, its selection (PD) and a redraw.
     /// </summary>
     internal class Tern : Control
     {
@@ -58,7 +58,7 @@ namespace RalsaLin.PDF.TextEngine
 
     /// <summary>
     /// The input stack of an expression editor: the entries typed so far, the current term and its
-    /// list of choices. Written from the dialogs that read and push entries.
+    /// list of choices; the dialogs read and push its entries.
     /// </summary>
     internal class EditorInputControl
     {

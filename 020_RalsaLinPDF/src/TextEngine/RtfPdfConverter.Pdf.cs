@@ -7,7 +7,7 @@ using RalsaLin.PDF.Core;
 
 namespace RalsaLin.PDF.TextEngine
 {
-    // The converter's entry point, which the first commit leaves out: the RTF reader fills the script,
+    // The converter's entry point: the RTF reader fills the script,
     // whose paragraphs are set in lines on A4 pages and written by PdfDocument, a text record a piece.
     public partial class RtfPdfConverter
     {

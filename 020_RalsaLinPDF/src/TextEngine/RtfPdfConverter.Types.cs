@@ -1,6 +1,6 @@
 namespace RalsaLin.PDF.TextEngine
 {
-    // Records of the converter that no copy holds: most are used as field and parameter types only;
+    // Records of the converter: most are used as field and parameter types only;
     // StrFont and ClsLinePtr hold the script that the RTF reader fills (RtfReader.ImportRtfTextLine).
     public partial class RtfPdfConverter
     {
