@@ -1,7 +1,6 @@
 Namespace Torlavo.Mise_a_jour
 ''' <summary>
-''' The window of the program that started the update, which Mdl_Main holds (_framMain); its view is not
-''' in the sources, so it is a plain window.
+''' The window of the program that started the update, which Mdl_Main holds (_framMain): a plain window.
 ''' </summary>
 Friend Class FrameMain
     Inherits System.Windows.Forms.Form

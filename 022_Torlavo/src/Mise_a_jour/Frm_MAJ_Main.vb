@@ -1,7 +1,7 @@
 Namespace Torlavo.Mise_a_jour
 ''' <summary>
-''' The updater's main window, which Mdl_Main holds (_fram_MAJ_Main) and Mdl_Traduction translates; its
-''' view is not in the sources, so it is a plain window.
+''' The updater's main window, which Mdl_Main holds (_fram_MAJ_Main) and Mdl_Traduction translates: a
+''' plain window.
 ''' </summary>
 Friend Class Frm_MAJ_Main
     Inherits System.Windows.Forms.Form
