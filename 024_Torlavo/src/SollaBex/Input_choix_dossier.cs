@@ -5,7 +5,7 @@ namespace Torlavo.Fonction_LDiag
     /// <summary>
     /// Asks for a dossier in programming (debug) mode when the program is started without arguments: the
     /// label says what is asked, the text typed in TextBox1 is read by the caller once the box is closed
-    /// ("OK" or Enter closes it). Declared nowhere in the parts; written for SollaBex's start.
+    /// ("OK" or Enter closes it). SollaBex's start opens it.
     /// </summary>
     internal class Input_choix_dossier : Form
     {
