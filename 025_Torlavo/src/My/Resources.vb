@@ -1,5 +1,4 @@
-' The resources of 025's forms (Frm_Amiante_Synchro's menu images). The pictures are not in the
-' sources: each is a blank placeholder.
+' The resources of 025's forms (Frm_Amiante_Synchro's menu images): each picture is a blank placeholder.
 Namespace My.Resources
 Friend Module Resources
     Friend ReadOnly Property Logo_Lic_Ico_96_Nouv() As System.Drawing.Bitmap
