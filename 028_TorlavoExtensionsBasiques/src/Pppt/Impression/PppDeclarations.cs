@@ -1,4 +1,4 @@
-// Names that the report model's files (016's PppOutils and Pastilles) use and that are declared nowhere:
+// Names that the report model's files (016's PppOutils and Pastilles) use:
 // the error of a PPPT that can't be read, the columns that carry badges and the states of a document.
 using System;
 
