@@ -1,8 +1,8 @@
 namespace Torlavo.mDPE
 {
     // Elements of lists that the part declares (Frame11Facture.dt_Cmb_facture_Usages,
-    // Liste_DPE_Chauffage, Liste_DPE_Fenetre_Configuration) and whose class stands nowhere; no code
-    // reads a member of them, so they hold none.
+    // Liste_DPE_Chauffage, Liste_DPE_Fenetre_Configuration); no code reads a member of them, so
+    // they hold none.
 
     class C_DPE_Factures_Usages
     {

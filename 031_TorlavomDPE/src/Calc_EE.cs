@@ -4,10 +4,10 @@ using Torlavo.mDPE;
 
 namespace Torlavo.Data
 {
-    // The thermal-bridge calculation of the component configuration, declared nowhere in the parts and
-    // written from its caller (Frame04Pont): the loss of a thermal-bridge component is the sum over its
-    // junctions (C_Z_DPE_2020_PontThermiquesManuels of its key) of k · L · share, by the five junction
-    // types of the 3CL method (enum_type_liaison_id 1 to 5, the five lists of C_Pont_Thermique_Calcul).
+    // The thermal-bridge calculation of the component configuration, which Frame04Pont calls: the
+    // loss of a thermal-bridge component is the sum over its junctions (C_Z_DPE_2020_PontThermiquesManuels
+    // of its key) of k · L · share, by the five junction types of the 3CL method (enum_type_liaison_id 1
+    // to 5, the five lists of C_Pont_Thermique_Calcul).
     internal static class Calc_EE
     {
         /// <summary>

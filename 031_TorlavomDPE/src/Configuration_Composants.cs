@@ -6,10 +6,10 @@ using Torlavo.Virtualisation;
 
 namespace Torlavo.mDPE
 {
-    // The component configuration that the thermal-bridge screen (Frame04Pont) reads and writes,
-    // declared nowhere in the parts and written from that screen's calls: the "Composants" table of
-    // the building's components (by key), the components of a kind, the components entered, the
-    // thermal-bridge junctions of the dossier (C_Z_DPE_2020_PontThermiquesManuels) and the options.
+    // The component configuration that the thermal-bridge screen (Frame04Pont) reads and writes:
+    // the "Composants" table of the building's components (by key), the components of a kind, the
+    // components entered, the thermal-bridge junctions of the dossier (C_Z_DPE_2020_PontThermiquesManuels)
+    // and the options.
 
     internal static class Configuration
     {

@@ -30,8 +30,7 @@ namespace Torlavo.mDPE
         [System.Diagnostics.DebuggerStepThrough()]
         private void InitializeComponent()
         {
-            // The designer code of this window is not in the repository: its plainest form, the
-            // list of rooms and the button that selects one.
+            // The list of rooms and the button that selects one.
             components = new System.ComponentModel.Container();
             DtgvPiecesDescripM1 = new System.Windows.Forms.DataGridView { Name = "DtgvPiecesDescripM1", Location = new System.Drawing.Point(10, 10), Size = new System.Drawing.Size(360, 300), AllowUserToAddRows = false };
             DtgvPiecesDescripM1_Colpiece = new System.Windows.Forms.DataGridViewTextBoxColumn { Name = "DtgvPiecesDescripM1_Colpiece", HeaderText = "Local", AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.Fill };

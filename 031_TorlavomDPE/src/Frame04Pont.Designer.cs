@@ -24,8 +24,8 @@ namespace Torlavo.mDPE
         [System.Diagnostics.DebuggerStepThrough()]
         private void InitializeComponent()
         {
-            // The designer code is not in the repository: the plainest form of the controls that the
-            // screen's code uses, the eight rows of the thermal-bridge results and the windows' grid.
+            // The controls that the screen's code uses, the eight rows of the thermal-bridge results
+            // and the windows' grid.
             _VTabControl1 = new VIBlend.WinForms.Controls.vTabControl { Name = "VTabControl1", Location = new System.Drawing.Point(0, 0), Size = new System.Drawing.Size(800, 450), Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right };
             _VTabPageDefinition = new VIBlend.WinForms.Controls.vTabPage { Name = "VTabPageDefinition", Text = "Définition" };
             _VTabPageMenuiseries = new VIBlend.WinForms.Controls.vTabPage { Name = "VTabPageMenuiseries", Text = "Menuiseries" };

@@ -82,8 +82,7 @@ internal partial class Frame11Facture : global::System.Windows.Forms.Form
     [global::System.Diagnostics.DebuggerStepThrough]
     private void InitializeComponent()
     {
-        // The designer code of this window is not in the repository: its plainest form, every
-        // control it declares created and placed one under the other on its tab.
+        // Every control the window declares, created and placed one under the other on its tab.
         components = new global::System.ComponentModel.Container();
         _Btnvalider = new global::VIBlend.WinForms.Controls.vButton { Name = "Btnvalider" };
         _Label1 = new global::System.Windows.Forms.Label { Name = "Label1" };

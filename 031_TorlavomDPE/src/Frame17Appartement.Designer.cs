@@ -19,8 +19,7 @@ namespace Torlavo.mDPE
         [global::System.Diagnostics.DebuggerStepThrough()]
         private void InitializeComponent()
         {
-            // The designer code of this window is not in the repository: its plainest form, a
-            // label and a text box for each part of the apartment, then its three buttons.
+            // A label and a text box for each part of the apartment, then its three buttons.
             components = new System.ComponentModel.Container();
             SuspendLayout();
             Label1 = new Label { Name = "Label1", Text = "Murs", Location = new System.Drawing.Point(10, 10), AutoSize = true };

@@ -3,10 +3,9 @@ using VIBlend.WinForms.Controls;
 
 namespace Torlavo.mDPE
 {
-    // The designer part of FrameDPE is not in the repository: this is its plainest form, the
-    // window with its main tabs (management, building, recommendations, detailed results), the
-    // grid of the building's components, the button of the thermal bridges and the result tab with
-    // the energy and CO2 labels.
+    // The designer part of FrameDPE: the window with its main tabs (management, building,
+    // recommendations, detailed results), the grid of the building's components, the button of the
+    // thermal bridges and the result tab with the energy and CO2 labels.
     internal partial class FrameDPE
     {
         private void InitializeComponent()

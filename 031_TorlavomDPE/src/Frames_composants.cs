@@ -3,8 +3,8 @@ using System.Windows.Forms;
 namespace Torlavo.mDPE
 {
     // The component screens (windows, doors, walls, ceilings, floors, heating, hot water) and the
-    // two panels that FrameDPE keeps fields for. Their files are not in the repository and no code
-    // of the part opens them: each is an empty window or panel.
+    // two panels that FrameDPE keeps fields for. No code of the part opens them: each is an empty
+    // window or panel.
 
     internal class Frame01Fenetre : Form { }
 

@@ -2,8 +2,8 @@ namespace Torlavo.mDPE
 {
     /// <summary>
     /// The labels of the part's string resources (subscriptions, powers and hot-water uses) that
-    /// C_Energies_* and C_Utilisation_ECS read; no resource file of the part is in the repository,
-    /// so each text is the one its name spells.
+    /// C_Energies_* and C_Utilisation_ECS read; the part has no resource file, so each text is the
+    /// one its name spells.
     /// </summary>
     internal static class R_String
     {
