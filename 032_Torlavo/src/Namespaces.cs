@@ -1,6 +1,6 @@
-// Namespaces and classes that files of this project import (`using`, `using static`), that are declared
-// nowhere in the suite and from which these files use nothing. Declared empty here so that the
-// directives resolve; they add nothing to what the files do.
+// Namespaces and classes that files of this project import (`using`, `using static`) and from which
+// these files use nothing: declared empty so that the directives resolve; they add nothing to what
+// the files do.
 namespace Torlavo.Control_User { }
 namespace Torlavo.EXCEL { }
 namespace Torlavo.Fonction_Communes.C_Transfert_Variable { }
