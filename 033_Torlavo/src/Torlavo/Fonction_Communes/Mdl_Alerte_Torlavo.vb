@@ -1,8 +1,8 @@
 Namespace Torlavo.Fonction_Communes
 Public Module Mdl_Alerte_Torlavo
     ''' <summary>
-    ''' Called by a program's Main before its first window. No alert, nor any place to read one,
-    ''' is named in the parts: there is nothing to check.
+    ''' Called by a program's Main before its first window. No alert is known, nor any place to read
+    ''' one: there is nothing to check.
     ''' </summary>
     Public Sub Verifier_alerte_torlavo_simplifie()
     End Sub
