@@ -1,6 +1,6 @@
-' The root of the XML of a diagnostics dossier and the two parts of its InformationsDossier that
-' 035 lacked (cabinet, diagnostician), in VB here from 007's C# copies (XML_Generics.cs,
-' XML_Ralbenex.cs), so that every user reaches them from this bottom project.
+' The root of the XML of a diagnostics dossier and two parts of its InformationsDossier (cabinet,
+' diagnostician), shaped as 007's C# copies (XML_Generics.cs, XML_Ralbenex.cs) are; they stand in this
+' bottom project so that every user reaches them.
 
 ''' <summary>
 ''' The dossier as read and written by XmlSerializer: its element is DossierDeDiagnostics.

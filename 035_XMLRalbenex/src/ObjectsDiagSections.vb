@@ -1,7 +1,7 @@
-' The sections of DossierDeDiagnosticsDiagnostics and the parts of the survey records that no file
-' declared. Each survey with a *RequisFourni record is shaped as DPE and Plomb are (007's
-' XML_Ralbenex.cs): the section holds a Requis element, which holds either Fourni (the record) or
-' NonFourni (the reason it is missing). Classes whose members no file names stay empty.
+' The sections of DossierDeDiagnosticsDiagnostics and parts of the survey records. Each survey with
+' a *RequisFourni record is shaped as DPE and Plomb are (007's XML_Ralbenex.cs): the section holds a
+' Requis element, which holds either Fourni (the record) or NonFourni (the reason it is missing).
+' Classes whose members no code names are empty.
 <System.Serializable(), System.Xml.Serialization.XmlType(AnonymousType:=True)>
 Public Class DossierDeDiagnosticsDiagnosticsDPE
     <System.Xml.Serialization.XmlElement("Requis")>
