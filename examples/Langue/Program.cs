@@ -1,4 +1,4 @@
-// Example caller of 016's language change window (Frm_Changer_Langue, which no program of the first commit opens):
+// Example caller of 016's language change window (Frm_Changer_Langue, which no program of the suite opens):
 // the language and the country checked, once "Sélectionner" is pressed, become the program's and the window shows
 // its texts in that language; the choice is printed when the window closes.
 // Run: xvfb-run -a mono build/bin/examples/Langue/Langue/LangueExemple.exe

@@ -1,5 +1,5 @@
 // Example: opens 014's Carrez tool in a window on a room, as its host frame would (no program of the
-// sources opens it), enters the measures through the tool's own entry windows and prints the lengths
+// suite opens it), enters the measures through the tool's own entry windows and prints the lengths
 // and the surface that the window shows.
 //   mainlevee [lengths in m]: the freehand outline of a room (four corners clicked), cut into triangles,
 //     each side and diagonal entered on the keypad (default 4 3 4 3 5: AB BC CD DA, then the diagonal).

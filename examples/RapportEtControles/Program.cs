@@ -1,4 +1,4 @@
-// Example caller of parts 013, 023, 028 and 037, which no program of the first commit calls:
+// Example caller of parts 013, 023, 028 and 037, which no program of the suite calls:
 //   pppt [FILE.json [complet]]   reads a PPPT export (by default pppt-exemple.json) and prints its report
 //                                (RapportPppt: each block's fields, tables and inserted blocks)
 //   orthographe WORD... [+WORD]  checks words with the spell checker (dictionaries of <client base>/Dictionnaires,
