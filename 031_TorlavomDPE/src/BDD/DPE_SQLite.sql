@@ -1,5 +1,5 @@
--- The DPE reference tables of the common SQLite base (Commun.db), in their plainest form; no data
--- ships. Read by 031's V_PT_Deperdition (PT_Deperdition) and DB_DPE_* (the other three).
+-- The DPE reference tables of the common SQLite base (Commun.db): their columns only, no rows.
+-- Read by 031's V_PT_Deperdition (PT_Deperdition) and DB_DPE_* (the other three).
 -- PT_Deperdition: codte is the U value; annee_construction a range "1975-1977", "-1974" or "2013-";
 -- version "13" marks the rows of the 2013 edition.
 CREATE TABLE IF NOT EXISTS PT_Deperdition (isolation TEXT, type_comble TEXT, annee_construction TEXT, annee_isolation TEXT, version TEXT, codte REAL);
