@@ -38,7 +38,7 @@ namespace Torlavo.lib.Impression
 
         #region Evenements   
 
-        // The delegates of these events are declared in Frm_Impression.2.cs.
+        // The delegates of these events are declared in Frm_Impression.Methodes.cs.
         /// <summary>
         /// Declared as a field-like event, so it is null until someone subscribes. Raising it needs
         /// a null check or the ?. operator.

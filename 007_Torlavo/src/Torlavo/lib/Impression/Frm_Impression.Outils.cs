@@ -3,7 +3,7 @@ using System.Drawing;
 using System.Windows.Forms;
 using Torlavo.Fonction_Communes;
 
-// Names that the printing window's code (Frm_Impression.2.cs) uses and that no part declares.
+// Names that the printing window's code (Frm_Impression.Methodes.cs) uses and that no part declares.
 namespace Torlavo.lib.Impression
 {
     internal partial class Frm_Impression
