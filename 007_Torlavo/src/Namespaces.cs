@@ -1,7 +1,6 @@
-// Namespaces that files of this project import (`using`) and from which they use no type, declared
-// nowhere in the suite (or, like RalsaLin.DAO and Torlavo.ExportExcelCalc, only empty or in projects
-// built above this one). Declared empty here so that the directives resolve; an empty namespace adds
-// nothing to the built assembly.
+// Namespaces that files of this project import (`using`) and from which they use no type (RalsaLin.DAO and
+// Torlavo.ExportExcelCalc are otherwise only empty or in projects built above this one). Declared empty here so
+// that the directives resolve; an empty namespace adds nothing to the built assembly.
 namespace Access { }
 namespace Interop.Word { }
 namespace Interop.WORD { }

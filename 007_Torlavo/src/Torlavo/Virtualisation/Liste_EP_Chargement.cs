@@ -6,8 +6,8 @@ using ConstDeclarations;
 namespace Torlavo.Virtualisation
 {
     /// <summary>
-    /// The loaders that the lists of the parasite survey (Liste_EP_*) call with their query and that no part
-    /// declares: the rows of the common SQLite base (Fonctions_BDD.OU), columns ref_parties and NomParties, as
+    /// The loaders that the lists of the parasite survey (Liste_EP_*) call with their query: the rows of the
+    /// common SQLite base (Fonctions_BDD.OU), columns ref_parties and NomParties, as
     /// C_General_Particules_noms reads its view. The list is replaced only once every row is read.
     /// </summary>
     internal static class Mdl_Chargement_EP

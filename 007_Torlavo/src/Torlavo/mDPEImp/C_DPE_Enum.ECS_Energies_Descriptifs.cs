@@ -2,8 +2,6 @@ namespace Torlavo.mDPEImp
 {
     public partial class C_DPE_Enum : C_DPE_Enum_Perso
     {
-        // The classes below come from C_DPE_Enum.Generateurs_ECS_Libelles.cs, which is not built: its enum_type_generateur_ecs_id
-        // repeats C_DPE_Enum.Emission_Generateurs_ECS.cs's (built from there); what it adds is built here.
         /// <summary>
         /// Appellation des bouclages de réseaux ECS
         /// </summary>

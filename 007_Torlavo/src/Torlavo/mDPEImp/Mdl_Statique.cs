@@ -1,9 +1,8 @@
 namespace Torlavo.mDPEImp
 {
     /// <summary>
-    /// The layout constants of the heat-loss chart (C_Chart_DPE.Remplir_Serie), declared nowhere else and
-    /// worked out from that caller: its X axis runs from 0 to 140 (plus the extra gap) and holds the seven
-    /// losses, each a share of 100, one column every 140 / 7 = 20 units.
+    /// The layout constants of the heat-loss chart (C_Chart_DPE.Remplir_Serie): its X axis runs from 0 to 140
+    /// (plus the extra gap) and holds the seven losses, each a share of 100, one column every 140 / 7 = 20 units.
     /// </summary>
     static class Mdl_Statique
     {

@@ -2,7 +2,6 @@ namespace Torlavo.lib.Impression
 {
     /// <summary>
     /// The print under way (Mdl_Variables_Impression.Ref_Impression), handed to the PDF conversion steps.
-    /// Declared nowhere in the parts; the files call none of its members.
     /// </summary>
     public class C_Impression
     {

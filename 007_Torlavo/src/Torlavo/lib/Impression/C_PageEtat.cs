@@ -1,16 +1,16 @@
 using System.IO;
 using Torlavo.Fonction_Communes;
 
-// What the progress control (CtrlMessagesImpression) names for the documents sent by mail and that no part
-// declares: the état page of such a document, the paper formats, the temporary display folder, and the
-// base put at the clients' disposal while a document is produced.
+// What the progress control (CtrlMessagesImpression) names for the documents sent by mail: the état page of
+// such a document, the paper formats, the temporary display folder, and the base put at the clients' disposal
+// while a document is produced.
 namespace fr.Impression.Word
 {
     internal static class C_Impression_Word
     {
         /// <summary>
-        /// The état page to generate for a document sent by mail. No part holds état pages (nor anything
-        /// that builds one from a model), so none is found and the mail branch generates nothing.
+        /// The état page to generate for a document sent by mail. None is found, so the mail branch
+        /// generates nothing.
         /// </summary>
         internal static Torlavo.lib.Impression.C_PageEtat RetournePageEtat(C_Modeles _modele)
         {

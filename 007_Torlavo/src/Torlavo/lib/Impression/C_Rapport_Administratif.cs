@@ -7,10 +7,10 @@ using Torlavo.Fonction_Communes;
 namespace Torlavo.lib.Impression
 {
     /// <summary>
-    /// The report generators that the progress control (CtrlMessagesImpression) starts for each document,
-    /// declared nowhere in the parts: the office's (C_Rapport_Administratif) and the field's
-    /// (C_Rapport_Terrain), both on C_Rapport_Commun. A report is named by its model (Nom_Rapport, looked up
-    /// in the window's list of that part); on its own thread it copies the model into the dossier's folder,
+    /// The report generators that the progress control (CtrlMessagesImpression) starts for each document:
+    /// the office's (C_Rapport_Administratif) and the field's (C_Rapport_Terrain), both on C_Rapport_Commun.
+    /// A report is named by its model (Nom_Rapport, looked up in the window's list of that part); on its own
+    /// thread it copies the model into the dossier's folder,
     /// converts it to PDF when asked, keeps the Word file when asked, then sets the control's progress to 100,
     /// which starts the next document.
     /// </summary>

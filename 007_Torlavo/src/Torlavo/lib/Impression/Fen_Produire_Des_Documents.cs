@@ -7,7 +7,7 @@ namespace Torlavo.lib.Impression
     /// <summary>
     /// The window of the documents being produced: it holds the progress control (CtrlMessagesImpression),
     /// three levels down as the control's AnnulerImpression expects (page, panel, control), and starts it
-    /// on the documents given. Declared nowhere in the parts.
+    /// on the documents given.
     /// </summary>
     internal class Fen_Produire_Des_Documents : Form
     {

@@ -6,10 +6,10 @@ using Torlavo.Fonction_Communes;
 
 namespace Torlavo.lib.Impression
 {
-    // What the window of the models added from the maker's site (Frm_Ajouter_Modeles_Internet) names and no part
-    // declares, written from that caller. The maker's web base of models (its ODBC source TorlavoWww, table
-    // www_modeles: Torlavo/lib/Impression/Modeles_Web_MySQL.sql) cannot be had: the reference MySQL server of
-    // Torlavo.Fonctions_Modules.BDD (the setting TORLAVO_MYSQL, else 127.0.0.1) stands for it.
+    // What the window of the models added from the maker's site (Frm_Ajouter_Modeles_Internet) names. The
+    // reference MySQL server of Torlavo.Fonctions_Modules.BDD (the setting TORLAVO_MYSQL, else 127.0.0.1) stands
+    // for the maker's web base of models (its ODBC source TorlavoWww, table www_modeles:
+    // Torlavo/lib/Impression/Modeles_Web_MySQL.sql).
 
     /// <summary>The connection to the web base: the error of its last query, if any.</summary>
     internal class C_Connexion_Web

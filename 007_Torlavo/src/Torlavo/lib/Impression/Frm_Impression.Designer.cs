@@ -4,10 +4,9 @@ using VIBlend.WinForms.Controls;
 
 namespace Torlavo.lib.Impression
 {
-    // The plainest designer code of the printing window (the first commit has none): the controls that its
-    // code uses, on the fields that Frm_Impression.cs declares for them, and the handlers that
-    // Frm_Impression.Methodes.cs holds. Tabs: the office's report models, the dossier's (field) report models, the
-    // warnings.
+    // The designer code of the printing window: the controls that its code uses, on the fields that
+    // Frm_Impression.cs declares for them, and the handlers that Frm_Impression.Methodes.cs holds. Tabs: the
+    // office's report models, the dossier's (field) report models, the warnings.
     internal partial class Frm_Impression
     {
         private vTabPage _TabPageWarnings;

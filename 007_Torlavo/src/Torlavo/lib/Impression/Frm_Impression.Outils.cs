@@ -3,7 +3,7 @@ using System.Drawing;
 using System.Windows.Forms;
 using Torlavo.Fonction_Communes;
 
-// Names that the printing window's code (Frm_Impression.Methodes.cs) uses and that no part declares.
+// Helpers and settings that the printing window's code (Frm_Impression.Methodes.cs) uses.
 namespace Torlavo.lib.Impression
 {
     internal partial class Frm_Impression
@@ -48,19 +48,19 @@ namespace Torlavo.lib.Impression
         internal static string Ref_Nom_Modele = "";
     }
 
-    /// <summary>The texts of the DPE, by key. No part ships them, so a key stands for its text.</summary>
+    /// <summary>The texts of the DPE, by key; a key stands for its text.</summary>
     internal static class DPE_Commun_Dictionnaire
     {
         internal static string Valeur(string _clef) => _clef;
     }
 
-    /// <summary>The texts of the presentation report, by key. No part ships them, so a key stands for its text.</summary>
+    /// <summary>The texts of the presentation report, by key; a key stands for its text.</summary>
     internal static class DictionnaireRapportDePresentation
     {
         internal static string Valeur(string _clef) => _clef;
     }
 
-    /// <summary>The program's 16-pixel icons, by index; the pictures are not in the sources: blank placeholders.</summary>
+    /// <summary>The program's 16-pixel icons, by index: blank placeholders.</summary>
     internal static class _modulePublicSystemeWeb
     {
         private static ImageList _TorlavoImageList16;

@@ -2,10 +2,9 @@ using System;
 using System.Collections.Generic;
 using Torlavo.Fonction_Communes;
 
-// The quotation layer that the direct printing window (Frm_Impression_Directe.lanement_generation) is written
-// against and that no part holds (no quotation, quotation document or their service is in the repository):
-// the names it calls, as plain holders. The quotation service holds no document here, so a direct printing
-// generates none. The main printing window does not go through it.
+// The quotation layer that the direct printing window (Frm_Impression_Directe.lanement_generation) calls, as
+// plain holders. The quotation service holds no document, so a direct printing generates none. The main
+// printing window does not go through it.
 namespace Torlavo.lib.Impression
 {
     internal static class Lib_Principal

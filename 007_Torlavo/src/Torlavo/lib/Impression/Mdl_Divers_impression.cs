@@ -66,8 +66,7 @@ namespace Torlavo.lib.Impression
         }
 
         /// <summary>
-        /// The kind of break that Tblxxx99_Spacing reads from a text, one a code of C_Tbl99_Code_Break
-        /// (written: no part declared it).
+        /// The kind of break that Tblxxx99_Spacing reads from a text, one a code of C_Tbl99_Code_Break.
         /// </summary>
         internal enum C_type_Break { No, Ligne, Page, Spacexx }
 

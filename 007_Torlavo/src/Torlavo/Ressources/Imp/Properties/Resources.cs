@@ -1,5 +1,5 @@
-// The resources of the printing window (Torlavo.Ressources.Imp.Properties.Resources, which its files import
-// and no part holds): Resources.resx beside this file.
+// The resources of the printing window (Torlavo.Ressources.Imp.Properties.Resources, which its files import):
+// Resources.resx beside this file.
 using System.Drawing;
 using System.Resources;
 
