@@ -1,6 +1,5 @@
-// Namespaces that files of this project import (`using`) and from which they use no type: declared
-// nowhere in the suite, so declared empty here for the directives to resolve; an empty namespace adds
-// nothing to the built assembly.
+// Namespaces that files of this project import (`using`) and from which they use no type, declared
+// empty here for the directives to resolve; an empty namespace adds nothing to the built assembly.
 namespace Ralbenex.XMLUtilities { }
 namespace Torlavo.Cryptage { }
 namespace Torlavo.Data { }

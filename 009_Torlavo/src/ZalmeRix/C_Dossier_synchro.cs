@@ -4,7 +4,7 @@ namespace ZalmeRix
 {
     /// <summary>
     /// A dossier of this computer (a folder of the clients' base) to be sent to TORLAVO Cloud
-    /// (declared nowhere in the sources; its members are those the synchronisation reads).
+    /// (its members are those the synchronisation reads).
     /// </summary>
     internal class C_Dossier_synchro_upload
     {

@@ -2,7 +2,7 @@ namespace ZalmeRix
 {
     /// <summary>
     /// The invoicing window and its wait control, whose translation routines Mdl_Traduction names;
-    /// neither is in the sources and nothing of this program opens them.
+    /// nothing of this program opens them.
     /// </summary>
     internal class Frm_Facturation : System.Windows.Forms.Form
     {

@@ -597,8 +597,8 @@ namespace ZalmeRix
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void Lancer_Synchronisation_Complete_Tread_tr_tr(bool Pas_de_message)
         {
-            // The cloud options (sent, received, updated when present here, state refreshed, no age
-            // limit) are those of the options window, which this program does not hold.
+            // The cloud options are fixed: sent, received, updated when present here, state refreshed,
+            // no age limit.
             TORLAVO_Synchro.Lancer_Synchronisation_Dossiers_tr_Verif_ALL_dossier(Pas_de_message, true, true, false, true, true, 0);
         }
 

@@ -4,7 +4,7 @@ using VIBlend.WinForms.Controls;
 namespace Torlavo.Control_Vblend
 {
     /// <summary>
-    /// Look of the VIBlend controls (declared nowhere in the sources): gives a theme to every control
+    /// Look of the VIBlend controls: gives a theme to every control
     /// of a collection that carries one, down through their children.
     /// </summary>
     internal static class C_GestionApparenceCtrls_Vblend

@@ -4,7 +4,7 @@ using static Torlavo.Fonction_Communes.Mdp_Environnement_Logiciel;
 namespace Torlavo.Fonction_Communes
 {
     /// <summary>
-    /// Colours of the interface (declared nowhere in the sources): Anormal marks a state in error.
+    /// Colours of the interface: Anormal marks a state in error.
     /// </summary>
     internal static class C_Langue_Interface
     {

@@ -2,7 +2,7 @@ using System.Collections.Generic;
 
 namespace Torlavo.Virtualisation
 {
-    // The builders that Etat_Lieux_independant_Criter.cs calls and no file holds. As in 003's copies
+    // The builders that Etat_Lieux_independant_Criter.cs calls. As in 003's copies
     // of these lists, a list is created empty; its entries come from whoever fills it.
 
     partial class Liste_Etat_Lieux_criteres

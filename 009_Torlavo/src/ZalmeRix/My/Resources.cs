@@ -3,7 +3,7 @@ using System.Drawing;
 namespace ZalmeRix.My.Resources
 {
     /// <summary>
-    /// The program's resources (its resource file is not in the sources): the icon is the blank
+    /// The program's resources: the icon is the blank
     /// placeholder Vide.ico embedded beside this file.
     /// </summary>
     internal static class Resources
