@@ -22,8 +22,8 @@ Partial Class FrameDescription_Crep
     'Ne la modifiez pas à l'aide de l'éditeur de code.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        ' The plainest form (the first commit leaves this empty): the element's description on the first page, with the
-        ' keypad of the measure; the termites, parasites and fungi on the others; Enregistrer below.
+        ' The element's description on the first page, with the keypad of the measure; the termites, parasites
+        ' and fungi on the others; Enregistrer below.
         Me.SuspendLayout()
         Me.VTabControl1 = New VIBlend.WinForms.Controls.vTabControl() With {.Name = "VTabControl1", .Location = New System.Drawing.Point(0, 0), .Size = New System.Drawing.Size(640, 420), .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.VTabPage1 = New VIBlend.WinForms.Controls.vTabPage() With {.Name = "VTabPage1", .Text = "CREP"}

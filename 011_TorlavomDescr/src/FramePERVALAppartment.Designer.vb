@@ -17,8 +17,8 @@ Partial Class FramePERVALAppartment
     'Ne la modifiez pas à l'aide de l'éditeur de code.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        ' The plainest designer code: each control that the form declares, created, named and placed (a group box holds the
-        ' controls declared after it, in a grid); a check box's caption is its name's.
+        ' Each control that the form declares, created, named and placed (a group box holds the controls declared
+        ' after it, in a grid); a check box's caption is its name's.
         Me.GroupBox6 = New System.Windows.Forms.GroupBox() With {.Name = "GroupBox6", .Location = New System.Drawing.Point(8, 602), .Size = New System.Drawing.Size(1241, 96)}
         Me.Chk_PERVAL_A_Mutation_viager_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_viager_non", .Text = "Mutation viager non", .Location = New System.Drawing.Point(418, 42), .Size = New System.Drawing.Size(200, 20)}
         Me.Chk_PERVAL_A_Mutation_location_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_A_Mutation_location_non", .Text = "Mutation location non", .Location = New System.Drawing.Point(8, 18), .Size = New System.Drawing.Size(200, 20)}

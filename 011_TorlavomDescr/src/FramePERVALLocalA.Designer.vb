@@ -16,8 +16,8 @@ Partial Class FramePERVALLocalA
     'Ne la modifiez pas à l'aide de l'éditeur de code.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        ' The plainest designer code: each control that the form declares, created, named and placed (a group box holds the
-        ' controls declared after it, in a grid); a check box's caption is its name's.
+        ' Each control that the form declares, created, named and placed (a group box holds the controls declared
+        ' after it, in a grid); a check box's caption is its name's.
         Me.Chk_PERVAL_L_viager_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_PERVAL_L_viager_non", .Text = "viager non", .Location = New System.Drawing.Point(1041, 572), .Size = New System.Drawing.Size(200, 20)}
         Me.Label38 = New System.Windows.Forms.Label() With {.Name = "Label38", .Location = New System.Drawing.Point(426, 600), .Size = New System.Drawing.Size(200, 20)}
         Me.Chk_Perval_L_Occup_libre_non = New System.Windows.Forms.CheckBox() With {.Name = "Chk_Perval_L_Occup_libre_non", .Text = "Occup libre non", .Location = New System.Drawing.Point(631, 572), .Size = New System.Drawing.Size(200, 20)}

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The other frames of a dossier's description (rooms, changes, buildings, lead measures, the
-''' lead changes, the social-housing form). Their files are not in the repository; only their names
-''' are used, by the translation routines of Mdl_Traduction.
+''' lead changes, the social-housing form). Only their names are used, by the translation routines
+''' of Mdl_Traduction.
 ''' </summary>
 Friend Class FrameDescription
     Inherits Form

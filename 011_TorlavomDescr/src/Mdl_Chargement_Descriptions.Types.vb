@@ -1,6 +1,5 @@
-' Types that the description module names and that no file of the repository declares: a
-' substrate or coating of the lead survey (CREP), and a component of the method-4 list. Only
-' their names are used.
+' Types that the description module names: a substrate or coating of the lead survey (CREP), and a
+' component of the method-4 list. Only their names are used.
 Friend Class C_SrtSubstrat_Revetement
 End Class
 

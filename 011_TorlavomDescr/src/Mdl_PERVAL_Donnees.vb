@@ -5,10 +5,10 @@ Imports Torlavo.Fonction_Communes
 
 ''' <summary>
 ''' What the PERVAL frames of the land (FramePERVALTerrain), the premises (FramePERVALLocalA) and the farm
-''' (FramePERVALBienAgricole) use and that no part declares, written from those callers. The dossier's PERVAL
-''' data (sdb, UInstance.dbV) stands in SQLite bases in the dossier's folder, one file a base that the frames
-''' name (AdE.db, DDI.db), each table holding one row: the description of the dossier's property. The land frame
-''' names its fields; the other frames keep theirs in a table of AdE each, a column a field of the frame.
+''' (FramePERVALBienAgricole) use. The dossier's PERVAL data (sdb, UInstance.dbV) stands in SQLite bases in the
+''' dossier's folder, one file a base that the frames name (AdE.db, DDI.db), each table holding one row: the
+''' description of the dossier's property. The land frame names its fields; the other frames keep theirs in a
+''' table of AdE each, a column a field of the frame.
 ''' </summary>
 Module Mdl_PERVAL_Donnees
 
@@ -60,7 +60,7 @@ Module Mdl_PERVAL_Donnees
     End Sub
 
     ''' <summary>
-    ''' Makes the form follow the user's language: no text table ships with the part (the Traduction_* of
+    ''' Makes the form follow the user's language: there is no text table (the Traduction_* of
     ''' Mdl_Traduction are empty too), so the designer's texts stay.
     ''' </summary>
     Friend Sub initform()
