@@ -1,6 +1,6 @@
 ''' <summary>
-''' The choice of components that the explorer's buttons "effacer les choix" clear (Effacer_Tous_Choix),
-''' declared nowhere in the parts: its choices are its check boxes.
+''' The choice of components that the explorer's buttons "effacer les choix" clear (Effacer_Tous_Choix):
+''' its choices are its check boxes.
 ''' </summary>
 Friend Class Frm_ChoixDesComposants
     Inherits Form

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The windows of the HTTPS transfer (Main_Update_HTTPS) and of the TORLAVO V4 update over HTTPS
-''' (Main_MAJ_TORLAVO_V4_HTTPS), which Mdl_Traduction names and no part declares. The upload queue and its
+''' (Main_MAJ_TORLAVO_V4_HTTPS), which Mdl_Traduction names. The upload queue and its
 ''' progress that they show (DTGV_UPL, ProgressBar, LlConnectError, the status bar, the queue timers) are
 ''' Frm_http_Explorateur's window: they are that window.
 ''' </summary>

@@ -1,5 +1,5 @@
 ' My.Resources of part 012: the images that Frm_http_Explorateur's buttons name (blank placeholders in
-' Resources.resx, the pictures are not in the sources).
+' Resources.resx).
 Namespace My.Resources
 
     Friend Module Resources
