@@ -1,5 +1,5 @@
-// The indexer of C__Dossier_Client.6.cs, moved here unchanged: its body reads the backing field as one list of
-// custom-module models, which C__Dossier_Client.cs declares as three slots of form components (README, 016.b).
+// The custom-module indexer of C__Dossier_Client: its body reads the backing field as one list of
+// custom-module models, which C__Dossier_Client.cs declares as three slots of form components.
 using System.Collections.Generic;
 using Torlavo.Fonction_Communes;
 using System;
