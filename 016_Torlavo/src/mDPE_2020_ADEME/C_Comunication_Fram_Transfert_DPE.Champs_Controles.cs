@@ -1,6 +1,5 @@
-// The other half of C_Comunication_Fram_Transfert_DPE (the frame that shows a DPE transmission to the
-// ADEME), missing from the sources: written from what C_Comunication_Fram_Transfert_DPE.cs and
-// Ctrltransmission use, with the plainest designer code for its controls.
+// The fields and controls of C_Comunication_Fram_Transfert_DPE (the frame that shows a DPE transmission to the
+// ADEME) that C_Comunication_Fram_Transfert_DPE.cs and Ctrltransmission use; the constructor creates the controls.
 using System.Windows.Forms;
 
 namespace Torlavo.mDPE_2020_ADEME
