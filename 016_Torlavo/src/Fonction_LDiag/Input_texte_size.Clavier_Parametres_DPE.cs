@@ -1,10 +1,10 @@
-// What the heating-share input box (Input_texte_size) asks and no part declares:
+// What the heating-share input box (Input_texte_size) uses:
 // - its keypad's function (cmdBtn_Fn): digits and signs typed into the box being edited, 0 clears it,
 //   21 takes back the last character, 19 validates;
 // - the texts of its buttons in the program's language (Msgbox_Btn_Annuler / _Valider; "" keeps the designer's);
 // - the DPE settings it reads and writes (My.Settings), kept as "name=value" lines in
 //   <ApplicationData>/TORLAVO/Parametres/Parametres_DPE.ini by Save;
-// - the DPE windows it fills (My.MyProject.Forms), of which only the members it uses are written.
+// - the DPE windows it fills (My.MyProject.Forms), with the members it uses.
 using System;
 using System.Collections.Generic;
 using System.IO;

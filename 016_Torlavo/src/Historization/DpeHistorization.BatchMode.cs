@@ -1,4 +1,4 @@
-// What DpeHistorization names from the DPE batch tool and its forms, declared nowhere in the parts:
+// What DpeHistorization uses from the DPE batch tool and its forms:
 // - CommunForm.HandleException: an error of a step goes to the program's error log (Mdl_Debug);
 // - Program.batch: the program runs without windows (off: the suite runs with its windows);
 // - Configuration / Constants.DirectoryCtrl: the folders of the DPE files: the common folder is the

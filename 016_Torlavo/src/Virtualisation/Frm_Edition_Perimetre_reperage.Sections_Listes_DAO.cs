@@ -1,7 +1,7 @@
-// What the window of the survey's perimeter (Frm_Edition_Perimetre_reperage) calls and no part declares, written from it:
+// What the window of the survey's perimeter (Frm_Edition_Perimetre_reperage) calls:
 // the state of the sections being worked on (V_Constante_public_generale, str, user), its lists (V_Chargements_des_listes:
 // the table of each list in the master file), the master file itself, an Access base read through DAO (V_DAO, m_DAO,
-// m_Rs over OLE DB: no provider under Mono, so opening it fails there), its numbered texts (V_Langue: none ships, ""),
+// m_Rs over OLE DB: no provider under Mono, so opening it fails there), its numbered texts (V_Langue: all ""),
 // the CSV files of the sections (VB_Ecrire_Tableau_dans_Fichier, V_Lire_DPE_FicCSV), its progress window
 // (Frm_DegradeCouleur) and the name under which it gives French (LGL_Francais).
 using System;
@@ -37,7 +37,7 @@ namespace Torlavo.Virtualisation
         private static void VB_Ecrire_Tableau_dans_Fichier(string fichier) => File.WriteAllLines(fichier, user.strArray);
     }
 
-    /// <summary>The numbered texts of the language: none ships with the sources.</summary>
+    /// <summary>The numbered texts of the language: every one is empty.</summary>
     internal class C_Textes_Numerotes
     {
         internal string V_Langue(int numero, C_Langues_Logiciel.C_Langue_Logiciel langue, string insere = "") => "";

@@ -1,4 +1,4 @@
-// The names that Frm_RegenerationDPE_SelDiag reads and that no part declares, written from its code:
+// The names that Frm_RegenerationDPE_SelDiag reads:
 // the démarche chosen for the regeneration, the current user's operator number and the role codes kept
 // in an operator's signature field.
 namespace Torlavo.Virtualisation

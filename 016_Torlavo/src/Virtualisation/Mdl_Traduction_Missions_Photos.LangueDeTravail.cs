@@ -1,4 +1,4 @@
-// What the photo and plan keywords (Mdl_Traduction_Missions_Photos) read and no part declares, written from them:
+// What the photo and plan keywords (Mdl_Traduction_Missions_Photos) read:
 // the working language (V_LangueDeTravail), which is the program's language (C_Langues_Logiciel.Langue_Programme).
 using Torlavo.Fonction_Communes;
 

@@ -1,5 +1,5 @@
-// Schema types of the DPE 2021 observatory XML that the generated classes of this folder name and that
-// stand nowhere in the sources: written here with the values the callers need.
+// Schema types of the DPE 2021 observatory XML that the generated classes of this folder name, with the values
+// the callers use.
 namespace Torlavo.mDPE_2020_ADEME
 {
     using System.Xml.Serialization;
