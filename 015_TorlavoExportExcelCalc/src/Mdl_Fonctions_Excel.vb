@@ -620,11 +620,11 @@ Gestion_erreur:
 
             Dim result As New C_VariableCellRange
 
-            Dim num1 As Integer = CInt(tb(0))
-            Dim num2 As Integer = CInt(tb(1))
+            Dim premiere_ligne As Integer = CInt(tb(0))
+            Dim derniere_ligne As Integer = CInt(tb(1))
 
             ' A reversed range such as "7:3" adds no rows and returns an empty selection.
-            For t As Integer = num1 To num2
+            For t As Integer = premiere_ligne To derniere_ligne
                 result.V_RowCollection.Add(excelSheet.Rows.Item(t - 1))
             Next
 
@@ -662,11 +662,11 @@ Gestion_erreur:
 
             Dim result As New C_VariableCellRange
 
-            Dim num1 As Integer = Transfomer_nom_colonne_A_Z_en_numero(tb(0))
-            Dim num2 As Integer = Transfomer_nom_colonne_A_Z_en_numero(tb(1))
+            Dim premiere_colonne As Integer = Transfomer_nom_colonne_A_Z_en_numero(tb(0))
+            Dim derniere_colonne As Integer = Transfomer_nom_colonne_A_Z_en_numero(tb(1))
 
 
-            For t As Integer = num1 To num2
+            For t As Integer = premiere_colonne To derniere_colonne
                 result.V_ColumnCollection.Add(excelSheet.Columns.Item(t - 1))
             Next
 

@@ -80,10 +80,10 @@ Public Module ParamTableur_CellColorMDL
     ''' </summary>
     Public Function NewParamTableur_CellColor(ParamTableur_CellColor As ParamTableur_CellColor, Optional ParamTableur_CellColor2 As ParamTableur_CellColor = Nothing, Optional ParamTableur_CellColor3 As ParamTableur_CellColor = Nothing) As List(Of ParamTableur_CellColor)
         On Error Resume Next
-        Dim list1 As New List(Of ParamTableur_CellColor)
-        list1.Add(ParamTableur_CellColor)
-        If ParamTableur_CellColor2 IsNot Nothing Then list1.Add(ParamTableur_CellColor2)
-        If ParamTableur_CellColor3 IsNot Nothing Then list1.Add(ParamTableur_CellColor3)
-        Return list1
+        Dim couleurs As New List(Of ParamTableur_CellColor)
+        couleurs.Add(ParamTableur_CellColor)
+        If ParamTableur_CellColor2 IsNot Nothing Then couleurs.Add(ParamTableur_CellColor2)
+        If ParamTableur_CellColor3 IsNot Nothing Then couleurs.Add(ParamTableur_CellColor3)
+        Return couleurs
     End Function
 End Module
