@@ -131,8 +131,8 @@ namespace Torlavo.Virtualisation
 						EmettreTraceLog(C_Logs.Const_NV_info, $"Frm_Aide_MGL - DTGV_liste_contact_rensanor_CellClick(Me, e as DataGridViewCellEventArgs) - ID du dossier recuperer : {Id_dossier_a_importer}");
 						// Every value is escaped with MySqlHelper.EscapeString because the
 						// statement is built by string concatenation instead of parameters.
-						string text = "UPDATE ml_dossier_celtic_login SET BDD='" + MySqlHelper.EscapeString(com_mysql.lblSociete.BaseDonnees) + "', MOTDEPASSEBDD='" + MySqlHelper.EscapeString(com_mysql.MotDePasse) + "', UTILISATEURBDD='" + MySqlHelper.EscapeString(com_mysql.m_Utilisateur) + "' WHERE IDLIENCELTIC='" + MySqlHelper.EscapeString(Conversions.ToString(com_mysql.lblSociete.IDDML)) + "' AND LOGINCELTIC='" + MySqlHelper.EscapeString(com_mysql.m_Utilisateur) + "'";
-						com_mysql.execution_commande_mysql(bdd_rensanor, text);
+						string requete_mise_a_jour = "UPDATE ml_dossier_celtic_login SET BDD='" + MySqlHelper.EscapeString(com_mysql.lblSociete.BaseDonnees) + "', MOTDEPASSEBDD='" + MySqlHelper.EscapeString(com_mysql.MotDePasse) + "', UTILISATEURBDD='" + MySqlHelper.EscapeString(com_mysql.m_Utilisateur) + "' WHERE IDLIENCELTIC='" + MySqlHelper.EscapeString(Conversions.ToString(com_mysql.lblSociete.IDDML)) + "' AND LOGINCELTIC='" + MySqlHelper.EscapeString(com_mysql.m_Utilisateur) + "'";
+						com_mysql.execution_commande_mysql(bdd_rensanor, requete_mise_a_jour);
 						EmettreTraceLog(C_Logs.Const_NV_info, "Frm_Aide_MGL - DTGV_liste_contact_rensanor_CellClick(Me, e as DataGridViewCellEventArgs) - Requete mise a jour des parametre de connexion de l'utilisateur executee");
 						EmettreTraceLog(C_Logs.Const_NV_VerboseInfo, $"Frm_Aide_MGL - DTGV_liste_contact_rensanor_CellClick(Me, e as DataGridViewCellEventArgs) - Tentative de lancement MGL avec les identifiants : {com_mysql.lblSociete.BaseDonnees}/***/{com_mysql.m_Utilisateur}");
 						// The script takes the database name, password, UID and "I" followed by
@@ -149,8 +149,8 @@ namespace Torlavo.Virtualisation
 					if (!Mode_externe)
 					{
 						EmettreTraceLog(C_Logs.Const_NV_info, $"Frm_Aide_MGL - DTGV_liste_contact_rensanor_CellClick(Me, e as DataGridViewCellEventArgs) - ID du dossier recuperer : {Id_dossier_a_importer}");
-						string text2 = "UPDATE ml_dossier_celtic_login SET BDD='" + MySqlHelper.EscapeString(com_mysql.lblSociete.BaseDonnees) + "', MOTDEPASSEBDD='" + MySqlHelper.EscapeString(com_mysql.MotDePasse) + "', UTILISATEURBDD='" + MySqlHelper.EscapeString(com_mysql.m_Utilisateur) + "' WHERE IDLIENCELTIC='" + MySqlHelper.EscapeString(Conversions.ToString(com_mysql.lblSociete.IDDML)) + "' AND LOGINCELTIC='" + MySqlHelper.EscapeString(com_mysql.m_Utilisateur) + "'";
-						com_mysql.execution_commande_mysql(bdd_rensanor, text2);
+						string requete_mise_a_jour = "UPDATE ml_dossier_celtic_login SET BDD='" + MySqlHelper.EscapeString(com_mysql.lblSociete.BaseDonnees) + "', MOTDEPASSEBDD='" + MySqlHelper.EscapeString(com_mysql.MotDePasse) + "', UTILISATEURBDD='" + MySqlHelper.EscapeString(com_mysql.m_Utilisateur) + "' WHERE IDLIENCELTIC='" + MySqlHelper.EscapeString(Conversions.ToString(com_mysql.lblSociete.IDDML)) + "' AND LOGINCELTIC='" + MySqlHelper.EscapeString(com_mysql.m_Utilisateur) + "'";
+						com_mysql.execution_commande_mysql(bdd_rensanor, requete_mise_a_jour);
 						EmettreTraceLog(C_Logs.Const_NV_info, "Frm_Aide_MGL - DTGV_liste_contact_rensanor_CellClick(Me, e as DataGridViewCellEventArgs) - Requete mise a jour des parametre de connexion de l'utilisateur executee");
 						EmettreTraceLog(C_Logs.Const_NV_VerboseInfo, $"Frm_Aide_MGL - DTGV_liste_contact_rensanor_CellClick(Me, e as DataGridViewCellEventArgs) - Tentative de lancement MGL avec les identifiants : {com_mysql.lblSociete.BaseDonnees}/***/{com_mysql.m_Utilisateur}");
 						Process.Start(AppDomain.CurrentDomain.BaseDirectory + "Connexion_dml.bat", com_mysql.lblSociete.BaseDonnees + " " + com_mysql.MotDePasse + " " + com_mysql.UID + " " + "I" + Id_dossier_a_importer);
@@ -163,8 +163,8 @@ namespace Torlavo.Virtualisation
 					if (!Mode_externe)
 					{
 						EmettreTraceLog(C_Logs.Const_NV_info, $"Frm_Aide_MGL - DTGV_liste_contact_rensanor_CellClick(Me, e as DataGridViewCellEventArgs) - ID du dossier recuperer : {Id_dossier_a_importer}");
-						string text3 = "UPDATE ml_dossier_celtic_login SET BDD='" + MySqlHelper.EscapeString(com_mysql.lblSociete.BaseDonnees) + "', MOTDEPASSEBDD='" + MySqlHelper.EscapeString(com_mysql.MotDePasse) + "', UTILISATEURBDD='" + MySqlHelper.EscapeString(com_mysql.m_Utilisateur) + "' WHERE IDLIENCELTIC='" + MySqlHelper.EscapeString(Conversions.ToString(com_mysql.lblSociete.IDDML)) + "' AND LOGINCELTIC='" + MySqlHelper.EscapeString(com_mysql.m_Utilisateur) + "'";
-						com_mysql.execution_commande_mysql(bdd_rensanor, text3);
+						string requete_mise_a_jour = "UPDATE ml_dossier_celtic_login SET BDD='" + MySqlHelper.EscapeString(com_mysql.lblSociete.BaseDonnees) + "', MOTDEPASSEBDD='" + MySqlHelper.EscapeString(com_mysql.MotDePasse) + "', UTILISATEURBDD='" + MySqlHelper.EscapeString(com_mysql.m_Utilisateur) + "' WHERE IDLIENCELTIC='" + MySqlHelper.EscapeString(Conversions.ToString(com_mysql.lblSociete.IDDML)) + "' AND LOGINCELTIC='" + MySqlHelper.EscapeString(com_mysql.m_Utilisateur) + "'";
+						com_mysql.execution_commande_mysql(bdd_rensanor, requete_mise_a_jour);
 						EmettreTraceLog(C_Logs.Const_NV_info, "Frm_Aide_MGL - DTGV_liste_contact_rensanor_CellClick(Me, e as DataGridViewCellEventArgs) - Requete mise a jour des parametre de connexion de l'utilisateur executee");
 						EmettreTraceLog(C_Logs.Const_NV_VerboseInfo, $"Frm_Aide_MGL - DTGV_liste_contact_rensanor_CellClick(Me, e as DataGridViewCellEventArgs) - Tentative de lancement MGL avec les identifiants : {com_mysql.lblSociete.BaseDonnees}/***/{com_mysql.m_Utilisateur}");
 						Process.Start(AppDomain.CurrentDomain.BaseDirectory + "Connexion_dml.bat", com_mysql.lblSociete.BaseDonnees + " " + com_mysql.MotDePasse + " " + com_mysql.UID + " " + "I" + Id_dossier_a_importer);
