@@ -260,8 +260,8 @@ namespace Torlavo.Fonction_Communes
         private void Frm_Performance_Load(object sender, EventArgs e)
         {
             string[] messageArray = Module3.Envoi.Append_LogTrace_Server("[Frm_Performance] [Frm_Performance_Load]").Split(Module3.Envoi.separateur, StringSplitOptions.None);
-            int num1 = messageArray.Length;
-            for (int index = 0; index <= num1 - 1; ++index)
+            int messageCount = messageArray.Length;
+            for (int index = 0; index <= messageCount - 1; ++index)
             {
                 string message = messageArray[index];
                 Module3.DPE.Fn_Enregistre_Evenement("(Audit) : " + message.Substring(6, message.Length - 6) + ": " + this.Text, 0);
