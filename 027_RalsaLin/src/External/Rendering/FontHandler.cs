@@ -1,4 +1,3 @@
-// Written from its callers in this library (no copy of it stands in the sources).
 using RalsaLin.Drawing;
 using RalsaLin.Drawing.Legacy;
 using Font = External.Rendering.DocumentObjectModel.Font;

@@ -1,4 +1,3 @@
-// Written from its callers in this library (no copy of it stands in the sources).
 using System;
 using System.Collections.Generic;
 

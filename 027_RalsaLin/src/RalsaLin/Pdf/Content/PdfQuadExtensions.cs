@@ -1,4 +1,3 @@
-// Written from its callers in this library (no copy of it stands in the sources).
 namespace RalsaLin.Pdf.Content
 {
     /// <summary>The edges of a quadrilateral, and whether points lie on them.</summary>

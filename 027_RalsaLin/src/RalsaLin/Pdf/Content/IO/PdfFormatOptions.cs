@@ -1,4 +1,3 @@
-// Written from its callers in this library (no copy of it stands in the sources).
 namespace RalsaLin.Pdf.Content.IO
 {
     /// <summary>How many fractional digits the numbers of written content keep.</summary>

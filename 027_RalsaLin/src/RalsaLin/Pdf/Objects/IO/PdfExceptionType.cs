@@ -1,4 +1,3 @@
-// Written from its callers in this library (no copy of it stands in the sources).
 namespace RalsaLin.Pdf.Objects.IO
 {
     /// <summary>The fault in a PDF file that an exception reports.</summary>
