@@ -1,5 +1,4 @@
-// Written from its callers in this library (no copy of it stands in the sources): the affine
-// transform of the fixed-content reader, in the PDF form [a b c d e f]
+// The affine transform of the fixed-content reader, in the PDF form [a b c d e f]
 // (x' = a*x + c*y + e, y' = b*x + d*y + f).
 using System;
 using System.Globalization;

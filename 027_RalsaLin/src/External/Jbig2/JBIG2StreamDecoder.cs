@@ -1,5 +1,5 @@
-// Written from its callers in this library (no copy of it stands in the sources): the JBIG2
-// decoder of the PDF JBIG2Decode filter, handing the work to the JBig2Decoder.NETStandard package.
+// The JBIG2 decoder of the PDF JBIG2Decode filter, handing the work to the JBig2Decoder.NETStandard
+// package.
 namespace External.Jbig2
 {
     internal sealed class JBIG2StreamDecoder

@@ -78,7 +78,7 @@ namespace External.Pdf
         }
     }
 
-    /// <summary>What the key info attribute of a key field says, and the key's value (its name). Written from DictionaryMeta.</summary>
+    /// <summary>What the key info attribute of a key field says, and the key's value (its name).</summary>
     internal sealed class KeyDescriptor
     {
         public KeyDescriptor(KeyInfoAttribute attribute)

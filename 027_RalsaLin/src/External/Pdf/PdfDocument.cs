@@ -1,5 +1,4 @@
-// Written from its callers in this library (no copy of it stands in the sources): a PDF document
-// as the fixed-content reader and the writer's resource tables see it.
+// A PDF document as the fixed-content reader and the writer's resource tables see it.
 namespace External.Pdf
 {
     internal sealed class PdfDocument

@@ -1,5 +1,4 @@
-// Written from its callers in this library (no copy of it stands in the sources): the encodings
-// and the string and colour forms that the drawing context writes into page content.
+// The encodings and the string and colour forms that the drawing context writes into page content.
 using System.Globalization;
 using System.Text;
 

@@ -1,5 +1,5 @@
-// Written from its callers in this library (no copy of it stands in the sources): an image
-// XObject of the written document, filled by the bitmap loader (which writes the encoded data).
+// An image XObject of the written document, filled by the bitmap loader (which writes the encoded
+// data).
 using System.IO;
 using RalsaLin;
 using RalsaLin.Drawing;

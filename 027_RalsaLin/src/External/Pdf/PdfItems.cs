@@ -1,5 +1,4 @@
-// Written from its callers in this library (no copy of it stands in the sources): the items of a
-// PDF file as the fixed-content reader walks them. Direct values are items; objects
+// The items of a PDF file as the fixed-content reader walks them. Direct values are items; objects
 // (PdfObject) may also stand as indirect objects, which a reference points to.
 using System.Collections;
 using System.Collections.Generic;

@@ -1,5 +1,4 @@
-// Written from their callers in this library (no copy of them stands in the sources): the
-// objects that the PDF drawing context makes while it draws a page or a form — link
+// The objects that the PDF drawing context makes while it draws a page or a form — link
 // annotations, fonts with the characters used, transparency states, gradient patterns, forms —
 // and the tables and resource dictionaries that name them. The document writer puts them into
 // the file.

@@ -1,7 +1,6 @@
-// Written from its callers in this library (no copy of it stands in the sources): the PDF writer
-// of a paginated document. Each page is drawn by the renderer through the PDF drawing context on
-// a page surface; the pages, fonts (subsets embedded), images, forms, links and bookmarks are then
-// written as a plain PDF file (uncompressed content, a cross-reference table).
+// The PDF writer of a paginated document. Each page is drawn by the renderer through the PDF drawing
+// context on a page surface; the pages, fonts (subsets embedded), images, forms, links and bookmarks
+// are then written as a plain PDF file (uncompressed content, a cross-reference table).
 using System;
 using System.Collections.Generic;
 using System.Globalization;

@@ -1,4 +1,3 @@
-// Brought from 026_External (External\Rendering\BreakFormatInfo.cs); the namespace is the same in 027.
 using External.Rendering.DocumentObjectModel;
 namespace External.Rendering
 {

@@ -1,5 +1,4 @@
-// Brought from 026_External (External\Rendering\External.Rendering.cs, whose members were left
-// empty there) and given its behaviour from its callers: a break takes no room and ends the area.
+// A break takes no room and ends the area.
 using External.Rendering.DocumentObjectModel;
 using RalsaLin.Drawing;
 

@@ -1,7 +1,6 @@
-// Written from its callers in this library (the document renderer, the paragraph and table renderers,
-// the content renderer and the fields): no copy of these types stands in the sources. The layout is
-// plain: each section starts a new page, and its elements flow top-down over the content boxes of
-// its pages.
+// Used by the document renderer, the paragraph and table renderers, the content renderer and the
+// fields. The layout is plain: each section starts a new page, and its elements flow top-down over
+// the content boxes of its pages.
 using System;
 using System.Collections;
 using System.Collections.Generic;

@@ -1,5 +1,4 @@
-// Written from its callers in this library (ParagraphRenderer, ContentRenderer): no copy of these
-// types stands in the sources.
+// Used by ParagraphRenderer and ContentRenderer.
 using System;
 using System.Collections.Generic;
 using External.Rendering.DocumentObjectModel;

@@ -28,7 +28,7 @@ namespace External.Rendering
     /// </summary>
     public const double DefaultAscent = 0.78d;
 
-    // Written from its callers: a small width taken off comparisons and justified gaps so that
+    // A small width taken off comparisons and justified gaps so that
     // rounding never pushes a line past the available width.
     private double Tolerance => 0.001;
 

@@ -1,5 +1,5 @@
-// Written from its callers in this library (the paragraph, table and content renderers, the
-// document renderer, the formatted drawings): no copy of these base types stands in the sources.
+// Base types used by the paragraph, table and content renderers, the document renderer and the
+// formatted drawings.
 using System;
 using System.Collections;
 using System.Collections.Generic;

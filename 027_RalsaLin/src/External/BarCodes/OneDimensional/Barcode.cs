@@ -1,5 +1,5 @@
-// Written from its caller in this library (FormattedBarcode): no copy of this one-dimensional
-// barcode stands in the sources. The bars of each symbology come from the ZXing.Net package's writers.
+// The one-dimensional barcode that FormattedBarcode uses. The bars of each symbology come from the
+// ZXing.Net package's writers.
 using System;
 using External.Rendering;
 using RalsaLin.Drawing;

@@ -1,7 +1,6 @@
-// Written from its callers in this library (no copy of it stands in the sources): reads the bytes
-// of a content stream into its operators, each with the operands before it (ISO 32000-1, 7.2 and
-// 8.2). Comments are dropped; an inline image (BI ... ID data EI) gives one BI operator whose
-// operand is the image dictionary, its data being skipped.
+// Reads the bytes of a content stream into its operators, each with the operands before it
+// (ISO 32000-1, 7.2 and 8.2). Comments are dropped; an inline image (BI ... ID data EI) gives one BI
+// operator whose operand is the image dictionary, its data being skipped.
 using System;
 using System.Globalization;
 using System.Text;

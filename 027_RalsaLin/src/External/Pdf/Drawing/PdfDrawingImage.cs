@@ -1,6 +1,5 @@
-// Written from its callers in this library (no copy of it stands in the sources): a drawing
-// recorded as a form XObject of the PDF document, drawn on by its own PDF drawing context and
-// then placed like an image.
+// A drawing recorded as a form XObject of the PDF document, drawn on by its own PDF drawing context
+// and then placed like an image.
 using System.IO;
 using RalsaLin.Drawing;
 using RalsaLin.Drawing.Imaging;

@@ -1,5 +1,5 @@
-// Written for the headers and footers of this library, which hang on their section by a property
-// and not in a collection.
+// Used for the headers and footers, which hang on their section by a property and not in a
+// collection.
 using System;
 using System.Collections;
 

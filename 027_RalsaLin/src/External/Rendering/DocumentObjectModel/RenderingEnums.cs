@@ -1,7 +1,6 @@
 namespace External.Rendering.DocumentObjectModel
 {
-    // Enums of the rendering object model that no copy holds, written from their callers
-    // (members are those the code names).
+    // Enums of the rendering object model.
 
     internal enum TextDirection
     {

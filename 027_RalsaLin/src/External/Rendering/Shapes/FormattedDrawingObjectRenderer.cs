@@ -1,5 +1,5 @@
-// Written from its callers (DrawingElement.Format, the barcode field of FieldResolver): a single
-// formatted drawing of a document renderer as a one-page paginator, the page being the drawing.
+// A single formatted drawing of a document renderer as a one-page paginator, the page being the
+// drawing (used by DrawingElement.Format and the barcode field of FieldResolver).
 using System;
 using RalsaLin.Drawing;
 using RalsaLin.Pagination;

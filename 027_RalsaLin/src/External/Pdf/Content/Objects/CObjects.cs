@@ -1,5 +1,4 @@
-// Written from its callers in this library (no copy of it stands in the sources): the objects of a
-// parsed content stream (operands and operators), as the content reader gives them.
+// The objects of a parsed content stream (operands and operators), as the content reader gives them.
 using System.Collections;
 using System.Collections.Generic;
 

@@ -1,4 +1,4 @@
-// Written from its callers (the numeric fields and page fields) in this library.
+// Used by the numeric fields and page fields.
 using System;
 using System.Globalization;
 using System.Text;

@@ -1,5 +1,4 @@
-// Written from its callers in this library (ParagraphConverter, ExternalSvgDocument, FormattedImage):
-// the 026 copy of Image is of an older release that holds none of these members.
+// Used by ParagraphConverter, ExternalSvgDocument and FormattedImage.
 using System.IO;
 using RalsaLin.Drawing.Imaging;
 

@@ -1,6 +1,5 @@
-// Brought from 026_External (External\Rendering\DocumentObjectModel\Tables\Table.cs) and set on
-// 027's cell model: cells are views (Cell) over their data (CellData), merges are kept in the data
-// (the origin counts the cells it covers, covered cells hold the negative offset to the origin).
+// Cells are views (Cell) over their data (CellData); merges are kept in the data (the origin counts
+// the cells it covers, covered cells hold the negative offset to the origin).
 namespace External.Rendering.DocumentObjectModel.Tables
 {
     using RalsaLin;

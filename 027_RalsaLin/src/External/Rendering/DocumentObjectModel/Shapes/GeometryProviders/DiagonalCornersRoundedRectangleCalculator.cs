@@ -1,5 +1,5 @@
-// Written from its caller (ParagraphConverter.CreateGeometryProvider) in this library, in the
-// manner of TopCornersRoundedRectangleCalculator beside it.
+// Made by ParagraphConverter.CreateGeometryProvider; it works like TopCornersRoundedRectangleCalculator
+// beside it.
 using System;
 using System.Collections.Generic;
 using RalsaLin.Drawing;
