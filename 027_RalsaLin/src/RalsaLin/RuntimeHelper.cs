@@ -71,8 +71,8 @@ namespace RalsaLin
 		}
 
 		/// <summary>
-		/// Combines field hash codes, each weighted by a power of 37 by its position (from 026's
-		/// RuntimeHelpers, for the tuples of External).
+		/// Combines field hash codes, each weighted by a power of 37 by its position (for the
+		/// tuples of External).
 		/// </summary>
 		public static int GetHashCode(IEnumerable<int> fieldHashCodes)
 		{

@@ -8,7 +8,7 @@ namespace RalsaLin
     /// </summary>
     internal abstract class UnicodeUtility
     {
-        // Written from its callers (PDF form and annotation appearances): any line break.
+        // Any line break (used by the PDF form and annotation appearances).
         internal static readonly System.Text.RegularExpressions.Regex NewLineRegex = new System.Text.RegularExpressions.Regex("\r\n|\n|\r");
 
         /// <summary>

@@ -2,8 +2,6 @@ using System;
 using System.Collections;
 using System.Collections.Generic;
 
-// Brought from 026_External (External\Collections\CallbackCollection.cs), namespace renamed to
-// 027's; its emptied members given their read-only list behaviour.
 namespace RalsaLin.Collections
 {
     /// <summary>

@@ -1,5 +1,4 @@
-// Written from its callers in this library (the VBA project reader); no copy of it stands in the sources.
-// The compound file itself is read and written with the OpenMcdf package.
+// Used by the VBA project reader. The compound file itself is read and written with the OpenMcdf package.
 using System;
 using System.Collections.Generic;
 using System.IO;

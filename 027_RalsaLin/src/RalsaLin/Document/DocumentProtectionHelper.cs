@@ -1,6 +1,6 @@
-// Written from its caller (DocumentProtection.Password.SetPassword): the salt and the hash of the
-// editing-restriction password that a document stores in w:documentProtection (SHA-1 over the
-// salt and the legacy 32-bit password key, then spun cryptSpinCount times).
+// The salt and the hash of the editing-restriction password that a document stores in
+// w:documentProtection (SHA-1 over the salt and the legacy 32-bit password key, then spun
+// cryptSpinCount times), used by DocumentProtection.Password.SetPassword.
 using System;
 using System.Security.Cryptography;
 using System.Text;

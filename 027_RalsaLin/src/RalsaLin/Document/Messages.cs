@@ -1,5 +1,5 @@
-// Written from its callers in this library (the document model, its readers, writers, mail merge and
-// renderer), beside RalsaLin.Drawing.Messages which it mirrors: the texts of the exceptions thrown.
+// The texts of the exceptions that the document model, its readers, writers, mail merge and renderer
+// throw, beside RalsaLin.Drawing.Messages which it mirrors.
 using System;
 
 namespace RalsaLin.Document

@@ -1,4 +1,4 @@
-// Written from its callers (list items, note marks, the OpenDocument writer): the text of a list or
+// Used by list items, note marks and the OpenDocument writer: the text of a list or
 // note number in each numbering style.
 using System;
 using System.Globalization;

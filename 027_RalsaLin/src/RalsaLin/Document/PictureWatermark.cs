@@ -1,4 +1,4 @@
-// Written from its caller (HeaderFooter.LoadWatermark): a picture drawn behind the text of the
+// Used by HeaderFooter.LoadWatermark: a picture drawn behind the text of the
 // pages, centred on the margins, optionally washed out.
 namespace RalsaLin.Document
 {

@@ -8,7 +8,7 @@ namespace RalsaLin.Document
 {
     /// <summary>
     /// An inline the library does not model, kept as read (its Tag holds the preserved content) so
-    /// that it is written back unchanged. Written from its callers, after <see cref="Run"/>.
+    /// that it is written back unchanged.
     /// </summary>
     public sealed class PreservedInline : Inline, IFormatProvider<CharacterFormatData>
     {

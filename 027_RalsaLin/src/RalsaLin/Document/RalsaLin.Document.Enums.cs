@@ -1,6 +1,5 @@
 namespace RalsaLin.Document {
-	// Enums of the document model that no copy of the library holds, written from their callers
-	// (members are those the code names; orders follow the converters that index or cast them).
+	// Enums of the document model (their orders follow the converters that index or cast them).
 
 	/// <summary>Order follows the unit table of LengthUnitConverter.</summary>
 	public enum LengthUnit {

@@ -1,4 +1,4 @@
-// Written from its callers (PictureData, PrintOptions): the argument check they share.
+// The argument check that PictureData and PrintOptions share.
 using System;
 
 namespace RalsaLin.Document

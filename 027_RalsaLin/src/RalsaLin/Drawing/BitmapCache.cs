@@ -1,5 +1,4 @@
-// Written from its callers in this library (the save options that make it, the drawing contexts
-// that read it): no copy of it stands in the sources.
+// Made by the save options and read by the drawing contexts.
 using System.Collections.Generic;
 using System.IO;
 using RalsaLin.Drawing.Imaging;

@@ -1,4 +1,4 @@
-// Written from its callers in this library (the PDF drawing context); no copy of it stands in the sources.
+// Used by the PDF drawing context.
 namespace RalsaLin.Drawing
 {
     /// <summary>

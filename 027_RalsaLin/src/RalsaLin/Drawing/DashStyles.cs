@@ -1,6 +1,6 @@
 namespace RalsaLin.Drawing
 {
-    // Written from its callers: dash patterns in units of the pen width.
+    // Dash patterns in units of the pen width.
     internal static class DashStyles
     {
         public static readonly DashStyle Solid = default(DashStyle);

@@ -2,7 +2,7 @@ using RalsaLin.Drawing.Text;
 
 namespace RalsaLin.Drawing
 {
-    // Written from its callers: canonical lookup of a family through its identifier, kept on the
+    // Canonical lookup of a family through its identifier, kept on the
     // family once found, and the equality of families by identifier.
     internal static class FontFamilyExtensions
     {

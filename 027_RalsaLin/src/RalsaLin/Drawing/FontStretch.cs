@@ -1,5 +1,4 @@
-// Written from its callers in this library, beside FontWeight (the same form: an OpenType value,
-// 1 ultra-condensed to 9 ultra-expanded, 5 normal).
+// Of the same form as FontWeight: an OpenType value, 1 ultra-condensed to 9 ultra-expanded, 5 normal.
 using System;
 
 namespace RalsaLin.Drawing

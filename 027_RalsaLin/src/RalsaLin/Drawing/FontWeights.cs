@@ -1,4 +1,4 @@
-// Written from its callers in this library, beside FontWeight: the named weights (OpenType values).
+// The named weights of FontWeight (OpenType values).
 using System;
 
 namespace RalsaLin.Drawing

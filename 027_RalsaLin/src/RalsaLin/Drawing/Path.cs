@@ -8,8 +8,7 @@ namespace RalsaLin.Drawing
     /// <summary>
     /// A resolution-independent geometry: figures of line and cubic Bezier segments, a fill rule
     /// and a transform. It is built through the <see cref="Context"/> that <see cref="Open"/>
-    /// returns, and replayed into other contexts (PDF content, WPF geometry). Written from its
-    /// callers.
+    /// returns, and replayed into other contexts (PDF content, WPF geometry).
     /// </summary>
     internal sealed class Path
     {

@@ -6,7 +6,7 @@ using WindowsPrecursors = System.Windows;
 namespace RalsaLin.Drawing
 {
     /// <summary>
-    /// A resolution-independent point, beside <see cref="Size"/>. Written from its callers.
+    /// A resolution-independent point, beside <see cref="Size"/>.
     /// </summary>
     [DebuggerDisplay("{ToString(\"0.###\", System.Globalization.NumberFormatInfo.InvariantInfo),nq}")]
     internal struct Point : IEquatable<Point>, IFormattable

@@ -8,7 +8,6 @@ namespace RalsaLin.Drawing
     /// <summary>
     /// A resolution-independent rectangle (location and size), beside <see cref="Size"/> and
     /// <see cref="Point"/>. Empty has negative infinite size like <see cref="Size.Empty"/>.
-    /// Written from its callers.
     /// </summary>
     [DebuggerDisplay("{ToString(\"0.###\", System.Globalization.NumberFormatInfo.InvariantInfo),nq}")]
     internal struct Rect : IEquatable<Rect>, IFormattable

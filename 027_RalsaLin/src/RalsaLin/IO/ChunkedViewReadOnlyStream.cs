@@ -1,4 +1,4 @@
-// Written from its callers in this library (PngBitmapDecoder); no copy of it stands in the sources.
+// Used by PngBitmapDecoder.
 using System.Collections.Generic;
 using System.IO;
 

@@ -1,4 +1,4 @@
-// Written from its callers in this library (MemoryKeepingZipArchive); no copy of it stands in the sources.
+// Used by MemoryKeepingZipArchive.
 using System.IO;
 
 namespace RalsaLin.IO

@@ -1,5 +1,4 @@
-// Written from its callers in this library (no copy of it stands in the sources): the byte reader
-// of the content and CMap readers, over a stream that cannot seek.
+// The byte reader of the content and CMap readers, over a stream that cannot seek.
 using System;
 using System.Diagnostics;
 using System.IO;

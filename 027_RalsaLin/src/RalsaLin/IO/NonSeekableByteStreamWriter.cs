@@ -1,5 +1,4 @@
-// Written from its callers in this library (no copy of it stands in the sources): the byte writer
-// of the content and CMap writers, over a stream that need not seek.
+// The byte writer of the content and CMap writers, over a stream that need not seek.
 using System;
 using System.Diagnostics;
 using System.IO;

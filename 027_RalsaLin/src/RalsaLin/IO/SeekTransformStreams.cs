@@ -1,4 +1,4 @@
-// Written from its callers in this library (StreamExtensions.AsSeekable); no copy of it stands in the sources.
+// Used by StreamExtensions.AsSeekable.
 using System.IO;
 
 namespace RalsaLin.IO

@@ -13,7 +13,7 @@ namespace RalsaLin.Mime
 
 namespace RalsaLin.Mime
 {
-    // Written from its caller (ContentEntity.UpdateContentDisposition).
+    // Used by ContentEntity.UpdateContentDisposition.
     internal static class ContentDispositionTypeExtensions
     {
         /// <summary>

@@ -1,5 +1,4 @@
-// Written from its callers in this library (ContentEntity, MultipartEntity, EntitySerializer,
-// MimeResourceResolver): no copy of it stands in the sources.
+// Used by ContentEntity, MultipartEntity, EntitySerializer and MimeResourceResolver.
 using System.Collections.Generic;
 using System.ComponentModel;
 

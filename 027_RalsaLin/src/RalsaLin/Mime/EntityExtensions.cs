@@ -1,4 +1,4 @@
-// Written from its caller (EntitySerializer); no copy of it stands in the sources.
+// Used by EntitySerializer.
 namespace RalsaLin.Mime
 {
     internal static class EntityExtensions

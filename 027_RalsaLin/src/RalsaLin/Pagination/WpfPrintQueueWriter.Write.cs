@@ -1,5 +1,5 @@
-// The writing of the print queue writer, which its other part leaves out: written from WpfWriter's
-// paginator (a WPF paginator) and the queue and ticket that the other part opens.
+// The writing of the print queue writer: WpfWriter's paginator (a WPF paginator) goes to the queue
+// with the ticket that the other part opens.
 using System.Printing;
 
 namespace RalsaLin.Pagination;

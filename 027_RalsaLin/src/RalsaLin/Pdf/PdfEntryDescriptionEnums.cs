@@ -1,5 +1,4 @@
-// Written from its callers in this library (no copy of it stands in the sources): the enums that
-// entry and item infos name in place of a specification page (the value only picks the help link).
+// The enums that entry and item infos name in place of a specification page (the value only picks the help link).
 namespace RalsaLin.Pdf
 {
     /// <summary>Adobe developer extension levels that introduced an entry.</summary>

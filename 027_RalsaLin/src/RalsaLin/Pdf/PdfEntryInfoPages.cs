@@ -1,4 +1,4 @@
-// Written from their callers: the entry and item infos of the PDF objects name the specification page
+// The entry and item infos of the PDF objects name the specification page
 // that describes an entry (a number handed on to the help link) sometimes as a number and sometimes
 // as a member of one of these enums; each holds the members that the callers name.
 namespace RalsaLin.Pdf

@@ -8,7 +8,7 @@ namespace RalsaLin.Pdf
     internal sealed class PdfFileSpecification : PdfObject
     {
         // Specification pages named by the trailer's entry infos, used only for help links; the
-        // values are unknown (written from the callers).
+        // values are unknown.
         internal const int ISO_32000_2008 = 0;
         internal const int ISO_32000_2008_HybridReference = 0;
 

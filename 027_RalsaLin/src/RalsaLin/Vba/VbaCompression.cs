@@ -1,5 +1,4 @@
-// Written from its callers in this library (ProjectRootStorageReader, ModuleStream); no copy of it
-// stands in the sources. The format is the one of [MS-OVBA] 2.4.1.
+// Used by ProjectRootStorageReader and ModuleStream. The format is the one of [MS-OVBA] 2.4.1.
 using System;
 using System.IO;
 

@@ -3,7 +3,7 @@ using System.Text;
 
 namespace RalsaLin.Vba
 {
-    // Written from its callers (the VBA records and the PROJECT stream writer).
+    // Used by the VBA records and the PROJECT stream writer.
     internal static class VbaTextExtensions
     {
         // Reads the next two bytes and moves back, so the record that starts with them can be

@@ -4,8 +4,7 @@ using RalsaLin.Document.Visitors;
 namespace RalsaLin.Document.Drawing
 {
     /// <summary>
-    /// A group of drawings (shapes, pictures, text boxes, other groups) laid out together. Written
-    /// from its callers.
+    /// A group of drawings (shapes, pictures, text boxes, other groups) laid out together.
     /// </summary>
     public sealed class Group : DrawingElement
     {

@@ -4,7 +4,7 @@ namespace RalsaLin.Document.Drawing
 {
     /// <summary>
     /// A drawing the library does not model, kept as read (its Tag holds the markup) so that it
-    /// is written back unchanged. Written from its callers.
+    /// is written back unchanged.
     /// </summary>
     public sealed class PreservedDrawingElement : DrawingElement
     {

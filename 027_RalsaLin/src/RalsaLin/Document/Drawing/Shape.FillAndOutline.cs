@@ -1,6 +1,6 @@
-// The part of Shape that the first commit leaves out, written from its callers (the Open XML, VML,
-// RTF and ODT readers and writers, the renderer's converter): its constructors, the fill and outline
-// it falls back to, its line ends and its horizontal-rule and watermark marks.
+// The constructors of Shape, the fill and outline it falls back to, its line ends and its
+// horizontal-rule and watermark marks, as the Open XML, VML, RTF and ODT readers and writers and the
+// renderer's converter use them.
 using System;
 
 namespace RalsaLin.Document.Drawing {

@@ -1,5 +1,5 @@
-// Written from its caller (SequentialFieldResolver): the text of a field's number in the numbering
-// format of its general switch (\* ROMAN, \* alphabetic, ...).
+// The text of a field's number in the numbering format of its general switch (\* ROMAN,
+// \* alphabetic, ...), used by SequentialFieldResolver.
 using System;
 using System.Globalization;
 

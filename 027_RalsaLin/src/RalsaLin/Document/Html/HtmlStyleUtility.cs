@@ -1,5 +1,4 @@
-// Written from its callers (the HTML block, inline and table writers): CSS values of the model's
-// colours and borders.
+// CSS values of the model's colours and borders, used by the HTML block, inline and table writers.
 using System;
 using System.Globalization;
 using System.Text;

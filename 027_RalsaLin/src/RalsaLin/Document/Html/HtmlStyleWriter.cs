@@ -1,6 +1,5 @@
-// Written from its callers (HtmlBlockWriter, HtmlInlineWriter): the style attribute of the
-// paragraphs, runs, text boxes and drawing groups of the HTML output, and the type of text form
-// fields.
+// The style attribute of the paragraphs, runs, text boxes and drawing groups of the HTML output,
+// and the type of text form fields, used by HtmlBlockWriter and HtmlInlineWriter.
 using System;
 using System.Globalization;
 using System.Text;

@@ -1,4 +1,4 @@
-// Written from its caller (HtmlBlockWriter): a table of the document as an HTML table, each cell
+// Used by HtmlBlockWriter: a table of the document as an HTML table, each cell
 // with its span, size, background, borders, padding and vertical alignment, its blocks written by
 // the block writer.
 using System.Globalization;

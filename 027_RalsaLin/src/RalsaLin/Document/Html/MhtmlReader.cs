@@ -1,4 +1,4 @@
-// Written from its caller (HtmlLoadOptions): a web archive (MHTML) is a MIME message whose HTML
+// Used by HtmlLoadOptions: a web archive (MHTML) is a MIME message whose HTML
 // part is read as an HTML document, its pictures and style sheets taken from the other parts.
 using System.IO;
 using System.Linq;

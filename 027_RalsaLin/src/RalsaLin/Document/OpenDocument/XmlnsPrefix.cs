@@ -1,4 +1,4 @@
-// Written from its callers (the OpenDocument readers and writers): the namespace prefixes they
+// Used by the OpenDocument readers and writers: the namespace prefixes they
 // write element and attribute names with.
 namespace RalsaLin.Document.OpenDocument
 {

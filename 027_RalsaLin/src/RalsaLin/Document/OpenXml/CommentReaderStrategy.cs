@@ -1,4 +1,4 @@
-// Written from its caller (OpenXmlReader.ReadCommentsXml): reads the comments of comments.xml, each
+// Used by OpenXmlReader.ReadCommentsXml: reads the comments of comments.xml, each
 // with its blocks, and keeps the relationships of that part that the model does not use.
 using System;
 using System.Collections.Generic;

@@ -1,4 +1,4 @@
-// Written from its callers (OpenXmlReader.ReadDocumentXml, the alt-chunk import of
+// Used by OpenXmlReader.ReadDocumentXml and the alt-chunk import of
 // BlockReaderStrategyBase): reads the body of document.xml section by section, with each
 // section's page setup, notes settings and headers and footers.
 using System;

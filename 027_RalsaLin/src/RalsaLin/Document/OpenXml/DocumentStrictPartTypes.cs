@@ -1,4 +1,4 @@
-// Written from its callers (the DOCX reader and the VBA part writer): the word-processing parts
+// Used by the DOCX reader and the VBA part writer: the word-processing parts
 // that the readers and writers name by part type, with the relationship types of the Strict
 // schema.
 namespace RalsaLin.Document.OpenXml

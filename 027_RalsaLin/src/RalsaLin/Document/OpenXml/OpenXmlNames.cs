@@ -1,4 +1,4 @@
-// Written from its callers in this library (the Open XML readers and writers): the local names of the
+// Used by the Open XML readers and writers: the local names of the
 // elements and attributes they read and write, and the values of the simple types they compare, each
 // constant holding its own name.
 namespace RalsaLin.Document.OpenXml

@@ -1,4 +1,4 @@
-// Written from its callers (DocxSaveOptions.Save, DocumentWriterStrategy): saves a document as a
+// Used by DocxSaveOptions.Save and DocumentWriterStrategy: saves a document as a
 // DOCX package with the part writers of this folder, the counterpart of OpenXmlReader.
 using System;
 using System.Collections.Generic;

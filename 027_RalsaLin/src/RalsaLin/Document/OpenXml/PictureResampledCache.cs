@@ -1,4 +1,4 @@
-// Written from its callers in this library (no copy of it stands in the sources): the DOCX writer
+// Used by the DOCX writer
 // (one cache over the document's pictures) and the PDF save (a cache over the renderer's images).
 using System.Collections.Generic;
 using System.IO;

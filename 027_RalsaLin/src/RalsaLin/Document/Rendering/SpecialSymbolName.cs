@@ -1,4 +1,4 @@
-// Written from its caller (DocumentConverter.CanParagraphBeRemoved) in this library.
+// Used by DocumentConverter.CanParagraphBeRemoved.
 using External.Rendering.DocumentObjectModel;
 
 namespace RalsaLin.Document.Rendering

@@ -1,4 +1,4 @@
-// Written from its caller (RtfBlockWriterStrategyBase.WritePicture): the Windows metafile copy of a
+// Used by RtfBlockWriterStrategyBase.WritePicture: the Windows metafile copy of a
 // picture that RTF readers without support for the picture's own format show (\nonshppict with
 // \wmetafile8).
 using System;

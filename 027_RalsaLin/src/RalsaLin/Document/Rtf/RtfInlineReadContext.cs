@@ -1,4 +1,4 @@
-// Written from its callers in the RTF reader, after WordMLInlineReadContext (same library).
+// Used by the RTF reader; it works like WordMLInlineReadContext.
 using System.Collections.Generic;
 using System.Linq;
 using System.Text;

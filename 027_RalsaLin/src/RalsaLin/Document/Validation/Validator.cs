@@ -7,7 +7,6 @@ namespace RalsaLin.Document.Validation
     /// <summary>
     /// Checks a value read from a binary record (e.g. the VBA project records) against what the
     /// format allows; a failed check throws <see cref="InvalidDataException"/> naming the field.
-    /// Written from its callers.
     /// </summary>
     internal abstract class Validator<T> where T : struct, IComparable<T>
     {

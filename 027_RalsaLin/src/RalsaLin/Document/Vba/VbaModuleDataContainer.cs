@@ -1,5 +1,4 @@
-// Written from its callers in this library (no copy of it stands in the sources): the module list
-// of a VBA storage that the reader fills, the writer walks and the document's VbaModuleCollection
+// The module list of a VBA storage that the reader fills, the writer walks and the document's VbaModuleCollection
 // edits.
 using System;
 using System.Collections;

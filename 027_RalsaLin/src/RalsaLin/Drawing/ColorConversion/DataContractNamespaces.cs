@@ -1,4 +1,4 @@
-// Written from its callers (the colour conversion structs' DataContract attributes).
+// Used by the colour conversion structs' DataContract attributes.
 namespace RalsaLin
 {
     /// <summary>The namespaces of the data contracts that this library serializes.</summary>

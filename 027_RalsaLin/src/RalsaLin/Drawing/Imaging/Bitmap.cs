@@ -1,5 +1,4 @@
-// Written from its callers in this library (BitmapCache's users: the PDF and WPF drawing contexts,
-// the PDF image table): no copy of it stands in the sources.
+// Used by BitmapCache's users: the PDF and WPF drawing contexts, the PDF image table.
 using System.IO;
 
 namespace RalsaLin.Drawing.Imaging

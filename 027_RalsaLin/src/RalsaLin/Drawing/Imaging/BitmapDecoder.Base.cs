@@ -1,5 +1,5 @@
-// Written from its callers in this library (BitmapDecoder<T>, the PNG, JPEG and JPEG 2000 decoders,
-// the GDI+ and WPF decoders, BitmapProcessor, PdfImageLoader): no copy of it stands in the sources.
+// Used by BitmapDecoder<T>, the PNG, JPEG and JPEG 2000 decoders, the GDI+ and WPF decoders,
+// BitmapProcessor and PdfImageLoader.
 using System;
 using System.Buffers;
 using System.Collections.Generic;

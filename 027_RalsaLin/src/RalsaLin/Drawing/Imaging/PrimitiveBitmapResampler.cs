@@ -1,4 +1,4 @@
-// Written from its callers in this library (DefaultBitmapProcessorImpl); no copy of it stands in the sources.
+// Used by DefaultBitmapProcessorImpl.
 using System;
 
 namespace RalsaLin.Drawing.Imaging

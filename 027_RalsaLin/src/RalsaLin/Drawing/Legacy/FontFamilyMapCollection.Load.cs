@@ -1,5 +1,4 @@
-// Load, merged from the older release's copy of this class (026_External:
-// External/Rendering/Extensions/FontFamilyMapCollection.cs), which 027's file calls.
+// Load, which FontFamilyMapCollection.cs calls.
 using System.Collections.Generic;
 using System.IO;
 using System.Reflection;

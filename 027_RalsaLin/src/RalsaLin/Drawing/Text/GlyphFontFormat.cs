@@ -1,4 +1,4 @@
-// Written from its callers in this library (CanonicalFonts); no copy of it stands in the sources.
+// Used by CanonicalFonts.
 namespace RalsaLin.Drawing.Text
 {
     /// <summary>

@@ -1,6 +1,6 @@
 namespace RalsaLin.Drawing.Text
 {
-    // Enums of the font engine that no copy holds, written from their callers.
+    // Enums of the font engine.
 
     internal enum FontFormat
     {

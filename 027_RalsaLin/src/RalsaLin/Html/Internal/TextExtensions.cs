@@ -3,7 +3,7 @@ using System.Text;
 
 namespace RalsaLin.Html.Internal
 {
-    // Written from its callers (the HTML reader): tests on the text gathered so far.
+    // Used by the HTML reader: tests on the text gathered so far.
     internal static class TextExtensions
     {
         public static bool IsWhitespace(this char ch) => char.IsWhiteSpace(ch);

@@ -1,5 +1,4 @@
-// Written from its callers in this library (HeaderSerializer, HeaderStructureSerializer, Id); no
-// copy of it stands in the sources.
+// Used by HeaderSerializer, HeaderStructureSerializer and Id.
 using System;
 using System.Collections.Generic;
 using System.IO;

@@ -1,6 +1,5 @@
-// Written from its callers in this library (the MIME header, entity and date serializers, the
-// quoted-printable encoding) and the character classes of RFC 5322 and RFC 2045: no copy of it stands
-// in the sources.
+// Used by the MIME header, entity and date serializers and the quoted-printable encoding; its
+// character classes are those of RFC 5322 and RFC 2045.
 using System.IO;
 using System.Text;
 using RalsaLin.Mime.Serialization.TransferEncodings;

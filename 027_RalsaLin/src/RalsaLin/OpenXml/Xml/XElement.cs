@@ -10,7 +10,7 @@ namespace RalsaLin.OpenXml.Xml
 {
     /// <summary>
     /// An element of an XML part as the Open XML readers see it: names are local names, attributes
-    /// are read by local name and converted on demand. Written from its callers, over the
+    /// are read by local name and converted on demand. It is built over the
     /// framework's System.Xml.Linq tree.
     /// </summary>
     internal sealed class XElement

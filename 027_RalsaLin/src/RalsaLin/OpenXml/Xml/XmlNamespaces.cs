@@ -1,4 +1,4 @@
-// Written from its caller (XWriter): the namespace its elements and their val attributes are
+// Used by XWriter: the namespace its elements and their val attributes are
 // written in, WordprocessingML's main namespace (which holds the structured document tags too).
 namespace RalsaLin.OpenXml.Xml
 {

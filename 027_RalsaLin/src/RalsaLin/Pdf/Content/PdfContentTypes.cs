@@ -1,5 +1,5 @@
-// Written from their callers in this library, beside the fill format (PdfContentResource.cs) and
-// the image content (PdfImageContent.cs) that they mirror: no copy of them stands in the sources.
+// Beside the fill format (PdfContentResource.cs) and the image content (PdfImageContent.cs), which
+// they mirror.
 using System;
 using RalsaLin.Pdf.Content.Patterns;
 

@@ -2,7 +2,7 @@ using System;
 
 namespace RalsaLin.Pdf.Content
 {
-    /// <summary>A size in PDF user space units, beside <see cref="PdfPoint"/>. Written from its callers.</summary>
+    /// <summary>A size in PDF user space units, beside <see cref="PdfPoint"/>.</summary>
     internal readonly struct PdfSize : IEquatable<PdfSize>
     {
         public PdfSize(double width, double height)
@@ -41,7 +41,7 @@ namespace RalsaLin.Pdf.Content
 
     /// <summary>
     /// A rectangle in PDF user space (lower-left corner, width and height), the mutable value the
-    /// matrix extenders transform in place. Written from its callers.
+    /// matrix extenders transform in place.
     /// </summary>
     internal struct PdfRect
     {

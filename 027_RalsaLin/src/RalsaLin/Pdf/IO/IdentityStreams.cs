@@ -1,5 +1,4 @@
-// Written from its callers in this library (no copy of it stands in the sources): the streams of
-// the filters that leave the data as it is.
+// The streams of the filters that leave the data as it is.
 using System.IO;
 using RalsaLin.IO;
 

@@ -8,7 +8,7 @@ using System.Text;
 namespace RalsaLin.Pdf.Objects
 {
     /// <summary>
-    /// A PDF array: an ordered list of basic PDF objects. Written from its callers; direct
+    /// A PDF array: an ordered list of basic PDF objects; direct
     /// containers added to it get it as their parent.
     /// </summary>
     internal class PdfArray : PdfBasicCollection, IList<PdfBasicObject>

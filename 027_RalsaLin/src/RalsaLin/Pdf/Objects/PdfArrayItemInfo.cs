@@ -2,7 +2,6 @@ namespace RalsaLin.Pdf.Objects
 {
     /// <summary>
     /// What an item of a PDF array may hold, and where the specification describes it.
-    /// Written from its callers.
     /// </summary>
     internal sealed class PdfArrayItemInfo : PdfValueInfo
     {

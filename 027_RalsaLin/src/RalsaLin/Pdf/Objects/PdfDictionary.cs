@@ -8,8 +8,8 @@ using System.Text;
 namespace RalsaLin.Pdf.Objects
 {
     /// <summary>
-    /// A PDF dictionary: name keys mapped to basic PDF objects, kept in insertion order. Written
-    /// from its callers; direct containers set in it get it as their parent.
+    /// A PDF dictionary: name keys mapped to basic PDF objects, kept in insertion order. Direct
+    /// containers set in it get it as their parent.
     /// </summary>
     [DebuggerTypeProxy(typeof(PdfDictionaryDebugView))]
     internal class PdfDictionary : PdfBasicCollection, IEnumerable<PdfDictionaryEntry>

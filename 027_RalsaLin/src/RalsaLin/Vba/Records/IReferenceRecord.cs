@@ -1,6 +1,6 @@
 namespace RalsaLin.Vba.Records
 {
-    /// <summary>One of the record kinds a project reference holds (registered, project, control, original). Written from its implementers.</summary>
+    /// <summary>One of the record kinds a project reference holds (registered, project, control, original).</summary>
     internal interface IReferenceRecord
     {
     }

@@ -2,7 +2,7 @@ namespace RalsaLin.Drawing.Imaging.Png
 {
     /// <summary>
     /// PNG chunk types: each value is the chunk's four ASCII letters read as a big-endian integer,
-    /// as the decoder reads and the encoder writes them. Written from their callers.
+    /// as the decoder reads and the encoder writes them.
     /// </summary>
     internal enum PngChunkType
     {

@@ -1,5 +1,4 @@
-// Written from its callers in this library (Typeface, the document's FontSettings); no copy of it
-// stands in the sources.
+// Used by Typeface and the document's FontSettings.
 using System;
 using System.Collections.Generic;
 

@@ -1,6 +1,6 @@
-// Written from their callers in this library (the text formatter's bidi state); no copy of them
-// stands in the sources. A plain form of the Unicode Bidirectional Algorithm (UAX #9) for text
-// without explicit embeddings: weak types (W1-W7), neutrals (N1-N2) and implicit levels (I1-I2).
+// Used by the text formatter's bidi state. A plain form of the Unicode Bidirectional Algorithm
+// (UAX #9) for text without explicit embeddings: weak types (W1-W7), neutrals (N1-N2) and implicit
+// levels (I1-I2).
 using System.Globalization;
 using RalsaLin.Drawing.Text.Unicode.Utils;
 

@@ -1,4 +1,4 @@
-// Written from its callers in this library (the text formatter); no copy of it stands in the sources.
+// Used by the text formatter.
 using System.Globalization;
 
 namespace RalsaLin.Drawing.Text.Unicode

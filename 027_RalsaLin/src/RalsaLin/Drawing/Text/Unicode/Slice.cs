@@ -1,4 +1,4 @@
-// Written from its callers in this library (the text formatter's bidi state); no copy of it stands in the sources.
+// Used by the text formatter's bidi state.
 namespace RalsaLin.Drawing.Text.Unicode.Utils
 {
     /// <summary>

@@ -1,4 +1,4 @@
-// Written from its callers in this library (TransferEncoding, HeaderSerializer), beside QuotedPrintable.
+// Used by TransferEncoding and HeaderSerializer, beside QuotedPrintable.
 using System.IO;
 
 namespace RalsaLin.Mime.Serialization.TransferEncodings {

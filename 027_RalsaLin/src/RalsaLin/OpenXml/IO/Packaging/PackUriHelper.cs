@@ -1,4 +1,4 @@
-// Written from its callers in this library (PackagePartType); no copy of it stands in the sources.
+// Used by PackagePartType.
 namespace RalsaLin.OpenXml.IO.Packaging
 {
     internal static class PackUriHelper

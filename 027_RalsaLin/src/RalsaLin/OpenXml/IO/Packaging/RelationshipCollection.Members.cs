@@ -1,4 +1,4 @@
-// Written from the callers in RelationshipCollection.cs (no copy of these members stands in the sources).
+// The members that RelationshipCollection.cs calls.
 using RalsaLin.OpenXml.Xml;
 
 namespace RalsaLin.OpenXml.IO.Packaging

@@ -144,7 +144,7 @@ namespace RalsaLin.Pdf.Objects.IO
       return false;
     }
 
-    // The bytes of PDF syntax that the writers and readers name (written from them; ISO 32000-1, 7.2).
+    // The bytes of PDF syntax that the writers and readers name (ISO 32000-1, 7.2).
     public const byte Null = 0x00;
     public const byte Backspace = 0x08;
     public const byte HorizontalTab = 0x09;

@@ -1,5 +1,4 @@
-// Written from its callers in this library (FontFile.ToKeepOpen, the TrueType/OpenType font files):
-// no copy of it stands in the sources.
+// Used by FontFile.ToKeepOpen and the TrueType/OpenType font files.
 using System;
 using System.IO;
 

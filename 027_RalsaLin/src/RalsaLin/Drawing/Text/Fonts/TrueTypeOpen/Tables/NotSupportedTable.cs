@@ -1,4 +1,4 @@
-// Written from its caller in this library (TrueTypeOpenFontTable.Create); no copy of it stands in the sources.
+// Used by TrueTypeOpenFontTable.Create.
 namespace RalsaLin.Drawing.Text.Fonts.TrueTypeOpen.Tables
 {
     /// <summary>

@@ -1,5 +1,4 @@
-// Written from its callers in this library (TrueTypeOpenFont, cmapTable, WpfPackFontUri) and the
-// OpenType 'name' table layout: no copy of it stands in the sources.
+// The OpenType 'name' table, used by TrueTypeOpenFont, cmapTable and WpfPackFontUri.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
