@@ -1,6 +1,6 @@
-// The entry and item infos of the PDF objects name the specification page
-// that describes an entry (a number handed on to the help link) sometimes as a number and sometimes
-// as a member of one of these enums; each holds the members that the callers name.
+// The entry and item infos of the PDF objects name the specification page that describes an entry
+// (a number handed on to the help link) sometimes as a number and sometimes as a member of one of
+// these enums.
 namespace RalsaLin.Pdf
 {
     [System.Flags]
