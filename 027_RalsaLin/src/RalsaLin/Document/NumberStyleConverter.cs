@@ -1,5 +1,5 @@
-// Used by list items, note marks and the OpenDocument writer: the text of a list or
-// note number in each numbering style.
+// Used by list items, note marks and the OpenDocument writer: the text of a list or note number in
+// each numbering style.
 using System;
 using System.Globalization;
 using System.Text;

@@ -1,5 +1,5 @@
-// Used by HeaderFooter.LoadWatermark: a picture drawn behind the text of the
-// pages, centred on the margins, optionally washed out.
+// Used by HeaderFooter.LoadWatermark: a picture drawn behind the text of the pages, centred on the
+// margins, optionally washed out.
 namespace RalsaLin.Document
 {
 	using RalsaLin.Document.Drawing;

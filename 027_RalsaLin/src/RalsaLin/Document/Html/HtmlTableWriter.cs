@@ -1,6 +1,5 @@
-// Used by HtmlBlockWriter: a table of the document as an HTML table, each cell
-// with its span, size, background, borders, padding and vertical alignment, its blocks written by
-// the block writer.
+// Used by HtmlBlockWriter: a table of the document as an HTML table, each cell with its span, size,
+// background, borders, padding and vertical alignment, its blocks written by the block writer.
 using System.Globalization;
 using System.Text;
 using RalsaLin.Document.Tables;

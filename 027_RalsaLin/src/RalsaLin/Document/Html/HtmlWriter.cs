@@ -1,5 +1,5 @@
-// Used by HtmlSaveOptions: writes a document as an HTML page, its pictures
-// embedded or saved beside it, or as a web archive (MHTML) holding the page and its pictures.
+// Used by HtmlSaveOptions: writes a document as an HTML page, its pictures embedded or saved beside
+// it, or as a web archive (MHTML) holding the page and its pictures.
 using System;
 using System.Collections.Generic;
 using System.Globalization;

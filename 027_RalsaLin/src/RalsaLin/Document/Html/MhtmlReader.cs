@@ -1,5 +1,5 @@
-// Used by HtmlLoadOptions: a web archive (MHTML) is a MIME message whose HTML
-// part is read as an HTML document, its pictures and style sheets taken from the other parts.
+// Used by HtmlLoadOptions: a web archive (MHTML) is a MIME message whose HTML part is read as an
+// HTML document, its pictures and style sheets taken from the other parts.
 using System.IO;
 using System.Linq;
 using System.Text;

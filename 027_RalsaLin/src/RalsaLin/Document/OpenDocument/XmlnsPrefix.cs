@@ -1,5 +1,5 @@
-// Used by the OpenDocument readers and writers: the namespace prefixes they
-// write element and attribute names with.
+// Used by the OpenDocument readers and writers: the namespace prefixes they write element and
+// attribute names with.
 namespace RalsaLin.Document.OpenDocument
 {
     internal static class XmlnsPrefix

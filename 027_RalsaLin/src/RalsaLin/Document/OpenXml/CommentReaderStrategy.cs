@@ -1,5 +1,5 @@
-// Used by OpenXmlReader.ReadCommentsXml: reads the comments of comments.xml, each
-// with its blocks, and keeps the relationships of that part that the model does not use.
+// Used by OpenXmlReader.ReadCommentsXml: reads the comments of comments.xml, each with its blocks,
+// and keeps the relationships of that part that the model does not use.
 using System;
 using System.Collections.Generic;
 using System.Globalization;

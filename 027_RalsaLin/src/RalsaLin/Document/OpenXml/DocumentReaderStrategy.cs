@@ -1,6 +1,6 @@
-// Used by OpenXmlReader.ReadDocumentXml and the alt-chunk import of
-// BlockReaderStrategyBase): reads the body of document.xml section by section, with each
-// section's page setup, notes settings and headers and footers.
+// Used by OpenXmlReader.ReadDocumentXml and the alt-chunk import of BlockReaderStrategyBase: reads
+// the body of document.xml section by section, with each section's page setup, notes settings and
+// headers and footers.
 using System;
 using System.Collections.Generic;
 using System.IO;

@@ -1,6 +1,5 @@
-// Used by the DOCX reader and the VBA part writer: the word-processing parts
-// that the readers and writers name by part type, with the relationship types of the Strict
-// schema.
+// Used by the DOCX reader and the VBA part writer: the word-processing parts that the readers and
+// writers name by part type, with the relationship types of the Strict schema.
 namespace RalsaLin.Document.OpenXml
 {
     using RalsaLin.OpenXml;

@@ -1,6 +1,6 @@
-// Used by the Open XML readers and writers: the local names of the
-// elements and attributes they read and write, and the values of the simple types they compare, each
-// constant holding its own name.
+// Used by the Open XML readers and writers: the local names of the elements and attributes they
+// read and write, and the values of the simple types they compare, each constant holding its own
+// name.
 namespace RalsaLin.Document.OpenXml
 {
     internal static class OpenXmlNames

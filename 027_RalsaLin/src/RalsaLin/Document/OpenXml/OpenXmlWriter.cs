@@ -1,5 +1,5 @@
-// Used by DocxSaveOptions.Save and DocumentWriterStrategy: saves a document as a
-// DOCX package with the part writers of this folder, the counterpart of OpenXmlReader.
+// Used by DocxSaveOptions.Save and DocumentWriterStrategy: saves a document as a DOCX package with
+// the part writers of this folder, the counterpart of OpenXmlReader.
 using System;
 using System.Collections.Generic;
 using System.Globalization;

@@ -1,5 +1,5 @@
-// Used by the DOCX writer
-// (one cache over the document's pictures) and the PDF save (a cache over the renderer's images).
+// Used by the DOCX writer (one cache over the document's pictures) and the PDF save (a cache over
+// the renderer's images).
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;

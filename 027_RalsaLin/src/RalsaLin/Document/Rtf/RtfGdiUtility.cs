@@ -1,6 +1,5 @@
-// Used by RtfBlockWriterStrategyBase.WritePicture: the Windows metafile copy of a
-// picture that RTF readers without support for the picture's own format show (\nonshppict with
-// \wmetafile8).
+// Used by RtfBlockWriterStrategyBase.WritePicture: the Windows metafile copy of a picture that RTF
+// readers without support for the picture's own format show (\nonshppict with \wmetafile8).
 using System;
 using System.Drawing;
 using System.Drawing.Drawing2D;

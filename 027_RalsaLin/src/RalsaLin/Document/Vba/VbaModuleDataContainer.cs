@@ -1,5 +1,5 @@
-// The module list of a VBA storage that the reader fills, the writer walks and the document's VbaModuleCollection
-// edits.
+// The module list of a VBA storage that the reader fills, the writer walks and the document's
+// VbaModuleCollection edits.
 using System;
 using System.Collections;
 using System.Collections.Generic;

@@ -1,6 +1,6 @@
-// Used by DocxLoadOptions, DocxSaveOptions, XmlLoadOptions and XmlSaveOptions: a
-// password-protected Open XML package is an OLE compound file holding an EncryptionInfo stream and
-// the EncryptedPackage. The compound file is read and written with the OpenMcdf package; agile
+// Used by DocxLoadOptions, DocxSaveOptions, XmlLoadOptions and XmlSaveOptions: a password-protected
+// Open XML package is an OLE compound file holding an EncryptionInfo stream and the
+// EncryptedPackage. The compound file is read and written with the OpenMcdf package; agile
 // encryption is read with OpenXmlAgileEncryption, standard encryption (AES-128, SHA-1) is read and
 // written here.
 namespace RalsaLin.OpenXml.Encryption

@@ -1,5 +1,5 @@
-// Used by XWriter: the namespace its elements and their val attributes are
-// written in, WordprocessingML's main namespace (which holds the structured document tags too).
+// Used by XWriter: the namespace its elements and their val attributes are written in,
+// WordprocessingML's main namespace (which holds the structured document tags too).
 namespace RalsaLin.OpenXml.Xml
 {
     internal static class XmlNamespaces
