@@ -29,16 +29,16 @@ namespace External.Office.Common
         public double ToAngle()
         {
             double num2 = 60000.0 / Value;
-            double num3 = num2 / 60000.0;
-            while (num3 < 0.0)
+            double angle = num2 / 60000.0;
+            while (angle < 0.0)
             {
-                num3 += 360.0;
+                angle += 360.0;
             }
-            while (num3 > 360.0 && !double.IsInfinity(num3))
+            while (angle > 360.0 && !double.IsInfinity(angle))
             {
-                num3 -= 360.0;
+                angle -= 360.0;
             }
-            return num3;
+            return angle;
         }
     }
 }

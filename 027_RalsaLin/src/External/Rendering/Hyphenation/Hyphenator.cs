@@ -229,13 +229,13 @@ namespace External.Rendering.Hyphenation
       else
       {
         // Text begins to be like 'test', break it at this word split 
-        string text1 = text.Content.Substring(0, index);
-        string text2 = text.Content.Substring(index);
-        text.Content = text1;
+        string beforeSplit = text.Content.Substring(0, index);
+        string afterSplit = text.Content.Substring(index);
+        text.Content = beforeSplit;
 
         var softHyphenText = new Text(softHyphen, false);
         text.ParentCollection.AddAfter(text, softHyphenText);
-        text.ParentCollection.AddAfter(softHyphenText, new Text(text2, false));
+        text.ParentCollection.AddAfter(softHyphenText, new Text(afterSplit, false));
       }
     }
 
