@@ -536,13 +536,13 @@ namespace RalsaLin.Document.Fields
 		private static IEnumerable<Inline> ResolveFormula(Field field)
 		{
 			string text = field.GetInstructionText();
-			string text2 = text;
+			string expression = text;
 			string formatString = "G14";
-			int num = text.IndexOf("\\#");
-			if (num >= 0)
+			int formatSwitchIndex = text.IndexOf("\\#");
+			if (formatSwitchIndex >= 0)
 			{
-				text2 = text.Substring(0, num).Trim();
-				formatString = text.Substring(num + 2).Trim();
+				expression = text.Substring(0, formatSwitchIndex).Trim();
+				formatString = text.Substring(formatSwitchIndex + 2).Trim();
 				if (formatString.StartsWith("\"") && formatString.EndsWith("\""))
 				{
 					formatString = formatString.Substring(1, formatString.Length - 2);
@@ -561,9 +561,9 @@ namespace RalsaLin.Document.Fields
 			object obj;
 			try
 			{
-				double? num2 = documentExpressionContext.Parser.Parse("=" + text2, documentExpressionContext)?.EvaluateAsDouble(documentExpressionContext);
-				result = num2 != null;
-				obj = num2.GetValueOrDefault().ToString(formatString, CultureInfo.CurrentCulture);
+				double? value = documentExpressionContext.Parser.Parse("=" + expression, documentExpressionContext)?.EvaluateAsDouble(documentExpressionContext);
+				result = value != null;
+				obj = value.GetValueOrDefault().ToString(formatString, CultureInfo.CurrentCulture);
 			}
 			catch
 			{
@@ -726,15 +726,15 @@ namespace RalsaLin.Document.Fields
 		{
 			if (resizeHorizontally && resizeVertically)
 			{
-				double num = placeholderSize.Width / sourceSize.Width;
-				double num2 = placeholderSize.Height / sourceSize.Height;
-				if (num < num2)
+				double widthScale = placeholderSize.Width / sourceSize.Width;
+				double heightScale = placeholderSize.Height / sourceSize.Height;
+				if (widthScale < heightScale)
 				{
-					return new Size(placeholderSize.Width, sourceSize.Height * num);
+					return new Size(placeholderSize.Width, sourceSize.Height * widthScale);
 				}
-				if (num2 < num)
+				if (heightScale < widthScale)
 				{
-					return new Size(sourceSize.Width * num2, placeholderSize.Height);
+					return new Size(sourceSize.Width * heightScale, placeholderSize.Height);
 				}
 				return placeholderSize;
 			}
