@@ -107,7 +107,7 @@ public sealed class ImportMapping
         // name, but only when the style belongs to the source style collection.
         if (sourceStyle.StyleType != StyleType.List && (sourceStyle.StyleType != StyleType.Paragraph || !((ParagraphStyle)sourceStyle).ListFormat.IsList))
         {
-            for (int num = 0; (value = DestinationDocument.Styles.FindStyle(text)) != null; text = sourceStyle.Name + "_" + num.ToString())
+            for (int suffix = 0; (value = DestinationDocument.Styles.FindStyle(text)) != null; text = sourceStyle.Name + "_" + suffix.ToString())
             {
                 if (UseDestinationStyles || value.ResolvedEquals(sourceStyle))
                 {
@@ -118,16 +118,16 @@ public sealed class ImportMapping
                 // fully resolved values in place of values inherited from a differently defined
                 // base.
                 flag = true;
-                num++;
+                suffix++;
             }
         }
         else if (SourceDocument.Styles.Contains(sourceStyle))
         {
-            int num2 = 0;
+            int suffix = 0;
             while (DestinationDocument.Styles.Contains(text))
             {
-                num2++;
-                text = sourceStyle.Name + "_" + num2.ToString();
+                suffix++;
+                text = sourceStyle.Name + "_" + suffix.ToString();
             }
         }
         if (value == null)
@@ -367,12 +367,12 @@ public sealed class ImportMapping
             destinationListFormatProvider.Item = item;
             return;
         }
-        ListFormatData item2 = sourceListFormatProvider.Item.Clone(setDocument ? DestinationDocument : null);
-        if (item2.Num != null)
+        ListFormatData clone = sourceListFormatProvider.Item.Clone(setDocument ? DestinationDocument : null);
+        if (clone.Num != null)
         {
-            item2.Num = GetOrCreateNum(item2.Num);
+            clone.Num = GetOrCreateNum(clone.Num);
         }
-        destinationListFormatProvider.Item = item2;
+        destinationListFormatProvider.Item = clone;
         if (destinationListFormatProvider.Factory != null)
         {
             destinationListFormatProvider.Factory.AddItem(destinationListFormatProvider);
@@ -388,24 +388,24 @@ public sealed class ImportMapping
             destinationListLevelFormatProvider.Item = item;
             return;
         }
-        ListLevelFormatData item2 = sourceListLevelFormatProvider.Item.Clone(setDocument ? DestinationDocument : null);
-        if (item2.PStyle != null)
+        ListLevelFormatData clone = sourceListLevelFormatProvider.Item.Clone(setDocument ? DestinationDocument : null);
+        if (clone.PStyle != null)
         {
-            item2.PStyle = (ParagraphStyle)GetOrAddDestinationStyle(item2.PStyle);
+            clone.PStyle = (ParagraphStyle)GetOrAddDestinationStyle(clone.PStyle);
         }
-        if (item2.LvlPicBullet != null)
+        if (clone.LvlPicBullet != null)
         {
-            item2.LvlPicBullet = GetOrCreateBulletPicture(item2.LvlPicBullet);
+            clone.LvlPicBullet = GetOrCreateBulletPicture(clone.LvlPicBullet);
         }
-        if (item2.PPr != null)
+        if (clone.PPr != null)
         {
-            ImportFormatData<ParagraphFormatData>(sourceListLevelFormatProvider.ParagraphFormatProvider, item2, setDocument);
+            ImportFormatData<ParagraphFormatData>(sourceListLevelFormatProvider.ParagraphFormatProvider, clone, setDocument);
         }
-        if (item2.RPr != null)
+        if (clone.RPr != null)
         {
-            ImportFormatData<CharacterFormatData>(sourceListLevelFormatProvider.CharacterFormatProvider, item2, setDocument);
+            ImportFormatData<CharacterFormatData>(sourceListLevelFormatProvider.CharacterFormatProvider, clone, setDocument);
         }
-        destinationListLevelFormatProvider.Item = item2;
+        destinationListLevelFormatProvider.Item = clone;
         if (destinationListLevelFormatProvider.Factory != null)
         {
             destinationListLevelFormatProvider.Factory.AddItem(destinationListLevelFormatProvider);
