@@ -220,23 +220,23 @@ namespace RalsaLin.Drawing.Text.Fonts
         return false;
       // Math.Sign on the difference avoids the precision issues of casting the double difference
       // to int.
-      int num = Math.Sign(this.Version - other.Version);
-      if (num > 0)
+      int versionOrder = Math.Sign(this.Version - other.Version);
+      if (versionOrder > 0)
         return true;
-      if (num < 0)
+      if (versionOrder < 0)
         return false;
       // Assumes both fonts have a file; a null File throws here.
       RalsaLin.Drawing.Text.Fonts.IO.FontFile file1 = this.File;
       RalsaLin.Drawing.Text.Fonts.IO.FontFile file2 = other.File;
       StringComparison ignoreCaseInvariant = StringComparison.InvariantCultureIgnoreCase;
-      int num1 = Uri.Compare(file1.Uri, file2.Uri, UriComponents.AbsoluteUri, UriFormat.SafeUnescaped, ignoreCaseInvariant);
-      if (num1 > 0)
+      int uriOrder = Uri.Compare(file1.Uri, file2.Uri, UriComponents.AbsoluteUri, UriFormat.SafeUnescaped, ignoreCaseInvariant);
+      if (uriOrder > 0)
         return true;
-      if (num1 < 0)
+      if (uriOrder < 0)
         return false;
       // Both indices are -1 for non-collection fonts, giving 0 and so false in both directions.
-      int numArray = this.IndexInCollection - other.IndexInCollection;
-      return numArray < 0;
+      int indexDifference = this.IndexInCollection - other.IndexInCollection;
+      return indexDifference < 0;
     }
 
     [DebuggerBrowsable(DebuggerBrowsableState.Never)]

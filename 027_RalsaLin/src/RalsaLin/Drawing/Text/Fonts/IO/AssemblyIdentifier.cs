@@ -64,54 +64,54 @@ namespace RalsaLin.Drawing.Text.Fonts.IO
             }
             // One leading '/' is optional. The assembly part is the first segment, and only when
             // it ends with ";component", compared ignoring case.
-            int num = (partComponent[0] == '/') ? 1 : 0;
-            int num2 = partComponent.IndexOf('/', num);
-            bool flag = false;
-            string text = null;
-            if (num2 > 0)
+            int start = (partComponent[0] == '/') ? 1 : 0;
+            int slashIndex = partComponent.IndexOf('/', start);
+            bool isComponentPart = false;
+            string assemblyPart = null;
+            if (slashIndex > 0)
             {
-                text = partComponent.Substring(num, num2 - num);
-                if (text.EndsWith(";component", StringComparison.OrdinalIgnoreCase))
+                assemblyPart = partComponent.Substring(start, slashIndex - start);
+                if (assemblyPart.EndsWith(";component", StringComparison.OrdinalIgnoreCase))
                 {
-                    flag = true;
+                    isComponentPart = true;
                 }
             }
-            string text2 = null;
-            string text3 = null;
-            string text4 = null;
-            if (flag)
+            string assemblyName = null;
+            string version = null;
+            string publicKeyToken = null;
+            if (isComponentPart)
             {
-                name = partComponent.Substring(num2 + 1);
-                string[] array = text.Split(COMPONENT_DELIMITERS);
-                int num3 = array.Length;
+                name = partComponent.Substring(slashIndex + 1);
+                string[] parts = assemblyPart.Split(COMPONENT_DELIMITERS);
+                int partCount = parts.Length;
                 // Parts split on ';': name and the "component" marker, plus up to two optional
                 // parts in between. Example: "Fonts;v2.0;31bf3856ad364e35;component" gives 4
                 // parts.
-                if (num3 < 2 || num3 > 4)
+                if (partCount < 2 || partCount > 4)
                 {
                     throw new UriFormatException("The required pattern for URI containing \";component\" is \"AssemblyName;Vxxxx;PublicKey;component\", where Vxxxx is the assembly version and PublicKey is the 16-character string representing the assembly public key token. Vxxxx and PublicKey are optional.");
                 }
-                text2 = Uri.UnescapeDataString(array[0]);
-                for (int i = 1; i < num3 - 1; i++)
+                assemblyName = Uri.UnescapeDataString(parts[0]);
+                for (int i = 1; i < partCount - 1; i++)
                 {
                     // A middle part starting with 'v' or 'V' is the version, with the prefix
                     // removed. Any other part is the key token. Either one given twice is
                     // rejected.
-                    if (array[i].StartsWith("v", StringComparison.OrdinalIgnoreCase))
+                    if (parts[i].StartsWith("v", StringComparison.OrdinalIgnoreCase))
                     {
-                        if (text3 != null)
+                        if (version != null)
                         {
                             throw new UriFormatException("The required pattern for URI containing \";component\" is \"AssemblyName;Vxxxx;PublicKey;component\", where Vxxxx is the assembly version and PublicKey is the 16-character string representing the assembly public key token. Vxxxx and PublicKey are optional.");
                         }
-                        text3 = array[i].Substring(1);
+                        version = parts[i].Substring(1);
                     }
                     else
                     {
-                        if (text4 != null)
+                        if (publicKeyToken != null)
                         {
                             throw new UriFormatException("The required pattern for URI containing \";component\" is \"AssemblyName;Vxxxx;PublicKey;component\", where Vxxxx is the assembly version and PublicKey is the 16-character string representing the assembly public key token. Vxxxx and PublicKey are optional.");
                         }
-                        text4 = array[i];
+                        publicKeyToken = parts[i];
                     }
                 }
             }
@@ -119,9 +119,9 @@ namespace RalsaLin.Drawing.Text.Fonts.IO
             {
                 // Without an assembly part, the whole remainder is the name and the identifier
                 // stays empty.
-                name = partComponent.Substring(num);
+                name = partComponent.Substring(start);
             }
-            return new AssemblyIdentifier(text2, text3, text4);
+            return new AssemblyIdentifier(assemblyName, version, publicKeyToken);
         }
 
         internal string ToPartComponent(string name)
