@@ -189,9 +189,9 @@ namespace RalsaLin.DrawingML
 						// on this.stops, which fails if stops is null.
 						if (flag.GetValueOrDefault() == flag2.GetValueOrDefault() && flag.HasValue == flag2.HasValue && stops.StructuralEquals(other.stops))
 						{
-							double? num = angle;
-							double? num2 = other.angle;
-							if (num.GetValueOrDefault() == num2.GetValueOrDefault() && num.HasValue == num2.HasValue)
+							double? thisAngle = angle;
+							double? otherAngle = other.angle;
+							if (thisAngle.GetValueOrDefault() == otherAngle.GetValueOrDefault() && thisAngle.HasValue == otherAngle.HasValue)
 							{
 								flag2 = scaled;
 								flag = other.scaled;
@@ -232,72 +232,72 @@ namespace RalsaLin.DrawingML
 			HashCodes hashCode = default(HashCodes);
 			hashCode.Add(FillDataType.GetHashCode());
 			ref PositionOptions? reference = ref flip;
-			int num;
+			int flipHash;
 			if (!reference.HasValue)
 			{
-				num = 0;
+				flipHash = 0;
 			}
 			else
 			{
-				num = reference.GetValueOrDefault().GetHashCode();
+				flipHash = reference.GetValueOrDefault().GetHashCode();
 			}
-			hashCode.Add(num);
+			hashCode.Add(flipHash);
 			ref bool? reference2 = ref rotateWithShape;
-			int num2;
+			int rotateWithShapeHash;
 			if (!reference2.HasValue)
 			{
-				num2 = 0;
+				rotateWithShapeHash = 0;
 			}
 			else
 			{
-				num2 = reference2.GetValueOrDefault().GetHashCode();
+				rotateWithShapeHash = reference2.GetValueOrDefault().GetHashCode();
 			}
-			hashCode.Add(num2);
+			hashCode.Add(rotateWithShapeHash);
 			hashCode.Add(stops?.GetHashCode() ?? 0);
 			ref double? reference3 = ref angle;
-			int num3;
+			int angleHash;
 			if (!reference3.HasValue)
 			{
-				num3 = 0;
+				angleHash = 0;
 			}
 			else
 			{
-				num3 = reference3.GetValueOrDefault().GetHashCode();
+				angleHash = reference3.GetValueOrDefault().GetHashCode();
 			}
-			hashCode.Add(num3);
+			hashCode.Add(angleHash);
 			ref bool? reference4 = ref scaled;
-			int num4;
+			int scaledHash;
 			if (!reference4.HasValue)
 			{
-				num4 = 0;
+				scaledHash = 0;
 			}
 			else
 			{
-				num4 = reference4.GetValueOrDefault().GetHashCode();
+				scaledHash = reference4.GetValueOrDefault().GetHashCode();
 			}
-			hashCode.Add(num4);
+			hashCode.Add(scaledHash);
 			ref RelativeRectangle? reference5 = ref fillRectangle;
-			int num5;
+			int fillRectangleHash;
 			if (!reference5.HasValue)
 			{
-				num5 = 0;
+				fillRectangleHash = 0;
 			}
 			else
 			{
-				num5 = reference5.GetValueOrDefault().GetHashCode();
+				fillRectangleHash = reference5.GetValueOrDefault().GetHashCode();
 			}
-			hashCode.Add(num5);
+			hashCode.Add(fillRectangleHash);
 			ref RelativeRectangle? reference6 = ref tileRectangle;
-			int num6;
+			int tileRectangleHash;
 			if (!reference6.HasValue)
 			{
-				num6 = 0;
+				tileRectangleHash = 0;
 			}
 			else
 			{
-				num6 = reference6.GetValueOrDefault().GetHashCode();
+				tileRectangleHash = reference6.GetValueOrDefault().GetHashCode();
 			}
-			hashCode.Add(num6);
+			hashCode.Add(tileRectangleHash);
 			return (int)hashCode;
 		}
 

@@ -223,38 +223,38 @@ internal sealed class LineFormatData : Freezable, IEquatable<LineFormatData>
 			{
 				return false;
 			}
-			long? num = width;
-			long? num2 = other.width;
+			long? thisWidth = width;
+			long? otherWidth = other.width;
 			// Nullable values match only when both are unset or both hold the same value; an unset
 			// width and a width of zero compare unequal, because GetValueOrDefault alone would
 			// give 0 for both.
-			if ((num.GetValueOrDefault() == num2.GetValueOrDefault()) & (num.HasValue == num2.HasValue))
+			if ((thisWidth.GetValueOrDefault() == otherWidth.GetValueOrDefault()) & (thisWidth.HasValue == otherWidth.HasValue))
 			{
-				LineFormatDataCapType? num3 = capType;
-				LineFormatDataCapType? num4 = other.capType;
-				if ((num3.GetValueOrDefault() == num4.GetValueOrDefault()) & (num3.HasValue == num4.HasValue))
+				LineFormatDataCapType? thisCapType = capType;
+				LineFormatDataCapType? otherCapType = other.capType;
+				if ((thisCapType.GetValueOrDefault() == otherCapType.GetValueOrDefault()) & (thisCapType.HasValue == otherCapType.HasValue))
 				{
-					LineFormatDataCompoundType? num5 = compoundType;
-					LineFormatDataCompoundType? num6 = other.compoundType;
-					if ((num5.GetValueOrDefault() == num6.GetValueOrDefault()) & (num5.HasValue == num6.HasValue))
+					LineFormatDataCompoundType? thisCompoundType = compoundType;
+					LineFormatDataCompoundType? otherCompoundType = other.compoundType;
+					if ((thisCompoundType.GetValueOrDefault() == otherCompoundType.GetValueOrDefault()) & (thisCompoundType.HasValue == otherCompoundType.HasValue))
 					{
-						LineFormatDataPenAlignment? num7 = penAlignment;
-						LineFormatDataPenAlignment? num8 = other.penAlignment;
-						if ((num7.GetValueOrDefault() == num8.GetValueOrDefault()) & (num7.HasValue == num8.HasValue))
+						LineFormatDataPenAlignment? thisPenAlignment = penAlignment;
+						LineFormatDataPenAlignment? otherPenAlignment = other.penAlignment;
+						if ((thisPenAlignment.GetValueOrDefault() == otherPenAlignment.GetValueOrDefault()) & (thisPenAlignment.HasValue == otherPenAlignment.HasValue))
 						{
-							LineFormatDataDashType? num9 = dashType;
-							LineFormatDataDashType? num10 = other.dashType;
+							LineFormatDataDashType? thisDashType = dashType;
+							LineFormatDataDashType? otherDashType = other.dashType;
 							// The dash stops are compared by their contents rather than by
 							// reference, so two separately built collections with the same stops
 							// count as equal.
-							if ((num9.GetValueOrDefault() == num10.GetValueOrDefault()) & (num9.HasValue == num10.HasValue) && RuntimeHelper.StructuralEquals(dashes, other.dashes))
+							if ((thisDashType.GetValueOrDefault() == otherDashType.GetValueOrDefault()) & (thisDashType.HasValue == otherDashType.HasValue) && RuntimeHelper.StructuralEquals(dashes, other.dashes))
 							{
-								LineFormatDataJoinType? num11 = joinType;
-								LineFormatDataJoinType? num12 = other.joinType;
+								LineFormatDataJoinType? thisJoinType = joinType;
+								LineFormatDataJoinType? otherJoinType = other.joinType;
 								// The miter limit is compared approximately, so two limits that
 								// differ only by rounding count as equal. Both sides must agree on
 								// whether a limit is set before the values are compared.
-								if ((num11.GetValueOrDefault() == num12.GetValueOrDefault()) & (num11.HasValue == num12.HasValue) && miterJoinLimit.HasValue == other.miterJoinLimit.HasValue && (!miterJoinLimit.HasValue || RuntimeHelper.EqualsApprox(miterJoinLimit.Value, other.miterJoinLimit!.Value)))
+								if ((thisJoinType.GetValueOrDefault() == otherJoinType.GetValueOrDefault()) & (thisJoinType.HasValue == otherJoinType.HasValue) && miterJoinLimit.HasValue == other.miterJoinLimit.HasValue && (!miterJoinLimit.HasValue || RuntimeHelper.EqualsApprox(miterJoinLimit.Value, other.miterJoinLimit!.Value)))
 								{
 									LineFormatDataArrow? num13 = beginArrow;
 									LineFormatDataArrow? num14 = other.beginArrow;

@@ -87,11 +87,11 @@ internal sealed class PatternFillFormatData : FillFormatData, IEquatable<Pattern
 			{
 				return false;
 			}
-			PatternFillFormatDataType? num = patternType;
-			PatternFillFormatDataType? num2 = other.patternType;
+			PatternFillFormatDataType? thisPatternType = patternType;
+			PatternFillFormatDataType? otherPatternType = other.patternType;
 			// Both sides must agree on whether a pattern kind is set; the colours are then
 			// compared by their contents, not by reference.
-			if ((num.GetValueOrDefault() == num2.GetValueOrDefault()) & (num.HasValue == num2.HasValue) && RuntimeHelper.StructuralEquals(foregroundColor, other.foregroundColor))
+			if ((thisPatternType.GetValueOrDefault() == otherPatternType.GetValueOrDefault()) & (thisPatternType.HasValue == otherPatternType.HasValue) && RuntimeHelper.StructuralEquals(foregroundColor, other.foregroundColor))
 			{
 				return RuntimeHelper.StructuralEquals(backgroundColor, other.backgroundColor);
 			}
