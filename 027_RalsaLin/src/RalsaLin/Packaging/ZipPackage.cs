@@ -48,27 +48,27 @@ namespace RalsaLin.Packaging
 			{
 				NameTable = contentTypesNameTable
 			});
-			foreach (IZipArchiveEntry item in this.zipArchive.Entries)
+			foreach (IZipArchiveEntry entry in this.zipArchive.Entries)
 			{
 				string fullName;
 				// Skips the content types entry itself and entries ending in ".piece".
-				if ((fullName = item.FullName) == PackageInfo.ContentTypes.NameHint || fullName.EndsWith(".piece"))
+				if ((fullName = entry.FullName) == PackageInfo.ContentTypes.NameHint || fullName.EndsWith(".piece"))
 				{
 					continue;
 				}
-				string item2 = ConvertZipEntryNameToPartName(fullName);
-				if (!PartNameHelper.IsValid(item2))
+				string partName = ConvertZipEntryNameToPartName(fullName);
+				if (!PartNameHelper.IsValid(partName))
 				{
 					continue;
 				}
-				string text = partContentTypeCollection[item2];
+				string contentType = partContentTypeCollection[partName];
 				// Entries with no content type, and relationship parts, are not exposed as parts;
 				// links are read separately through GetRelationshipsCore.
-				if (text != null && !(text == PackageInfo.Relationships.ContentType))
+				if (contentType != null && !(contentType == PackageInfo.Relationships.ContentType))
 				{
 					// Compression is inferred from size, so an entry that did not shrink counts as
 					// uncompressed.
-					yield return new ZipPart(this, item, item2, text, item.CompressedLength < item.Length);
+					yield return new ZipPart(this, entry, partName, contentType, entry.CompressedLength < entry.Length);
 				}
 			}
 		}
