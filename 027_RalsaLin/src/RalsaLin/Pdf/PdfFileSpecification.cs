@@ -679,9 +679,9 @@ namespace RalsaLin.Pdf
                 {
                     // Keys compare by value while embedded files compare by reference, so two
                     // pairs with equal keys and different file objects stay distinct.
-                    var item2 = this.GetItem(i);
-                    if (item2.Key.Equals((object)item.Key) &&
-                        object.ReferenceEquals(item.Value, item2.Value))
+                    var candidate = this.GetItem(i);
+                    if (candidate.Key.Equals((object)item.Key) &&
+                        object.ReferenceEquals(item.Value, candidate.Value))
                         return i;
                 }
                 return -1;

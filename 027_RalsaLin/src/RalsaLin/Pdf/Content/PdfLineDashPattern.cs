@@ -112,22 +112,22 @@ internal struct PdfLineDashPattern : IEquatable<PdfLineDashPattern>
 
     public bool Equals(PdfLineDashPattern other)
     {
-        double[] array1 = ArrayOrEmpty;
-        double[] array2 = other.ArrayOrEmpty;
+        double[] dashArray = ArrayOrEmpty;
+        double[] otherDashArray = other.ArrayOrEmpty;
         // A null array and an empty array compare equal because both go through ArrayOrEmpty.
-        if (array1.Length != array2.Length || !PdfDoubleComparer.Default.Equals(Phase, other.Phase))
+        if (dashArray.Length != otherDashArray.Length || !PdfDoubleComparer.Default.Equals(Phase, other.Phase))
         {
             return false;
         }
 
-        if (ReferenceEquals(array1, array2))
+        if (ReferenceEquals(dashArray, otherDashArray))
         {
             return true;
         }
 
-        for (int i = 0; i < array1.Length; i++)
+        for (int i = 0; i < dashArray.Length; i++)
         {
-            if (!PdfDoubleComparer.Default.Equals(array1[i], array2[i]))
+            if (!PdfDoubleComparer.Default.Equals(dashArray[i], otherDashArray[i]))
             {
                 return false;
             }
@@ -138,9 +138,9 @@ internal struct PdfLineDashPattern : IEquatable<PdfLineDashPattern>
 
     public override bool Equals(object? obj)
     {
-        if (obj is PdfLineDashPattern obj2)
+        if (obj is PdfLineDashPattern other)
         {
-            return Equals(obj2);
+            return Equals(other);
         }
 
         return false;

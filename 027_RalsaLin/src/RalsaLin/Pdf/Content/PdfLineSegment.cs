@@ -55,9 +55,9 @@ internal struct PdfLineSegment : IEquatable<PdfLineSegment>
 
     public override bool Equals(object? obj)
     {
-        if (obj is PdfLineSegment obj2)
+        if (obj is PdfLineSegment other)
         {
-            return Equals(obj2);
+            return Equals(other);
         }
 
         return false;

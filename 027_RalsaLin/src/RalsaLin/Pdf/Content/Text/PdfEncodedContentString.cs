@@ -190,14 +190,14 @@ namespace RalsaLin.Pdf.Content.Text
                 case PdfBasicObjectType.String: return ((PdfString)(object)valueOrEmpty).Equals(valueOrEmpty2);
                 case PdfBasicObjectType.Array:
                     PdfArray array = (PdfArray)(object)valueOrEmpty;
-                    PdfArray array2 = (PdfArray)(object)valueOrEmpty2;
-                    if (array.Count != array2.Count)
+                    PdfArray otherArray = (PdfArray)(object)valueOrEmpty2;
+                    if (array.Count != otherArray.Count)
                     {
                         return false;
                     }
                     for (int i = 0; i < array.Count; i++)
                     {
-                        if (!array[i].Equals(array2[i]))
+                        if (!array[i].Equals(otherArray[i]))
                         {
                             return false;
                         }
