@@ -72,12 +72,12 @@ namespace RalsaLin.Pdf.Security
 		public override string ToString()
 		{
 			string text = CryptographicFilterName;
-			string text2 = CryptographicFilterVersion;
-			if (!string.IsNullOrEmpty(text2))
+			string version = CryptographicFilterVersion;
+			if (!string.IsNullOrEmpty(version))
 			{
 				// Yields "Name Version" when a version is present, otherwise the filter name
 				// alone.
-				text = text + ' ' + text2;
+				text = text + ' ' + version;
 			}
 			return text;
 		}

@@ -290,26 +290,26 @@ namespace RalsaLin.Pdf.Content.Text
             PdfArray wEntry = WEntry;
             if (wEntry != null)
             {
-                int num = 0;
-                while (num < wEntry.Count)
+                int index = 0;
+                while (index < wEntry.Count)
                 {
                     // Each group starts with an integer first CID; the next item decides which
                     // form the group uses.
-                    int num2 = wEntry.GetValue<PdfInteger>(num++, WEntryNumberItemInfo).Value;
-                    PdfBasicObject value = wEntry.GetValue(num++, WEntryNumberOrArrayItemInfo);
+                    int firstCid = wEntry.GetValue<PdfInteger>(index++, WEntryNumberItemInfo).Value;
+                    PdfBasicObject value = wEntry.GetValue(index++, WEntryNumberOrArrayItemInfo);
                     switch (value.ObjectType)
                     {
                         case PdfBasicObjectType.Number:
                             {
-                                int value2 = ((PdfInteger)(object)value).Value;
-                                double value3 = wEntry.GetValue<PdfNumber>(num++, WEntryNumberItemInfo).Value;
+                                int lastCid = ((PdfInteger)(object)value).Value;
+                                double width = wEntry.GetValue<PdfNumber>(index++, WEntryNumberItemInfo).Value;
                                 // Range bounds are clamped to 0..MaxCID; when first exceeds last
                                 // after clamping the range adds nothing. Later groups overwrite
                                 // earlier ones for the same CID.
-                                int last = Math.Min(value2, MaxCID);
-                                for (int i = Math.Max(num2, 0); i <= last; i++)
+                                int last = Math.Min(lastCid, MaxCID);
+                                for (int i = Math.Max(firstCid, 0); i <= last; i++)
                                 {
-                                    dictionary[i] = value3;
+                                    dictionary[i] = width;
                                 }
                                 break;
                             }
@@ -320,7 +320,7 @@ namespace RalsaLin.Pdf.Content.Text
                                 {
                                     // Array form: "10 [500 600]" sets CID 10 to 500 and CID 11 to
                                     // 600. These CIDs are not clamped.
-                                    dictionary[num2++] = pdfArray.GetValue<PdfNumber>(j, WEntryNumberItemInfo).Value;
+                                    dictionary[firstCid++] = pdfArray.GetValue<PdfNumber>(j, WEntryNumberItemInfo).Value;
                                 }
                                 break;
                             }
@@ -381,24 +381,24 @@ namespace RalsaLin.Pdf.Content.Text
             PdfArray w2Entry = W2Entry;
             if (w2Entry != null)
             {
-                int num = 0;
-                while (num < w2Entry.Count)
+                int index = 0;
+                while (index < w2Entry.Count)
                 {
-                    int num2 = w2Entry.GetValue<PdfInteger>(num++, WEntryNumberItemInfo).Value;
-                    PdfBasicObject value = w2Entry.GetValue(num++, WEntryNumberOrArrayItemInfo);
+                    int firstCid = w2Entry.GetValue<PdfInteger>(index++, WEntryNumberItemInfo).Value;
+                    PdfBasicObject value = w2Entry.GetValue(index++, WEntryNumberOrArrayItemInfo);
                     switch (value.ObjectType)
                     {
                         case PdfBasicObjectType.Number:
                             {
-                                int value2 = ((PdfInteger)(object)value).Value;
-                                PdfCIDFontHeight value3 = CreateCIDFontHeight(w2Entry, num);
+                                int lastCid = ((PdfInteger)(object)value).Value;
+                                PdfCIDFontHeight height = CreateCIDFontHeight(w2Entry, index);
                                 // A range group uses three numbers after "first last", so the
                                 // index skips all three.
-                                num += 3;
-                                int last = Math.Min(value2, MaxCID);
-                                for (int i = Math.Max(num2, 0); i <= last; i++)
+                                index += 3;
+                                int last = Math.Min(lastCid, MaxCID);
+                                for (int i = Math.Max(firstCid, 0); i <= last; i++)
                                 {
-                                    dictionary[i] = value3;
+                                    dictionary[i] = height;
                                 }
                                 break;
                             }
@@ -409,7 +409,7 @@ namespace RalsaLin.Pdf.Content.Text
                                 // expected to be a multiple of three.
                                 for (int j = 0; j < pdfArray.Count; j += 3)
                                 {
-                                    dictionary[num2++] = CreateCIDFontHeight(pdfArray, j);
+                                    dictionary[firstCid++] = CreateCIDFontHeight(pdfArray, j);
                                 }
                                 break;
                             }
