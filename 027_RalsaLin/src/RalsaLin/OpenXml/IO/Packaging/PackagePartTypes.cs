@@ -90,8 +90,7 @@ namespace RalsaLin.OpenXml.IO.Packaging
 		protected static PackagePartType Define(string name, string id, string ns, string rt, string element, string alias, string path, PackagePartTypeAttributes attributes)
 		{
 			// Each field's name argument must equal the field name; VerifyMembers checks this.
-			var c = new PackagePartType(name, id, ns, rt, element, alias, path, attributes);
-			return c;
+			return new PackagePartType(name, id, ns, rt, element, alias, path, attributes);
 		}
 
 		/// <summary>
