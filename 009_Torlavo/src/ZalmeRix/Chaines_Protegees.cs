@@ -1,7 +1,7 @@
 namespace ZalmeRix
 {
     /// <summary>
-    /// Accessor of the program's hidden strings (declared nowhere in the sources). Their texts are not
+    /// Accessor of the program's hidden strings. Their texts are not
     /// decoded here: each one reads as empty.
     /// </summary>
     internal static class Chaines_Protegees

@@ -1,8 +1,7 @@
-// The accessors of hidden strings that the copies of the Virtualisation and printing classes name and that no
-// part declares (007's C_DPE_Enum.Derogations_Travaux, Imports_specifiques, C_Exports_specifiques,
-// C_Missions_Nom_Missions_Starndards_ES, Mdl_Divers_impression.Inspection_Carrez_Dechets; 024 and 032 name the same), built here, at
-// the bottom of the projects that use them. They decode nothing: a lookup gives no text (""), the set-up
-// calls do nothing.
+// The accessors of hidden strings that the copies of the Virtualisation and printing classes name (007's
+// C_DPE_Enum.Derogations_Travaux, Imports_specifiques, C_Exports_specifiques, C_Missions_Nom_Missions_Starndards_ES,
+// Mdl_Divers_impression.Inspection_Carrez_Dechets; 024 and 032 name the same), at the bottom of the projects that
+// use them. They decode nothing: a lookup gives no text (""), the set-up calls do nothing.
 namespace dg3ypDAonQcOidMs0w
 {
     public static class WP6RZJql8gZrNhVA9v

@@ -1,4 +1,4 @@
-// The accessors that files moved in from 026 call but that no copy holds: the hidden-string
+// The accessors that the package and fixed-content files call: the hidden-string
 // accessor (it returns no decoded text), its start and concatenation helpers, and the integer
 // constants those files name (their values follow from each use: the separator's length, the
 // first character, the digit after "rId").
@@ -26,7 +26,7 @@ internal static class GdmPqBJnQGIsOtkOhi
 
 namespace MS.Internal.Packaging
 {
-    /// <summary>The argument checks of the package relationships moved in from 026.</summary>
+    /// <summary>The argument checks of the package relationships.</summary>
     internal static class Validation
     {
         internal static void CheckString(string value, string name, bool checkForNull)

@@ -1,5 +1,4 @@
-// Written from its callers in this library (no copy of it stands in the sources): the start call
-// that the static constructors of the fixed-content reader make, like the one in
+// The start call that the static constructors of the fixed-content reader make, like the one in
 // External/HiddenStrings.cs (it does nothing here and decodes nothing).
 namespace fJs8l3DpXtivckXTqR
 {
