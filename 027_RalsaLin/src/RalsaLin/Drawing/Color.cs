@@ -301,7 +301,7 @@ namespace RalsaLin.Drawing
         public Color SetPatternTransform(Matrix transform)
         {
             // Throws InvalidCastException when the space is not a pattern space.
-            var space = (PatternColorSpace)(object)this.Space;
+            var space = (PatternColorSpace)this.Space;
             return new Color(space.SetTransform(transform));
         }
 
@@ -483,7 +483,7 @@ namespace RalsaLin.Drawing
                         switch (gradient.SpaceType)
                         {
                             case ColorSpaceType.LinearGradient:
-                                var linear = (LinearGradientColorSpace)(object)gradient;
+                                var linear = (LinearGradientColorSpace)gradient;
                                 brush = new System.Drawing.Drawing2D.LinearGradientBrush((System.Drawing.PointF)linear.StartPoint, (System.Drawing.PointF)linear.EndPoint, colors[0], colors[count - 1])
                                 {
                                     InterpolationColors = colorBlend
@@ -577,7 +577,7 @@ namespace RalsaLin.Drawing
                         switch (gradient.SpaceType)
                         {
                             case ColorSpaceType.LinearGradient:
-                                var linear = (LinearGradientColorSpace)(object)gradient;
+                                var linear = (LinearGradientColorSpace)gradient;
                                 brush = new System.Windows.Media.LinearGradientBrush(stops, (System.Windows.Point)linear.StartPoint, (System.Windows.Point)linear.EndPoint);
                                 if (!linear.Transform.IsIdentity)
                                 {
