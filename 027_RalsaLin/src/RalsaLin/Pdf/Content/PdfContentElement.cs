@@ -25,7 +25,7 @@ namespace RalsaLin.Pdf.Content
         {
             // With no collection, the element must be the PdfContent root itself; any other type
             // would fail this cast.
-            this.content = collection != null ? collection.parent.content : (PdfContent)(object)this;
+            this.content = collection != null ? collection.parent.content : (PdfContent)this;
             this.collection = collection;
         }
 

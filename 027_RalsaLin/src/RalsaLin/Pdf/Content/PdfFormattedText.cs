@@ -188,7 +188,7 @@ namespace RalsaLin.Pdf.Content
 
 		public PdfFontFace FontFace
 		{
-			get => (PdfFontFace)(object)paragraphBuilder.TextProperties.Typeface;
+			get => (PdfFontFace)paragraphBuilder.TextProperties.Typeface;
 			set
 			{
 				// Comparison is by reference; setting the same instance again keeps the cached
@@ -225,7 +225,7 @@ namespace RalsaLin.Pdf.Content
 
 		public PdfFontFamily FontFamily
 		{
-			get => (PdfFontFamily)(object)paragraphBuilder.TextProperties.Typeface.FontFamily;
+			get => (PdfFontFamily)paragraphBuilder.TextProperties.Typeface.FontFamily;
 			set => FontFace = FontFace.SetFamily(value ?? throw new ArgumentNullException(nameof(value)));
 		}
 
