@@ -36,7 +36,7 @@ namespace RalsaLin.Pdf.Content.Text
                 base.ResourceKey = value;
                 if (ResourceKey.Container != null && IsSimple)
                 {
-                    ((PdfSimpleFont)(object)this).Name = null;
+                    ((PdfSimpleFont)this).Name = null;
                 }
             }
         }
@@ -80,7 +80,7 @@ namespace RalsaLin.Pdf.Content.Text
         {
             if (dictionary.AttachedObject != null)
             {
-                return (PdfBasicFont)(object)dictionary.AttachedObject;
+                return (PdfBasicFont)dictionary.AttachedObject;
             }
 
             PdfObjectType? subtype = dictionary.GetSubtypeValue(true, false, true, expectedSubtypes);
@@ -209,7 +209,7 @@ namespace RalsaLin.Pdf.Content.Text
             // degrades to no mapping instead of failing the font.
             try
             {
-                return (PdfToUnicodeCMap)(object)stream?.Dictionary.GetOrCreateAttachedObject<PdfEmbeddedCMap>().ToUnicodeCMap;
+                return (PdfToUnicodeCMap)stream?.Dictionary.GetOrCreateAttachedObject<PdfEmbeddedCMap>().ToUnicodeCMap;
             }
             catch
             {
@@ -222,7 +222,7 @@ namespace RalsaLin.Pdf.Content.Text
         /// example after ToUnicode was read.
         /// </summary>
         internal void SaveToUnicode()
-            => ((PdfEmbeddedCMap)(object)ToUnicodeEntry.Dictionary.AttachedObject).Save();
+            => ((PdfEmbeddedCMap)ToUnicodeEntry.Dictionary.AttachedObject).Save();
 
         /// <summary>
         /// Resetting to default clears IsDefined, so the next read recomputes the value.
@@ -275,7 +275,7 @@ namespace RalsaLin.Pdf.Content.Text
                 case PdfObjectType.Type0:
                     // A Type 0 font names its face through its descendant font, not its own
                     // BaseFont.
-                    baseFont = ((PdfType0Font)(object)this).DescendantFont.BaseFont;
+                    baseFont = ((PdfType0Font)this).DescendantFont.BaseFont;
                     baseFont = baseFont.WithoutSubsetPrefix;
                     face = PdfFontFaceResolver.Resolve(baseFont.ToString(), styleSimulations);
                     break;
@@ -295,7 +295,7 @@ namespace RalsaLin.Pdf.Content.Text
             // wrapped through FromDictionaryInternal so it gets its own attached font.
             if (VerifyOrSetOrClone(dictionary, document, true, out PdfBasicContainer clone))
             {
-                return FromDictionaryInternal((PdfDictionary)(object)clone);
+                return FromDictionaryInternal((PdfDictionary)clone);
             }
             return this;
         }
@@ -303,7 +303,7 @@ namespace RalsaLin.Pdf.Content.Text
         internal PdfBasicFont Clone(PdfCloneContext context)
         {
             DocumentFace?.AcceptChanges();
-            return FromDictionaryInternal((PdfDictionary)(object)context.GetOrClone(dictionary));
+            return FromDictionaryInternal((PdfDictionary)context.GetOrClone(dictionary));
         }
 
         private double CalculateSpaceDisplacement()
@@ -334,7 +334,7 @@ namespace RalsaLin.Pdf.Content.Text
                 // Vertical fonts use the descendant's default height with no quarter scaling.
                 if (IsVerticalWritingMode)
                 {
-                    result = ((PdfType0Font)(object)this).DescendantFont.DefaultHeight;
+                    result = ((PdfType0Font)this).DescendantFont.DefaultHeight;
                 }
                 else
                 {
