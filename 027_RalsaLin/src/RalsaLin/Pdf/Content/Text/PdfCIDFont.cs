@@ -131,7 +131,7 @@ namespace RalsaLin.Pdf.Content.Text
             get
             {
                 // A missing DW entry means a default width of 1000, in thousandths of text space.
-                return ((PdfNumber)(object)Dictionary[DWEntryInfo])?.Value ?? 1000.0;
+                return ((PdfNumber)Dictionary[DWEntryInfo])?.Value ?? 1000.0;
             }
             set
             {
@@ -301,7 +301,7 @@ namespace RalsaLin.Pdf.Content.Text
                     {
                         case PdfBasicObjectType.Number:
                             {
-                                int lastCid = ((PdfInteger)(object)value).Value;
+                                int lastCid = ((PdfInteger)value).Value;
                                 double width = wEntry.GetValue<PdfNumber>(index++, WEntryNumberItemInfo).Value;
                                 // Range bounds are clamped to 0..MaxCID; when first exceeds last
                                 // after clamping the range adds nothing. Later groups overwrite
@@ -315,7 +315,7 @@ namespace RalsaLin.Pdf.Content.Text
                             }
                         case PdfBasicObjectType.Array:
                             {
-                                PdfArray pdfArray = (PdfArray)(object)value;
+                                PdfArray pdfArray = (PdfArray)value;
                                 for (int j = 0; j < pdfArray.Count; j++)
                                 {
                                     // Array form: "10 [500 600]" sets CID 10 to 500 and CID 11 to
@@ -390,7 +390,7 @@ namespace RalsaLin.Pdf.Content.Text
                     {
                         case PdfBasicObjectType.Number:
                             {
-                                int lastCid = ((PdfInteger)(object)value).Value;
+                                int lastCid = ((PdfInteger)value).Value;
                                 PdfCIDFontHeight height = CreateCIDFontHeight(w2Entry, index);
                                 // A range group uses three numbers after "first last", so the
                                 // index skips all three.
@@ -404,7 +404,7 @@ namespace RalsaLin.Pdf.Content.Text
                             }
                         case PdfBasicObjectType.Array:
                             {
-                                PdfArray pdfArray = (PdfArray)(object)value;
+                                PdfArray pdfArray = (PdfArray)value;
                                 // Array form steps by three numbers per CID; the array length is
                                 // expected to be a multiple of three.
                                 for (int j = 0; j < pdfArray.Count; j += 3)
