@@ -48,7 +48,7 @@ namespace RalsaLin.Pdf.Content.Text
             // is applied only when the value is still an array.
             if (valueOrEmpty.ObjectType == PdfBasicObjectType.Array)
             {
-                ((PdfArray)(object)valueOrEmpty).SetDeepReadOnly();
+                ((PdfArray)valueOrEmpty).SetDeepReadOnly();
             }
 
             return encodedContentString;
@@ -68,7 +68,7 @@ namespace RalsaLin.Pdf.Content.Text
                 PdfBasicObject firstItem = value[0];
                 if (firstItem.ObjectType == PdfBasicObjectType.String)
                 {
-                    this.value = (PdfString)(object)firstItem;
+                    this.value = (PdfString)firstItem;
                     return;
                 }
             }
@@ -84,8 +84,8 @@ namespace RalsaLin.Pdf.Content.Text
                 PdfBasicObject value = ValueOrEmpty;
                 switch (value.ObjectType)
                 {
-                    case PdfBasicObjectType.String: return ((PdfString)(object)value).Length == 0;
-                    case PdfBasicObjectType.Array: return ((PdfArray)(object)value).Count == 0;
+                    case PdfBasicObjectType.String: return ((PdfString)value).Length == 0;
+                    case PdfBasicObjectType.Array: return ((PdfArray)value).Count == 0;
                     default: return true;
                 }
             }
@@ -101,7 +101,7 @@ namespace RalsaLin.Pdf.Content.Text
                 // string gives 0.
                 if (value?.ObjectType == PdfBasicObjectType.Array)
                 {
-                    PdfArray array = (PdfArray)(object)value;
+                    PdfArray array = (PdfArray)value;
                     for (int index = 0; index < array.Count; index++)
                     {
                         PdfBasicObject item = array[index];
@@ -109,7 +109,7 @@ namespace RalsaLin.Pdf.Content.Text
                         {
                             break;
                         }
-                        result += ((PdfNumber)(object)item).Value;
+                        result += ((PdfNumber)item).Value;
                     }
                 }
                 return result;
@@ -122,7 +122,7 @@ namespace RalsaLin.Pdf.Content.Text
         /// </summary>
         internal int GetItemCount(int itemIndex, int startItemIndex)
         {
-            PdfArray array = (PdfArray)(object)value;
+            PdfArray array = (PdfArray)value;
             while (itemIndex >= startItemIndex && array[itemIndex].ObjectType == PdfBasicObjectType.Number)
             {
                 itemIndex--;
@@ -133,12 +133,12 @@ namespace RalsaLin.Pdf.Content.Text
 
         internal PdfEncodedContentString Substring(int itemIndex, int itemCount)
         {
-            var valueArray = (PdfArray)(object)ValueOrEmpty;
+            var valueArray = (PdfArray)ValueOrEmpty;
             // A single item is assumed to be a string, so a one-item range must not point at a
             // number.
             if (itemCount == 1)
             {
-                return new PdfEncodedContentString((PdfString)(object)valueArray[itemIndex]);
+                return new PdfEncodedContentString((PdfString)valueArray[itemIndex]);
             }
 
             var newValueArray = PdfArray.Create(itemCount);
@@ -156,7 +156,7 @@ namespace RalsaLin.Pdf.Content.Text
             {
                 case PdfBasicObjectType.String: return valueOrEmpty.DebuggerDisplayValue;
                 case PdfBasicObjectType.Array:
-                    var array = (PdfArray)(object)valueOrEmpty;
+                    var array = (PdfArray)valueOrEmpty;
                     var sb = StringBuilderCache.Acquire(16);
                     sb.Append('[');
                     for (int i = 0; i < array.Count; i++)
@@ -187,10 +187,10 @@ namespace RalsaLin.Pdf.Content.Text
 
             switch (valueOrEmpty.ObjectType)
             {
-                case PdfBasicObjectType.String: return ((PdfString)(object)valueOrEmpty).Equals(valueOrEmpty2);
+                case PdfBasicObjectType.String: return ((PdfString)valueOrEmpty).Equals(valueOrEmpty2);
                 case PdfBasicObjectType.Array:
-                    PdfArray array = (PdfArray)(object)valueOrEmpty;
-                    PdfArray otherArray = (PdfArray)(object)valueOrEmpty2;
+                    PdfArray array = (PdfArray)valueOrEmpty;
+                    PdfArray otherArray = (PdfArray)valueOrEmpty2;
                     if (array.Count != otherArray.Count)
                     {
                         return false;
@@ -222,7 +222,7 @@ namespace RalsaLin.Pdf.Content.Text
             {
                 case PdfBasicObjectType.String: return valueOrEmpty.GetHashCode();
                 case PdfBasicObjectType.Array:
-                    PdfArray array = (PdfArray)(object)valueOrEmpty;
+                    PdfArray array = (PdfArray)valueOrEmpty;
                     // Hashes each item in order, matching the item-by-item Equals.
                     var hashCode = new HashCode();
                     for (int i = 0; i < array.Count; i++)
