@@ -74,7 +74,7 @@ namespace RalsaLin.Cryptography.Impl.BouncyCastle
             // parameters, for example a hash name followed by "withRSAandMGF1".
             if (algorithmIdentifier.Algorithm.Id == "1.2.840.113549.1.1.10")
             {
-                return HashAlgorithmOids.All.ToFriendlyName(((RsassaPssParameters)(object)algorithmIdentifier.Parameters).HashAlgorithm.Algorithm.Id) + "withRSAandMGF1";
+                return HashAlgorithmOids.All.ToFriendlyName(((RsassaPssParameters)algorithmIdentifier.Parameters).HashAlgorithm.Algorithm.Id) + "withRSAandMGF1";
             }
 
             var bouncyCastleName = SignatureAlgorithmOids.All.ToFriendlyName(algorithmIdentifier.Algorithm.Id);
