@@ -126,7 +126,7 @@ namespace Torlavo.Tests.Impression007
             var programme = new Thread(() => Mdl_Main_Impression.Main(new[] { "42" }));
             programme.SetApartmentState(ApartmentState.STA);
             programme.Start();
-            // The window is shown once its Load has filled the lists (_formLoaded): under Mono it is visible before that.
+            // Waits for the window's Load to have filled the lists (_formLoaded): under Mono the window is visible before that.
             var chargee = typeof(Frm_Impression).GetField("_formLoaded", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
             for (int i = 0; i < 300 && !(Mdl_Variables._Frm_Impression?.IsHandleCreated == true && (bool)chargee.GetValue(Mdl_Variables._Frm_Impression)); i++) Thread.Sleep(100);
             Frm_Impression fenetre = Mdl_Variables._Frm_Impression;
