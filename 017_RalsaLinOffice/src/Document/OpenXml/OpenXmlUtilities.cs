@@ -66,10 +66,6 @@ namespace RalsaLin.Office.Document.OpenXml
                 {
                     supportedCount++;
                 }
-                // The requested types must be as many as the supported ones, so a partial list
-                // always returns false.
-                if (borderTypes.Length != supportedCount) return false;
-
                 foreach (SingleBorderType type in borderTypes)
                 {
                     SingleBorder? b = borders.GetBorder(type);
