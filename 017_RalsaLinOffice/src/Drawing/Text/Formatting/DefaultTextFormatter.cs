@@ -47,6 +47,7 @@ namespace RalsaLin.Office.Drawing.Text.Formatting {
 								// An embedded object stops the preceding whitespace from counting
 								// as trailing.
 								currentMetrics.TrailingWhitespaceLength = 0;
+								currentMetrics.Length += element.Length;
 								firstCharIndex += element.Length;
 								break;
 						}
@@ -83,6 +84,7 @@ namespace RalsaLin.Office.Drawing.Text.Formatting {
 							currentMetrics.ElementCount++;
 							currentMetrics.EmbeddedObjectCount++;
 							currentMetrics.TrailingWhitespaceLength = 0;
+							currentMetrics.Length += shapeableRun.Length;
 							firstCharIndex += shapeableRun.Length;
 							break;
 						case TextRunType.Characters:
