@@ -85,7 +85,7 @@ namespace External.Fixed.Content
                 for (int i = 0; i < value.Length; i += 4)
                 {
                     // Substring throws if the hex length is not a multiple of four.
-                    output.Append(char.ConvertFromUtf32(Convert.ToInt32(value.Substring(i, 4), 16)));
+                    output.Append((char)Convert.ToUInt16(value.Substring(i, 4), 16));
                 }
             }
 
