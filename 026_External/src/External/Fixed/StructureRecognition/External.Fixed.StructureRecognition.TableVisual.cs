@@ -162,8 +162,8 @@ namespace External.Fixed.StructureRecognition
         {
             // Gaps are positive when the rows sit inside the table; a negative gap clamps the
             // content edge to the table edge before the alignment is worked out.
-            double leftGap = left - totalLeft;
-            double rightGap = totalRight - right;
+            double leftGap = totalLeft - left;
+            double rightGap = right - totalRight;
 
             if (leftGap < 0.0)
             {
