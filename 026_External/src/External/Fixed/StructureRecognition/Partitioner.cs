@@ -51,9 +51,13 @@ namespace External.Fixed.StructureRecognition
                     // Each child is cut between the previous cut bottom and just above each chosen
                     // bottom, so neighbouring pieces do not overlap.
                     candidatePartitions.AddRange(from maxValidChildrenPartition in currentMaxValidChildrenPartitions
+                                                 let pieceTop = (from otherPartition in currentMaxValidChildrenPartitions
+                                                                 where otherPartition.ToBottom < maxValidChildrenPartition.ToBottom
+                                                                 select otherPartition.ToBottom).DefaultIfEmpty(
+                                                                 prevMaxValidChildrenPartition == null ? 0 :
+                                                                 prevMaxValidChildrenPartition.ToBottom).Max()
                                                  let currentPartition = childPartition.Sub(
-                                                 prevMaxValidChildrenPartition == null ? 0 :
-                                                 prevMaxValidChildrenPartition.ToBottom, maxValidChildrenPartition.ToBottom - 1)
+                                                 pieceTop, maxValidChildrenPartition.ToBottom - 1)
                                                  select currentPartition);
                     currentMaxValidChildrenPartition = currentMaxValidChildrenPartitions.FirstOrDefault();
                 }
