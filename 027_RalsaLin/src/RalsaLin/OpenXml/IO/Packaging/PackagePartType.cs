@@ -138,9 +138,9 @@ namespace RalsaLin.OpenXml.IO.Packaging
 			Debug.Assert(path != null);
 			Debug.Assert(index >= 0);
 			var r = path.TrimEnd(PackUriHelper.ForwardSlash);
-			// Index is only checked, not used. This strips trailing slashes and any text up to the
-			// first ':'.
-			return r.Substring(r.IndexOf(':') + 1);
+			// This strips trailing slashes and any text up to the first ':', then appends the
+			// index.
+			return r.Substring(r.IndexOf(':') + 1) + index;
 		}
 
 		[Conditional("DEBUG")]
