@@ -55,7 +55,7 @@ using Validation = MS.Internal.Packaging.Validation;
                 extraFrag=targetPath.Substring(firstQuestionMark);
 
                 // Remove the query or fragment from the target.
-                targetPath=targetPath.Substring(GdmPqBJnQGIsOtkOhi.bAYjpqBHE, firstQuestionMark);
+                targetPath=targetPath.Substring(0, firstQuestionMark);
             }
 
             // remove the first slash character and the filename from the source path
@@ -93,10 +93,10 @@ using Validation = MS.Internal.Packaging.Validation;
             //Example1: /foo/bar.xml       -> /foo/_rels/bar.xml.rels
             //Example2: /foo/             -> /foo/_rels/.rels
             int lastSlashIndex=partPath.LastIndexOf(kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3034)[GdmPqBJnQGIsOtkOhi.bAYjpqBHE])+GdmPqBJnQGIsOtkOhi.bAYjpqBHE; //gets the rightmost front slash.
-            // A source with its last slash at index 0 is a root-level part and takes the root
-            // relationship name; otherwise the name is inserted after the part's folder, following
+            // A source that is the package root itself takes the root relationship name;
+            // otherwise the name is inserted after the part's folder, following
             // the examples above.
-            return(kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.I1CETuU5y(kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3036), (lastSlashIndex==GdmPqBJnQGIsOtkOhi.bAYjpqBHE)?(kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3038)+kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3059)):(kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.I1CETuU5y(kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3040), partPath.Substring(GdmPqBJnQGIsOtkOhi.nUMyqH2aX, lastSlashIndex), kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3050), partPath.Substring(lastSlashIndex))), kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3065)));
+            return(kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.I1CETuU5y(kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3036), (partPath.Length==1)?(kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3038)+kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3059)):(kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.I1CETuU5y(kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3040), partPath.Substring(GdmPqBJnQGIsOtkOhi.nUMyqH2aX, lastSlashIndex), kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3050), partPath.Substring(lastSlashIndex))), kZ5SQN9RGg1AGFIbgP.d0qD5r1OnnYvQGmNVw.G4XCtAhEO(3065)));
         }
 
         /// <summary>
