@@ -130,7 +130,7 @@ namespace RalsaLin.Office.Document
         {
             get
             {
-                return this.Value;
+                return this.defaultValue;
             }
         }
 
