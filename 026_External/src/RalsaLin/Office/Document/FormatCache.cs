@@ -42,6 +42,14 @@ namespace RalsaLin.Office.Document
 		internal FormatCache(DocumentModel document)
 		{
 			this.document = document;
+			characterFormatDataCache = new FlyweightFactory<CharacterFormatData>();
+			paragraphFormatDataCache = new FlyweightFactory<ParagraphFormatData>();
+			listFormatDataCache = new FlyweightFactory<ListFormatData>();
+			tableFormatDataCache = new FlyweightFactory<TableFormatData>();
+			tableRowFormatDataCache = new FlyweightFactory<TableRowFormatData>();
+			tableCellFormatDataCache = new FlyweightFactory<TableCellFormatData>();
+			listLevelFormatDataCache = new FlyweightFactory<ListLevelFormatData>();
+			tableOverrideFormatDataCache = new FlyweightFactory<TableOverrideFormatData>();
 		}
 
 		/// <summary>
