@@ -19,7 +19,7 @@ namespace RalsaLin.Office.Document
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)]
 		private double metafileScaleFactor = 2;
 		[DebuggerBrowsable(DebuggerBrowsableState.Never)]
-		private DigitalSignatureSaveOptions digitalSignature = null;
+		private DigitalSignatureSaveOptions digitalSignature = new DigitalSignatureSaveOptions();
 
 		/// <summary>
 		/// Gets or sets the permissions for this cryptographically-protected pdf.
