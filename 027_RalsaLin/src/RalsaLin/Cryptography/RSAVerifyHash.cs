@@ -24,8 +24,11 @@ internal abstract class RSAVerifyHash
 
     private static RSAVerifyHash? CreateInstance()
     {
-        // Looked up by name alone; a second public VerifyHash overload would make this throw.
-        var verifyHash = typeof(RSA).GetMethod("VerifyHash");
+        // Looked up by name and the byte[] hash and signature parameters, so other overloads are skipped.
+        var verifyHash = Array.Find(typeof(RSA).GetMethods(), m => m.Name == "VerifyHash" &&
+            m.GetParameters() is { Length: 4 } p &&
+            p[0].ParameterType == typeof(byte[]) &&
+            p[1].ParameterType == typeof(byte[]));
         if (verifyHash is null)
         {
             return null;
@@ -62,7 +65,8 @@ internal sealed class RSAVerifyHash<THashAlgorithmName, TRSASignaturePadding> : 
     /// </summary>
     public RSAVerifyHash()
     {
-        var verifyHash = typeof(RSA).GetMethod("VerifyHash")!;
+        var verifyHash = typeof(RSA).GetMethod("VerifyHash",
+            new[] { typeof(byte[]), typeof(byte[]), typeof(THashAlgorithmName), typeof(TRSASignaturePadding) })!;
         var ps = verifyHash.GetParameters();
         this.verifyHashFunc = (Func<RSA, byte[], byte[], THashAlgorithmName, TRSASignaturePadding, bool>)
             Delegate.CreateDelegate(
