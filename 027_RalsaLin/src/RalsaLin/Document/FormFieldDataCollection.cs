@@ -133,8 +133,9 @@ namespace RalsaLin.Document
 					continue;
 				}
 
-				// The end element stops the walk, so fields after it are excluded.
-				if (element == range.End.Parent)
+				// The end element, or leaving the parent that start and end share, stops the walk, so
+				// fields after it are excluded.
+				if (element == range.End.Parent || (inRange && range.Start.Parent == range.End.Parent && !element.HasAncestor(range.End.Parent)))
 					break;
 
 				if (!inRange || element.ElementType != ElementType.Field)
