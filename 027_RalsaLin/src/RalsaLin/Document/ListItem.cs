@@ -130,7 +130,7 @@ namespace RalsaLin.Document
 		{
 			CharacterFormat characterFormat;
 			var element = target.CloneElement( out characterFormat );
-			if ( target.ListFormat.ListLevelFormat.NumberStyle == NumberStyle.Bullet )
+			if ( target.ListFormat.ListLevelFormat != null && target.ListFormat.ListLevelFormat.NumberStyle == NumberStyle.Bullet )
 			{
 				characterFormat.Bold = false;
 				characterFormat.Italic = false;
