@@ -70,9 +70,12 @@ public sealed class ListLevelFormatCollection : ReadOnlyCollection<ListLevelForm
 
 		public void CopyTo(ListLevelFormat[] array, int arrayIndex)
 		{
-			// The copy goes through a temporary list, which creates every level wrapper that has
+			// The copy reads every level through the indexer, which creates every level wrapper that has
 			// not been created yet.
-			new List<ListLevelFormat>(this).CopyTo(array, arrayIndex);
+			for (int i = 0; i < Count; i++)
+			{
+				array[arrayIndex + i] = this[i];
+			}
 		}
 
 		public int Count => 9;
