@@ -94,7 +94,7 @@ namespace RalsaLin.Document.OpenDocument.Models
 
         /// <summary>
         /// The reverse mapping is not a strict inverse. An empty or unknown StyleWrap falls into
-        /// the last branch and gives Both with Through, not Inline.
+        /// the last branch and gives Both with Square, or a contour style, not Inline.
         /// </summary>
         public void ToRalsaLinWrapping(out TextWrappingStyle textWrappingStyle, out WrapTextType wrapTextType)
         {
@@ -136,9 +136,9 @@ namespace RalsaLin.Document.OpenDocument.Models
                     _ => WrapTextType.Both
                 };
 
-                // Only an explicit false gives Square. A null contour flag goes on to the contour
-                // mode and gives Through.
-                if (this.StyleWrapContour == false)
+                // A false or null contour flag gives Square, since the attribute defaults to false.
+                // Only an explicit true goes on to the contour mode.
+                if (this.StyleWrapContour != true)
                 {
                     textWrappingStyle = TextWrappingStyle.Square;
                     return;
