@@ -43,7 +43,7 @@ namespace RalsaLin.Drawing.Text.Fonts.IO {
 
                 // A null, non-file or unparsable location yields the default DateTime, so the file
                 // reports no change time.
-                if (!Uri.TryCreate(assemblyLocation, UriKind.RelativeOrAbsolute, out var location) || !location.IsFile)
+                if (!Uri.TryCreate(assemblyLocation, UriKind.RelativeOrAbsolute, out var location) || !location.IsAbsoluteUri || !location.IsFile)
                     return new DateTime().ToUniversalTime();
 
                 // This is the assembly file's time, shared by every resource inside that assembly.
