@@ -77,7 +77,8 @@ namespace RalsaLin.Drawing.Text
 
         public Typeface GetTypeface(PackFontUri packUri, StyleSimulations styleSimulations)
         {
-            return ((WpfPackFontUri)GetGlyphTypeface(packUri, styleSimulations).FontUri).Typeface;
+            var glyphTypeface = GetGlyphTypeface(packUri, styleSimulations);
+            return glyphTypeface == null ? null : ((WpfPackFontUri)glyphTypeface.FontUri).Typeface;
         }
 
         public void Dispose()
