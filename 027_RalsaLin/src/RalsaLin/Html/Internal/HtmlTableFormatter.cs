@@ -21,9 +21,11 @@ namespace RalsaLin.Html.Internal
         private readonly HtmlElement table;
         private readonly HtmlElement parent;
         /// <summary>
-        /// Position right after the table in the parent.
+        /// The table's slot in the parent. Purged content goes after the table when the table is
+        /// there, else at this slot, ahead of the table that is added later.
         /// </summary>
         private readonly int index;
+        private int purgedCount;
         private Mode mode;
         private HtmlElement lastContainer;
 
@@ -55,10 +57,16 @@ namespace RalsaLin.Html.Internal
             if (parent == null)
                 return;
             
-            if (node.NodeType == HtmlNodeType.Text)
-                parent.AddTextNode((HtmlText)node);
+            var position = index + purgedCount;
+            if (parent.Nodes.IndexOf(table) == index)
+                position++;
+            if (node.NodeType == HtmlNodeType.Text && position > 0 && parent.Nodes[position - 1] is HtmlText previousText)
+                previousText.Append(((HtmlText)node).Text);
             else
-                parent.Nodes.Add(node);
+            {
+                parent.Nodes.Insert(position, node);
+                purgedCount++;
+            }
         }
 
         /// <summary>
