@@ -104,7 +104,7 @@ namespace RalsaLin.Html.Selectors
         /// <summary>
         /// Builds a selector for a pseudo-class name without its colon. Functional forms such as
         /// "nth-child(2n)" include their parentheses. A null current selector stands for any
-        /// element and is used for nth-child counting.
+        /// element.
         /// </summary>
         public static ICssSelector CreateSelector(string value, ICssSelector current)
         {
@@ -306,10 +306,9 @@ namespace RalsaLin.Html.Selectors
                             foreach (var child in parent.Nodes.GetElements())
                             {
                                 ICssSelector dummy;
-                                // Only siblings that match the current selector are counted, so a
-                                // compound such as "p:nth-child(2)" numbers only the p siblings.
-                                // With AnySelector every element sibling counts.
-                                if (current.Match(child, out dummy))
+                                // Every element sibling is counted, whatever selector precedes
+                                // the pseudo-class.
+                                if (CssSimpleSelector.AnySelector.Match(child, out dummy))
                                 {
                                     index++;
                                     if (ReferenceEquals(child, e))
