@@ -22,6 +22,10 @@ namespace RalsaLin.Mime
         internal HeaderCollection(IList<Header> items)
             : base(items)
         {
+            foreach (Header item in this.Items)
+            {
+                item.Changed += this.Item_Changed;
+            }
         }
 
         internal HeaderCollection()
