@@ -144,13 +144,14 @@ namespace RalsaLin.Pdf.Forms
         }
 
         /// <summary>
-        /// Selecting adds the row to the index list and deselecting removes it; the display text is
-        /// refreshed after each change.
+        /// Selecting adds the row to the index list (replacing any earlier row when multiple
+        /// selection is off) and deselecting removes it; the display text is refreshed after each change.
         /// </summary>
         private protected override void SetSelectedCore(int index, bool value)
         {
             if (value)
             {
+                if (!MultipleSelection) { ClearItemIndexes(); }
                 InsertItemIndex(index);
             }
             else
