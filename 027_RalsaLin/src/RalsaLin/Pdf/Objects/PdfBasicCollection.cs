@@ -33,7 +33,7 @@ namespace RalsaLin.Pdf.Objects
                 ref attachedObjectFactory,
                 new Dictionary<Type, PdfAttachedObjectFactory>(attachedObjectFactory)
                     {
-                        { factory.AttachedObjectType, factory },
+                        [factory.AttachedObjectType] = factory,
                     });
 
         private protected PdfBasicCollection()
