@@ -72,7 +72,7 @@ namespace RalsaLin.Pdf.Security
 
             set
             {
-                Set(DocMDPEntryInfo, value != null ? value.Dictionary.IndirectParent : null);
+                Set(DocMDPEntryInfo, value != null ? value.Dictionary.IndirectOrSelf : null);
             }
         }
 
