@@ -136,6 +136,9 @@ namespace Torlavo.ExtensionsControles
             }
 
             graphics.DrawString( text, font, brush, translation, stringFormat );
+            stringFormat.Dispose();
+            brush.Dispose();
+            font.Dispose();
 
             graphics.ResetTransform();
 
