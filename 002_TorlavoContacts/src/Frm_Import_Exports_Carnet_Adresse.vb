@@ -94,6 +94,7 @@ l0:
             ' Excel, and goes back to email_ste on import.
             ligne.Cells(C_Backoffice.Name).Value = mon_contact.email_ste
             ligne.Cells(C_RefExterne.Name).Value = mon_contact.ref_externe
+            ligne.Tag = mon_contact
 
         Next
         FermerConnexionAll()
@@ -221,9 +222,15 @@ l0:
         Dim liste_contact = New List(Of C_Contact)
         For Each row As DataGridViewRow In DTGV_liste_contact_rensanor.Rows
             Dim mon_contact As New C_Contact
-            ' Each imported row gets a fresh id, so none has the empty id that
+            ' A row shown from the client records updates that record in place and keeps its id.
+            ' Any other row gets a fresh id, so none has the empty id that
             ' Charge_liste_contact skips.
-            mon_contact.id_contact = C_Dates.Date_AAAA_MM_JJ_HH_mm_ss_mmmmmmm_aleatoire_avec_underscore
+            Dim contact_existant As Boolean = TypeOf row.Tag Is C_Contact
+            If contact_existant Then
+                mon_contact = DirectCast(row.Tag, C_Contact)
+            Else
+                mon_contact.id_contact = C_Dates.Date_AAAA_MM_JJ_HH_mm_ss_mmmmmmm_aleatoire_avec_underscore
+            End If
             mon_contact.type_societe = row.Cells(C_Type_Societe.Name).Value
             mon_contact.nom_societe = row.Cells(C_nom_societe.Name).Value
             mon_contact.prenom_contact = row.Cells(C_prenom_contact.Name).Value
@@ -252,7 +259,7 @@ l0:
                 ' underscores.
                 mon_contact.ref_externe = mon_contact.ref_externe.Replace("_", "").Substring(0, 15)
             End If
-            liste_contact.Add(mon_contact)
+            If Not contact_existant Then liste_contact.Add(mon_contact)
         Next
 
         ' Captured only on the first import, so later imports pass the same title.
@@ -260,9 +267,10 @@ l0:
         ' The Dossiers_Clients.xml file is written with empty text before the new list is saved
         ' into it.
         Chargement_Sauvegarde_txt.Sauver_fichier_txt_tr(Mdp_Environnement_Logiciel.Ref_Variables_programme.Repertoire_base_Clients & "DATA_SOCIETE_XML\" & "Dossiers_Clients.xml", "", True, "")
-        ' The whole record list is replaced by the grid rows. Records not currently displayed are
-        ' dropped, including all client records when the grid shows Outlook or Excel contacts.
-        Liste_Donnees_Dossiers_Clients.Donnees_Dossiers_Clients = liste_contact
+        ' New rows are added to the record list; records not currently displayed are kept.
+        For Each nouveau_contact As C_Contact In liste_contact
+            Liste_Donnees_Dossiers_Clients.Donnees_Dossiers_Clients.Add(nouveau_contact)
+        Next
         Liste_Donnees_Dossiers_Clients.Sauvegarder_Donnees_Dossiers_Clients(Me, _nom_fenetre_originale)
 
         Message_information(Traduction_Operation_reussie, "")
