@@ -54,7 +54,7 @@ Module Mdl_Debug
 
     End Sub
     Public Function DEV_REP_DIAG_DEFAUT() As String
-        Return DEV_REP_DIAG_DEFAUT
+        Return _DEV_REP_DIAG_DEFAUT
     End Function
 
     Friend Function Debug_profondeur_recherche_get() As Integer
