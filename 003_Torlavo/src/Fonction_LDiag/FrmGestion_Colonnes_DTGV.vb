@@ -31,6 +31,8 @@ Namespace Fonction_LDiag
 
         Private _liste_des_colonnes As Dictionary(Of String, C_Info_liste_colonnes)
 
+        Private _bulles As New ToolTip()
+
         ''' <summary>
         ''' Only references are stored, so the dictionary and the grid stay shared with the caller.
         ''' </summary>
@@ -52,10 +54,10 @@ Namespace Fonction_LDiag
             Me.VLabel11.Text = _Langue.Txt_0082_Label
             Me.VLabel1.Text = _Langue.Txt_0081_Label & _Langue.Txt_0051_Deuxpoints
             ''Traduction Aide bulles des boutons
-            Me.Btn_enregistrer.Text = _Langue.Txt_0114_Tips_Enregistrer
-            Me.Btn_effacer.Text = _Langue.Txt_0115_Tips_Supprimer
-            Me.Btn_Restaurer.Text = _Langue.Txt_0256_Tips_Restaurer_les_colonnes_par_defaut
-            Me.Btn_Valeurs_Actuelles.Text = _Langue.Txt_0257_Tips_Visualiser_les_colonnes_actuellement_visibles
+            _bulles.SetToolTip(Me.Btn_enregistrer, _Langue.Txt_0114_Tips_Enregistrer)
+            _bulles.SetToolTip(Me.Btn_effacer, _Langue.Txt_0115_Tips_Supprimer)
+            _bulles.SetToolTip(Me.Btn_Restaurer, _Langue.Txt_0256_Tips_Restaurer_les_colonnes_par_defaut)
+            _bulles.SetToolTip(Me.Btn_Valeurs_Actuelles, _Langue.Txt_0257_Tips_Visualiser_les_colonnes_actuellement_visibles)
         End Sub
 
         ''' <summary>
@@ -191,10 +193,10 @@ Namespace Fonction_LDiag
         End Sub
 
         Private Sub Btn_Restaurer_Click(sender As Object, e As EventArgs) Handles Btn_Restaurer.Click
-            liste_des_colonnes_a_modifier = "VIDE"
             Creer_Chaine()
             C_Gestion_Colonnes_DTGV.DTGV_Modifier_Affichage_Colonnes(_DTGV, _chine_a_retourner, New System.Collections.Generic.List(Of String))
             Me.Btn_Valeurs_Actuelles_tr()
+            liste_des_colonnes_a_modifier = "VIDE"
         End Sub
 
         ''' <summary>
@@ -372,7 +374,7 @@ Namespace Fonction_LDiag
 
         Private Sub Dtgv_Actuel_DragOver(sender As Object, e As DragEventArgs) Handles Dtgv_Actuel.DragOver
             ''Set the drag drop indicator effect you want
-            e.Effect = DragDropEffects.Move
+            e.Effect = DragDropEffects.Copy
         End Sub
 
     End Class
