@@ -6,7 +6,13 @@ Partial Friend Class Frm_Changer_Langue
     'Base membres de la classe remplace le formulaire Dispose.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
     End Sub
     'Nécessaire au concepteur de Windows Form
     Private components As System.ComponentModel.IContainer
