@@ -31,7 +31,7 @@ Friend Class Frm_Clavier_ES
     Private Sub Frm_Clavier_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         'Traduction
         Traduction(Langue_de_Travail)
-        MC = Sender
+        MC = Application.OpenForms.OfType(Of C_OCR)().FirstOrDefault()
 
         Attente_Majuscule = False
 
