@@ -84,8 +84,8 @@ Friend Class Frm_Clavier_US
                 ' labels still type capitals.
                 Txt_Clavier.Text = Txt_Clavier.Text & sender.text.ToUpper
                 Saisie_En_Cours = Saisie_En_Cours & sender.text.ToUpper
-                Attente_Majuscule = False
                 Btn_Maj__Click()
+                Attente_Majuscule = False
             End If
         Else
             Clavier_Calcul_Click(sender, e)
@@ -95,9 +95,9 @@ Friend Class Frm_Clavier_US
 
     Private Sub Btn_correction_Click(sender As Object, e As EventArgs) Handles Btn_correction.Click
         Dim MyCaret As Integer
-        ' For example, a start of 5 with a length of 2 gives MyCaret 3.
+        ' For example, a start of 5 with a length of 2 gives MyCaret 5.
         If Txt_Clavier.SelectionStart > Txt_Clavier.SelectionLength Then
-            MyCaret = Txt_Clavier.SelectionStart - Txt_Clavier.SelectionLength
+            MyCaret = Txt_Clavier.SelectionStart
         Else : MyCaret = Txt_Clavier.SelectionStart
         End If
         ' The body runs at least once and Txt_Clavier.Text does not change inside the loop. Unless
