@@ -6,7 +6,7 @@ Partial Friend Class Frm_Invisible
     'Form remplace la méthode Dispose pour nettoyer la liste des composants.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-
+        MyBase.Dispose(disposing)
     End Sub
 
     'Requise par le Concepteur Windows Form
