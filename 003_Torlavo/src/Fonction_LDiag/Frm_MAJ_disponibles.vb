@@ -41,9 +41,13 @@ Class Frm_MAJ_disponibles
 
         Dim TXT_MAJ As String = ""
 
-        Using webClient As New System.Net.WebClient
-            TXT_MAJ = Encoding.UTF8.GetString(webClient.DownloadData(URL))
-        End Using
+        Try
+            Using webClient As New System.Net.WebClient
+                TXT_MAJ = Encoding.UTF8.GetString(webClient.DownloadData(URL))
+            End Using
+        Catch ex As Exception
+            TXT_MAJ = ""
+        End Try
 
         ' Controls may only be touched on the UI thread, so from the worker thread the result goes
         ' through Invoke.
@@ -64,9 +68,9 @@ Class Frm_MAJ_disponibles
 
         Dim _LigneCourante As String = ""
 
-        For _Ligne = 0 To TXT_MAJ.Split(vbCrLf).Count - 1
+        For _Ligne = 0 To TXT_MAJ.Split(New String() {vbCrLf}, StringSplitOptions.None).Count - 1
 
-            _LigneCourante = TXT_MAJ.Split(vbCrLf).GetValue(_Ligne)
+            _LigneCourante = TXT_MAJ.Split(New String() {vbCrLf}, StringSplitOptions.None).GetValue(_Ligne)
 
             ' A line starting with "*" heads an update. It gets a blank line before it and loses
             ' every asterisk, so "*Version" shows as "Version".
