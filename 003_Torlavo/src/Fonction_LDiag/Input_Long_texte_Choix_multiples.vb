@@ -213,6 +213,8 @@ Friend Class Input_Long_texte_Choix_multiples
         'Change la valeur du button si non annulation
         If Not Input.Annulation Then
             _button.Text = Input.Input.Text
+            Dim idx = _liste_btn.IndexOf(_button)
+            If idx >= 0 AndAlso idx < _liste_choix_possibles_ref.Length Then _liste_choix_possibles_ref(idx) = Input.Input.Text
         End If
 
         Mettre_a_jour_champs()
