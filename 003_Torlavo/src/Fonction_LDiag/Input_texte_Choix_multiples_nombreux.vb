@@ -37,14 +37,17 @@ Friend Class Input_texte_Choix_multiples_nombreux
 
         'Menu local actif quels que soient  les élements selectionnés
         Dim myMenuItem1 = New System.Windows.Forms.ToolStripMenuItem(Traduction_Entrez_un_text)
+        myMenuItem1.Name = Traduction_Entrez_un_text()
         AddHandler myMenuItem1.CheckStateChanged, AddressOf MenuPrive_Editer_Texte_Bouton_Click
         Me.MenuPrive_Editer_Texte_Bouton.Items.Add(myMenuItem1)
 
         Dim myMenuItem2 = New System.Windows.Forms.ToolStripMenuItem(Traduction_Editer_Texte_Bouton)
+        myMenuItem2.Name = Traduction_Editer_Texte_Bouton()
         AddHandler myMenuItem2.CheckStateChanged, AddressOf MenuPrive_Editer_Texte_Bouton_Click
         Me.MenuPrive_Editer_Texte_Bouton.Items.Add(myMenuItem2)
 
         Dim myMenuItem3 = New System.Windows.Forms.ToolStripMenuItem(Traduction_Supprimer_Texte_Bouton)
+        myMenuItem3.Name = Traduction_Supprimer_Texte_Bouton()
         AddHandler myMenuItem3.CheckStateChanged, AddressOf MenuPrive_Editer_Texte_Bouton_Click
         Me.MenuPrive_Editer_Texte_Bouton.Items.Add(myMenuItem3)
 
@@ -77,9 +80,9 @@ Friend Class Input_texte_Choix_multiples_nombreux
 
         '1)Gestion de la timeout de la fenêtre===========================================================================================
         If timout_fenetre > 0 Then
-            ' The interval is the whole timeout in milliseconds, so a timeout of 5 gives 5000 ms
-            ' between ticks. Zero or the default -1 means no countdown at all.
-            Me.Timer1.Interval = timout_fenetre * 1000
+            ' One tick per second while the count goes down from the timeout, so a timeout of 5
+            ' gives five ticks. Zero or the default -1 means no countdown at all.
+            Me.Timer1.Interval = 1000
             Dim textedecompte As String = Lbl_FrameResultat.Text
             Lbl_FrameResultat.Text = textedecompte
             Timer1.Start()
@@ -185,6 +188,8 @@ Friend Class Input_texte_Choix_multiples_nombreux
 
         End If
 
+        Nouveau_texte.Dispose()
+
 
         Mettre_a_jour_champs()
 
@@ -192,7 +197,7 @@ Friend Class Input_texte_Choix_multiples_nombreux
 
     Friend Sub Supprimer_Texte_Bouton(ByRef _button As VIBlend.WinForms.Controls.vButton)
 
-        ' The emptied button stays in the list and is still translated and prefixed.
+        ' The emptied button stays in the list and keeps an empty label.
         _button.Text = ""
 
         Mettre_a_jour_champs()
@@ -205,9 +210,11 @@ Friend Class Input_texte_Choix_multiples_nombreux
 
         For Each _bouton_courant In Me._liste_btn
 
-            ' Runs after every edit or removal. Each label is passed through translation again and
-            ' gets the hard-space prefix in front.
-            _bouton_courant.Text = Torlavo.Fonction_Communes.C_Prefixes.Prefixe_Str_hard_space & VIBlend_Utilities.Traduction(_bouton_courant.Text, Torlavo.Fonction_Communes.C_Langues_Logiciel.Langue_Logiciel_utilisee)
+            ' Runs after every edit or removal. Each non-empty label not yet prefixed is passed
+            ' through translation and gets the hard-space prefix in front.
+            If _bouton_courant.Text <> "" AndAlso Not _bouton_courant.Text.StartsWith(Torlavo.Fonction_Communes.C_Prefixes.Prefixe_Str_hard_space, StringComparison.Ordinal) Then
+                _bouton_courant.Text = Torlavo.Fonction_Communes.C_Prefixes.Prefixe_Str_hard_space & VIBlend_Utilities.Traduction(_bouton_courant.Text, Torlavo.Fonction_Communes.C_Langues_Logiciel.Langue_Logiciel_utilisee)
+            End If
 
         Next
 
@@ -311,16 +318,16 @@ Friend Class Input_texte_Choix_multiples_nombreux
 
 
             ' On the first call the button's own label is captured as the base text. Later calls
-            ' cut everything from the last "-" onward before adding the new countdown suffix.
+            ' cut everything from the last " - " onward before adding the new countdown suffix.
             If texte IsNot Nothing Then '(pour éviter la 1ère boucle
-                texte = texte.Substring(0, texte.LastIndexOf("-"))
+                texte = texte.Substring(0, texte.LastIndexOf(" - "))
                 _sender.Text = texte
             Else
                 texte = _sender.Text
             End If
 
 
-            texte = texte & " - " & Replace(Replace("00:00:00", 5, 2, compteur), 8, 2, compteur)
+            texte = texte & " - " & TimeSpan.FromSeconds(compteur).ToString("hh\:mm\:ss")
 
             _sender.Text = texte
 
