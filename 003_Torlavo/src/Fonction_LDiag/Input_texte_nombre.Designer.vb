@@ -229,7 +229,7 @@ Partial Class Input_texte_nombre
         '
         Me._Btn_Cal9.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me._Btn_Cal9.Location = New System.Drawing.Point(95, 71)
+        Me._Btn_Cal9.Location = New System.Drawing.Point(179, 370)
         Me._Btn_Cal9.Name = "_Btn_Cal9"
         Me._Btn_Cal9.Size = New System.Drawing.Size(75, 54)
         Me._Btn_Cal9.TabIndex = 62
@@ -277,7 +277,7 @@ Partial Class Input_texte_nombre
         '
         Me._Btn_Cal4.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me._Btn_Cal4.Location = New System.Drawing.Point(11, 191)
+        Me._Btn_Cal4.Location = New System.Drawing.Point(11, 370)
         Me._Btn_Cal4.Name = "_Btn_Cal4"
         Me._Btn_Cal4.Size = New System.Drawing.Size(75, 54)
         Me._Btn_Cal4.TabIndex = 68
@@ -313,7 +313,7 @@ Partial Class Input_texte_nombre
         '
         Me._Btn_Cal7.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me._Btn_Cal7.Location = New System.Drawing.Point(11, 251)
+        Me._Btn_Cal7.Location = New System.Drawing.Point(95, 370)
         Me._Btn_Cal7.Name = "_Btn_Cal7"
         Me._Btn_Cal7.Size = New System.Drawing.Size(75, 54)
         Me._Btn_Cal7.TabIndex = 72
