@@ -4,8 +4,8 @@ Friend Class Input_texte_nombre
     Public Sub New(_Message_a_montrer As String, Titre As String, Optional _message_par_dafaut As String = "", Optional _timout_fenetre As Integer = -1, Optional _valeur_en_cas_d_annulation As String = "idem_message_defaut", Optional NP_selectionner_le_texte As Boolean = False)
         MyBase.New()
         InitializeComponent()
-        timout_fenetre = _timout_fenetre
         TextBox1.Text = _message_par_dafaut
+        timout_fenetre = _timout_fenetre
         Me.Text = Titre
         Label1.Text = _Message_a_montrer
         If (NP_selectionner_le_texte = True) Then
@@ -67,13 +67,13 @@ Friend Class Input_texte_nombre
                 End If
             Case Else
                 Me.TextBox1.Text = Me.TextBox1.Text & CStr(CType(Sender, Button).Tag)
-                timout_fenetre = 0
+                timout_fenetre = -1
         End Select
 
     End Sub
 
     Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs) Handles TextBox1.TextChanged
-        timout_fenetre = 0
+        timout_fenetre = -1
     End Sub
 
     Private Sub Frm_Message_box_Load(sender As Object, e As EventArgs) Handles MyBase.Load
