@@ -9,6 +9,7 @@ Namespace Fonction_LDiag
 ''' </summary>
 Friend Class Input_texte_size
     Dim timout_fenetre As Integer
+    Dim valeur_en_cas_d_annulation As String
     Dim TextBox1_original As Integer
     Dim TextBox2_original As Integer
     ''' <summary>
@@ -29,6 +30,7 @@ Friend Class Input_texte_size
             Dim _NbLig As Integer = 1
             TextBox1.Multiline = True
             TextBox2.Multiline = True
+            TextBox1.Text = _message_par_dafaut
 
             If NP_selectionner_le_texte = True Then
                 TextBox1.SelectAll()
@@ -38,6 +40,11 @@ Friend Class Input_texte_size
                 TextBox1.Select()
             End If
             Me.timout_fenetre = _timout_fenetre
+            If _valeur_en_cas_d_annulation = "idem_message_defaut" Then
+                Me.valeur_en_cas_d_annulation = _message_par_dafaut
+            Else
+                Me.valeur_en_cas_d_annulation = _valeur_en_cas_d_annulation
+            End If
 
 
         Catch ex As System.Runtime.InteropServices.COMException
@@ -63,8 +70,11 @@ Friend Class Input_texte_size
         Label2.Visible = False
         TextBox2.Visible = False
         On Error GoTo 0
-        Me.TextBox1.Undo()
-        Me.TextBox2.Undo()
+        If Me.DialogResult <> DialogResult.OK Then
+            Me.TextBox1.Undo()
+            Me.TextBox2.Undo()
+            Me.TextBox1.Text = Me.valeur_en_cas_d_annulation
+        End If
     End Sub
     Private Sub Btn_Annuler_Click(sender As Object, e As EventArgs) Handles Btn_Annuler.Click
         Me.DialogResult = DialogResult.Cancel
@@ -120,6 +130,10 @@ Friend Class Input_texte_size
         End If
         ' Recalculation depends on the checkbox being visible, not on it being ticked.
         If Me.ChkConserver_ratio.Visible = True Then
+            Dim _valeur As Double
+            If Not Double.TryParse(Me.TextBox1.Text, _valeur) Then
+                Exit Sub
+            End If
             Me._modif_en_cours = True
 
             If Me.RadioButton1.Checked = True Then
@@ -147,6 +161,10 @@ Friend Class Input_texte_size
             Exit Sub
         End If
         If Me.ChkConserver_ratio.Visible = True Then
+            Dim _valeur As Double
+            If Not Double.TryParse(Me.TextBox2.Text, _valeur) Then
+                Exit Sub
+            End If
             Me._modif_en_cours = True
             If Me.RadioButton1.Checked = True Then
 
