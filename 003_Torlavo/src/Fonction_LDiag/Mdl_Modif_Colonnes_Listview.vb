@@ -13,6 +13,7 @@ Namespace Fonction_LDiag
 
             ''Actualisation du grid
             liste_des_colonnes_a_modifier = Frm_Liste_Colonnes_courante.liste_des_colonnes_a_modifier
+            Frm_Liste_Colonnes_courante.Dispose()
         End Sub
 
     End Module
