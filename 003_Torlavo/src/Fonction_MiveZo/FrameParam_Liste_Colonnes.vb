@@ -98,7 +98,7 @@ Partial Class FrameParam_Liste_Colonnes
     End Sub
 
     Private Sub Btn_fleche_bas_Click(sender As Object, e As EventArgs) Handles Btn_fleche_bas.Click
-        Monte_Ligne_dans_DTGV(Me.Dtgv_Actuel)
+        Descend_Ligne_dans_DTGV(Me.Dtgv_Actuel)
         Colorier_DTGV()
     End Sub
 
@@ -167,7 +167,29 @@ Partial Class FrameParam_Liste_Colonnes
     ''' <param name="DTGV"></param>
     ''' <remarks></remarks>
     Friend Sub Descend_Ligne_dans_DTGV(DTGV As DataGridView)
+        Dim _ligne_selectionne As DataGridViewRow
+        Dim _ligne As DataGridViewRow
 
+        _ligne_selectionne = Nothing
+        ' MultiSelect is off, so at most one row is selected; the first one found is taken.
+        For Each _ligne In DTGV.Rows
+            If _ligne.Selected Then
+                _ligne_selectionne = _ligne
+                Exit For
+            End If
+        Next
+
+        If Not _ligne_selectionne Is Nothing Then
+            If _ligne_selectionne.Index < DTGV.Rows.Count - 1 Then
+                _ligne = DTGV.Rows(_ligne_selectionne.Index + 1)
+
+                ' Only the highlight moves down a row; the rows keep their order.
+                _ligne_selectionne.Selected = False
+                _ligne.Selected = True
+            End If
+        Else
+            MsgBox("Il faut selectionner une ligne!")
+        End If
     End Sub
 
     Private Sub Dtgv_Toutes_MouseDown(sender As Object, e As MouseEventArgs)
