@@ -60,6 +60,7 @@ Friend Class ClassEmail
             ii0 = InStrRev(s, "\") + 1
         End If
         ii1 = InStrRev(s, ".") - 1
+        If ii1 < ii0 - 1 Then Return Mid(s, ii0)
         ' Example: "C:\docs\rapport.pdf" gives ii0 = 9 and ii1 = 15, so Mid returns "rapport" and
         ' Right returns ".pdf".
         Return Mid(s, ii0, ii1 - ii0 + 1) & Right(s, Len(s) - ii1)
@@ -79,13 +80,12 @@ Friend Class ClassEmail
 
         ' What to do with the inbox
         Select Case Torlavo.Param.Mdl_MyTorlavo_Constantes.C_Constante_Email_Type_Envoi_Mail
-            Case Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Outlook_Par_Defaut
-            Case Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Outlook_Avec_Display
-            Case Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Outlook_Sans_Display
-            Case Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Envoi_Mail_Officiel
+            Case Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Outlook_Par_Defaut,
+                 Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Outlook_Avec_Display,
+                 Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Outlook_Sans_Display,
+                 Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Envoi_Mail_Officiel
                 ' Create a new item.
                 Mail = olFolder.Items.Add
-                Mail.Display(True)
                 Mail.To = _to
                 Mail.Subject = _subject
                 Mail.Body = _body
@@ -100,6 +100,7 @@ Friend Class ClassEmail
                         oAttachments.Add(oFile1, Outlook.OlAttachmentType.olByValue, 1, oFile)
                     Next
                 End If
+                Mail.Display(False)
                 ' Send.
                 Mail.Send()
         End Select
@@ -109,6 +110,7 @@ Friend Class ClassEmail
     Private Sub Fn_ClassMAPI_EnvoiMail()
         ' The form is only a host for the MAPI ActiveX controls and is never shown here.
         Dim oFormMAPI As New FormMAPI()
+        Try
         With oFormMAPI.AxMAPISession1
             .DownLoadMail = True
             .NewSession = True ' fais en sorte que la session se ferme entre chaque envoi
@@ -116,6 +118,7 @@ Friend Class ClassEmail
             .Password = ""
             .SignOn()
         End With
+        Try
         With oFormMAPI.AxMAPIMessages1
             .SessionID = oFormMAPI.AxMAPISession1.SessionID
             .Action = 1
@@ -142,10 +145,15 @@ Friend Class ClassEmail
             ' Send.
             .Action = 3
         End With
-        oFormMAPI.AxMAPISession1.SignOff()
-        ' This is reached only if no step above threw. There is no Try here, so a MAPI error goes
+        Finally
+            oFormMAPI.AxMAPISession1.SignOff()
+        End Try
+        ' This is reached only if no step above threw. There is no Catch here, so a MAPI error goes
         ' up to the caller of Envoi.
         MsgBox(LNG_Constante.Constantes_.Constante_Email_Send_Message_Correctly)
+        Finally
+            oFormMAPI.Dispose()
+        End Try
     End Sub
     '_________________________________________________________________________________________________________________________________________________________________________________________________________________________________________________________________________________________________
 End Class
