@@ -67,7 +67,9 @@ Friend Class ClassMsOutlook
                     ' Each contact is saved on its own. An error stops the loop, but contacts
                     ' already saved stay in Outlook.
                     For Each oContact In Me.ContactList
-                        Dim item = folder.Items.Add() 'Outlook.OlItemType.olContactItem
+                        Dim folderItems = folder.Items
+                        comObjects.Add(folderItems)
+                        Dim item = folderItems.Add() 'Outlook.OlItemType.olContactItem
                         comObjects.Add(item)
                         With item
                             .CompanyName = oContact.CompanyName
@@ -119,7 +121,7 @@ Friend Class ClassMsOutlook
                         Dim filter = New StringBuilder()
                         ' Single quotes are doubled for the Restrict filter, so "L'Atelier"
                         ' becomes 'L''Atelier'. CompanyName is always part of the filter.
-                        filter.Append($"[CompanyName] = '{oContact.CompanyName.Replace("'", "''")}'")
+                        filter.Append($"[CompanyName] = '{If(oContact.CompanyName, String.Empty).Replace("'", "''")}'")
                         ' Empty FullName or Email1Address is left out of the filter, so that field
                         ' matches any value.
                         If Not String.IsNullOrEmpty(oContact.FullName) Then
