@@ -146,7 +146,7 @@ Friend Class C_Composants_DPE_Elements
             ' Tous and any unlisted label land here. Stop breaks into an attached debugger, and
             ' resuming returns -1.
             Case Else
-                Stop
+                If System.Diagnostics.Debugger.IsAttached Then Stop
         End Select
         Return -1
     End Function
@@ -201,7 +201,7 @@ Friend Class C_Composants_DPE_Elements
                 Return C_Composants_DPE_Elements.Ponts_Thermiques
 
             Case Else
-                Stop
+                If System.Diagnostics.Debugger.IsAttached Then Stop
         End Select
         Return Nothing
     End Function
