@@ -12,7 +12,8 @@ Class C_Ctrl_Gaz_liste_concl
 
     End Sub
     Sub New(ByVal __ref_parties As String, ByVal __NomParties As String)
-
+        _ref_parties = __ref_parties
+        _NomParties = __NomParties
     End Sub
 
     Public Property ref_parties() As String
