@@ -62,7 +62,7 @@ Class C_DPE2020_Mur_details
     Private _Chk_veranda_EO As String
     Private _Txt_veranda_data As String
 
-    Private _ChkEnduitEpais, _Chk_Doublage_sup15mm, _Chk_Doublage_inf15mm As String
+    Private _ChkEnduitEpais, _Chk_Doublage_sup15mm, _Chk_Doublage_inf15mm, _Chk_Doublage_LameAir As String
     Private _data_fiche_technique As String
 
 
@@ -692,10 +692,10 @@ Class C_DPE2020_Mur_details
     End Property
     Public Property Chk_Doublage_LameAir() As String
         Get
-            Return Me._Chk_Doublage_inf15mm
+            Return Me._Chk_Doublage_LameAir
         End Get
         Set(ByVal value As String)
-            Me._Chk_Doublage_inf15mm = value
+            Me._Chk_Doublage_LameAir = value
         End Set
     End Property
     Public Property data_fiche_technique() As String
