@@ -18,7 +18,7 @@ Namespace Virtualisation
             Criteres = __Criteres
 
             'Remplacer '[&#x9;]+' en ' '
-            Criteres = Criteres.Replace("[&#x9;]+", " ")
+            Criteres = System.Text.RegularExpressions.Regex.Replace(Criteres, "[\t]+", " ")
         End Sub
     End Class
 
