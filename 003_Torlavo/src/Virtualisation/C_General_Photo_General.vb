@@ -60,7 +60,7 @@ Friend Class C_General_Photo_General
     Private _Numerotation_automatisee As Boolean
     Property GNumerotation_automatisee() As Boolean
         Get
-            Return True
+            Return _Numerotation_automatisee
         End Get
         Set(ByVal value As Boolean)
             _Numerotation_automatisee = value
@@ -70,7 +70,7 @@ Friend Class C_General_Photo_General
     Private _GNumerotation_sur_4_chr As Boolean
     Property GNumerotation_sur_4_chr() As Boolean
         Get
-            Return True
+            Return _GNumerotation_sur_4_chr
         End Get
         Set(ByVal value As Boolean)
             _GNumerotation_sur_4_chr = value
@@ -80,7 +80,7 @@ Friend Class C_General_Photo_General
     Private _Numerotation_par_module As Boolean
     Property GNumerotation_par_module() As Boolean
         Get
-            Return True
+            Return _Numerotation_par_module
         End Get
         Set(ByVal value As Boolean)
             _Numerotation_par_module = value
