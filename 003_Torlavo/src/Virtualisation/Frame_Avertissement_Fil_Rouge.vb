@@ -45,6 +45,8 @@ Friend Class Frame_Avertissement_Fil_Rouge
 
         Cs.actualiser_position_element(Cs.Frm.Width, Cs.Frm.Height)
 
+        Me.Cursor = Cursors.Default
+
     End Sub
 
 End Class
