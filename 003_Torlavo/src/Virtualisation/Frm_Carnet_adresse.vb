@@ -2,6 +2,8 @@ Imports Torlavo.BddSQL
 Namespace Virtualisation
 Friend Class Frm_Carnet_adresse
     Private mode_selection As Boolean
+    Private filtre_contact As String
+    Private filtre_nom As String
     Private InfblDetailDescrip As ToolTip
     Public Sub New(_filtre_contact As String, _filtre_nom As String, _mode_selection As Boolean)
 
@@ -10,6 +12,8 @@ Friend Class Frm_Carnet_adresse
 
         ' Ajoutez une initialisation quelconque après l'appel InitializeComponent().
         Me.mode_selection = _mode_selection
+        filtre_contact = _filtre_contact
+        filtre_nom = _filtre_nom
 
     End Sub
     Public Sub Traduction(ByVal _Langue As Torlavo.Fonction_Communes.C_Langues_Logiciel.C_Langue_Logiciel)
@@ -17,9 +21,9 @@ Friend Class Frm_Carnet_adresse
     End Sub
     Private Sub Frm_Carnet_adresse_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        ' Passing "%" for both filters is the same as two empty boxes on refresh, so the first
-        ' load shows the unfiltered list.
-        If Charge_liste_contact("%", "%", Me.DTGV_liste_contact_rensanor) = True Then
+        ' The filters given to the constructor are used as prefixes, as on refresh; empty filters
+        ' become "%", so the first load then shows the unfiltered list.
+        If Charge_liste_contact(filtre_contact & "%", filtre_nom & "%", Me.DTGV_liste_contact_rensanor) = True Then
 
         End If
 
