@@ -5,10 +5,9 @@ Imports Torlavo.Fonction_Communes
 Namespace Virtualisation
 Partial Class Frm_Detail_contact
     ''' <summary>
-    ''' Shared, so one value serves every open instance of this form; creating a second form
-    ''' replaces the id that the first one sees.
+    ''' Held per instance, so each open form keeps the id of its own contact.
     ''' </summary>
-    Private Shared _id_contact As String = ""
+    Private _id_contact As String = ""
     Private _Composant_Txt_Particule As ComboBox
     Private _Composant_Txt_Societe As TextBox
     Private _Composant_Txt_Adresse As TextBox
