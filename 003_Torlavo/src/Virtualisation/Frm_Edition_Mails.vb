@@ -9,6 +9,9 @@ Friend Class Frm_Edition_Mails
     Public Valeur_Sujet As String
     Public Valeur_Body As String
 
+    ' Last text box that had focus, so a grid click can still insert into it.
+    Private Dernier_Texte As Object = Nothing
+
     Public Sub New()
         ' This call is required by the designer.
         InitializeComponent()
@@ -40,16 +43,20 @@ Friend Class Frm_Edition_Mails
         Me.Hide()
     End Sub
 
+    Private Sub txt_Texte_Enter(sender As Object, e As EventArgs) Handles txt_Sujet.Enter, txt_Body.Enter
+        Dernier_Texte = sender
+    End Sub
+
     Private Sub DtgvChamps_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DtgvChamps.CellClick
         ' Header clicks give row index -1.
         If e.RowIndex < 0 Then Exit Sub
 
-        If txt_Sujet.Focused = True Then
+        If txt_Sujet.Focused = True OrElse Dernier_Texte Is txt_Sujet Then
             ' SelectedText replaces the selection, or inserts at the caret when nothing is
             ' selected.
             txt_Sujet.SelectedText = DtgvChamps.Rows(e.RowIndex).Cells(DtgvChamps_Balise.Index).Value
 
-        ElseIf txt_Body.Focused = True Then
+        ElseIf txt_Body.Focused = True OrElse Dernier_Texte Is txt_Body Then
             txt_Body.SelectedText = DtgvChamps.Rows(e.RowIndex).Cells(DtgvChamps_Balise.Index).Value
         End If
     End Sub
