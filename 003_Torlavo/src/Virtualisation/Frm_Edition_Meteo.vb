@@ -52,9 +52,9 @@ Friend Class Frm_Edition_Meteo
     Private Function concatener_champ_meteo() As String
         Dim Chaine_buffer As String
 
-        ' Fields are joined with single spaces, e.g. "A", "B" and "12" give "A B 12" before
+        ' Fields are joined with single spaces, e.g. "B" and "12" give "B 12" before
         ' special characters are inserted.
-        Chaine_buffer = Txt_Meteo.Text + " " + Cmb_Meteo.Text + " " + Cmb_temperature.Text
+        Chaine_buffer = Cmb_Meteo.Text + " " + Cmb_temperature.Text
 
         Return Chaine_buffer
 
