@@ -16,8 +16,10 @@ Partial Class Frm_Edition_Precision_lieux
     End Sub
 
     Private Sub Btn_Valider_lettre_Click(sender As Object, e As EventArgs) Handles Btn_Valider.Click
-        ' Runs validation on the focused control only; the form stays open.
+        ' Runs validation on the focused control, then confirms and closes the form.
         Me.Validate()
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
     End Sub
 
     Private Sub Txt_Prochaine_lettre_KeyDown(sender As Object, e As KeyEventArgs)
