@@ -99,6 +99,7 @@ Partial Class Frm_Options_Synchronisation_Cloud
         ' Taken before the menu is built so it opens where the user clicked.
         Dim Mouse_pos As System.Drawing.Point = Cursor.Position
 
+        If MenuPrive IsNot Nothing Then MenuPrive.Dispose()
         MenuPrive = New ContextMenuStrip With {.ImageScalingSize = New Size(24, 24)}
 
         '---------------------------------------------
@@ -145,7 +146,11 @@ Partial Class Frm_Options_Synchronisation_Cloud
     Private Sub MenuPriveDates_Click(sender As Object, e As ToolStripItemClickedEventArgs)
         ' DirectCast throws if sender is anything but a Label.
         Dim _label_recevant As Label = DirectCast(sender, Label)
-        _label_recevant.Text = CDate(GV_Date_Add).ToShortDateString
+        If _label_recevant.Name = "Lbl_heure_recup_max" OrElse _label_recevant.Name = "Lbl_heure_recup_min" Then
+            _label_recevant.Text = CDate(GV_Date_Add).ToShortTimeString
+        Else
+            _label_recevant.Text = CDate(GV_Date_Add).ToShortDateString
+        End If
     End Sub
 
 
