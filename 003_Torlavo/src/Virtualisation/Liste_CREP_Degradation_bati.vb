@@ -39,8 +39,8 @@ Namespace Virtualisation
                     ' then 11 and 12, then 14 and 15.
                     Colonne_Courante = 8
                     ' Pvoir les points de Navigation de la zone partiecomposante 
-                    While Worksheets("valeurs par défaut").Cells(Ligne_Courante, Colonne_Courante).Value <> " "
-                        ' The pair loop stops at the first reference cell holding a single space.
+                    While Trim(CStr(Worksheets("valeurs par défaut").Cells(Ligne_Courante, Colonne_Courante).Value)) <> ""
+                        ' The pair loop stops at the first reference cell that is empty or holds only spaces.
                         Me.ref_parties = Worksheets("valeurs par défaut").Cells(Ligne_Courante, Colonne_Courante).Value
                         Me.NomParties = Worksheets("valeurs par défaut").Cells(Ligne_Courante, Colonne_Courante + 1).Value
                         Colonne_Courante = Colonne_Courante + 3
@@ -50,9 +50,11 @@ Namespace Virtualisation
 
                 Else
 
-                    ' The first row whose column 3 does not match ends the whole scan, so only
-                    ' matching rows that follow one another from row 1 are read.
-                    Exit While
+                    ' Rows before the matching ones are skipped; once matching rows have been read,
+                    ' the first row whose column 3 does not match ends the whole scan.
+                    If Me.ref_parties IsNot Nothing Then
+                        Exit While
+                    End If
 
                 End If
 
