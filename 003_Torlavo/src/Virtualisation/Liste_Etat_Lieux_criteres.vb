@@ -66,8 +66,8 @@ Namespace Virtualisation
             Criteres = __Criteres
 
             'Remplacer '[&#x9;]+' en ' '
-            Type_Pieces = Type_Pieces.Replace("[&#x9;]+", " ")
-            Criteres = Criteres.Replace("[&#x9;]+", " ")
+            Type_Pieces = System.Text.RegularExpressions.Regex.Replace(Type_Pieces, "\t+", " ")
+            Criteres = System.Text.RegularExpressions.Regex.Replace(Criteres, "\t+", " ")
         End Sub
     End Class
 
