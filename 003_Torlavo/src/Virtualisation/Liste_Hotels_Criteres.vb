@@ -154,7 +154,7 @@ Namespace Virtualisation
                         AfficherInformationDansStatusBarDiagSynchro("Erreur n401 " & .Fields(i, "P_1"), True)
                         ' Stop breaks into the debugger when one is attached. After resuming,
                         ' loading continues with the rest of the row.
-                        Stop
+                        If System.Diagnostics.Debugger.IsAttached Then Stop
                     End Try
 
                     Try
@@ -167,7 +167,7 @@ Namespace Virtualisation
                         End Select
                     Catch ex As Exception
                         AfficherInformationDansStatusBarDiagSynchro("Erreur n402 " & .Fields(i, "P_2"), True)
-                        Stop
+                        If System.Diagnostics.Debugger.IsAttached Then Stop
                     End Try
 
                     Try
@@ -183,7 +183,7 @@ Namespace Virtualisation
                         ' n404 and n405. Anyone searching for these status bar messages needs that
                         ' code.
                         AfficherInformationDansStatusBarDiagSynchro("Erreur n348 " & .Fields(i, "P_3"), True)
-                        Stop
+                        If System.Diagnostics.Debugger.IsAttached Then Stop
                     End Try
 
                     Try
@@ -196,7 +196,7 @@ Namespace Virtualisation
                         End Select
                     Catch ex As Exception
                         AfficherInformationDansStatusBarDiagSynchro("Erreur n404 " & .Fields(i, "P_4"), True)
-                        Stop
+                        If System.Diagnostics.Debugger.IsAttached Then Stop
                     End Try
 
                     Try
@@ -209,7 +209,7 @@ Namespace Virtualisation
                         End Select
                     Catch ex As Exception
                         AfficherInformationDansStatusBarDiagSynchro("Erreur n405 " & .Fields(i, "P_5"), True)
-                        Stop
+                        If System.Diagnostics.Debugger.IsAttached Then Stop
                     End Try
 
                     ' The column name Précisions has an accent, and it must match the file.
@@ -349,7 +349,7 @@ Namespace Virtualisation
                         End Select
                     Catch ex As Exception
                         AfficherInformationDansStatusBarDiagSynchro("Erreur n401 " & .Fields(i, "P_1"), True)
-                        Stop
+                        If System.Diagnostics.Debugger.IsAttached Then Stop
                     End Try
 
                     Try
@@ -362,7 +362,7 @@ Namespace Virtualisation
                         End Select
                     Catch ex As Exception
                         AfficherInformationDansStatusBarDiagSynchro("Erreur n402 " & .Fields(i, "P_2"), True)
-                        Stop
+                        If System.Diagnostics.Debugger.IsAttached Then Stop
                     End Try
 
                     Try
@@ -376,7 +376,7 @@ Namespace Virtualisation
                     Catch ex As Exception
                         ' The P_3 message code here is also n348.
                         AfficherInformationDansStatusBarDiagSynchro("Erreur n348 " & .Fields(i, "P_3"), True)
-                        Stop
+                        If System.Diagnostics.Debugger.IsAttached Then Stop
                     End Try
 
                     Try
@@ -389,7 +389,7 @@ Namespace Virtualisation
                         End Select
                     Catch ex As Exception
                         AfficherInformationDansStatusBarDiagSynchro("Erreur n404 " & .Fields(i, "P_4"), True)
-                        Stop
+                        If System.Diagnostics.Debugger.IsAttached Then Stop
                     End Try
 
                     Try
@@ -402,7 +402,7 @@ Namespace Virtualisation
                         End Select
                     Catch ex As Exception
                         AfficherInformationDansStatusBarDiagSynchro("Erreur n405 " & .Fields(i, "P_5"), True)
-                        Stop
+                        If System.Diagnostics.Debugger.IsAttached Then Stop
                     End Try
 
                     _Hotels_VRT_Criteres(i).Precisions = .Fields(i, "Précisions")
@@ -535,7 +535,7 @@ Namespace Virtualisation
                         End Select
                     Catch ex As Exception
                         AfficherInformationDansStatusBarDiagSynchro("Erreur n401 " & .Fields(i, "P_1"), True)
-                        Stop
+                        If System.Diagnostics.Debugger.IsAttached Then Stop
                     End Try
 
                     Try
@@ -548,7 +548,7 @@ Namespace Virtualisation
                         End Select
                     Catch ex As Exception
                         AfficherInformationDansStatusBarDiagSynchro("Erreur n402 " & .Fields(i, "P_2"), True)
-                        Stop
+                        If System.Diagnostics.Debugger.IsAttached Then Stop
                     End Try
 
                     Try
@@ -562,7 +562,7 @@ Namespace Virtualisation
                     Catch ex As Exception
                         ' The P_3 message code is n348, the same as in the other two loaders.
                         AfficherInformationDansStatusBarDiagSynchro("Erreur n348 " & .Fields(i, "P_3"), True)
-                        Stop
+                        If System.Diagnostics.Debugger.IsAttached Then Stop
                     End Try
 
                     Try
@@ -575,7 +575,7 @@ Namespace Virtualisation
                         End Select
                     Catch ex As Exception
                         AfficherInformationDansStatusBarDiagSynchro("Erreur n404 " & .Fields(i, "P_4"), True)
-                        Stop
+                        If System.Diagnostics.Debugger.IsAttached Then Stop
                     End Try
 
                     Try
@@ -588,7 +588,7 @@ Namespace Virtualisation
                         End Select
                     Catch ex As Exception
                         AfficherInformationDansStatusBarDiagSynchro("Erreur n405 " & .Fields(i, "P_5"), True)
-                        Stop
+                        If System.Diagnostics.Debugger.IsAttached Then Stop
                     End Try
 
                     _Hotels_VV_Criteres(i).Precisions = .Fields(i, "Précisions")
