@@ -17,9 +17,16 @@ Class Liste_Mold_Inspection_Photo
     End Property
 
     ''' <summary>
-    ''' This auto-property has its own hidden shared field. It never reads or writes
-    ''' _Mold_Inspection_Photo, so the two can hold different lists.
+    ''' This property reads and writes _Mold_Inspection_Photo, so both properties
+    ''' hold the same list.
     ''' </summary>
     Public Shared Property Mold_Inspection_Photo_SansCreation As List(Of C_Mold_Inspection_Photo)
+        Get
+            Return _Mold_Inspection_Photo
+        End Get
+        Set(ByVal value As List(Of C_Mold_Inspection_Photo))
+            _Mold_Inspection_Photo = value
+        End Set
+    End Property
 End Class
 End Namespace
