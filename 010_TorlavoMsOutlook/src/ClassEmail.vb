@@ -54,17 +54,19 @@ Erreur:
             Case "GMail"
                 ' An empty recipient becomes the placeholder "e-mail", and body line breaks become
                 ' "%0A" so they stay in the URL.
-                Shell_Simple_OpenExplorer_OpenURL(String.Format("https://mail.google.com/mail/?view=cm&fs=1&to={0}&su={1}&body={2}", If(_to = "", "e-mail", _to), _subject, Remplacer(_body, vbcr_vbnet(), "%0A", True)))
+                Shell_Simple_OpenExplorer_OpenURL(String.Format("https://mail.google.com/mail/?view=cm&fs=1&to={0}&su={1}&body={2}", If(_to = "", "e-mail", _to), Uri.EscapeDataString(_subject), Uri.EscapeDataString(Remplacer(_body, vbcr_vbnet(), vbLf, True))))
             Case "Yahoo Mail"
-                Shell_Simple_OpenExplorer_OpenURL(String.Format("http://compose.mail.yahoo.com/?to={0}&subj={1}&body={2}", If(_to = "", "e-mail", _to), _subject, Remplacer(_body, vbcr_vbnet(), "%0A", True)))
+                Shell_Simple_OpenExplorer_OpenURL(String.Format("http://compose.mail.yahoo.com/?to={0}&subj={1}&body={2}", If(_to = "", "e-mail", _to), Uri.EscapeDataString(_subject), Uri.EscapeDataString(Remplacer(_body, vbcr_vbnet(), vbLf, True))))
             Case "HotMail"
-                Shell_Simple_OpenExplorer_OpenURL(String.Format("https://mail.live.com/default.aspx?rru=compose&to={0}&subject={1}&body={2}", If(_to = "", "e-mail", _to), _subject, Remplacer(_body, vbcr_vbnet(), "%0A", True)))
+                Shell_Simple_OpenExplorer_OpenURL(String.Format("https://mail.live.com/default.aspx?rru=compose&to={0}&subject={1}&body={2}", If(_to = "", "e-mail", _to), Uri.EscapeDataString(_subject), Uri.EscapeDataString(Remplacer(_body, vbcr_vbnet(), vbLf, True))))
             Case "AOL Mail"
-                Shell_Simple_OpenExplorer_OpenURL(String.Format("http://mail.aol.com/mail/compose-message.aspx?to={0}&subject={1}&body={2}", If(_to = "", "e-mail", _to), _subject, Remplacer(_body, vbcr_vbnet(), "%0A", True)))
+                Shell_Simple_OpenExplorer_OpenURL(String.Format("http://mail.aol.com/mail/compose-message.aspx?to={0}&subject={1}&body={2}", If(_to = "", "e-mail", _to), Uri.EscapeDataString(_subject), Uri.EscapeDataString(Remplacer(_body, vbcr_vbnet(), vbLf, True))))
             Case "Microsoft Office Outlook"
                 Call Fn_ClassMsOutlook_EnvoiMail()
             Case "Microsoft Outlook Express"
-                Process.Start("C:\Program Files\Outlook Express\msimn.exe", String.Format("/mailurl:mailto:{0}?subject={1}&Body={2}", If(_to = "", "e-mail", _to), _subject, _body))
+                ' Only ASCII characters are percent-encoded, so spaces no longer split the argument;
+                ' accented letters go as they are, in the code page Outlook Express reads them in.
+                Process.Start("C:\Program Files\Outlook Express\msimn.exe", String.Format("/mailurl:mailto:{0}?subject={1}&Body={2}", If(_to = "", "e-mail", _to), System.Text.RegularExpressions.Regex.Replace(_subject, "[\x00-\x7F]", Function(c) Uri.EscapeDataString(c.Value)), System.Text.RegularExpressions.Regex.Replace(_body, "[\x00-\x7F]", Function(c) Uri.EscapeDataString(c.Value))))
 
             Case Else
                 Call Fn_ClassMAPI_EnvoiMail()
@@ -129,10 +131,10 @@ Erreur:
         f.AxMAPIMessages1.MsgSubject = _subject
 
         If _files IsNot Nothing Then
-            ' When attachments are present, an empty body is given one character, since MAPI
+            ' When attachments are present, an empty body is given one character per attachment, since MAPI
             ' places attachments at positions within the note text.
             If _body = "" Then
-                f.AxMAPIMessages1.MsgNoteText = "-"
+                f.AxMAPIMessages1.MsgNoteText = New String("-"c, Math.Max(1, _files.Count))
             Else
                 f.AxMAPIMessages1.MsgNoteText = _body
             End If
