@@ -398,6 +398,7 @@ Partial Class FramePERVALBienAgricole
         Me.GroupBox3.Controls.Add(Me.Label9)
         Me.GroupBox3.Controls.Add(Me.Chk_Perval_AG_TerreAgricole_non)
         Me.GroupBox3.Controls.Add(Me.Txt_Perval_AG_Nature_autre)
+        Me.GroupBox3.Controls.Add(Me.Chk_Perval_AG_Nature_specialisation)
         Me.GroupBox3.Controls.Add(Me.Txt_Perval_AG_Nature_specialisation)
         Me.GroupBox3.Controls.Add(Me.Chk_Perval_AG_Type_TerreSSBatiment)
         Me.GroupBox3.Controls.Add(Me.Chk_Perval_AG_Type_GrandePropriete)
@@ -901,7 +902,7 @@ Partial Class FramePERVALBienAgricole
         '
         'Chk_Perval_AG_Nature_specialisation
         '
-        Me.Chk_Perval_AG_Nature_specialisation.Location = New System.Drawing.Point(379, 120)
+        Me.Chk_Perval_AG_Nature_specialisation.Location = New System.Drawing.Point(172, 114)
         Me.Chk_Perval_AG_Nature_specialisation.Name = "Chk_Perval_AG_Nature_specialisation"
         Me.Chk_Perval_AG_Nature_specialisation.Size = New System.Drawing.Size(13, 13)
         Me.Chk_Perval_AG_Nature_specialisation.TabIndex = 140
