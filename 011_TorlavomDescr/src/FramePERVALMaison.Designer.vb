@@ -1069,7 +1069,7 @@ Partial Class FramePERVALMaison
         'Chk_PERVAL_M_EnergieR_Biomasse
         '
         Me.Chk_PERVAL_M_EnergieR_Biomasse.AutoSize = True
-        Me.Chk_PERVAL_M_EnergieR_Biomasse.Location = New System.Drawing.Point(214, 465)
+        Me.Chk_PERVAL_M_EnergieR_Biomasse.Location = New System.Drawing.Point(280, 465)
         Me.Chk_PERVAL_M_EnergieR_Biomasse.Name = "Chk_PERVAL_M_EnergieR_Biomasse"
         Me.Chk_PERVAL_M_EnergieR_Biomasse.Size = New System.Drawing.Size(76, 17)
         Me.Chk_PERVAL_M_EnergieR_Biomasse.TabIndex = 151
@@ -1089,7 +1089,7 @@ Partial Class FramePERVALMaison
         'Chk_PERVAL_M_EnergieR_Eolien
         '
         Me.Chk_PERVAL_M_EnergieR_Eolien.AutoSize = True
-        Me.Chk_PERVAL_M_EnergieR_Eolien.Location = New System.Drawing.Point(214, 481)
+        Me.Chk_PERVAL_M_EnergieR_Eolien.Location = New System.Drawing.Point(280, 481)
         Me.Chk_PERVAL_M_EnergieR_Eolien.Name = "Chk_PERVAL_M_EnergieR_Eolien"
         Me.Chk_PERVAL_M_EnergieR_Eolien.Size = New System.Drawing.Size(52, 17)
         Me.Chk_PERVAL_M_EnergieR_Eolien.TabIndex = 153
@@ -1099,7 +1099,7 @@ Partial Class FramePERVALMaison
         'Chk_PERVAL_M_EnergieP_bois
         '
         Me.Chk_PERVAL_M_EnergieP_bois.AutoSize = True
-        Me.Chk_PERVAL_M_EnergieP_bois.Location = New System.Drawing.Point(360, 497)
+        Me.Chk_PERVAL_M_EnergieP_bois.Location = New System.Drawing.Point(425, 497)
         Me.Chk_PERVAL_M_EnergieP_bois.Name = "Chk_PERVAL_M_EnergieP_bois"
         Me.Chk_PERVAL_M_EnergieP_bois.Size = New System.Drawing.Size(42, 17)
         Me.Chk_PERVAL_M_EnergieP_bois.TabIndex = 154
@@ -1109,7 +1109,7 @@ Partial Class FramePERVALMaison
         'Chk_PERVAL_M_EnergieP_reseau
         '
         Me.Chk_PERVAL_M_EnergieP_reseau.AutoSize = True
-        Me.Chk_PERVAL_M_EnergieP_reseau.Location = New System.Drawing.Point(360, 512)
+        Me.Chk_PERVAL_M_EnergieP_reseau.Location = New System.Drawing.Point(425, 512)
         Me.Chk_PERVAL_M_EnergieP_reseau.Name = "Chk_PERVAL_M_EnergieP_reseau"
         Me.Chk_PERVAL_M_EnergieP_reseau.Size = New System.Drawing.Size(57, 17)
         Me.Chk_PERVAL_M_EnergieP_reseau.TabIndex = 155
