@@ -809,6 +809,9 @@ Gestion_erreur:
             If nom_table = "" Then
                 nom_table = String.Format("Page {0}", i_ong_ok)
             End If
+            If nom_table.Length > 30 Then
+                nom_table = substring_left(nom_table, 30, " ")
+            End If
             workSheet.Name = nom_table
 
             '****la table dans laquelle nous allons injecter les données du datatable 
@@ -1067,10 +1070,15 @@ Gestion_erreur:
             '****gestion des autofit
             For Each _autofitone In ParamTableur.Autofit
                 If Verif_si_champ_contient(_autofitone, ":ALL") Then
-                    ' ":ALL" is replaced by the data row count plus one, to count the header row.
-                    ' With 40 rows, "A:ALL" becomes "A:41". Only entries that resolve to columns
+                    ' ":ALL" after a column letter is dropped, so "A:ALL" becomes "A". Otherwise
+                    ' it is replaced by the data row count plus one, to count the header row.
+                    ' With 40 rows, "3:ALL" becomes "3:41". Only entries that resolve to columns
                     ' are fitted, measured from the first to the last sheet row.
-                    _autofitone = Remplacer(_autofitone, ":ALL", ":" & (dt.Rows.Count + 1).ToString(), True)
+                    If _rxColonne1.IsMatch(Remplacer(_autofitone, ":ALL", "", True)) Then
+                        _autofitone = Remplacer(_autofitone, ":ALL", "", True)
+                    Else
+                        _autofitone = Remplacer(_autofitone, ":ALL", ":" & (dt.Rows.Count + 1).ToString(), True)
+                    End If
                 End If
 
                 Dim _VariableCellRange As C_VariableCellRange = FormaterSelection(_autofitone, workSheet)
