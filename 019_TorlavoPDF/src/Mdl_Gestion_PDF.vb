@@ -5,7 +5,7 @@ Imports Torlavo.Fonction_Communes
 Public Module Mdl_Gestion_PDF
 
     ''' <summary>
-    ''' Returns Nothing if the check fails, "" when no usable file was selected, the single file's
+    ''' Returns Nothing if the check fails or an error occurs, "" when no usable file was selected, the single file's
     ''' path when only one is usable, and otherwise the path of the merged PDF.
     ''' </summary>
     Public Function Selectioner_fichier_PDF_image_et_mettre_en_PDF(Repertoire_initial As String, nomFichier As String) As String
@@ -47,12 +47,17 @@ On Error GoTo Erreur_Module
 
         ' Plain concatenation, so Repertoire_initial must end with a path separator.
         Dim nomFichierPDFout As String = Repertoire_initial & nomFichier
-        If FO_FileExists(nomFichierPDFout) = True Then
-            Supprimer_delete_fichier(nomFichierPDFout)
+        Dim nomFichierPDFtmp As String = nomFichierPDFout & "_tmpTORLAVO.pdf"
+        If FO_FileExists(nomFichierPDFtmp) = True Then
+            Supprimer_delete_fichier(nomFichierPDFtmp)
         End If
 
         Dim Pdf_t_out As New Pdf_Traitement
-        Pdf_t_out.MergePdfFilesWithBookmarks(Liste_fichier_pret.ToArray, nomFichierPDFout)
+        Pdf_t_out.MergePdfFilesWithBookmarks(Liste_fichier_pret.ToArray, nomFichierPDFtmp)
+        If FO_FileExists(nomFichierPDFout) = True Then
+            Supprimer_delete_fichier(nomFichierPDFout)
+        End If
+        System.IO.File.Move(nomFichierPDFtmp, nomFichierPDFout)
 
         For i = 0 To Liste_fichier_pret.Count - 1
             If Verif_si_champ_contient(Liste_fichier_pret(i), "_tmpTORLAVO.pdf") Then
@@ -64,9 +69,9 @@ On Error GoTo Erreur_Module
 
 Exit Function
 Erreur_Module:
-    ' After the message, Resume Next continues with the statement following the one that failed.
+    ' After the message, the function returns Nothing.
     If Message_erreur(" -> Erreur: " & Err.Description) Then realiser_un_resume_next()
-    Resume Next
+    Return Nothing
     End Function
 
 
