@@ -82,7 +82,7 @@ On Error GoTo Erreur_Module
         reader.Close()
 
         ' The source is replaced only if the encrypted copy exists.
-        If FO_FileExists(sourcePdf & "_secure.pdf") = True Then
+        If stamper IsNot Nothing AndAlso FO_FileExists(sourcePdf & "_secure.pdf") = True Then
             FO_FileMove(sourcePdf & "_secure.pdf", sourcePdf)
         End If
 
@@ -135,7 +135,7 @@ On Error GoTo Erreur_Module
                             ' Appearance states are read with the full name, while SetField
                             ' receives the short name from fieldData.
                             Dim stateListName As String() = form.GetAppearanceStates(item_debug)
-                            Dim tmp_value_index As Integer = Filtre_numerique_int(Remplacer(fieldData(j).value, "true", "", True))
+                            Dim tmp_value_index As Integer = fieldData(j).value_index
                             If tmp_value_index < stateListName.Length Then ' j <- state de position aprés true
                                 form.SetField(fieldData(j).field, stateListName(tmp_value_index))
                             Else
