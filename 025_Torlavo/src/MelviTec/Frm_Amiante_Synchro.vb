@@ -384,6 +384,7 @@ Partial Friend Class Frm_Amiante_Synchro
 
     End Sub
     Private Sub Afficher_Menu(ByVal sender_composant As Object, ByVal _x As Integer, ByVal _y As Integer, ByVal numero_dossier_a_ouvrir As Integer, ByVal _num_dossier As String)
+        If MenuPrive IsNot Nothing Then MenuPrive.Dispose()
         MenuPrive = New ContextMenuStrip
 
         Dim mi_ As System.Windows.Forms.ToolStripItem = MenuPrive.Items.Add("Lancer la Synchro", Nothing)
