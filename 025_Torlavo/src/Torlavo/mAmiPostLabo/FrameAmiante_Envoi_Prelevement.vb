@@ -127,7 +127,7 @@ Friend Class FrameAmiante_Envoi_Prelevement
             End If
 
         Catch ex As Exception
-
+            MsgBox("une erreur est survenue dans le chargement des laboratoires.")
         End Try
     End Sub
 
@@ -170,6 +170,10 @@ Friend Class FrameAmiante_Envoi_Prelevement
     End Property
     'Création procedure d'affichage
     Private Sub Affichage_PnlMsg_Wait_tr_handle()
+        If Me.InvokeRequired Then
+            Me.Invoke(New MethodInvoker(AddressOf Affichage_PnlMsg_Wait_tr_handle))
+            Exit Sub
+        End If
         PnlMsg_Wait.Enabled = False
         PnlMsg_Wait.Visible = True
         With PnlMsg_Wait
@@ -379,7 +383,7 @@ Friend Class FrameAmiante_Envoi_Prelevement
 
             'C'est la fin du chargement
             RaiseEvent Affichage_PnlMsg_Wait_OFF(False)
-            PnlMsg_Wait.Visible = True
+            PnlMsg_Wait.Visible = False
 
 
             'Déclaration du temps moyen de traitement au moment de la prise d'échantillon par le laboratoire.
@@ -406,8 +410,8 @@ Friend Class FrameAmiante_Envoi_Prelevement
             Next
 
         Catch ex As Exception
-
-            Throw ex
+            PnlMsg_Wait.Visible = False
+            MsgBox("une erreur est survenue dans la transmission de la commande : " & ex.Message)
         End Try
     End Sub
 
@@ -435,8 +439,8 @@ Friend Class FrameAmiante_Envoi_Prelevement
             Else
 
                 ' The file does not exist yet, so this call creates it and writes the first entry
-                ' with no CRLF after it.
-                System.IO.File.AppendAllText(Nom_du_fichier_json, _dossier_Prelevement_json, System.Text.Encoding.UTF8)
+                ' with a CRLF after it.
+                System.IO.File.AppendAllText(Nom_du_fichier_json, _dossier_Prelevement_json & vbCrLf, System.Text.Encoding.UTF8)
             End If
 
             'Envoi de la commande au laboratoire ; ses prélèvements enregistrés sont gardés pour la synchronisation des résultats
