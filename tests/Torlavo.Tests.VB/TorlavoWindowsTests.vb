@@ -378,6 +378,18 @@ Public Class TorlavoWindowsTests
         End Using
     End Sub
 
+    ' The US keyboard's correction key takes away the characters selected, and only them.
+    <Fact>
+    Public Sub La_correction_du_clavier_americain_efface_la_selection()
+        Using clavier As New Frm_Clavier_US
+            clavier.Show()
+            clavier.Txt_Clavier.Text = "ABCDEFGH"
+            clavier.Txt_Clavier.Select(5, 2)
+            clavier.Btn_correction.PerformClick()
+            Assert.Equal("ABCDEH", clavier.Txt_Clavier.Text)
+        End Using
+    End Sub
+
     ' The DPE test cases' window lists the test cases that it shares with its host window.
     <Fact>
     Public Sub La_fenetre_des_cas_test_DPE_liste_les_cas_de_sa_fenetre_hote()
@@ -430,6 +442,32 @@ Public Class TorlavoWindowsTests
         C_Gestion_Colonnes_DTGV.Actualiser_Largeur_Colonne_fn_charger(suivante, disposition)
         Assert.Equal({True, False, False, True}, suivante.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.Visible).ToArray())
         Assert.Equal(60, suivante.Columns(0).Width)
+    End Sub
+
+    ' The column window's restoring of the default columns: the layout it hands back on closing is the mark of
+    ' the defaults, which leaves every column of the grid of the next start as it is.
+    <Fact>
+    Public Sub Les_colonnes_par_defaut_restaurees_sont_rendues_a_la_fermeture()
+        Dim liste As New DataGridView
+        For Each titre As String In {"N°", "Date", "Lieu", "Client"}
+            liste.Columns.Add(titre, titre)
+        Next
+        Dim disposition As String = "0¤N°¤60¤1§3¤Client¤120¤1§"
+        C_Gestion_Colonnes_DTGV.DTGV_Modifier_Affichage_Colonnes(liste, disposition, New List(Of String))
+        DTGV_Utilise.Dtg_listing = liste
+        Dim toutes As Dictionary(Of String, Torlavo.Fonction_Communes.C_Info_liste_colonnes) = liste.Columns.Cast(Of DataGridViewColumn)().ToDictionary(
+            Function(c) c.Index.ToString(), Function(c) New Torlavo.Fonction_Communes.C_Info_liste_colonnes With {.index = c.Index.ToString(), .Colonne = c})
+        Dim fait As Boolean = False
+        Pendant(Of FrmGestion_Colonnes_DTGV)(Sub(fenetre)
+                                                  fenetre.Btn_Restaurer.PerformClick()
+                                                  fenetre.Close()
+                                                  fait = True
+                                              End Sub)
+        For essai As Integer = 1 To 3 ' see Parametres: a quit message left on this thread ends the first modal loop
+            Ouvrir_Fenetre_Liste_Colonnes(disposition, toutes)
+            If fait Then Exit For
+        Next
+        Assert.Equal("VIDE", disposition)
     End Sub
 
     ' The cloud options: what is ticked and validated, and this computer set as the billing one, are kept once the
