@@ -504,4 +504,26 @@ Public Class TorlavoWindowsTests
         Assert.True(File.Exists(Path.Combine(dossier, "Parametres", "Options_Cloud.xml")))
     End Sub
 
+    ' A choice box given a delay of one second counts it down and cancels itself at its end.
+    <Fact>
+    Public Sub Une_boite_de_choix_minutee_s_annule_a_la_fin_de_son_delai()
+        Dim erreurs As New List(Of Exception)
+        Dim noter As ThreadExceptionEventHandler = Sub(s, e) erreurs.Add(e.Exception)
+        AddHandler Application.ThreadException, noter
+        Try
+            Dim boite As New Input_texte_Choix_multiples_nombreux("Pièce :", "Saisie", "Salon", New String() {"Salon", "Cuisine"}, 1)
+            boite.Show()
+            Dim limite As Date = Date.Now.AddSeconds(5)
+            Do Until boite.IsDisposed OrElse Date.Now > limite
+                Application.DoEvents()
+                Thread.Sleep(20)
+            Loop
+            Assert.Empty(erreurs)
+            Assert.True(boite.IsDisposed)
+            Assert.Equal(DialogResult.Cancel, boite.DialogResult)
+        Finally
+            RemoveHandler Application.ThreadException, noter
+        End Try
+    End Sub
+
 End Class
