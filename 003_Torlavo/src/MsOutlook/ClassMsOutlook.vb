@@ -241,12 +241,11 @@ Friend Class ClassMsOutlook
     Public Shared Sub EnvoiMail([to] As String, subject As String, body As String, files As List(Of String))
         Dim olFolder As Outlook.MAPIFolder = CreateOutlookInstance().GetNamespace("MAPI").GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox)
         Select Case Torlavo.Param.Mdl_MyTorlavo_Constantes.C_Constante_Email_Type_Envoi_Mail
-            Case Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Outlook_Par_Defaut
-            Case Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Outlook_Avec_Display
-            Case Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Outlook_Sans_Display
-            Case Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Envoi_Mail_Officiel
+            Case Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Outlook_Par_Defaut,
+                 Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Outlook_Avec_Display,
+                 Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Outlook_Sans_Display,
+                 Torlavo.Param.Mdl_MyTorlavo_Constantes.Constantes_Email_Type_Envoi_Mail.Envoi_Mail_Officiel
                 Dim Mail As Outlook.MailItem = olFolder.Items.Add
-                Mail.Display(True)
                 Mail.To = [to]
                 Mail.Subject = subject
                 Mail.Body = body
@@ -255,6 +254,7 @@ Friend Class ClassMsOutlook
                         Mail.Attachments.Add(oFile1, Outlook.OlAttachmentType.olByValue, 1, Torlavo.Fonction_Communes.Mdl_Operations_Fichiers.Selectionner_fichier_nom_avec_extension(oFile1))
                     Next
                 End If
+                Mail.Display(False)
                 Mail.Send()
         End Select
     End Sub
