@@ -1,6 +1,6 @@
 Namespace Param
 ''' <summary>
-''' How a mail goes out through Outlook (ClassEmail): only Envoi_Mail_Officiel composes and sends it.
+''' How a mail goes out through Outlook (ClassEmail): every mode composes and sends it.
 ''' </summary>
 Friend Module Mdl_MyTorlavo_Constantes
     Friend Enum Constantes_Email_Type_Envoi_Mail
