@@ -99,6 +99,23 @@ Public Class AddressBookMailSpreadsheetPdfTests
     End Sub
 
     <Fact>
+    Public Sub Contacts_imported_from_outlook_are_added_to_the_clients_already_in_the_base()
+        Directory.CreateDirectory(Path.Combine(racine, "outlook"))
+        File.WriteAllLines(Path.Combine(racine, "outlook", "dupont.vcf"), {"BEGIN:VCARD", "VERSION:3.0", "FN:Jean Dupont", "ORG:Dupont SARL", "END:VCARD"})
+        Mdp_Environnement_Logiciel.Ref_Variables_programme.Repertoire_base_Clients = racine & "/base/"
+        Liste_Donnees_Dossiers_Clients.Donnees_Dossiers_Clients = New List(Of C_Contact) From {New C_Contact With {.id_contact = "C1", .nom_societe = "Martin SA", .ref_externe = "R1"}}
+        Using fenetre As New Frm_Import_Exports_Carnet_Adresse()
+            Liste_Donnees_Dossiers_Clients.Sauvegarder_Donnees_Dossiers_Clients(fenetre, "")
+            fenetre.Show()
+            Cliquer(fenetre.ContactOutlookToolStripMenuItem)
+            Cliquer(fenetre.ImporterÉlémentsSéléctionnésDansTORLAVOToolStripMenuItem)
+        End Using
+
+        Liste_Donnees_Dossiers_Clients.Creer_Donnees_Dossiers_Clients()
+        Assert.Equal({"C1 Martin SA", "Dupont SARL"}, Liste_Donnees_Dossiers_Clients.Donnees_Dossiers_Clients.Select(Function(c) If(c.id_contact = "C1", "C1 ", "") & c.nom_societe))
+    End Sub
+
+    <Fact>
     Public Sub Mail_of_any_other_program_code_goes_through_MAPI()
         Dim mail As New ClassEmail("client@example.org", "Rapport", "Bonjour", Nothing, 7)
         mail.Envoi()
