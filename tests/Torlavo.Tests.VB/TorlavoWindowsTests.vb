@@ -526,4 +526,27 @@ Public Class TorlavoWindowsTests
         End Try
     End Sub
 
+    ' An hour chosen in the cloud options' date menu for the latest download is shown and saved as an hour.
+    <Fact>
+    Public Sub L_heure_choisie_pour_le_cloud_est_gardee_comme_heure()
+        Mdl_Options_Cloud.Class_Params_Enc = Nothing
+        Dim heure As New Date(2024, 3, 5, 21, 30, 0)
+        Dim gardee As String = Nothing
+        Pendant(Of Frm_Options_Synchronisation_Cloud)(Sub(fenetre)
+                                                           Mdl_Options_Cloud.GV_Date_Add = heure
+                                                           GetType(Frm_Options_Synchronisation_Cloud).GetMethod("MenuPriveDates_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(fenetre, {fenetre.Lbl_heure_recup_max, Nothing})
+                                                           fenetre.Btn_EtatDossier_Valider_cases.PerformClick()
+                                                           gardee = Mdl_Options_Cloud.Class_Params_Enc.Download_heure_max
+                                                           fenetre.MdiParent.Close()
+                                                       End Sub)
+        For essai As Integer = 1 To 3
+            Using options As New Frm_Param_Options
+                options.ShowDialog()
+            End Using
+            If gardee IsNot Nothing Then Exit For
+        Next
+        Mdl_Options_Cloud.Class_Params_Enc = Nothing
+        Assert.Equal(heure.ToShortTimeString(), gardee)
+    End Sub
+
 End Class
