@@ -7,7 +7,7 @@ namespace Torlavo.Tests.CS
 {
     /// <summary>
     /// The document library (part 027, the copy that is built of 017's files): the first-line indentation of a
-    /// paragraph format, and the preset colour LightGoldenrodYellow. A document cannot be built without a key
+    /// paragraph format, the preset colour LightGoldenrodYellow, and the levels of a list style copied into a list. A document cannot be built without a key
     /// (see RalsaLinLicenceCheckTests), so these cases go through what stands without one.
     /// </summary>
     public class RalsaLinIndentationPresetColourTests
@@ -34,6 +34,17 @@ namespace Torlavo.Tests.CS
                 .Invoke(null, new object[] { "ltGoldenrodYellow" });
 
             Assert.Equal(new Color(250, 250, 210), color);
+        }
+
+        [Fact]
+        public void TheLevelsOfAListStyle_CopyIntoAList()
+        {
+            var levels = new ListStyle(ListTemplateType.NumberWithDot).ListLevelFormats;
+
+            var copy = new System.Collections.Generic.List<ListLevelFormat>(levels);
+
+            Assert.Equal(9, copy.Count);
+            Assert.Same(levels[8], copy[8]);
         }
     }
 }
