@@ -208,8 +208,10 @@ namespace RalsaLin.Drawing.Text
                 {
                     // This result is not stored in the cache, so each call with a provider asks
                     // the package again. A later call without a provider still builds from the
-                    // family.
-                    return fontPackageProvider.FontPackage.GetTypeface(packUri, id.StyleSimulations);
+                    // family, as does this one when the package cannot load the font.
+                    var packTypeface = fontPackageProvider.FontPackage.GetTypeface(packUri, id.StyleSimulations);
+                    if (packTypeface != null)
+                        return packTypeface;
                 }
 
                 var axes = this.Axes;
