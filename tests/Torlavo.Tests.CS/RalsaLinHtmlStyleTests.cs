@@ -59,6 +59,15 @@ namespace Torlavo.Tests.CS
         }
 
         [Fact]
+        public void AnNthChildSelectorCountsEverySiblingElement()
+        {
+            object style = StyleOf("<html><head><style>p:nth-child(2) { color: red }</style></head><body>" +
+                "<div><h2>Constat</h2><p id='t'>Amiante</p></div></body></html>");
+
+            Assert.Equal("red", Value(style, "color"));
+        }
+
+        [Fact]
         public void AHyphenAttributeSelectorMatchesALanguageWithItsRegion()
         {
             object style = StyleOf("<html><head><style>[lang|=fr] { color: red }</style></head><body>" +
