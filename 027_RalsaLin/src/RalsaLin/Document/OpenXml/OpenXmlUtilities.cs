@@ -148,22 +148,13 @@ namespace RalsaLin.Document.OpenXml
                     count++;
                 }
 
-                // The caller's list must be as long as the supported set. An empty list therefore
-                // fails unless no types are supported.
-                if (borderTypes.Length != count)
+                foreach (SingleBorderType sborderType in borderTypes)
                 {
-                    return false;
-                }
-                else
-                {
-                    foreach (SingleBorderType sborderType in borderTypes)
+                    // A type with no value counts as unequal, so an unset border makes the
+                    // result false.
+                    if (!borders.GetBorder(sborderType).HasValue || borders.GetBorder(sborderType).Value != border)
                     {
-                        // A type with no value counts as unequal, so an unset border makes the
-                        // result false.
-                        if (!borders.GetBorder(sborderType).HasValue || borders.GetBorder(sborderType).Value != border)
-                        {
-                            return false;
-                        }
+                        return false;
                     }
                 }
             }
