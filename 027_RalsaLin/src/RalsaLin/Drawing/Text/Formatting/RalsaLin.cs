@@ -194,6 +194,7 @@ namespace RalsaLin.Drawing.Text.Formatting
 									currentMetrics.ElementCount++;
 									currentMetrics.EmbeddedObjectCount++;
 									currentMetrics.TrailingWhitespaceLength = 0;
+									currentMetrics.Length += textLineElement.Length;
 
 									firstCharIndex += textLineElement.Length;
 									break;
@@ -254,6 +255,7 @@ namespace RalsaLin.Drawing.Text.Formatting
 							currentMetrics.ElementCount++;
 							currentMetrics.EmbeddedObjectCount++;
 							currentMetrics.TrailingWhitespaceLength = 0;
+							currentMetrics.Length += textRun.Length;
 							firstCharIndex += textRun.Length;
 							break;
 						case TextRunType.Characters:
