@@ -195,6 +195,15 @@ Public Class AddressBookMailSpreadsheetPdfTests
     End Sub
 
     <Fact>
+    Public Sub A_pdf_that_cannot_be_opened_to_be_protected_is_kept()
+        Dim protege As String = Pdf("protege", 50, 50)
+        Pdf_Manipulation.ProtectPDF(protege, "lecteur", "auteur", False, False)
+        Dim avant As Byte() = File.ReadAllBytes(protege)
+        Pdf_Manipulation.ProtectPDF(protege, "", "autre", False, False)
+        Assert.Equal(avant, File.ReadAllBytes(protege))
+    End Sub
+
+    <Fact>
     Public Sub Pdf_opened_without_the_callers_key_is_left_alone_and_one_file_merges_as_a_copy()
         Dim source As String = Pdf("source", 50, 80)
         Dim traitement As New Pdf_Traitement()

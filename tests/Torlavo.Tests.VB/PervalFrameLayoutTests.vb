@@ -29,6 +29,18 @@ Namespace Part011
             End Using
         End Sub
 
+        ''' <summary>Each energy check box of the house frame takes the click at its centre.</summary>
+        <Fact>
+        Public Sub The_house_frames_energy_check_boxes_each_take_their_click()
+            Using f As New Global.Torlavo.mDescr.FramePERVALMaison()
+                f.Show()
+                For Each c In f.Controls.OfType(Of CheckBox)().Where(Function(b) b.Name.StartsWith("Chk_PERVAL_M_Energie"))
+                    Dim centre As New System.Drawing.Point(c.Left + c.Width \ 2, c.Top + c.Height \ 2)
+                    Assert.Same(c, f.GetChildAtPoint(centre))
+                Next
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
