@@ -559,6 +559,11 @@ namespace Torlavo.Param
 		[DebuggerNonUserCode]
 		protected override void Dispose(bool disposing)
 		{
+			if (disposing && components != null)
+			{
+				components.Dispose();
+			}
+			base.Dispose(disposing);
 		}
 
 		[DebuggerStepThrough]
