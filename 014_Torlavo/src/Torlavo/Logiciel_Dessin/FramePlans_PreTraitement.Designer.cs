@@ -12,6 +12,11 @@ namespace Torlavo.Logiciel_Dessin
         [DebuggerNonUserCode()]
         protected override void Dispose(bool disposing)
         {
+            if (disposing && components != null)
+            {
+                components.Dispose();
+            }
+            base.Dispose(disposing);
         }
 
         // Requis par le Concepteur Windows Form
