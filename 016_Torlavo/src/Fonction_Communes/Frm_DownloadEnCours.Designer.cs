@@ -16,6 +16,11 @@ public partial class Frm_DownloadEnCours : System.Windows.Forms.Form
 	[global::System.Diagnostics.DebuggerNonUserCode()]
 	protected override void Dispose(bool disposing)
 	{
+		if (disposing && components != null)
+		{
+			components.Dispose();
+		}
+		base.Dispose(disposing);
 	}
 
 	// REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
