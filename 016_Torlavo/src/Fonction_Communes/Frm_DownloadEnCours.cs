@@ -151,6 +151,11 @@ public class Frm_DownloadEnCoursMultiple : Form
 	[System.Diagnostics.DebuggerNonUserCode]
 	protected override void Dispose(bool disposing)
 	{
+		if (disposing && components != null)
+		{
+			components.Dispose();
+		}
+		base.Dispose(disposing);
 	}
 
 	[MethodImpl(MethodImplOptions.NoInlining)]
@@ -287,6 +292,11 @@ internal class Frm_UploadEnCours : Form
 	[System.Diagnostics.DebuggerNonUserCode]
 	protected override void Dispose(bool disposing)
 	{
+		if (disposing && components != null)
+		{
+			components.Dispose();
+		}
+		base.Dispose(disposing);
 	}
 
 	[MethodImpl(MethodImplOptions.NoInlining)]
