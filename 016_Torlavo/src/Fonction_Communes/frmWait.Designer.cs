@@ -16,6 +16,11 @@ namespace Torlavo.Fonction_Communes
         [DebuggerNonUserCode()]
         protected override void Dispose(bool disposing)
         {
+            if (disposing && components != null)
+            {
+                components.Dispose();
+            }
+            base.Dispose(disposing);
         }
 
         // Requise par le Concepteur Windows Form
