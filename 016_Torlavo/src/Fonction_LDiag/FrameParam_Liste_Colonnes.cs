@@ -93,6 +93,11 @@ namespace Torlavo.Fonction_LDiag
     [MethodImpl(MethodImplOptions.NoInlining)]
     protected override void Dispose(bool disposing)
     {
+      if (disposing && components != null)
+      {
+        components.Dispose();
+      }
+      base.Dispose(disposing);
     }
 
     /// <summary>
