@@ -18,6 +18,11 @@ namespace Torlavo.Fonction_LDiag
         [global::System.Diagnostics.DebuggerNonUserCode()]
         protected override void Dispose(bool disposing)
         {
+            if (disposing && components != null)
+            {
+                components.Dispose();
+            }
+            base.Dispose(disposing);
         }
 
         //Requise par le Concepteur Windows Form
