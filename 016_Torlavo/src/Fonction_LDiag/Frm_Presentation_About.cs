@@ -7,6 +7,11 @@ internal partial class Frm_Presentation_About : global::System.Windows.Forms.For
     [global::System.Diagnostics.DebuggerNonUserCode()]
     protected override void Dispose(bool disposing)
     {
+        if (disposing && components != null)
+        {
+            components.Dispose();
+        }
+        base.Dispose(disposing);
     }
 
     // Requis par le Concepteur Windows Form
