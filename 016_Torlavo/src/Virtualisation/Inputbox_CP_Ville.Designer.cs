@@ -18,6 +18,11 @@ namespace Torlavo.Virtualisation
         [global::System.Diagnostics.DebuggerNonUserCode()]
         protected override void Dispose(bool disposing)
         {
+            if (disposing && components != null)
+            {
+                components.Dispose();
+            }
+            base.Dispose(disposing);
         }
 
         /// <summary>
