@@ -21,6 +21,11 @@ namespace Torlavo.mDPE
         [DebuggerNonUserCode()]
         protected override void Dispose(bool disposing)
         {
+            if (disposing && components != null)
+            {
+                components.Dispose();
+            }
+            base.Dispose(disposing);
         }
 
         // Requise par le Concepteur Windows Form
