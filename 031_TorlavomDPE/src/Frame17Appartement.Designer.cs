@@ -11,6 +11,11 @@ namespace Torlavo.mDPE
         [DebuggerNonUserCode()]
         protected override void Dispose(bool disposing)
         {
+            if (disposing && components != null)
+            {
+                components.Dispose();
+            }
+            base.Dispose(disposing);
         }
 
         // REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
