@@ -256,15 +256,15 @@ internal sealed class LineFormatData : Freezable, IEquatable<LineFormatData>
 								// whether a limit is set before the values are compared.
 								if ((thisJoinType.GetValueOrDefault() == otherJoinType.GetValueOrDefault()) & (thisJoinType.HasValue == otherJoinType.HasValue) && miterJoinLimit.HasValue == other.miterJoinLimit.HasValue && (!miterJoinLimit.HasValue || RuntimeHelper.EqualsApprox(miterJoinLimit.Value, other.miterJoinLimit!.Value)))
 								{
-									LineFormatDataArrow? num13 = beginArrow;
-									LineFormatDataArrow? num14 = other.beginArrow;
+									LineFormatDataArrow? thisArrow = beginArrow;
+									LineFormatDataArrow? otherArrow = other.beginArrow;
 									// Arrows are compared by value; an unset arrow on one side and
 									// a set arrow on the other never match.
-									if ((num13 != null) == (num14 != null) && (!num13.HasValue || ((num13.GetValueOrDefault() == num14.GetValueOrDefault()) ? 1 : 0) != 0))
+									if ((thisArrow != null) == (otherArrow != null) && (!thisArrow.HasValue || thisArrow.GetValueOrDefault() == otherArrow.GetValueOrDefault()))
 									{
-										num14 = endArrow;
-										num13 = other.endArrow;
-										if ((num14 != null) == (num13 != null) && (!num14.HasValue || ((num14.GetValueOrDefault() == num13.GetValueOrDefault()) ? 1 : 0) != 0))
+										thisArrow = endArrow;
+										otherArrow = other.endArrow;
+										if ((thisArrow != null) == (otherArrow != null) && (!thisArrow.HasValue || thisArrow.GetValueOrDefault() == otherArrow.GetValueOrDefault()))
 										{
 											return RuntimeHelper.StructuralEquals(fill, other.fill);
 										}
