@@ -179,41 +179,41 @@ namespace RalsaLin.DrawingML
 			{
 				if (other != null && gradientType == other.gradientType)
 				{
-					PositionOptions? positionOptions = flip;
-					PositionOptions? positionOptions2 = other.flip;
-					if (positionOptions.GetValueOrDefault() == positionOptions2.GetValueOrDefault() && positionOptions.HasValue == positionOptions2.HasValue)
+					PositionOptions? thisFlip = flip;
+					PositionOptions? otherFlip = other.flip;
+					if (thisFlip.GetValueOrDefault() == otherFlip.GetValueOrDefault() && thisFlip.HasValue == otherFlip.HasValue)
 					{
-						bool? flag = rotateWithShape;
-						bool? flag2 = other.rotateWithShape;
+						bool? thisFlag = rotateWithShape;
+						bool? otherFlag = other.rotateWithShape;
 						// Stops are compared element by element, not by reference. This is called
 						// on this.stops, which fails if stops is null.
-						if (flag.GetValueOrDefault() == flag2.GetValueOrDefault() && flag.HasValue == flag2.HasValue && stops.StructuralEquals(other.stops))
+						if (thisFlag.GetValueOrDefault() == otherFlag.GetValueOrDefault() && thisFlag.HasValue == otherFlag.HasValue && stops.StructuralEquals(other.stops))
 						{
 							double? thisAngle = angle;
 							double? otherAngle = other.angle;
 							if (thisAngle.GetValueOrDefault() == otherAngle.GetValueOrDefault() && thisAngle.HasValue == otherAngle.HasValue)
 							{
-								flag2 = scaled;
-								flag = other.scaled;
-								if (flag2.GetValueOrDefault() == flag.GetValueOrDefault() && flag2.HasValue == flag.HasValue)
+								thisFlag = scaled;
+								otherFlag = other.scaled;
+								if (thisFlag.GetValueOrDefault() == otherFlag.GetValueOrDefault() && thisFlag.HasValue == otherFlag.HasValue)
 								{
-									RelativeRectangle? relativeRectangle = fillRectangle;
-									RelativeRectangle? relativeRectangle2 = other.fillRectangle;
-									if (relativeRectangle.HasValue != relativeRectangle2.HasValue || (relativeRectangle.HasValue && !(relativeRectangle.GetValueOrDefault() == relativeRectangle2.GetValueOrDefault())))
+									RelativeRectangle? thisRectangle = fillRectangle;
+									RelativeRectangle? otherRectangle = other.fillRectangle;
+									if (thisRectangle.HasValue != otherRectangle.HasValue || (thisRectangle.HasValue && !(thisRectangle.GetValueOrDefault() == otherRectangle.GetValueOrDefault())))
 									{
 										return false;
 									}
-									relativeRectangle2 = tileRectangle;
-									relativeRectangle = other.tileRectangle;
-									if (relativeRectangle2.HasValue != relativeRectangle.HasValue)
+									thisRectangle = tileRectangle;
+									otherRectangle = other.tileRectangle;
+									if (thisRectangle.HasValue != otherRectangle.HasValue)
 									{
 										return false;
 									}
-									if (!relativeRectangle2.HasValue)
+									if (!thisRectangle.HasValue)
 									{
 										return true;
 									}
-									return relativeRectangle2.GetValueOrDefault() == relativeRectangle.GetValueOrDefault();
+									return thisRectangle.GetValueOrDefault() == otherRectangle.GetValueOrDefault();
 								}
 							}
 						}
