@@ -20,11 +20,10 @@ namespace RalsaLin.DrawingML
 		{
 			// Each enum value is used as an index into this array, so the enum values must run
 			// densely from zero; a gap or a negative value throws here.
-			FieldInfo[] array = ReflectionHelper.GetEnumFields(typeof(T)).ToArray();
-			enumToAttribute = new ContentTypeDescriptionAttribute[array.Length];
+			FieldInfo[] fields = ReflectionHelper.GetEnumFields(typeof(T)).ToArray();
+			enumToAttribute = new ContentTypeDescriptionAttribute[fields.Length];
 			stringToEnum = new Dictionary<string, T>();
-			FieldInfo[] array2 = array;
-			foreach (FieldInfo fieldInfo in array2)
+			foreach (FieldInfo fieldInfo in fields)
 			{
 				T value = (T)fieldInfo.GetValue(null);
 				ContentTypeDescriptionAttribute attribute = ReflectionHelper.GetAttribute<ContentTypeDescriptionAttribute>(fieldInfo);
