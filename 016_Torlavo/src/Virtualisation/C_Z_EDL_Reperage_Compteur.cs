@@ -28,7 +28,7 @@ namespace Torlavo.Virtualisation
         private string _Photo;
 
         // nom de la table
-        public static string Table_Z_EDL_Reperage_Autre = C_Virtualisation.T("Z_EDL_Reperage_Compteur");
+        public static string Table_Z_EDL_Reperage_Compteur = C_Virtualisation.T("Z_EDL_Reperage_Compteur");
 
         // constructeur
         public C_Z_EDL_Reperage_Compteur()
