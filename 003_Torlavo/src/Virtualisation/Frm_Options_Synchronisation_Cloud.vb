@@ -146,7 +146,7 @@ Partial Class Frm_Options_Synchronisation_Cloud
     Private Sub MenuPriveDates_Click(sender As Object, e As ToolStripItemClickedEventArgs)
         ' DirectCast throws if sender is anything but a Label.
         Dim _label_recevant As Label = DirectCast(sender, Label)
-        If _label_recevant.Name = "Lbl_heure_recup_max" OrElse _label_recevant.Name = "Lbl_heure_recup_min" Then
+        If _label_recevant Is Lbl_heure_recup_max OrElse _label_recevant Is Lbl_heure_recup_min Then
             _label_recevant.Text = CDate(GV_Date_Add).ToShortTimeString
         Else
             _label_recevant.Text = CDate(GV_Date_Add).ToShortDateString
