@@ -125,7 +125,7 @@ namespace RalsaLin.Office.Document
 
 		protected override int IndexOfCore(Element item)
 		{
-			return base.IndexOf(item);
+			return IndexOf((Comment)item);
 		}
 
 		protected override Element GetCore(int index)

@@ -145,7 +145,7 @@ namespace RalsaLin.Document
 
         protected override int IndexOfCore(Element item)
         {
-            return base.IndexOf(item);
+            return IndexOf((Comment)item);
         }
 
         protected override Element GetCore(int index)
