@@ -120,7 +120,7 @@ namespace RalsaLin.Office.Document
 
 		protected override void InsertCore(int index, Element item)
 		{
-			Insert(index, item);
+			((IList<Comment>)this).Insert(index, (Comment)item);
 		}
 
 		protected override int IndexOfCore(Element item)

@@ -140,7 +140,7 @@ namespace RalsaLin.Document
 
         protected override void InsertCore(int index, Element item)
         {
-            Insert(index, item);
+            ((IList<Comment>)this).Insert(index, (Comment)item);
         }
 
         protected override int IndexOfCore(Element item)
