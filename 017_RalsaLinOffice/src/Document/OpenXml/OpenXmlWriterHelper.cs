@@ -782,8 +782,8 @@ namespace RalsaLin.Office.Document.OpenXml
                 {
                     WriteTableColumn(writer, column);
                 }
-                writer.WriteEndElement();
                 WriteTableColumnCollectionChangeRevision(writer, columnRevision);
+                writer.WriteEndElement();
             }
         }
 

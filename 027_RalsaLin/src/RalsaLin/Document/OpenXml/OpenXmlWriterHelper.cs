@@ -724,11 +724,11 @@ namespace RalsaLin.Document.OpenXml
 			writer.WriteStartElement("w:tblGrid");
 			foreach (TableColumn column in columns)
 				WriteTableColumn(writer, column);
-			writer.WriteEndElement();
 
-			// The grid change is written after w:tblGrid, as a sibling. The nested grid is given a
-			// null revision so it cannot recurse again.
+			// The grid change is written inside w:tblGrid, after its columns. The nested grid is
+			// given a null revision so it cannot recurse again.
 			WriteTableColumnCollectionChangeRevision(writer, columnRevision);
+			writer.WriteEndElement();
 		}
 
 		/// <exclude/>
