@@ -181,7 +181,7 @@ Partial Friend Class Frm_http_Explorateur
         End Try
         InvokeChangeControl_ErreurConnexion(ID_base = "-1", 0)
         If ID_base <> "-1" Then Me.Invoke(New Action(Of String)(AddressOf rafraichir_repertoire), "/")
-        Me.Select()
+        Me.Invoke(New Action(AddressOf Me.Select))
     End Sub
 
     Public Sub Lancer_connexion()
