@@ -82,7 +82,7 @@ Friend Class Input_texte_nombre
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         Dim leBtn As Button
-        leBtn = DirectCast(sender, Button)
+        leBtn = Me.Btn_Annuler
         Timer1_Tick(leBtn)
     End Sub
     Private Sub Timer1_Tick(ByRef _sender As Button)
@@ -92,7 +92,7 @@ Friend Class Input_texte_nombre
             Me.Close()
         ElseIf (timout_fenetre > 0) Then
             ' E.g. a count of 3 with Tag "s" shows "3 s".
-            _sender.Text = CStr(timout_fenetre) & " " & _sender.Tag.ToString
+            _sender.Text = CStr(timout_fenetre) & " " & CStr(_sender.Tag)
             timout_fenetre -= 1
         End If
 
