@@ -528,22 +528,23 @@ Class C_DPE2020_Plancher_details
 
 
     End Property
+    Private _Check_donnant_sur_isole_justif As String
     ''' <summary>
-    ''' Reads and writes _Check_donnant_sur_isole, the same field as Check_donnant_sur_isole. Both
-    ''' names always hold the same value, and setting one replaces the other.
+    ''' Reads and writes its own field, _Check_donnant_sur_isole_justif, apart from
+    ''' Check_donnant_sur_isole, so setting one leaves the other as it is.
     ''' </summary>
     Public Property Check_donnant_sur_isole_justif() As String
         Get
-            Return _Check_donnant_sur_isole
+            Return _Check_donnant_sur_isole_justif
         End Get
         Set(ByVal Value As String)
-            _Check_donnant_sur_isole = Value
+            _Check_donnant_sur_isole_justif = Value
         End Set
 
 
     End Property
     ''' <summary>
-    ''' This is an auto-implemented property with its own hidden field. Unlike
+    ''' This is an auto-implemented property with its own hidden field. Like
     ''' Check_donnant_sur_isole_justif, it is not tied to Check_donnant_sur_Sch_isole, so the two
     ''' can hold different values.
     ''' </summary>
