@@ -67,5 +67,16 @@ namespace Torlavo.Tests.Part014
             var forme = new C_Shape_Line(parametres);
             Assert.Equal(HatchStyle.DiagonalCross, ((HatchBrush)forme.Brush_Style).HatchStyle);
         }
+
+        [Fact]
+        public void A_sector_from_the_right_of_its_centre_to_the_left_keeps_its_angles_however_often_it_is_drawn()
+        {
+            var secteur = (C_Shape_Sector)Part014DessinCarrezTests.Forme(new C_Shape_Sector(new C__Sketch_Base_Shape_Names().F_Secteur), 0, 0, 100, 100);
+            secteur.OldPt = new Point(90, 40);
+            secteur.secondpoint_for_creation = new Point(10, 40);
+            double debut = secteur.StartAngle(), balayage = secteur.SweepAngle();
+            Assert.Equal(balayage, secteur.SweepAngle());
+            Assert.Equal(debut, secteur.StartAngle());
+        }
     }
 }

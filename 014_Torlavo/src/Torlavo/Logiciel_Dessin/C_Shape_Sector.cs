@@ -348,15 +348,15 @@ namespace Torlavo.Logiciel_Dessin
                 c.X = c.X - ((Points[1].X - Points[0].X) / 2);
                 c.Y = Points[0].Y + (Points[1].Y - Points[0].Y) / 2;
 
-                // This writes to the OldPt field itself, so StartAngle, Drag_Shape and later calls
-                // see the shifted point.
-                OldPt.X = OldPt.X - ((Points[1].X - Points[0].X) / 2);
-                OldPt.Y = Points[0].Y + (Points[1].Y - Points[0].Y) / 2;
+                // The start point is shifted on a copy, so OldPt itself stays as it was.
+                Point d = this.OldPt;
+                d.X = d.X - ((Points[1].X - Points[0].X) / 2);
+                d.Y = Points[0].Y + (Points[1].Y - Points[0].Y) / 2;
 
                 a.X = a.X - (Points[1].X - Points[0].X)/2;
                 a.Y = a.Y + (Points[1].Y - Points[0].Y)/2;
 
-                double angle = total_du_programme.Geo.Geometry.Points_Angle_Degree(a, OldPt, c);
+                double angle = total_du_programme.Geo.Geometry.Points_Angle_Degree(a, d, c);
                 return angle;
             }
             else if ((b.X - c.X > 0) && (OldPt.X - c.X < 0))
