@@ -44,5 +44,21 @@ namespace Torlavo.Tests.Part014
             Assert.Equal("4.", apres);
             Assert.Equal(4d.ToString("0.00"), outil.DTGV_Triangulation_Longueurs.Rows[0].Cells[1].Value);
         }
+
+        [Fact]
+        public void Erasing_the_only_character_leaves_the_length_empty()
+        {
+            using (var f = new FrameCarrez_Saisie(0, 0))
+            {
+                f.Show();
+                f.Chk_Saisie_Cm.Checked = true;
+                f.Txt_Longueur.Text = "7";
+                f._Btn_CalEff.PerformClick();
+                Assert.Equal(string.Empty, f.Txt_Longueur.Text);
+                f._Btn_Cal3.PerformClick();
+                f.Btn_Saisie_CalculerEnvoyer.PerformClick();
+                Assert.Equal(3d, f._Restultat_Longeur);
+            }
+        }
     }
 }

@@ -596,9 +596,9 @@ namespace Torlavo.lib.Carrez
 
                 case var case3 when case3 == "_Btn_CalEff":
                     {
-                        // Removes the last character unless the text ends right after a separator;
-                        // that case asks for confirmation instead.
-                        if (Strings.InStr(Txt_Longueur.Text.ToUpper(), CurrentLangue._VIRGULE().ToUpper(), CompareMethod.Text) > 1 || Strings.Mid(Txt_Longueur.Text.ToUpper(), Txt_Longueur.Text.Length - Conversion.Int(CurrentLangue._VIRGULE().Length), 1) != CurrentLangue._VIRGULE().ToUpper())
+                        // Removes the last character (a single one too) unless the text ends right
+                        // after a separator; that case asks for confirmation instead.
+                        if (Txt_Longueur.Text.Length == 1 || Strings.InStr(Txt_Longueur.Text.ToUpper(), CurrentLangue._VIRGULE().ToUpper(), CompareMethod.Text) > 1 || Strings.Mid(Txt_Longueur.Text.ToUpper(), Txt_Longueur.Text.Length - Conversion.Int(CurrentLangue._VIRGULE().Length), 1) != CurrentLangue._VIRGULE().ToUpper())
                         {
                             Txt_Longueur.SelectionStart = Txt_Longueur.Text.Length - 1;
                             Txt_Longueur.SelectionLength = 1;
