@@ -109,6 +109,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
             _commentaire = commentaire;
             _ordre = ordre;
             _favori = favori;
+            _postes = formulaire.Sections.SelectMany(PosteTravaux.Lire).ToList();
         }
 
         /// <summary>Images de synthèse du scénario.</summary>
@@ -133,7 +134,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
         public IReadOnlyList<PosteTravaux> Postes => _postes;
 
         /// <summary>Total du chiffrage : somme des postes.</summary>
-        public decimal Total => _postes.Sum(poste => poste.Total);
+        public decimal Total => _postes.Sum(poste => poste.Cout);
     }
 
     /// <summary>
