@@ -185,7 +185,7 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
                     new LignePppt("immeuble_erp_categorie", "Catégorie d'ERP",
                         new Dictionary<string, string> { [""] = Intitule(structure.Code("section_de_gestion", "normes", "")) }),
                     new LignePppt("immeuble_adresse_longue", "Adresse",
-                        new Dictionary<string, string> { [""] = Coordonnees(etat.Section("erp_01_adresse_de_l_etablissement")) }),
+                        new Dictionary<string, string> { [""] = Coordonnees(structure.SectionOuVide("erp_01_adresse_de_l_etablissement")) }),
                     new LignePppt("immeuble_lots_annexes", "Lots et nomenclature", dispositifs: null),
                     new LignePppt("immeuble_syndic_adresse", "Adresse du syndic", dispositifs: null),
                 }) { Code = code, Titre = "Identification de l'immeuble", Prototype = PrototypeTitreSection },
