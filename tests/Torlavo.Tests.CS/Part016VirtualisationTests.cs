@@ -398,5 +398,16 @@ namespace Torlavo.Tests.Part016
             // A part of the same diagnostic never saved stays unset.
             Assert.Null(client.Hotel_VV_General);
         }
+
+        [Fact]
+        public void The_sketch_list_names_the_file_of_the_type_asked_for()
+        {
+            Liste_Croquis_images.Croquis_Images = new List<C_Croquis_images>
+            {
+                new C_Croquis_images { PicName = "Facade.png", PicType = C_Croquis_images_Type.Image_CREP },
+                new C_Croquis_images { PicName = "Croquis_Images.xml", PicType = C_Croquis_images_Type.Type_fichier_XML_TorlaVo },
+            };
+            Assert.Equal("Croquis_Images.xml", Liste_Croquis_images.Nom_Images_Croquis_Images(C_Croquis_images_Type.Type_fichier_XML_TorlaVo));
+        }
     }
 }

@@ -223,8 +223,8 @@ namespace Torlavo.Virtualisation
         }
 
         /// <summary>
-        /// Returns the PicName of the first cached entry, or an empty string when the list is
-        /// empty. Type_image is not used to select the entry.
+        /// Returns the PicName of the first cached entry of type Type_image, or an empty string
+        /// when no entry has that type.
         /// </summary>
         public static string Nom_Images_Croquis_Images(C_Croquis_images_Type Type_image)
         {
@@ -262,6 +262,7 @@ namespace Torlavo.Virtualisation
 
             for (int icpt1 = 0; icpt1 < Liste_Croquis_images.Croquis_Images.Count; icpt1++)
             {
+                if (Liste_Croquis_images.Croquis_Images[icpt1].PicType == Type_image)
                 {
                     Reponse = Liste_Croquis_images.Croquis_Images[icpt1].PicName;
                     break;
