@@ -155,7 +155,7 @@ namespace Torlavo.mDPE_2020_ADEME
                             };
                             Enregistrer_DossierTerrain(nomTable: "dpe_2020_bdd_dossiers_terrain",
                                 donnees: valeurs, nbLignesDonnees: dossiersTerrains.Count(),
-                                typeDonnees: types.GetType());
+                                typeDonnees: types);
                         }
 
                         if (zho != null)
@@ -173,7 +173,7 @@ namespace Torlavo.mDPE_2020_ADEME
                             };
                             Enregistrer_DossierTerrain(nomTable: "dpe_2020_bdd_dossiers_terrain_chiffrage",
                                 donnees: valeursChiffrage, nbLignesDonnees: zho.DPE_2020_BDD_Dossiers_Terrain_Chiffrage.Count,
-                                typeDonnees: typesChiffrage.GetType());
+                                typeDonnees: typesChiffrage);
                         }
                     }
                 }
@@ -189,7 +189,7 @@ namespace Torlavo.mDPE_2020_ADEME
         }
 
 
-        private void Enregistrer_DossierTerrain(string nomTable, object donnees, int nbLignesDonnees, Type typeDonnees)
+        private void Enregistrer_DossierTerrain(string nomTable, object donnees, int nbLignesDonnees, string[] typeDonnees)
         {
 
 
@@ -206,9 +206,9 @@ namespace Torlavo.mDPE_2020_ADEME
             // BaseDeDonnees property.
             bddDPE_Dossier_Terrain.Chemin_du_fichier_BDD = C_Environnement.getString_Torlavo_9_Virtualisation + bddDPE_Dossier_Terrain.Mdp_Virtualisation.Login_Concatene + @"\" + bddDPE_Dossier_Terrain.Mdp_Virtualisation.Login_Editable + ".db";
 
-            // The table is identified by a SELECT on it, and the type argument is passed as its
-            // type name string.
-            bddDPE_Dossier_Terrain.Inserer_ou_remplacer_dans_table("SELECT * FROM " + nomTable, pvValeurs: pvValeurs.ToArray(), pvTypeChamps: Convert.ToString(typeDonnees));
+            // The table is identified by a SELECT on it, and the column types are passed as one
+            // comma-separated string.
+            bddDPE_Dossier_Terrain.Inserer_ou_remplacer_dans_table("SELECT * FROM " + nomTable, pvValeurs: pvValeurs.ToArray(), pvTypeChamps: string.Join(",", typeDonnees));
 
         }
 
