@@ -81,5 +81,18 @@ namespace Torlavo.Tests.Part016
             secours.Stop();
             Assert.Equal("Maison", reponse);
         }
+
+        [Fact]
+        public void Sorting_the_photos_orders_them_by_prestation_then_by_work()
+        {
+            var photos = new List<C_General_Photo>
+            {
+                new C_General_Photo { Prestation = "Gaz", Ouvrage = "Mur", Partie = "Salon", Description = "Fissure", Photo = "1.jpg" },
+                new C_General_Photo { Prestation = "Amiante", Ouvrage = "Sol", Partie = "Salon", Description = "Dalle", Photo = "2.jpg" },
+                new C_General_Photo { Prestation = "Amiante", Ouvrage = "Mur", Partie = "Salon", Description = "Enduit", Photo = "3.jpg" },
+            };
+            C_General_Photo.Trier_Prestation_Photo_Ouvrage(ref photos);
+            Assert.Equal(new[] { "3.jpg", "2.jpg", "1.jpg" }, photos.Select(p => p.Photo));
+        }
     }
 }

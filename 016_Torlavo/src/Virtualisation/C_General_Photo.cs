@@ -189,8 +189,7 @@ namespace Torlavo.Virtualisation
         /// <summary>
         /// Sorts by Prestation, then Ouvrage, Partie and Description, with nulls first at each
         /// level. Two photos null at the same level compare equal, and later fields are not
-        /// consulted. Strings are only checked for null at each level, not compared, so the final
-        /// order is decided by Photo.
+        /// consulted. Photos equal on all four fields are ordered by Photo.
         /// </summary>
         public static void Trier_Prestation_Photo_Ouvrage( ref List<C_General_Photo> _liste)
         {
@@ -199,21 +198,25 @@ namespace Torlavo.Virtualisation
                 if (a.Prestation == null && b.Prestation == null) return 0;
                 else if (a.Prestation == null) return -1;
                 else if (b.Prestation == null) return 1;
+                else if (a.Prestation != b.Prestation) return a.Prestation.CompareTo(b.Prestation);
                 else
                 {
                     if (a.Ouvrage == null && b.Ouvrage == null) return 0;
                     else if (a.Ouvrage == null) return -1;
                     else if (b.Ouvrage == null) return 1;
+                    else if (a.Ouvrage != b.Ouvrage) return a.Ouvrage.CompareTo(b.Ouvrage);
                     else
                     {
                         if (a.Partie == null && b.Partie == null) return 0;
                         else if (a.Partie == null) return -1;
                         else if (b.Partie == null) return 1;
+                        else if (a.Partie != b.Partie) return a.Partie.CompareTo(b.Partie);
                         else
                         {
                             if (a.Description == null && b.Description == null) return 0;
                             else if (a.Description == null) return -1;
                             else if (b.Description == null) return 1;
+                            else if (a.Description != b.Description) return a.Description.CompareTo(b.Description);
                             else return a.Photo.CompareTo(b.Photo);
                         }
                     }
