@@ -94,5 +94,12 @@ namespace Torlavo.Tests.Part016
             C_General_Photo.Trier_Prestation_Photo_Ouvrage(ref photos);
             Assert.Equal(new[] { "3.jpg", "2.jpg", "1.jpg" }, photos.Select(p => p.Photo));
         }
+
+        [Fact]
+        public void The_cost_label_of_a_recommendation_adds_hot_water_only_for_its_hot_water_slots()
+        {
+            Assert.Equal("');' Chauffage", new C_Z_Exp_Handicape_Recommandations_DATA { Data_0 = "x" }.Cout_reco1());
+            Assert.Equal("');' Chauffage + ECS", new C_Z_Exp_Handicape_Recommandations_DATA { Data_12 = "x", Data_4 = "y" }.Cout_reco1());
+        }
     }
 }

@@ -170,8 +170,7 @@ namespace Torlavo.Virtualisation
         }
 
         /// <summary>
-        /// Data_0 to Data_2 mark heating in every variant, and in Cout_reco1 they also trigger " +
-        /// ECS".
+        /// Data_0 to Data_2 mark heating in every variant.
         /// </summary>
         public string Data_0
         {
@@ -338,8 +337,7 @@ namespace Torlavo.Virtualisation
         }
 
         /// <summary>
-        /// Data_11 to Data_13 mark heating only. Unlike Data_0 to Data_2, in Cout_reco1 they never
-        /// add " + ECS".
+        /// Data_11 to Data_13 mark heating only, like Data_0 to Data_2.
         /// </summary>
         public string Data_11
         {
@@ -906,7 +904,7 @@ namespace Torlavo.Virtualisation
         {
             // The result always starts with the three characters "');", even when no use is found.
             // With every slot null or empty, the method returns just "');". Any label found is
-            // appended directly after it, so Data_0 set gives "');' Chauffage + ECS".
+            // appended directly after it, so Data_0 and Data_3 set give "');' Chauffage + ECS".
             string text = "');";
             // A slot counts only if it is non-null and has at least one character. A null slot and
             // an empty string are treated the same, and whitespace-only text counts as present.
@@ -915,9 +913,9 @@ namespace Torlavo.Virtualisation
             if ((this.Data_0 != null && this.Data_0.Length > 0) || (this.Data_1 != null && this.Data_1.Length > 0) || (this.Data_2 != null && this.Data_2.Length > 0) || (this.Data_11 != null && this.Data_11.Length > 0) || (this.Data_12 != null && this.Data_12.Length > 0) || (this.Data_13 != null && this.Data_13.Length > 0))
             {
                 text += "' Chauffage";
-                // Only Data_0 to Data_2 add " + ECS" here. A heating match that comes only from
-                // Data_11 to Data_13 returns "');' Chauffage" with nothing after it.
-                if ((this.Data_0 != null && this.Data_0.Length > 0) || (this.Data_1 != null && this.Data_1.Length > 0) || (this.Data_2 != null && this.Data_2.Length > 0))
+                // Only Data_3 to Data_5 add " + ECS" here; lighting and auxiliaries are never
+                // appended after heating in this variant.
+                if ((this.Data_3 != null && this.Data_3.Length > 0) || (this.Data_4 != null && this.Data_4.Length > 0) || (this.Data_5 != null && this.Data_5.Length > 0))
                 {
                     text += " + ECS";
                 }
@@ -951,7 +949,7 @@ namespace Torlavo.Virtualisation
         public string Cout_reco2()
         {
             // The same "');" prefix and the same empty-input result apply here as in Cout_reco1.
-            // Each later use is tested against its own slots, unlike the heating branch of the first variant.
+            // Each later use is tested against its own slots, as in the first variant.
             string text = "');";
             // The heating test is the same six slots as in Cout_reco1. Data_11 to Data_13 count
             // only toward heating and are never checked for any other use.
