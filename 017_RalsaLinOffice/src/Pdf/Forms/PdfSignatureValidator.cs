@@ -57,11 +57,6 @@ namespace RalsaLin.Office.Pdf.Forms
                 return PdfSignatureValidationResult.Invalid;
             }
 
-            if (format == PdfSignatureFormat.RFC3161)
-            {
-                return this.ValidateTimestamp(content);
-            }
-
             var timestampToken = content.TimestampToken;
 
             if (timestampToken != null)
@@ -115,6 +110,15 @@ namespace RalsaLin.Office.Pdf.Forms
                     {
                         return PdfSignatureValidationResult.Invalid;
                     }
+                }
+
+                // An RFC3161 signature is itself a timestamp token: its message imprint has to be
+                // the hash of the covered bytes, and the token's own signature has to verify.
+                if (format == PdfSignatureFormat.RFC3161)
+                {
+                    var imprint = content.GetHash(out var imprintAlgorithm);
+
+                    return imprintAlgorithm != PdfHashAlgorithm.Unknown && Block.Equals(imprint, HashAlgorithmOids.ComputeHash(imprintAlgorithm.ToString(), stream)) ? this.ValidateTimestamp(content) : PdfSignatureValidationResult.Invalid;
                 }
 
                 return PdfCryptoService.Default.VerifyFirstCmsSignerInfoSignature(content.RawDataUnsafe, format != PdfSignatureFormat.PKCS7_SHA1 ? stream : null) ? PdfSignatureValidationResult.Valid : PdfSignatureValidationResult.Invalid;

@@ -46,11 +46,6 @@ namespace RalsaLin.Pdf.Forms
             if (content.Format == PdfSignatureFormat.Unknown)
                 return PdfSignatureValidationResult.Invalid;
 
-            // An RFC3161 signature is itself a timestamp token, so there are no file bytes to
-            // hash.
-            if (format == PdfSignatureFormat.RFC3161) // content is a signed timestamp
-                return this.ValidateTimestamp(content);
-
             PdfSignatureContent timestampToken = content.TimestampToken;
             // An embedded timestamp that fails makes the whole signature invalid, even if the main
             // signature would verify.
@@ -108,6 +103,15 @@ namespace RalsaLin.Pdf.Forms
                     byte[] actualSHA1Hash = HashAlgorithmOids.ComputeHash("SHA1", dataStreamWithoutContents);
                     if (!Block.Equals(content.EncapsulatedContent, actualSHA1Hash))
                         return PdfSignatureValidationResult.Invalid;
+                }
+
+                // An RFC3161 signature is itself a timestamp token: its message imprint has to be
+                // the hash of the covered bytes, and the token's own signature has to verify.
+                if (format == PdfSignatureFormat.RFC3161)
+                {
+                    byte[] imprint = content.GetHash(out PdfHashAlgorithm imprintAlgorithm);
+                    return imprintAlgorithm != PdfHashAlgorithm.Unknown && Block.Equals(imprint, HashAlgorithmOids.ComputeHash(imprintAlgorithm.ToString(), dataStreamWithoutContents)) ?
+                        this.ValidateTimestamp(content) : PdfSignatureValidationResult.Invalid;
                 }
 
                 // For other formats the covered bytes are passed as detached content. Only the
