@@ -273,7 +273,7 @@ namespace RalsaLin.Office.Document.OpenXml
                         }
                         else
                         {
-                            using (var fileStream = new FileStream(originalFilePath, FileMode.Open))
+                            using (var fileStream = new FileStream(originalFilePath, FileMode.Open, FileAccess.Read))
                             {
                                 originalExcelFile = SpreadsheetUtility.ReadFile(fileStream);
                             }
