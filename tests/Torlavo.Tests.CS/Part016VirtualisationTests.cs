@@ -346,6 +346,36 @@ namespace Torlavo.Tests.Part016
         }
 
         [Fact]
+        public void The_dossier_chosen_to_import_starts_the_connection_script_with_the_base_password_user_and_dossier_in_their_places()
+        {
+            Sql_MySQL("CREATE TABLE IF NOT EXISTS ml_dossier_celtic_login (BDD VARCHAR(64), MOTDEPASSEBDD VARCHAR(64), UTILISATEURBDD VARCHAR(64), IDLIENCELTIC VARCHAR(20), LOGINCELTIC VARCHAR(64));");
+            var compte = new MySqlConnectionStringBuilder(BDD.Chaine_Connexion);
+            // The script stands where the window looks for it; here it writes down the arguments it is given.
+            string script = AppDomain.CurrentDomain.BaseDirectory + "Connexion_dml.bat";
+            string recu = Path.Combine(Path.GetTempPath(), "t016_dml_" + Guid.NewGuid().ToString("N") + ".txt");
+            File.WriteAllText(script, "#!/bin/sh\nprintf '[%s]' \"$@\" > '" + recu + ".tmp' && mv '" + recu + ".tmp' '" + recu + "'\n");
+            try
+            {
+                System.Diagnostics.Process.Start("chmod", "+x \"" + script + "\"").WaitForExit();
+                using (var fenetre = new Frm_importer_dossier())
+                {
+                    fenetre.Show();
+                    fenetre.DTGV_liste_contact_rensanor.Rows.Add(7L, "D-2024-7", "Maison", "Dupont", "Paris");
+                    typeof(Frm_importer_dossier).GetMethod("DTGV_liste_contact_rensanor_CellClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+                        .Invoke(fenetre, new object[] { fenetre, new System.Windows.Forms.DataGridViewCellEventArgs(fenetre.Columnchoisir.Index, 0) });
+                }
+                for (int i = 0; i < 100 && !File.Exists(recu); i++) System.Threading.Thread.Sleep(100);
+                // The account of this machine has no password: its place stays, empty.
+                Assert.Equal("[" + compte.Database + "][" + compte.Password + "][" + compte.UserID + "][ID-2024-7]", File.ReadAllText(recu));
+            }
+            finally
+            {
+                File.Delete(script);
+                File.Delete(recu);
+            }
+        }
+
+        [Fact]
         public void The_perimeter_window_puts_the_choices_made_into_the_callers_field()
         {
             // The lists are the caller's, loaded already (their master file is an Access base: no provider here).

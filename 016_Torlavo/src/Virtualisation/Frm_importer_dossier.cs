@@ -136,10 +136,10 @@ namespace Torlavo.Virtualisation
 						EmettreTraceLog(C_Logs.Const_NV_info, "Frm_Aide_MGL - DTGV_liste_contact_rensanor_CellClick(Me, e as DataGridViewCellEventArgs) - Requete mise a jour des parametre de connexion de l'utilisateur executee");
 						EmettreTraceLog(C_Logs.Const_NV_VerboseInfo, $"Frm_Aide_MGL - DTGV_liste_contact_rensanor_CellClick(Me, e as DataGridViewCellEventArgs) - Tentative de lancement MGL avec les identifiants : {com_mysql.lblSociete.BaseDonnees}/***/{com_mysql.m_Utilisateur}");
 						// The script takes the database name, password, UID and "I" followed by
-						// the folder number as arguments separated by spaces, so a value that
-						// contains a space moves every later argument. For example, folder 1024
-						// gives the last argument "I1024".
-						Process.Start(AppDomain.CurrentDomain.BaseDirectory + "Connexion_dml.bat", com_mysql.lblSociete.BaseDonnees + " " + com_mysql.MotDePasse + " " + com_mysql.UID + " " + "I" + Id_dossier_a_importer);
+						// the folder number as four arguments, each quoted (Argument), so an empty
+						// value or one that contains a space keeps its place. For example, folder
+						// 1024 gives the last argument "I1024".
+						Process.Start(AppDomain.CurrentDomain.BaseDirectory + "Connexion_dml.bat", Argument(com_mysql.lblSociete.BaseDonnees) + " " + Argument(com_mysql.MotDePasse) + " " + Argument(com_mysql.UID) + " " + Argument("I" + Id_dossier_a_importer));
 						EmettreTraceLog(C_Logs.Const_NV_info, "Frm_Aide_MGL - DTGV_liste_contact_rensanor_CellClick(Me, e as DataGridViewCellEventArgs) - lancement MGL Effectuer");
 					}
 				}
@@ -153,7 +153,7 @@ namespace Torlavo.Virtualisation
 						com_mysql.execution_commande_mysql(bdd_rensanor, requete_mise_a_jour);
 						EmettreTraceLog(C_Logs.Const_NV_info, "Frm_Aide_MGL - DTGV_liste_contact_rensanor_CellClick(Me, e as DataGridViewCellEventArgs) - Requete mise a jour des parametre de connexion de l'utilisateur executee");
 						EmettreTraceLog(C_Logs.Const_NV_VerboseInfo, $"Frm_Aide_MGL - DTGV_liste_contact_rensanor_CellClick(Me, e as DataGridViewCellEventArgs) - Tentative de lancement MGL avec les identifiants : {com_mysql.lblSociete.BaseDonnees}/***/{com_mysql.m_Utilisateur}");
-						Process.Start(AppDomain.CurrentDomain.BaseDirectory + "Connexion_dml.bat", com_mysql.lblSociete.BaseDonnees + " " + com_mysql.MotDePasse + " " + com_mysql.UID + " " + "I" + Id_dossier_a_importer);
+						Process.Start(AppDomain.CurrentDomain.BaseDirectory + "Connexion_dml.bat", Argument(com_mysql.lblSociete.BaseDonnees) + " " + Argument(com_mysql.MotDePasse) + " " + Argument(com_mysql.UID) + " " + Argument("I" + Id_dossier_a_importer));
 						EmettreTraceLog(C_Logs.Const_NV_info, "Frm_Aide_MGL - DTGV_liste_contact_rensanor_CellClick(Me, e as DataGridViewCellEventArgs) - lancement MGL Effectuer");
 					}
 				}
@@ -167,7 +167,7 @@ namespace Torlavo.Virtualisation
 						com_mysql.execution_commande_mysql(bdd_rensanor, requete_mise_a_jour);
 						EmettreTraceLog(C_Logs.Const_NV_info, "Frm_Aide_MGL - DTGV_liste_contact_rensanor_CellClick(Me, e as DataGridViewCellEventArgs) - Requete mise a jour des parametre de connexion de l'utilisateur executee");
 						EmettreTraceLog(C_Logs.Const_NV_VerboseInfo, $"Frm_Aide_MGL - DTGV_liste_contact_rensanor_CellClick(Me, e as DataGridViewCellEventArgs) - Tentative de lancement MGL avec les identifiants : {com_mysql.lblSociete.BaseDonnees}/***/{com_mysql.m_Utilisateur}");
-						Process.Start(AppDomain.CurrentDomain.BaseDirectory + "Connexion_dml.bat", com_mysql.lblSociete.BaseDonnees + " " + com_mysql.MotDePasse + " " + com_mysql.UID + " " + "I" + Id_dossier_a_importer);
+						Process.Start(AppDomain.CurrentDomain.BaseDirectory + "Connexion_dml.bat", Argument(com_mysql.lblSociete.BaseDonnees) + " " + Argument(com_mysql.MotDePasse) + " " + Argument(com_mysql.UID) + " " + Argument("I" + Id_dossier_a_importer));
 						EmettreTraceLog(C_Logs.Const_NV_info, "Frm_Aide_MGL - DTGV_liste_contact_rensanor_CellClick(Me, e as DataGridViewCellEventArgs) - lancement MGL Effectuer");
 					}
 				}
@@ -176,6 +176,17 @@ namespace Torlavo.Virtualisation
 			{
 				EmettreTraceLog(C_Logs.Const_NV_info, "Error in DTGV_liste_contact_rensanor_CellClick: " + projectError.Message + fr_mgl.crlf);
 			}
+		}
+
+		/// <summary>
+		/// One argument of a command line, in double quotes: a quote inside is escaped with a
+		/// backslash and the backslashes before it (or before the closing quote) are doubled, so
+		/// the started program reads the value back whole, even empty or with spaces.
+		/// </summary>
+		private static string Argument(string valeur)
+		{
+			string texte = System.Text.RegularExpressions.Regex.Replace(valeur ?? "", "(\\\\*)\"", "$1$1\\\"");
+			return "\"" + System.Text.RegularExpressions.Regex.Replace(texte, "(\\\\+)$", "$1$1") + "\"";
 		}
 
 		/// <summary>
