@@ -216,6 +216,21 @@ namespace Torlavo.Tests.Part016
             Assert.Equal("", Mdl_Gestion_Licence.Verifier_Clef_Moteur("LIC-INCONNUE", "A", ""));
         }
         [Fact]
+        public void The_same_text_encrypted_twice_with_one_passphrase_gives_two_texts_that_both_decrypt()
+        {
+            using (var c = new ClassC())
+            {
+                string premier = c.Encrypt("Dupont 12 rue des Lilas", "phrase du poste");
+                string second = c.Encrypt("Dupont 12 rue des Lilas", "phrase du poste");
+                Assert.NotEqual(premier, second);
+                Assert.Equal("Dupont 12 rue des Lilas", c.Decrypt(premier, "phrase du poste"));
+                Assert.Equal("Dupont 12 rue des Lilas", c.Decrypt(second, "phrase du poste"));
+                // A text written before the IV went with it (the fixed IV) still reads.
+                Assert.Equal("Dupont 12 rue des Lilas", c.Decrypt("yXv8ViclvZdPDpnILsqLo4JYgkvqknM56R4FJMxe36M=", "phrase du poste"));
+            }
+        }
+
+        [Fact]
         public void A_folder_is_zipped_with_a_password_and_unzipped_only_with_it()
         {
             string d = Dossier(), source = Path.Combine(d, "source");

@@ -37,6 +37,7 @@ namespace Torlavo.Fonction_Communes
         /// <summary>
         /// Encrypt the given string using AES.  The string can be decrypted using 
         /// Decrypt().  The passphrase parameters must match.
+        /// Each call draws a new IV, written in base 64 after the encrypted text and a ':'.
         /// </summary>
         /// <param name="t">The text to encrypt.</param>
         /// <param name="p">A passphrase used to generate a key for encryption.</param>
@@ -53,13 +54,13 @@ namespace Torlavo.Fonction_Communes
 
                 // encrypt data using AES256
                 using (var aesAlg = new AesManaged() { KeySize = 256, Padding = PaddingMode.PKCS7 })
-                using (var encryptor = aesAlg.CreateEncryptor(pdb.GetBytes(aesAlg.KeySize / 8), _iv))
+                using (var encryptor = aesAlg.CreateEncryptor(pdb.GetBytes(aesAlg.KeySize / 8), aesAlg.IV))
                 using (var msEncrypt = new MemoryStream())
                 using (var csEncrypt = new CryptoStream(msEncrypt, encryptor, CryptoStreamMode.Write))
                 {
                     csEncrypt.Write(plainBytes, 0, plainBytes.Length);
                     csEncrypt.FlushFinalBlock();
-                    return Convert.ToBase64String(msEncrypt.ToArray());
+                    return Convert.ToBase64String(msEncrypt.ToArray()) + ":" + Convert.ToBase64String(aesAlg.IV);
                 }
             }
             catch
@@ -70,7 +71,8 @@ namespace Torlavo.Fonction_Communes
 
         /// <summary>
         /// Decrypt the given string.  Assumes the string was encrypted using 
-        /// Encrypt(), using an identical passphrase.
+        /// Encrypt(), using an identical passphrase. A string without ':' (written
+        /// before the IV was stored with it) is read with the fixed IV.
         /// </summary>
         public string Decrypt(string s, string k)
         {
@@ -78,11 +80,12 @@ namespace Torlavo.Fonction_Communes
 
             try
             {
-                var cipherBytes = Convert.FromBase64String(s);
+                var parts = s.Split(':');
+                var cipherBytes = Convert.FromBase64String(parts[0]);
                 var pdb = new Rfc2898DeriveBytes(k, _pPh);
 
                 using (var aesAlg = new AesManaged() { KeySize = 256, Padding = PaddingMode.PKCS7 })
-                using (var decryptor = aesAlg.CreateDecryptor(pdb.GetBytes(aesAlg.KeySize / 8), _iv))
+                using (var decryptor = aesAlg.CreateDecryptor(pdb.GetBytes(aesAlg.KeySize / 8), parts.Length > 1 ? Convert.FromBase64String(parts[1]) : _iv))
                 using (var msDecrypt = new MemoryStream(cipherBytes))
                 using (var csDecrypt = new CryptoStream(msDecrypt, decryptor, CryptoStreamMode.Read))
                 using (var trDecrypt = new StreamReader(csDecrypt))
