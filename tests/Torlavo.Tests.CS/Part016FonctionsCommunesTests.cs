@@ -231,6 +231,18 @@ namespace Torlavo.Tests.Part016
         }
 
         [Fact]
+        public void A_file_encrypted_with_one_key_is_not_given_back_as_decrypted_with_another()
+        {
+            string d = Dossier();
+            Directory.CreateDirectory(d);
+            File.WriteAllText(d + "releve.txt", "Dupont 12 rue des Lilas");
+            C_Crypto.Enc_Fichier_AES256(d + "releve.txt", d + "releve.aes", "clef du poste", false);
+            Assert.Equal(d + "releve.clair", C_Crypto.Decr_Fichier_AES256(d + "releve.aes", d + "releve.clair", "clef du poste", false));
+            Assert.Equal("Dupont 12 rue des Lilas", File.ReadAllText(d + "releve.clair"));
+            Assert.Equal("", C_Crypto.Decr_Fichier_AES256(d + "releve.aes", d + "autre.clair", "autre clef", false));
+        }
+
+        [Fact]
         public void A_folder_is_zipped_with_a_password_and_unzipped_only_with_it()
         {
             string d = Dossier(), source = Path.Combine(d, "source");

@@ -379,6 +379,8 @@ namespace Torlavo.Fonction_Communes
                             {
                                 if (ligne_cryptee.Length == 0) continue;
                                 string ligne_decryptee = C_Crypto.Decr_AES256(ligne_cryptee, clef_cryptage);
+                                //une ligne que la clef ne décrypte pas fait échouer le décryptage du fichier
+                                if (ligne_decryptee.Length == 0) throw new CryptographicException();
                                 byte[] tmp_bte = Convert.FromBase64String(ligne_decryptee);
                                 tmp_fich_W.Write(tmp_bte, 0, tmp_bte.Length);
                                 tmp_bte = null;
