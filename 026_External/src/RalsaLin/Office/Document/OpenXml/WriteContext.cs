@@ -151,10 +151,8 @@ namespace RalsaLin.Office.Document.OpenXml
             else
             {
                 relativeImagePath = path;
+                absoluteImagePath = path;
             }
-            // Assigned after both branches, so the absolute path always equals the path built at
-            // this call level, even when the recursive call set it first.
-            absoluteImagePath = path;
         }
 
         public void WritePart(string packageRelationshipTypeSuffix, string partPath, string partContentType, Action<Stream> writeAction)
