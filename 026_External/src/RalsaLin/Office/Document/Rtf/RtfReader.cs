@@ -776,29 +776,22 @@ namespace RalsaLin.Office.Document.Rtf
             // If every space-separated piece is empty, text stays null and is returned as null.
             string text = null;
 
-            // A run that starts with a double quote is read as one quoted token, and the quotes
-            // are removed from the result.
-            if ((char)textReader.Peek() == '\"')
-                text = ReadQuotedText();
-            else
-            {
-                string raw = ReadToString(
-                    q => !((char)q == '{' || (char)q == '}' || (char)q == '\\' || (char)q == '\n' || (char)q == '\r'), false);
-                foreach (string s in raw.Split(' '))
-                    if (!string.IsNullOrEmpty(s))
-                    {
-                        // A single space is added between non-empty pieces, never before the
-                        // first one.
-                        if (!string.IsNullOrEmpty(text))
-                            text += ' ';
+            string raw = ReadToString(
+                q => !((char)q == '{' || (char)q == '}' || (char)q == '\\' || (char)q == '\n' || (char)q == '\r'), false);
+            foreach (string s in raw.Split(' '))
+                if (!string.IsNullOrEmpty(s))
+                {
+                    // A single space is added between non-empty pieces, never before the
+                    // first one.
+                    if (!string.IsNullOrEmpty(text))
+                        text += ' ';
 
-                        text += s;
-                    }
+                    text += s;
+                }
 
-                // A trailing space before the next token is kept as one space.
-                if (!string.IsNullOrEmpty(text) && raw.EndsWith(" "))
-                    text += ' ';
-            }
+            // A trailing space before the next token is kept as one space.
+            if (!string.IsNullOrEmpty(text) && raw.EndsWith(" "))
+                text += ' ';
 
             // When textBuilder already holds content, the new text is appended to it and the whole
             // accumulated string is returned. Otherwise only the text just read is returned.
@@ -811,7 +804,7 @@ namespace RalsaLin.Office.Document.Rtf
         /// <returns>Quoted text token</returns>
         private string ReadQuotedText()
         {
-            // This consumes the opening quote, which ReadText has only peeked.
+            // This consumes the opening quote.
             textReader.Read();
             // Reading stops at the closing quote, at end of stream, or at a character above 255.
             // Quoted text may therefore contain braces, backslashes and line breaks, which are not
