@@ -230,9 +230,7 @@ namespace RalsaLin.Office.Document.Tables
 
 			set
 			{
-				// The same positive-value rule as the spans applies here, so a first column cannot
-				// be given an index of zero through this setter.
-				this.ModifyProperty(ref this.columnIndex, value, ValidatingValues.ArgumentMustBePositive);
+				this.columnIndex = value;
 			}
 		}
 
