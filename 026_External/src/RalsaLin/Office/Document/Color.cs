@@ -461,10 +461,6 @@ namespace RalsaLin.Office.Document
 				// h can come out negative, for example with the red maximum and B greater than G,
 				// so it is wrapped into 0 to 360.
 				h = MoveHueSaturationLuminanceToValidRange(h);
-				// Outside the grey branch, l and s are returned as percentages from 0 to 100,
-				// while the inputs to FromHueSaturationLuminance are from 0 to 1.
-				l *= 100.0;
-				s *= 100.0;
 			}
 		}
 
