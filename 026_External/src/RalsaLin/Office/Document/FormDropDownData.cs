@@ -56,7 +56,7 @@ namespace RalsaLin.Office.Document
         {
             get
             {
-                return FieldType.DropDown;
+                return FieldType.FormDropDown;
             }
         }
 
