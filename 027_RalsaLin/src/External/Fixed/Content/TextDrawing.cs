@@ -157,7 +157,8 @@ namespace External.Fixed.Content
 
         /// <summary>
         /// Widths are in units of the font size, with per-mille map entries divided by 1000. A
-        /// width map gives one value per raw code, otherwise there is one per decoded character.
+        /// width map gives one value per code, read as the text was decoded (byte pairs joined where
+        /// Decode joined them), otherwise there is one per decoded character.
         /// Without a font, all widths are zero.
         /// </summary>
         private IEnumerable<double> GetGlyphAdvanceWidths()
@@ -169,9 +170,12 @@ namespace External.Fixed.Content
                 {
                     var widthMap = font.WidthMap;
                     GlyphTypeface typeface = null;
-                    for (int i = 0; i < TextBytes.Length; i++)
+                    string codes = font.UnicodeMap != null && (TextBytes.Contains("\0") || font.IsCid)
+                        ? Encoding.BigEndianUnicode.GetString(Encoding.GetEncoding("iso-8859-1").GetBytes(TextBytes))
+                        : TextBytes;
+                    for (int i = 0; i < codes.Length; i++)
                     {
-                        var width = widthMap[TextBytes[i]];
+                        var width = widthMap[codes[i]];
                         if (width == null)
                         {
                             // The typeface is loaded only once a code has no entry in the width
