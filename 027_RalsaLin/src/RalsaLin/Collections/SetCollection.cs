@@ -47,8 +47,7 @@ internal sealed class SetCollection<T> : IList<T>
     {
         foreach (var item in collection)
         {
-            // The source may hold duplicates; only the first occurrence is indexed, later copies
-            // are appended to the list without a dictionary entry.
+            // The source may hold duplicates; only the first occurrence is kept.
             AddPossibleDuplicate(item);
         }
     }
@@ -88,14 +87,12 @@ internal sealed class SetCollection<T> : IList<T>
     }
 
     /// <summary>
-    /// After a duplicate is appended, the dictionary still points at the first occurrence, so Count
-    /// can exceed the number of keys.
+    /// An item already in the set is skipped, so Count stays equal to the number of keys.
     /// </summary>
     private void AddPossibleDuplicate(T item)
     {
         if (dictionary.ContainsKey(item))
         {
-            list.Add(item);
             return;
         }
         Add(item);
