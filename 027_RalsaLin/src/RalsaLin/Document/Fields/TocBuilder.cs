@@ -419,11 +419,6 @@ namespace RalsaLin.Document.Fields
                 {
                     case ElementType.AutomaticPageNumber:
                     case ElementType.AutomaticParagraphNumber:
-                    case ElementType.BookmarkEnd:
-                    case ElementType.BookmarkStart:
-                    case ElementType.CommentRangeEnd:
-                    case ElementType.CommentRangeStart:
-                    case ElementType.FootnoteReference:
                     case ElementType.InlineContentControlCheckBox:
                     case ElementType.InlineContentControlCheckBoxSymbol:
                     case ElementType.InlineContentControlComboBox:
@@ -431,13 +426,21 @@ namespace RalsaLin.Document.Fields
                     case ElementType.InlineContentControlDropDownList:
                     case ElementType.InlineContentControlPlainText:
                     case ElementType.InlineContentControlRichText:
-                    case ElementType.PreservedBookmarkStart:
                     case ElementType.SmartTagEnd:
                     case ElementType.SmartTagStart:
-                    case ElementType.XrefBookmarkEnd:
-                    case ElementType.XrefBookmarkStart:
                     case ElementType.Xref:
                         yield return inline.Clone(true);
+                        break;
+                    case ElementType.BookmarkEnd:
+                    case ElementType.BookmarkStart:
+                    case ElementType.CommentRangeEnd:
+                    case ElementType.CommentRangeStart:
+                    case ElementType.FootnoteReference:
+                    case ElementType.PreservedBookmarkStart:
+                    case ElementType.XrefBookmarkEnd:
+                    case ElementType.XrefBookmarkStart:
+                        // Markers are left out of the entry, so a heading's bookmarks, notes and comments
+                        // are not repeated in the table.
                         break;
                     case ElementType.PageBreak:
                         // Page breaks, tabs, line breaks and carriage returns become single
