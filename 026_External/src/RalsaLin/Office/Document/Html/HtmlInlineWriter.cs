@@ -205,6 +205,7 @@ namespace RalsaLin.Office.Document.Html
 			{
 			case SpecialCharacterKind.Tab:
 				this.WriteTab();
+				this.writer.WriteString("\t");
 				return;
 			case SpecialCharacterKind.LineBreak:
 				if (paragraphFormat.ContainsTabWithLeader())
