@@ -633,9 +633,9 @@ internal class HtmlInlineWriter
             default:
                 foreach (Inline inline in FieldResolver.Resolve(field))
                 {
-                    WriteInline(inline, paragraphFormat);
                     if (inline == field)
                         break;
+                    WriteInline(inline, paragraphFormat);
                 }
                 break;
         }

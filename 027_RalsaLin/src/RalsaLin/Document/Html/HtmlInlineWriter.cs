@@ -653,11 +653,11 @@ namespace RalsaLin.Document.Html
 						default:
 							foreach (var inline in FieldResolver.Resolve(field))
 							{
-								this.WriteInline(inline, paragraphFormat);
 								if (inline == field)
 								{
 									break;
 								}
+								this.WriteInline(inline, paragraphFormat);
 							}
 							break;
 					}
