@@ -36,9 +36,9 @@ namespace RalsaLin.Office.Document {
         }
 
         private ListStyle(ListStyle source) {
-            // Array Clone is shallow, so the copy shares the same ListLevelFormatData objects with
-            // the source until a slot is replaced. The document is not copied and stays null.
-            this.lvl = (ListLevelFormatData[])source.lvl.Clone();
+            // Each level is copied, so a change to a level of the copy leaves the source as it was.
+            // The document is not copied and stays null.
+            this.lvl = Array.ConvertAll(source.lvl, data => data?.Clone());
             this.baseStyle = source.baseStyle;
             this.id = source.id;
             this.listType = source.listType;
