@@ -128,8 +128,7 @@ namespace RalsaLin.Office.Document
             pageHeight = source.pageHeight;
             orientation = source.orientation;
             paperType = source.paperType;
-            // This assigns the same PageMargins value that the source holds.
-            pageMargins = source.pageMargins;
+            pageMargins = source.pageMargins?.Clone();
             lineNumberDistanceFromText = source.lineNumberDistanceFromText;
             lineNumberRestartSetting = source.lineNumberRestartSetting;
             lineStartingNumber = source.lineStartingNumber;
