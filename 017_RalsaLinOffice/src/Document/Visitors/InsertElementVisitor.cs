@@ -354,7 +354,7 @@ namespace RalsaLin.Office.Document.Visitors
                         return (textBox == null) ?
                             paragraph.Add(true, AtEnd, insertingElement).ContentEnd :
                             paragraph.IsLastOrFirstDescendantOf(AtEnd, TextBox, out _) ? InsertToTextBox(textBox) :
-                            new ContentPosition(paragraph, AtEnd, AtChildren);
+                            throw new NotSupportedException("Nested TextBoxes are not supported.");
                     }
 
                 default:

@@ -602,14 +602,14 @@ namespace RalsaLin.Document.Visitors
 					if (textBoxParent != null)
 					{
 						// A text box inside a text box is not nested. At the edge of the enclosing
-						// text box, the new one is placed beside it. Elsewhere the position is
-						// returned unchanged and nothing is inserted.
+						// text box, the new one is placed beside it. Anywhere else inside that text
+						// box the insert throws instead.
 						if (paragraph.IsLastOrFirstDescendantOf(this.AtEnd, ElementType.TextBox, out ElementNode tp))
 						{
 							return this.InsertToTextBox(textBoxParent);
 						}
 
-						return new ContentPosition(paragraph, this.AtEnd, this.AtChildren);
+						throw new NotSupportedException("Nested TextBoxes are not supported.");
 					}
 
 					return paragraph.Add(true, this.AtEnd, this.insertingElement).ContentEnd;
