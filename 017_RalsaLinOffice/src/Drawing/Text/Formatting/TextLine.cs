@@ -174,8 +174,8 @@ namespace RalsaLin.Office.Drawing.Text.Formatting
                         element.Index, element.Line);
                 }
 
-                // This reads element.Glyphs for every element, so every element must have glyphs.
-                currentPosition += element.Glyphs.Advance;
+                // A glyph element advances by its glyphs, an embedded object by its own width.
+                currentPosition += element.ElementType == TextLineElementType.EmbeddedObject ? element.EmbeddedObject.EmbeddedObject.ComputeBoundingBox(!isLeftToRight).Width : element.Glyphs.Advance;
 
                 if (!isLeftToRight)
                 {

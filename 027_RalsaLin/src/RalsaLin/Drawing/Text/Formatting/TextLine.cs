@@ -141,9 +141,8 @@ namespace RalsaLin.Drawing.Text.Formatting
 				{
 					elements[elementIndex] = new TextLineElement(element.OffsetToFirstChar, element.Length, element.ElementType, new Point(offset, element.BaselineOrigin.Y), element.Index, element.Line);
 				}
-				// Assumes every element has glyphs; Glyphs is read for each element regardless of
-				// its type.
-				offset += element.Glyphs.Advance;
+				// A glyph element advances by its glyphs, an embedded object by its own width.
+				offset += element.ElementType == TextLineElementType.EmbeddedObject ? element.EmbeddedObject.EmbeddedObject.ComputeBoundingBox(!baselineOriginUpdated).Width : element.Glyphs.Advance;
 				if (!baselineOriginUpdated)
 				{
 					elements[elementIndex] = new TextLineElement(element.OffsetToFirstChar, element.Length, element.ElementType, new Point(offset, element.BaselineOrigin.Y), element.Index, element.Line);
