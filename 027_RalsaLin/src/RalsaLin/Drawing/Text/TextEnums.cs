@@ -96,7 +96,8 @@ namespace RalsaLin.Drawing.Text.Formatting
     internal enum TextLineElementType
     {
         Glyphs,
-        GlyphRun,
+        // The line's callers name a glyph element by either name.
+        GlyphRun = Glyphs,
         EmbeddedObject,
     }
 
