@@ -108,6 +108,24 @@ namespace Torlavo.Tests.CS
         }
 
         [Fact]
+        public void AStrokeCopiedFromAnAlphaSourceElementKeepsItsOpacityAsTheFillDoes()
+        {
+            object resources = RalsaLinPdfTextFontTests.Dictionary("ExtGState", RalsaLinPdfTextFontTests.Dictionary(
+                "GS1", RalsaLinPdfTextFontTests.Dictionary("AIS", Call(TypeOf("RalsaLin.Pdf.Objects.PdfBoolean"), "Create", true),
+                    "CA", Call(TypeOf("RalsaLin.Pdf.Objects.PdfNumber"), "Create", 0.2), "ca", Call(TypeOf("RalsaLin.Pdf.Objects.PdfNumber"), "Create", 0.2))));
+            object source = Get(Path(Get(Form("/GS1 gs 0 0 10 10 re B", resources), "Content")), "Format");
+            object content = Get(Form("0 0 10 10 re B"), "Content");
+            object target = Get(Path(content), "Format");
+            Call(content, "BeginEdit");
+
+            target.GetType().GetProperty("Fill").SetValue(target, Get(source, "Fill"));
+            target.GetType().GetProperty("Stroke").SetValue(target, Get(source, "Stroke"));
+
+            Assert.Equal((double)Get(Get(source, "Fill"), "Opacity"), (double)Get(Get(target, "Fill"), "Opacity"), 3);
+            Assert.Equal((double)Get(Get(source, "Stroke"), "Opacity"), (double)Get(Get(target, "Stroke"), "Opacity"), 3);
+        }
+
+        [Fact]
         public void ASoundAnnotationWithoutASoundIsCloned()
         {
             Type type = TypeOf("RalsaLin.Pdf.Annotations.PdfSoundAnnotation");

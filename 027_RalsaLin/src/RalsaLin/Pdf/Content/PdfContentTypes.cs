@@ -121,6 +121,14 @@ namespace RalsaLin.Pdf.Content
                 var srcDocument = strokeFormatProvider.Document;
                 data = (object)document != (object)srcDocument ? strokeFormatProvider.FormatData.Stroke.Clone(document.BeginClone(srcDocument))
                     : PdfFormatHelper.GetCachedStrokeFormatData(strokeFormatProvider);
+                // As for the fill, an alpha-source alpha is inverted, on a copy of sealed data.
+                if (strokeFormatProvider.FormatData.DeviceIndependent.AlphaSource)
+                {
+                    if (data.IsSealed)
+                        data = data.Clone(null);
+
+                    data.Alpha = 1 - data.Alpha;
+                }
             }
             else
                 data = PdfStrokeFormatData.Initial;
