@@ -28,12 +28,12 @@ namespace RalsaLin.Vba
         public ProjectModule ProjectModule
         {
             get => projectModule;
-            // Setting the project entry also rewrites the dir type record id: 0x0021 for document
+            // Setting the project entry also rewrites the dir type record id: 0x0021 for procedural
             // modules, 0x0022 for all others, so both places agree on the module kind.
             set
             {
                 projectModule = value;
-                ModuleRecord.TypeRecord.Id = value.VbaModuleType == VbaModuleType.Document
+                ModuleRecord.TypeRecord.Id = value.VbaModuleType == VbaModuleType.Procedural
                     ? (ushort)0x0021
                     : (ushort)0x0022;
             }
