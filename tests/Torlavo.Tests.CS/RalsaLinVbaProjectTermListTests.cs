@@ -56,5 +56,26 @@ namespace Torlavo.Tests.CS
             Assert.Equal(0x0021, typeIds["Calculs"]);
             Assert.Equal(0x0022, typeIds["Piece"]);
         }
+
+        [Fact]
+        public void AModuleNameWithAnAccentIsWrittenInTheProjectCodePageAndReadBack()
+        {
+            VbaProject project = NewProject("Rapport");
+            project.Modules.Add("Relevé");
+            MemoryStream file = Write(project);
+
+            byte[] text;
+            using (RootStorage root = RootStorage.Open(new MemoryStream(file.ToArray())))
+            using (CfbStream stream = root.OpenStream("PROJECT"))
+                text = new BinaryReader(stream).ReadBytes((int)stream.Length);
+            Assert.Contains("Module=Relevé", Encoding.GetEncoding(1252).GetString(text));
+
+            Type reader = RalsaLin.GetType("RalsaLin.Vba.ProjectRootStorageReader", true);
+            Delegate containers = Delegate.CreateDelegate(reader.GetNestedType("GetVbaModuleDataContainerDeleagete", Members),
+                typeof(VbaProject).Assembly.GetType("RalsaLin.Document.Vba.VbaProjectReader", true).GetMethod("GetVbaModuleContainer", Members));
+            object read = RalsaLinCssJpegMimeTests.Invoke(reader.GetMethod("Read"), null, containers, file);
+            var readProject = (VbaProject)Activator.CreateInstance(typeof(VbaProject), Members, null, new[] { read }, null);
+            Assert.Equal("Relevé", readProject.Modules.Single().Name);
+        }
     }
 }

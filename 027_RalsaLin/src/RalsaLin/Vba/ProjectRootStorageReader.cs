@@ -164,9 +164,10 @@ namespace RalsaLin.Vba
 
         private static ProjectStream ReadProject(Ole2CompoundFile compoundFile)
         {
-            // PROJECT is text: it is decoded as UTF-8 here, and the writer encodes it the same
-            // way, so both sides must change together.
-            return ProjectStream.Read(Encoding.UTF8.GetString(((Ole2Stream)compoundFile.Root["PROJECT"]).GetData()));
+            // PROJECT is text in the project's code page, which the dir stream holds: it is decoded
+            // with it here, and the writer encodes it the same way, so both sides must change together.
+            ushort codePage = ReadCompressed<DirStream>((Ole2Stream)((Ole2Storage)compoundFile.Root["VBA"])["dir"]).InformationRecord.CodePage.CodePage;
+            return ProjectStream.Read(Encoding.GetEncoding(codePage).GetString(((Ole2Stream)compoundFile.Root["PROJECT"]).GetData()));
         }
 
         private static ProjectLkStream ReadProjectLk(Ole2CompoundFile compoundFile)

@@ -17,7 +17,7 @@ namespace RalsaLin.Vba
             using (var stringWriter = new StringWriter())
             {
                 projectRootStorage.Project.Write(stringWriter);
-                byte[] data = Encoding.UTF8.GetBytes(stringWriter.ToString());
+                byte[] data = Encoding.GetEncoding(projectRootStorage.Vba.Dir.InformationRecord.CodePage.CodePage).GetBytes(stringWriter.ToString());
                 ReplaceStream(compoundFile.Root, "PROJECT", data);
             }
         }
