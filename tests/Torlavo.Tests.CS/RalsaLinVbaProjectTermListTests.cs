@@ -77,5 +77,21 @@ namespace Torlavo.Tests.CS
             var readProject = (VbaProject)Activator.CreateInstance(typeof(VbaProject), Members, null, new[] { read }, null);
             Assert.Equal("Relevé", readProject.Modules.Single().Name);
         }
+
+        [Fact]
+        public void TheTermListDialogListsTheTermsOfTheEditorWhenItOpens()
+        {
+            Assembly pdf = typeof(RalsaLin.PDF.TextEngine.RtfPdfConverter).Assembly;
+            var editor = (Control)Activator.CreateInstance(pdf.GetType("RalsaLin.PDF.TextEngine.Tern", true));
+            object term = Member(Member(editor, "Input"), "curterm");
+            term.GetType().GetField("term_list", Members).SetValue(term, new[] { "plomb", "amiante" });
+
+            using (var dialog = (Form)Activator.CreateInstance(pdf.GetType("RalsaLin.PDF.TextEngine.terdlg_listor_select", true), editor))
+            {
+                RalsaLinCssJpegMimeTests.Invoke(typeof(Form).GetMethod("OnLoad", Members), dialog, EventArgs.Empty);
+
+                Assert.Equal(new[] { "amiante", "plomb" }, ((ListBox)dialog.Controls["box"]).Items.Cast<string>());
+            }
+        }
     }
 }

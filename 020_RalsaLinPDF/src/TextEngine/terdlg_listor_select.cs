@@ -109,6 +109,7 @@ namespace RalsaLin.PDF.TextEngine
 		private void terdlg_listor_select_Load(object sender, EventArgs ev)
 		{
 			int i;
+			ctl = EditorInputControl.Ref(e);
 			// The box is sorted, so term_list order is not kept.
 			for (i = 0; i < ctl.curterm.term_list.Length; i++)
 				box.Items.Add(ctl.curterm.term_list[i]);
