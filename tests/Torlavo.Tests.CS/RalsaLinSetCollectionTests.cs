@@ -8,7 +8,7 @@ namespace Torlavo.Tests.CS
     /// <summary>
     /// The document library (part 027): a set built from a collection that holds an item twice.
     /// </summary>
-    public class RalsaLinTextWidthBarcodeSetTocTests
+    public class RalsaLinSetCollectionTests
     {
         private static readonly Assembly RalsaLin = typeof(RalsaLin.Document.Layout).Assembly;
 
