@@ -162,11 +162,10 @@ namespace RalsaLin.Vba
             }
         }
 
-        private static ProjectStream ReadProject(Ole2CompoundFile compoundFile)
+        private static ProjectStream ReadProject(Ole2CompoundFile compoundFile, ushort codePage)
         {
             // PROJECT is text in the project's code page, which the dir stream holds: it is decoded
             // with it here, and the writer encodes it the same way, so both sides must change together.
-            ushort codePage = ReadCompressed<DirStream>((Ole2Stream)((Ole2Storage)compoundFile.Root["VBA"])["dir"]).InformationRecord.CodePage.CodePage;
             return ProjectStream.Read(Encoding.GetEncoding(codePage).GetString(((Ole2Stream)compoundFile.Root["PROJECT"]).GetData()));
         }
 
@@ -221,9 +220,8 @@ namespace RalsaLin.Vba
             return new VbaModuleData(moduleStream, module, nameMap, projectModule, projectWindow);
         }
 
-        private static VbaStorage ReadVbaStorage(GetVbaModuleDataContainerDeleagete getVbaModuleDataContainer, Ole2Storage vba, ProjectRootStorage projectRootStorage)
+        private static VbaStorage ReadVbaStorage(GetVbaModuleDataContainerDeleagete getVbaModuleDataContainer, Ole2Storage vba, DirStream dirStream, ProjectRootStorage projectRootStorage)
         {
-            DirStream dirStream = ReadCompressed<DirStream>((Ole2Stream)vba["dir"]);
             var vbaStorage = new VbaStorage(projectRootStorage, dirStream);
             // Modules are read in the order PROJECT lists them, and the writer emits module
             // streams in this same order.
@@ -246,16 +244,17 @@ namespace RalsaLin.Vba
             // The cache streams are purged before anything else is read, so they are absent from
             // the file that is later saved.
             PurgePerformanceCache(vba);
+            DirStream dirStream = ReadCompressed<DirStream>((Ole2Stream)vba["dir"]);
 
             var projectRootStorage = new ProjectRootStorage(compoundFile)
             {
-                Project = ReadProject(compoundFile),
+                Project = ReadProject(compoundFile, dirStream.InformationRecord.CodePage.CodePage),
                 ProjectWm = ReadProjectWm(compoundFile),
                 ProjectLk = ReadProjectLk(compoundFile),
             };
             // The VBA storage is read last because ReadVbaModule looks up name maps and window
             // records through the parent's Project and ProjectWm.
-            projectRootStorage.Vba = ReadVbaStorage(getVbaModuleDataContainer, vba, projectRootStorage);
+            projectRootStorage.Vba = ReadVbaStorage(getVbaModuleDataContainer, vba, dirStream, projectRootStorage);
 
             return projectRootStorage;
         }
