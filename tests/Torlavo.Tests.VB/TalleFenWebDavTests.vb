@@ -101,12 +101,13 @@ Public Class TalleFenWebDavTests
         Assert.True(TORLAVO_WebDAV_Up.VerifierMAJFichiers())
         Assert.Equal("Plan v1, changé sur le serveur", File.ReadAllText(Path.Combine(racine, "plan.txt")))
 
-        ' A send that fails (server down) reports False and is made again on the next pass.
+        ' A send that fails (server down) reports False and is made again on a later pass (the watch passes each
+        ' second): under Mono the first pass after the restart may still fall on a connection the old server left open.
         Arreter_serveur()
         File.WriteAllText(local, "Plan v2")
         Assert.False(TORLAVO_WebDAV_Up.VerifierMAJFichiers())
         Demarrer_serveur()
-        Assert.True(TORLAVO_WebDAV_Up.VerifierMAJFichiers())
+        Attendre(Function() TORLAVO_WebDAV_Up.VerifierMAJFichiers())
         Assert.Equal("Plan v2", File.ReadAllText(Path.Combine(racine, "plan.txt")))
     End Sub
 
