@@ -25,12 +25,11 @@ Friend Class Input_Long_texte_Choix_multiples
         Me.timout_fenetre = _timout_fenetre
 
         ' Only the array reference is kept, so later changes the caller makes to its elements show
-        ' up the next time Mettre_a_jour_champs runs.
-        _liste_choix_possibles_ref = _liste_choix_possibles
+        ' up the next time Mettre_a_jour_champs runs. Without a list, an empty one stands in.
+        _liste_choix_possibles_ref = If(_liste_choix_possibles, New String() {})
 
         ' Only thirty buttons exist, so extra choices are dropped: with 45 entries only indexes 0
-        ' to 29 are shown, and with 4 entries buttons 5 to 30 keep their designer state. The array
-        ' must not be Nothing, since its Length is read here.
+        ' to 29 are shown, and with 4 entries buttons 5 to 30 keep their designer state.
         Dim max_nb_bt = Math.Min(_liste_choix_possibles_ref.Length, 30)
 
         ' List order, not screen order, decides which choice lands on which button: index 18 goes
