@@ -97,7 +97,7 @@ Friend Class C_Donnees_Dossier
 
                 ' The case is reloaded only when the difference is strictly positive. With zero or
                 ' a negative value nothing is reloaded, yet True is still returned.
-                Call ChargerDossierNo_FROM_XML(Donnees.ClientPrestataire.Chemin_Absolu_dossier_client)
+                Call ChargerDossierNo_FROM_XML(dossier_out.No_dossier)
 
             End If
 
