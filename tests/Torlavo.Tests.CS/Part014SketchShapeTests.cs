@@ -1,5 +1,6 @@
 using System.Collections.Generic;
 using System.Drawing;
+using System.Linq;
 using System.Drawing.Drawing2D;
 using System.Windows.Forms;
 using Torlavo.Logiciel_Dessin;
@@ -77,6 +78,22 @@ namespace Torlavo.Tests.Part014
             double debut = secteur.StartAngle(), balayage = secteur.SweepAngle();
             Assert.Equal(balayage, secteur.SweepAngle());
             Assert.Equal(debut, secteur.StartAngle());
+        }
+
+        // A sector whose start lies left of its centre, or on the centre's X, and whose end lies right of it is drawn.
+        [Fact]
+        public void A_sector_from_the_left_of_its_centre_or_from_its_middle_to_the_right_is_drawn()
+        {
+            foreach (var debut in new[] { new Point(10, 40), new Point(50, 10) })
+            {
+                var secteur = (C_Shape_Sector)Part014DessinCarrezTests.Forme(new C_Shape_Sector(new C__Sketch_Base_Shape_Names().F_Secteur), 0, 0, 100, 100);
+                secteur.OldPt = debut;
+                secteur.secondpoint_for_creation = new Point(90, 40);
+                var calque = new C_Sketch_Layer("SECTEUR");
+                calque.Lst_Shapes.Add(secteur);
+                using (var image = Part014DessinCarrezTests.Enregistrer(calque, false))
+                    Assert.Contains(Enumerable.Range(88, 10), y => Part014DessinCarrezTests.Noir(image, 75, y));
+            }
         }
     }
 }

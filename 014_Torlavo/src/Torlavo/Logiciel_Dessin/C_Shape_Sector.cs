@@ -311,8 +311,8 @@ namespace Torlavo.Logiciel_Dessin
         }
 
         /// <summary>
-        /// The result depends on which side of the centre OldPt and secondpoint_for_creation fall.
-        /// The start-right/end-left case returns 0, and so does a point exactly on the centre's X.
+        /// The result depends on which side of the centre OldPt and secondpoint_for_creation fall;
+        /// a point exactly on the centre's X counts as right of it, as in StartAngle.
         /// </summary>
         public double SweepAngle()
         {
@@ -322,7 +322,7 @@ namespace Torlavo.Logiciel_Dessin
             Point c = new Point(Points[0].X + (Points[1].X - Points[0].X) / 2, Points[0].Y + (Points[1].Y - Points[0].Y) / 2);
 
             // Both points are to the right: the angle between them, measured at the centre.
-            if ((b.X - c.X > 0) && (OldPt.X - c.X > 0))
+            if ((b.X - c.X >= 0) && (OldPt.X - c.X >= 0))
             {
                 double angle = total_du_programme.Geo.Geometry.Points_Angle_Degree(this.OldPt, b, c);
                 return angle;
@@ -343,7 +343,7 @@ namespace Torlavo.Logiciel_Dessin
                 double angle = total_du_programme.Geo.Geometry.Points_Angle_Degree(a, b, c);
                 return angle;
             }
-            else if ((b.X - c.X < 0) && (OldPt.X - c.X > 0))
+            else if ((b.X - c.X < 0) && (OldPt.X - c.X >= 0))
             {
                 c.X = c.X - ((Points[1].X - Points[0].X) / 2);
                 c.Y = Points[0].Y + (Points[1].Y - Points[0].Y) / 2;
@@ -359,9 +359,11 @@ namespace Torlavo.Logiciel_Dessin
                 double angle = total_du_programme.Geo.Geometry.Points_Angle_Degree(a, d, c);
                 return angle;
             }
-            else if ((b.X - c.X > 0) && (OldPt.X - c.X < 0))
+            else if ((b.X - c.X >= 0) && (OldPt.X - c.X < 0))
             {
-                return 0;
+                // Start to the left, end to the right: the angle between them, measured at the centre.
+                double angle = total_du_programme.Geo.Geometry.Points_Angle_Degree(this.OldPt, b, c);
+                return angle;
             }
 
             return 0;
