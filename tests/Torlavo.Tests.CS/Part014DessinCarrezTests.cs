@@ -202,6 +202,22 @@ namespace Torlavo.Tests.Part014
             }
         }
 
+        // Plus and minus on a length holding its decimal point work on it as on a whole length.
+        [Fact]
+        public void Plus_and_minus_on_a_length_with_a_decimal_point_give_a_length()
+        {
+            using (var f = new FrameCarrez_Saisie(0, 0))
+            {
+                f.Show();
+                f.Txt_Longueur.Text = "1.5";
+                f._Btn_CalPlus.PerformClick();
+                Assert.Equal(" 6.5", f.Txt_Longueur.Text);
+                f.Txt_Longueur.Text = "1.5";
+                f._Btn_CalMoins.PerformClick();
+                Assert.Equal("-3.5", f.Txt_Longueur.Text);
+            }
+        }
+
         [Fact]
         public void Stopping_the_entry_hands_back_no_length()
         {

@@ -526,9 +526,7 @@ namespace Torlavo.lib.Carrez
                         }
                         else if (Txt_Longueur.Text.Trim() != string.Empty)
                         {
-                            // Convert.ToInt32 throws on text holding a separator or a non-digit,
-                            // and nothing catches that exception here.
-                            Longueur_Saisie_Avant_Virgule = Conversion.Val(Convert.ToInt32(Txt_Longueur.Text.Trim()));
+                            Longueur_Saisie_Avant_Virgule = Conversion.Val(Txt_Longueur.Text.Trim());
                         }
 
                         // For "12" this selects the last digit "2" and adds it to 12, giving 14;
@@ -567,7 +565,7 @@ namespace Torlavo.lib.Carrez
                         }
                         else if (Txt_Longueur.Text.Trim() != string.Empty)
                         {
-                            Longueur_Saisie_Avant_Virgule = Conversion.Val(Convert.ToInt32(Txt_Longueur.Text.Trim()));
+                            Longueur_Saisie_Avant_Virgule = Conversion.Val(Txt_Longueur.Text.Trim());
                         }
 
                         if (Txt_Longueur.Text.Length > 1)
