@@ -108,17 +108,22 @@ namespace External.Encryption
 			}
 			byte[] passwordBytes = Encoding.Unicode.GetBytes(password);
 			byte[] key = this.GenerateAgileEncryptionKey(hashAlgorithm, bytes, passwordBytes, OpenXmlAgileEncryption.encryptedVerifierHashInputBlockKey, this.keyBits / 8);
-			byte[] ivBytes = hashAlgorithm.ComputeHash(bytes).Take(this.blockSize);
+			byte[] ivBytes = bytes;
 			int num;
 			byte[] value = this.DecryptWithSymmetricKeyAlgorithm(key, ivBytes, data, out num);
 			key = this.GenerateAgileEncryptionKey(hashAlgorithm, bytes, passwordBytes, OpenXmlAgileEncryption.encryptedVerifierHashValueBlockKey, this.keyBits / 8);
-			ivBytes = hashAlgorithm.ComputeHash(bytes).Take(this.blockSize);
 			byte[] value2 = this.DecryptWithSymmetricKeyAlgorithm(key, ivBytes, data2, out num);
 			if (hashAlgorithm.ComputeHash(value).SequenceEqual(value2.Take(hashAlgorithm.HashSize / 8)))
 			{
 				key = this.GenerateAgileEncryptionKey(hashAlgorithm, bytes, passwordBytes, OpenXmlAgileEncryption.encryptedKeyValueBlockKey, this.keyBits / 8);
-				ivBytes = hashAlgorithm.ComputeHash(bytes).Take(this.blockSize);
-				return this.DecryptWithSymmetricKeyAlgorithm(key, ivBytes, data3, out num);
+				byte[] decryptedKeyValue = this.DecryptWithSymmetricKeyAlgorithm(key, ivBytes, data3, out num);
+				byte[] decryptedPackage = new byte[ePackage.Length - 8];
+				for (int i = 0; i * 0x1000 < decryptedPackage.Length; i++)
+				{
+					this.DecryptProcess(ePackage, decryptedPackage, 8 + i * 0x1000, i * 0x1000, hashAlgorithm, bytes2, this.blockSize, decryptedKeyValue, i);
+				}
+				Array.Resize(ref decryptedPackage, (int)BitConverter.ToUInt64(ePackage, 0));
+				return decryptedPackage;
 			}
 			return null;
 		}
@@ -128,8 +133,8 @@ namespace External.Encryption
 		}
 		public void DecryptProcess(byte[] src, byte[] dst, int srcOffset, int dstOffset, HashAlgorithm hashAlg, byte[] keyDataSaltBytes, int kdBlockSize, byte[] decryptedKeyValue, int chunk)
 		{
-			byte[] iV = this.GenerateAgileEncryptionKey(hashAlg, keyDataSaltBytes, BitConverter.GetBytes(chunk), null, kdBlockSize);
-			byte[] decrypt = new byte[0x1000];
+			byte[] iV = OpenXmlAgileEncryption.CorrectHashSize(OpenXmlAgileEncryption.HashAppend(hashAlg, keyDataSaltBytes, BitConverter.GetBytes(chunk)), kdBlockSize, 0);
+			byte[] decrypt = new byte[Math.Min(0x1000, src.Length - srcOffset)];
 			Buffer.BlockCopy(src, srcOffset, decrypt, 0, decrypt.Length);
 			int decryptedCount;
 			byte[] array = this.DecryptWithSymmetricKeyAlgorithm(decryptedKeyValue, iV, decrypt, out decryptedCount);
