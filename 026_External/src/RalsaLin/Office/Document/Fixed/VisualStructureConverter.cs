@@ -939,16 +939,16 @@ namespace RalsaLin.Office.Document.Fixed
 				},
 				Borders = new MultipleBordersVisual()
 				{
-					Left = boxBorder.Count > 0 ? new List<SingleBorderVisual>(boxBorder.Keys)[2] : defaultBorder,
-					Right = boxBorder.Count > 0 ? new List<SingleBorderVisual>(boxBorder.Keys)[3] : defaultBorder,
+					Left = boxBorder.Count > 2 ? new List<SingleBorderVisual>(boxBorder.Keys)[2] : defaultBorder,
+					Right = boxBorder.Count > 3 ? new List<SingleBorderVisual>(boxBorder.Keys)[3] : defaultBorder,
 					Top = boxBorder.Count > 0 ? new List<SingleBorderVisual>(boxBorder.Keys)[0] : defaultBorder,
-					Bottom = boxBorder.Count > 0 ? new List<SingleBorderVisual>(boxBorder.Keys)[1] : defaultBorder,
+					Bottom = boxBorder.Count > 1 ? new List<SingleBorderVisual>(boxBorder.Keys)[1] : defaultBorder,
 					Horizontal = boxBorder.Count == 2 ?
 						(boxBorder.Values.ElementAt(0) > boxBorder.Values.ElementAt(1) ?
 						new List<SingleBorderVisual>(boxBorder.Keys)[0] :
 						new List<SingleBorderVisual>(boxBorder.Keys)[1]) : defaultBorder,
-					Vertical = boxBorder.Count > 0 ? new List<SingleBorderVisual>(boxBorder.Keys)[2] : defaultBorder,
-					Frame = boxBorder.Count > 0 ? new List<SingleBorderVisual>(boxBorder.Keys)[3] : defaultBorder
+					Vertical = boxBorder.Count > 2 ? new List<SingleBorderVisual>(boxBorder.Keys)[2] : defaultBorder,
+					Frame = boxBorder.Count > 3 ? new List<SingleBorderVisual>(boxBorder.Keys)[3] : defaultBorder
 				},
 				FirstChar = new FirstCharInfo()
 				{
