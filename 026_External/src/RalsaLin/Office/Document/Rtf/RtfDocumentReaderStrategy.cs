@@ -521,19 +521,19 @@ namespace RalsaLin.Office.Document.Rtf
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void ReadDocumentInformation()
 		{
+			int depth = 0;
 			do
 			{
-				if (this.Iterator.Token.Type == RtfTokenTypes.GroupStart)
-				{
-					if (!this.Iterator.MoveToNextToken())
-						break;
-				}
-
-				if (this.Iterator.Token.Type == RtfTokenTypes.GroupEnd)
+				if (!this.Iterator.MoveToNextToken())
 					break;
 
-				// Reads document information properties.
-				this.ReadDocumentInformationItem();
+				if (this.Iterator.Token.Type == RtfTokenTypes.GroupStart)
+					depth++;
+				else if (this.Iterator.Token.Type == RtfTokenTypes.GroupEnd && depth-- == 0)
+					break;
+				else
+					// Reads document information properties.
+					this.ReadDocumentInformationItem();
 			} while (true);
 		}
 
