@@ -55,9 +55,8 @@ namespace RalsaLin.Office.Document.OpenXml
         }
 
         /// <summary>
-        /// Part order matters. Settings is written before the constant parts, so the settings entry
-        /// there collides with the part that already exists. Preserved parts come last so they
-        /// never claim a path first.
+        /// Part order matters: preserved parts come last so they never claim a path first. Settings
+        /// is written by WriteSettingsXml alone, not among the constant parts.
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         public void Write(DocumentModel document, Stream stream, DocxSaveOptions options)
@@ -346,7 +345,6 @@ namespace RalsaLin.Office.Document.OpenXml
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void WriteConstantParts()
         {
-            this.AddConstantPart("/word/settings.xml", "openword", "application/vnd.openxmlformats-officedocument.wordprocessingml.settings+xml", null);
             this.AddConstantPart("/word/styles.xml", "openword", "application/vnd.openxmlformats-officedocument.wordprocessingml.styles+xml", this.Document.ConstantParts.Styles);
             this.AddConstantPart("/word/fontTable.xml", "openword", "application/vnd.openxmlformats-officedocument.wordprocessingml.fontTable+xml", this.Document.ConstantParts.FontTable);
             this.AddConstantPart("/word/webSettings.xml", "openword", "application/vnd.openxmlformats-officedocument.wordprocessingml.webSettings+xml", this.Document.ConstantParts.WebSettings);
