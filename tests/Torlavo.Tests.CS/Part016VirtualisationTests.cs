@@ -430,6 +430,26 @@ namespace Torlavo.Tests.Part016
         }
 
         [Fact]
+        public void The_diagnostician_choice_keeps_its_operators_when_all_users_mode_is_left_and_taken_again()
+        {
+            using (var fenetre = new Frm_RegenerationDPE_SelDiag())
+            {
+                var prive = System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance;
+                typeof(Frm_RegenerationDPE_SelDiag).GetField("General_Liste_Operateurs", prive).SetValue(fenetre, new List<C_Informations_operateurs>
+                {
+                    new C_Informations_operateurs { ID = -1, Nom = "Martin" }, new C_Informations_operateurs { ID = -2, Nom = "Durand" },
+                });
+                Torlavo.Fonctions_Communes.Fct_Communes_Variables.UtilisateurValidationDPE = false;
+                // All users, back to the user alone, then all users again.
+                for (int clic = 0; clic < 3; clic++)
+                    typeof(Frm_RegenerationDPE_SelDiag).GetMethod("VLabel1_DoubleClick", prive).Invoke(fenetre, new object[] { null, EventArgs.Empty });
+                Torlavo.Fonctions_Communes.Fct_Communes_Variables.UtilisateurValidationDPE = false;
+                Assert.Equal(new object[] { "Martin", "Durand" }, fenetre.DTGV_Operateurs_Bdd.Rows.Cast<System.Windows.Forms.DataGridViewRow>()
+                    .Where(r => !r.IsNewRow).Select(r => r.Cells[fenetre.DTGV_Operateurs_Bdd_Nom.Name].Value));
+            }
+        }
+
+        [Fact]
         public void The_sketch_list_names_the_file_of_the_type_asked_for()
         {
             Liste_Croquis_images.Croquis_Images = new List<C_Croquis_images>

@@ -84,9 +84,6 @@ namespace Torlavo.Virtualisation
             else
             {
                 UtilisateurValidationDPE = false;
-                // Switching back to single-user mode drops the operator list, so the grid is then
-                // empty and reopening all-users mode shows nothing until the list is reloaded.
-                General_Liste_Operateurs = new List<C_Informations_operateurs>();
                 LoadConfig(false);
                 Cmb_SelectionDiagnostiqueurs.Visible = false;
             }
