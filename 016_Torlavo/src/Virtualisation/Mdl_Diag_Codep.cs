@@ -195,7 +195,7 @@ namespace Torlavo.Virtualisation
             // Si on detecte la France, on va regarder par deux méthodes le code postal pour avoir
             // une meilleur fiabilité de l'information
 
-            if (_pays_de_recherche_format.Pays_Lowercase == "france" | CP_saisie.Length > 5)
+            if (_pays_de_recherche_format.Pays_Lowercase == "france")
             {
                 var strPays = Retourner_Pays(combo_pays.Text).Pays_Lowercase;
                 var strRequete = "?codePostal=" + CP_saisie;
