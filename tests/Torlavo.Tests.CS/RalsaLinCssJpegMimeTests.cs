@@ -10,8 +10,8 @@ namespace Torlavo.Tests.CS
 {
     /// <summary>
     /// The document library (part 027, the copy that is built of 017's files): a CSS
-    /// pseudo selector with nested parentheses, the colour profile of a JPEG, and a signed message read from
-    /// a stream and written again.
+    /// pseudo selector with nested parentheses, the colour profile of a JPEG, a JPEG cut inside its Adobe tag,
+    /// and a signed message read from a stream and written again.
     /// </summary>
     public class RalsaLinCssJpegMimeTests
     {
@@ -75,6 +75,17 @@ namespace Torlavo.Tests.CS
             var read = (byte[])decoder.GetType().GetField("colorProfile", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(decoder);
 
             Assert.Equal(profile, read);
+        }
+
+        [Fact]
+        public void AJpegThatEndsInsideTheAdobeTagHasNoColourTransform()
+        {
+            var jpeg = new MemoryStream(new byte[] { 0xFF, 0xD8, 0xFF, 0xEE, 0x00, 0x0E, (byte)'A', (byte)'d', (byte)'o' });
+
+            object decoder = Create("RalsaLin.Drawing.Imaging.JpegBitmapDecoder", jpeg);
+            object transform = decoder.GetType().GetField("adobeColorTransform", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(decoder);
+
+            Assert.Null(transform);
         }
 
         [Fact]

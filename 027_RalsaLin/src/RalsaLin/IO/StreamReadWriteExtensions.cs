@@ -105,8 +105,9 @@ namespace RalsaLin.IO
 		#region Byte String
 
 		/// <summary>
-		/// Compares bytes with the chars of value in order; a mismatch returns false with the
-		/// stream just past that byte. When isNullTerminated, a zero byte must follow.
+		/// Compares bytes with the chars of value in order; a mismatch, or a stream that ends before
+		/// all of value, returns false with the stream just past the last byte read. When
+		/// isNullTerminated, a zero byte must follow.
 		/// </summary>
 		public static bool ReadByteString(this Stream stream, string value, bool isNullTerminated = false)
 		{
@@ -120,7 +121,7 @@ namespace RalsaLin.IO
 				}
 				charCount++;
 			}
-			return !isNullTerminated || stream.ReadByte() == 0;
+			return charCount == value.Length && (!isNullTerminated || stream.ReadByte() == 0);
 		}
 
 		#endregion
