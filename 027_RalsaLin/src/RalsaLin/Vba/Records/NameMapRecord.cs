@@ -7,8 +7,8 @@ using System.IO;
 namespace RalsaLin.Vba.Records
 {
     /// <summary>
-    /// Pair of zero-terminated names, the first as UTF-8 ending in one zero byte and the second as
-    /// UTF-16 ending in two.
+    /// Pair of zero-terminated names, the first in the default code page, as the dir stream's module
+    /// names, ending in one zero byte and the second as UTF-16 ending in two.
     /// </summary>
     [DebuggerDisplay("ModuleName = {" + nameof(ModuleName) + "}, ModuleNameUnicode = {" + nameof(ModuleNameUnicode) + "}")]
     class NameMapRecord : BaseVbaObject<NameMapRecord>
@@ -36,7 +36,7 @@ namespace RalsaLin.Vba.Records
                 byte ReadToBuffer() => buffer[index++] = reader.ReadByte();
 
                 while (ReadToBuffer() != 0) ;
-                ModuleName = System.Text.Encoding.UTF8.GetString(buffer, 0, index - 1);
+                ModuleName = System.Text.Encoding.Default.GetString(buffer, 0, index - 1);
 
                 index = 0;
                 while (ReadToBuffer() != 0 | ReadToBuffer() != 0) ;
@@ -55,7 +55,7 @@ namespace RalsaLin.Vba.Records
         /// </summary>
         public override void Write(BinaryWriter writer)
         {
-            writer.WriteString(ModuleName, System.Text.Encoding.UTF8, false);
+            writer.WriteString(ModuleName, System.Text.Encoding.Default, false);
             writer.Write((byte)0);
 
             writer.WriteString(ModuleNameUnicode, System.Text.Encoding.Unicode, false);
