@@ -142,9 +142,7 @@ namespace RalsaLin.Cryptography.Impl.DotNet
                         case SecureString secureString:
                             return new X509Certificate2(bytes, secureString, keyStorageFlags);
                         case null:
-                            // With no password the key storage flags are not applied, and the
-                            // default flags of the constructor are used.
-                            return new X509Certificate2(bytes);
+                            return new X509Certificate2(bytes, (string)null, keyStorageFlags);
                     }
                     return default;
                 case string filePath:
@@ -167,7 +165,7 @@ namespace RalsaLin.Cryptography.Impl.DotNet
                         case SecureString secureString:
                             return new X509Certificate2(filePath, secureString, keyStorageFlags);
                         case null:
-                            return new X509Certificate2(filePath);
+                            return new X509Certificate2(filePath, (string)null, keyStorageFlags);
                     }
                     return default;
                 default:
