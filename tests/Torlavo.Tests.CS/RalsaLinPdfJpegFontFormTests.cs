@@ -84,6 +84,18 @@ namespace Torlavo.Tests.CS
         }
 
         [Fact]
+        public void AJpegWithAnAdobeMarkerKeepsItsColoursOnceLoadedAsAPdfImage()
+        {
+            object image = RalsaLinCssJpegMimeTests.Invoke(TypeOf("RalsaLin.Pdf.Content.PdfImage").GetMethod("Load", new[] { typeof(Stream) }),
+                null, new MemoryStream(RgbJpeg(200, 40, 40, true)));
+            var pixels = new MemoryStream();
+            using (var data = (Stream)Call(Get(Get(image, "Dictionary"), "ParentStream"), "Open", Enum.ToObject(TypeOf("RalsaLin.Pdf.Objects.PdfStreamDataMode"), 0)))
+                data.CopyTo(pixels);
+
+            AssertColour(new byte[] { 200, 40, 40 }, pixels.ToArray().Take(3).ToArray());
+        }
+
+        [Fact]
         public void AFontEncodingWhoseDifferencesGiveOneGlyphToTwoCodesEncodesText()
         {
             object differences = Call(TypeOf("RalsaLin.Pdf.Objects.PdfArray"), "Create", 0);

@@ -425,7 +425,7 @@ namespace RalsaLin.Drawing.Imaging
 			bool hasColorProfile = colorProfile != null;
 			bool hasXmpMetadata = options.SetMetadata && xmpMetadata != null;
 			// Transform 0 on three-component data means the APP14 segment is dropped when the
-			// image is written.
+			// image is written, and ColorTransform 0 states it in its place.
 			bool hasAdobeTransform = adobeColorTransform == 0 && pixelFormat == BitmapPixelFormat.Rgb24;
 			ColorSpaceType colorSpaceType = pixelFormat.GetColorSpaceType();
 			image.SetColorSpace(colorSpaceType, null, hasColorProfile ? colorProfile : null, isZlibCompressed: false);
@@ -434,7 +434,7 @@ namespace RalsaLin.Drawing.Imaging
 			{
 				image.SetDecode(CmykDecode);
 			}
-			using (System.IO.Stream dest = image.OpenWriteDCTDecode())
+			using (System.IO.Stream dest = image.OpenWriteDCTDecode(hasAdobeTransform ? false : (bool?)null))
 			{
 				// Nothing to drop, so the file is passed through unchanged.
 				if (!hasColorProfile && !hasXmpMetadata && !hasAdobeTransform)
