@@ -348,11 +348,10 @@ namespace RalsaLin.Office.Document.OpenXml
             PreservedOpenXmlFragment preservationData = contentControl.PreservationData as PreservedOpenXmlFragment
                 ?? new PreservedOpenXmlFragment();
 
-            if (!string.IsNullOrEmpty(preservationData["stdEndPr"]))
-                writer.WriteRaw(preservationData["stdEndPr"]);
-
             WriteContentControlProperties(writer, contentControl.Properties, contentControl.ContentControlType,
                                           preservationData);
+            if (!string.IsNullOrEmpty(preservationData["sdtEndPr"]))
+                writer.WriteRaw(preservationData["sdtEndPr"]);
             writer.WriteStartElement("w:sdtContent");
             contentWriter();
             writer.WriteEndElement();

@@ -388,9 +388,9 @@ namespace RalsaLin.Document.OpenXml
             writer.WriteStartElement("w:sdt");
             PreservedOpenXmlFragment preservedOpenXmlFragment = contentControl.PreservationData as PreservedOpenXmlFragment ?? new PreservedOpenXmlFragment();
             WriteContentControlProperties(writer, contentControl.Properties, contentControl.ContentControlType, preservedOpenXmlFragment);
-            if (!String.IsNullOrEmpty(preservedOpenXmlFragment["stdEndPr"]))
+            if (!String.IsNullOrEmpty(preservedOpenXmlFragment["sdtEndPr"]))
             {
-                writer.WriteRaw(preservedOpenXmlFragment["stdEndPr"]);
+                writer.WriteRaw(preservedOpenXmlFragment["sdtEndPr"]);
             }
             writer.WriteStartElement("w:sdtContent");
             contentWriter();
