@@ -39,7 +39,7 @@ namespace RalsaLin.Office.Mime.Serialization
 			if (this.Current >= 0)
 			{
 				// The inner reader ending before length bytes throws rather than ending early.
-				if (!this.inner.ReadNext())
+				if (!this.inner.ReadNext() && this.Index + 1 < this.length)
 					CharProcessor.ThrowEndOfStream();
 				this.Index++;
 				if (this.Index < this.length)
