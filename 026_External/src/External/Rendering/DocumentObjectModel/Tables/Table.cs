@@ -311,10 +311,10 @@ namespace External.Rendering.DocumentObjectModel.Tables
                 this.RemoveRowAt(this.Rows.Count - 1);
         }
 
-        private Row InsertRow(int index, Row sourceRow, Func<CellData, CellData> cellDataImporter)
+        private Row InsertRow(int index, Row sourceRow, Func<CellData, CellData, CellData> cellDataImporter)
         {
             IList<CellData> sourceRowCells = sourceRow.Cells.Cast<CellData>().ToList();
-            return this.InsertRow(index, i => cellDataImporter(sourceRowCells[i]));
+            return this.InsertRow(index, i => cellDataImporter(sourceRowCells[i], new CellData(this, this.rows[index], this.columns[i])));
         }
 
         public Row AddRow(Row sourceRow)
@@ -390,14 +390,18 @@ namespace External.Rendering.DocumentObjectModel.Tables
             }
         }
 
-        private static CellData ImportAddedCellData(CellData sourceCellData)
+        private static CellData ImportAddedCellData(CellData sourceCellData, CellData cellData)
         {
-            return sourceCellData;
+            cellData.Content = sourceCellData.Content;
+            cellData.Format = sourceCellData.Format;
+            return cellData;
         }
 
-        private static CellData ImportPrependedCellData(CellData sourceCellData)
+        private static CellData ImportPrependedCellData(CellData sourceCellData, CellData cellData)
         {
-            return sourceCellData;
+            cellData.Content = sourceCellData.Content;
+            cellData.Format = sourceCellData.Format;
+            return cellData;
         }
     }
 
