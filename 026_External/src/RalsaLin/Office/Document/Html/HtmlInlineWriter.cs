@@ -124,7 +124,7 @@ namespace RalsaLin.Office.Document.Html
 			else
 			{
 				this.writer.WriteStartElement("img");
-				this.writer.WriteAttributeString("src", this.embedPictures ? "data:image/png;base64," : Path.ChangeExtension(this.exportPictures ? ("pictures/" + picture.Id.ToString()) : picture.Id.ToString(), ".png"));
+				this.writer.WriteAttributeString("src", this.embedPictures ? "data:image/png;base64," + Convert.ToBase64String(HtmlPicturesExporter.GetPictureBytes(picture, this.imageCache)) : Path.ChangeExtension(this.exportPictures ? ("pictures/" + picture.Id.ToString()) : picture.Id.ToString(), ".png"));
 				this.writer.WriteAttributeString("width", width.ToString(CultureInfo.InvariantCulture));
 				this.writer.WriteAttributeString("height", height.ToString(CultureInfo.InvariantCulture));
 				this.writer.WriteAttributeString("style", "vertical-align:" + PictureVerticalAlignmentConverter.ToString((int)picture.VerticalAlignment));
