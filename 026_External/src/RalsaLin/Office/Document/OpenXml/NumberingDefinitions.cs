@@ -487,6 +487,7 @@ namespace RalsaLin.Office.Document.OpenXml
             int abstractNumId = XConvert.ToInt32(num.GetWmlElement("abstractNumId").GetWmlValAttribute());
 
             var listLevelOverrides = new List<KeyValuePair<int, ListLevelFormatData>>();
+            var startOverrides = new Dictionary<int, int>();
             foreach (XElement child in num.Elements())
             {
                 if (child.NameEqualsTo(Namespaces.Wml, "lvlOverride"))
@@ -498,6 +499,10 @@ namespace RalsaLin.Office.Document.OpenXml
                     string rPrStyle;
                     var lvlOverride = this.ReadNumberingLevelDefinitionOverride(child, out ilvl, out startOverride, out pStyle, out pPrStyle, out rPrStyle);
                     listLevelOverrides.Add(lvlOverride);
+                    if (startOverride != null)
+                    {
+                        startOverrides[ilvl] = startOverride.Value;
+                    }
                 }
                 else if (child.NameEqualsTo(Namespaces.Wml, "startOverride"))
                 {
@@ -516,8 +521,9 @@ namespace RalsaLin.Office.Document.OpenXml
             ListLevelFormatData[] listLevels = abstractNumStyle.ListLevels;
             foreach (var lvlOverride in listLevelOverrides)
             {
-                // Overrides with no lvl child or an out-of-range level are ignored.
-                if (lvlOverride.Value != null && lvlOverride.Key >= 0 && lvlOverride.Key < listLevels.Length)
+                // Overrides with neither a lvl child nor a startOverride, or with an out-of-range
+                // level, are ignored.
+                if ((lvlOverride.Value != null || startOverrides.ContainsKey(lvlOverride.Key)) && lvlOverride.Key >= 0 && lvlOverride.Key < listLevels.Length)
                 {
                     // The level array is copied on the first valid override only, so the abstract
                     // definition is never changed and an instance without overrides keeps the same
@@ -526,7 +532,13 @@ namespace RalsaLin.Office.Document.OpenXml
                     {
                         listLevels = (ListLevelFormatData[])listLevels.Clone();
                     }
-                    listLevels[lvlOverride.Key] = lvlOverride.Value;
+                    // A startOverride alone restarts a copy of the abstract level.
+                    listLevels[lvlOverride.Key] = lvlOverride.Value ?? listLevels[lvlOverride.Key].Clone();
+                    int start;
+                    if (startOverrides.TryGetValue(lvlOverride.Key, out start))
+                    {
+                        listLevels[lvlOverride.Key].StartAt = start;
+                    }
                 }
             }
             this.numberingDefinitions.SetNum(numId, new ListStyleInstance(abstractNumStyle, listLevels));
