@@ -68,7 +68,7 @@ namespace RalsaLin.Office.Document.Tables
         internal void SetOwner(IFormatProvider<TableCellFormatData> parent, ref TableCellFormatData tableCellFormatDataField)
         {
             this.provider = new PropertyDataProvider<TableCellFormatData>(parent, tableCellFormatDataField);
-            this.borders = new MultipleBorders(new TableCellBorderResolver(supportedBorderTypes.Length - 1));
+            this.borders = new MultipleBorders(this.provider, supportedBorderTypes, this.ResolveBorder, this.UpdateBorders);
         }
 
         /// <summary>
