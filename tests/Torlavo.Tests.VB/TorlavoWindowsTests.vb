@@ -204,6 +204,19 @@ Public Class TorlavoWindowsTests
         Assert.Equal("annulé", minutee.Tag)
     End Sub
 
+    ' The number input box shows its prompt, its box and each key of its keypad in the window, apart from the others.
+    <Fact>
+    Public Sub La_saisie_d_un_nombre_montre_chaque_touche_a_sa_place()
+        Using saisie As New Input_texte_nombre("Rentrer un nombre de mesure puis valider", "Mesure", "12")
+            saisie.Show()
+            Dim controles As List(Of Control) = saisie.Controls.Cast(Of Control)().ToList()
+            For Each c As Control In controles
+                Assert.True(saisie.ClientRectangle.Contains(c.Bounds), c.Name)
+                Assert.DoesNotContain(controles, Function(autre) autre IsNot c AndAlso autre.Bounds.IntersectsWith(c.Bounds))
+            Next
+        End Using
+    End Sub
+
     Private Function Demarrer_serveur_de_mise_a_jour(ByVal racine As String) As Process
         Dim depot As String = AppDomain.CurrentDomain.BaseDirectory
         Do Until File.Exists(Path.Combine(depot, "Torlavo.sln"))

@@ -75,7 +75,7 @@ Partial Class Input_texte_nombre
         '
         Me.Btn_Annuler.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.Btn_Annuler.BackColor = System.Drawing.Color.FromArgb(CType(CType(247, Byte), Integer), CType(CType(148, Byte), Integer), CType(CType(30, Byte), Integer))
-        Me.Btn_Annuler.Location = New System.Drawing.Point(10, 425)
+        Me.Btn_Annuler.Location = New System.Drawing.Point(10, 490)
         Me.Btn_Annuler.Name = "Btn_Annuler"
         Me.Btn_Annuler.Size = New System.Drawing.Size(91, 23)
         Me.Btn_Annuler.TabIndex = 14
@@ -86,7 +86,7 @@ Partial Class Input_texte_nombre
         '
         Me.Btn_Valider.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.Btn_Valider.BackColor = System.Drawing.Color.YellowGreen
-        Me.Btn_Valider.Location = New System.Drawing.Point(165, 425)
+        Me.Btn_Valider.Location = New System.Drawing.Point(165, 490)
         Me.Btn_Valider.Name = "Btn_Valider"
         Me.Btn_Valider.Size = New System.Drawing.Size(91, 23)
         Me.Btn_Valider.TabIndex = 13
@@ -301,7 +301,7 @@ Partial Class Input_texte_nombre
         '
         Me._Btn_CalOK.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me._Btn_CalOK.Location = New System.Drawing.Point(11, 10)
+        Me._Btn_CalOK.Location = New System.Drawing.Point(11, 430)
         Me._Btn_CalOK.Name = "_Btn_CalOK"
         Me._Btn_CalOK.Size = New System.Drawing.Size(75, 55)
         Me._Btn_CalOK.TabIndex = 60
@@ -325,7 +325,7 @@ Partial Class Input_texte_nombre
         '
         Me._Btn_CalSupp.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me._Btn_CalSupp.Location = New System.Drawing.Point(95, 10)
+        Me._Btn_CalSupp.Location = New System.Drawing.Point(95, 430)
         Me._Btn_CalSupp.Name = "_Btn_CalSupp"
         Me._Btn_CalSupp.Size = New System.Drawing.Size(75, 55)
         Me._Btn_CalSupp.TabIndex = 58
@@ -337,7 +337,7 @@ Partial Class Input_texte_nombre
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(266, 451)
+        Me.ClientSize = New System.Drawing.Size(266, 516)
         Me.Controls.Add(Me._Btn_CalParferm)
         Me.Controls.Add(Me._Btn_CalParouv)
         Me.Controls.Add(Me._Btn_CalDiv)
