@@ -483,6 +483,27 @@ Public Class TorlavoWindowsTests
         Assert.Equal("VIDE", disposition)
     End Sub
 
+    ' The list's column settings: the arrows move the column selected among the current ones up or down the list.
+    <Fact>
+    Public Sub Les_fleches_deplacent_la_colonne_choisie_dans_la_liste()
+        Using fenetre As New Torlavo.Fonction_MiveZo.FrameParam_Liste_Colonnes(New Dictionary(Of String, Torlavo.Fonction_Communes.C_Info_liste_colonnes))
+            fenetre.Show()
+            For Each titre As String In {"N°", "Date", "Lieu", "Client"}
+                fenetre.Dtgv_Actuel.Rows.Add(titre, titre, 80)
+            Next
+            fenetre.Dtgv_Toutes.Rows.Add("Ville", "Ville", 80)
+            fenetre.Dtgv_Toutes.Rows(0).Selected = True
+            Dim titres As Func(Of String()) = Function() fenetre.Dtgv_Actuel.Rows.Cast(Of DataGridViewRow)().Select(Function(l) CStr(l.Cells(1).Value)).ToArray()
+            fenetre.Dtgv_Actuel.ClearSelection()
+            fenetre.Dtgv_Actuel.Rows(2).Selected = True
+            fenetre.Btn_fleche_haut.PerformClick()
+            Assert.Equal({"N°", "Lieu", "Date", "Client"}, titres())
+            fenetre.Btn_fleche_bas.PerformClick()
+            fenetre.Btn_fleche_bas.PerformClick()
+            Assert.Equal({"N°", "Date", "Client", "Lieu"}, titres())
+        End Using
+    End Sub
+
     ' The cloud options: what is ticked and validated, and this computer set as the billing one, are kept once the
     ' options window closes, and shown again on the next opening.
     <Fact>

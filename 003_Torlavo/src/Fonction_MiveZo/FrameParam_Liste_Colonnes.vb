@@ -93,7 +93,7 @@ Partial Class FrameParam_Liste_Colonnes
 
 
     Private Sub Btn_fleche_haut_Click(sender As Object, e As EventArgs) Handles Btn_fleche_haut.Click
-        Monte_Ligne_dans_DTGV(Me.Dtgv_Toutes)
+        Monte_Ligne_dans_DTGV(Me.Dtgv_Actuel)
         Colorier_DTGV()
     End Sub
 
@@ -151,9 +151,9 @@ Partial Class FrameParam_Liste_Colonnes
                 _ligne = DTGV.Rows(_ligne_selectionne.Index - 1)
 
 
-                ' Only the highlight moves up a row; the rows keep their order.
-                _ligne_selectionne.Selected = False
-                _ligne.Selected = True
+                ' The row above moves below the selected one, which keeps its highlight.
+                DTGV.Rows.Remove(_ligne)
+                DTGV.Rows.Insert(_ligne_selectionne.Index + 1, _ligne)
 
             End If
         Else
@@ -183,9 +183,9 @@ Partial Class FrameParam_Liste_Colonnes
             If _ligne_selectionne.Index < DTGV.Rows.Count - 1 Then
                 _ligne = DTGV.Rows(_ligne_selectionne.Index + 1)
 
-                ' Only the highlight moves down a row; the rows keep their order.
-                _ligne_selectionne.Selected = False
-                _ligne.Selected = True
+                ' The row below moves above the selected one, which keeps its highlight.
+                DTGV.Rows.Remove(_ligne)
+                DTGV.Rows.Insert(_ligne_selectionne.Index, _ligne)
             End If
         Else
             MsgBox("Il faut selectionner une ligne!")
