@@ -69,6 +69,17 @@ namespace Torlavo.Tests.Part014
             Assert.Equal(HatchStyle.DiagonalCross, ((HatchBrush)forme.Brush_Style).HatchStyle);
         }
 
+        // The opacity of the parameters is a percentage: 100 draws the outline and the fill fully opaque.
+        [Fact]
+        public void A_shape_at_full_opacity_is_drawn_opaque()
+        {
+            Color fond = Color.White;
+            var plan = new C_Sketch_Properties(100, 200, 96, 96, 1.0, ref fond, "m");
+            var ligne = new C_Shape_Line(new C__Sketch_Base_Shape_Names().F_Ligne);
+            Assert.Equal(255, ligne.Couleur_pour_dessiner("", plan).A);
+            Assert.Equal(255, ligne.CouleurDeFond_pour_dessiner("", plan).A);
+        }
+
         [Fact]
         public void A_sector_from_the_right_of_its_centre_to_the_left_keeps_its_angles_however_often_it_is_drawn()
         {

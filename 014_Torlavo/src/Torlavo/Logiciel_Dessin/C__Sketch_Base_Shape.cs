@@ -244,18 +244,16 @@ namespace Torlavo.Logiciel_Dessin
             return retShape;
         }
         /// <summary>
-        /// Works out the outline colour with the shape's raw Alfa_Value as alpha. Color.FromArgb
-        /// throws if alpha or any channel falls outside 0..255, so Alfa_Value must already be in
-        /// that range.
+        /// Works out the outline colour with the shape's Alfa_Value, a percentage, scaled to a
+        /// 0..255 alpha.
         /// </summary>
         public Color Couleur_pour_dessiner(string __ClefComposant_Appartenance, C_Sketch_Properties __C_Sketch_Properties, bool Use_master_component = false)
         {
             C__Sketch_Base_Shape Shape = this;
             Color retColor = Shape.Color_Background_Color;
             int shadowVal = 0;
-            // Alfa_Value is passed to FromArgb unscaled here, unlike ColorWithDefAlfaValue, which
-            // multiplies by 2.55. For example, 100 gives alpha 100 here but 255 there.
-            int contourAlfa = Shape.Alfa_Value;
+            // Alfa_Value is scaled by 2.55, as in ColorWithDefAlfaValue: 100 gives alpha 255.
+            int contourAlfa = Shape.AlfaValue_255();
 
             // Every branch leaves shadowVal at 0, so subtracting it never changes a channel. Any
             // non-zero value would need clamping, because a channel below 0 makes FromArgb throw.
@@ -343,7 +341,7 @@ namespace Torlavo.Logiciel_Dessin
                 if (OItem_Group != null)
                     retColor = OItem_Group.Color_Background_Color;
 
-                retColor = Color.FromArgb(Shape.Alfa_Value, retColor.R - shadowVal, retColor.G - shadowVal, retColor.B - shadowVal);
+                retColor = Color.FromArgb(Shape.AlfaValue_255(), retColor.R - shadowVal, retColor.G - shadowVal, retColor.B - shadowVal);
                 return retColor;
             }
             //
@@ -351,7 +349,7 @@ namespace Torlavo.Logiciel_Dessin
             if (!Shape.Shape_Is_Of_Type(C__Sketch_Base_Shape_Names.Forme_Escalier)) // not staircase 
             {
                 retColor = Shape.Color_Background_Color;
-                retColor = Color.FromArgb(Shape.Alfa_Value, retColor.R - shadowVal, retColor.G - shadowVal, retColor.B - shadowVal);
+                retColor = Color.FromArgb(Shape.AlfaValue_255(), retColor.R - shadowVal, retColor.G - shadowVal, retColor.B - shadowVal);
                 return retColor;
             }
             //
@@ -369,13 +367,13 @@ namespace Torlavo.Logiciel_Dessin
                     retColor = OParametreEscalier.MarcheColor;
                 // In this branch shadowVal is not subtracted, unlike the other branches. While it
                 // stays 0 the result is the same.
-                retColor = Color.FromArgb(Shape.Alfa_Value, retColor.R, retColor.G, retColor.B);
+                retColor = Color.FromArgb(Shape.AlfaValue_255(), retColor.R, retColor.G, retColor.B);
 
             } else
             {
                 // Case 4 : other staircase elements
                 retColor = Shape.Color_Background_Color;
-                retColor = Color.FromArgb(Shape.Alfa_Value, retColor.R - shadowVal, retColor.G - shadowVal, retColor.B - shadowVal);
+                retColor = Color.FromArgb(Shape.AlfaValue_255(), retColor.R - shadowVal, retColor.G - shadowVal, retColor.B - shadowVal);
             }
            
 
@@ -709,8 +707,7 @@ namespace Torlavo.Logiciel_Dessin
         public void Apply_Style_From_Parameters(C__Sketch_Base_Shape_Parameters _t_Parametres_Defaut_Composants)
         {
             this.Color_Background_Color = _t_Parametres_Defaut_Composants.Color_Background_Color;
-            // The percentage alpha is copied as is. Later use decides whether it is scaled by 2.55
-            // or used raw.
+            // The percentage alpha is copied as is; it is scaled by 2.55 where a colour is made.
             this.Alfa_Value = _t_Parametres_Defaut_Composants.Alfa_Value_Couleur_Fond;
             this.Color_Foreground_Color = _t_Parametres_Defaut_Composants.Color_Contour;
             this.Thickness_Line_Value = _t_Parametres_Defaut_Composants.Thickness_Line;
