@@ -91,7 +91,8 @@ namespace Torlavo.Tests.Part014
             Assert.Equal(debut, secteur.StartAngle());
         }
 
-        // A sector whose start lies left of its centre, or on the centre's X, and whose end lies right of it is drawn.
+        // A sector whose start lies left of its centre, or on the centre's X, and whose end lies right of it is drawn,
+        // over the top from its start to its end.
         [Fact]
         public void A_sector_from_the_left_of_its_centre_or_from_its_middle_to_the_right_is_drawn()
         {
@@ -103,8 +104,22 @@ namespace Torlavo.Tests.Part014
                 var calque = new C_Sketch_Layer("SECTEUR");
                 calque.Lst_Shapes.Add(secteur);
                 using (var image = Part014DessinCarrezTests.Enregistrer(calque, false))
-                    Assert.Contains(Enumerable.Range(88, 10), y => Part014DessinCarrezTests.Noir(image, 75, y));
+                    Assert.Contains(Enumerable.Range(2, 10), y => Part014DessinCarrezTests.Noir(image, 75, y));
             }
+        }
+
+        // A sector placed away from the plan's origin starts at its start point: from the right of its centre to below it,
+        // it is drawn as the lower right quarter.
+        [Fact]
+        public void A_sector_away_from_the_origin_starts_at_its_start_point()
+        {
+            var secteur = (C_Shape_Sector)Part014DessinCarrezTests.Forme(new C_Shape_Sector(new C__Sketch_Base_Shape_Names().F_Secteur), 100, 0, 200, 100);
+            secteur.OldPt = new Point(200, 50);
+            secteur.secondpoint_for_creation = new Point(150, 100);
+            var calque = new C_Sketch_Layer("SECTEUR");
+            calque.Lst_Shapes.Add(secteur);
+            using (var image = Part014DessinCarrezTests.Enregistrer(calque, false))
+                Assert.Contains(Enumerable.Range(80, 10), y => Part014DessinCarrezTests.Noir(image, 185, y));
         }
     }
 }

@@ -290,19 +290,21 @@ namespace Torlavo.Logiciel_Dessin
         }
 
         /// <summary>
-        /// Angle at the box centre between (0,1) and OldPt. The helper's result is mirrored to 360
-        /// - angle when OldPt lies left of the centre, so both halves map into 0..360.
+        /// Angle at the box centre from the X axis's direction to OldPt. The helper's result is
+        /// mirrored to 360 - angle when OldPt lies above the centre, so both halves map into 0..360,
+        /// clockwise on the screen as DrawArc takes it.
         /// </summary>
         public double StartAngle()
         {
-            Point a = new Point(0, 1);
+            Point a = new Point(1, 0);
             Point b = this.OldPt;
             // The centre is the midpoint of the two corners, with integer division.
             Point c = new Point(Points[0].X + (Points[1].X - Points[0].X) / 2, Points[0].Y + (Points[1].Y - Points[0].Y) / 2);
+            a.Offset(c);
 
             double angle = total_du_programme.Geo.Geometry.Points_Angle_Degree(a, b, c);
 
-            if (this.OldPt.X - c.X <0)
+            if (this.OldPt.Y - c.Y <0)
             {
                 angle = 360 - angle;
             }
@@ -312,7 +314,7 @@ namespace Torlavo.Logiciel_Dessin
 
         /// <summary>
         /// The result depends on which side of the centre OldPt and secondpoint_for_creation fall;
-        /// a point exactly on the centre's X counts as right of it, as in StartAngle.
+        /// a point exactly on the centre's X counts as right of it.
         /// </summary>
         public double SweepAngle()
         {
