@@ -253,6 +253,15 @@ namespace Torlavo.Tests.CS
         }
 
         [Fact]
+        public void ASectionLeftOutOfAFormIsPrintedEmptyAndTheOthersAsEntered()
+        {
+            ImpressionPppt impression = Pppt(j => j["copropriete"]["instance"]["corps"]["sections"][2].Remove());
+            Assert.Empty(impression.Copropriete.Section("ADMIN_COMMENTAIRE_COPRO").Lignes);
+            var copro = RapportPppt.Construire(impression, new DateTime(2025, 6, 1)).Copropriete.Balises.ToDictionary(b => b.Key, b => b.Value);
+            Assert.Equal("Syndicat Les Tilleuls", copro["li_ppt_copro_nom"]);
+        }
+
+        [Fact]
         public void WorksWithoutAPostAreLeftOutAndAColumnWithoutVatSumsPricesExcludingTax()
         {
             ImpressionPppt impression = Pppt(j =>

@@ -115,9 +115,9 @@ namespace Torlavo.ExtensionsBasiques.Pppt.Impression
                 // If two sections have the same id, the last one wins.
                 saisies[Json.Scalaire(section.Value<JToken>("id"))] = section;
             }
-            // Each catalogue section must have an entry with the same id in the body, or the
-            // indexer throws KeyNotFoundException. Sections found only in the body are ignored.
-            return new FormulairePppt(modele.Select(section => section.Resoudre(saisies[section.Id])).ToList());
+            // A catalogue section with no entry of the same id in the body is resolved empty.
+            // Sections found only in the body are ignored.
+            return new FormulairePppt(modele.Select(section => section.Resoudre(saisies.TryGetValue(section.Id, out JToken saisie) ? saisie : new JObject())).ToList());
         }
 
         /// <summary>Modèle officiel d'une section, tel que fourni par le catalogue ADEME.</summary>
