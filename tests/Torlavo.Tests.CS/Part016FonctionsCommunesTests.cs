@@ -173,6 +173,10 @@ namespace Torlavo.Tests.Part016
                     fenetre.Chk_OM.Checked = true;
                     fenetre.Btn_Filtrer.PerformClick();
                     Assert.Equal(" F1 ", Assert.Single(fenetre.DTGV.Rows.Cast<DataGridViewRow>()).Cells[4].Value);
+                    // Two types checked: the rows of either type are listed.
+                    fenetre.Chk_EM.Checked = true;
+                    fenetre.Btn_Filtrer.PerformClick();
+                    Assert.Equal(new[] { " F1 ", " F2 " }, fenetre.DTGV.Rows.Cast<DataGridViewRow>().Select(r => (string)r.Cells[4].Value).OrderBy(v => v));
                 }
             }
             finally { Directory.Delete(dossier, true); }

@@ -393,23 +393,24 @@ namespace Torlavo.Fonction_LDiag
                 foreach (var maligne in _liste_des_lignes)
                 {
                     // Filtrer : Si l'utilisateur ne veut pas certaines lignes (dont le Type Est pas souhaité) alors ne pas afficher la ligne
-                    if ((Chk_OM.Checked == true && (maligne.Log_Type.Contains("OM") == false & maligne.Log_Type.Contains("OD") == false)) |
-                        (Chk_EM.Checked == true && (maligne.Log_Type.Contains("EM") == false & maligne.Log_Type.Contains("ED") == false)) |
-                            (Chk_OMAJ.Checked == true && maligne.Log_Type.Contains("ORD") == false) |
-                            (Chk_EMAJ.Checked == true && maligne.Log_Type.Contains("ERD") == false) |
-                            (Chk_SUPP.Checked == true && maligne.Log_Type.Contains("SXD") == false) |
-                            (Chk_TRANS.Checked == true && maligne.Log_Type.Contains("TXD") == false) |
+                    if (((Chk_OM.Checked | Chk_EM.Checked | Chk_OMAJ.Checked | Chk_EMAJ.Checked | Chk_SUPP.Checked | Chk_TRANS.Checked) &&
+                        !((Chk_OM.Checked == true && (maligne.Log_Type.Contains("OM") | maligne.Log_Type.Contains("OD"))) |
+                            (Chk_EM.Checked == true && (maligne.Log_Type.Contains("EM") | maligne.Log_Type.Contains("ED"))) |
+                            (Chk_OMAJ.Checked == true && maligne.Log_Type.Contains("ORD")) |
+                            (Chk_EMAJ.Checked == true && maligne.Log_Type.Contains("ERD")) |
+                            (Chk_SUPP.Checked == true && maligne.Log_Type.Contains("SXD")) |
+                            (Chk_TRANS.Checked == true && maligne.Log_Type.Contains("TXD")))) |
                             (Txt_Recherche_DATA.Text != "" && maligne.Log_AllDATA.Contains(Txt_Recherche_DATA.Text) == false) |
                             (Txt_Recherche_ID.Text != "" && maligne.Log_id.Contains(Txt_Recherche_ID.Text) == false) |
                             (Txt_Recherche_Dossier.Text != "" && maligne.Log_NumDossier.Contains(Txt_Recherche_Dossier.Text) == false) |
                             (Txt_Recherche_Facture.Text != "" && maligne.Log_NumFacture.Contains(Txt_Recherche_Facture.Text) == false)
                         )
                     {
-                        // A row is kept only if it passes every active test, so checked types
-                        // combine as AND. With both OM and EM checked, a row passes only if its
-                        // type contains OM or OD and also EM or ED. With no box checked, every
-                        // type is shown. All matches are case-sensitive substring tests. The
-                        // Données search looks at the full text, not at the truncated text shown.
+                        // A row is kept if its type fits one of the checked types and it passes
+                        // every search box. With both OM and EM checked, a row passes if its type
+                        // contains OM, OD, EM or ED. With no box checked, every type is shown. All
+                        // matches are case-sensitive substring tests. The Données search looks at
+                        // the full text, not at the truncated text shown.
                         continue;
                     }
                     else
