@@ -107,7 +107,8 @@ L0:
     Public Sub Fin_Edition(PDF_Destination As String, Optional ByVal userPassword As String = "", Optional ByVal ownerPassword As String = "", Optional ByVal ALLOW_PRINTING As Boolean = True)
         On Error GoTo L0
         If Not C__Run_Clef_TORLAVO_fonctions_test() Then : Exit Sub : End If
-
+        ' Open_pdf failed or stopped early: no temp file replaces the destination.
+        If Fichier_traite Is Nothing Then : Exit Sub : End If
 
         Fichier_traite.Close()
         Fichier_traite_flux.Close()

@@ -180,6 +180,17 @@ Public Class AddressBookMailSpreadsheetPdfTests
     End Sub
 
     <Fact>
+    Public Sub A_pdf_that_cannot_be_opened_to_be_stamped_is_kept()
+        Dim source As String = Pdf("source", 50, 50)
+        Pdf_Manipulation.ProtectPDF(source, "lecteur", "auteur", True, False)
+        Dim avant As Byte() = File.ReadAllBytes(source)
+        Dim traitement As New Pdf_Traitement()
+        traitement.Open_pdf(source, "autre", ClefPdf)
+        traitement.Fin_Edition(source)
+        Assert.Equal(avant, File.ReadAllBytes(source))
+    End Sub
+
+    <Fact>
     Public Sub Protection_forbids_printing_only_when_asked()
         Dim imprimable As String = Pdf("imprimable", 50, 50), non_imprimable As String = Pdf("non_imprimable", 50, 50)
         Pdf_Manipulation.ProtectPDF(imprimable, "", "auteur", True, False)
