@@ -74,7 +74,8 @@ L0:
         If Not C__Run_Clef_TORLAVO_fonctions_test() Then : Exit Function : End If
         If ClefCryptage <> "sdfs654fze541z635ef46z5f13sd2fd" Then : Return 0 : End If
 
-        Fichier_original = Nothing
+        ' A reader of its own: the one of an open edition stays with its stamper.
+        Dim Fichier_original As PdfReader = Nothing
 
         Dim NbPage As Integer
         If Fichier_original Is Nothing Then

@@ -180,6 +180,22 @@ Public Class AddressBookMailSpreadsheetPdfTests
     End Sub
 
     <Fact>
+    Public Sub Counting_the_pages_of_another_pdf_leaves_the_open_one_stamped_on_every_page()
+        Dim fusion As String = Path.Combine(racine, "fusion.pdf")
+        Assert.True(New Pdf_Traitement().MergePdfFilesWithBookmarks({Pdf("a", 100, 200), Pdf("b", 300, 400)}, fusion))
+        Dim marque As String = Path.Combine(racine, "marque.pdf")
+        Dim traitement As New Pdf_Traitement()
+        traitement.Open_pdf(fusion, "", ClefPdf)
+        Assert.Equal(1, traitement.Nb_Pages_dans_PDF(Pdf("c", 50, 50), "", ClefPdf))
+        traitement.AddWatermarkText({"COPIE"})
+        traitement.Fin_Edition(marque)
+
+        Dim lu As New PdfReader(marque)
+        Assert.Contains("(COPIE)", System.Text.Encoding.ASCII.GetString(lu.GetPageContent(2)))
+        lu.Close()
+    End Sub
+
+    <Fact>
     Public Sub A_pdf_that_cannot_be_opened_to_be_stamped_is_kept()
         Dim source As String = Pdf("source", 50, 50)
         Pdf_Manipulation.ProtectPDF(source, "lecteur", "auteur", True, False)
